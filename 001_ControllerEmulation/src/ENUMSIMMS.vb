@@ -1,0 +1,13 @@
+Public Enum NWWViolationType
+  None
+  ZeroAllRuntimes
+  AdjustProgram
+End Enum
+
+''' <summary>
+''' It is Byte-backed with explicit values, so renaming members keeps their numbers.
+''' </summary>
+Public Enum ProgramStackOverlapSetting As Byte
+  Stack_e = 0
+  Overlap_e = 1
+End Enum

@@ -1,0 +1,683 @@
+Option Compare Text
+
+Imports System.Data
+Imports GenericCommManager
+Imports IMSCore
+Imports Infragistics.Win.UltraWinGrid
+Imports Infragistics.Win
+Imports System.Collections.Generic
+
+Partial Public Class ctlETSettings
+    Inherits System.Windows.Forms.UserControl
+
+#Region "Member Variables"
+    Private amt As L337Toolkit.UnexpectedExceptionHandler
+
+    Private amv As CoreFramework.ETSettingsItems
+    Private amw As CoreFramework.ETEnumStringConversion
+    Private anm As Boolean
+    Private ann As Boolean
+
+    Private anq As CoreFramework.Plants
+
+    Private aoa As Integer
+    Private aob As Integer
+    Private aod As Boolean
+
+    Private aoi As Hashtable
+
+#End Region
+
+#Region "Properties"
+
+    Public Overloads Property Controller() As CoreFramework.ControllerBase
+        Get
+            Return _controller
+        End Get
+        Set(ByVal value As CoreFramework.ControllerBase)
+            _controller = value
+
+            Try
+                If Not value Is Nothing Then
+                    ' The site's plant list is cached in anq for filling the plant combo in
+                    ' Populate.
+                    anq = _controller.Site.System.PlantsObj
+
+                    If value.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.English Then
+                        _nudDeficit.Maximum = 5
+                        _nudPrecip.Maximum = 5
+                    Else
+                        ' Limits are 5 inches, either as-is or converted to millimetres. At 25.4
+                        ' mm per inch that gives 127.
+                        _nudDeficit.Maximum = CType(5 * CoreFramework.ControllerBase.InchesToMillimeters(1), Decimal)
+                        _nudPrecip.Maximum = CType(5 * CoreFramework.ControllerBase.InchesToMillimeters(1), Decimal)
+                    End If
+                End If
+
+                ' The cycle/soak editor and the ET and rain values control receive the same
+                ' controller, including Nothing.
+                _cycleSoakEditor.Controller = value
+
+                aod = False
+
+                ' The grid is rebuilt only while the ET settings sub-screen of irrigation programs
+                ' is showing.
+                If ApplicationFeaturesManager.ApplicationScreen = ApplicationScreen_e.IrrigProgs AndAlso ApplicationFeaturesManager.ApplicationSubScreen = ApplicationSubScreen_e.ETSettings Then
+                    Populate()
+                End If
+
+                CtlETandRainValues1.Controller = value
+
+            Catch ex As Exception
+                amt.HandleException(ex, True)
+            End Try
+        End Set
+    End Property
+
+#End Region
+
+#Region "Private Methods"
+
+    ''' --------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Adding Items to the Grid at Runtime
+    ''' </summary>
+    ''' <remarks>
+    ''' </remarks>
+    ''' <history>
+    ''' 	1/16/2006	Created  - SWMD-1652
+    ''' </history>
+    ''' --------------------------------------------------------------------------------
+    Private Sub h()
+        Try
+            With Me.grdETSettings
+                .Controls.Add(_soilType) 'SWMD-1651
+                .Controls.Add(_nudSlopePct)
+                .Controls.Add(_sunType)
+                .Controls.Add(_maturityType)
+                .Controls.Add(_plantType)
+                .Controls.Add(_sprinklerType)
+                .Controls.Add(_ETProg)
+                .Controls.Add(_nudDeficit)
+                .Controls.Add(_nudPrecip)
+                .Controls.Add(_nudETPct)
+
+                .Controls.Add(_cycleSoakEditor)
+                .Controls.Add(_nudEfficy)
+                .Controls.Add(_cboCSMode)
+
+                'Setting Nud ranges
+                _nudDeficit.Minimum = 0
+                _nudDeficit.Maximum = 1 'SWMD-2110: Changed the maximum value as 1
+                _nudDeficit.Increment = 0.01
+                _nudDeficit.DecimalPlaces = 3
+                _nudPrecip.Minimum = 0
+                _nudPrecip.Maximum = 10
+                _nudPrecip.Increment = 0.01
+                _nudPrecip.DecimalPlaces = 2
+                _nudETPct.Minimum = 10
+                _nudETPct.Maximum = 150
+                _nudETPct.Increment = 1
+                _nudETPct.DecimalPlaces = 0
+                _nudEfficy.Minimum = 0
+                _nudEfficy.Maximum = 1
+                _nudEfficy.Increment = 0.01
+                _nudEfficy.DecimalPlaces = 2
+                _nudSlopePct.Minimum = 0
+                _nudSlopePct.Maximum = 50
+                _nudSlopePct.Increment = 1
+                _nudSlopePct.DecimalPlaces = 0
+
+                ' Every hosted editor starts hidden.
+                _soilType.Visible = False
+                _nudSlopePct.Visible = False
+                _sunType.Visible = False
+                _plantType.Visible = False
+                _maturityType.Visible = False
+                _sprinklerType.Visible = False
+                _ETProg.Visible = False
+                _nudDeficit.Visible = False
+                _nudPrecip.Visible = False
+                _nudETPct.Visible = False
+                _nudEfficy.Visible = False
+                _cboCSMode.Visible = False
+                _cycleSoakEditor.Visible = False
+
+                ' The lists are filled only after the editors are hidden and added to the grid, so
+                ' the selections set there apply to the hosted controls.
+                aol() 'SWMD-1651
+
+                ' DropDownList stops free text, so each combo value is always one of the listed
+                ' strings.
+                For Each c As Control In grdETSettings.Controls
+                    If TypeOf c Is ComboBox Then
+                        CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDownList
+                    End If
+                Next
+
+            End With
+            anm = True
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+
+    ''' --------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Binds drop dowm of PlantType, Soil, Sun, Maturity and Sprinkler types to its corresponding values.
+    ''' And Cycle/Soak mode to its corresponding strings from resource files. 
+    ''' </summary>
+    ''' <remarks>
+    ''' </remarks>
+    ''' <history>
+    ''' 	1/16/2006	Created  - SWMD-1652
+    '''     06-Feb-2006 Modified to remove the use of year comparision methods
+    ''' </history>
+    ''' --------------------------------------------------------------------------------
+    Private Sub aol() Handles _cboCSMode.SelectionChangeCommitted
+        Try
+
+            Dim CycleSoakdrpDwnVal As String
+            Dim maturity As String
+            Dim soil As String
+            Dim sprinkler As String
+            Dim sun As String
+
+            _soilType.Items.Clear()
+
+            ' Items are added in Enum.GetValues order, so a list index is the enum's position in
+            ' that order.
+            For Each so As ETCalc.ETCalc.eSoilType In [Enum].GetValues(GetType(ETCalc.ETCalc.eSoilType))
+                soil = amw.GetSoilTypeString(so)
+                _soilType.Items.Add(soil)
+            Next
+            _soilType.SelectedIndex = 0 'SWMD-1651
+
+            _sunType.Items.Clear()
+            For Each su As ETCalc.ETCalc.eSunExposure In [Enum].GetValues(GetType(ETCalc.ETCalc.eSunExposure))
+                sun = amw.GetSunTypeString(su)
+                _sunType.Items.Add(sun)
+            Next
+            _sunType.SelectedIndex = 0 'SWMD-1651
+
+            _maturityType.Items.Clear()
+            For Each ma As ETCalc.ETCalc.eMaturity In [Enum].GetValues(GetType(ETCalc.ETCalc.eMaturity))
+                maturity = amw.GetMaturiyTypeString(ma)
+                _maturityType.Items.Add(maturity)
+            Next
+            _maturityType.SelectedIndex = 0 'SWMD-1651
+
+            _sprinklerType.Items.Clear()
+            For Each sp As ETCalc.ETCalc.eSprinklerType In [Enum].GetValues(GetType(ETCalc.ETCalc.eSprinklerType))
+                sprinkler = amw.GetSprinklerString(sp)
+                _sprinklerType.Items.Add(sprinkler)
+            Next
+            _sprinklerType.SelectedIndex = 0 'SWMD -1658
+
+            _cboCSMode.Items.Clear()
+            For Each cs As ControllerEmulation.SharedLib.CycleSoakMode In [Enum].GetValues(GetType(ControllerEmulation.SharedLib.CycleSoakMode))
+                CycleSoakdrpDwnVal = amw.GetCycleSoakString(cs)
+                _cboCSMode.Items.Add(CycleSoakdrpDwnVal)
+            Next
+
+            'set the default value of Cycle/Soak mode
+            _cboCSMode.SelectedIndex = 1 'Cycle/Soak Normal - SWMD-2017
+
+
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+
+    Private Sub aom(ByVal plants As CoreFramework.Plants)
+        Try
+            _plantType.Items.Clear()
+
+            ' Items are cleared first, so passing Nothing leaves an empty plant list.
+            If plants Is Nothing Then Exit Sub
+
+            For Each Plant As CoreFramework.Plant In plants
+                ' Plants marked Deleted are left out of the list.
+                If Plant.DataStatus <> ControllerEmulation.SharedLib.DataStatus_e.Deleted Then
+                    _plantType.Items.Add(Plant.Name)
+                End If
+            Next
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+
+    Public Sub RefreshProgramComboBox()
+        Try
+            'clear
+            _ETProg.Items.Clear()
+            ' Index 0 is the not-assigned entry, matching program index 0.
+            _ETProg.Items.Add(I18n.GetString("CTLC_NOTASSI_1297"))
+
+
+            For Each progbase As CoreFramework.ProgramBase In _controller.ProgramsList
+                If progbase.IsETProgram Then
+                    _ETProg.Items.Add(aok(progbase))
+                End If
+            Next
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+
+
+#End Region
+
+#Region "Public methods"
+
+    Public Sub Populate() 'SWMD-1651
+        Try
+            ' Grid and combo updates must run on the UI thread, so calls from other threads are
+            ' marshalled through Invoke.
+            If Me.InvokeRequired Then
+                Me.Invoke(New at(AddressOf Populate))
+            Else
+                If _controller Is Nothing Then Exit Sub
+
+                apo()
+                ann = True
+
+                _ETProg.Items.Clear()
+                _ETProg.Items.Add(I18n.GetString("CTLC_NOTASSI_1297"))
+
+                Dim progCount As Integer = 0
+                For Each progbase As CoreFramework.ProgramBase In _controller.ProgramsList
+                    If progbase.IsETProgram Then
+                        _ETProg.Items.Add(progbase.LetterandName)
+                        progCount += 1
+                    End If
+                Next
+
+                aom(anq)
+
+                If anm = True Then
+                    If _ETProg.Items.Count > 0 Then
+                        _ETProg.SelectedIndex = 0
+                    End If
+
+                    If _plantType.Items.Count > 0 Then
+                        _plantType.SelectedIndex = 0 'SWMD-1651
+                    End If
+                End If
+
+                Dim firstRowIndex As Integer
+                Dim activeRowIndex As Integer
+
+                If aod = True Then
+                    If grdETSettings.ActiveRowScrollRegion.FirstRow IsNot Nothing Then
+                        firstRowIndex = grdETSettings.ActiveRowScrollRegion.FirstRow.Index
+                    End If
+
+                    If grdETSettings.ActiveRow IsNot Nothing Then
+                        activeRowIndex = grdETSettings.ActiveRow.Index
+                    End If
+                End If
+
+                ' The grid is detached while amv is cleared and refilled, and rebound only after
+                ' every row has been added.
+                grdETSettings.DataSource = Nothing 'clear datasource
+                amv.Clear()
+
+                If _controller.ControllerMode = ControllerEmulation.ControllerMode_e.Virtual Then
+                    ' Virtual controllers count station devices, which can include SSGs. Others
+                    ' count stations only.
+                    aoa = _controller.StationDevices.Count
+                Else
+                    aoa = _controller.StationList.Count
+                End If
+
+                ' aob is the station count, the offset at which SSG indices begin.
+                aob = _controller.StationList.Count
+
+                ' When StationDevices outnumbers StationList (virtual mode), indices past the last
+                ' station map to SSGList(ind - aob). Example: 10 stations and 14 devices gives ind
+                ' 10..13, which reads SSGs 0..3. Only Maxicom4 and Maxicom6 controllers add rows
+                ' for those indices.
+                For ind As Integer = 0 To aoa - 1
+
+                    If ind > _controller.StationList.Count - 1 Then
+                        'get ssg object from its link list
+                        Select Case _controller.ControllerType 'PAO.0
+                            Case IMSCore.IMMSEnums.ControllerType_e.Maxicom4, IMSCore.IMMSEnums.ControllerType_e.Maxicom6
+                                Dim ssg As IMSCore.CoreFramework.SSG = CType(_controller, CoreFramework.ACCController).SSGList(ind - aob)
+                                aok(ssg, amv)
+                        End Select
+                    Else
+                        'stationmodule or station if its single stationmodule controller
+                        Dim station As CoreFramework.Station = _controller.StationList.Item(ind)
+                        aok(station, amv)
+                    End If
+                Next
+
+                grdETSettings.DataSource = amv
+
+                'SWMD-4480
+                For i As Integer = 0 To Me.grdETSettings.DisplayLayout.Bands(0).Columns.Count - 1 'SWMD-42139, SWMD-42153
+                    If aoi.Count > 0 AndAlso aoi.ContainsKey(Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Key) Then
+                        Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Width = CInt(aoi.Item(Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Key))
+                    End If
+                Next
+
+                If aod = True Then
+                    ' Rows are restored only when the first visible row is not below the active
+                    ' row.
+                    If firstRowIndex > activeRowIndex Then Exit Sub
+
+                    ' The grid may now hold fewer rows than before, so a saved index can fall
+                    ' outside Rows. That exception is swallowed and the grid keeps its default
+                    ' position.
+                    Try
+                        Me.grdETSettings.DisplayLayout.RowScrollRegions(0).FirstRow = Me.grdETSettings.Rows(firstRowIndex)
+                    Catch ex As Exception
+                    End Try
+
+
+                    If grdETSettings.ActiveRow IsNot Nothing Then
+                        Try
+                            Me.grdETSettings.ActiveRow = Me.grdETSettings.Rows(activeRowIndex)
+                        Catch ex As Exception
+                        End Try
+
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        Finally
+            ' anm is set by h(), so only the first Populate after building the editors resets the
+            ' program and plant lists to their first entry.
+            anm = False
+            ann = False
+            ' aod becomes True after the first pass, so later calls keep the user's scroll
+            ' position and active row. The Controller setter clears it so a new controller starts
+            ' at the top.
+            aod = True
+        End Try
+    End Sub
+
+#End Region
+
+#Region "ETSetting code"
+
+    'PAO.0a
+    Private Sub aok(ByVal ssg As CoreFramework.SSG, ByRef etlist As CoreFramework.ETSettingsItems)
+        Try
+
+            Dim item As New CoreFramework.ETSettingsItem
+            item.StationDevice = ssg
+            item.Name = ssg.NumberAndName
+
+            item.CycleSoakMode = amw.GetCycleSoakString(ssg.CycleSoadMode)
+
+            ' Minutes are shown as H:MM, so 90 becomes "1:30". TimeSpan.Hours excludes whole days,
+            ' so 1500 minutes shows as "1:00".
+            Dim time As TimeSpan = TimeSpan.FromMinutes(CType(ssg.CycleTime, Double))
+            item.Cycle = String.Format("{0:0}:{1:0#}", time.Hours, time.Minutes)
+
+            Dim soaktime As TimeSpan = TimeSpan.FromMinutes(CType(ssg.SoakTime, Double))
+            item.Soak = String.Format("{0:0}:{1:0#}", soaktime.Hours, soaktime.Minutes)
+
+            ' A missing plant or PlantID 0 is replaced on the SSG itself with the first site
+            ' plant, so this writes to the model, not just the row.
+            If Not ssg.Plant Is Nothing Then
+                If ssg.Plant.PlantID = 0 Then ssg.Plant = _controller.Site.System.PlantsObj(0)
+            Else
+                ssg.Plant = _controller.Site.System.PlantsObj(0)
+            End If
+
+            item.PlantType = ssg.Plant.Name
+            item.Maturity = amw.GetMaturiyTypeString(ssg.Maturity)
+            item.SlopePct = CStr(ssg.SlopePct)
+            item.Soil = amw.GetSoilTypeString(ssg.Soil)
+            item.Sun = amw.GetSunTypeString(ssg.Sun)
+            item.SprinklerType = amw.GetSprinklerString(ssg.SprinklerType)
+
+            Dim mm As Double = 1
+            If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.English Then
+                mm = CoreFramework.ControllerBase.InchesToMillimeters(1)
+            End If
+            ' Rates are held in inches and scaled for metric sites. Example: 0.5 in becomes 12.7
+            ' at 25.4 mm per inch. Rounding to 2 and 3 decimals matches the DecimalPlaces of
+            ' _nudPrecip and _nudDeficit.
+            item.Precip = CStr(Math.Round(ssg.PrecipRate * mm, 2))
+            item.Deficit = CStr(Math.Round(ssg.Deficit * mm, 3))
+
+            ''overall mad improvement display
+            aok(ssg, item)
+
+            item.Program = aom(ssg.ProgramIndex)
+            item.Pct = String.Format(ssg.PctETAdjustment, " ##%")
+
+            item.Efficiency = CType(ssg.Efficiency, String)
+
+            etlist.Add(item)
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+
+
+    Private Sub aok(ByVal station As CoreFramework.Station, ByRef etlist As CoreFramework.ETSettingsItems)
+        Try
+
+            Dim item As New CoreFramework.ETSettingsItem
+
+            item.StationDevice = station
+            item.Name = station.NumberAndName
+
+            item.CycleSoakMode = amw.GetCycleSoakString(station.CycleSoadMode)
+
+            Dim time As TimeSpan = TimeSpan.FromMinutes(CType(station.CycleTime, Double))
+            item.Cycle = String.Format("{0:0}:{1:0#}", time.Hours, time.Minutes)
+
+            Dim soaktime As TimeSpan = TimeSpan.FromMinutes(CType(station.SoakTime, Double))
+            item.Soak = String.Format("{0:0}:{1:0#}", soaktime.Hours, soaktime.Minutes)
+
+            ' Stations without a plant, or with PlantID 0, get the full-ET plant. If the site has
+            ' none, the first site plant is used. station.Plant is therefore non-null before
+            ' aok(station, item) reads it.
+            If station.Plant IsNot Nothing Then
+                If station.Plant.PlantID = 0 Then
+                    station.Plant = _controller.Site.System.GetFULLETPlant 'SWMD-1900
+                End If
+            Else
+                station.Plant = _controller.Site.System.GetFULLETPlant 'SWMD-1900
+            End If
+            If station.Plant Is Nothing Then
+                station.Plant = _controller.Site.System.PlantsObj(0)
+            End If
+            item.PlantType = station.Plant.Name
+            item.Maturity = amw.GetMaturiyTypeString(station.Maturity)
+            item.SlopePct = CStr(station.SlopePct)
+            item.Soil = amw.GetSoilTypeString(station.Soil)
+            item.Sun = amw.GetSunTypeString(station.Sun)
+            item.SprinklerType = amw.GetSprinklerString(station.SprinklerType)
+            Dim mm As Double = 1
+            If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.English Then
+                mm = CoreFramework.ControllerBase.InchesToMillimeters(1)
+            End If
+            item.Precip = CStr(Math.Round(station.PrecipRate * mm, 2))
+            item.Deficit = CStr(Math.Round(station.Deficit * mm, 3))
+
+            ''overall mad improvement display
+            aok(station, item)
+
+            item.Program = aom(station.ProgramIndex)
+            item.Pct = String.Format(station.PctETAdjustment, " ##%")
+
+            item.Efficiency = CType(station.Efficiency, String)
+
+            etlist.Add(item)
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+
+    Private Sub aok(ByVal station As CoreFramework.Station, ByVal item As CoreFramework.ETSettingsItem)
+        Try
+
+            Dim curEtCalc As New ETCalc.ETCalc
+            curEtCalc.PlantType = station.Plant.Type
+
+            'manage feature crash. Plant variety is not a part of IMMS application.
+            If station.Plant.Type = ETCalc.ETCalc.ePlantType.Annual Then
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.Other
+            Else
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.ColdSeasonTurf
+            End If
+
+            curEtCalc.Slope = station.Slope
+            curEtCalc.SunExposure = station.Sun
+            curEtCalc.CustomKc = station.Plant.CustomKc
+            curEtCalc.SoilType = station.Soil
+            ' The sprinkler type passed to the calculation is always MultiStream_Rotor, whatever
+            ' the station's own setting.
+            curEtCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.MultiStream_Rotor
+            curEtCalc.Maturity = station.Maturity
+            curEtCalc.CustomPrecipRate = station.PrecipRate
+            curEtCalc.CustomRootDepth = CSng(station.Plant.RootDepth)
+            curEtCalc.CustomEfficiency = station.Efficiency
+            ' The percentage adjustment becomes a multiplier, so 80 gives 0.8.
+            curEtCalc.ScalingFactor = CSng(station.PctETAdjustment / 100)
+
+            ' The deficit is passed in stored units, not the millimetre display value. The result
+            ' is shown to one decimal.
+            curEtCalc.WaterDeficit = station.Deficit
+            Dim deficitDisplay As Double
+            deficitDisplay = curEtCalc.WaterDeficitAsPercentageOfTAW
+            item.DeficitPercentage = CStr(Math.Round(deficitDisplay, 1))
+
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+    Private Sub aok(ByVal ssg As CoreFramework.SSG, ByVal item As CoreFramework.ETSettingsItem)
+        Try
+            'Validation for overall mad/deficit
+            'variables regarding overall mad water deficit display.
+            Dim curEtCalc As New ETCalc.ETCalc
+            curEtCalc.PlantType = ssg.Plant.Type
+
+            'manage feature crash. Plant variety is not a part of IMMS application.
+            If ssg.Plant.Type = ETCalc.ETCalc.ePlantType.Annual Then
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.Other
+            Else
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.ColdSeasonTurf
+            End If
+
+            curEtCalc.Slope = ssg.Slope
+            curEtCalc.SunExposure = ssg.Sun
+            curEtCalc.CustomKc = ssg.Plant.CustomKc
+            curEtCalc.SoilType = ssg.Soil
+            curEtCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.MultiStream_Rotor
+            curEtCalc.Maturity = ssg.Maturity
+            curEtCalc.CustomPrecipRate = ssg.PrecipRate
+            curEtCalc.CustomRootDepth = CSng(ssg.Plant.RootDepth)
+            curEtCalc.CustomEfficiency = ssg.Efficiency
+            curEtCalc.ScalingFactor = CSng(ssg.PctETAdjustment / 100)
+
+            curEtCalc.WaterDeficit = ssg.Deficit
+            Dim deficitDisplay As Double
+            deficitDisplay = curEtCalc.WaterDeficitAsPercentageOfTAW
+            item.DeficitPercentage = CStr(Math.Round(deficitDisplay, 1))
+
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+
+    'set controller ET master programs
+    Private Sub aon() Handles _soilType.SelectionChangeCommitted
+        Try
+            If _controller Is Nothing Then Exit Sub
+            CoreFramework.ControllerBase.UpdateControllerCycleAndSoakForET(Controller)
+            CoreFramework.ControllerBase.UpdateControllerProgramsForET(Controller)
+            Populate()
+            _controller.RunEmulator(True)
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Returns Nothing for program index 0 or a Nothing program.
+    ''' </summary>
+    Private Function aok(ByVal program As CoreFramework.ProgramBase) As String
+        Try
+            If Not program Is Nothing Then
+                Dim index As Integer = program.ProgramIndex
+                If index <> 0 Then
+                    Return program.LetterandName
+                End If
+            End If
+            Return Nothing
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Function
+    Private Function aom(ByVal programNumber As Integer) As String
+        Try
+            ' Program number 0 means not assigned and is shown with the localized text, not a
+            ' program name.
+            If programNumber = 0 Then
+                Return I18n.GetString("CTLC_NOTASSI_1297")
+            Else
+                Dim program As CoreFramework.ProgramBase
+                program = aok(programNumber)
+                Return program.LetterandName
+            End If
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+    End Function
+
+    Private Function aok(ByVal id As Integer) As CoreFramework.ProgramBase
+        Try
+            ' A linear search of ProgramsList on ProgramIndex returns the first match.
+            For Each program As CoreFramework.ProgramBase In _controller.ProgramsList
+                If program.ProgramIndex = id Then
+                    Return program
+                End If
+            Next
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+            Return Nothing
+        End Try
+    End Function
+
+    Private Function aok(ByVal programname As Object) As CoreFramework.ProgramBase
+        Try
+            For Each program As CoreFramework.ProgramBase In _controller.ProgramsList
+                If program.LetterandName = programname Then
+                    Return program
+                End If
+            Next
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+            Return Nothing
+        End Try
+    End Function
+
+    Private Function aok(ByVal name As String) As Integer
+        Try
+            ' The not-assigned text is compared ignoring case and maps to program index 0. Any
+            ' other name is looked up by LetterandName.
+            If String.Compare(name, I18n.GetString("CTLC_NOTASSI_1297"), True) = 0 Then
+                Return 0
+            Else
+                Dim program As CoreFramework.ProgramBase = aok(CObj(name))
+                Return program.ProgramIndex
+            End If
+        Catch ex As Exception
+            amt.HandleException(ex, True)
+        End Try
+
+    End Function
+
+#End Region
+
+End Class

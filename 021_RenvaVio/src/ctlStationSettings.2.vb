@@ -1,0 +1,804 @@
+Option Compare Text
+Option Strict On
+Option Explicit On
+
+Imports System.ComponentModel
+Imports RenvaVio.clsUtilities
+Imports L337Toolkit
+Imports GenericCommManager
+Imports IMSCore
+Imports IMSCore.CoreFramework
+Imports DraraRen.modSharedFunctions
+
+Imports IMSCore.IMMSTools
+
+Imports Infragistics
+Imports System.Text
+
+#Region "Infragistics Using Statements"
+
+Imports Infragistics.Win.UltraWinGrid
+
+#End Region
+
+Partial Public Class ctlStationSettings
+    Inherits UserControl
+
+#Region "private variable"
+    Private dib() As NumericUpDown
+    Private dig As Boolean
+    Private dii As Boolean ' =True use for retrieve only form
+    Private dij As IMMSEnums.RetrieveStationSSGDisplayType_e
+    Private dil As Boolean
+    Private [dim] As SSG
+
+    Private din As ControllerEmulation.FlowUnit_e
+    Private dip As Boolean
+    Private dix As Integer
+    Private diy As UnexpectedExceptionHandler
+    Private djg As SSGViewMode
+
+#End Region
+
+    ''' <summary>
+    ''' Determines if the user control will be used to entirely retrieve stuff from the
+    ''' controller 
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property RetrieveMode() As Boolean
+        Get
+            RetrieveMode = dii
+        End Get
+        Set(ByVal value As Boolean)
+            dii = value
+
+        End Set
+    End Property
+#Region "Private Sub dks"
+    ''' <summary>
+    ''' Initiates A StoreEngineering 
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub dks()
+        Try
+            ' Only accessory controllers load group settings. For any other controller type this
+            ' does nothing.
+            If TypeOf Controller Is CoreFramework.ACCController Then
+                Dim dll As New mdlDeclarations.CommAction
+                dll.DevRef = Controller
+                dll.DevType = mdlDeclarations.DeviceType_e.Accessory
+                dll.Action = mdlDeclarations.CommActionType_e.LoadSSG
+                dll.PortSettings = GetPortSettings(Controller)
+                ' The command must be placed on the shared manager before ExecuteCommCommand runs
+                ' it.
+                Controller.Site.System.ComMGR.ActiveCommand = dll
+                Controller.Site.System.ComMGR.ExecuteCommCommand()
+            End If
+
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' If Retrieve is True then determines what will be displayed on this form for Accessory
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Property RetrieveDisplayType() As IMMSEnums.RetrieveStationSSGDisplayType_e
+        Get
+            RetrieveDisplayType = dij
+        End Get
+        Set(ByVal Value As IMMSEnums.RetrieveStationSSGDisplayType_e)
+            dij = Value
+            ' The label updates only in retrieve mode, so RetrieveMode must be set before
+            ' RetrieveDisplayType.
+            If RetrieveMode = True Then
+                dkt()
+            End If
+        End Set
+    End Property
+#Region "Private Sub dkt"
+    ''' <summary>
+    ''' Update what will be opened to show the _
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub dkt()
+        Try
+            Select Case RetrieveDisplayType
+                Case IMMSEnums.RetrieveStationSSGDisplayType_e.RetrieveStations
+                    lblControllerStations.Text = I18n.GetString("CTLS_CONTROL_1687")
+
+                Case IMMSEnums.RetrieveStationSSGDisplayType_e.RetrieveSSGParameters
+                    lblControllerStations.Text = I18n.GetString("CTLS_SSGPARA_1701")
+
+                Case IMMSEnums.RetrieveStationSSGDisplayType_e.RetrieveSSGStations
+                    lblControllerStations.Text = I18n.GetString("CTLS_STATION_1702")
+
+                ' Any other display type leaves the label text unchanged.
+                Case Else
+                    Exit Sub
+            End Select
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Sub
+#End Region
+
+#Region "Private Sub __nd4735e3a265e16eee03f5971(ByVal Value As IMSCore.CoreFramework.ControllerBase)"
+    Private Sub __nd4735e3a265e16eee03f5971(ByVal Value As IMSCore.CoreFramework.ControllerBase)
+        Try
+            ' Reruns on the UI thread with the same argument, then stops so the body runs only
+            ' once.
+            If InvokeRequired Then
+                Invoke(New ct(AddressOf __nd4735e3a265e16eee03f5971), New Object() {Value})
+                Exit Sub
+
+            End If
+
+            _flowDesignation.Visible = False
+            _cycleSoakEditor.Controller = Value
+            _cycleSoakEditorSSG.Controller = Value
+            ' Cleared so the first station grid build for this controller does not reuse the
+            ' previous controller's scroll position and active row.
+            dip = False
+
+            ' Repopulates only while the ACC settings screen is showing.
+            If ApplicationFeaturesManager.ApplicationScreen = ApplicationScreen_e.ACC Then
+                If (ApplicationFeaturesManager.ApplicationSubScreen = ApplicationSubScreen_e.Settings) Then
+                    Me.Populate()
+                End If
+            End If
+            If Not (Value Is Nothing) Then
+                If TypeOf Value Is CoreFramework.ACCController Then
+                    If djg = SSGViewMode.HideSSGs Then
+                        'Controller setting all SSGs are hidden on screen
+                        fcy()
+
+                    Else
+                        'Controller setting all SSGs are displayed on screen
+                        dlw()
+                    End If
+                Else
+                    'Single Station only mode, hide SSGViewMode
+                    pnlSSGGroup.Visible = False
+                    pnlStationDevices.Height = Me.Height
+                End If
+            Else
+                ' With no controller, the group panel is hidden and the stations take the full
+                ' height.
+                pnlSSGGroup.Visible = False
+                pnlStationDevices.Height = Me.Height
+            End If
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Sub
+#End Region
+
+    Public Sub BlastIcons()
+        Try
+            'Reload Values based on controller type and water flow setting in configuration
+            UpdateFlowRelatedColumns(True)
+
+
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Sub
+#Region "Public Property Controller() As IMSCore.CoreFramework.ControllerBase"
+    ''' <summary>
+    ''' Use to retrieve or set a controller(local controller) on this control
+    ''' </summary>
+    ''' <value></value>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Property Controller() As IMSCore.CoreFramework.ControllerBase
+        Get
+            Controller = _Controller
+        End Get
+        Set(ByVal Value As IMSCore.CoreFramework.ControllerBase)
+            ' The field is stored before the refresh below, which reads Controller and may call
+            ' Populate.
+            _Controller = Value
+            __nd4735e3a265e16eee03f5971(Value)
+        End Set
+    End Property
+
+#End Region
+
+#Region "Private Sub h()"
+    Private Sub h()
+        Try
+
+            Dim enms() As IMMSEnums.ACCFlowDesignation_e
+            Dim str As String
+            Dim enm As IMMSEnums.ACCFlowDesignation_e
+            Try
+                gridStations.Controls.Add(_flowEditor)
+                gridStations.Controls.Add(_flowDesignation)
+                gridStations.Controls.Add(_limit)
+                gridStations.Controls.Add(_delay)
+                gridStations.Controls.Add(_flowUnit)
+                gridStations.Controls.Add(_decPF)
+                gridStations.Controls.Add(_nudMultipleCellsEditor)
+                gridStations.Controls.Add(_ctlMultipleCellsEdit)
+                gridStations.Controls.Add(_cboDesigMulticellsEdit)
+                gridStations.Controls.Add(_cboUnitMulticellEdit)
+                gridStations.Controls.Add(_mv)
+                gridStations.Controls.Add(_cycleSoakEditor)
+
+
+                grdSSGs.Controls.Add(_nudMultipleCellsEdit_ForSSGs)
+                grdSSGs.Controls.Add(_cycleSoakEditorSSG)
+
+
+                ' _decPF accepts whole numbers from 1 to 5.
+                _decPF.Maximum = 5
+                _decPF.Minimum = 1
+                _decPF.Increment = 1
+                _decPF.DecimalPlaces = 0
+                _decPF.Visible = False
+                _flowEditor.Visible = False
+                _limit.Visible = False
+                _delay.Visible = False
+                _flowUnit.Visible = False
+                _flowDesignation.Visible = False
+                _nudMultipleCellsEditor.Visible = False
+                _cboDesigMulticellsEdit.Visible = False
+                _cboUnitMulticellEdit.Visible = False
+                _ctlMultipleCellsEdit.Visible = False
+                _nudMultipleCellsEdit_ForSSGs.Visible = False
+                _mv.Visible = False
+                _cycleSoakEditor.Visible = False
+                _cycleSoakEditorSSG.Visible = False
+                ' dib must already have at least three slots when h runs.
+                dib(0) = _decPF
+                dib(1) = _flowEditor
+                dib(2) = _limit
+
+
+                _flowDesignation.Items.Clear()
+                _cboDesigMulticellsEdit.Items.Clear()
+
+
+                ' Both designation lists are filled in the order Enum.GetValues returns, which is
+                ' sorted by value. A combo index is therefore the position in that order, not the
+                ' numeric enum value.
+                enms = CType(System.Enum.GetValues(GetType(IMMSEnums.ACCFlowDesignation_e)), IMMSEnums.ACCFlowDesignation_e())
+                For Each enm In enms
+                    str = __n5feceb66ffc86f38d952786c(enm)
+                    _flowDesignation.Items.Add(str)
+                    _cboDesigMulticellsEdit.Items.Add(str)
+
+                Next
+                _flowDesignation.SelectedIndex = 0
+                _cboDesigMulticellsEdit.SelectedIndex = 0
+
+
+                lblTrueCountValue.Text = I18n.GetString("CTLC_NA_2149")  ' <N/A>
+
+                pnlSSGGroup.Visible = False
+
+
+            Catch ex As System.Exception
+                diy.HandleException(ex, True)
+            End Try
+        Finally
+            ' dig is True after h whether or not setup succeeded.
+            dig = True
+        End Try
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Hides only the station grid editors. The two group grid editors keep their visibility.
+    ''' </summary>
+    Private Sub dku()
+        Try
+            'SSG cycle soak setting, flow editor, limit editor and flow unit dropdown.
+            _cycleSoakEditor.Visible = False
+            _flowEditor.Visible = False
+            _limit.Visible = False
+            _decPF.Visible = False
+            _delay.Visible = False
+            _flowUnit.Visible = False
+            _flowDesignation.Visible = False
+            _mv.Visible = False
+
+            _nudMultipleCellsEditor.Visible = False
+            _cboDesigMulticellsEdit.Visible = False
+            _cboUnitMulticellEdit.Visible = False
+            _ctlMultipleCellsEdit.Visible = False
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Sub
+#Region "Public Sub Populate()"
+    ''' <summary>
+    ''' Populate this user control with the active controller
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub Populate()
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New cu(AddressOf Populate))
+                Exit Sub
+            End If
+            dig = False
+            ' With no controller, both grids are emptied and their unbound columns dropped, and
+            ' nothing else is loaded.
+            If Controller Is Nothing Then
+                gridStations.DataSource = Nothing
+                gridStations.DisplayLayout.Bands(0).Columns.ClearUnbound()
+                grdSSGs.DataSource = Nothing
+                grdSSGs.DisplayLayout.Bands(0).Columns.ClearUnbound()
+                Exit Sub
+            End If
+            'SSG cycle soak setting, flow editor, limit editor and flow unit dropdown.
+            dku()
+            _delay.Controller = _Controller
+            _delay.AlarmDelay = True
+            _ctlMultipleCellsEdit.Controller = _Controller
+            _ctlMultipleCellsEdit.AlarmDelay = True
+            ' The unit lists are rebuilt each time because their entries depend on the
+            ' controller's flow setting.
+            _flowUnit.Items.Clear()
+            _cboUnitMulticellEdit.Items.Clear()
+
+            'Flow unit = index of combobox, water flow setting enumerations value
+
+            _flowEditor.DecimalPlaces = 2
+            _flowEditor.Increment = 0.1D
+
+            ' Every range below is 0.1 to 6550 scaled by the factor UpdateUnitChangeFlowValue uses
+            ' for that unit: 6550 × 0.22712470704 = 1487.666831112, 6550 × 60 = 393000, and 6550 ×
+            ' 3.785 = 24791.75, shown as 24791.8. A setting with no case leaves both unit lists
+            ' empty and keeps the editor's previous range.
+            Select Case _Controller.WaterFlowUnits
+                Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+
+                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                    Dim str As String = __n5feceb66ffc86f38d952786c(sensor)
+                    _flowUnit.Items.Add(str)
+                    _cboUnitMulticellEdit.Items.Add(str)
+                    _flowEditor.Minimum = 0.022712470704D
+                    _flowEditor.Maximum = 1487.666831112D
+
+                ' Both metric settings offer L/min then L/s, so index 0 is always L/min.
+                Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN, ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+
+                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                    Dim str As String = __n5feceb66ffc86f38d952786c(sensor)
+                    _flowUnit.Items.Add(str)
+                    _cboUnitMulticellEdit.Items.Add(str)
+
+                    sensor = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                    Dim str1 As String = __n5feceb66ffc86f38d952786c(sensor)
+                    _flowUnit.Items.Add(str1)
+                    _cboUnitMulticellEdit.Items.Add(str1)
+                    _flowEditor.Minimum = 0.1D
+                    _flowEditor.Maximum = 393000
+
+
+                Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+
+                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                    Dim str As String = __n5feceb66ffc86f38d952786c(sensor)
+
+                    _flowUnit.Items.Add(str)
+                    _cboUnitMulticellEdit.Items.Add(str)
+                    ' 0.1 × 3.785 = 0.3785, rounded up to 0.4 and also used as the step.
+                    _flowEditor.Minimum = 0.4D
+                    _flowEditor.Increment = 0.4D
+                    _flowEditor.Maximum = 24791.8D
+
+
+
+            End Select
+            ' B controllers replace the unit range with 0 to 10000 in steps of 1.
+            If TypeOf Controller Is CoreFramework.BController Then
+                _flowEditor.Minimum = 0
+                _flowEditor.Maximum = 10000
+                _flowEditor.Increment = 1
+                _flowEditor.DecimalPlaces = 2
+                pnlTopHeaderRight.Visible = False
+                pnlTopHeaderLeft.Width = Me.Width
+            Else
+                pnlTopHeaderRight.Visible = True
+                ' CType rounds half to even, so a width of 805 gives 241.5, then 242.
+                pnlTopHeaderLeft.Width = CType(Me.Width * 0.3, Integer)
+                ' With Option Compare Text this comparison ignores case. The literal is replaced
+                ' by the localized N/A text.
+                If CType(Controller, CoreFramework.ACCController).TrueStationSize = "<N/A>" Then
+                    lblTrueCountValue.Text = I18n.GetString("CTLC_NA_2149")
+                Else
+                    lblTrueCountValue.Text = CType(Controller, CoreFramework.ACCController).TrueStationSize 'i.e., 4096
+                End If
+            End If
+            If dig Then
+                _flowUnit.SelectedIndex = 0
+                _cboUnitMulticellEdit.SelectedIndex = 0
+            End If
+
+
+            gridStations.DataSource = Nothing
+            gridStations.DisplayLayout.Bands(0).Columns.ClearUnbound()
+            grdSSGs.DataSource = Nothing
+            grdSSGs.DisplayLayout.Bands(0).Columns.ClearUnbound()
+
+            dix = 0
+            If TypeOf _Controller Is CoreFramework.ACCController Then
+                dil = CType(_Controller, CoreFramework.ACCController).FlowColumnLocked
+                dkx()
+                pnlSSGGroup.Visible = True
+
+                ' Fills the group grid before its first row is read below.
+                dkw()
+
+                ' Rows(0) needs at least one group row. With an empty SSGList this throws, and the
+                ' rest of Populate is skipped through the handler.
+                [dim] = CType(grdSSGs.Rows(0).Tag, CoreFramework.SSG)
+                If [dim] IsNot Nothing Then
+                    __nd4735e3a265e16eee03f5971([dim])
+                Else
+                    lvwSSGMembers.Items.Clear()
+                End If
+                pnlFlow.Visible = True
+
+                ' A receives 1 when the flow column is locked, otherwise 0.
+                If dil Then
+                    A(CType(1, Short))
+                Else
+                    A(CType(0, Short))
+                End If
+
+
+            Else
+                dkx()
+                pnlSSGGroup.Visible = False
+                pnlFlow.Visible = False
+
+                UpdateFlowRelatedColumns(False)
+
+            End If
+            txtStationCount.Text = CStr(_Controller.StationList.Count)
+
+            ' Cached last, so a failure earlier in Populate leaves the previous unit in din.
+            din = Controller.Site.System.WaterFlowUnit
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        Finally
+            dig = False
+        End Try
+    End Sub
+#End Region
+
+#Region "Private Sub dkv()"
+    Private Sub dkv()
+        Try
+            If TypeOf _Controller Is CoreFramework.ACCController Then
+                ' One record is added per group, in SSGList order.
+                Dim col As New SSGRecords
+                Dim Sg As CoreFramework.SSG
+                For Each Sg In CType(_Controller, CoreFramework.ACCController).SSGList
+                    Dim rec As New SSGRecord(Sg)
+                    col.Add(CType(rec, Object))
+                Next
+
+                grdSSGs.DataSource = Nothing   'Force Rebind
+                grdSSGs.DataSource = col
+                grdSSGs.DataBind()
+            End If
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Sub
+#End Region
+
+#Region "Private Sub dkw()"
+    Private Sub dkw()
+        Try
+            ' The member list is cleared for every controller type; the station list is cleared
+            ' only for accessory controllers.
+            lvwSSGMembers.Items.Clear()
+
+            If TypeOf _Controller Is CoreFramework.ACCController Then
+                dkv()
+                Dim Sta As Station
+                Dim lvwi As ListViewItem
+                Dim str As String
+                lvwStations.Items.Clear()
+                For Each Sta In CType(_Controller, CoreFramework.ACCController).StationList
+                    ' Only stations that are not group members are listed.
+                    If Not Sta.IsSSGMember Then
+                        ' Unnamed stations use FullName with the parentheses removed and trimmed,
+                        ' placed into the localized station text.
+                        If Sta.Name = CStr("") Then
+                            str = Sta.FullName
+
+                            str = str.Replace("(", "")
+                            str = str.Replace(")", "")
+                            str = Trim(str)
+                            lvwi = New ListViewItem(String.Format(I18n.GetString("CTLS_STA0_1703"), str))
+                        Else
+                            lvwi = New ListViewItem(Sta.NumberAndName)
+                        End If
+
+                        lvwi.Tag = Sta
+                        lvwStations.Items.Add(lvwi)
+                    End If
+                Next
+                ' The first station is selected when the list has any entries.
+                If lvwStations.Items.Count > 0 Then
+                    lvwStations.Items.Item(0).Selected = True
+                End If
+            End If
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+    End Sub
+#End Region
+
+#Region "Public Function UpdateUnitChangeFlowValue(ByVal sta As CoreFramework.Station) As Single"
+    Public Function UpdateUnitChangeFlowValue(ByVal sta As CoreFramework.Station) As Single
+        Try
+            Dim result As Single
+            If sta Is Nothing = False Then
+                ' B controllers show the stored value unconverted, rounded to one place, or two
+                ' places for IMPERIAL_GPM.
+                If TypeOf sta.Controller Is CoreFramework.BController Then
+                    Select Case sta.WaterFlowSetting
+                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                            result = CSng(Math.Round(sta.WaterFlow, 1))
+                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                            result = CSng(Math.Round(sta.WaterFlow, 1))
+                        Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                            result = CSng(Math.Round(sta.WaterFlow, 1))
+                        Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                            result = CSng(Math.Round(sta.WaterFlow, 2))
+
+                    End Select
+
+
+                Else
+
+                    ' Non-B stations are shown converted from the stored value. L/s is ×60 (2 →
+                    ' 120.0), L/min is unchanged, gallons are ×3.785 (2 → 7.6 after rounding to
+                    ' one place), and IMPERIAL_GPM is ×0.22712470704 to two places (100 → 22.71).
+                    ' A setting with no case returns 0.
+                    Select Case sta.WaterFlowSetting
+                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                            result = CSng(Math.Round(sta.WaterFlow * 60.0, 1))
+                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                            result = CSng(Math.Round(sta.WaterFlow, 1))
+                        Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                            result = CSng(Math.Round(sta.WaterFlow * 3.785, 1))
+                        Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                            result = CSng(Math.Round(sta.WaterFlow * 0.22712470704, 2))
+
+                    End Select
+
+                End If
+            Else
+                ' Reached only when sta is Nothing. Reading its setting then throws, the handler
+                ' reports it, and the function returns 0.
+                Select Case sta.WaterFlowSetting
+                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                        result = CSng(Math.Round(sta.WaterFlow * 60.0, 1))
+                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                        result = CSng(Math.Round(sta.WaterFlow, 1))
+                    Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                        result = CSng(Math.Round(sta.WaterFlow * 3.785, 1))
+                    Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                        result = CSng(Math.Round(sta.WaterFlow * 0.22712470704, 2))
+                End Select
+
+            End If
+
+            UpdateUnitChangeFlowValue = result
+
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Function
+#End Region
+
+#Region "Private Sub __n5feceb66ffc86f38d952786c(ByRef Sta As CoreFramework.Station)"
+    Private Sub __n5feceb66ffc86f38d952786c(ByRef Sta As CoreFramework.Station)
+        Try
+
+
+            If Not Sta Is Nothing Then
+
+                ' First the station unit is forced from the controller setting. Both metric
+                ' settings map to LiterPer_Min, GALLONS_PER_SEC maps to Gallons_per_Min and
+                ' IMPERIAL_GPM maps to M3.
+                Select Case _Controller.WaterFlowUnits
+                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min Then
+
+                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min
+                        End If
+
+                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min Then
+
+                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min
+                        End If
+                    Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.Gallons_per_Min Then
+
+                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.Gallons_per_Min
+                        End If
+
+                    Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.M3 Then
+
+                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.M3
+                        End If
+
+                End Select
+                ' Then the station setting is derived back from that unit. LiterPer_Min keeps
+                ' METRIC_L_PER_SEC if the station already had it; otherwise it becomes
+                ' METRIC_L_PER_MIN.
+                Select Case Sta.WaterFlowUnits
+                    Case ControllerEmulation.FlowUnit_e.Gallons_per_Min
+                        If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC Then
+
+                            Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                        End If
+
+                    Case ControllerEmulation.FlowUnit_e.LiterPer_Min
+                        If Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC Then
+                            If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC Then
+
+                                Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                            End If
+                        Else
+
+                            If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN Then
+
+                                Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                            End If
+                        End If
+
+                    Case ControllerEmulation.FlowUnit_e.M3
+                        If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM Then
+
+                            Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                        End If
+
+                End Select
+            End If
+
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        End Try
+
+    End Sub
+
+#End Region
+#Region "Private Sub dkx()"
+    Private Sub dkx()
+        Try
+            Dim i As Integer
+            Dim firstRowIndex As Integer
+            ' Scroll position and active row are kept only on rebuilds after the first one for the
+            ' current controller. The Controller setter clears dip.
+            If dip = True Then
+                If Not gridStations.ActiveRowScrollRegion.FirstRow Is Nothing Then firstRowIndex = gridStations.ActiveRowScrollRegion.FirstRow.Index
+                If Not gridStations.ActiveRow Is Nothing Then i = gridStations.ActiveRow.Index
+            End If
+
+            Dim col As New StationGridItems
+            gridStations.DataSource = Nothing   'Force Rebind
+            col.Clear()
+            Dim j As Integer
+            Dim Sta As Station
+            Dim rec As StationGridItem
+            Dim ts As TimeSpan
+            For j = 0 To _Controller.StationList.Count - 1
+                Sta = _Controller.StationList.Item(j)
+                rec = New StationGridItem
+                ' LocalID is padded to two digits after the localized prefix, so 5 becomes "05".
+                rec.FormattedID = String.Format(I18n.GetString("IMMS_STA_2203") & "{0:0#}", Sta.LocalID)
+                rec.Name = Sta.Name
+                ' Must run before the two lines below. It rewrites the station's unit and setting
+                ' to match the controller, and the unit label and converted flow are read from the
+                ' result.
+                __n5feceb66ffc86f38d952786c(Sta)
+                rec.FlowUnits = __n5feceb66ffc86f38d952786c(Sta.WaterFlowSetting)
+
+
+                rec.Flow = CStr(UpdateUnitChangeFlowValue(Sta))
+
+                ' Master valve is filled only for these types. ACC1Conversion gets it but gets no
+                ' cycle or soak times below.
+                Select Case _Controller.ControllerType
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.ACC1Conversion, IMMSEnums.ControllerType_e.IrriVision, IMMSEnums.ControllerType_e.CentralWeb
+                        rec.MasterValve = Sta.MasterValve
+                End Select
+
+                Select Case _Controller.ControllerType
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.IrriVision, IMMSEnums.ControllerType_e.CentralWeb
+                        ' Minutes are shown as H:MM, so 95 becomes "1:35".
+                        ts = TimeSpan.FromMinutes(Sta.CycleTime)
+                        rec.Cycle = String.Format("{0:0}:{1:0#}", ts.Hours, ts.Minutes)
+                        ts = TimeSpan.FromMinutes(Sta.SoakTime)
+                        rec.Soak = String.Format("{0:0}:{1:0#}", ts.Hours, ts.Minutes)
+                End Select
+
+
+                'Display of the FlowDesignation (Non ACC1 Accessories)
+                If _Controller.ControllerType = IMMSEnums.ControllerType_e.IrriVision OrElse _Controller.ControllerType = IMMSEnums.ControllerType_e.CentralWeb Then
+                    ' For IrriVision and CentralWeb, each station must be a StationACC or the cast
+                    ' throws.
+                    rec.MasterValve2 = CType(Sta, CoreFramework.StationACC).MasterValve2
+                    rec.FlowDesignation = __n5feceb66ffc86f38d952786c(CType(Sta, CoreFramework.StationACC).FlowDesignation)
+                    rec.FlowLimit = CStr(CType(Sta, CoreFramework.StationACC).FlowLimitPercentage)
+
+                    Dim tts As TimeSpan = System.TimeSpan.FromSeconds(CType(Sta, CoreFramework.StationACC).FlowAlarmDelay)
+                    Dim sDelay As String
+
+                    ' The delay is shown as total minutes:seconds. 3725 s (1 h 2 min 5 s) becomes
+                    ' "62:05", and 125 s becomes "2:05".
+                    If tts.Hours > 0 Then
+                        sDelay = String.Format("{0:0}:{1:0#}", (tts.Hours * 60 + tts.Minutes), tts.Seconds)
+
+                    Else
+                        sDelay = String.Format("{0:0}:{1:0#}", tts.Minutes, tts.Seconds)
+
+                    End If
+
+                    rec.AlarmDelay = sDelay
+
+                End If
+
+                col.Add(rec)
+            Next
+            gridStations.DataSource = col
+
+            Dim StationListGridRow As UltraGridRow
+            Dim ssv As Int32
+            ' Tags are matched to stations by position, so grid rows must stay in StationList
+            ' order. Rows beyond the station count get no tag.
+            For Each StationListGridRow In gridStations.Rows
+                If ssv <= _Controller.StationList.Count - 1 Then
+                    StationListGridRow.Tag = Controller.StationList.Item(ssv)
+                    StationListGridRow.Hidden = False
+                End If
+                ssv += 1
+            Next StationListGridRow
+            dky()
+            If dip = True Then
+                ' Position is restored only when the first visible row is not below the active
+                ' row. Exit Sub still runs the Finally, so dip is set either way.
+                If firstRowIndex > i Then Exit Sub
+                gridStations.DisplayLayout.RowScrollRegions(0).FirstRow = gridStations.Rows(firstRowIndex)
+                If Not gridStations.ActiveRow Is Nothing Then
+                    gridStations.ActiveRow = gridStations.Rows(i)
+
+                End If
+            End If
+        Catch ex As System.Exception
+            diy.HandleException(ex, True)
+        Finally
+            ' Set even when the rebuild fails, so the next rebuild tries to restore position.
+            dip = True
+        End Try
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,6 @@
+Imports IMSCore
+Namespace Global.ab
+Partial Class frmOpenDatabase
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Imports IMSCore
+Namespace Global.ab
+Partial Class frmPortOverrides
+
+End Class
+End Namespace
