@@ -55,7 +55,7 @@ Public Class MapSharedTranslator
 
 
     Private Const MAPLANGUAGES_BIN_PATH As String = "\MapLanguages.bin"
-    Private Const TEST_LANG As translationLanguage = translationLanguage.eng
+    Private Const TEST_LANG As translationLanguage = translationLanguage.english
 
   
     ''' <summary>

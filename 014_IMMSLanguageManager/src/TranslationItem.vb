@@ -127,26 +127,26 @@ Public Class TranslationItem
     ''' Any language value without a case here gets the English text. If an exception occurs, it is
     ''' reported and the English text is returned.
     ''' </summary>
-    Public Function stringValue(Optional ByVal lang As translationLanguage = translationLanguage.eng) As Object Implements ITranslation.ITranslation.stringValue
+    Public Function stringValue(Optional ByVal lang As translationLanguage = translationLanguage.english) As Object Implements ITranslation.ITranslation.stringValue
         Try
             Select Case lang
-                Case translationLanguage.eng
+                Case translationLanguage.english
                     Return english
-                Case translationLanguage.kor
+                Case translationLanguage.korean
                     Return korean
-                Case translationLanguage.sp
+                Case translationLanguage.spanish
                     Return spanish
                 Case translationLanguage.german
                     Return german
-                Case translationLanguage.it
+                Case translationLanguage.italian
                     Return italian
-                Case translationLanguage.chin
+                Case translationLanguage.chinese
                     Return chinese
-                Case translationLanguage.fren
+                Case translationLanguage.french
                     Return french
-                Case translationLanguage.hung
+                Case translationLanguage.hungarian
                     Return hungarian
-                Case translationLanguage.russ
+                Case translationLanguage.russian
                     Return russian
                 Case Else
                     Return english
@@ -169,7 +169,7 @@ Public Class TranslationItem
                            , Optional ByVal chin As String = "N/A" _
                            , Optional ByVal fren As String = "N/A" _
                            , Optional ByVal hung As String = "N/A" _
-                           , Optional ByVal russ As String = "N/A")
+                           , Optional ByVal russ As String = "N/A") Implements ITranslation.ITranslation.constructor
         Me.resourceName = resourceName
         Me.originalString = originalString
         english = eng
