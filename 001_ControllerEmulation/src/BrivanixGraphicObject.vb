@@ -295,6 +295,11 @@ Imports System.Windows.Forms
 	'           Sizing
 	'---------------------------
 
+	Protected Sub New()
+		' With no size given the object sizes itself.
+		Me.AutoSize = True
+	End Sub
+
 	Protected Sub New(ByVal a As PointF)
 		' Position is set after the parameterless constructor has run, so it replaces whatever
 		' position that constructor set.

@@ -416,7 +416,7 @@
                             ' Only the day of month of the run date is compared with the simulated
                             ' day. A band that fails is marked finished without running and
                             ' counted as done, and its emulated start is set to its desired start.
-                            If Day(CDate(waterEvent.RunDate)) = Day(DayDesired) Then
+                            If DateAndTime.Day(CDate(waterEvent.RunDate)) = DateAndTime.Day(DayDesired) Then
                                 Select Case waterEvent.Status
                                     Case ProgramEventStatus_e.Running_e
                                         ' need to change the status of these events to finished and remove from running list
@@ -596,7 +596,7 @@
                         newBand.RunDate = wp.NextWaterDate(CStr(currentDate))
                         newBand.ProgramID = wp.ProgramID
 
-                        If newBand.RunDate <> "NONE" AndAlso Day(DateValue(newBand.RunDate)) = Day(currentDate) Then
+                        If newBand.RunDate <> "NONE" AndAlso DateAndTime.Day(DateValue(newBand.RunDate)) = DateAndTime.Day(currentDate) Then
                             newBand.StartDate = CDate(newBand.RunDate).Date + CDate(st.StartTime).TimeOfDay
                             If Not EventsScored.Contains(newBand) Then
                                 EventsScored.Add(newBand)

@@ -4,6 +4,7 @@
 Public Interface IStartTime
   Property EmulatedStart() As String
   Property ID() As Integer
+  Property StartTime() As String
   Property LocalID() As Integer
   ReadOnly Property ProgramIndex() As Integer
   Function IsOff() As Boolean

@@ -229,7 +229,7 @@ Public Class VerRectangleGraphic
         ' is shared, not copied.
         y = CType(GraphicProperties.Clone, EmuGraphicStyle)
 
-        Dim obj As New EmuRectangleGraphic(New PointF(X, Y), GraphicProperties, GetSize)
+        Dim obj As New EmuRectangleGraphic(New PointF(X, Me.Y), GraphicProperties, GetSize)
 
         If Not Parent Is Nothing Then obj.Parent = Parent
 

@@ -387,7 +387,7 @@ Public Class ctlVerificationGantt
                     If (DateValue(currentDate) = DateValue(startDate)) Then
                         bShow = True
                     ElseIf (Month(currentDate) >= Month(startDate) And Year(currentDate) >= Year(startDate)) Then
-                        If Day(currentDate) = Day(startDate) Then
+                        If DateAndTime.Day(currentDate) = DateAndTime.Day(startDate) Then
                             bShow = True
                         End If
                     End If
@@ -396,7 +396,7 @@ Public Class ctlVerificationGantt
                 ' February only matches leap years.
                 Case RepeatType_rt.Anually
                     If Year(currentDate) >= Year(startDate) Then
-                        If (Month(currentDate) = Month(startDate) And Day(currentDate) = Day(startDate)) Then
+                        If (Month(currentDate) = Month(startDate) And DateAndTime.Day(currentDate) = DateAndTime.Day(startDate)) Then
                             bShow = True
                         End If
                     End If

@@ -6,7 +6,7 @@ Imports SharedLib
 Imports L337Toolkit
 #End Region
 
-<Serializable()> Public Class u
+<Serializable()> Public Class StartTime
 	Implements System.IComparable, IStartTime, SharedLib.IDataObject, System.ICloneable
 
 	Protected m_lngID As Integer
@@ -294,7 +294,7 @@ Imports L337Toolkit
 		End Set
 	End Property
 
-	Public Overridable Property StartTime() As String
+	Public Overridable Property StartTime() As String Implements IStartTime.StartTime
 		Get
 			Return Me.m_strStart
 		End Get
@@ -374,10 +374,10 @@ Imports L337Toolkit
 	''' </summary>
 	Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
 		Try
-			If TypeOf obj Is u Then
+			If TypeOf obj Is StartTime Then
 				If obj Is Nothing Then Return -1
 
-				Dim obj2 As u = CType(obj, u)
+				Dim obj2 As StartTime = CType(obj, StartTime)
 				If Me.IsOff() Then
 					If obj2.IsOff Then
 						'0 between - compare local IDs
