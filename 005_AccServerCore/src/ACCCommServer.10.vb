@@ -16,7 +16,7 @@ Partial Public Class ACCCommServer
         Dim bArrAccETdata(0) As Byte
 
         Try
-            If ACore.SendMessage(eACCcommands.SEASON_ADJUST_INFO_A3H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, bArrAccETdata, AccStatus, False, ePHXcommands.NONE, False) = True Then
+            If ACore.SendMessage(eACCcommands.GET_ET_DETAILDATA_A3H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, bArrAccETdata, AccStatus, False, ePHXcommands.NONE, False) = True Then
 
                 ssETData.SSSeasonAdjust = ACore.TwoBytesToInt(bArrAccETdata, 8)
                 ' The two-byte value is in hundredths, and "/" is floating division, so a raw 250
@@ -85,7 +85,7 @@ Partial Public Class ACCCommServer
             Select Case ssTest.SubFuncNumber
                 Case 0, 3, 4
                     ReDim CmdData(3)
-                    ' Every USER_CMND_F1H payload in this class starts with C3 3C. The third byte
+                    ' Every F1H payload in this class starts with C3 3C. The third byte
                     ' differs per call (0E here, 01 for ET detail, 02 for accumulation).
                     CmdData(0) = &HC3 'C3
                     CmdData(1) = &H3C
@@ -119,7 +119,7 @@ Partial Public Class ACCCommServer
             End Select
 
             ' The length argument is the data length plus one. Calls with no data pass 1.
-            If ACore.SendMessage(eACCcommands.USER_CMND_F1H, CAddress, blnIsSpecificStation(CAddress), CmdData.Length + 1, CmdData, Nothing, AccStatus, False, ePHXcommands.NONE, False) Then
+            If ACore.SendMessage(eACCcommands.CONFIG_SOLARSYNC_TEST_F1H, CAddress, blnIsSpecificStation(CAddress), CmdData.Length + 1, CmdData, Nothing, AccStatus, False, ePHXcommands.NONE, False) Then
                 Return True
             Else
                 Return False
@@ -134,7 +134,7 @@ Partial Public Class ACCCommServer
         Try
             Dim bArrAccETdata(0) As Byte
 
-            If ACore.SendMessage(eACCcommands.ICORESSETDATA_A4H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, bArrAccETdata, AccStatus, False, ePHXcommands.NONE, False) = True Then
+            If ACore.SendMessage(eACCcommands.CONFIGURE_ET_USAGESETTINGS_A4H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, bArrAccETdata, AccStatus, False, ePHXcommands.NONE, False) = True Then
 
                 Return True
             Else
@@ -164,7 +164,7 @@ Partial Public Class ACCCommServer
                 dataBuff(6) = 0
             End If
 
-            If ACore.SendMessage(eACCcommands.USER_CMND_F1H, CAddress, blnIsSpecificStation(CAddress), dataBuff.Length + 1, dataBuff, Nothing, AccStatus, False, ePHXcommands.NONE, False) Then
+            If ACore.SendMessage(eACCcommands.LOAD_ET_DETAIL_DATA_F1H, CAddress, blnIsSpecificStation(CAddress), dataBuff.Length + 1, dataBuff, Nothing, AccStatus, False, ePHXcommands.NONE, False) Then
                 Return True
             Else
                 Return False
@@ -184,10 +184,10 @@ Partial Public Class ACCCommServer
             dataBuff(2) = &H2
             ' Each accumulation is written as two bytes at offsets 3 and 5, so only two bytes of
             ' each Int32 are sent.
-            ACore.IntToTwoBytes(etAccum).CopyTo(dataBuff, 3)
-            ACore.IntToTwoBytes(rainAccum).CopyTo(dataBuff, 5)
+            ACore.ConvertValueToHiLoByte(etAccum).CopyTo(dataBuff, 3)
+            ACore.ConvertValueToHiLoByte(rainAccum).CopyTo(dataBuff, 5)
 
-            If ACore.SendMessage(eACCcommands.USER_CMND_F1H, CAddress, blnIsSpecificStation(CAddress), dataBuff.Length + 1, dataBuff, Nothing, AccStatus, False, ePHXcommands.NONE, False) Then
+            If ACore.SendMessage(eACCcommands.LOAD_ET_RAIN_ACCUM_DATA_F1H, CAddress, blnIsSpecificStation(CAddress), dataBuff.Length + 1, dataBuff, Nothing, AccStatus, False, ePHXcommands.NONE, False) Then
                 Return True
             Else
                 Return False
@@ -217,12 +217,10 @@ Partial Public Class ACCCommServer
 
 #End Region
 
-    Public Const ALL_CALL_HEX As Int32 = 6464
     Private mStrPort As String
     Private mLoggingReceivedMessages As Boolean
     Private mCommLogfilename As String
     Private mLogPath As String
-    Public Const UNUSED_STATION As Int32 = 256
     Private mCommDemoMode As Boolean
 
     'Used for complete exception handling
@@ -265,7 +263,7 @@ Partial Public Class ACCCommServer
         End Try
 
     End Sub
-    Public Sub WriteToLog(ByVal parStr As String, Optional ByVal blnIsBlankLine As Boolean = False)
+    Public Overrides Sub WriteToLog(ByVal parStr As String, Optional ByVal blnIsBlankLine As Boolean = False)
         Try
             ' The file is opened in append mode for each entry, so no handle stays open between
             ' writes and the rotation below can move the file.
@@ -359,7 +357,7 @@ Partial Public Class ACCCommServer
         ' has to come back from SendMessage holding the full reply.
         Dim b(2) As Byte 'used for version information
         Dim blnIssueSpecificStationCall As Boolean = blnIsSpecificStation(CAddress)
-        blnSuccess = ACore.SendMessage(eACCcommands.GET_PRODUCT_VERNO_9AH, CAddress, blnIssueSpecificStationCall, 1, Nothing, b, CommError, False, ePHXcommands.NONE, False)
+        blnSuccess = ACore.SendMessage(eACCcommands.GET_COM_MODULE_VERSION_9AH, CAddress, blnIssueSpecificStationCall, 1, Nothing, b, CommError, False, ePHXcommands.NONE, False)
         ' True is returned only when the send succeeds and CommError is NoError.
         If blnSuccess Then
             If CommError = AccCoreFramework.AccCore.CommErrors.NoError Then
@@ -508,10 +506,9 @@ Partial Public Class ACCCommServer
     End Sub
 
     ''' <summary>
-    ''' Both ACore port-problem and heartbeat events are raised as PostPortProblemMSG, with this
-    ''' server as the sender.
+    ''' ACore port problems are raised as PostPortProblemMSG, with this server as the sender.
     ''' </summary>
-    Private Sub PostPortProblemMSG_Changed(ByVal sender As Object, ByVal comE As Object) Handles ACore.PostPortProblemMSG, ACore.HeartbeatReceived
+    Private Sub PostPortProblemMSG_Changed(ByVal sender As Object, ByVal comE As Object) Handles ACore.PostPortProblemMSG
         Try
             RaiseEvent PostPortProblemMSG(Me, comE)
         Catch ex As Exception

@@ -131,6 +131,10 @@ Partial Public Class ACCCommServer
         ''' This has the same value as COMMODULE_GET_VERSION_9AH in eCommModuleCommands.
         ''' </summary>
         GET_COM_MODULE_VERSION_9AH = &H9A
+        COMMODULE_SET_GLOBALS_91H = &H91
+        COMMODULE_GET_GLOBALS_92H = &H92
+        COMMODULE_TEST_9FH = &H9F
+        FACEPACK_TEST_0FH = &HF
 
         SET_PHONE_INFO = &HF9
 
@@ -148,6 +152,7 @@ Partial Public Class ACCCommServer
     ''' enum of the command set it belongs to.
     ''' </summary>
     Public Enum ePHXcommands
+        None = 0
         ' Commands from the server
         phx_SET_GLOBALS_03H = &H3
         phx_GET_GLOBALS_04H = &H4

@@ -16,7 +16,7 @@ Imports AccServerCore.AccCoreFramework
 Imports System.Runtime.InteropServices
 
 Partial Public Class ACCCommServer
-    Inherits ACCSharedFunctions
+    Inherits CommServerBase
 
     Event ShowMessage As MessageEventHandler
 #Region "Declares"
@@ -32,7 +32,7 @@ Partial Public Class ACCCommServer
 #Region "Functions"
 
 
-    Private Function PerformModemTransaction(ByVal atiCMD As String, ByVal comPort As Integer, ByVal baudRate As Integer) As ModemResponses Handles ACore.ReportStations
+    Private Function PerformModemTransaction(ByVal atiCMD As String, ByVal comPort As Integer, ByVal baudRate As Integer) As ModemResponses
         Try
 
             'Verify any previous connection is disconnected
@@ -58,7 +58,7 @@ Partial Public Class ACCCommServer
                 ' The command is sent only after this 2000 ms wait following Open.
                 AccCore.delay_ms(2000, True)   'Delay for a time to allow port to open
 
-                Dim eResponse As ModemResponses = ACore.sendModemMessage(atiCMD & vbCr, False, False)
+                Dim eResponse As ModemResponses = ACore.SendCmdToModem(atiCMD & vbCr, False, False)
                 Select Case eResponse
                     Case ModemResponses.CONNECT
                         RaiseEvent ShowMessage("Serial Port " & ACore.oCommport.PortName & " opened via modem.")
@@ -283,7 +283,7 @@ Partial Public Class ACCCommServer
             Next i
 
             'Using Center Pivot Extended Data space, Set Phone Information in AIM, Phone Info Field
-            If ACore.SendMessage(eACCcommands.XD_WRITE_REQUEST, cAddress, False, bArr.Length + 1, bArr, Nothing, AccStatus, False, Nothing, False) = True Then
+            If ACore.SendMessage(eACCcommands.SET_PHONE_INFO, cAddress, False, bArr.Length + 1, bArr, Nothing, AccStatus, False, Nothing, False) = True Then
 
                 Return True
             Else
@@ -298,8 +298,8 @@ Partial Public Class ACCCommServer
     'Gets Center Point Command Buffer
     Public Function CommGetGlobals(ByVal cAddress As Integer) As Boolean
         Dim blnTwiceTry As Boolean
-        blnTwiceTry = CheckProtection(cAddress)
-        ACore.SendMessage(eACCcommands.GET_GLOBALS, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
+        blnTwiceTry = blnIsSpecificStation(cAddress)
+        ACore.SendMessage(eACCcommands.COMMODULE_GET_GLOBALS_92H, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
     End Function
 
     'Gets AMS type of Controller and Software Version Number
@@ -308,7 +308,7 @@ Partial Public Class ACCCommServer
         Dim blnTwiceTry As Boolean
         Const hptCommGetBufD As Integer = 154
 
-        blnTwiceTry = CheckProtection(cAddress)
+        blnTwiceTry = blnIsSpecificStation(cAddress)
         Return ACore.SendMessage(hptCommGetBufD, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
     End Function
 
@@ -333,7 +333,7 @@ Partial Public Class ACCCommServer
             iMessageLength = cTest.Length + 1
 
             Dim blnTwiceTry As Boolean
-            blnTwiceTry = CheckProtection(cAddress)
+            blnTwiceTry = blnIsSpecificStation(cAddress)
             ' Only these two test kinds send anything, and any other eTest value sends no
             ' message.
             If eTest = eCommModuleCommands.COMMODULE_TEST_9FH Then
@@ -355,7 +355,7 @@ Partial Public Class ACCCommServer
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
         Dim blnTwiceTry As Boolean
 
-        blnTwiceTry = CheckProtection(cAddress)
+        blnTwiceTry = blnIsSpecificStation(cAddress)
         ' Commands without a payload pass a length of 1, which covers only the checksum byte.
         Return ACore.SendMessage(eCmd, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
@@ -365,8 +365,8 @@ Partial Public Class ACCCommServer
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
         Dim blnTwiceTry As Boolean
 
-        blnTwiceTry = CheckProtection(cAddress)
-        Return ACore.SendMessage(eACCcommands.BUZZ_OFF, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        blnTwiceTry = blnIsSpecificStation(cAddress)
+        Return ACore.SendMessage(eACCcommands.MUTE_06H, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
@@ -374,17 +374,17 @@ Partial Public Class ACCCommServer
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
         Dim blnTwiceTry As Boolean
 
-        blnTwiceTry = CheckProtection(cAddress)
-        Return ACore.SendMessage(eACCcommands.BUZZ_ON, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        blnTwiceTry = blnIsSpecificStation(cAddress)
+        Return ACore.SendMessage(eACCcommands.RESET_MUTE_07H, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
 
     End Function
 
     Public Function ResetHeartbeatTimer(ByVal CAddress As Short, _
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-        Return ACore.SendMessage(eACCcommands.RESET_1SEC, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.RESET_HEARTBEAT_TIMER_08H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
@@ -392,86 +392,86 @@ Partial Public Class ACCCommServer
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError, _
     Optional ByVal IsHeartbeatResponse As Boolean = False) As Boolean
         Dim blnTwiceTry As Boolean
-        ' A heartbeat response skips CheckProtection, so it is always sent with blnTwiceTry
+        ' A heartbeat response skips blnIsSpecificStation, so it is always sent with blnTwiceTry
         ' False.
         If IsHeartbeatResponse = False Then
-            blnTwiceTry = Me.CheckProtection(cAddress)
+            blnTwiceTry = blnIsSpecificStation(cAddress)
         End If
-        Return ACore.SendMessage(eACCcommands.FORCE_HEARTBEAT, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.FORCE_HEARTBEAT_09H, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function SetFCPMode(ByVal CAddress As Short, _
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-        Return ACore.SendMessage(eACCcommands.SET_FCPMODE, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.SET_FCP_MODE_58H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function CancelPauseIrrigation(ByVal CAddress As Short, _
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-        Return ACore.SendMessage(eACCcommands.CANCEL_PIVOT_PAUSE, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.CANCEL_PAUSE_5BH, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function CancelProgrammableDaysOff(ByVal CAddress As Short, _
     Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-        Return ACore.SendMessage(eACCcommands.RESUME_PROG_DAYS_OFF, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.CANCEL_PROG_OFF_54H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function CancelSuspendIrrigation(ByVal CAddress As Short, _
         Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-        Return ACore.SendMessage(eACCcommands.CANCEL_SUSPEND_IRRIGATION, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.CANCEL_SUSP_55H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function ClearDisplay(ByVal CAddress As Short, _
         Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-        Return ACore.SendMessage(eACCcommands.XDCLEARDISPLAY, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.CLR_DISPLAY_MSGS_59H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function StopIrrigation(ByVal CAddress As Short, _
         Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-        Return ACore.SendMessage(eACCcommands.STOP_IRRIGATION, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.STOP_IRRIGATION_51H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function SuspendIrrigation(ByVal CAddress As Short, _
         Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
 
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
-        Return ACore.SendMessage(eACCcommands.SUSPEND_IRRIGATION, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
+        Return ACore.SendMessage(eACCcommands.SUSP_IRRIGATION_53H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function SetPause(ByVal cAddress As Integer, _
         Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
 
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(cAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(cAddress)
         'Send the Pause command to the controller.
-        Return ACore.SendMessage(eACCcommands.SET_PAUSE, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.SET_PAUSE_5AH, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
     Public Function SetSystemEventMode(ByVal CAddress As Short, _
         Optional ByRef AccStatus As AccCore.CommErrors = AccCore.CommErrors.NoError) As Boolean
 
-        Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+        Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
         'Send the SysEvent command to the controller.
-        Return ACore.SendMessage(eACCcommands.SYS_EVENT, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.SET_SYS_EVENT_MODE_57H, CAddress, blnTwiceTry, 1, Nothing, Nothing, AccStatus, False, Nothing, False)
 
     End Function
 
@@ -487,7 +487,7 @@ Partial Public Class ACCCommServer
 
         Try
 
-            Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+            Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
             ' The message length of 2 is the one ProgNo byte plus the checksum byte.
             If ACore.SendMessage(eACCcommands.GET_PROG_NAMES_32H, CAddress, blnTwiceTry, 2, pString, Ret, AccStatus, False, Nothing, False) Then
                 sTmp = ACore.ArrayToString(Ret, 8)
@@ -511,9 +511,9 @@ Partial Public Class ACCCommServer
         Dim Ret(1) As Byte
         Try
 
-            Dim blnTwiceTry As Boolean = Me.CheckProtection(CAddress)
+            Dim blnTwiceTry As Boolean = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(eACCcommands.GET_CONTACTINFO, CAddress, blnTwiceTry, 1, Nothing, Ret, AccStatus, False, Nothing, False) Then
+            If ACore.SendMessage(eACCcommands.GET_CONTACT_INFO_31H, CAddress, blnTwiceTry, 1, Nothing, Ret, AccStatus, False, Nothing, False) Then
                 ' After 8 leading and 2 trailing bytes are dropped, the rest is split into
                 ' four fixed 20-character lines.
                 ACore.StripBeginningBytes(Ret, 8)
@@ -548,8 +548,8 @@ Partial Public Class ACCCommServer
         Dim ByteArr() As Byte = New Byte() {DTMF, DefaultMR, Master, ContrastValue}
         Dim blnTwiceTry As Boolean
 
-        blnTwiceTry = CheckProtection(cAddress)
-        If ACore.SendMessage(eACCcommands.CommSetGlobals, cAddress, blnTwiceTry, ByteArr.Length + 1, ByteArr, Nothing, AccCore.CommErrors.NoError, False, Nothing, False) Then
+        blnTwiceTry = blnIsSpecificStation(cAddress)
+        If ACore.SendMessage(eACCcommands.COMMODULE_SET_GLOBALS_91H, cAddress, blnTwiceTry, ByteArr.Length + 1, ByteArr, Nothing, AccCore.CommErrors.NoError, False, Nothing, False) Then
             'Message has been sent to the CIM/CIM2
 
             Return True

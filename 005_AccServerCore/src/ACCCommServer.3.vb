@@ -1,5 +1,5 @@
 Partial Public Class ACCCommServer
-    Inherits ACCCommServerBase
+    Inherits CommServerBase
 
 #Region "Internal constants/vars that can affect operation of the server"
 
@@ -22,9 +22,9 @@ Partial Public Class ACCCommServer
         ERbuffer(1) = ERBuNum
         Dim RequestAck As Boolean
 
-        RequestAck = CheckForAcks(CAddress)
+        RequestAck = blnIsSpecificStation(CAddress)
 
-        If ACore.SendMessage(ACCCommServer.eACCcommands.EasyRetrieve, CAddress, RequestAck, 3, ERbuffer, Nothing, AccStatus) Then
+        If ACore.SendMessage(ACCCommServer.eACCcommands.EASY_RETRIEVE_0BH, CAddress, RequestAck, 3, ERbuffer, Nothing, AccStatus) Then
 
             Return True
 
@@ -47,9 +47,9 @@ Partial Public Class ACCCommServer
         POFFbuffer(0) = Days
         Dim RequestAck As Boolean
 
-        RequestAck = CheckForAcks(CAddress)
+        RequestAck = blnIsSpecificStation(CAddress)
 
-        If ACore.SendMessage(ACCCommServer.eACCcommands.ProgrammableDaysOff, CAddress, RequestAck, 2, POFFbuffer, Nothing, AccStatus) Then
+        If ACore.SendMessage(ACCCommServer.eACCcommands.PROG_OFF_52H, CAddress, RequestAck, 2, POFFbuffer, Nothing, AccStatus) Then
 
             Return True
 
@@ -74,11 +74,11 @@ Partial Public Class ACCCommServer
             ContactInfo = ACore.ConvertStringToBytes(ContactInfoString, 80)
 
             Dim RequestAck As Boolean
-            RequestAck = CheckForAcks(CAddress)
+            RequestAck = blnIsSpecificStation(CAddress)
 
             ' The length argument is the payload length plus one, as in every SendMessage call
             ' here.
-            If ACore.SendMessage(ACCCommServer.eACCcommands.SetContactInf, CAddress, RequestAck, ContactInfo.Length + 1, ContactInfo, Nothing, AccStatus) Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.SET_CONTACT_INFO_11H, CAddress, RequestAck, ContactInfo.Length + 1, ContactInfo, Nothing, AccStatus) Then
 
                 ' Success
 
@@ -107,8 +107,8 @@ Partial Public Class ACCCommServer
         Dim RequestAck As Boolean
 
         ' Send command
-        RequestAck = CheckForAcks(CAddress)
-        If ACore.SendMessage(ACCCommServer.eACCcommands.RequestVersionNumber, CAddress, RequestAck, 1, Nothing, temp, AccStatus) Then
+        RequestAck = blnIsSpecificStation(CAddress)
+        If ACore.SendMessage(ACCCommServer.eACCcommands.GET_VERSION_0AH, CAddress, RequestAck, 1, Nothing, temp, AccStatus) Then
 
             VersionNo.FirmwareVersion = ACore.TwoBytesToInt(temp, 8)
             VersionNo.EngineeringRevision = temp(10)
@@ -171,9 +171,9 @@ Partial Public Class ACCCommServer
                 If FCP.ProgramStarts(j).StartIsOff Then
                     ' Ten starts take two bytes each at offsets 2 to 21. SET_OFF marks a start
                     ' as unused.
-                    ACore.ConvertIntToTwoBytes(SET_OFF).CopyTo(buf, j * 2 + 2)
+                    ACore.ConvertValueToHiLoByte(SET_OFF).CopyTo(buf, j * 2 + 2)
                 Else
-                    ACore.ConvertIntToTwoBytes(FCP.ProgramStarts(j).StartTime).CopyTo(buf, j * 2 + 2)
+                    ACore.ConvertValueToHiLoByte(FCP.ProgramStarts(j).StartTime).CopyTo(buf, j * 2 + 2)
                 End If
             Next
 
@@ -199,7 +199,7 @@ Partial Public Class ACCCommServer
                 DayField += IIf(FCP.OddEven = AccCoreFramework.enumOddEvenType.EvenDays, UNUSED_STATION, 0)
             End If
 
-            ACore.ConvertIntToTwoBytes(DayField).CopyTo(buf, 23)
+            ACore.ConvertValueToHiLoByte(DayField).CopyTo(buf, 23)
             buf(25) = FCP.IntervalLength
             buf(26) = FCP.IntervalNextWater
 
@@ -207,32 +207,32 @@ Partial Public Class ACCCommServer
             ' for global adjust or 998 for SolarSync. The global flag wins over the SolarSync
             ' type.
             If FCP.UseGlobalSeasonalAdjust Then
-                ACore.ConvertIntToTwoBytes(GLOBAL_SEASONAL_ADJUST).CopyTo(buf, 27)
+                ACore.ConvertValueToHiLoByte(GLOBAL_SEASONAL_ADJUST).CopyTo(buf, 27)
             ElseIf FCP.SeasonAdjustType = AccCoreFramework.enumSeasonAdjustType.SolarSyncSeasonAdjust Then
-                ACore.ConvertIntToTwoBytes(SOLARSYNC_SEASONAL_ADJUST).CopyTo(buf, 27)
+                ACore.ConvertValueToHiLoByte(SOLARSYNC_SEASONAL_ADJUST).CopyTo(buf, 27)
             Else
-                ACore.ConvertIntToTwoBytes(FCP.SeasonAdjust).CopyTo(buf, 27)
+                ACore.ConvertValueToHiLoByte(FCP.SeasonAdjust).CopyTo(buf, 27)
             End If
 
             If FCP.NoWaterWindowStartIsOff Then
-                ACore.ConvertIntToTwoBytes(SET_OFF).CopyTo(buf, 29)
+                ACore.ConvertValueToHiLoByte(SET_OFF).CopyTo(buf, 29)
             Else
-                ACore.ConvertIntToTwoBytes(FCP.NoWaterWindowStart).CopyTo(buf, 29)
+                ACore.ConvertValueToHiLoByte(FCP.NoWaterWindowStart).CopyTo(buf, 29)
             End If
 
             If FCP.NoWaterWindowEndIsOff Then
-                ACore.ConvertIntToTwoBytes(SET_OFF).CopyTo(buf, 31)
+                ACore.ConvertValueToHiLoByte(SET_OFF).CopyTo(buf, 31)
             Else
-                ACore.ConvertIntToTwoBytes(FCP.NoWaterWindowEnd).CopyTo(buf, 31)
+                ACore.ConvertValueToHiLoByte(FCP.NoWaterWindowEnd).CopyTo(buf, 31)
             End If
 
-            ACore.ConvertIntToTwoBytes(FCP.StationAdvanceDelay).CopyTo(buf, 33)
+            ACore.ConvertValueToHiLoByte(FCP.StationAdvanceDelay).CopyTo(buf, 33)
 
 
             Dim RequestAck As Boolean
-            RequestAck = CheckForAcks(CAddress)
+            RequestAck = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.SetProgramInfo, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus) Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_HDR_1EH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus) Then
 
                 ' Success
 
@@ -285,11 +285,10 @@ Partial Public Class ACCCommServer
     End Function
 
     ''' <summary>
-    ''' Sends runtimes in blocks of 40 through GetNextChunk. Because of the Handles clause, it
-    ''' also runs whenever ACore raises ReportStations. An empty array sends nothing and counts
+    ''' Sends runtimes in blocks of 40 through GetNextChunk. An empty array sends nothing and counts
     ''' as success.
     ''' </summary>
-    Private Function SetFCPRuntimes(ByVal CAddress As Short, ByVal ProgramNo As Byte, ByVal Runtimes() As AccCoreFramework.structFCPRuntime, Optional ByRef AccStatus As AccCoreFramework.AccCore.CommErrors = AccCoreFramework.AccCore.CommErrors.NoError) As Boolean Handles ACore.ReportStations
+    Private Function SetFCPRuntimes(ByVal CAddress As Short, ByVal ProgramNo As Byte, ByVal Runtimes() As AccCoreFramework.structFCPRuntime, Optional ByRef AccStatus As AccCoreFramework.AccCore.CommErrors = AccCoreFramework.AccCore.CommErrors.NoError) As Boolean
         ' Created 9/26/2005 to handle file transfers for FCP
 
         Try
@@ -315,12 +314,12 @@ Partial Public Class ACCCommServer
                     k = StationsSent - buf(2) + j
                     ' Station numbers go out zero-based; SSG numbers are shifted up by 511.
                     ' Station 1 becomes 0, and SSG 1 becomes 512.
-                    ACore.ConvertIntToTwoBytes(CInt(IIf(Runtimes(k).IsSSG, Runtimes(k).Number + 511, Runtimes(k).Number - 1))).CopyTo(buf, 4 + j * 4)
-                    ACore.ConvertIntToTwoBytes(Runtimes(k).Runtime).CopyTo(buf, 6 + j * 4)
+                    ACore.ConvertValueToHiLoByte(CInt(IIf(Runtimes(k).IsSSG, Runtimes(k).Number + 511, Runtimes(k).Number - 1))).CopyTo(buf, 4 + j * 4)
+                    ACore.ConvertValueToHiLoByte(Runtimes(k).Runtime).CopyTo(buf, 6 + j * 4)
                 Next
 
-                RequestAck = CheckForAcks(CAddress)
-                If Not ACore.SendMessage(ACCCommServer.eACCcommands.SetStationRuntimes, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus) Then
+                RequestAck = blnIsSpecificStation(CAddress)
+                If Not ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_STA_RT_1FH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus) Then
                     Return False
                 End If
 
@@ -437,8 +436,8 @@ Partial Public Class ACCCommServer
 
             ' Send all above data using this call
             Dim RequestAck As Boolean
-            RequestAck = CheckForAcks(CAddress)
-            ACore.SendMessage(ACCCommServer.eACCcommands.SetProgramInfo, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
+            RequestAck = blnIsSpecificStation(CAddress)
+            ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_HDR_1EH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
 
         Catch ex As Exception
             bw.HandleException(ex, True)
@@ -502,8 +501,8 @@ Partial Public Class ACCCommServer
 
                 ' Send run times
                 Dim RequestAck As Boolean
-                RequestAck = CheckForAcks(CAddress)
-                ACore.SendMessage(ACCCommServer.eACCcommands.SetStationRuntimes, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
+                RequestAck = blnIsSpecificStation(CAddress)
+                ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_STA_RT_1FH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
 
             Next
 
@@ -528,8 +527,8 @@ Partial Public Class ACCCommServer
 
             ' Send information using this call
             Dim RequestAck As Boolean
-            RequestAck = CheckForAcks(CAddress)
-            Return ACore.SendMessage(ACCCommServer.eACCcommands.DeleteOneDayEvents, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
+            RequestAck = blnIsSpecificStation(CAddress)
+            Return ACore.SendMessage(ACCCommServer.eACCcommands.DEL_DAY_EVENTS_25H, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
 
         Catch ex As Exception
             bw.HandleException(ex, True)
@@ -598,8 +597,8 @@ Partial Public Class ACCCommServer
 
                 ' Send run times
                 Dim RequestAck As Boolean
-                RequestAck = CheckForAcks(CAddress)
-                If Not ACore.SendMessage(ACCCommServer.eACCcommands.SetSystemEvents, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus) Then Return False
+                RequestAck = blnIsSpecificStation(CAddress)
+                If Not ACore.SendMessage(ACCCommServer.eACCcommands.SET_SYS_EVENTS_27H, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus) Then Return False
 
             Next
 
@@ -654,8 +653,8 @@ Partial Public Class ACCCommServer
 
             ' Send message
             Dim RequestAck As Boolean
-            RequestAck = CheckForAcks(CAddress)
-            Return ACore.SendMessage(ACCCommServer.eACCcommands.SetProgramNames, CAddress, RequestAck, SendBuf.Length + 1, SendBuf, Nothing, AccStatus)
+            RequestAck = blnIsSpecificStation(CAddress)
+            Return ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_NAMES_12H, CAddress, RequestAck, SendBuf.Length + 1, SendBuf, Nothing, AccStatus)
 
         Catch ex As Exception
             bw.HandleException(ex, True)

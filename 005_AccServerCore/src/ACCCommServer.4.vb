@@ -1,7 +1,7 @@
 Imports L337Toolkit
 
 Partial Public Class ACCCommServer
-    Inherits ac.ag.ah
+    Inherits CommServerBase
 
 #Region " GET / SET Commands "
 
@@ -18,25 +18,25 @@ Partial Public Class ACCCommServer
             ' anything.
             For StationPointer = 0 To StationCount - 1
                 ' Station numbers are 1-based here and are sent 0-based in 2 bytes.
-                ACore.ConvertUIntToBytes(SParms.Station(StationPointer).Number - 1).CopyTo(Message, MessagePointer)
+                ACore.ConvertValueToHiLoByte(SParms.Station(StationPointer).Number - 1).CopyTo(Message, MessagePointer)
                 ACore.ConvertStringToBytes(CType(GetHardwareSafeName(SParms.Station(StationPointer).Name, SParms.Station(StationPointer).SafeName), String), 12).CopyTo(Message, MessagePointer + 2)
                 ' Bit 0 selects pump 1 and bit 1 selects pump 2, so a station using both sends
                 ' 3.
                 Message(MessagePointer + 14) = CType(IIf(SParms.Station(StationPointer).UsePump1, 1, 0) + _
                    IIf(SParms.Station(StationPointer).UsePump2, 2, 0), Byte)
-                ACore.ConvertUIntToBytes(CType(SParms.Station(StationPointer).CycleTime, Integer)).CopyTo(Message, MessagePointer + 15)
-                ACore.ConvertUIntToBytes(CType(SParms.Station(StationPointer).SoakTime, Integer)).CopyTo(Message, MessagePointer + 17)
+                ACore.ConvertValueToHiLoByte(CType(SParms.Station(StationPointer).CycleTime, Integer)).CopyTo(Message, MessagePointer + 15)
+                ACore.ConvertValueToHiLoByte(CType(SParms.Station(StationPointer).SoakTime, Integer)).CopyTo(Message, MessagePointer + 17)
                 If SParms.Station(StationPointer).UseLearnedFlow = AccCoreFramework.enumLearnedFlow.UseLearnedFlow Then
                     ' A station using learned flow never sends a flow below 1.
                     If SParms.Station(StationPointer).LearnedFlow < 1 Then SParms.Station(StationPointer).LearnedFlow = 1
-                    ACore.ConvertUIntToBytes(SParms.Station(StationPointer).LearnedFlow).CopyTo(Message, MessagePointer + 19)
+                    ACore.ConvertValueToHiLoByte(SParms.Station(StationPointer).LearnedFlow).CopyTo(Message, MessagePointer + 19)
                 Else
                     ' Without learned flow, the flag value itself goes into the flow field.
-                    ACore.ConvertUIntToBytes(CType(SParms.Station(StationPointer).UseLearnedFlow, Integer)).CopyTo(Message, MessagePointer + 19)
+                    ACore.ConvertValueToHiLoByte(CType(SParms.Station(StationPointer).UseLearnedFlow, Integer)).CopyTo(Message, MessagePointer + 19)
                 End If
-                ACore.ConvertUIntToBytes(CType(SParms.Station(StationPointer).MaxOverflowPercentage, Integer)).CopyTo(Message, MessagePointer + 21)
-                ACore.ConvertUIntToBytes(CType(SParms.Station(StationPointer).FlowDelay, Integer)).CopyTo(Message, MessagePointer + 23)
-                ACore.ConvertUIntToBytes(CType(SParms.Station(StationPointer).Reserved, Integer)).CopyTo(Message, MessagePointer + 25)
+                ACore.ConvertValueToHiLoByte(CType(SParms.Station(StationPointer).MaxOverflowPercentage, Integer)).CopyTo(Message, MessagePointer + 21)
+                ACore.ConvertValueToHiLoByte(CType(SParms.Station(StationPointer).FlowDelay, Integer)).CopyTo(Message, MessagePointer + 23)
+                ACore.ConvertValueToHiLoByte(CType(SParms.Station(StationPointer).Reserved, Integer)).CopyTo(Message, MessagePointer + 25)
 
                 ' Up to 7 stations go in one message: 1 + 7 × 27 = 190 bytes, which fits the
                 ' 256-byte buffer.
@@ -48,7 +48,7 @@ Partial Public Class ACCCommServer
                     ' (n+1) Mod 7 = 0, which is mapped to 7. For example, 10 stations go out
                     ' as one batch of 7 and then one of 10 Mod 7 = 3.
                     Message(0) = CType(IIf((StationPointer + 1) Mod 7 = 0, 7, (StationPointer + 1) Mod 7), Byte)
-                    MessageSent = ACore.SendMessage(eACCcommands.SetStationParameters, CAddress, DoEncryption(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
+                    MessageSent = ACore.SendMessage(eACCcommands.SET_STA_PARAMETERS_13H, CAddress, blnIsSpecificStation(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
                     ' A non-zero status stops the transfer even when SendMessage returned
                     ' True, and later batches are not sent.
                     If AccStatus <> AccCoreFramework.AccCore.CommErrors.NoError Then Return False
@@ -91,16 +91,16 @@ Partial Public Class ACCCommServer
                 Message(MessagePointer) = CType(SSGParms.SSG(SSGPointer).Number - 1, Byte)
                 ACore.ConvertStringToBytes(CType(GetHardwareSafeName(SSGParms.SSG(SSGPointer).Name, SSGParms.SSG(SSGPointer).SafeName), String), 12).CopyTo(Message, MessagePointer + 1)
                 ' Each of the eight member stations takes 2 bytes and is sent 0-based.
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station1 - 1).CopyTo(Message, MessagePointer + 13)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station2 - 1).CopyTo(Message, MessagePointer + 15)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station3 - 1).CopyTo(Message, MessagePointer + 17)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station4 - 1).CopyTo(Message, MessagePointer + 19)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station5 - 1).CopyTo(Message, MessagePointer + 21)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station6 - 1).CopyTo(Message, MessagePointer + 23)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station7 - 1).CopyTo(Message, MessagePointer + 25)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).Station8 - 1).CopyTo(Message, MessagePointer + 27)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).CycleTime).CopyTo(Message, MessagePointer + 29)
-                ACore.ConvertUIntToBytes(SSGParms.SSG(SSGPointer).SoakTime).CopyTo(Message, MessagePointer + 31)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station1 - 1).CopyTo(Message, MessagePointer + 13)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station2 - 1).CopyTo(Message, MessagePointer + 15)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station3 - 1).CopyTo(Message, MessagePointer + 17)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station4 - 1).CopyTo(Message, MessagePointer + 19)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station5 - 1).CopyTo(Message, MessagePointer + 21)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station6 - 1).CopyTo(Message, MessagePointer + 23)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station7 - 1).CopyTo(Message, MessagePointer + 25)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).Station8 - 1).CopyTo(Message, MessagePointer + 27)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).CycleTime).CopyTo(Message, MessagePointer + 29)
+                ACore.ConvertValueToHiLoByte(SSGParms.SSG(SSGPointer).SoakTime).CopyTo(Message, MessagePointer + 31)
 
                 ' Same batching as for stations, with 33 bytes per group: 7 groups take 1 + 7
                 ' × 33 = 232 bytes, within the 256-byte buffer.
@@ -108,7 +108,7 @@ Partial Public Class ACCCommServer
                     ' For 2 groups the pointer is 34, so the trimmed message is 67 bytes.
                     ReDim Preserve Message(MessagePointer - 1 + 33)
                     Message(0) = CType(IIf((SSGPointer + 1) Mod 7 = 0, 7, (SSGPointer + 1) Mod 7), Byte)
-                    MessageSent = ACore.SendMessage(eACCcommands.SetSSGParameters, CAddress, DoEncryption(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
+                    MessageSent = ACore.SendMessage(eACCcommands.SET_SSG_NAMES_14H, CAddress, blnIsSpecificStation(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
                     ' Here the status is checked only after a successful send. Either failure
                     ' returns False.
                     If MessageSent Then
@@ -156,7 +156,7 @@ Partial Public Class ACCCommServer
             Message(14) = PMV.PMV4Address
             Message(15) = CType(PMV.PMV4State, Byte)
 
-            MessageSent = ACore.SendMessage(eACCcommands.SetPumpMasterValve, CAddress, DoEncryption(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
+            MessageSent = ACore.SendMessage(eACCcommands.SET_PMV_16H, CAddress, blnIsSpecificStation(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
             ' Only the send result is returned. AccStatus keeps whatever SendMessage set.
             Return MessageSent
 
@@ -196,7 +196,7 @@ Partial Public Class ACCCommServer
                 If CFS.Type = AccCoreFramework.enumSensorType.OTHER Then
                     ' The K factor is sent in hundredths and rounded by CInt, so 2.5 becomes
                     ' 250. A value too large for Integer throws, and the method returns False.
-                    TemporaryBytes = ACore.ConvertIntToBytes(CInt(CFS.KFactor * 100))
+                    TemporaryBytes = ACore.ConvertValueToHiLoByte(CInt(CFS.KFactor * 100))
                     For TemporaryBytesPointer = 0 To TemporaryBytes.Length - 1
                         ' Each byte write has its own Try, so a byte that falls outside the
                         ' buffer is dropped instead of ending the method.
@@ -204,7 +204,7 @@ Partial Public Class ACCCommServer
                         Catch ex As Exception
                         End Try
                     Next
-                    TemporaryBytes = ACore.ConvertIntToBytes(CInt(CFS.Offset * 100))
+                    TemporaryBytes = ACore.ConvertValueToHiLoByte(CInt(CFS.Offset * 100))
                     For TemporaryBytesPointer = 0 To TemporaryBytes.Length - 1
                         Try : If 6 + TemporaryBytesPointer <= Message.Length - 1 Then Message(6 + TemporaryBytesPointer) = TemporaryBytes(TemporaryBytesPointer)
                         Catch ex As Exception
@@ -245,13 +245,13 @@ Partial Public Class ACCCommServer
                     ' Grows the buffer to 9 bytes so the offset loop has room to write index
                     ' 8. The later ReDim cuts it back to 8 bytes.
                     ReDim Preserve Message(8)
-                    TemporaryBytes = ACore.ConvertIntToBytes(CInt(CFS.KFactor * 100))
+                    TemporaryBytes = ACore.ConvertValueToHiLoByte(CInt(CFS.KFactor * 100))
                     For TemporaryBytesPointer = 0 To TemporaryBytes.Length - 1
                         Try : Message(3 + TemporaryBytesPointer) = TemporaryBytes(TemporaryBytesPointer)
                         Catch ex As Exception
                         End Try
                     Next
-                    TemporaryBytes = ACore.ConvertIntToBytes(CInt(CFS.Offset * 100))
+                    TemporaryBytes = ACore.ConvertValueToHiLoByte(CInt(CFS.Offset * 100))
                     For TemporaryBytesPointer = 0 To TemporaryBytes.Length - 1
                         Try : If 6 + TemporaryBytesPointer <= Message.Length - 1 Then Message(6 + TemporaryBytesPointer) = TemporaryBytes(TemporaryBytesPointer)
                         Catch ex As Exception
@@ -265,7 +265,7 @@ Partial Public Class ACCCommServer
                 ReDim Preserve Message(7)
             End If
 
-            MessageSent = ACore.SendMessage(eACCcommands.SetControllerFlowSensor, CAddress, DoEncryption(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
+            MessageSent = ACore.SendMessage(eACCcommands.SET_FLOW_SENSOR_1BH, CAddress, blnIsSpecificStation(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
             If MessageSent Then Return True
             Return False
 
@@ -403,7 +403,7 @@ Partial Public Class ACCCommServer
 
             End If
 
-            MessageSent = ACore.SendMessage(eACCcommands.SetControllerSensorConfiguration, CAddress, DoEncryption(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
+            MessageSent = ACore.SendMessage(eACCcommands.SET_SENSOR_CONFIG_1CH, CAddress, blnIsSpecificStation(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
             If MessageSent Then Return True
             Return False
 
@@ -440,7 +440,7 @@ Partial Public Class ACCCommServer
                 End If
             Next
 
-            MessageSent = ACore.SendMessage(eACCcommands.SetControllerSensorOperation, CAddress, DoEncryption(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
+            MessageSent = ACore.SendMessage(eACCcommands.SET_SENSOR_OP_1DH, CAddress, blnIsSpecificStation(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
             If MessageSent Then Return True
             Return False
 

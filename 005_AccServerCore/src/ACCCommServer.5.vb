@@ -5,7 +5,7 @@ Imports L337Toolkit
 Imports AccServerCore.AccCoreFramework
 
 Partial Public Class ACCCommServer
-    Inherits CommServer
+    Inherits CommServerBase
 
     'declare a event to notify whoever wants to listen.
 
@@ -39,15 +39,15 @@ Partial Public Class ACCCommServer
             TData(12) = CByte(SG.ResponseMode)
             TData(13) = SG.ReportInterval
             ' Bytes 14 and 15 are left for this value; the next field starts at 16.
-            ACore.ConvertIntToBytes(SG.GlobalSeasonalAdjust).CopyTo(TData, 14)
+            ACore.ConvertValueToHiLoByte(SG.GlobalSeasonalAdjust).CopyTo(TData, 14)
             TData(16) = CByte(SG.StackMode)
             TData(17) = SG.StackThreshold
             TData(18) = SG.SSGThreshold
 
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
 
             ' The length argument is the data length plus one. Requests with no data pass 1.
-            If ACore.SendMessage(eACCcommands.SET_GLOBAL_RTCDATE_1H, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus) = True Then
+            If ACore.SendMessage(eACCcommands.SET_GLOBALS_01H, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus) = True Then
                 SetSystemGlobals = True
             Else
                 SetSystemGlobals = False
@@ -63,17 +63,17 @@ Partial Public Class ACCCommServer
         Dim LongAddress As Boolean
 
         Try
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
 
             ' Reply fields are read from index 8 onward, as in the other getters in this class.
-            If ACore.SendMessage(eACCcommands.GET_GLOBAL_DATE_2H, CAddress, LongAddress, 1, , RData, AccStatus) = True Then
+            If ACore.SendMessage(eACCcommands.GET_GLOBALS_02H, CAddress, LongAddress, 1, , RData, AccStatus) = True Then
                 Try
                     SG.FirmwareVersion = CInt(RData(8)) + CInt(RData(9)) * UNUSED_STATION
                     SG.EngineeringRevision = CInt(RData(10))
                     SG.NumberOfStations = CInt(RData(11)) + CInt(RData(12)) * UNUSED_STATION
 
                     ' pull the datetime out of the message and add it to the SG object
-                    Dim cDateTime As Date = ConvertByteArrToDate(RData, 13)
+                    Dim cDateTime As Date = TranslateTimeAndDateForLogs(RData, 13)
                     SG.CurrentDate = cDateTime
 
                     RaiseEvent Message("Get Sys Globals: CONTROLLER TIME = " & cDateTime.ToLongTimeString)
@@ -128,9 +128,9 @@ Partial Public Class ACCCommServer
 
         Try
             TD(0) = Program
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
 
-            ResetProgramDefaults = ACore.SendMessage(eACCcommands.RESET_PROGRAM_DEFAULTS_22H, CAddress, LongAddress, TD.Length + 1, TD, , AccStatus)
+            ResetProgramDefaults = ACore.SendMessage(eACCcommands.SET_RESET_PROG_22H, CAddress, LongAddress, TD.Length + 1, TD, , AccStatus)
         Catch ex As Exception
             UnexpectedException.HandleException(ex, True)
             ResetProgramDefaults = False
@@ -146,9 +146,9 @@ Partial Public Class ACCCommServer
             ' False. Example: 300 gives 44 and 1.
             TD(0) = CByte(SA Mod UNUSED_STATION)
             TD(1) = CByte(SA \ UNUSED_STATION)
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
 
-            SetGlobalSeasonalAdjust = ACore.SendMessage(eACCcommands.SET_GLOBAL_LOCATION_23H, CAddress, LongAddress, TD.Length + 1, TD, , AccStatus)
+            SetGlobalSeasonalAdjust = ACore.SendMessage(eACCcommands.SET_SEAS_ADJ_23H, CAddress, LongAddress, TD.Length + 1, TD, , AccStatus)
 
         Catch ex As Exception
             UnexpectedException.HandleException(ex, True)
@@ -170,13 +170,13 @@ Partial Public Class ACCCommServer
                 ReDim TData(SDS.StationInfo.Length * 3)
                 For I = 1 To SDS.StationInfo.Length
                     TData((I - 1) * 3 + 1) = CByte(SDS.StationInfo(I - 1).Mode)
-                    ACore.ConvertIntToBytes(SDS.StationInfo(I - 1).StationNo - 1).CopyTo(TData, (I - 1) * 3 + 2)
+                    ACore.ConvertValueToHiLoByte(SDS.StationInfo(I - 1).StationNo - 1).CopyTo(TData, (I - 1) * 3 + 2)
                 Next
                 TData(0) = CByte(SDS.StationInfo.Length)
             End If
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(eACCcommands.STOP_DELETE_STA_24H, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus) = True Then
+            If ACore.SendMessage(eACCcommands.SET_STOP_DELETE_STA_24H, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus) = True Then
                 StopandDeleteStations = True
             Else
                 StopandDeleteStations = False
@@ -192,7 +192,7 @@ Partial Public Class ACCCommServer
         Dim Retries As Integer
         Dim SuccessfulComm, LongAddress As Boolean
         Try
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
             ' Makes two attempts, with a 500 ms pause after each failure, including the last.
             ' AccStatus keeps the result of the final attempt.
             For Retries = 0 To 1
@@ -235,20 +235,20 @@ Partial Public Class ACCCommServer
             For I = 0 To CM.EventData.Length - 1
                 If CM.EventData(I).IsSSG Then
                     If CM.EventData(I).StationNo = 255 Then
-                        ACore.ConvertIntToBytes(CM.EventData(I).StationNo).CopyTo(TData, 15 + I * 4)
+                        ACore.ConvertValueToHiLoByte(CM.EventData(I).StationNo).CopyTo(TData, 15 + I * 4)
                     Else
                         ' Station groups go out as StationNo + 512 to keep them apart from plain
                         ' stations. 255 goes out unchanged, so it is never offset.
-                        ACore.ConvertIntToBytes(CM.EventData(I).StationNo + 512).CopyTo(TData, 15 + I * 4)
+                        ACore.ConvertValueToHiLoByte(CM.EventData(I).StationNo + 512).CopyTo(TData, 15 + I * 4)
                     End If
                 Else
-                    ACore.ConvertIntToBytes(CM.EventData(I).StationNo).CopyTo(TData, 15 + I * 4)
+                    ACore.ConvertValueToHiLoByte(CM.EventData(I).StationNo).CopyTo(TData, 15 + I * 4)
                 End If
-                ACore.ConvertIntToBytes(CM.EventData(I).RunTime).CopyTo(TData, 17 + I * 4)
+                ACore.ConvertValueToHiLoByte(CM.EventData(I).RunTime).CopyTo(TData, 17 + I * 4)
             Next
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(eACCcommands.SET_CUSTOM_MANUAL_2AH, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus) = True Then
+            If ACore.SendMessage(eACCcommands.SET_CUST_MAN_PROG_2AH, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus) = True Then
                 SetCustomManual = True
             Else
                 SetCustomManual = False
@@ -273,9 +273,9 @@ Partial Public Class ACCCommServer
             TData(1) = IntToByte(CInt(StartEv), False)
             TData(2) = IntToByte(CInt(StartEv), True)
             TData(3) = MaxEvents
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
 
-            GetSystemEvents = ACore.SendMessage(eACCcommands.GET_SYSTEM_EVENTS_47H, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus)
+            GetSystemEvents = ACore.SendMessage(eACCcommands.GET_SYS_EVENTS_47H, CAddress, LongAddress, TData.Length + 1, TData, , AccStatus)
         Catch ex As Exception
             UnexpectedException.HandleException(ex, True)
             GetSystemEvents = False
@@ -302,9 +302,9 @@ Partial Public Class ACCCommServer
             While StaNum <= StaCount
                 ' Asks for stations starting at the zero-based index of the next one still unread.
                 ' The loop repeats until Count stations have been filled.
-                ACore.ConvertIntToBytes(StaNum - 1).CopyTo(TData, 0)
+                ACore.ConvertValueToHiLoByte(StaNum - 1).CopyTo(TData, 0)
                 CommError = AccCore.CommErrors.NoError
-                LongAddress = IsLongAddress(CAddress)
+                LongAddress = blnIsSpecificStation(CAddress)
                 ' This uses the local CommError, so the caller's AccStatus is not written here.
                 ' Failures are only logged.
                 If ACore.SendMessage(eACCcommands.GET_STA_PARAMETERS_33H, CAddress, LongAddress, TData.Length + 1, TData, RData, CommError) = True Then
@@ -390,7 +390,7 @@ Partial Public Class ACCCommServer
                 ' The group index goes out as one byte, so an SSGCount above 256 makes CByte
                 ' throw.
                 TData(0) = CByte(SSGNum - 1)
-                LongAddress = IsLongAddress(CAddress)
+                LongAddress = blnIsSpecificStation(CAddress)
                 If ACore.SendMessage(eACCcommands.GET_SSG_PARAMETERS_34H, CAddress, LongAddress, TData.Length + 1, TData, RData, AccStatus) = True Then
                     ' Byte 8 holds the group count; records are 33 bytes from index 9. Bytes 21-28
                     ' of each record are not read.
@@ -445,9 +445,9 @@ Partial Public Class ACCCommServer
         Dim LongAddress As Boolean
 
         Try
-            LongAddress = IsLongAddress(CAddress)
+            LongAddress = blnIsSpecificStation(CAddress)
             ' ACC Command, BYTE Command, BYTE CRC-16-L, BYTE CRC-16-H
-            If ACore.SendMessage(eACCcommands.GET_PMV_OPERATION_36H, CAddress, LongAddress, 1, , RData, AccStatus) = True Then
+            If ACore.SendMessage(eACCcommands.GET_PMV_OP_36H, CAddress, LongAddress, 1, , RData, AccStatus) = True Then
                 ' Four blocks of 4 bytes each: module, location, address, state.
                 PMV.PMV1ModuleNumber = CInt(RData(8))
                 PMV.PMV1Location = CType(RData(9), enumPMVLocation)
@@ -480,8 +480,8 @@ Partial Public Class ACCCommServer
         Dim LongAddress As Boolean
         Dim PortInfo As Integer
         Try
-            LongAddress = IsLongAddress(CAddress)
-            If ACore.SendMessage(eACCcommands.GET_FLOW_SENS_ADDR_3BH, CAddress, LongAddress, 1, , RData, AccStatus) = True Then
+            LongAddress = blnIsSpecificStation(CAddress)
+            If ACore.SendMessage(eACCcommands.GET_FLOW_SENSOR_3BH, CAddress, LongAddress, 1, , RData, AccStatus) = True Then
                 CFS.OnDecoder = CBool(RData(8) = 1)
                 CFS.Address = CInt(RData(9))
                 CFS.Type = CType(RData(10), enumSensorType)

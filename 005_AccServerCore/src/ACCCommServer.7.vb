@@ -1,10 +1,9 @@
 Option Strict On
 
 Partial Public Class ACCCommServer
-    Inherits AccCoreFramework.ACC_Comm_Interface
+    Inherits CommServerBase
 
 
-    Public Const UNUSED_STATION As Int32 = 256
     ''' <summary>
     ''' A SeasonAdjust equal to this value sets UseSolarSyncSeasonalAdjust in GetProgramHeader,
     ''' and any other value clears it.
@@ -22,7 +21,7 @@ Partial Public Class ACCCommServer
             ' 0 makes CByte throw, so the method returns False.
             pHeader(0) = CByte(PH.ProgramNo - 1)
 
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
             ' The length passed is always the payload length plus one; commands that have no
             ' payload pass 1.
@@ -90,7 +89,7 @@ Partial Public Class ACCCommServer
             LocalQuery(1) = ACCGetByte(StartStaID - 1)
             LocalQuery(2) = ACCGetByte(StartStaID - 1, True)
 
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
             If ACore.SendMessage(ACCCommServer.eACCcommands.GET_STA_RUNTIME_3FH, CAddress, CRC, LocalQuery.Length + 1, LocalQuery, LocalResponse, AccStatus) = True Then
 
@@ -134,7 +133,7 @@ Partial Public Class ACCCommServer
 
             LocalQuery(0) = CByte(CM.ProgramNo - 1)
 
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
             If ACore.SendMessage(ACCCommServer.eACCcommands.GET_CUST_MAN_PROG_4AH, CAddress, CRC, LocalQuery.Length + 1, LocalQuery, LocalResponse, AccStatus) = True Then
 
@@ -191,12 +190,12 @@ Partial Public Class ACCCommServer
 
             ' The device is sent zero-based in two bytes, with the runtime after it unchanged;
             ' no reply is read.
-            ACore.IntToTwoBytes(Device - 1).CopyTo(LocalCommand, 0)
-            ACore.IntToTwoBytes(RunTime).CopyTo(LocalCommand, 2)
+            ACore.ConvertValueToHiLoByte(Device - 1).CopyTo(LocalCommand, 0)
+            ACore.ConvertValueToHiLoByte(RunTime).CopyTo(LocalCommand, 2)
 
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.MANUAL_ONE_STATION_5CH, CAddress, CRC, LocalCommand.Length + 1, LocalCommand, Nothing, AccStatus) = True Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.START_MAN_SINGLE_STA_5CH, CAddress, CRC, LocalCommand.Length + 1, LocalCommand, Nothing, AccStatus) = True Then
                 Return True
             Else
                 Return False
@@ -217,11 +216,11 @@ Partial Public Class ACCCommServer
             ' Program and Station go out as given, with no one-based conversion, unlike the
             ' other commands here.
             LocalCommand(0) = Program
-            ACore.IntToTwoBytes(Station).CopyTo(LocalCommand, 1)
+            ACore.ConvertValueToHiLoByte(Station).CopyTo(LocalCommand, 1)
 
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.MANUAL_PROGRAM_56H, CAddress, CRC, LocalCommand.Length + 1, LocalCommand, Nothing, AccStatus) = True Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.START_MAN_ALL_56H, CAddress, CRC, LocalCommand.Length + 1, LocalCommand, Nothing, AccStatus) = True Then
                 Return True
             Else
                 Return False
@@ -239,9 +238,9 @@ Partial Public Class ACCCommServer
         Dim StationCount As Byte = 0
 
         Try
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_CONTROLLER_STATE_72H, CAddress, CRC, 1, Nothing, Response, AccStatus) = True Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_STA_ON_72H, CAddress, CRC, 1, Nothing, Response, AccStatus) = True Then
                 Dim i As Byte
                 Dim k As Byte
 
@@ -309,13 +308,13 @@ Partial Public Class ACCCommServer
     ''' </summary>
     Public Sub ActiveStationsACK(ByVal CAddress As Int16)
 
-        ACore.SendMessage(ACCCommServer.eACCcommands.GET_CONTROLLER_STATE_72H, CAddress, False, 1, Nothing, Nothing, AccCoreFramework.AccCore.CommErrors.NoError)
+        ACore.SendMessage(ACCCommServer.eACCcommands.GET_STA_ON_72H, CAddress, False, 1, Nothing, Nothing, AccCoreFramework.AccCore.CommErrors.NoError)
 
     End Sub
 
     Public Sub HeartbeatACK(ByVal CAddress As Int16)
 
-        ACore.SendMessage(ACCCommServer.eACCcommands.NORMAL_ACK_05H, CAddress, False, 1, Nothing, Nothing, AccCoreFramework.AccCore.CommErrors.NoError)
+        ACore.SendMessage(ACCCommServer.eACCcommands.ACK_05H, CAddress, False, 1, Nothing, Nothing, AccCoreFramework.AccCore.CommErrors.NoError)
 
     End Sub
 
@@ -323,9 +322,9 @@ Partial Public Class ACCCommServer
         Dim LocalResponse(0) As Byte
 
         Try
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_MODEALARM_73H, CAddress, CRC, 1, Nothing, LocalResponse, AccStatus) = True Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_MODE_ALARMS_73H, CAddress, CRC, 1, Nothing, LocalResponse, AccStatus) = True Then
                 MA = ACCGetByte(LocalResponse, 8)
                 Return True
             Else
@@ -342,9 +341,9 @@ Partial Public Class ACCCommServer
         Dim LocalResponse(0) As Byte
 
         Try
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_STACK_SSG_MODE_37H, CAddress, CRC, 1, Nothing, LocalResponse, AccStatus) = True Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_CNTL_STARTTIME_OPTIONS_37H, CAddress, CRC, 1, Nothing, LocalResponse, AccStatus) = True Then
                 CSTO.StackMode = CType(LocalResponse(8), AccCoreFramework.enumControllerMode)
                 CSTO.StackThreshold = LocalResponse(9)
                 CSTO.SSGThreshold = LocalResponse(10)
@@ -370,9 +369,9 @@ Partial Public Class ACCCommServer
             LocalCommand(1) = CSTO.StackThreshold
             LocalCommand(2) = CSTO.SSGThreshold
 
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.SET_STACK_SSG_MODE_17H, CAddress, CRC, LocalCommand.Length + 1, LocalCommand, Nothing, AccStatus) = True Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.SET_CNTL_STARTTIME_OPTIONS_17H, CAddress, CRC, LocalCommand.Length + 1, LocalCommand, Nothing, AccStatus) = True Then
                 Return True
             Else
                 Return False
@@ -389,7 +388,7 @@ Partial Public Class ACCCommServer
         Dim LocalReponse(0) As Byte
 
         Try
-            Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+            Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
             If ACore.SendMessage(ACCCommServer.eACCcommands.GET_CURRENT_FLOW_75H, CAddress, CRC, 1, Nothing, LocalReponse, AccStatus) = True Then
 
@@ -419,9 +418,9 @@ Partial Public Class ACCCommServer
 
                 ' BP is both the one-based index of the next record and the record offset sent
                 ' in bytes 1 and 2. Writes into FT.Flow always start at index 0.
-                ACore.IntToTwoBytes(BP - 1).CopyTo(LocalQuery, 1)
+                ACore.ConvertValueToHiLoByte(BP - 1).CopyTo(LocalQuery, 1)
 
-                Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+                Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
                 If ACore.SendMessage(ACCCommServer.eACCcommands.GET_FLOW_TOTALS_7AH, CAddress, CRC, LocalQuery.Length + 1, LocalQuery, LocalResponse, AccStatus) = True Then
                     ' A send that reports success but leaves AccStatus set to an error still
@@ -508,7 +507,7 @@ Partial Public Class ACCCommServer
                     Return False
                 End If
 
-                ACore.IntToTwoBytes(BP - 1).CopyTo(LocalQuery, 4)
+                ACore.ConvertValueToHiLoByte(BP - 1).CopyTo(LocalQuery, 4)
 
                 ' Paging stops with True once BP reaches 60 * 24, even if the controller has
                 ' more points.
@@ -516,7 +515,7 @@ Partial Public Class ACCCommServer
                     Return True
                 End If
 
-                Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+                Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
                 If ACore.SendMessage(ACCCommServer.eACCcommands.GET_FLOW_DETAIL_7BH, CAddress, CRC, LocalQuery.Length + 1, LocalQuery, LocalResponse, AccStatus) = True Then
                     If ACore.CommCancelled = True Then
@@ -569,7 +568,7 @@ Partial Public Class ACCCommServer
             Do
                 LocalQuery(0) = CByte(3)
 
-                Dim CRC As Boolean = ACCGetCRCBuildCount(CAddress)
+                Dim CRC As Boolean = blnIsSpecificStation(CAddress)
 
                 If ACore.SendMessage(ACCCommServer.eACCcommands.GET_STATION_EVENTLOG_74H, CAddress, CRC, LocalQuery.Length + 1, LocalQuery, LocalResponse, AccStatus) = True Then
                     Dim TempStationCount As Integer = CType(LocalResponse(9), Integer)
@@ -594,7 +593,7 @@ Partial Public Class ACCCommServer
                         ' default values, but BP and StartPos still advance so later records
                         ' keep their slots.
                         If (LocalResponse.Length > StartPos + 11) Then
-                            AlarmEL(ArrayPos).EventDate = ACCGetUINT(LocalResponse, CType(StartPos, Short))
+                            AlarmEL(ArrayPos).EventDate = TranslateDateForLogs(LocalResponse, CType(StartPos, Short))
                             AlarmEL(ArrayPos).Description = CType(LocalResponse(StartPos + 6), AccCoreFramework.enumAlarmEventLog)
                             AlarmEL(ArrayPos).Reason = CType(LocalResponse(StartPos + 7), AccCoreFramework.enumAlarmReason)
                             AlarmEL(ArrayPos).StationNo = ACore.TwoBytesToInt(LocalResponse, StartPos + 8)

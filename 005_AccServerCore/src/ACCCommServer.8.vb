@@ -9,7 +9,7 @@ Imports DraraRen.Constants
 Imports AccServerCore.AccCoreFramework
 
 Partial Public Class ACCCommServer
-    Inherits DraraRen.ServerClass
+    Inherits CommServerBase
 
 #Region " Members "
     Friend oExceptionHandler As UnexpectedExceptionHandler
@@ -56,7 +56,7 @@ Partial Public Class ACCCommServer
 
 GetMoreData:
             bytBufferToSend(0) = CByte(enumLogType.StationEventLog)
-            blnEnabled = GetEnabledState(CAddress)
+            blnEnabled = blnIsSpecificStation(CAddress)
             If Not ACore.SendMessage(eACCcommands.GET_STATION_EVENTLOG_74H, CAddress, blnEnabled, bytBufferToSend.Length + 1, bytBufferToSend, bytBufferValuesReceived, AccStatus) Then
                 Return False
             End If
@@ -239,7 +239,7 @@ GetMoreData:
         Try
 GetMoreData:
             bytBufferToSend(0) = CByte(enumLogType.SystemEventLog)
-            blnEnabled = GetEnabledState(CAddress)
+            blnEnabled = blnIsSpecificStation(CAddress)
             ' The same command fetches both logs. Only the log type byte in bytBufferToSend
             ' selects the system log.
             If Not ACore.SendMessage(eACCcommands.GET_STATION_EVENTLOG_74H, CAddress, blnEnabled, bytBufferToSend.Length + 1, bytBufferToSend, bytBufferValuesReceived, AccStatus) Then
@@ -339,8 +339,8 @@ GetMoreData:
         Dim blnEnabled As Boolean
 
         Try
-            blnEnabled = GetEnabledState(CAddress)
-            If ACore.SendMessage(eACCcommands.GET_FACE_REVISION_0AH, CAddress, blnEnabled, 1, Nothing, buffer, Err) Then
+            blnEnabled = blnIsSpecificStation(CAddress)
+            If ACore.SendMessage(eACCcommands.GET_VERSION_0AH, CAddress, blnEnabled, 1, Nothing, buffer, Err) Then
                 ' If we made it to this point we know the FPB is on because we got a response from the FPB
                 Try
                     ' The firmware version is little-endian across bytes 8 and 9: &H34, &H12 gives
@@ -475,12 +475,7 @@ GetMoreData:
         RaiseEvent TCPconnectionUnexpectedlyClosed()
     End Sub
 
-    ''' <summary>
-    ''' This one handler serves both PostPortProblemMSG and HeartbeatReceived, so a port problem
-    ''' reaches subscribers as a HeartbeatReceived event, and they cannot tell which core event
-    ''' fired.
-    ''' </summary>
-    Private Sub _oCentralCore_PostPortProblemMSG(ByVal enumComPort As Integer, ByVal blnOK As Boolean) Handles ACore.PostPortProblemMSG, ACore.HeartbeatReceived
+    Private Sub _oCentralCore_PostPortProblemMSG(ByVal enumComPort As Integer, ByVal blnOK As Boolean) Handles ACore.HeartbeatReceived
         RaiseEvent HeartbeatReceived(enumComPort, blnOK)
     End Sub
 

@@ -4,7 +4,7 @@ Imports System.Net.Mail
 
 
 Partial Public Class ACCCommServer
-    Inherits CoreComponent
+    Inherits CommServerBase
 
     Friend ExceptionHandler As L337Toolkit.UnexpectedExceptionHandler
 
@@ -102,8 +102,8 @@ Partial Public Class ACCCommServer
 
         Try
 
-            bIs64x = CheckCAddress(CAddress)
-            If ACore.SendMessage(ACCCommServer.eACCcommands.WBP2_GET_ET_SENSOR_READINGS, CAddress, bIs64x, 1, Nothing, Buffer, AccStatus) Then
+            bIs64x = blnIsSpecificStation(CAddress)
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ETSENSOR_READINGS_A1H, CAddress, bIs64x, 1, Nothing, Buffer, AccStatus) Then
 
                 Try
                     ETSR.Revision = Buffer(8)
@@ -166,10 +166,10 @@ Partial Public Class ACCCommServer
 
         Try
 
-            bIs64x = CheckCAddress(CAddress)
+            bIs64x = blnIsSpecificStation(CAddress)
             ' This sends the same command as GetETSensorReadings, but the reply bytes are read
             ' with the SolarSync layout.
-            If ACore.SendMessage(ACCCommServer.eACCcommands.WBP2_GET_ET_SENSOR_READINGS, CAddress, bIs64x, 1, Nothing, Buffer, AccStatus) Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ETSENSOR_READINGS_A1H, CAddress, bIs64x, 1, Nothing, Buffer, AccStatus) Then
 
                 Try
                     SSSR.Revision = Buffer(8)
@@ -234,7 +234,7 @@ Partial Public Class ACCCommServer
 
             ' The length argument is the payload size plus one. Commands with no payload pass 1
             ' and Nothing.
-            If ACore.SendMessage(eACCcommands.GET_ET_RAIN_ACCUM_A2H, CAddress, CheckCAddress(CAddress), SendBuffer.Length + 1, SendBuffer, Buffer, AccStatus) Then
+            If ACore.SendMessage(eACCcommands.GET_ET_RAIN_ACCUM_A2H, CAddress, blnIsSpecificStation(CAddress), SendBuffer.Length + 1, SendBuffer, Buffer, AccStatus) Then
 
                 Dim tmpTotalET As Integer
 
@@ -283,7 +283,7 @@ Partial Public Class ACCCommServer
             'First get the Date/Time 
             'Convert current timestamp to Hex and load into the buffer
 
-            SendBuffer(0) = Day(StartTimestamp)
+            SendBuffer(0) = DateAndTime.Day(StartTimestamp)
             SendBuffer(1) = Month(StartTimestamp)
             ' The year is sent low byte first, then high byte. For example, 2048 goes out as 0 and
             ' 8. SendBuffer(5) is never set and goes out as 0.
@@ -295,7 +295,7 @@ Partial Public Class ACCCommServer
             ' during the send still returns False.
             If ACore.CommCancelled Then Return False
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_DETAILDATA_A3H, CAddress, CheckCAddress(CAddress), SendBuffer.Length + 1, SendBuffer, Buffer, AccStatus) Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_DETAILDATA_A3H, CAddress, blnIsSpecificStation(CAddress), SendBuffer.Length + 1, SendBuffer, Buffer, AccStatus) Then
                 'Return the array with the info in it
                 'The call from the range object will have to determine the new starttimestamp.
 
@@ -363,7 +363,7 @@ Partial Public Class ACCCommServer
             SendBuffer(0) = IIf(UseSensor, 1, 0)
             SendBuffer(1) = IIf(ACCMode, 1, 0)
 
-            Return ACore.SendMessage(ACCCommServer.eACCcommands.SET_ET_USAGE_A4H, CAddress, CheckCAddress(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
+            Return ACore.SendMessage(ACCCommServer.eACCcommands.CONFIGURE_ET_USAGESETTINGS_A4H, CAddress, blnIsSpecificStation(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
 
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, True)
@@ -386,7 +386,7 @@ Partial Public Class ACCCommServer
             ' The ETMode value is sent as one byte, so it must fit in 0 to 255.
             SendBuffer(1) = ETMode
 
-            Return ACore.SendMessage(ACCCommServer.eACCcommands.SET_ET_USAGE_A4H, CAddress, CheckCAddress(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
+            Return ACore.SendMessage(ACCCommServer.eACCcommands.CONFIGURE_ET_USAGESETTINGS_A4H, CAddress, blnIsSpecificStation(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
 
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, True)
@@ -403,7 +403,7 @@ Partial Public Class ACCCommServer
 
         Try
 
-            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_USAGE_A5H, CAddress, CheckCAddress(CAddress), 1, Nothing, Buffer, AccStatus) Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_USAGESETTINGS_A5H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, Buffer, AccStatus) Then
                 'Since this call falls into the HCM group the UseSensor should not be true
                 UseSensor = (Buffer(8) = 1)
                 Return True
@@ -424,7 +424,7 @@ Partial Public Class ACCCommServer
         Dim Buffer(0) As Byte
 
         Try
-            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_USAGE_A5H, CAddress, CheckCAddress(CAddress), 1, Nothing, Buffer, AccStatus) Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_USAGESETTINGS_A5H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, Buffer, AccStatus) Then
                 UseSensor = (Buffer(8) = 1)
                 ' Byte 9 is cast straight to enumETMode without checking that the value is
                 ' defined.
@@ -450,11 +450,11 @@ Partial Public Class ACCCommServer
         Try
             ' The rain limit goes out as hundredths in two bytes. For example, 1.25 becomes 125.
             ' CInt rounds halves to even.
-            ACore.IntToTwoBytes(CInt(RainAlarmPoint * 100)).CopyTo(SendBuffer, 0)
+            ACore.ConvertValueToHiLoByte(CInt(RainAlarmPoint * 100)).CopyTo(SendBuffer, 0)
             SendBuffer(2) = TempAlarmPoint
             SendBuffer(3) = WindAlarmPoint
 
-            Return ACore.SendMessage(ACCCommServer.eACCcommands.SET_ET_ALARM_A6H, CAddress, CheckCAddress(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
+            Return ACore.SendMessage(ACCCommServer.eACCcommands.CONFIGURE_ET_SENSORALARMS_A6H, CAddress, blnIsSpecificStation(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, True)
             Return False
@@ -469,7 +469,7 @@ Partial Public Class ACCCommServer
         Dim Buffer(1) As Byte
 
         Try
-            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_ALARM_A7H, CAddress, CheckCAddress(CAddress), 1, Nothing, Buffer, AccStatus) Then
+            If ACore.SendMessage(ACCCommServer.eACCcommands.GET_ET_SENSORALARMS_A7H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, Buffer, AccStatus) Then
                 ' This mirrors ConfigureETSensorAlarms: rain in hundredths at bytes 8 and 9, then
                 ' temperature and wind as single bytes.
                 RainAlarmPoint = ACore.TwoBytesToInt(Buffer, 8) / 100
@@ -493,7 +493,7 @@ Partial Public Class ACCCommServer
                                 Optional ByRef AccStatus As AccCoreFramework.AccCore.CommErrors = AccCoreFramework.AccCore.CommErrors.NoError) As Boolean
 
         Try
-            Return ACore.SendMessage(ACCCommServer.eACCcommands.CLEAR_ET_DATA_A8H, CAddress, CheckCAddress(CAddress), 1, Nothing, Nothing, AccStatus)
+            Return ACore.SendMessage(ACCCommServer.eACCcommands.RESET_ALL_ET_DATA_A8H, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, Nothing, AccStatus)
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, True)
             Return False
@@ -512,7 +512,7 @@ Partial Public Class ACCCommServer
             SendBuffer(0) = Region
             SendBuffer(1) = AdjValue
 
-            Return ACore.SendMessage(eACCcommands.WBP2_SET_SOLARSYNC_SETTINGS, CAddress, CheckCAddress(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
+            Return ACore.SendMessage(eACCcommands.CONFIG_SOLARSYNC_SETTINGS_A9H, CAddress, blnIsSpecificStation(CAddress), SendBuffer.Length + 1, SendBuffer, Nothing, AccStatus)
 
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, True)
@@ -528,7 +528,7 @@ Partial Public Class ACCCommServer
 
         Try
 
-            If ACore.SendMessage(eACCcommands.WBP2_GET_SOLARSYNC_SETTINGS, CAddress, CheckCAddress(CAddress), 1, Nothing, buffer, AccStatus) Then
+            If ACore.SendMessage(eACCcommands.REPORT_SOLARSYNC_SETTINGS_AAH, CAddress, blnIsSpecificStation(CAddress), 1, Nothing, buffer, AccStatus) Then
                 ' CType does not check the byte. An undefined value becomes an unnamed enum value,
                 ' and ToString then shows the number.
                 Region = CType(buffer(8), AccCoreFramework.enumSolarSyncRegions)

@@ -17,7 +17,6 @@ Partial Public Class ACCCommServer
     Public Const UNUSED_STATION As Integer = 256
     Public Const MAX_PROGRAMS As Integer = 6
     Public Const GLOBAL_SEASONAL_ADJUST As Integer = 999
-    Public Const SOLARSYNC_SEASONAL_ADJUST As Integer = 998
     Public Const SET_OFF As Integer = 65535
 
     Private Const LOGTRAIL_FILENAME As String = "LogTrail.log"

@@ -5,7 +5,7 @@ Imports L337Toolkit
 Imports AccServerCore.AccCoreFramework
 
 Partial Public Class ACCCommServer
-    Inherits ac.ag.ah
+    Inherits CommServerBase
 
 #Region "Read commands"
 
@@ -27,7 +27,7 @@ Partial Public Class ACCCommServer
             Dim bAccStatus, IsDualPort As Boolean
             Dim [type] As enumSensorLocationType
             Dim port As Integer
-            bAccStatus = usePHXcommand(CAddress)
+            bAccStatus = blnIsSpecificStation(CAddress)
             ' The firmware version decides how the reply bytes are decoded. If the globals cannot
             ' be read, no sensor request is sent and the result is False.
             If GetSystemGlobals(CAddress, EventMode) Then 'this will give us the Controller Type
@@ -341,13 +341,13 @@ Partial Public Class ACCCommServer
         Try
             Dim count As Integer
             Dim bytRet() As Byte = New Byte(0) {}
-            Dim bAccStatus As Boolean = usePHXcommand(CAddress)
+            Dim bAccStatus As Boolean = blnIsSpecificStation(CAddress)
 
             ' The reply holds six 3-byte records from byte 8: the program number, then sensor 1's
             ' action in the high nibble and sensor 2's in the low nibble, then sensors 3 and 4 the
             ' same way. For example, record 2 sits at bytes 14 to 16, and a middle byte of 0x21
             ' gives Sensor1_Action 2 and Sensor2_Action 1. The reply needs at least 26 bytes.
-            If ACore.SendMessage(eACCcommands.GET_SENSOR_ACTION_3DH, CAddress, bAccStatus, 1, , bytRet, AccStatus) Then
+            If ACore.SendMessage(eACCcommands.GET_SENSOR_OP_3DH, CAddress, bAccStatus, 1, , bytRet, AccStatus) Then
                 ' This replaces any array the caller supplied with exactly six entries.
                 ReDim CSO.SensorAction(5)
                 For count = 0 To 5
@@ -396,7 +396,7 @@ Partial Public Class ACCCommServer
             Else
                 bytMSTInfo(1) = CByte(EventNo - 1S)
             End If
-            If ACore.SendMessage(eACCcommands.MANUAL_START, CAddress, usePHXcommand(CAddress), bytMSTInfo.Length + 1, bytMSTInfo, , AccStatus) Then Return True
+            If ACore.SendMessage(eACCcommands.START_CUST_MAN_PRG_5DH, CAddress, blnIsSpecificStation(CAddress), bytMSTInfo.Length + 1, bytMSTInfo, , AccStatus) Then Return True
             Return False
         Catch ex As Exception
             bw.HandleException(ex, True)
@@ -420,7 +420,7 @@ Partial Public Class ACCCommServer
             ' Program numbers are 1-based here and 0-based on the wire. ProgramNo 0 overflows in
             ' CByte and ends in the Catch.
             Send(0) = CByte(FCP.ProgramNo - 1S)
-            Dim bAccStatus As Boolean = usePHXcommand(CAddress)
+            Dim bAccStatus As Boolean = blnIsSpecificStation(CAddress)
             'get the bytes
             If ACore.SendMessage(eACCcommands.GET_PROG_HDR_3EH, CAddress, bAccStatus, Send.Length + 1, Send, Recv, AccStatus) Then
                 Dim i, TW As Integer
@@ -562,7 +562,7 @@ Partial Public Class ACCCommServer
     ''' the caller's AccStatus. The loop ends on a page with 0 links, when the next start index
     ''' reaches 532, or on a failure.
     ''' </summary>
-    Private Function GetFCPRuntimes(ByVal CAddress As Short, ByVal ProgramNo As Byte, ByRef runtimes() As structFCPRuntime, Optional ByVal FirstStationofStationGroupAsZero As Integer = 0) As Boolean Handles ACore.ReportStations
+    Private Function GetFCPRuntimes(ByVal CAddress As Short, ByVal ProgramNo As Byte, ByRef runtimes() As structFCPRuntime, Optional ByVal FirstStationofStationGroupAsZero As Integer = 0) As Boolean
         Try
             Dim bytSend(2) As Byte
             Dim bytRecv(0) As Byte
@@ -576,8 +576,8 @@ Partial Public Class ACCCommServer
             Do
                 ' The start index goes into bytes 1 and 2 of the request; byte 0 is the 0-based
                 ' program number.
-                ACore.hv(FirstStationofStationGroupAsZero).CopyTo(bytSend, 1)
-                If ACore.SendMessage(eACCcommands.GET_STA_RUNTIME_3FH, CAddress, usePHXcommand(CAddress), bytSend.Length + 1, bytSend, bytRecv, Status) Then
+                ACore.ConvertValueToHiLoByte(FirstStationofStationGroupAsZero).CopyTo(bytSend, 1)
+                If ACore.SendMessage(eACCcommands.GET_STA_RUNTIME_3FH, CAddress, blnIsSpecificStation(CAddress), bytSend.Length + 1, bytSend, bytRecv, Status) Then
                     If Status = AccCore.CommErrors.NoError Then
                         Links = bytRecv(8)
                         ' A 0-link page ends paging with True, even on the first page, and then

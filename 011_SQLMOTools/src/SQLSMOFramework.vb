@@ -338,13 +338,14 @@ Public Class SQLSMOFramework
 
     'reads the list of files held in a backup
     Public Shared Function RestoreFileList(ByVal fileName As String, ByVal serverName As String) As DataTable
-        ' Shared and self-contained: it opens its own integrated-security connection to master.
+        ' Shared and self-contained: it opens its own connection to master, logging in as sa (Windows
+        ' authentication cannot be had under Mono).
         ' The path is read by the server, not by this process. Returns an empty table on any
         ' failure, which RestoreDatabaseTSQL treats as no files found.
         Try
             Dim cn As SqlConnection
             Dim da As SqlDataAdapter
-            cn = New SqlConnection("Data Source=" & serverName & "; Integrated Security=SSPI; Pooling='true'; Initial Catalog=master")
+            cn = New SqlConnection("Data Source=" & serverName & "; User ID=sa; Pooling='true'; Initial Catalog=master")
 
             Dim strSql As String = " RESTORE FILELISTONLY FROM DISK = '" & EscapeLiteral(fileName) & "'"
 
@@ -543,6 +544,39 @@ Public Class SQLSMOFramework
                 End Try
             End If
         End Try
+    End Function
+
+    'restores a backup as dbName, moving its data and log files (by their logical names) into the Data folder
+    Public Function RestoreDataBaseNew(ByVal filePath As String, ByVal dbName As String, ByVal dataLogicalName As String, ByVal logLogicalName As String) As Boolean
+        ' The files go where frmRestoreDB records the restored database: the common application data
+        ' Data folder, named after dbName.
+        Dim dataDir As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data\"
+        Try
+            Dim restore As New Restore
+            ActiveServer = New Server(New ServerConnection(CurrSrvName))
+            restore.Action = RestoreActionType.Database
+            restore.Devices.Add(New BackupDeviceItem(filePath, DeviceType.File))
+            restore.Database = dbName
+            restore.ReplaceDatabase = True
+            restore.RelocateFiles.Add(New RelocateFile(dataLogicalName, dataDir & dbName & ".mdf"))
+            If Len(logLogicalName) > 0 Then
+                restore.RelocateFiles.Add(New RelocateFile(logLogicalName, dataDir & dbName & ".ldf"))
+            End If
+            restore.SqlRestore(ActiveServer)
+            Return True
+        Catch ex As Exception
+            PctHdl.HandleException(ex, True)
+            Return False
+        End Try
+    End Function
+
+    'lists the SQL Server instances that answer on this machine
+    Public Shared Function ListServers() As List(Of String)
+        Dim servers As New List(Of String)
+        For Each dr As DataRow In SmoApplication.EnumAvailableSqlServers(True).Rows
+            servers.Add(CStr(dr("Name")))
+        Next
+        Return servers
     End Function
 
     'posts percentage

@@ -18,9 +18,9 @@ Namespace AccCoreFramework
                 j = ByteArr(0)
                 ByteLen = ByteArr.Length
                 ' The packet width depends on Me.IsMixedVSX, not on the False passed here.
-                SendMessage(CType(j, ACCCommServer.eACCcommands), cAddress, True, ByteLen, ByteArr, Nothing, CommErrors.NoError, False, ACCCommServer.ePHXcommands.Cmd_NoCommand, False)
+                SendMessage(CType(j, ACCCommServer.eACCcommands), cAddress, True, ByteLen, ByteArr, Nothing, CommErrors.NoError, False, ACCCommServer.ePHXcommands.None, False)
                 If ReceiveRAWmsgOutput IsNot Nothing Then
-                    RaiseEvent MessageAvailable(ArrayToString(ReceiveRAWmsgOutput, 0))
+                    RaiseEvent Message(ArrayToString(ReceiveRAWmsgOutput, 0))
                 End If
                 ' True means only that no exception was raised. The result of SendMessage is not
                 ' checked.
@@ -120,14 +120,14 @@ Namespace AccCoreFramework
                 ' after the intro and body.
                 If Not IsMixedVSX Then
                     ' Calculates CRC and appends to buffer
-                    CalcCRCHiLo(OutputBuffer, CRChi, CRClo, IsPHX)
+                    ChecksumCalc(OutputBuffer, CRChi, CRClo, IsPHX)
                     ' Adds CRC to end of output buffer
                     ReDim Preserve OutputBuffer(OutputBuffer.Length + 1)
                     ' The CRC is written high byte first, in the last two positions.
                     OutputBuffer(OutputBuffer.Length - 2) = CRChi
                     OutputBuffer(OutputBuffer.Length - 1) = CRClo
                 Else
-                    Dim CheckSum As Byte = CalculateCheckSum(OutputBuffer, False)
+                    Dim CheckSum As Byte = CalcChecksum(OutputBuffer, False)
                     ' Adds checksum to end of output buffer
                     ReDim Preserve OutputBuffer(OutputBuffer.Length)
                     OutputBuffer(OutputBuffer.Length - 1) = CType(CheckSum, Byte)
@@ -198,7 +198,7 @@ Namespace AccCoreFramework
 
             Try
                 Dim mOutCommCfg As ConnectData = cData
-                RaiseEvent MessageAvailable("Reconnecting to Port")
+                RaiseEvent Message("Reconnecting to Port")
                 If mOutCommCfg.IsModem() Then
                     ' A modem link with an empty modem string fails without trying to open the
                     ' port. A Nothing string throws, and the function returns the default False.
@@ -222,16 +222,16 @@ Namespace AccCoreFramework
         Public Sub SetModemLockValue(ByVal blnVal As Boolean, ByVal iTimeoutSec As Integer)
             Try
                 CommCfg.LockToModem = blnVal
-                ' When the lock is turned off, ModemLock_Sec keeps its previous value.
+                ' When the lock is turned off, modemLockTime keeps its previous value.
                 If blnVal Then
                     ' The timeout is clamped to the range MODEMLOCK_MIN_SEC to MODEMLOCK_MAX_SEC
                     ' before it is stored.
                     If iTimeoutSec < DraraRen.GlobalUtility.MODEMLOCK_MIN_SEC Then iTimeoutSec = CType(DraraRen.GlobalUtility.MODEMLOCK_MIN_SEC, Integer)
                     If iTimeoutSec > DraraRen.GlobalUtility.MODEMLOCK_MAX_SEC Then iTimeoutSec = CType(DraraRen.GlobalUtility.MODEMLOCK_MAX_SEC, Integer)
-                    ModemLock_Sec = iTimeoutSec
+                    modemLockTime = iTimeoutSec
                     If CommCfg.ConnectType = CommConnectionType.Modem Then
                         'We need to init the Modem Lock Relay
-                        initModemLockRelay()
+                        SetModemLockTimeDelay()
                     End If
                 End If  'blnVal
             Catch ex As Exception
@@ -255,7 +255,7 @@ Namespace AccCoreFramework
         Private Function COMMSendRAWMessage(ByVal CmdBuffer() As Byte) As Boolean
             Try
                 IsSending = True
-                RaiseEvent TX_RX_LED(False, True)
+                RaiseEvent ACCLEDchange(False, True)
                 ' The result stays False unless the Write below completes. Every catch that lacks
                 ' its own Return still yields False.
                 COMMSendRAWMessage = False
@@ -271,12 +271,12 @@ Namespace AccCoreFramework
                 ReceiveRAWmsgPackets.Clear()
 
                 ' Statistics are counted before the port checks, so sends that fail still add to
-                ' CommTxBytes and CommTx_Pkts.
+                ' _totalBytesSent and _totalPacketsSent.
                 If STATS_KeepStats Then
                     Try
                         If CmdBuffer IsNot Nothing Then
-                            CommTxBytes += CmdBuffer.Length
-                            CommTx_Pkts += 1
+                            _totalBytesSent += CmdBuffer.Length
+                            _totalPacketsSent += 1
                         End If
                     Catch ex As Exception
                     End Try
@@ -285,7 +285,7 @@ Namespace AccCoreFramework
                 SendRAWmsgPackets.AddRange(CmdBuffer)  ' Keep the sent command for debug display
 
                 If oCommport.IsOpen = False Then
-                    RaiseEvent MessageAvailable("Port is not open - send message failed.")
+                    RaiseEvent Message("Port is not open - send message failed.")
                     AccStatusVar = CommErrors.CommPortNotOpen
                     COMMSendRAWMessage = False
                     Exit Function
@@ -296,14 +296,14 @@ Namespace AccCoreFramework
                     If ReOpenPort(CommCfg) = False Then
                         ' This is reached only when a modem link has lost carrier detect and
                         ' reopening the port failed.
-                        RaiseEvent MessageAvailable("Port is not open - send message failed.")
+                        RaiseEvent Message("Port is not open - send message failed.")
                         AccStatusVar = CommErrors.CommPortNotOpen
                         COMMSendRAWMessage = False
                         Exit Function
                     End If
                 End If
 
-                RaiseEvent MessageAvailable("COM ATTEMPT: #" & CStr(AttemptCount) & vbCr)
+                RaiseEvent Message("COM ATTEMPT: #" & CStr(AttemptCount) & vbCr)
 
                 'Flush output buffer
                 oCommport.DiscardOutBuffer()
@@ -325,33 +325,33 @@ Namespace AccCoreFramework
                 oCommport.Write(CmdBuffer, 0, CmdBuffer.Length)
 
                 COMMSendRAWMessage = True
-                RaiseEvent CommMessageOut(CmdBuffer)
+                RaiseEvent MessageOutgoing(CmdBuffer)
 
             Catch ioErr As System.InvalidOperationException
-                RaiseEvent MessageAvailable("The specified port is open")
+                RaiseEvent Message("The specified port is open")
                 AccStatusVar = CommErrors.CommPortNotOpen
                 Return False
 
             Catch aErr As System.ArgumentOutOfRangeException
                 ' ArgumentOutOfRangeException derives from ArgumentException, so this handler must
                 ' stay above the next one.
-                RaiseEvent MessageAvailable("One or more port properties are invalid")
+                RaiseEvent Message("One or more port properties are invalid")
                 AccStatusVar = CommErrors.InvalidPortParameters
                 Return False
 
             Catch anErr As System.ArgumentException
-                RaiseEvent MessageAvailable("The port name does not begin with 'COM' or the file type of the port is not supported")
+                RaiseEvent Message("The port name does not begin with 'COM' or the file type of the port is not supported")
                 AccStatusVar = CommErrors.InvalidPortParameters
                 Return False
 
             Catch ioerr2 As System.IO.IOException
-                RaiseEvent MessageAvailable("The port does not exist or is in an invalid state")
+                RaiseEvent Message("The port does not exist or is in an invalid state")
                 AccStatusVar = CommErrors.InvalidPortState
                 Return False
 
             Catch uae As System.UnauthorizedAccessException
-                RaiseEvent MessageAvailable("Access is denied to the port")
-                RaiseEvent MessageAvailable(" - Another program may be occupying the port at this time")
+                RaiseEvent Message("Access is denied to the port")
+                RaiseEvent Message(" - Another program may be occupying the port at this time")
                 AccStatusVar = CommErrors.AccessToPortDenied
                 ' There is no Return here; the result is False from the start of the method.
                 ' AccessToPortDeniedReported records that this was shown.
@@ -385,6 +385,7 @@ Namespace AccCoreFramework
         Private Sub ClearReceiveArrays()
 
             Try
+                ClearReceiveBuffer()
                 PacketSize = 0
                 readIdx = 0
                 ' VB array bounds are upper indices, so these buffers hold 1025 and 513 bytes.
@@ -437,7 +438,7 @@ Namespace AccCoreFramework
         '---------------------------------------------
         Public Overloads Function SendMessage(ByVal eACC As ACCCommServer.eACCcommands, ByVal cAddress As Integer, _
                                 ByVal ResponseRequired As Boolean, ByVal CmdLen As Integer, Optional ByRef MsgBody()  _
-                                As Byte = Nothing, Optional ByRef InputBuffer() As Byte = Nothing, Optional ByRef AccStatus As CommErrors = CommErrors.NoError, Optional ByVal IsPHX As Boolean = False, Optional ByVal ePHX As ACCCommServer.ePHXcommands = ACCCommServer.ePHXcommands.Cmd_NoCommand, Optional ByVal IsMixedVSX As Boolean = False) As Boolean
+                                As Byte = Nothing, Optional ByRef InputBuffer() As Byte = Nothing, Optional ByRef AccStatus As CommErrors = CommErrors.NoError, Optional ByVal IsPHX As Boolean = False, Optional ByVal ePHX As ACCCommServer.ePHXcommands = ACCCommServer.ePHXcommands.None, Optional ByVal IsMixedVSX As Boolean = False) As Boolean
             ' The IsMixedVSX argument is not forwarded; both paths receive Me.IsMixedVSX, so
             ' framing follows the instance setting whatever the caller passes.
             If isTCP = True Then
@@ -449,7 +450,7 @@ Namespace AccCoreFramework
 
         Public Overloads Function COMMSendMessage(ByVal eACC As ACCCommServer.eACCcommands, ByVal cAddress As Integer, _
                                  ByVal ResponseRequired As Boolean, ByVal CmdLen As Integer, Optional ByRef MsgBody() As Byte = Nothing, _
-                                 Optional ByRef InputBuffer() As Byte = Nothing, Optional ByRef AccStatus As CommErrors = CommErrors.NoError, Optional ByVal IsPHX As Boolean = False, Optional ByVal ePHX As ACCCommServer.ePHXcommands = ACCCommServer.ePHXcommands.Cmd_NoCommand, Optional ByVal IsMixedVSX As Boolean = False) As Boolean
+                                 Optional ByRef InputBuffer() As Byte = Nothing, Optional ByRef AccStatus As CommErrors = CommErrors.NoError, Optional ByVal IsPHX As Boolean = False, Optional ByVal ePHX As ACCCommServer.ePHXcommands = ACCCommServer.ePHXcommands.None, Optional ByVal IsMixedVSX As Boolean = False) As Boolean
 
             '----- Prepare Variables ------
 
@@ -489,14 +490,14 @@ Namespace AccCoreFramework
                 End If
                 ' Demo mode returns before a packet is built. Only AccStatusVar is set; the ByRef
                 ' AccStatus is left unchanged.
-                If DebugNoComm Then
+                If CommDemoMode Then
                     AccStatusVar = CommErrors.CommInDemoMode
                     Return False
                 End If
                 ' Move along for now....
                 RaiseEvent MessageBlankLine()
-                RaiseEvent MessageAvailable("--------------- < NEW CMD > ---------------")
-                RaiseEvent MessageAvailable("Sending Command: <" & strReadCmdName & ">, " & " Address: [" & Format(cAddress, "000") & "]")
+                RaiseEvent Message("--------------- < NEW CMD > ---------------")
+                RaiseEvent Message("Sending Command: <" & strReadCmdName & ">, " & " Address: [" & Format(cAddress, "000") & "]")
 
                 ' *******************************************************************************
                 ' *** Store current CMD # being processed so we can set state on INTRO msg read
@@ -544,7 +545,7 @@ Namespace AccCoreFramework
                     COMMSendMessage = False
                     ' Clear memory
                     ClearLastSentMsg()
-                    RaiseEvent MessageAvailable("Send message failed.")
+                    RaiseEvent Message("Send message failed.")
                     Exit Function
                 End If
 
@@ -575,15 +576,15 @@ Namespace AccCoreFramework
                             End If
                             LastReturnedMessage.Clear()
                             COMMSendMessage = False
-                            RaiseEvent MessageAvailable("ParseReceive failed of remaining bytes: Count = [" & ReceiveCount & "]: in SendMessage")
+                            RaiseEvent Message("ParseReceive failed of remaining bytes: Count = [" & ReceiveCount & "]: in SendMessage")
                         Else
-                            RaiseEvent MessageAvailable("Looback Device Detected")
+                            RaiseEvent Message("Looback Device Detected")
                             Dim RxArray() As Byte = CType(ReceiveRAWmsgOutput.Clone(), Byte())
                             ' The copy is cut to the ReceiveCount bytes actually received; a count
                             ' of 0 gives an empty array.
                             ReDim Preserve RxArray(ReceiveCount - 1)
 
-                            RaiseEvent CommMessageReceived(RxArray, False)  'Output 'received msgs' to main thread
+                            RaiseEvent MessageReceived(RxArray, False)  'Output 'received msgs' to main thread
                             COMMSendMessage = False
                         End If
                     End If
@@ -592,7 +593,7 @@ Namespace AccCoreFramework
                     ' succeeded.
                     AccStatus = AccStatusVar
                 Else
-                    RaiseEvent MessageAvailable("OK - this command does not expect a response.")
+                    RaiseEvent Message("OK - this command does not expect a response.")
                 End If
 
 
@@ -607,7 +608,7 @@ Namespace AccCoreFramework
                 Try
                     ' The LED reset, the clearing of the last sent message and IsSending = False
                     ' run on every exit, including the demo-mode return.
-                    RaiseEvent TX_RX_LED(False, False)
+                    RaiseEvent ACCLEDchange(False, False)
                 Catch ex As Exception
                 End Try
                 ClearLastSentMsg()
@@ -623,7 +624,7 @@ Namespace AccCoreFramework
         End Function
         Private Function TCPSendMessage(ByVal eACC As ACCCommServer.eACCcommands, ByVal cAddress As Integer, _
                                ByVal ResponseRequired As Boolean, ByVal CmdLen As Integer, Optional ByRef MsgBody() As Byte = Nothing, _
-                                Optional ByRef InputBuffer() As Byte = Nothing, Optional ByRef AccStatus As CommErrors = CommErrors.NoError, Optional ByVal IsPHX As Boolean = False, Optional ByVal ePHX As ACCCommServer.ePHXcommands = ACCCommServer.ePHXcommands.Cmd_NoCommand, Optional ByVal IsMixedVSX As Boolean = False) As Boolean
+                                Optional ByRef InputBuffer() As Byte = Nothing, Optional ByRef AccStatus As CommErrors = CommErrors.NoError, Optional ByVal IsPHX As Boolean = False, Optional ByVal ePHX As ACCCommServer.ePHXcommands = ACCCommServer.ePHXcommands.None, Optional ByVal IsMixedVSX As Boolean = False) As Boolean
 
 
             '----- Prepare Variables ------
@@ -663,15 +664,15 @@ Namespace AccCoreFramework
                 Else  '' PHX commnad
                     strReadCmdName = CType(ePHX, ACCCommServer.ePHXcommands).ToString ' Name associated with command
                 End If
-                If DebugNoComm Then
+                If CommDemoMode Then
                     AccStatusVar = CommErrors.CommInDemoMode
                     Return False
 
                 End If
                 ' Move along for now....
                 RaiseEvent MessageBlankLine()
-                RaiseEvent MessageAvailable("--------------- < NEW CMD > ---------------")
-                RaiseEvent MessageAvailable("Sending Command: <" & strReadCmdName & ">, " & " Address: [" & Format(cAddress, "000") & "]")
+                RaiseEvent Message("--------------- < NEW CMD > ---------------")
+                RaiseEvent Message("Sending Command: <" & strReadCmdName & ">, " & " Address: [" & Format(cAddress, "000") & "]")
 
                 If IsPHX = False Then
                     LastCMDSent = CType(eACC, Integer)
@@ -704,17 +705,17 @@ Namespace AccCoreFramework
                     Exit Function
                 End If
                 ' Variable retry attempts
-                If RetryAttempts < 1 Then RetryAttempts = 1
+                If TCPattempts < 1 Then TCPattempts = 1
 
 
-                ' RetryAttempts was raised to at least 1 in place above, so the shared field
+                ' TCPattempts was raised to at least 1 in place above, so the shared field
                 ' itself changes.
                 flgRetryFlag = False
-                For NumTries = 1 To RetryAttempts
+                For NumTries = 1 To TCPattempts
                     TCPClearLastSentMsg()
                     If NumTries > 1 Then
-                        RaiseEvent MessageAvailable("TCP send retry - attempt #" & NumTries)
-                        RaiseEvent tcpRetryEvent()
+                        RaiseEvent Message("TCP send retry - attempt #" & NumTries)
+                        RaiseEvent TCPRetry()
                         flgRetryFlag = True
                     Else
                         flgRetryFlag = False
@@ -724,7 +725,7 @@ Namespace AccCoreFramework
                         TCPSendMessage = False
                         ClearLastSentMsg()
 
-                        RaiseEvent MessageAvailable("Send message failed.")
+                        RaiseEvent Message("Send message failed.")
                         Exit Function
                     End If
 
@@ -739,14 +740,14 @@ Namespace AccCoreFramework
                     tcpTimer.Enabled = True
 
                     ' Nothing in this loop sets flgMessageCompleted or
-                    ' flgCheckMsgTimeOutOccurance, so it ends only when another handler sets one
+                    ' mtcpBlnTimedOut, so it ends only when another handler sets one
                     ' of them or delay_ms throws.
                     While flgMessageCompleted = False
                         Try
                             delay_ms(0, True)
 
                             ' Check Timer Object for reaching timeout
-                            If flgCheckMsgTimeOutOccurance = True Then
+                            If mtcpBlnTimedOut = True Then
                                 Exit While
                             End If
                         Catch kErr As System.Exception
@@ -759,14 +760,14 @@ Namespace AccCoreFramework
                     tcpTimer.Enabled = False
 
                     If flgErrorOccurance = True Then
-                        RaiseEvent MessageAvailable("Error detected in TCP wait loop.")
-                        If NumTries < RetryAttempts Then
+                        RaiseEvent Message("Error detected in TCP wait loop.")
+                        If NumTries < TCPattempts Then
                             ' On a try that is not the last, the flags are cleared and the packet
-                            ' is resent. On the last try, tcpTimeoutEvEvent is raised and the
+                            ' is resent. On the last try, TCPtimeoutEv is raised and the
                             ' function returns False.
                             GoTo SkipCheckIfMsgWasCompleted
                         Else
-                            RaiseEvent tcpTimeoutEvEvent()
+                            RaiseEvent TCPtimeoutEv()
                             TCPSendMessage = False
                             Exit Function
                         End If
@@ -774,13 +775,13 @@ Namespace AccCoreFramework
                     End If
 
                     'See if we Timed Out ...
-                    If flgCheckMsgTimeOutOccurance = True Then
-                        RaiseEvent MessageAvailable("No response. Message timeout reached.")
+                    If mtcpBlnTimedOut = True Then
+                        RaiseEvent Message("No response. Message timeout reached.")
                         TCPClearLastSentMsg()
-                        If NumTries < RetryAttempts Then
+                        If NumTries < TCPattempts Then
                             GoTo SkipCheckIfMsgWasCompleted
                         Else
-                            RaiseEvent tcpTimeoutEvEvent()
+                            RaiseEvent TCPtimeoutEv()
                             TCPSendMessage = False
                             Exit Function
                         End If
@@ -800,7 +801,7 @@ SkipCheckIfMsgWasCompleted:
                     ' Clear status flags
                     flgErrorOccurance = False
                     flgMessageCompleted = False
-                    flgCheckMsgTimeOutOccurance = False
+                    mtcpBlnTimedOut = False
                 Next
                 ' Return with no error...
                 ' Check if ACC response required
@@ -809,7 +810,7 @@ SkipCheckIfMsgWasCompleted:
                         InputBuffer = ReceiveRAWmsgOutput
                     End If
                 Else
-                    RaiseEvent MessageAvailable("OK - this command does not expect a response.")
+                    RaiseEvent Message("OK - this command does not expect a response.")
                 End If
 
                 ' This is True even when the last try ended without flgMsgHasCompleted. AccStatus
@@ -831,7 +832,7 @@ SkipCheckIfMsgWasCompleted:
                     flgMessageCompleted = False
                     ' Clearing the flags here stops a timeout or completion from this command
                     ' carrying into the next one.
-                    flgCheckMsgTimeOutOccurance = False
+                    mtcpBlnTimedOut = False
                     tcpTimer.Enabled = False
                     flgRetryFlag = False
 
@@ -849,7 +850,7 @@ SkipCheckIfMsgWasCompleted:
                 If TCPClient Is Nothing Then
                     ' If TCPClient is still Nothing after this call, isConnected throws, and the
                     ' function returns False after logging.
-                    TCPOpenPort()  ' Future reconnect and preserve instance
+                    connectTCP()  ' Future reconnect and preserve instance
                 End If
 
                 ' Bytes are counted before the connection check, so attempts made while
@@ -857,8 +858,8 @@ SkipCheckIfMsgWasCompleted:
                 If STATS_KeepStats Then
                     Try
                         If CmdBuffer IsNot Nothing Then
-                            CommTxBytes += CmdBuffer.Length
-                            CommTx_Pkts += 1
+                            _totalBytesSent += CmdBuffer.Length
+                            _totalPacketsSent += 1
                         End If
                     Catch ex As Exception
                     End Try
@@ -871,13 +872,13 @@ SkipCheckIfMsgWasCompleted:
                 TCPClient.SendData(CmdBuffer)
 
                 'Tell everyone
-                RaiseEvent CommMessageOut(CmdBuffer)
-                RaiseEvent TX_RX_LED(False, True)  'flash green
+                RaiseEvent MessageOutgoing(CmdBuffer)
+                RaiseEvent ACCLEDchange(False, True)  'flash green
 
                 Return True
 
             Catch kErr As TCPNotConnectedException
-                RaiseEvent MessageAvailable("ERROR: The TCP connection is not open.")
+                RaiseEvent Message("ERROR: The TCP connection is not open.")
                 Return False
 
             Catch ex As Exception

@@ -303,7 +303,7 @@ Partial Public Class AccCore
 
                         Dim CRCbyte1 As Integer
                         Dim CRCbyte2 As Integer
-                        Dim chkSumResult As Boolean = DecodeChecksum(bytesIn, 0, CRCbyte1, CRCbyte2, desiredMsgLen + 2)
+                        Dim chkSumResult As Boolean = Calc16bitChecksum(bytesIn, 0, CRCbyte1, CRCbyte2, desiredMsgLen + 2)
 
                         If chkSumResult = False Then
                             RaiseEvent Message("ERR: Incomplete incoming message!")
@@ -322,7 +322,7 @@ Partial Public Class AccCore
                             Else
                                 RaiseEvent Message("ERR: Response Received with Incorrect CRC values")
 
-                                LogCommError(CommErrors.InvalidCRC)
+                                SetCommError(CommErrors.InvalidCRC)
                                 RaiseEvent StopContinuous()
                                 NeedCompleteClearOutOfMsg = True
                                 ' clean out message body bytes since we are handling the currently queued mssg...
@@ -519,13 +519,13 @@ Partial Public Class AccCore
                         Return False
                     End If
 
-                    Dim CheckSumResult As Byte = ACC_MVSX_DecodeChecksum(bytesIn, True)
+                    Dim CheckSumResult As Byte = CalcChecksum(bytesIn, True)
                     ' The computed checksum must equal the last byte of the trimmed frame.
                     If CheckSumResult = bytesIn(bytesIn.Length - 1) Then
                         RaiseEvent Message("Response received w/ good checksum")
                     Else
                         RaiseEvent Message("ERR: Response Received with Incorrect checksum")
-                        LogCommError(CommErrors.InvalidCRC)
+                        SetCommError(CommErrors.InvalidCRC)
                         RaiseEvent StopContinuous()
 
                         CleanUpAccCoreVars()
@@ -742,7 +742,7 @@ Partial Public Class AccCore
                 ' When the lock is held elsewhere the read is skipped, but parsing below still
                 ' runs outside the lock.
                 If Monitor.TryEnter(SerialLock) Then
-                    If ReadSerialPortBytes() = False Then
+                    If ReceiveBytesFromPorts() = False Then
                         ' A receive-buffer overflow ends the handler before any parsing.
                         If CommunicationError = CommErrors.ReceiveBufferOverflow Then
                             Return
@@ -757,10 +757,10 @@ Partial Public Class AccCore
             End Try
             If Not SerialCommandPending Then
                 If IsMixedVSX = False Then
-                    If ParseSerialMessage() Then
+                    If AssembleVSXDirectMessages() Then
                         HandleParsedSerialMessage()
                     End If
-                ElseIf ParseMVSXSerialMessage() Then
+                ElseIf AssembleVSX1000Msgs() Then
                     HandleParsedSerialMessage()
                 End If
             End If

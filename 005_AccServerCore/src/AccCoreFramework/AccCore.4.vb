@@ -152,7 +152,7 @@ Partial Public Class AccCore
                         End If
                         mintParsingIteration += 1   ' increment receive attempt counter
                         If mintParsingIteration <= CommRetries Then       ' retry halted comm
-                            If Not SendCommand(utCommand) Then
+                            If Not SendRAWMessage(utCommand) Then
                                 Application.DoEvents()
                                 If CommCancelled Then Return False
                                 RaiseEvent Message("Retry of previous command failed.")
@@ -171,7 +171,7 @@ Partial Public Class AccCore
                         If LoopBackDeviceDetected = True Then Return False
                         mintParsingIteration += 1
                         If mintParsingIteration <= CommRetries Then
-                            If Not SendCommand(utCommand) Then
+                            If Not SendRAWMessage(utCommand) Then
                                 Application.DoEvents()
                                 If CommCancelled Then Return False
                                 RaiseEvent Message("Retry of previous command failed.")
@@ -604,7 +604,7 @@ Partial Public Class AccCore
 
                         ' This is a return packet that needs CRC check
                         ' CRC calculation commences at STX
-                        If GetMessageCRC(ReceiveRaw, 0, lngCRC1, lngCRC2, intMsgCmdLength + 2) = False Then
+                        If Calc16bitChecksum(ReceiveRaw, 0, lngCRC1, lngCRC2, intMsgCmdLength + 2) = False Then
                             RaiseEvent MessageReceived(ReceiveImage, False)
                             RaiseEvent Message("Incomplete incoming message!")
                             ReceiveCount = ReceiveRaw.Length
@@ -625,7 +625,7 @@ Partial Public Class AccCore
 
                         ' Command carries all errors
                         If ReceiveRaw(7) = COMMERROR_HEX Then
-                            SetCommError()
+                            SetCommError(CType(ReceiveRaw(9) + 200, CommErrors))
                             RaiseEvent Message("Command Response Error:  " & LastCommError.ToString)
                             RaiseEvent MessageReceived(ReceiveImage, False)
                             Return False

@@ -256,6 +256,7 @@ Partial Public Class AccCore
     Private Sub SetCommError(ByVal commErr As CommErrors)
         Try
             _LastCommError = commErr
+            _lastError = commErr : mLastCommError = commErr : CommunicationError = commErr
         Catch ex As Exception
             UnhandledException.HandleException(ex, True)
         End Try

@@ -197,7 +197,7 @@ Partial Public Class AccCore
             hn.BaudeRate = Baudrate
             hn.ComPort = CommPort
 
-            hn.ConnectType = DraraRen.GlobalUtility.CommConnectionType.eConnectionSerial
+            hn.ConnectType = DraraRen.GlobalUtility.CommConnectionType.Hardwire
 
 
             ' Reset the modem lock varibles
@@ -326,7 +326,7 @@ Partial Public Class AccCore
                 ' Builds the command as "AT" + trimmed text + carriage return. For example " &D2 "
                 ' becomes "AT&D2" followed by CR.
                 str = "AT" & str & vbCr ' Dial number command
-                Return TestCommandOld(str, False, False)
+                Return SendCmdToModem(str, False, False)
             End With
 
         Catch ex As InvalidOperationException

@@ -72,7 +72,6 @@ Namespace AccCoreFramework
 
 #Region "Constants"
         Private Const ESC As Integer = 255
-        Private Const CR As Integer = 132
         Private Const LF As Integer = 161
         Private Const TIMEFORPHXRESPONSE As Integer = 1000
         Private Const MODEMRESPONSETIMEOUT As Integer = 4000
@@ -220,7 +219,7 @@ Namespace AccCoreFramework
                     If Len(LastModemString) > 0 Then
                         If String.Compare(LastModemString, ModemStr, ignoreCase:=True) = 0 Then
                             'THE SAME OLD INIT STRING & LOCKING TO MODEM ON LET'S AVOID HANGING UP THE LINE
-                            ReleaseModemPort()
+                            ResetModemLock()
 
                             'DETERMINE IF A CARRIER IS PRESENT AS A POINT OF REFERENCE
                             If oCommport.IsOpen AndAlso oCommport.CDHolding Then
@@ -234,12 +233,12 @@ Namespace AccCoreFramework
                             ' later call with the same string can reuse this call.
                             LastModemString = ModemStr
                             blnNewPort = True
-                            ReleaseModemPort()
+                            ResetModemLock()
                         End If
                     Else
                         blnNewPort = True
                         LastModemString = ModemStr
-                        ReleaseModemPort()
+                        ResetModemLock()
                     End If
 
                 Else
@@ -785,10 +784,11 @@ Namespace AccCoreFramework
             End If
         End Sub
 
+
         ''' <summary>
         ''' Close the Comport on the local system
         ''' </summary>
-        Private Sub ClosePort()
+        Private Sub CloseModemPort()
             ' Unlike ManageModemDisconnect this ignores LockToModem and raises no disconnect
             ' events; a modem line is always hung up before the port is closed.
             Try
@@ -833,7 +833,6 @@ Namespace AccCoreFramework
                 mCommExceptionHandler.HandleException(ex, True)
             End Try
         End Sub
-
         Private mblnDestroyPortAfterDisconnect As Boolean
         Public Property DestroyPortAfterDisconnect() As Boolean
             Get

@@ -350,9 +350,8 @@ Partial Public Class AccCore
 
             RemovetcpClientHandler()
 
-            ' TCP bytes go to the same handler as serial bytes, so both transports share one
-            ' receive path.
-            AddHandler TCPClient.dataByteReceived, AddressOf oCommport_DataReceived
+            ' TCP bytes go to the TCP handler, which RemovetcpClientHandler detaches again.
+            AddHandler TCPClient.dataByteReceived, AddressOf tcpClient_dataByteReceived
         Catch ex As Exception
             _exHandler.HandleException(ex, True)
         End Try

@@ -364,6 +364,12 @@ Namespace AccCoreFramework
 		ManualETSystemSingleStationMode = 13
 		LearnStationFlowMode = 14
 		TestMode = 15
+		' Modes that have no program (RenvaVio ctlStationActivity)
+		BlockedMode = 16
+		ExitMode = 17
+		ManualMode = 18
+		MeterOnMode = 19
+		UTCMode = 20
 	End Enum
 
 	Public Enum enumModuleTypes
@@ -561,6 +567,28 @@ Namespace AccCoreFramework
 		IrrigationDelayedFlowPause = 12
 		MissedIrrigationADMFaultSuspend = 13
 		IrrigationStoppedDecoderCommunicationFailure = 14
+		' Events that the event log readers (IMSCore, IMMSACCComm) name, after the ACC codes above
+		ControllerLockout = 15
+		UnLockDown = 16
+		Lockdown = 17
+		Drop_Default = 18
+		Drop_Local = 19
+		Drop_Custom = 20
+		Drop_Timeout = 21
+		Drop_MMS = 22
+		DefaultPlanChange = 23
+		NoLocalData = 24
+		AlternatePlan = 25
+		LostOscillatorLock = 26
+		OscillatorLockAcquired = 27
+		TypeChange = 28
+		StartOfTheFlasherPlan = 29
+		programruntimecomplete = 30
+		manualruncomplete = 31
+		customrevstart = 32
+		customrevstartcomplete = 33
+		customrev_custommanualprogstart = 34
+		customrev_custommanualprogcomplete = 35
 	End Enum
 
 	Public Enum enumStationMode
@@ -633,6 +661,59 @@ Namespace AccCoreFramework
 		SolarSyncChangedSeasonalAdjustValue = 44
 		IrrigationStoppedByICR = 45
 		UserChangedSolarSyncSetup = 46
+		' Events that the event log readers (IMSCore, IMMSACCComm) name, after the ACC codes above
+		Err_01_FlashDownloadCorruptfile_Comp = 47
+		Err_02_FlashDownloadNoCorruptFile_Incomp = 48
+		Err_03_PowerFailure_StartProgram = 49
+		Err_04_PowerFailure_Shutdown = 50
+		Err_05_ControllerResetWatchdogtimeout = 51
+		Err_06_TimeCorrectionLostVerification = 52
+		Err_07_InternalHighTemp = 53
+		Err_08_UnauthAccessDetected = 54
+		Err_09_RAMChecksumFailure_Dynamic = 55
+		Err_10_RAMChecksumFailure_Static = 56
+		Err_11_BatteryFailure = 57
+		Err_12_BatteryWarningLevel = 58
+		Err_13_BatteryOK = 59
+		Err_14_FCMInternalError = 60
+		Err_15_FCMGeneratedError = 61
+		Err_16_FCMNoCurrentTime = 62
+		Err_17_FCMNoConfigurationData = 63
+		Err_18_OSMNoDiskSpace = 64
+		Err_19_OSMCanNotWriteArchiveFile = 65
+		Err_20_OSMArchiveFileCorrupt = 66
+		Err_21_FCMCheckTableRequestCommand = 67
+		Err_22_OSMInvalidSystemMemoryRequest = 68
+		Err_23_OSMUnexpectedScreenSelect = 69
+		Err_24_OSMINVALIDMSGSVGSensor = 70
+		Err_25_OSMSensorSelectedforCurrentScreen = 71
+		Err_26_OSMInvalidSensorPickedfromMap = 72
+		Err_27_OSMNotEnoughDisplayMemory = 73
+		Err_28_OSMInvalidStationMsgtoFND = 74
+		Err_29_OSMInvalidStationMsgSequence = 75
+		Err_30_FCMCheckTableNunber = 76
+		Achv_01_FlashDownload_Comp = 77
+		Err_31_FlashDownloadIncomplete = 78
+		Err_32_SMNoTCPConnection = 79
+		Err_33_SMInvalidMessageToIPC = 80
+		Err_34_ECMINVALIDMSGETHLINK = 81
+		Achv_02_SMMsgETHLinkFromNODER = 82
+		Err_36_SMInvalidMsgETHLinktoNODER = 83
+		Err_37_LCMInvalidMsgLCMtoFCM = 84
+		Err_38_LCMInvalidMsgLCMtoSM = 85
+		Err_39_LCMInvalidMsgLCMFromSM = 86
+		Err_40_LCMInvalidMsgLCMToLoop = 87
+		Err_41_LCMInvalidMsgLCMFromLoop = 88
+		Err_42_DrivewayControlCanNotActivateOutput = 89
+		Err_43_DrivewayControlKeypadCanNotTalk = 90
+		Err_44_DrivewayControlInputArrayFailure = 91
+		Err_45_DrivewayControlDatabaseNotDownloaded = 92
+		Err_46_DrivewayControlConfigurationFileCorrupt = 93
+		mammodeexit = 94
+		mammodetimeout = 95
+		manualrun_start = 96
+		manualstp_start = 97
+		syncfinished = 98
 	End Enum
 
 #Region " phxStructures"

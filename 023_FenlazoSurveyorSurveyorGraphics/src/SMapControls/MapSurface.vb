@@ -1,0 +1,524 @@
+Imports System.Drawing.Drawing2D
+Imports System.Windows.Forms
+Imports Fenlazo.Surveyor.SurveyorGraphics.Tools
+Imports Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects
+Imports Fenlazo.Surveyor.SurveyorGraphics.Database
+
+Namespace SMapControls
+
+    Public Class SelectionChangedEventArgs
+        Inherits EventArgs
+
+        Private m_selection As SMSelection
+
+        Public Sub New(ByVal selection As SMSelection)
+            m_selection = selection
+        End Sub
+
+        Public ReadOnly Property Selection() As SMSelection
+            Get
+                Return m_selection
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' The map surface: keeps the maps opened on it (one active), draws the active map's grid
+    ''' and the objects on layers that are on, selects objects by click, places objects and
+    ''' blocks, loads and saves map files and raises the events the map controls handle.
+    ''' </summary>
+    Public Class MapSurface
+        Inherits UserControl
+
+        Public Event SelectionChanged(ByVal sender As Object, ByVal e As SelectionChangedEventArgs)
+        Public Event DeletionPerformed(ByVal sender As Object)
+        Public Event MapModified(ByVal sender As Object)
+        Public Event MapLoaded(ByVal sender As Object, ByVal filePath As String)
+        Public Event MapActivated(ByVal sender As Object, ByVal mapName As String)
+        Public Event ModifiedViews(ByVal sender As Object, ByVal views As SMViews)
+        Public Event RefreshDrawingToolbar(ByVal blockDef As SMBasicBlockDefinition)
+        Public Event RefreshClient(ByVal sender As Object, ByVal linkable As ILinkableClientObject)
+        Public Event ConfigureToolbars()
+        Public Event GenHostMenu(ByVal selection As SMSelection, ByVal menuType As eGraphicsHostMenuType)
+        Public Event ShowBlockDefEditor(ByVal sender As Object)
+        Public Event ShowLinkControlZoneForm(ByVal selectedObjects As SMSelection)
+
+        Private m_sites As New Hashtable(StringComparer.OrdinalIgnoreCase)
+        Private m_activeSite As SMSite
+        Private m_clientDB As IFenlazoCentralDatabase
+        Private m_command As String
+        Private m_inProgress As SMPathGraphic
+
+        Public Sub New()
+            Me.DoubleBuffered = True
+            Me.BackColor = Color.White
+        End Sub
+
+#Region " Settings "
+        Public Property MapStatus As eMapStatus
+        Public Property MapMode As eMapMode
+        Public Property MapUnits As eMapDrawingUnits
+        Public Property MapProductType As eMapProductType
+        Public Property RenderingQuality As eMapRenderingQuality
+        Public Property MapSelectionMode As eSelectionMode
+        Public Property ScalePointType As eScalePointType
+        Public Property CurrentGraphicPrimitiveType As eGraphicPrimitiveType
+        Public Property InputManager As SMInputManager
+        Public Property SecondarySelectionSet As SMSelection
+        Public Property MapXMLData As Object
+        Public Property MapScale As Single = 1
+        Public Property Transform As PointF
+        Public Property SurfaceMargins As RectangleF
+        Public Property PrintAreaBounds As RectangleF
+        Public Property PlotWindowLocation As Point
+        Public Property PlotWindowWidth As Single
+        Public Property PlotWindowHeight As Single
+        Public Property PlotScaleInches As Single
+        Public Property PlotScaleDrawingUnits As Single
+        Public Property EffectiveWidth As Single
+        Public Property EffectiveHeight As Single
+        Public Property GridColor As Color = Color.LightGray
+        Public Property GridSpacing As Single = 10
+        Public Property GridLineWidth As Single = 1
+        Public Property ShowGrid As Boolean
+        Public Property ShowRuler As Boolean
+        Public Property RulerFrontColor As Color
+        Public Property RulerBackColor As Color
+        Public Property MarginColor As Color
+        Public Property MarginLineWidth As Single
+        Public Property NonPrintingAreaColor As Color
+        Public Property PolarIncrement As Single
+        Public Property PolarAbsolute As Boolean
+        Public Property SelectOnMouseUp As Boolean
+        Public Property GraphicsEnabled As Boolean = True
+        Public Property Culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+        Public Property ControllerBoundariesVisible As Boolean = True
+        Public Property LocationBoundariesVisible As Boolean = True
+        Public Property SubGroupBoundariesVisible As Boolean = True
+        Public Property SelectedObject As SMGraphicObject
+        Public Property InsertedMapObject As SMGraphicObject
+        Public Property m_HighlightedObject As SMGraphicObject
+        Public m_linkedGraphicsObjects As New List(Of SMGraphicObject)
+
+        ''' <summary>The host database the map objects link to.</summary>
+        Public Property ClientDB() As IFenlazoCentralDatabase
+            Get
+                Return m_clientDB
+            End Get
+            Set(ByVal value As IFenlazoCentralDatabase)
+                m_clientDB = value
+            End Set
+        End Property
+
+        ''' <summary>The path drawn so far, while the user is placing its points.</summary>
+        Public Property InProgressGraphicObject() As SMGraphicObject
+            Get
+                Return m_inProgress
+            End Get
+            Set(ByVal value As SMGraphicObject)
+                m_inProgress = TryCast(value, SMPathGraphic)
+            End Set
+        End Property
+
+        Public ReadOnly Property GraphicsTransform() As Matrix
+            Get
+                Dim m As New Matrix
+                Dim db As SMDB = If(m_activeSite Is Nothing, Nothing, m_activeSite.Database)
+                Dim zoom As Single = If(db Is Nothing, 1, db.ZoomDecimal) * MapScale
+                m.Scale(zoom, zoom)
+                If db IsNot Nothing Then m.Translate(db.Transform.X, db.Transform.Y)
+                Return m
+            End Get
+        End Property
+
+        Public Sub InitMapSettings(ByVal product As eMapProductType)
+            MapProductType = product
+            If m_activeSite Is Nothing Then CreateNewMap("", New SizeF(1024, 768), eMapDrawingUnits.Feet)
+        End Sub
+#End Region
+
+#Region " Maps "
+        ''' <summary>The maps opened on the surface, by file path.</summary>
+        Public Property CachedSites() As Hashtable
+            Get
+                Return m_sites
+            End Get
+            Set(ByVal value As Hashtable)
+                If value IsNot Nothing Then m_sites = value
+            End Set
+        End Property
+
+        Public Property ActiveSite() As SMSite
+            Get
+                Return m_activeSite
+            End Get
+            Set(ByVal value As SMSite)
+                m_activeSite = value
+                Invalidate()
+            End Set
+        End Property
+
+        Public ReadOnly Property MapPath() As String
+            Get
+                If m_activeSite Is Nothing Then Return ""
+                Return m_activeSite.FilePath
+            End Get
+        End Property
+
+        Public ReadOnly Property IsDirty() As Boolean
+            Get
+                Return m_activeSite IsNot Nothing AndAlso m_activeSite.Database.IsDirty
+            End Get
+        End Property
+
+        ''' <summary>Opens a new empty map of that size and units under the path, and makes it active.</summary>
+        Public Sub CreateNewMap(ByVal mapPath As String, ByVal size As SizeF, ByVal units As eMapDrawingUnits)
+            Dim db As New SMDB
+            db.Size = size
+            db.Units = units
+            MapUnits = units
+            Dim site As New SMSite(db, mapPath)
+            m_sites(If(mapPath, "")) = site
+            ActivateSite(site)
+        End Sub
+
+        ''' <summary>Opens the map file, or shows it again if it is open, and makes it active.</summary>
+        Public Sub LoadFromFile(ByVal mapPath As String)
+            Dim site As SMSite = TryCast(m_sites(mapPath), SMSite)
+            If site Is Nothing Then
+                site = New SMSite(SMDB.LoadFromFile(mapPath), mapPath)
+                m_sites(mapPath) = site
+            End If
+            ActivateSite(site)
+            If m_clientDB IsNot Nothing Then UpdateHostObjectRefs(m_clientDB)
+            RaiseEvent MapLoaded(Me, mapPath)
+        End Sub
+
+        ''' <summary>Makes the open map kept under that path the active one.</summary>
+        Public Sub SetActiveMapKey(ByVal mapPath As String)
+            If m_sites.ContainsKey(mapPath) Then ActivateSite(CType(m_sites(mapPath), SMSite))
+        End Sub
+
+        Private Sub ActivateSite(ByVal site As SMSite)
+            Me.ActiveSite = site
+            MapUnits = site.Database.Units
+            RaiseEvent MapActivated(Me, site.FilePath)
+        End Sub
+
+        ''' <summary>Saves the active map to its own file.</summary>
+        Public Sub SaveToFile(ByVal prompt As Boolean)
+            If m_activeSite Is Nothing Then Return
+            SaveToFile(m_activeSite.FilePath, prompt)
+        End Sub
+
+        Public Sub SaveToFile(ByVal mapPath As String)
+            SaveToFile(mapPath, False)
+        End Sub
+
+        ''' <summary>Saves the active map to the file; asks first when prompt is set.</summary>
+        Public Sub SaveToFile(ByVal mapPath As String, ByVal prompt As Boolean)
+            If m_activeSite Is Nothing OrElse String.IsNullOrEmpty(mapPath) Then Return
+            If prompt AndAlso MessageBox.Show("Save the changes to the map?", "Map", MessageBoxButtons.YesNo) <> DialogResult.Yes Then Return
+            m_activeSite.Database.SaveToFile(mapPath)
+        End Sub
+
+        ''' <summary>Saves the active map under a new path and keeps it open under that path.</summary>
+        Public Sub SaveAs(ByVal mapPath As String)
+            If m_activeSite Is Nothing Then Return
+            m_sites.Remove(If(m_activeSite.FilePath, ""))
+            m_activeSite.FilePath = mapPath
+            m_sites(mapPath) = m_activeSite
+            m_activeSite.Database.SaveToFile(mapPath)
+        End Sub
+
+        ''' <summary>Links each map object again to the host object its client key names.</summary>
+        Public Sub UpdateHostObjectRefs(ByVal clientDB As IFenlazoCentralDatabase)
+            If m_activeSite Is Nothing OrElse clientDB Is Nothing Then Return
+            For Each o As SMGraphicObject In m_activeSite.Database.GraphicObjects.Values
+                If String.IsNullOrEmpty(o.ClientKey) Then Continue For
+                Dim host As Object = Nothing
+                Select Case SMDeclarations.GetLinkableObjectType(o)
+                    Case eGraphicsLinkObjectType.LocationGroup, eGraphicsLinkObjectType.LinkableLocations
+                        host = clientDB.GetLocationGroupByKey(o.ClientKey)
+                    Case eGraphicsLinkObjectType.SubGroup
+                        host = clientDB.GetSubGroupByKey(o.ClientKey)
+                    Case Else
+                        host = clientDB.GetControllerByKey(o.ClientKey, "")
+                End Select
+                If host IsNot Nothing Then SMDeclarations.LinkGraphicObjectsToDB(host, New SMGraphicObject() {o})
+            Next
+        End Sub
+#End Region
+
+#Region " Drawing "
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If m_activeSite Is Nothing Then Return
+            Dim db As SMDB = m_activeSite.Database
+            Dim g As Graphics = e.Graphics
+            g.SmoothingMode = If(RenderingQuality = eMapRenderingQuality.SuperHigh, SmoothingMode.AntiAlias, SmoothingMode.HighSpeed)
+            g.Transform = GraphicsTransform
+            If db.ShowGrid AndAlso db.GridSpacing > 0 Then
+                Dim x As Single = 0
+                While x <= db.Size.Width
+                    g.DrawLine(db.GridPen, x, 0, x, db.Size.Height)
+                    x += db.GridSpacing
+                End While
+                Dim y As Single = 0
+                While y <= db.Size.Height
+                    g.DrawLine(db.GridPen, 0, y, db.Size.Width, y)
+                    y += db.GridSpacing
+                End While
+            End If
+            For Each o As SMGraphicObject In db.VisibleObjects
+                If Not ControllerBoundariesVisible AndAlso TypeOf o Is SMControllerBoundaryGraphic Then Continue For
+                If Not LocationBoundariesVisible AndAlso TypeOf o Is SMLocationBoundaryGraphic Then Continue For
+                If Not SubGroupBoundariesVisible AndAlso (TypeOf o Is SMSubGroupBoundaryGraphic OrElse TypeOf o Is SMManagementGroupGraphic) Then Continue For
+                o.Draw(g)
+            Next
+            If m_inProgress IsNot Nothing Then m_inProgress.Draw(g)
+        End Sub
+
+        ''' <summary>A point of the surface in map units.</summary>
+        Public Function ToMapPoint(ByVal pt As Point) As PointF
+            Dim m As Matrix = GraphicsTransform
+            m.Invert()
+            Dim pts() As PointF = {New PointF(pt.X, pt.Y)}
+            m.TransformPoints(pts)
+            Return pts(0)
+        End Function
+
+        ''' <summary>The topmost object drawn at the map point, or Nothing.</summary>
+        Public Function HitTest(ByVal mapPt As PointF) As SMGraphicObject
+            If m_activeSite Is Nothing Then Return Nothing
+            Dim tol As Single = 3 / Math.Max(m_activeSite.Database.ZoomDecimal * MapScale, 0.01F)
+            Return m_activeSite.Database.VisibleObjects.LastOrDefault(Function(o) o.HitTest(mapPt, tol))
+        End Function
+
+        Public Sub ZoomPositive()
+            Zoom(1.25F)
+        End Sub
+
+        Public Sub ZoomNegative()
+            Zoom(0.8F)
+        End Sub
+
+        Private Sub Zoom(ByVal factor As Single)
+            If m_activeSite Is Nothing Then Return
+            m_activeSite.Database.ZoomDecimal *= factor
+            Invalidate()
+        End Sub
+
+        ''' <summary>Zooms so the rectangle (map units), widened by the margin fraction, fills the surface.</summary>
+        Public Sub ZoomToRectangle(ByVal rect As RectangleF, ByVal margin As Single)
+            If m_activeSite Is Nothing OrElse rect.Width <= 0 OrElse rect.Height <= 0 OrElse Width <= 0 OrElse Height <= 0 Then Return
+            rect.Inflate(rect.Width * margin, rect.Height * margin)
+            Dim db As SMDB = m_activeSite.Database
+            db.ZoomDecimal = Math.Min(Width / rect.Width, Height / rect.Height) / MapScale
+            db.Transform = New PointF(-rect.X, -rect.Y)
+            Invalidate()
+        End Sub
+
+        ''' <summary>Zooms to show every object, or the whole map when it has none.</summary>
+        Public Sub ZoomExtentsNew()
+            If m_activeSite Is Nothing Then Return
+            Dim r As RectangleF = RectangleF.Empty
+            For Each o As SMGraphicObject In m_activeSite.Database.GraphicObjects.Values
+                r = If(r.IsEmpty, o.Rectangle, RectangleF.Union(r, o.Rectangle))
+            Next
+            If r.Width <= 0 OrElse r.Height <= 0 Then r = New RectangleF(PointF.Empty, m_activeSite.Database.Size)
+            ZoomToRectangle(r, 0.05F)
+        End Sub
+
+        Public Sub SimulatePan()
+            Invalidate()
+        End Sub
+#End Region
+
+#Region " Editing "
+        ''' <summary>Starts drawing the named kind of object: clicks place its points, a double click ends it.</summary>
+        Public Sub CreateCommand(ByVal command As String)
+            m_command = command
+            m_inProgress = Nothing
+            MapStatus = eMapStatus.WaitingToStartObject
+        End Sub
+
+        Public Sub ResetInprogress()
+            m_command = Nothing
+            m_inProgress = Nothing
+            MapStatus = eMapStatus.None
+            Invalidate()
+        End Sub
+
+        ''' <summary>Turns the selected boundary or shape into a plain open path.</summary>
+        Public Sub ConvertToPath()
+            If m_activeSite Is Nothing Then Return
+            For Each o As SMGraphicObject In m_activeSite.Database.CurrentSelectionSet
+                ConvertToPath(o)
+            Next
+        End Sub
+
+        Public Sub ConvertToPath(ByVal go As SMGraphicObject)
+            Dim p As SMPathGraphic = TryCast(go, SMPathGraphic)
+            If p Is Nothing OrElse p.GetType Is GetType(SMPathGraphic) Then Return
+            Dim path As New SMPathGraphic(p.Points, p.IsClosed)
+            path.GraphicProperties = p.GraphicProperties.Clone()
+            ReplaceObject(p, path)
+        End Sub
+
+        ''' <summary>The object is kept as a path: curves are drawn through its points.</summary>
+        Public Sub ConvertToSpline(ByVal go As SMGraphicObject)
+            ConvertToPath(go)
+        End Sub
+
+        Public Sub ClosePolyline(ByVal path As SMGraphicObject)
+            Dim p As SMPathGraphic = TryCast(path, SMPathGraphic)
+            If p Is Nothing Then Return
+            p.IsClosed = True
+            p.UpdateArea()
+            Invalidate()
+        End Sub
+
+        Private Sub ReplaceObject(ByVal oldObj As SMGraphicObject, ByVal newObj As SMGraphicObject)
+            Dim db As SMDB = m_activeSite.Database
+            newObj.ClientKey = oldObj.ClientKey
+            newObj.ClientObjectRef = oldObj.ClientObjectRef
+            db.RemoveEntity(oldObj)
+            db.RoutAddedEntity(newObj)
+            RaiseEvent MapModified(Me)
+            Invalidate()
+        End Sub
+
+        ''' <summary>Shows or hides the objects of the named layer.</summary>
+        Public Sub ChangeLayerState(ByVal layerName As String)
+            If m_activeSite Is Nothing Then Return
+            Dim l As SMLayer = m_activeSite.Database.GetLayer(layerName)
+            If l IsNot Nothing Then l.LayerOn = Not l.LayerOn
+            Invalidate()
+        End Sub
+
+        Public Sub ShowSelectionFilter()
+            If m_activeSite Is Nothing Then Return
+            RaiseEvent GenHostMenu(m_activeSite.Database.CurrentSelectionSet, eGraphicsHostMenuType.LinkMapObjectOrEntity)
+        End Sub
+
+        Public Sub AddViewMenuItems()
+            If m_activeSite IsNot Nothing Then RaiseEvent ModifiedViews(Me, m_activeSite.Database.Views)
+        End Sub
+
+        ''' <summary>Every object of the active map.</summary>
+        Public Function GetAllDrawingEntities() As List(Of SMGraphicObject)
+            If m_activeSite Is Nothing Then Return New List(Of SMGraphicObject)
+            Return m_activeSite.Database.GraphicObjects.Values
+        End Function
+
+        ''' <summary>A picture of the surface as drawn now.</summary>
+        Public Function GetMapSnapShot() As Bitmap
+            Dim bmp As New Bitmap(Math.Max(Width, 1), Math.Max(Height, 1))
+            DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+            Return bmp
+        End Function
+
+        Public Function GetProjectPath() As String
+            Return System.IO.Path.GetDirectoryName(If(MapPath, ""))
+        End Function
+
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            MyBase.OnMouseDown(e)
+            If m_activeSite Is Nothing OrElse e.Button <> MouseButtons.Left Then Return
+            Dim pt As PointF = ToMapPoint(e.Location)
+            Dim db As SMDB = m_activeSite.Database
+            If MapStatus = eMapStatus.WaitingToStartObject AndAlso m_command IsNot Nothing Then
+                If m_inProgress Is Nothing Then
+                    m_inProgress = NewPathFor(m_command)
+                    m_inProgress.GraphicProperties = db.CurrentGraphicProperties.Clone()
+                    m_inProgress.GraphicProperties.Layer = db.ActiveLayer
+                End If
+                m_inProgress.Points.Add(pt)
+                Invalidate()
+                Return
+            End If
+            Dim hit As SMGraphicObject = HitTest(pt)
+            If (Control.ModifierKeys And Keys.Shift) = 0 Then db.CurrentSelectionSet.Clear()
+            If hit IsNot Nothing Then db.CurrentSelectionSet.Add(hit)
+            SelectedObject = hit
+            RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs(db.CurrentSelectionSet))
+            Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
+            MyBase.OnMouseDoubleClick(e)
+            If m_inProgress Is Nothing OrElse m_inProgress.Points.Count < 2 Then Return
+            m_inProgress.UpdateArea()
+            m_activeSite.Database.RoutAddedEntity(m_inProgress)
+            InsertedMapObject = m_inProgress
+            ResetInprogress()
+            RaiseEvent MapModified(Me)
+        End Sub
+
+        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+            MyBase.OnKeyDown(e)
+            If m_activeSite Is Nothing Then Return
+            If e.KeyCode = Keys.Escape Then
+                ResetInprogress()
+            ElseIf e.KeyCode = Keys.Delete AndAlso m_activeSite.Database.CurrentSelectionSet.Count > 0 Then
+                For Each o As SMGraphicObject In m_activeSite.Database.CurrentSelectionSet
+                    m_activeSite.Database.RemoveEntity(o)
+                Next
+                RaiseEvent DeletionPerformed(Me)
+                Invalidate()
+            End If
+        End Sub
+
+        ''' <summary>The kind of path a drawing command makes.</summary>
+        Private Shared Function NewPathFor(ByVal command As String) As SMPathGraphic
+            Dim c As String = command.ToLowerInvariant
+            If c.Contains("controller") Then Return New SMControllerBoundaryGraphic
+            If c.Contains("location") Then Return New SMLocationBoundaryGraphic
+            If c.Contains("management") OrElse c.Contains("sub") Then Return New SMSubGroupBoundaryGraphic
+            If c.Contains("non") AndAlso c.Contains("lateral") Then Return New SMNonPressurizedLateral
+            If c.Contains("lateral") Then Return New SMPressurizedLateral
+            If c.Contains("pipe") Then Return New SMPipeMainlineGraphic
+            If c.Contains("closed") OrElse c.Contains("polygon") OrElse c.Contains("rect") OrElse c.Contains("circ") Then Return New SMShapeGraphic
+            Return New SMPathGraphic
+        End Function
+#End Region
+
+    End Class
+
+    ''' <summary>The grid and background settings the map options form edits.</summary>
+    Public Class BackgroundOptions
+        Public Property Gridspacing As Single = 10
+        Public Property ShowGrid As Boolean
+        Public Property GridColor As Color = Color.LightGray
+        Public Property Units As eMapDrawingUnits
+        Public Property BackColor As Color = Color.White
+    End Class
+
+    ''' <summary>Edits the background options of a map.</summary>
+    Public Class frmMapOptions
+        Inherits Form
+
+        Private WithEvents m_grid As New PropertyGrid
+        Private WithEvents m_ok As New Button
+        Public Property BackgroundOptions As BackgroundOptions
+
+        Public Sub New()
+            Me.Text = "Map Options"
+            m_grid.Dock = DockStyle.Fill
+            m_ok.Text = "OK"
+            m_ok.Dock = DockStyle.Bottom
+            m_ok.DialogResult = DialogResult.OK
+            Me.Controls.Add(m_grid)
+            Me.Controls.Add(m_ok)
+            Me.AcceptButton = m_ok
+        End Sub
+
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            MyBase.OnLoad(e)
+            If BackgroundOptions Is Nothing Then BackgroundOptions = New BackgroundOptions
+            m_grid.SelectedObject = BackgroundOptions
+        End Sub
+    End Class
+
+End Namespace
