@@ -10,4 +10,9 @@ End Enum
 Public Enum ProgramStackOverlapSetting As Byte
   Stack_e = 0
   Overlap_e = 1
+  ' The other parts' spellings of the same values.
+  Stack = Stack_e
+  Off = Stack_e
+  Advance_sos_setting = Stack_e
+  Overlap = Overlap_e
 End Enum

@@ -4,7 +4,7 @@ Imports System.Drawing.Printing
 Public Class EmuGraphicObjectsDB
 #Region "Public Properties/Extended Functions"
     'Contains brivanix objects
-    Private m_grObs As BrivanixGraphicObjects
+    Private m_grObs As New BrivanixGraphicObjects
 
     ''' <summary>
     ''' These values are stored only. Nothing in this class reads the zoom or scroll values.
@@ -35,7 +35,6 @@ Public Class EmuGraphicObjectsDB
           ByVal xscale As Single, _
           ByVal yscale As Single, _
           ByVal rect As RectangleF)
-        ' GraphicObjects must be set first. With no collection this call throws.
         GraphicObjects.DrawObjects(g, xscale, yscale, rect)
     End Sub
 

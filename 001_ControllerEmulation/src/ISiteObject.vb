@@ -1,6 +1,7 @@
 ''' <summary>
-''' A site as the emulator and the verification Gantt see it: it keeps the header row drawn for it.
+''' A site as the emulator and the verification Gantt see it: drawable, with the header row drawn
+''' for it.
 ''' </summary>
 Public Interface ISiteObject
-  Property GraphicObject() As EmuRectangleGraphic
+  Inherits IDrawableItem
 End Interface

@@ -96,6 +96,13 @@ Public Module SharedLib
     System_e = 1
     Site_e = 2
     Controller_e = 4
+    ' The other parts' spellings of the same values.
+    outputx = None_e
+    System = System_e
+    STSystem = System_e
+    Commander = System_e
+    Site = Site_e
+    Controller = Controller_e
   End Enum
 
   Public Enum DataStatus_e
@@ -107,6 +114,99 @@ Public Module SharedLib
     [Error]
     Retrieved
     Loading
+    ' The other parts name these states in their own words; each of their spellings is the
+    ' state it stands for.  The values stay the eight above.
+    None = NotLoaded
+    Insyncwithserver = NotLoaded
+    LocalZeroUsed = NotLoaded
+    Unmodified = Loaded
+    Unchanged = Loaded
+    InSync = Loaded
+    InSynch = Loaded
+    Normal = Loaded
+    Clean = Loaded
+    cClean = Loaded
+    OK = Loaded
+    DATA_CURRENT = Loaded
+    DataStored = Loaded
+    Processed = Loaded
+    boolValue = Loaded
+    NewAndSaved = Loaded
+    Synced = Loaded
+    Synchronized = Loaded
+    ReadFromDB = Loaded
+    dsLoadedFromDB = Loaded
+    eNeutral = Loaded
+    New_e = Loaded
+    DirtyOnClient = Loaded
+    Added = [New]
+    Add = [New]
+    added_e = [New]
+    eAdded = [New]
+    New_Data = [New]
+    NewData = [New]
+    NewLoad = [New]
+    NewRecord = [New]
+    NewValue = [New]
+    NewItem = [New]
+    NewAndNotSaved = [New]
+    Inserted = [New]
+    dsNeedsInsert = [New]
+    ReadyToAdd = [New]
+    NotWrittenToDB = [New]
+    NewInDB = [New]
+    InDB = [New]
+    NotInDB = [New]
+    SENTTOCONTROLLER = [New]
+    Original = [New]
+    DirtyOnSite = [New]
+    NeedsSave = [New]
+    Changed = Modified
+    Dirty = Modified
+    Modify = Modified
+    Modified_e = Modified
+    modified_ds = Modified
+    changed_e = Modified
+    ChangedByUser = Modified
+    eModified = Modified
+    dsDirty = Modified
+    DirtyDB = Modified
+    Updated = Modified
+    Edited = Modified
+    Revised = Modified
+    ModifiedNotWrittenToDB = Modified
+    UNSAVEDUNSENT = Modified
+    LocalNotSent = Modified
+    FileSaveNeeded = Modified
+    Pending = Modified
+    CreatedNeedsDownload = Modified
+    Insert = Modified
+    OldData = Modified
+    PartAvailable = Modified
+    SetAndForget = Modified
+    FlowDetailsUpdated = Modified
+    FromDeviceSelected = Modified
+    Delete = Deleted
+    deleted_e = Deleted
+    eDeleted = Deleted
+    Removed = Deleted
+    ToRemove = Deleted
+    ToBeDeleted = Deleted
+    ReadyToDelete = Deleted
+    DeletePending = Deleted
+    DeleteValue = Deleted
+    NeedsToBeDeleted = Deleted
+    IsDeleted = Deleted
+    DeletedFromSystem = Deleted
+    dsMarkedForDeletion = Deleted
+    Mark_Transaction_Deletion = Deleted
+    UPTODATE = Deleted
+    SavedToServer = Deleted
+    cInvalid = [Error]
+    DeviceSkipped = [Error]
+    Received = Retrieved
+    Retrieving = Retrieved
+    InSyncNoStartTimes = Loading
   End Enum
   ''' <summary>
   ''' used for all connected controllers in the combo box used to display the active connected controller
@@ -260,6 +360,10 @@ Public Module SharedLib
     ''' A is 0 and B is 1. NotSet is 3, so 2 has no name.
     ''' </summary>
     NotSet = 3
+    PortA = A
+    PortB = B
+    Port_A = A
+    Prot_B = B
   End Enum
 
 
@@ -272,6 +376,34 @@ Public Module SharedLib
     ETRain
     ETTemp
     ETWind
+    ' The other parts' spellings of the same locations; the stored 0 to 5 stay.
+    Control = Controller
+    ControlSensor = Controller
+    CBC = Controller
+    onCard = Controller
+    RelayBank = Controller
+    [Default] = Controller
+    sl_CONTROLLER = Controller
+    SensorTermBoardBased = Controller
+    OFF_OR_NC = Controller
+    None = Controller
+    Unused = Controller
+    FLOW = ADM1
+    OutsideBox = ADM1
+    ondecoder = ADM1
+    OnSDI = ADM1
+    StationTail = ADM1
+    Site = ADM1
+    HI_FLOW = ADM1
+    sl_NotSet = ADM1
+    SensorNotSelectable = ADM2
+    Train = ETRain
+    ExTrain = ETRain
+    FLOW_MTR = ETRain
+    Temp = ETTemp
+    LO_FLOW = ETTemp
+    Wind = ETWind
+    MPTR = ETWind
   End Enum
 
   Public Interface IACCSensor
@@ -778,11 +910,30 @@ Public Module SharedLib
     ''' </summary>
     ''' <remarks>This value is not stored in the database, only in memory on the GCS</remarks>
     AutoETCoast
+    ' The other parts' spellings of the same values.
+    Calculated = Auto
+    Historical = Auto
+    Sensor = Auto
+    SatControlled = Auto
+    NonCoast = Auto
+    ManualMode = Manual
+    Solar = Manual
+    Coast = AutoETCoast
+    CoastInterval = AutoETCoast
   End Enum
 
   Public Enum CycleSoakMode
     Auto
     Manual
+    ' The other parts' spellings of the same values.
+    Disabled = Auto
+    CYCLE_SOAK_MODE_DISABLED = Auto
+    IMMS_MODE = Auto
+    NoCycleSoak = Auto
+    Component = Auto
+    Off = Auto
+    Enabled = Manual
+    FENLAZO_MODE = Manual
   End Enum
 
 

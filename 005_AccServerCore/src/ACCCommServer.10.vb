@@ -219,8 +219,6 @@ Partial Public Class ACCCommServer
 
     Private mStrPort As String
     Private mLoggingReceivedMessages As Boolean
-    Private mCommLogfilename As String
-    Private mLogPath As String
     Private mCommDemoMode As Boolean
 
     'Used for complete exception handling
@@ -267,7 +265,7 @@ Partial Public Class ACCCommServer
         Try
             ' The file is opened in append mode for each entry, so no handle stays open between
             ' writes and the rotation below can move the file.
-            Using StreamToWrite As StreamWriter = New StreamWriter(mCommLogfilename, True)
+            Using StreamToWrite As StreamWriter = New StreamWriter(_logAccServer, True)
 
                 StreamToWrite.AutoFlush = True
                 If blnIsBlankLine Then
@@ -282,7 +280,7 @@ Partial Public Class ACCCommServer
             MyExceptionHandler.HandleException(ex, True)
         Finally
             ' This runs in Finally so rotation is still checked when the write itself failed.
-            MaintainLogFileSize(mCommLogfilename)
+            MaintainLogFileSize(_logAccServer)
         End Try
     End Sub
     Private Sub MaintainLogFileSize(ByRef sFn As String)
@@ -301,9 +299,9 @@ Partial Public Class ACCCommServer
                 'move the file
                 Try
                     ' The rename frees the configured name, so the next WriteToLog starts a new
-                    ' file there. mLogPath is concatenated directly and must end with a path
+                    ' file there. _commFolder is concatenated directly and must end with a path
                     ' separator. Renamed files are not deleted here.
-                    fInfo.MoveTo(mLogPath & COMMSERVERLOGNAME & mStrPort & "_A_" & Format(DateTime.Now, "MM.dd.yyyy_HH.mm.ss.fff") & COMMSERVEREXT)
+                    fInfo.MoveTo(_commFolder & COMMSERVERLOGNAME & mStrPort & "_A_" & Format(DateTime.Now, "MM.dd.yyyy_HH.mm.ss.fff") & COMMSERVEREXT)
                 Catch ex As Exception
                     MyExceptionHandler.HandleException(ex, True)
                 End Try

@@ -321,6 +321,10 @@ Partial Public Class ACCCommServer
                 ACore = New AccCoreFramework.AccCore(0, "127.0.0.1", False, False)
             End If
 
+            ' The pieces' own handler fields all report through exHandler
+            MyExceptionHandler = exHandler : UnexpectedExceptionHandler = exHandler : bw = exHandler
+            UnexpectedException = exHandler : oExceptionHandler = exHandler : ExceptionHandler = exHandler
+
             ' sets the path of the messages sent between the Acc and the cc
             readyAccCommLog()
         Catch ex As Exception

@@ -8,10 +8,6 @@ Public MustInherit Class CommServerBase
 
     Public MustOverride Sub WriteToLog(ByVal parStr As String, Optional ByVal blnIsBlankLine As Boolean = False)
 
-    Public Function CustomCommand(ByVal ByteArr() As Byte, ByVal cAddress As Integer) As Boolean
-        Return False
-    End Function
-
     ' Low (or high) byte of a 16-bit value
     Protected Function GetIntByte(ByVal Value As Integer, ByVal HighByte As Boolean) As Byte
         If HighByte Then Return CByte((Value >> 8) And 255)

@@ -14,12 +14,12 @@ Public Module mdlShared
         ' Any other failure goes to the module handler, and the function then returns Nothing.
         Try
             Select Case ps.ConnectionType
-                Case CommConnectionType.ViaSerialComm, CommConnectionType.ViaSerialWinsock
-                    ' Serial and serial-over-Winsock both show the COM number, so port 3 gives
+                Case CommConnectionType.Hardwire
+                    ' A hardwired serial port shows the COM number, so port 3 gives
                     ' "(COM3)".
                     Return "(COM" & ps.PortNumber & ")"
 
-                Case CommConnectionType.ViaTCPIP
+                Case CommConnectionType.TCPIP
                     ' If building the address text throws, the error is swallowed and control
                     ' leaves the Select, so the function returns Nothing rather than "<N/A>".
                     Try
@@ -231,6 +231,10 @@ Public Module mdlShared
             Mouse = QS_MOUSE
             MouseMove = QS_MOUSEMOVE
             Timer = QS_TIMER
+            PostedMessageQueue = QS_POSTMESSAGE
+            ' Other spellings the other parts use for the same values
+            CrcThere = Standard
+            SensorCmdBuffer = Standard
         End Enum
         Public Property QueueUsed() As QueueMessagesUsed
             Get
@@ -611,6 +615,9 @@ Public Module mdlShared
         Comm_254 = 254
         Comm_255 = 255
         Comm_256 = 256
+        ' Other spellings the other parts use for the same values
+        COM8 = Comm_8
+        noport = [None]
     End Enum
 
     Public Class ComportEnumWrapper
@@ -649,6 +656,12 @@ Public Module mdlShared
         Idle = 0
         Transmitting = 1
         Receiving = 2
+        ' Other spellings the other parts use for the same values
+        CommDisconnected = Idle
+        NO_STATUS = Idle
+        OFF = Idle
+        INBOUND_STATUS = Receiving
+        OUTBOUND_STATUS = Transmitting
     End Enum
 #End Region
 

@@ -78,7 +78,7 @@ Public Class DayDrawFilter
 
 			If dataSource Is Nothing = False Then
 				If TypeOf dataSource Is CommTransmissionReports Then
-					If HasReportForDate(dt, dataSource) Then
+					If CommTransmissionReports.HasReportForDate(dt, dataSource) Then
 						bHasReport = True
 					End If
 				ElseIf TypeOf dataSource Is DataTable Then
@@ -145,7 +145,7 @@ Public Class DayDrawFilter
 
 		If dataSource Is Nothing = False Then
 			If TypeOf dataSource Is CommTransmissionReports Then
-				If HasReportForDate(dt, dataSource) Then
+				If CommTransmissionReports.HasReportForDate(dt, dataSource) Then
 					hasReport = True
 				End If
 				' borderColor is only assigned for the two known source types. Otherwise it stays

@@ -73,13 +73,13 @@ Public Class ctlCurrentFlow
             Dim szUnits As String
             ' A setting not listed leaves the current-flow label showing its previous text.
             Select Case (_controller.GetControllerWaterFlowSetting())
-                Case WaterFlowSetting_e.Gallons, WaterFlowSetting_e.GallonsX10
+                Case WaterFlowSetting_e.GPM, WaterFlowSetting_e.GPH
                     szUnits = " " & UNITS_GPM
                     lblCurrentVal.Text = (_controller.LastCheckedFlow * Multiplier).ToString("N", us) & szUnits
-                Case WaterFlowSetting_e.Liters
+                Case WaterFlowSetting_e.LPM
                     szUnits = " " & UNITS_LPM
                     lblCurrentVal.Text = (_controller.LastCheckedFlow * Multiplier).ToString("N", us) & szUnits
-                Case WaterFlowSetting_e.CubicMeters
+                Case WaterFlowSetting_e.M3PH
                     szUnits = " " & UNITS_M3PH
                     lblCurrentVal.Text = (_controller.LastCheckedFlow * Multiplier).ToString("N", us) & szUnits
             End Select

@@ -570,7 +570,7 @@ Partial Public Class frmComStatusWindow
             lViewItm = New System.Windows.Forms.ListViewItem(vbLf)
             lvwCommSummary.Items.Add(lViewItm)
 
-            lViewItm = New System.Windows.Forms.ListViewItem("Type: " & IIf(_comMGR.IsAutoSynch, "Auto Sync", "Manual Sync"))
+            lViewItm = New System.Windows.Forms.ListViewItem("Type: " & CStr(IIf(_comMGR.IsAutoSynch, "Auto Sync", "Manual Sync")))
             lViewItm.ForeColor = Color.Black
             lViewItm.Font = New Font(Me.Font, FontStyle.Bold)
             lvwCommSummary.Items.Add(lViewItm)

@@ -131,7 +131,7 @@ Public Class frmDisplayedFlowPoints
                                                               Handles CtlSystemTreeView1.SelectedTypeChanged
         Try
             ' Only controller nodes change the charted controller; other node types are ignored.
-            If newSelect = SharedLib.IMMSCommandType_e.Controller Then
+            If newSelect = SharedLib.IMMSCommandType_e.Controller_e Then
                 Controller = CType(sender, ControllerEmulation.ctlSystemTreeView).SelectedController
                 Dim dt As Date = DateAndTime.Now.Date
                 _currentDate = dt

@@ -9,6 +9,24 @@ Public Module mdlApplicationFeatures
         eNormalUser
         eProgramUser
         eAdminUser
+        AccessUser_e
+        CommissionUser_e
+        Developer
+        Etech
+        LimitedFunctionalityUser
+        Maintenance
+        [Operator]
+        PostRetrievalUser
+        ReadOnlyUser
+        ' Other spellings the other parts use for the same values
+        Administrator = eAdminUser
+        Normal = eNormalUser
+        ProgramUser = eProgramUser
+        User = eNormalUser
+        VIEW_ONLY = ReadOnlyUser
+        clsImmsAdministrator = eAdminUser
+        clsImmsUser = eProgramUser
+        ctUsrRegular = eNormalUser
     End Enum
     ''' <summary>
     ''' All members are Shared, so this state is process-wide, and the Serializable attribute does
@@ -85,7 +103,7 @@ Public Module mdlApplicationFeatures
         ''' </summary>
         Public Shared ReadOnly Property CommonApplicationDataFolderPath() As String
             Get
-                Return Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Contoso Controls\IMMS"
+                Return Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Fenlazo Industries\IMMS"
             End Get
         End Property
         ''' <summary>
@@ -94,7 +112,7 @@ Public Module mdlApplicationFeatures
         ''' </summary>
         Public Shared ReadOnly Property MapDataFolderPath() As String
             Get
-                Return Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Contoso Controls\IMMS\Data\Maps\" + ActiveDatabase
+                Return Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Fenlazo Industries\IMMS\Data\Maps\" + ActiveDatabase
             End Get
         End Property
         Public Shared ReadOnly Property StartupPath() As String

@@ -227,13 +227,13 @@ Public Module mdlDeclarations
                         Return "Power Outage"
                     Case enumAlarmEventLog.PowerRestore
                         Return "Power Restore"
-                    Case enumAlarmEventLog.PumpDecoderComFailure
+                    Case enumAlarmEventLog.PumpDecoderFailure
                         Return "Pump Decoder Failure"
                     Case enumAlarmEventLog.PumpFault
                         Return "Pump Fault"
-                    Case enumAlarmEventLog.SensorChangeState
+                    Case enumAlarmEventLog.SensorStateChanged
                         Return "Sensor State Changed"
-                    Case enumAlarmEventLog.StationDecoderComFailure
+                    Case enumAlarmEventLog.StationDecoderFailure
                         Return "Station Decoder Failure"
                     Case enumAlarmEventLog.StationFault
                         Return "Station Fault"
@@ -262,27 +262,27 @@ Public Module mdlDeclarations
                 Select Case _value
                     Case enumAlarmReason.Alarmed
                         Return "Alarmed"
-                    Case enumAlarmReason.CommFailed
+                    Case enumAlarmReason.CommunicationFailed
                         Return "Communication Failed"
                     Case enumAlarmReason.Damaged
                         Return "Damaged"
-                    Case enumAlarmReason.ClearAlarm
+                    Case enumAlarmReason.AlarmCleared
                         Return "Alarm Cleared"
-                    Case enumAlarmReason.DecoderModuleFault
+                    Case enumAlarmReason.Decoder
                         Return "Decoder"
-                    Case enumAlarmReason.DecoderModuleFaultArmed
+                    Case enumAlarmReason.ADM
                         Return "ADM"
                     Case enumAlarmReason.Overcurrent
                         Return "Overcurrent"
                     Case enumAlarmReason.Overflow
                         Return "Overflow"
-                    Case enumAlarmReason.ResourceUnavailableToAddProgram
+                    Case enumAlarmReason.ResourceUnavailable
                         Return "Resource Unavailable"
                     Case enumAlarmReason.Underflow
                         Return "Underflow"
-                    ' The None reason is shown as "Unknown". Any reason not listed returns
+                    ' The Unknown reason is shown as "Unknown". Any reason not listed returns
                     ' Nothing.
-                    Case enumAlarmReason.None
+                    Case enumAlarmReason.Unknown
                         Return "Unknown"
                 End Select
 
@@ -306,31 +306,31 @@ Public Module mdlDeclarations
                 Select Case _value
                     Case enumModeID.NotApplicable
                         Return CStr(NOT_APPLICABLE)
-                    Case enumModeID.AutoProgram
+                    Case enumModeID.AutoProgramMode
                         Return "Auto Program"
-                    Case enumModeID.CustomManual
+                    Case enumModeID.CustomManualProgramMode
                         Return "Custom Manual"
-                    Case enumModeID.ICRProgram
+                    Case enumModeID.ICRManualProgramMode
                         Return "ICR Program"
-                    Case enumModeID.ICRStation
+                    Case enumModeID.ICRManualSingleStationMode
                         Return "ICR Station"
-                    Case enumModeID.LearnStationFlow
+                    Case enumModeID.LearnStationFlowMode
                         Return "Learn Station Flow"
-                    Case enumModeID.MRProgram
+                    Case enumModeID.MaintenanceRadioManualProgramMode
                         Return "MR Program"
-                    Case enumModeID.MRStation
+                    Case enumModeID.MaintenanceRadioManualSingleStationMode
                         Return "MR Station"
-                    Case enumModeID.MRSSG
+                    Case enumModeID.MaintenanceRadioManualSSGMode
                         Return "MR SSG"
-                    Case enumModeID.ETProgram
+                    Case enumModeID.ManualETSystemProgramMode
                         Return "ET Program"
-                    Case enumModeID.ETSTation
+                    Case enumModeID.ManualETSystemSingleStationMode
                         Return "ET Station"
-                    Case enumModeID.ManualStation
+                    Case enumModeID.ManualOneStationMode
                         Return "Manual Station"
-                    Case enumModeID.ManualProgram
+                    Case enumModeID.ManualProgramMode
                         Return "Manual Program"
-                    Case enumModeID.SystemAutoEvent
+                    Case enumModeID.SystemAutoEventMode
                         Return "System Auto Event"
                     Case enumModeID.SystemManualEventMode
                         Return "System Manual Event Mode"
@@ -382,6 +382,14 @@ Public Module mdlDeclarations
     Public Enum ACCReportSourceType As Integer
         FlowTotals = 0
         FlowDetailData
+        ControllerView
+        SystemAverageView
+        LocalDB
+        Piccolo
+        acc_CS3000
+        acc_ET2000e
+        ' Other spellings the other parts use for the same values
+        ACCReportSourceType_AtControllersView = ControllerView
     End Enum
 
     Public Class ACCReportSourceTypeWrapper
@@ -417,6 +425,10 @@ Public Module mdlDeclarations
     Public Enum ACCReportViewType As Integer
         GridStyle = 0
         ChartStyle
+        acc_Average
+        acc_Comprehensive
+        ' Other spellings the other parts use for the same values
+        Chart = ChartStyle
     End Enum
 
     Public Class ACCReportViewTypeWrapper
@@ -577,7 +589,7 @@ Public Module mdlDeclarations
         Private _errorObj As Object
         Private _useWriteDelay As Boolean
         Private _lockOnModem As Boolean
-        Private _connType As GlobalUtility.CommConnectionType = GlobalUtility.CommConnectionType.Serial
+        Private _connType As GlobalUtility.CommConnectionType = GlobalUtility.CommConnectionType.Hardwire
         Private _ipPort As Integer
         Private _ipAddress As String
 
@@ -735,7 +747,7 @@ Public Module mdlDeclarations
         ''' </summary>
         Public Overrides Function ToString() As String
             Select Case ConnectionType
-                Case GlobalUtility.CommConnectionType.ModemPort
+                Case GlobalUtility.CommConnectionType.Modem
                     Dim strMODString As String = ", #:" & PhoneNumber
                     Dim strPort As String = PortNumber
                     If PortNumber = 0 Then
@@ -745,7 +757,7 @@ Public Module mdlDeclarations
                         Return "Baud:" & BaudRate & ", (COM" & strPort & ")" & strMODString
                     End If
 
-                Case GlobalUtility.CommConnectionType.Serial
+                Case GlobalUtility.CommConnectionType.Hardwire
                     Dim strPort As String = PortNumber
                     If PortNumber = 0 Then
                         strPort = NOT_SET
@@ -2132,7 +2144,7 @@ Public Module mdlDeclarations
         Private _parentCommand As CommAction
         Private _portSettings As PortSettings
         Private _lockOnModem As Boolean
-        Private _CommandStatus As AccCore.CommErrors = AccCore.CommErrors.Success
+        Private _CommandStatus As AccCore.CommErrors = AccCore.CommErrors.NoError
         Private _overrideMessage As String 'used for override messaging
 
         Public IsAutoSync As Boolean
@@ -2352,7 +2364,7 @@ Public Module mdlDeclarations
         End Function
 
         ''' <summary>
-        ''' The backing field is of type AccCore.CommErrors and starts at CommErrors.Success. Values
+        ''' The backing field is of type AccCore.CommErrors and starts at CommErrors.NoError. Values
         ''' pass between it and CommandStatus_e by their numeric value.
         ''' </summary>
         Public Property CommandStatus() As CommandStatus_e
@@ -3395,6 +3407,9 @@ Public Module mdlDeclarations
         None
         ArchiveDatabase
         Alarms
+        NotEnoughDBStorage
+        ' Other spellings the other parts use for the same values
+        Archival = ArchiveDatabase
     End Enum
 
     ''' <summary>
@@ -3516,6 +3531,14 @@ Public Module mdlDeclarations
         Report
         Month
 
+        Retrieval
+        ' Other spellings the other parts use for the same values
+        ACC = Programming
+        CONFIGURATION_SCREEN = Programming
+        IrrigProgs = Programming
+        ProgramPC = Programming
+        program = Programming
+        RetrieveView = Retrieval
     End Enum
 
     Public Enum ApplicationSubScreen_e
@@ -3525,6 +3548,22 @@ Public Module mdlDeclarations
         Programming_StationSettings
         Programming_CustomManual
         Programming_ETSettings
+        ' Other spellings the other parts use for the same values
+        Scheduling = Programming_ControllerScheduling
+        normal = Programming_ControllerScheduling
+        ControllerNonWaterWindows = Programming_ControllerNonWaterWindows
+        NonWaterWindows = Programming_ControllerNonWaterWindows
+        ControllerHardware = Programming_ControllerHardware
+        Controller_Settings = Programming_ControllerHardware
+        SensorConfig = Programming_ControllerHardware
+        StationSettings = Programming_StationSettings
+        Station = Programming_StationSettings
+        STATIONS = Programming_StationSettings
+        Settings = Programming_StationSettings
+        ACCSettings = Programming_StationSettings
+        CustomManual = Programming_CustomManual
+        ET = Programming_ETSettings
+        ETSettings = Programming_ETSettings
     End Enum
 
     Public Enum CommActionClass_e
@@ -3540,6 +3579,26 @@ Public Module mdlDeclarations
         Cancelled = 3
         NoCommand = 4
         NotApplicable = 100
+        ' Other spellings the other parts use for the same values
+        Ack = Success
+        ActionCancelled = Cancelled
+        ActionFailed = Failed
+        ActionSuccess = Success
+        CMD_CANCELLED = Cancelled
+        CMD_NONE = NoCommand
+        COMM_ACTION_RESULT_ERROR = Failed
+        COMM_ACTION_RESULT_OK_HAS_SYNCED_FLOW_TOTALS = Success
+        COMPLETE = Success
+        COMPLETE_CHECKED = Success
+        Comm_Success = Success
+        FailedNoAction = Failed
+        Failure = Failed
+        Interrupt = Cancelled
+        Nak = Failed
+        OK = Success
+        Successful = Success
+        Unsuccessful = Failed
+        pCmdDataUndefined = NoCommand
     End Enum
 
     ''' <summary>
@@ -3648,6 +3707,230 @@ Public Module mdlDeclarations
         ReturnAvailablePorts
         CommCancelled
 
+        '----- Jobs the comm servers and screens of the other parts name -----
+        ACC_T_SyncFailed
+        AccClearDataMFLow
+        AccQuickFillOrPurge
+        AlreadyAt9600
+        BackupController
+        CMD_PERFORM_IMMEDIATE_ACTION
+        CMD_SEND_GLOBALS
+        CMD_SEND_GLOBALS_ACC
+        COMM_ACTION_INFINITY_STATION_START
+        COMM_ACTION_START_IRRIGATION_FOR_X_HRS_XX_MINS
+        COM_Acknowledge_AlarmsClear_Command
+        COM_Acknowledge_AlarmsResume_Command
+        COM_Acknowledge_AlarmsSTOP_Command
+        COM_Acknowledge_All_AlarmsClear_Command
+        COM_Acknowledge_All_AlarmsResume_Command
+        COM_Acknowledge_All_AlarmsSTOP_Command
+        COM_Acknowledge_All_Resend_Alarm_Command
+        COM_Acknowledge_Resend_Alarm_Command
+        COM_Failed_Command
+        COM_Process_Notes_Command
+        CheckRS485Integrity
+        ClearHighFlowWarning
+        ClearPumpMode
+        ClearSensorFault
+        ClearSiteHiFlow
+        ClearSystemFaults
+        ClickDoorLatch
+        CloseCom
+        CntrReqTest
+        CntrSetClockBy
+        CntrVarySystemVoltage
+        CntrlLockOffDays
+        CntrlReadCurrents
+        CommFailure
+        CommandLine
+        CommandPrinting
+        CommunicationDisabled
+        ConnectHyperTerminal
+        ConnectToTCU
+        ConvertTo2306
+        CustomManualNotes
+        DiagCommStat
+        DiagFlow
+        DiagProgram
+        DiagStation
+        DirectorLinkCheck
+        DoClearACCDisplay
+        DoSetAccControllerName
+        DoUploadACCData
+        EnableOrDisableET
+        EnableOrDisableFlow
+        EnableOrDisablePress
+        EnableOrDisableSensor
+        ExitEmulationNormalMode
+        FailGlobals
+        GET_MODE_SSG_STATES
+        GetActiveStations
+        GetDiagACC
+        GetNewClock
+        GetProgramParameters
+        GetSeasonAdjust
+        GetSensorReadings
+        GetSystemInfo
+        IET_SOURCE_GROUP1_REQ
+        ImmediateIrrigation
+        InitiateHardwire
+        InitiateHardwireAt9600
+        JERDisableGfi
+        LoadSSG
+        OpenCom
+        PetDog
+        ReadAlarmHistory
+        ReadData
+        ReadFlowPoint
+        ReadSpecific
+        ReconnectToSite
+        RequestConnection
+        RequestStation_StartCurrent
+        ResetSyncFlag
+        RestoreController
+        RetrieveAccessSecurityCode
+        RetrieveFirmwareVersion
+        RetrievePasscode
+        RetrieveSignalTimeSentSignal
+        RetrieveTBBSoftwareActivation
+        RetrieveTimeInterval
+        RetrieveTimeSignal
+        RetrieveZigBeeNetworkAddress
+        RetryHardwire
+        SET_CONTROLLER_ETSOURCESENSOR_MODE
+        SET_CONTROLLER_USE_ETSOURCESENSOR
+        SendAllowAccess
+        SendETBathThreshold
+        SendETGroundHardwired
+        SendETGroundPrimaryOnline
+        SendETMeasureHardwired
+        SendETRemoteSensorInputs
+        SendETSiteSettings
+        SendETSoftwareConfiguration
+        SendLanguage
+        SendManualMode
+        SendModeAlarms
+        SendPasscode
+        SendRoundRobin
+        SendRuntimes
+        SendSSPReadyActivate
+        SendSchedule
+        SendStableSetPoints
+        SendStartTimes
+        SendStationsDelays
+        SendTBBSoftwareActivation
+        SendTimeSignal
+        SendTimeSignalOnOff
+        SendTimeSignalPreset
+        SendZigBeeNetworkAddress
+        SetAccGlobalParams
+        SetPumpAccessMaster
+        SetupETCustomComponent
+        SetupTBBSoftwareActivation
+        ShowFlowPoint
+        SiteClearFaults
+        SiteLockOffDays
+        SitePurgeSystem
+        SiteReadCurrents
+        SiteResetPumpDelay
+        StartCycleSoak
+        StartStopAllACCFlow
+        StartStopMasterValves
+        StopSystemFlow
+        SyncError
+        SyncStart
+        TurnEnableOnOfFCustomManualOverride
+        UpdateFirmware
+        caReadController
+        caReadPump_NineStation
+        ' Other spellings the other parts use for the same values
+        ACCPERFORMRETRIEVAL = ControllerRetrieveAll
+        ACCSITESYNC = SiteSynch
+        ACC_T_Disconnect = SiteDisconnectModem
+        ACC_T_GetAccVariableFlowTotals = SystemGetSelectiveFlowTotals
+        AccDetailFlow = ControllerGetFlowDetailData
+        AccGetAlarmAndStatus = ControllerGetAlarmsAndStatus
+        AllStop = SystemStopStations
+        AutoSyncSystem = AutoSyncCheck
+        CIAct_RetrieveAllControllers = SystemRetrieveAll
+        CIAct_RetrieveControllersAtSite = SiteRetrieveAll
+        CIAct_RetrieveSingleController = ControllerRetrieveAll
+        CMD_CANCEL_PROGRAM_DAYS_OFF = ControllerCancelProgrammableOff
+        COMM_ACTION_CUSTOM_MANUAL = ControllerSendCustomManual
+        COMM_ACTION_CUSTOM_MANUAL_START = ControllerStartCustomManual
+        COMM_ACTION_GET_FLOW = ControllerGetCurrentFlow
+        COMM_ACTION_MANUAL_STATION_START = ControllerRunStation
+        COMM_ACTION_READ_FLOW_TOTALS_FROM_ACC_ONLY = SystemGetSelectiveFlowTotals
+        COMM_ACTION_READ_MODE_ALARMS = ControllerReportModeAlarms
+        COMM_ACTION_RUN_PROGRAM = ControllerRunProgram
+        COMM_ACTION_STOP_IRRIGATION = ControllerStopStations
+        CONTROLLERSYNC = ControllerSynch
+        CancelPauseIrrigation = ControllerCancelPauseIrrigation
+        CntrSetClockTo = ControllerDateTime
+        CntrlCommOnOff = ControllerOnOff
+        CntrlOffDays = ControllerProgrammableOff
+        CntrlSeasonalAdjust = ControllerSeasonAdjust
+        CommCheck = ControllerComCheck
+        ConnectToSite = SiteConnectToModem
+        CustomManualStart = ControllerStartCustomManual
+        CustomManuals = ControllerSendAllCustomManuals
+        DO_ACCESS_GET_FLOW_TOTALS = SystemGetSelectiveFlowTotals
+        DeviceUpload = ControllerSendCustomManual
+        GetControllerStatus = ControllerGetAlarmsAndStatus
+        GetCustomManual = ControllerRetrieveCustomManual
+        GetETAndRain = ControllerGetETandRainAccumulation
+        ModemConnect = SiteConnectToModem
+        ModemHangup = SiteDisconnectModem
+        ProgrammableDaysOff = ControllerProgrammableOff
+        RetrieveController = ControllerRetrieveAll
+        RetrieveFlowDetail = ControllerGetFlowDetailData
+        RetrieveModeAlarms = ControllerReportModeAlarms
+        RetrieveSiteStatus = SiteGetAlarmsAndStatus
+        RetrieveWholeIMMSSystem = SystemRetrieveAll
+        RetrieveWholeSite = SiteRetrieveAll
+        SYSTEMSYNC = SystemSynch
+        SendController = ControllerConfigure
+        SendCustomManual = ControllerSendCustomManual
+        SendDateTime = ControllerDateTime
+        SendETSensorConfiguration = ControllerSendETSensorConfiguration
+        SendParameters = ControllerConfigure
+        SendProgram = ControllerSendProgram
+        SendProgramming = ControllerSendProgram
+        SetACCClockToPC = ControllerDateTime
+        SetPause = ControllerPauseIrrigation
+        SetupETUsage = ControllerETSensorUsage
+        SiteOffDays = SiteProgrammableOff
+        SiteRainOffDays = SiteRainOff
+        SiteSeasonalAdjust = SiteSeasonAdjust
+        SyncController = ControllerSynch
+        SyncControllerDateTime = ControllerDateTime
+        SyncControllerOnOff = ControllerOnOff
+        SyncControllerRainOff = ControllerRainOff
+        SyncControllerRepair = ControllerRepair
+        SyncControllerResetSensor = ControllerResetSensors
+        SyncControllerSeasonAdjust = ControllerSeasonAdjust
+        SyncLocation = SiteSynch
+        SyncLocationDateTime = SiteDatetime
+        SyncLocationOnOff = SiteOnOff
+        SyncLocationRainOffDays = SiteRainOff
+        SyncLocationSeasonAdjust = SiteSeasonAdjust
+        SyncLocationStopStations = SiteStopIrrigation
+        SyncSRRRunProgram = ControllerRunProgram
+        SyncSRRRunStation = ControllerRunStation
+        SyncSRRStopStations = ControllerStopStations
+        SyncSystem = SystemSynch
+        SyncSystemDateTime = SystemDateTime
+        SyncSystemOnOff = SystemOnOff
+        SyncSystemRainOffDays = SystemRainOff
+        SyncSystemSeasonAdjust = SystemSeasonAjust
+        SyncSystemStopStations = SystemStopStations
+        SynchronizeSystem = SystemSynch
+        SystemMVOnOff = SystemOnOff
+        SystemRainOffDays = SystemRainOff
+        SystemSeasonalAdjust = SystemSeasonAjust
+        TestPort = CommPortTest
+        UpdateController = ControllerConfigure
+
     End Enum
 
     Public Enum CommMSGType_e As Short
@@ -3665,36 +3948,146 @@ Public Module mdlDeclarations
         ComCancelled
         ComDisabled
         Warning
+        Debug 'written to the log only
+        ' Other spellings the other parts use for the same values
+        ACCWarning2 = Warning
+        Advise = SendingMSG
+        Alarm = Warning
+        Bad = Failure
+        Blank = LineFeed
+        BlankLine = LineFeed
+        COMMAND = SendingMSG
+        COMM_TYPE_DEBUG = Debug
+        COMM_TYPE_ERROR = Failure
+        COMM_TYPE_INFO = SendingMSG
+        COMM_TYPE_WARNING = Warning
+        Cancelled = ComCancelled
+        Clear_Message = LineFeed
+        CommBaseInfo = SendingMSG
+        CommFailuresExist = Failure
+        CommRunInfo = SendingMSG
+        CommStarted = SendingMSGInitial
+        Communication = SendingMSG
+        Complete = Success
+        ConMsg = SendingMSG
+        Device_Related_Message = SendingMSG
+        DiagMsg = SendingMSG
+        ERR = Failure
+        EXCEPTION = Failure
+        Emulation = SendingMSG
+        ErrAttention = Failure
+        ErrMsg = Failure
+        [Error] = Failure
+        ErrorMessage = Failure
+        ErrorMsg = Failure
+        Error_Red = Failure
+        Failed = Failure
+        GeneralMessage = SendingMSG
+        GeneralMessageDebug = Debug
+        Good = Success
+        Happy = Success
+        Header = SendingMSG
+        INFO = SendingMSG
+        Info_Blue = SendingMSG
+        Information = SendingMSG
+        Information2 = SendingMSG
+        InformationMessage = SendingMSG
+        Information_Message = SendingMSG
+        LogAndDisplay = SendingMSG
+        LogOnly = Debug
+        MSG_EVNT = SendingMSG
+        MSG_TYPE_BLANK = LineFeed
+        MSG_TYPE_Bold = SendingMSG
+        MSG_TYPE_CANCELLED = ComCancelled
+        MSG_TYPE_DEMO = SendingMSG
+        MSG_TYPE_ERROR = Failure
+        MSG_TYPE_FAILED = Failure
+        MSG_TYPE_FINISHED = FinishedOkay
+        MSG_TYPE_Indent1 = SendingMSG
+        MSG_TYPE_Indent2 = SendingMSG
+        MSG_TYPE_NORMAL = SendingMSG
+        MSG_TYPE_OK = Success
+        Message_Successful = Success
+        Message_Unsuccessful = Failure
+        MsgActivity = SendingMSG
+        MsgDefault = SendingMSG
+        MsgWarn = Warning
+        NoDisplay = Debug
+        NoMessage = Debug
+        Normal = SendingMSG
+        Operation = SendingMSG
+        OperationMessage = SendingMSG
+        QuickError = Failure
+        ReportedActionFailed = Failure
+        ReportedActionSuccess = Success
+        ResultFailure = Failure
+        ResultSuccess = Success
+        Settings = SendingMSG
+        Status = SendingMSG
+        [Stop] = Failure
+        SubCommand = SendingMSG
+        Successful = Success
+        UpdateCommStatus = SendingMSG
+        WarningMessage = Warning
+        cmerror = Failure
+        cminfo = SendingMSG
+        cmnormal = SendingMSG
+        cmwarning = Warning
+        msgalarm = Warning
     End Enum
 
     Public Enum CommPortType
         ACCHardwire
         CCCHardwire
         ModemPort
+        ' Other spellings the other parts use for the same values
+        ACC = ACCHardwire
+        CCC = CCCHardwire
+        Modem = ModemPort
     End Enum
 
     Public Enum CommResultType_e
         Failure
         Success
         Cancelled
+        Unknown
+        ' Other spellings the other parts use for the same values
+        Ok = Success
     End Enum
 
     Public Enum CommServerActivityType_e As Short
         ACCCommunication
         LegacyCommunication
         Mixed
+        ' Other spellings the other parts use for the same values
+        CommentaryMessage = ACCCommunication
+        GetDataFromController = ACCCommunication
+        ExecuteCommandInitiated = LegacyCommunication
+        NeutralActivity = Mixed
+        ACC = ACCCommunication
+        Legacy = LegacyCommunication
     End Enum
 
     Public Enum CommStatus
         Idle
         Communicating
         SyncCheck
+        ' Other spellings the other parts use for the same values
+        Ready = Idle
     End Enum
     Public Enum CommandLevel_e
         SystemLevel
         SiteLevel
         ControllerLevel
         NotSpecified
+        Programs
+        LinkCritical
+        ' Other spellings the other parts use for the same values
+        LocationLevel = SiteLevel
+        Site = SiteLevel
+        System_IMMS = SystemLevel
+        Controller_IMMS_ACTION = ControllerLevel
+        Controller_IMMS_QUERY = ControllerLevel
     End Enum
 
     Public Enum CommandStatus_e
@@ -3745,6 +4138,52 @@ Public Module mdlDeclarations
         ACCSSGType
         ACCPMVType
 
+        'Other device kinds
+        Accessory
+        Calsense
+        ControlMatic
+        Ctlr2WT
+        CustomManual
+        NimString
+        Site2WType
+        ' Other spellings the other parts use for the same values
+        ACC = ACCControllerType
+        ACCCONTROLLER = ACCControllerType
+        ACCProgram_t = ACCProgramType
+        ACCSITETYPE = ACCLocationType
+        BController = ControllerType
+        BProgram_t = ProgramType
+        CONTROLLER = ControllerType
+        CONTROLLER_GROUP = ControllerType
+        Conventional = ControllerType
+        Fenlazo_ACC = ACCControllerType
+        Fenlazo_ACC_SitePro = ACCLocationType
+        GE_StationGroup_e = ACCSSGType
+        GE_Station_e = StationType
+        IACC = ACCControllerType
+        IBoost = ControllerType
+        IMMS = SystemType
+        NonWaterWindows = ControllerType
+        None = SystemType
+        PrimaryIMMS = SystemType
+        RuntimeBase_Station_e = StationType
+        SITE = LocationType
+        SITE_GROUP = LocationType
+        SSGROUP = ACCSSGType
+        SYSTEM = SystemType
+        Sensor = SensorType
+        SiteACC = ACCLocationType
+        SiteConventional = LocationType
+        Site_ACC = ACCLocationType
+        Site_e = LocationType
+        Station = StationType
+        StationACC = ACCStationType
+        StationLog = AlarmType
+        UNDEFINED = SystemType
+        acc_StationLog = ACCAlarmType
+        cOMPUTER_SITE = LocationType
+        dtCustomManual = CustomManual
+
     End Enum
 
 
@@ -3752,11 +4191,19 @@ Public Module mdlDeclarations
     Public Enum DocumentReportExportType
         ControllerReportType
         AnalysisReportType
+        SGSettings
+        InfragisticsExcelExport
+        PDF
+        ' Other spellings the other parts use for the same values
+        AnalysisReport = AnalysisReportType
     End Enum
 
     Public Enum ETHierarchyViewType
         SystemView
         ETSourceView
+        ' Other spellings the other parts use for the same values
+        ctlrview = SystemView
+        etview = ETSourceView
     End Enum
 
     ''' <summary>
@@ -3794,6 +4241,35 @@ Public Module mdlDeclarations
         BackingUpDatabase
         GeneratingReport
         DBArchivalCheck 'special flag to indicate if app is checking archival settings
+        PerformingJob
+        ProcessingAlerts
+        RunningOverview
+        SavingCommentsAndLogs
+        Waiting
+        ' Other spellings the other parts use for the same values
+        BackingUp = BackingUpDatabase
+        BusyLoading = LoadingData
+        BusySaving = SavingData
+        Closing = ExitingApp
+        CommStatusChanged = Communicating
+        EnumBegin = Initializing
+        Fresh = Initializing
+        Generating = GeneratingReport
+        Idle = Idling
+        Initial = Initializing
+        Loading = LoadingData
+        LoadingDefaultDB = LoadingData
+        Minimum = Initializing
+        None = Initializing
+        Normal = Idling
+        PerformingBackup = BackingUpDatabase
+        Printing = GeneratingReport
+        Ready = Idling
+        Recovering = RestoringDatabase
+        Restoring = RestoringDatabase
+        Save_Complete = SaveCompleted
+        Saving = SavingData
+        Verifing = Verifying
 
     End Enum
 
@@ -3834,6 +4310,119 @@ Public Module mdlDeclarations
         RetrieveProgramE
         RetrieveProgramF
 
+        'Other sends the ACC comm server logs failures for, from 40, and retrieves, from 140.
+        FreezeCircuit = 40
+        FreezeOutput
+        GlobalPumpProgram
+        PumpControllerCodes
+        SITEDescription
+        SendAnalogCalibration
+        SendCalendar
+        SendCalibrate
+        SendCalibrateV2
+        SendCalibrateV4
+        SendCalibrateV5
+        SendCalibrateV6
+        SendCalibrateV7
+        SendCommand
+        SendConditions
+        SendConditionsV2
+        SendConditionsV2Program1
+        SendConditionsV2Program2
+        SendConditionsV2Program3
+        SendConditionsV2Program4
+        SendConditionsV2Program5
+        SendConditionsV2Program6
+        SendDeadbandCoils
+        SendNetSel
+        SendNetSelV2
+        SendNetworkStats
+        SendSeasonFinal
+        SendSeasonFinalCom
+        SendSecuritySetup
+        SendShedSetup
+        SetControllerWaterBudgets
+        SetControllerWaterWindows
+        Station
+        GetSensorActiveInactive = 140
+        GetSensorBleedOffTime
+        GetSensorCPR
+        GetSensorContactsOpenClosed
+        GetSensorDurationOpen
+        GetSensorFlowOperation
+        GetSensorFreezeThresholdStatus
+        GetSensorGroup1
+        GetSensorGroup2
+        GetSensorGroup3
+        GetSensorGroup4
+        GetSensorName
+        GetSensorRainFreeze
+        GetSensorRainThresholdStatus
+        GetSensorStatus
+        ReadAGOrTheater_DembelEnd
+        ReadAGOrTheater_DembelStart
+        ReadAGOrTheater_TembelEnd
+        ReadAGOrTheater_TembelStart
+        ReadAGOrTheater_WembelEnd
+        ReadAGOrTheater_WembelStart
+        ReadContact_0593
+        ReadContact_2050
+        ReadDirector
+        ReadI_O_Stable
+        ReadLZDL
+        ReadLamSound
+        ReadLamSound_0593
+        ReadLamSound_2050
+        ReadLamZoneShift
+        ReadLamZoneShift_0593
+        ReadProgramLam
+        ReadProgramLei
+        ReadProgramSquareWAI
+        ReadProgramSquareWAMI
+        ReadProgramSquareWEI
+        ReadProgramSquareWRI
+        ReadProgramTrigger
+        ReadVolume
+        ReadVolume_0593
+        ReadsetPoint
+        RequestCurrentConfig
+        RequestSeasonFinal
+        enumCmdDDSDataA
+        enumCmdDDSDataB
+        enumCmdDDSDataC
+        enumCmdDDSDataD
+        enumCmdDDSDataE
+        enumCmdDDSDataF
+        ' Other spellings the other parts use for the same values
+        CMD_ACC_GETPRGA = RetrieveProgramA
+        CMD_ACC_GETPRGB = RetrieveProgramB
+        CMD_ACC_GETPRGC = RetrieveProgramC
+        CMD_ACC_GETPRGD = RetrieveProgramD
+        CMD_ACC_GETPRGE = RetrieveProgramE
+        CMD_ACC_GETPRGF = RetrieveProgramF
+        CMD_ACC_RET_CONTACT = RetrieveContactInfo
+        CMD_ACC_RET_FLOWSENS = RetrieveFlowSensor
+        CMD_ACC_RET_PMV = RetrievePMVs
+        CMD_ACC_RET_PROGNAME = RetrieveProgramNames
+        CMD_ACC_RET_SENSORCFG = RetrieveSensorConfiguration
+        CMD_ACC_RET_SENSOROP = RetrieveSensorOperation
+        CMD_ACC_RET_SSG = RetrieveSSGParameters
+        CMD_ACC_RET_STATSPCEL = RetrieveStationParameters
+        CMD_ACC_RET_VARSTARTTM = RetrieveStartTimeOptions
+        ReadContact = RetrieveContactInfo
+        ReadSiteNames = RetrieveProgramNames
+        SSGSplitPrograms = SendSSGs
+        SendConfiguration = SendStationConfiguration
+        SetControllerContactInfo = SendContactInfo
+        SetPMVSettings = SendPumpMasterValves
+        SetProgramName = SendProgramNames
+        SetProgramTimeA = SendProgramA
+        SetProgramTimeB = SendProgramB
+        SetProgramTimeC = SendProgramC
+        SetProgramTimeD = SendProgramD
+        SetProgramTimeE = SendProgramE
+        SetProgramTimeF = SendProgramF
+
     End Enum
 
 
@@ -3849,7 +4438,6 @@ Public Module mdlDeclarations
         _8_hours = 8
         _12_hours = 12
         Daily = 24
-
     End Enum
 
     Public Enum SynchLoggingOptions
@@ -3960,5 +4548,27 @@ Public Module mdlDeclarations
 
         Property MarkedForTransmission() As Boolean
 
+    End Interface
+
+    ''' <summary>
+    ''' A comm window that stays for the next command: KillForm only hides it.
+    ''' </summary>
+    Public Interface ICommStatusWindow
+        Property ComMGR() As CommunicationManager
+    End Interface
+
+    ''' <summary>
+    ''' The main form; KillForm never closes it.
+    ''' </summary>
+    Public Interface IMainForm
+        Property OwningForm() As System.Windows.Forms.Form
+        Sub SaveCustomSyncMGRXML()
+    End Interface
+
+    ''' <summary>
+    ''' A database archival window whose progress bar is driven in percent (0-100).
+    ''' </summary>
+    Public Interface IDBArchiveWindow
+        Sub HandleProgress(ByVal dblPerc As Double)
     End Interface
 End Module

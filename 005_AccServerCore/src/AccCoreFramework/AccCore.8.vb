@@ -90,7 +90,6 @@ Partial Public Class AccCore
         ReceiveBuffer = New Byte(4000) {}
         TCPreceivedBytes = New List(Of Byte) : TCPMessageBody = New List(Of Byte)
         ReadyForTCPParsing = True : ReadyForSerialParsing = True
-        _tcpAttempts = _commRetries
     End Sub
 
     ' The 10-byte preamble (9 bytes for mixed VSX) in front of the address
@@ -130,8 +129,11 @@ Partial Public Class AccCore
         Loop
     End Function
 
-    ' A checked reply is in ReceiveRaw (from the byte after 3C C3): hand it to the waiting sender
+    ' A checked frame is in ReceiveRaw (from the byte after 3C C3): if it answers the last
+    ' command, hand it to the waiting sender
     Private Sub HandleParsedSerialMessage()
+        Dim cmdIdx As Integer = If(IsMixedVSX, 5, 7)
+        If ReceiveRaw.Length <= cmdIdx OrElse ReceiveRaw(cmdIdx) <> LastCMDSent Then Return
         ReceiveRAWmsgOutput = CType(ReceiveRaw.Clone(), Byte())
         PacketCompleteReceived = True
         flgMsgHasCompleted = True

@@ -1,0 +1,123 @@
+Imports System.Data.SqlClient
+Imports System.Threading
+Imports ControllerEmulation
+Imports GenericCommManager
+Imports GenericCommManager.mdlDeclarations
+Imports GenericCommManager.mdlApplicationFeatures
+Imports Xunit
+
+Public Class GenericCommManagerTests
+
+    ''' <summary>Comm server double: records the command it is handed and reports one listener item.</summary>
+    Private Class FakeServer
+        Implements IACCComServer, IConventionalCommServer
+        Public Executed As New List(Of CommAction)
+        Public Property ActiveCommand As CommAction Implements ICommServer.ActiveCommand
+        Public Property ComCancelled As Boolean Implements ICommServer.ComCancelled
+        Public Property IsAutoSynch As Boolean Implements ICommServer.IsAutoSynch
+        Public Property LastCommReport As CommTransmissionReport Implements ICommServer.LastCommReport
+        Public Property Parent As CommunicationManager Implements IACCComServer.Parent, IConventionalCommServer.Parent
+        Public Property FailedCount As Short Implements IACCComServer.FailedCount, IConventionalCommServer.FailedCount
+        Public Property SynchronizingObject As Object Implements IACCComServer.SynchronizingObject, IConventionalCommServer.SynchronizingObject
+        Public Property AccumalateMessages As Boolean Implements IConventionalCommServer.AccumalateMessages
+        Public Property CommAttempted As Boolean Implements IConventionalCommServer.CommAttempted
+        Public Event PostCommListenerItem(sender As Object, cli As CommListenerItem, csa As CommServerActivityType_e) Implements ICommServer.PostCommListenerItem
+        Public Event LEDStatusCh(sender As Object, ledStatus As mdlShared.LEDCommStatus_e) Implements ICommServer.LEDStatusCh
+        Public Event PostCommFailureItem(sender As Object, cfi As CommFailureItem) Implements ICommServer.PostCommFailureItem
+        Public Event PostCommCancelled(sender As Object) Implements ICommServer.PostCommCancelled
+        Public Event PostReportForPrinting(sender As Object, dataObj As Object, colMaps As ColInfoCollection) Implements ICommServer.PostReportForPrinting
+        Public Event ControllerModeAlarmsRetrieved(sender As Object, ctlr As Object) Implements IACCComServer.ControllerModeAlarmsRetrieved
+        Public Event ConfigureCommServer(sender As Object, csa As CommServerActivityType_e) Implements IACCComServer.ConfigureCommServer
+        Public Event ConfigureConvServer(sender As Object, csa As CommServerActivityType_e) Implements IConventionalCommServer.ConfigureCommServer
+        Public Event ForcedDisconnect(sender As Object) Implements IACCComServer.ForcedDisconnect
+        Public Event EnableReportButton(sender As Object) Implements IConventionalCommServer.EnableReportButton
+        Public Event PostDetailedProgressInfo(sender As Object, strMSG As String) Implements IConventionalCommServer.PostDetailedProgressInfo
+
+        Public Function ExecuteCommCommand() As CommActionResult_e Implements ICommServer.ExecuteCommCommand
+            Executed.Add(ActiveCommand)
+            RaiseEvent PostCommListenerItem(Me, New CommListenerItem With {.Message = "done", .CommMSGType = CommMSGType_e.Success}, CommServerActivityType_e.ACCCommunication)
+            Return CommActionResult_e.Success
+        End Function
+        Public Sub SetSelectedObject(sysDevice As Object) Implements ICommServer.SetSelectedObject
+        End Sub
+        Public Sub ComFinished() Implements ICommServer.ComFinished
+        End Sub
+        Public Sub DoETTrickleDown(ct As IETController) Implements IACCComServer.DoETTrickleDown
+        End Sub
+        Public Sub SetModemLockValue(blnVal As Boolean, iModLockTimeout As Integer) Implements IACCComServer.SetModemLockValue
+        End Sub
+        Public Function IsModemConnected(modString As String) As Boolean Implements IACCComServer.IsModemConnected
+            Return False
+        End Function
+        Public Sub SetSystemRef(obj As ISystem) Implements IConventionalCommServer.SetSystemRef
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub QueuedCommandReachesItsServerAndIsReported()
+        Dim acc As New FakeServer, conv As New FakeServer
+        Dim mgr As New CommunicationManager(conv, acc, Nothing)
+        Dim report As CommTransmissionReport = Nothing
+        Dim done As New ManualResetEvent(False)
+        AddHandler mgr.PostLastCommReport, Sub(s, r)
+                                               report = r
+                                               done.Set()
+                                           End Sub
+        mgr.SystemObject = New Object
+        Dim cmd As New CommAction With {.Action = CommActionType_e.ControllerComCheck, .DevType = DeviceType_e.ACCControllerType}
+        mgr.QueuedTasks.Enqueue(cmd)
+
+        Assert.True(done.WaitOne(20000))
+        Assert.Same(cmd, Assert.Single(acc.Executed))
+        Assert.Empty(conv.Executed)
+        Assert.Equal("done", CType(Assert.Single(report.ListenerItems), CommListenerItem).Message)
+        Assert.Equal(CommServerActivityType_e.ACCCommunication, report.TransmissionType)
+    End Sub
+
+    <Fact>
+    Public Sub AutoSyncTaskFiresAtItsIntervalNotBefore()
+        ' Start at midnight with SyncIntervalFactor 60, so the interval is IntervalValue minutes.
+        While Now.TimeOfDay.TotalMinutes < 2
+            Thread.Sleep(1000)
+        End While
+        Dim fired As New List(Of Integer)
+        Do
+            fired.Clear()
+            Dim minute As Integer = CInt(Int(Now.TimeOfDay.TotalMinutes))
+            Dim mgr As New TaskManager(Nothing) With {.SyncIntervalFactor = 60}
+            AddHandler mgr.PerformTask, Sub(s, t) fired.Add(t.IntervalValue)
+            For Each interval As Integer In {minute, minute + 1}
+                mgr.SystemTasks.Add(New AutoSyncTask With {.Parent = mgr, .StartTime = "12:00 AM", .IntervalType = IntervalType.ByMinute, .IntervalValue = interval})
+            Next
+            mgr.CheckStatus()
+            If CInt(Int(Now.TimeOfDay.TotalMinutes)) = minute Then
+                Assert.Equal(New Integer() {minute}, fired.ToArray())
+                Exit Do
+            End If
+        Loop
+    End Sub
+
+    <Fact>
+    Public Sub GetStringGivesTheTextOfAKnownKeyAndAnUnknownKeyBack()
+        Dim dt As New DataTable
+        dt.Columns.Add("ResourceName") : dt.Columns.Add("ResourceID", GetType(Integer))
+        dt.Columns.Add("OriginalString") : dt.Columns.Add("StringValue")
+        dt.Rows.Add("TEST_KNOWN_1", 1, "Known text ", "Known text ")
+        Singleton.SharedStringHash.Instance.PopulateStringHash(dt)
+        ' PopulateStringHash also caches the table as Languages.bin beside the running program.
+        IO.File.Delete(IO.Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location) & "\Languages.bin")
+
+        Assert.Equal("Known text", I18n.GetString("TEST_KNOWN_1"))
+        Assert.Equal("TEST_UNKNOWN_2", I18n.GetString("TEST_UNKNOWN_2"))
+    End Sub
+
+    <Fact>
+    Public Sub GetConnStringBuildsTheConnectionFromTheServerSetting()
+        Dim b As New SqlConnectionStringBuilder(ApplicationFeaturesManager.GetConnString("127.0.0.1,14330", "IMSData"))
+        Assert.Equal("127.0.0.1,14330", b.DataSource)
+        Assert.Equal("IMSData", b.InitialCatalog)
+        Assert.True(b.MultipleActiveResultSets)
+        Assert.False(b.IntegratedSecurity)
+    End Sub
+
+End Class
