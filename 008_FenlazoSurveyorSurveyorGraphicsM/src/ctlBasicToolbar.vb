@@ -63,7 +63,7 @@ Partial Public Class ctlBasicToolbar
     ''' <summary>
     ''' Gets or sets the menu that allows the user to configure the toolbars.
     ''' </summary>
-    Public Property ConfigureToolbarsMenu() As ContextMenu Implements Tools.IConfigureToolbars.ConfigureToolbarsMenu
+    Public Property ConfigureToolbarsMenu() As ContextMenu
         Get
             Return Me.configureToolbarsMenuPopup
         End Get

@@ -124,7 +124,7 @@ Partial Public Class ctlMapStatusPanel
         End Try
     End Sub
 
-    Public Property ConfigureToolbarsMenu() As ContextMenu Implements IConfigureToolbars.ConfigureToolbarsMenu
+    Public Property ConfigureToolbarsMenu() As ContextMenu
         Get
             Return Me.m_cmMapTb
         End Get
@@ -659,6 +659,41 @@ Partial Public Class ctlMapStatusPanel
             m_unEXP.HandleException(ex, True)
         End Try
     End Sub
+    ''' <summary>
+    ''' A block reference lists the controllers, showing the one the block is linked to, with the
+    ''' station filter below it, as a controller boundary does.
+    ''' </summary>
+    Private Sub ProcessBlockGraphic(ByRef oent As SMGraphicObject, ByVal sText As String)
+        Try
+            Me.cboFilterCTLRs.BeginUpdate()
+            Me.cboFilterCTLRs.Items.Clear()
+            Dim sysctlrMBInfo As ILinkableClientObject
+            Dim oCTLRColl As ArrayList = Me.ClientDB.GetControllersColl
+            For Each sysctlrMBInfo In oCTLRColl
+                Me.cboFilterCTLRs.Items.Add(sysctlrMBInfo)
+            Next
+            busySettingFilterCTLRCombo = True
+            Me.cboFilterCTLRs.Text = sText
+            busySettingFilterCTLRCombo = False
+            Me.cboFilterCTLRs.EndUpdate()
+            Me.cboFilteredStations.Items.Clear()
+            Me.cboFilteredStations.Text = ""
+            SetFilterHigh(eHighFilterType.CTLR)
+            Me.SetFilterLow(eLowFilterType.ST)
+        Catch ex As Exception
+            m_unEXP.HandleException(ex, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A published edit mode, from this panel's edit button or any other map control, becomes
+    ''' the panel's EditMode and is passed on to the host.
+    ''' </summary>
+    Private Sub m_MapEditMode_PublishMapEditMode(ByVal eHAM As eMapHostApplicationMode) Handles m_MapEditMode.PublishMapEditMode
+        Me.EditMode = eHAM
+        RaiseEvent ChangeEditMode(eHAM)
+    End Sub
+
     Public Sub ClearSelectionCombos()
         Try
             Me.cboFilteredStations.Items.Clear()

@@ -113,7 +113,7 @@ Partial Public Class frmConfigureToolbars
         End Try
     End Sub
 
-    Public Property ClientDB() As IFenlazoCentralDatabase Implements IMapTranslation.ClientDB
+    Public Property ClientDB() As IFenlazoCentralDatabase
         Get
             Return m_ClientDB
         End Get

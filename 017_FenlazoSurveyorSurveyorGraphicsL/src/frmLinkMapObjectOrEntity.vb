@@ -470,7 +470,7 @@ Partial Public Class frmLinkMapObjectOrEntity
 
     Private _clientDB As IFenlazoCentralDatabase
 
-    Public Property ClientDB() As IFenlazoCentralDatabase Implements Tools.IMapTranslation.ClientDB
+    Public Property ClientDB() As IFenlazoCentralDatabase
         Get
             Return _clientDB
         End Get

@@ -711,7 +711,7 @@ Partial Public Class frmLinkToControlZone : Inherits System.Windows.Forms.Form :
 
     Private m_CentralDB As IFenlazoCentralDatabase
 
-    Public Property ClientDB() As IFenlazoCentralDatabase Implements Fenlazo.Surveyor.SurveyorGraphics.Tools.IMapTranslation.ClientDB
+    Public Property ClientDB() As IFenlazoCentralDatabase
         Get
             Return m_CentralDB
         End Get

@@ -199,7 +199,7 @@ Public Class frmSemiAutoStart
     End Sub
 
     Private _centralDB As IFenlazoCentralDatabase
-    Public Property ClientDB() As IFenlazoCentralDatabase Implements IMapTranslation.ClientDB
+    Public Property ClientDB() As IFenlazoCentralDatabase
         Get
             Return _centralDB
         End Get

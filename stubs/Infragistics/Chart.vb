@@ -135,12 +135,8 @@ Namespace Infragistics.UltraChart.Resources.Appearance
     Public Class PaintElement
         Public Property ElementType As PaintElementType
         Public Property Fill As Color
-        Public Property FillStopColor As Color
-        Public Property Stroke As Color
     End Class
     Public Class GradientEffect
-        Public Property Style As Integer
-        Public Property Coloring As Integer
     End Class
     Public Class GridLinesAppearance
         Public Property AlphaLevel As Byte
@@ -183,7 +179,6 @@ Namespace Infragistics.UltraChart.Resources.Appearance
         Public ReadOnly Property Labels As New AxisLabelAppearance
         Public Property LineEndCapStyle As LineCapStyle
         Public Property LineThickness As Integer = 1
-        Public Property LineColor As Color = Color.Black
         Public ReadOnly Property MajorGridLines As New GridLinesAppearance
         Public ReadOnly Property MinorGridLines As New GridLinesAppearance
         Public ReadOnly Property Margin As New AxisMargins

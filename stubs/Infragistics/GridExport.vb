@@ -10,12 +10,10 @@ Namespace Infragistics.Win.UltraWinGrid.ExcelExport
         Inherits EventArgs
         Public Sub New(column As UltraGridColumn)
             Me.Column = column
-            FrameworkFormatStr = column.Format
         End Sub
         Public ReadOnly Property Column As UltraGridColumn
         ''' <summary>The Excel number format of the column's cells.</summary>
         Public Property ExcelFormatStr As String
-        Public Property FrameworkFormatStr As String
     End Class
 
     ''' <summary>Writes a grid's visible columns and rows to an Excel (.xls) file.</summary>

@@ -105,7 +105,6 @@ Namespace Infragistics.Win
     Public Class FontData
         Public Property Bold As DefaultableBoolean
         Public Property Italic As DefaultableBoolean
-        Public Property Underline As DefaultableBoolean
         Public Property Name As String
         Public Property SizeInPoints As Single
         Public Property BoldAsString As String
@@ -131,7 +130,6 @@ Namespace Infragistics.Win
             If Bold = DefaultableBoolean.True Then style = style Or FontStyle.Bold
             If Bold = DefaultableBoolean.False Then style = style And Not FontStyle.Bold
             If Italic = DefaultableBoolean.True Then style = style Or FontStyle.Italic
-            If Underline = DefaultableBoolean.True Then style = style Or FontStyle.Underline
             Dim size As Single = If(SizeInPoints > 0, SizeInPoints, baseFont.SizeInPoints)
             Return New Font(If(String.IsNullOrEmpty(Name), baseFont.FontFamily.Name, Name), size, style)
         End Function
@@ -148,7 +146,6 @@ Namespace Infragistics.Win
         Public Property Key As String
         Public Property BackColor As Color = Color.Empty
         Public Property BackColor2 As Color = Color.Empty
-        Public Property BackColorAlpha As Alpha
         Public Property BackGradientStyle As GradientStyle
         Public Property BackGradientAlignment As GradientAlignment
         Public Property BackHatchStyle As BackHatchStyle
@@ -158,7 +155,6 @@ Namespace Infragistics.Win
         Public Property AlphaLevel As Short
         Public Property ThemedElementAlpha As Alpha
         Public Property ForeColor As Color = Color.Empty
-        Public Property ForeColorDisabled As Color = Color.Empty
         Public ReadOnly Property FontData As New FontData
         Public Property Image As Object
         Public Property ImageHAlign As HAlign
@@ -175,14 +171,6 @@ Namespace Infragistics.Win
             End Get
             Set(value As String)
                 TextHAlign = CType([Enum].Parse(GetType(HAlign), value, True), HAlign)
-            End Set
-        End Property
-        Public Property TextVAlignAsString As String
-            Get
-                Return TextVAlign.ToString()
-            End Get
-            Set(value As String)
-                TextVAlign = CType([Enum].Parse(GetType(VAlign), value, True), VAlign)
             End Set
         End Property
         Public Sub Reset()
@@ -284,13 +272,6 @@ Namespace Infragistics.Win
             Next
             Return Nothing
         End Function
-        Public Function ElementFromPoint(pt As Point) As UIElement
-            For Each c As UIElement In _children
-                Dim hit As UIElement = c.ElementFromPoint(pt)
-                If hit IsNot Nothing Then Return hit
-            Next
-            Return If(Rect.Contains(pt), Me, Nothing)
-        End Function
     End Class
 
     ''' <summary>What a draw filter gets to draw an element itself.</summary>
@@ -367,8 +348,6 @@ Namespace Infragistics.Win
         End Sub
         Public Property Key As String
         Public ReadOnly Property ValueListItems As New ValueListItemsCollection
-        Public Property SortStyle As Integer
-        Public Property DisplayStyle As Integer
     End Class
 
     ''' <summary>Check-box editor of a column.</summary>

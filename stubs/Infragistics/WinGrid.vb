@@ -662,7 +662,6 @@ Namespace Infragistics.Win.UltraWinGrid
         End Property
         Private _value As Object
         Public Property Appearance As New Appearance
-        Public Property Activation As Activation
         Public Property ValueList As Object
         Public Property Tag As Object
         Public Property Value As Object
@@ -815,11 +814,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return _index
             End Get
         End Property
-        Public ReadOnly Property ListIndex As Integer
-            Get
-                Return _index
-            End Get
-        End Property
         Public ReadOnly Property VisibleIndex As Integer
             Get
                 Return If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
@@ -857,11 +851,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 Dim i As Integer = VisibleIndex
                 If i >= 0 Then Grid.View.Rows(i).Selected = value
             End Set
-        End Property
-        Public ReadOnly Property IsActiveRow As Boolean
-            Get
-                Return Grid IsNot Nothing AndAlso Grid.ActiveRow Is Me
-            End Get
         End Property
         Public Sub Activate()
             If Grid IsNot Nothing Then Grid.ActiveRow = Me
@@ -940,12 +929,10 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
     Public Class InitializeRowEventArgs
         Inherits EventArgs
-        Public Sub New(row As UltraGridRow, reinitialize As Boolean)
+        Public Sub New(row As UltraGridRow)
             Me.Row = row
-            Me.ReInitialize = reinitialize
         End Sub
         Public ReadOnly Property Row As UltraGridRow
-        Public ReadOnly Property ReInitialize As Boolean
     End Class
     Public Class RowEventArgs
         Inherits EventArgs
@@ -979,18 +966,11 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
     Public Class BeforeExitEditModeEventArgs
         Inherits CancelEventArgs
-        Public Sub New(cancellingEditOperation As Boolean)
-            Me.CancellingEditOperation = cancellingEditOperation
-        End Sub
-        Public ReadOnly Property CancellingEditOperation As Boolean
-        Public Property ForceExit As Boolean
     End Class
     Public Class CellDataErrorEventArgs
         Inherits EventArgs
         Public Property RaiseErrorEvent As Boolean = True
         Public Property RestoreOriginalValue As Boolean = True
-        Public Property StayInEditMode As Boolean
-        Public Property ForceExit As Boolean
     End Class
     Public Class AfterSelectChangeEventArgs
         Inherits EventArgs
@@ -1001,15 +981,10 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
     Public Class AfterColPosChangedEventArgs
         Inherits EventArgs
-        Public Sub New(columnHeaders As UltraGridColumnHeader())
-            Me.New(PosChanged.Moved, columnHeaders)
-        End Sub
-        Public Sub New(posChanged As PosChanged, columnHeaders As UltraGridColumnHeader())
+        Public Sub New(posChanged As PosChanged)
             Me.PosChanged = posChanged
-            Me.ColumnHeaders = columnHeaders
         End Sub
         Public ReadOnly Property PosChanged As PosChanged
-        Public ReadOnly Property ColumnHeaders As UltraGridColumnHeader()
     End Class
     Public Class RowScrollRegionEventArgs
         Inherits EventArgs
@@ -1027,21 +1002,11 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
     Public Class BeforeRowRegionScrollEventArgs
         Inherits CancelEventArgs
-        Public Sub New(newState As RowScrollRegion, oldState As RowScrollRegion)
-            Me.NewState = newState
-            Me.OldState = oldState
-        End Sub
-        Public ReadOnly Property NewState As RowScrollRegion
-        Public ReadOnly Property OldState As RowScrollRegion
+
     End Class
     Public Class BeforeColRegionScrollEventArgs
         Inherits CancelEventArgs
-        Public Sub New(newState As ColScrollRegion, oldState As ColScrollRegion)
-            Me.NewState = newState
-            Me.OldState = oldState
-        End Sub
-        Public ReadOnly Property NewState As ColScrollRegion
-        Public ReadOnly Property OldState As ColScrollRegion
+
     End Class
 
     ''' <summary>The grid: shows the rows and columns of its DataSource in a DataGridView.</summary>
@@ -1054,7 +1019,6 @@ Namespace Infragistics.Win.UltraWinGrid
         Private ReadOnly _rows As New RowsCollection
         Private ReadOnly _visible As New List(Of UltraGridRow)
         Private _dataSource As Object
-        Private _dataMember As String = ""
         Private _binding As Boolean
         Private _list As IList
 
@@ -1115,7 +1079,7 @@ Namespace Infragistics.Win.UltraWinGrid
                                                     Dim c As UltraGridColumn = TryCast(e.Column.Tag, UltraGridColumn)
                                                     If c Is Nothing OrElse _binding Then Return
                                                     c.WidthSilently(e.Column.Width)
-                                                    RaiseEvent AfterColPosChanged(Me, New AfterColPosChangedEventArgs(PosChanged.Sized, New UltraGridColumnHeader() {c.Header}))
+                                                    RaiseEvent AfterColPosChanged(Me, New AfterColPosChangedEventArgs(PosChanged.Sized))
                                                 End Sub
             AddHandler View.Scroll, AddressOf View_Scroll
             AddHandler View.MouseDown, Sub(s, e) OnMouseDown(e)
@@ -1126,8 +1090,6 @@ Namespace Infragistics.Win.UltraWinGrid
             AddHandler View.KeyDown, Sub(s, e) OnKeyDown(e)
             AddHandler View.KeyUp, Sub(s, e) OnKeyUp(e)
             AddHandler View.KeyPress, Sub(s, e) OnKeyPress(e)
-            AddHandler View.Leave, Sub(s, e) OnLeave(e)
-            AddHandler View.Enter, Sub(s, e) OnEnter(e)
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -1147,7 +1109,6 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
         Public Property ImageList As ImageList
-        Public Property UpdateMode As Integer
         Public ReadOnly Property ActiveRowScrollRegion As RowScrollRegion
             Get
                 Return _layout.RowScrollRegions(0)
@@ -1176,20 +1137,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 DataBind()
             End Set
         End Property
-        Public Property DataMember As String
-            Get
-                Return _dataMember
-            End Get
-            Set(value As String)
-                _dataMember = If(value, "")
-                DataBind()
-            End Set
-        End Property
-        Public Sub SetDataBinding(dataSource As Object, dataMember As String)
-            _dataSource = dataSource
-            _dataMember = If(dataMember, "")
-            DataBind()
-        End Sub
 
         ''' <summary>Reads the columns and rows of the DataSource anew and raises InitializeLayout and InitializeRow.</summary>
         Public Sub DataBind()
@@ -1199,7 +1146,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 _list = Nothing
                 _rows.List.Clear()
                 If _dataSource IsNot Nothing Then
-                    Dim src As Object = BindingHelper.GetList(_dataSource, _dataMember)
+                    Dim src As Object = BindingHelper.GetList(_dataSource, Nothing)
                     _list = TryCast(src, IList)
                     If _list Is Nothing AndAlso TypeOf src Is IEnumerable Then
                         _list = New ArrayList()
@@ -1232,7 +1179,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 End If
                 If _dataSource IsNot Nothing Then RaiseEvent InitializeLayout(Me, New InitializeLayoutEventArgs(_layout))
                 For Each r As UltraGridRow In _rows.List.ToArray()
-                    RaiseEvent InitializeRow(Me, New InitializeRowEventArgs(r, False))
+                    RaiseEvent InitializeRow(Me, New InitializeRowEventArgs(r))
                 Next
             Finally
                 _binding = False
@@ -1526,7 +1473,7 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub View_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs)
             Dim c As UltraGridCell = CellAt(e.RowIndex, e.ColumnIndex)
-            If c IsNot Nothing AndAlso (c.Activation <> Activation.AllowEdit) Then e.Cancel = True : Return
+            If c IsNot Nothing AndAlso c.Column.CellActivation <> Activation.AllowEdit Then e.Cancel = True : Return
             Dim a As New CancelEventArgs
             RaiseEvent BeforeEnterEditMode(Me, a)
             e.Cancel = a.Cancel
@@ -1539,9 +1486,9 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub View_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs)
             If Not View.IsCurrentCellInEditMode Then Return
-            Dim a As New BeforeExitEditModeEventArgs(False)
+            Dim a As New BeforeExitEditModeEventArgs()
             RaiseEvent BeforeExitEditMode(Me, a)
-            If a.Cancel AndAlso Not a.ForceExit Then e.Cancel = True
+            If a.Cancel Then e.Cancel = True
         End Sub
 
         Private Sub View_ColumnDisplayIndexChanged(sender As Object, e As DataGridViewColumnEventArgs)
@@ -1549,31 +1496,22 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim c As UltraGridColumn = TryCast(e.Column.Tag, UltraGridColumn)
             If c Is Nothing Then Return
             c.Header.VisiblePositionSilently(e.Column.DisplayIndex)
-            RaiseEvent AfterColPosChanged(Me, New AfterColPosChangedEventArgs(New UltraGridColumnHeader() {c.Header}))
+            RaiseEvent AfterColPosChanged(Me, New AfterColPosChangedEventArgs(PosChanged.Moved))
         End Sub
 
         Private Sub View_Scroll(sender As Object, e As ScrollEventArgs)
             If e.ScrollOrientation = ScrollOrientation.VerticalScroll Then
                 Dim region As RowScrollRegion = _layout.RowScrollRegions(0)
-                Dim a As New BeforeRowRegionScrollEventArgs(region, region)
+                Dim a As New BeforeRowRegionScrollEventArgs()
                 RaiseEvent BeforeRowRegionScroll(Me, a)
                 RaiseEvent AfterRowRegionScroll(Me, New RowScrollRegionEventArgs(region))
             Else
                 Dim region As New ColScrollRegion With {.Grid = Me}
-                Dim a As New BeforeColRegionScrollEventArgs(region, region)
+                Dim a As New BeforeColRegionScrollEventArgs()
                 RaiseEvent BeforeColRegionScroll(Me, a)
                 RaiseEvent AfterColRegionScroll(Me, New ColScrollRegionEventArgs(region))
             End If
         End Sub
-
-        Public Overrides Property Text As String
-            Get
-                Return MyBase.Text
-            End Get
-            Set(value As String)
-                MyBase.Text = value
-            End Set
-        End Property
     End Class
 
     ''' <summary>Drop-down that lists the rows of its DataSource: a Windows Forms ComboBox.</summary>
@@ -1653,8 +1591,6 @@ Namespace Infragistics.Win.UltraWinGrid
     ''' <summary>Text of a printed page's header or footer.</summary>
     Public Class PageSection
         Public Property TextLeft As String
-        Public Property TextCenter As String
-        Public Property TextRight As String
     End Class
 
     ''' <summary>The grid's visible columns and rows as text (for printing and the plain exports).</summary>

@@ -399,9 +399,6 @@ Namespace Infragistics.Win.UltraWinSchedule
 
     Public Class Appointment
         Public Property Locked As Boolean
-        Public Property StartDateTime As Date
-        Public Property EndDateTime As Date
-        Public Property Subject As String
     End Class
 
     Public Class TimeSlot

@@ -70,7 +70,6 @@ Namespace Infragistics.Win.Misc
         Public Property BorderStyle As GroupBoxBorderStyle
         Public Property HeaderPosition As GroupBoxHeaderPosition
         Public ReadOnly Property ContentPadding As New ContentPadding
-        Public Property SupportThemes As Boolean
     End Class
 
     ''' <summary>The client panel of an expandable group box.</summary>
@@ -84,7 +83,6 @@ Namespace Infragistics.Win.Misc
         Private _expanded As Boolean = True
         Private _expandedSize As Size
         Public Event ExpandedStateChanged As EventHandler
-        Public Event ExpandedStateChanging As CancelEventHandler
         Public Property ExpansionIndicator As GroupBoxExpansionIndicator
         Public Property UseHotTracking As DefaultableBoolean
         Public Property ExpandedSize As Size
@@ -102,9 +100,6 @@ Namespace Infragistics.Win.Misc
             End Get
             Set(value As Boolean)
                 If value = _expanded Then Return
-                Dim a As New CancelEventArgs
-                RaiseEvent ExpandedStateChanging(Me, a)
-                If a.Cancel Then Return
                 If _expanded Then _expandedSize = Size
                 _expanded = value
                 Size = If(value, _expandedSize, New Size(Width, Font.Height + 8))
@@ -124,9 +119,6 @@ Namespace Infragistics.Win.Misc
     Public Class UltraButton
         Inherits Button
         Public Property Appearance As New Appearance
-        Public Property ButtonStyle As UIElementButtonStyle
-        Public Property ShowFocusRect As Boolean
-        Public Property ShowOutline As Boolean
         Protected Overrides Sub OnCreateControl()
             MyBase.OnCreateControl()
             If TypeOf Appearance.Image Is Image Then Image = DirectCast(Appearance.Image, Image)
@@ -139,49 +131,19 @@ Namespace Infragistics.Win.Misc
         Inherits Label
         Public Property Appearance As New Appearance
         Public Property BorderStyleOuter As UIElementBorderStyle
-        Public Property BorderStyleInner As UIElementBorderStyle
         Protected Overrides Sub OnCreateControl()
             MyBase.OnCreateControl()
             Appearance.ApplyTo(Me)
         End Sub
     End Class
 
-    ''' <summary>Shows a control in a drop-down window.</summary>
+    ''' <summary>Shows a control in a drop-down window (IMMS only creates one).</summary>
     Public Class UltraPopupControlContainer
         Inherits Component
-        Private _host As ToolStripDropDown
-        Public Sub New()
-        End Sub
         Public Sub New(container As IContainer)
             container?.Add(Me)
         End Sub
-        Public Property PopupControl As Control
-        Public Sub Show(owner As Control, location As Point)
-            If PopupControl Is Nothing Then Return
-            _host = New ToolStripDropDown()
-            _host.Items.Add(New ToolStripControlHost(PopupControl))
-            _host.Show(owner, owner.PointToClient(location))
-        End Sub
-        Public Sub Show()
-            Show(Form.ActiveForm, Cursor.Position)
-        End Sub
-        Public Sub Close()
-            _host?.Close()
-        End Sub
-        Public ReadOnly Property IsDisplayed As Boolean
-            Get
-                Return _host IsNot Nothing AndAlso _host.Visible
-            End Get
-        End Property
     End Class
-End Namespace
-
-Namespace Infragistics.Win
-    Public Enum UIElementButtonStyle
-        [Default] = 0
-        Flat = 1
-        Button = 2
-    End Enum
 End Namespace
 
 Namespace Infragistics.Win.UltraWinEditors
@@ -199,8 +161,6 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
         Public Property Appearance As New Appearance
         Public Property DisplayStyle As EmbeddableElementDisplayStyle
-        Public Property SortStyle As Integer
-        Public Property NullText As String
         Public Overloads Property DropDownStyle As DropDownStyle
             Get
                 Return If(MyBase.DropDownStyle = ComboBoxStyle.DropDownList, DropDownStyle.DropDownList, DropDownStyle.DropDown)
@@ -337,15 +297,6 @@ Namespace Infragistics.Win.UltraWinEditors
                 Value = v
             End Set
         End Property
-        Public Property MaskInput As String
-            Get
-                Return CustomFormat
-            End Get
-            Set(v As String)
-                Format = DateTimePickerFormat.Custom
-                CustomFormat = v
-            End Set
-        End Property
     End Class
 
     ''' <summary>A set of option buttons, one for each item; the checked one gives CheckedIndex and CheckedItem.</summary>
@@ -458,7 +409,6 @@ Namespace Infragistics.Win.UltraWinProgressBar
     Public Class UltraProgressBar
         Inherits ProgressBar
         Public Property Appearance As New Appearance
-        Public Property FillAppearance As New Appearance
         Public Overrides Property Text As String
     End Class
 End Namespace

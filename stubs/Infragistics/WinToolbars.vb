@@ -49,7 +49,6 @@ Namespace Infragistics.Win.UltraWinToolbars
             End Set
         End Property
         Public Property PressedAppearance As Object
-        Public Property HotTrackAppearance As Object
     End Class
 
     ''' <summary>What all instances of a tool share.</summary>
@@ -121,7 +120,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         End Sub
         Public ReadOnly Property AppearancesSmall As AppearancesSmall
         Public Property DisplayStyle As ToolDisplayStyle
-        Public Property IsFirstInGroup As Boolean
         Public Property Caption As String
             Get
                 Return If(_caption, Tool?.SharedProps.Caption)
@@ -205,9 +203,7 @@ Namespace Infragistics.Win.UltraWinToolbars
         End Sub
         Public Sub New(key As String, optionSetKey As String)
             MyBase.New(key)
-            Me.OptionSetKey = optionSetKey
         End Sub
-        Public Property OptionSetKey As String
         Public Property Checked As Boolean
             Get
                 Return If(Root IsNot Nothing, DirectCast(Root, StateButtonTool).Checked, _checked)
@@ -285,12 +281,6 @@ Namespace Infragistics.Win.UltraWinToolbars
             Next
             Manager?.ToolsChanged()
         End Sub
-        Public Function AddTool(key As String) As ToolBase
-            Dim root As ToolBase = Manager?.Tools(key)
-            Dim t As ToolBase = DirectCast(Activator.CreateInstance(root.GetType(), key), ToolBase)
-            Add(t)
-            Return t
-        End Function
         Public Sub Remove(tool As ToolBase)
             _list.Remove(tool)
             Manager?.ToolsChanged()
@@ -577,7 +567,6 @@ Namespace Infragistics.Win.UltraWinToolbars
                         Dim sb As ToolStripButton = TryCast(item, ToolStripButton)
                         If sb IsNot Nothing AndAlso TypeOf t Is StateButtonTool Then sb.Checked = DirectCast(t, StateButtonTool).Checked
                         If Not TypeOf item Is ToolStripTextBox Then AddHandler item.Click, Sub(s, e) _manager.OnToolClick(t)
-                        If t.InstanceProps.IsFirstInGroup AndAlso strip.Items.Count > 0 Then strip.Items.Add(New ToolStripSeparator())
                         strip.Items.Add(item)
                     Next
                     Controls.Add(strip)

@@ -67,9 +67,6 @@ Namespace Infragistics.Win.UltraWinTree
             End Get
         End Property
         Public Property SelectionType As SelectType
-        Public Property ShowExpansionIndicator As DefaultableBoolean
-        Public Property ActiveNodeAppearance As New Appearance
-        Public Property SelectedNodeAppearance As New Appearance
     End Class
 
     Public Class TreeNodesCollection
@@ -155,7 +152,6 @@ Namespace Infragistics.Win.UltraWinTree
         Public Property Tag As Object
         Public ReadOnly Property Nodes As TreeNodesCollection
         Public ReadOnly Property LeftImages As New List(Of Object)
-        Public ReadOnly Property RightImages As New List(Of Object)
         Public Property Text As String
             Get
                 Return TvNode.Text
@@ -564,12 +560,10 @@ Namespace Infragistics.Win.UltraWinTabControl
 
     Public Class ActiveTabChangedEventArgs
         Inherits EventArgs
-        Public Sub New(tab As UltraTab, previous As UltraTab)
+        Public Sub New(tab As UltraTab)
             Me.Tab = tab
-            PreviousSelectedTab = previous
         End Sub
         Public ReadOnly Property Tab As UltraTab
-        Public ReadOnly Property PreviousSelectedTab As UltraTab
     End Class
     Public Class ActiveTabChangingEventArgs
         Inherits CancelEventArgs
@@ -603,11 +597,9 @@ Namespace Infragistics.Win.UltraWinTabControl
         Implements ISupportInitialize
         Private ReadOnly _tc As New TabControl With {.Dock = DockStyle.Fill}
         Private _shared As UltraTabSharedControlsPage
-        Private _previous As UltraTab
         Private _syncing As Boolean
         Public Event ActiveTabChanged As EventHandler(Of ActiveTabChangedEventArgs)
         Public Event ActiveTabChanging As EventHandler(Of ActiveTabChangingEventArgs)
-        Public Event SelectedTabChanged As EventHandler(Of ActiveTabChangedEventArgs)
         Public Sub New()
             Tabs = New UltraTabsCollection(Me)
             SharedControls = New SharedControlsCollection(Me)
@@ -705,11 +697,7 @@ Namespace Infragistics.Win.UltraWinTabControl
         Private Sub Tc_SelectedIndexChanged(sender As Object, e As EventArgs)
             If _syncing Then Return
             ShowShared()
-            Dim t As UltraTab = SelectedTab
-            Dim a As New ActiveTabChangedEventArgs(t, _previous)
-            _previous = t
-            RaiseEvent ActiveTabChanged(Me, a)
-            RaiseEvent SelectedTabChanged(Me, a)
+            RaiseEvent ActiveTabChanged(Me, New ActiveTabChangedEventArgs(SelectedTab))
         End Sub
     End Class
 End Namespace

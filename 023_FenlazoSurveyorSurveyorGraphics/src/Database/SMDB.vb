@@ -29,6 +29,10 @@ Namespace Database
     Public Class SMBlockDefinitions
         Inherits SMItemsCollection(Of SMBasicBlockDefinition)
 
+        Public Overloads Sub Add(ByVal key As String, ByVal item As SMBasicBlockDefinition)
+            MyBase.Add(item, key)
+        End Sub
+
         Protected Overrides Function KeyOf(ByVal item As SMBasicBlockDefinition) As String
             Return item.BlockName
         End Function
@@ -64,11 +68,11 @@ Namespace Database
         End Function
 
         Public Function GetBlockSize(ByVal blockName As String) As SizeF
-            Return m_blocks(blockName).BlockSize
+            Return m_blocks(blockName).Size
         End Function
 
         Public Sub SetBlockSize(ByVal blockName As String, ByVal size As SizeF)
-            m_blocks(blockName).BlockSize = size
+            m_blocks(blockName).Size = size
         End Sub
 
         ''' <summary>The category of that name, added when the library has none.</summary>
@@ -206,10 +210,13 @@ Namespace Database
             End Get
         End Property
 
-        Public ReadOnly Property NamedStyles() As SMNamedStyles
+        Public Property NamedStyles() As SMNamedStyles
             Get
                 Return m_namedStyles
             End Get
+            Set(ByVal value As SMNamedStyles)
+                m_namedStyles = value
+            End Set
         End Property
 
         ''' <summary>Every object of the map, in drawing order.</summary>
@@ -410,9 +417,18 @@ Namespace Database
             Return l
         End Function
 
-        ''' <summary>A new layer name must not be empty nor name a layer there is already.</summary>
-        Public Function IsValidLayerName(ByVal name As String) As Boolean
-            Return name IsNot Nothing AndAlso name.Trim.Length > 0 AndAlso GetLayer(name.Trim) Is Nothing
+        ''' <summary>
+        ''' Checks a name for a new layer: not empty, none of the characters a layer name may not
+        ''' hold, not layer 0 nor another system layer, and no user layer of that name yet.
+        ''' </summary>
+        Public Function IsValidLayerName(ByVal name As String) As eLayerValidationCode
+            If name Is Nothing OrElse name.Trim.Length = 0 Then Return eLayerValidationCode.NotValid
+            name = name.Trim
+            If name.IndexOfAny("<>/\:;?*|=`[]{}""".ToCharArray) >= 0 Then Return eLayerValidationCode.InvalidCharacter
+            If name = SYSTEM_LAYERNAME_ZERO Then Return eLayerValidationCode.eSetToZero
+            If SystemLayers.Contains(name) Then Return eLayerValidationCode.eIsSystemLayer
+            If m_userLayers.Contains(name) Then Return eLayerValidationCode.LayerExist
+            Return eLayerValidationCode.Valid
         End Function
 
         ''' <summary>The block category of that name, added when the library has none.</summary>
@@ -466,7 +482,7 @@ Namespace Database
         Public Function InsertBlock(ByVal blockName As String, ByVal location As PointF, ByVal width As Single, ByVal height As Single) As SMBlockReference
             Dim def As SMBasicBlockDefinition = m_blockLibrary.GetBlockDef(blockName)
             Dim br As New SMBlockReference(def, location)
-            Dim sz As SizeF = def.BlockSize
+            Dim sz As SizeF = def.Size
             If sz.Width > 0 AndAlso width > 0 Then br.XScale = width / sz.Width
             If sz.Height > 0 AndAlso height > 0 Then br.YScale = height / sz.Height
             br.GraphicProperties = m_currentStyle.Clone()

@@ -59,7 +59,7 @@ Namespace Database
                 Dim be As New XElement("Block", New XAttribute("name", b.BlockName),
                                        New XAttribute("category", If(b.BlockCategory Is Nothing, "", b.BlockCategory.Name)),
                                        New XAttribute("system", b.IsSystemBlock),
-                                       New XAttribute("size", F(b.BlockSize.Width) & ";" & F(b.BlockSize.Height)))
+                                       New XAttribute("size", F(b.Size.Width) & ";" & F(b.Size.Height)))
                 For Each p As SMGraphicObject In b.Primitives
                     be.Add(ObjectXml(p))
                 Next
@@ -118,7 +118,7 @@ Namespace Database
                 Dim b As New SMBasicBlockDefinition(be.@name, If(be.@category = "", Nothing, db.m_blockLibrary.GetCategory(be.@category)))
                 b.IsSystemBlock = CBool(be.@system)
                 Dim bs() As Single = Pair(be.@size)
-                b.BlockSize = New SizeF(bs(0), bs(1))
+                b.Size = New SizeF(bs(0), bs(1))
                 For Each pe As XElement In be.Elements("Object")
                     b.Primitives.Add(db.ObjectFromXml(pe))
                 Next
@@ -162,6 +162,7 @@ Namespace Database
                 Dim p As SMPathGraphic = CType(o, SMPathGraphic)
                 e.Add(New XAttribute("closed", p.IsClosed))
                 e.Add(New XAttribute("points", String.Join(" ", p.Points.Select(Function(pt) F(pt.X) & ";" & F(pt.Y)))))
+                If p.GPath.PointCount > 0 Then e.Add(New XAttribute("types", String.Join(" ", p.GPath.PathTypes)))
                 If TypeOf o Is SMPipeGraphic Then e.Add(New XAttribute("diameter", CType(o, SMPipeGraphic).Diameter.ToString(Inv)))
             ElseIf TypeOf o Is SMTextGraphic Then
                 Dim t As SMTextGraphic = CType(o, SMTextGraphic)
@@ -195,11 +196,14 @@ Namespace Database
             If TypeOf o Is SMPathGraphic Then
                 Dim p As SMPathGraphic = CType(o, SMPathGraphic)
                 p.IsClosed = CBool(e.@closed)
+                Dim pts As New List(Of PointF)
                 For Each pt As String In CStr(e.@points).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                     Dim xy() As Single = Pair(pt)
-                    p.Points.Add(New PointF(xy(0), xy(1)))
+                    pts.Add(New PointF(xy(0), xy(1)))
                 Next
-                p.UpdateArea()
+                If pts.Count > 0 Then
+                    p.UpdateGPath(pts.ToArray, CStr(e.@types).Split(" "c).Select(Function(ty) Byte.Parse(ty)).ToArray)
+                End If
                 If TypeOf o Is SMPipeGraphic Then CType(o, SMPipeGraphic).Diameter = Double.Parse(e.@diameter, Inv)
             ElseIf TypeOf o Is SMTextGraphic Then
                 Dim tg As SMTextGraphic = CType(o, SMTextGraphic)

@@ -10,10 +10,13 @@ Namespace Database
             m_path = filePath
         End Sub
 
-        Public ReadOnly Property Database() As SMDB
+        Public Property Database() As SMDB
             Get
                 Return m_db
             End Get
+            Set(ByVal value As SMDB)
+                m_db = value
+            End Set
         End Property
 
         Public Property FilePath() As String

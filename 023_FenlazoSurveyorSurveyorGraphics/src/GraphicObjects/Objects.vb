@@ -19,6 +19,7 @@ Namespace GraphicObjects
         Private m_clientKey As String = ""
         Private m_parent As Object
         Private m_selected As Boolean
+        Private m_lastPosition As PointF
 
         Public Sub New()
             s_nextKey += 1
@@ -83,6 +84,21 @@ Namespace GraphicObjects
             End Set
         End Property
 
+        ''' <summary>The turn of the object in degrees, and the turn and rectangle it last had.</summary>
+        Public Property Rotation As Single
+        Public Property LastRotation As Single
+        Public Property LastRectangle As RectangleF
+
+        ''' <summary>Where the object was last placed.</summary>
+        Public Property LastPosition() As PointF
+            Get
+                Return m_lastPosition
+            End Get
+            Set(ByVal value As PointF)
+                m_lastPosition = value
+            End Set
+        End Property
+
         Public Property Selected() As Boolean
             Get
                 Return m_selected
@@ -93,9 +109,26 @@ Namespace GraphicObjects
         End Property
 
         ''' <summary>The area the object covers, in map units.</summary>
-        Public Overridable ReadOnly Property Rectangle() As RectangleF
+        Private m_rect As RectangleF
+
+        Public Overridable Property Rectangle() As RectangleF
             Get
-                Return RectangleF.Empty
+                Return m_rect
+            End Get
+            Set(ByVal value As RectangleF)
+                m_rect = value
+            End Set
+        End Property
+
+        Public ReadOnly Property Width() As Single
+            Get
+                Return Rectangle.Width
+            End Get
+        End Property
+
+        Public ReadOnly Property Height() As Single
+            Get
+                Return Rectangle.Height
             End Get
         End Property
 
@@ -127,7 +160,8 @@ Namespace GraphicObjects
         ''' <summary>A tree node that shows the object.</summary>
         Public Function AsTreeNode() As SMExtendedTreeViewNode
             Dim n As New SMExtendedTreeViewNode(Me.ToString)
-            n.ExtendedObject = Me
+            n.MapDBObject = Me
+            n.ClientKey = m_clientKey
             n.Tag = Me
             Return n
         End Function
@@ -145,11 +179,12 @@ Namespace GraphicObjects
         End Function
     End Class
 
-    ''' <summary>A line through points; open or closed.</summary>
+    ''' <summary>A line through points, kept as a graphics path; open or closed.</summary>
     Public Class SMPathGraphic
         Inherits SMGraphicObject
 
-        Private m_points As New List(Of PointF)
+        Private m_gpath As New GraphicsPath
+        Private m_gpathTransformed As GraphicsPath
         Private m_closed As Boolean
         Private m_area As Double
 
@@ -157,16 +192,61 @@ Namespace GraphicObjects
         End Sub
 
         Public Sub New(ByVal points As IEnumerable(Of PointF), ByVal closed As Boolean)
-            m_points.AddRange(points)
             m_closed = closed
+            SetPoints(points.ToList)
             UpdateArea()
         End Sub
 
+        ''' <summary>The path of the object, in map units.</summary>
+        Public Property GPath() As GraphicsPath
+            Get
+                Return m_gpath
+            End Get
+            Set(ByVal value As GraphicsPath)
+                m_gpath = value
+            End Set
+        End Property
+
+        ''' <summary>The path as last drawn on the surface.</summary>
+        Public Property GPathTransformed() As GraphicsPath
+            Get
+                Return m_gpathTransformed
+            End Get
+            Set(ByVal value As GraphicsPath)
+                m_gpathTransformed = value
+            End Set
+        End Property
+
+        ''' <summary>Makes the path of these points and point types.</summary>
+        Public Sub UpdateGPath(ByVal points() As PointF, ByVal types() As Byte)
+            m_gpath = New GraphicsPath(points, types)
+            UpdateArea()
+        End Sub
+
+        ''' <summary>The points of the path.</summary>
         Public ReadOnly Property Points() As List(Of PointF)
             Get
-                Return m_points
+                If m_gpath.PointCount = 0 Then Return New List(Of PointF)
+                Return New List(Of PointF)(m_gpath.PathPoints)
             End Get
         End Property
+
+        ''' <summary>Adds a point at the end of the line.</summary>
+        Public Sub AddPoint(ByVal pt As PointF)
+            Dim pts As List(Of PointF) = Points
+            pts.Add(pt)
+            SetPoints(pts)
+        End Sub
+
+        Private Sub SetPoints(ByVal pts As List(Of PointF))
+            m_gpath = New GraphicsPath
+            If pts.Count > 1 Then
+                m_gpath.AddLines(pts.ToArray)
+            ElseIf pts.Count = 1 Then
+                m_gpath.AddLine(pts(0), pts(0))
+            End If
+            If m_closed AndAlso pts.Count > 2 Then m_gpath.CloseFigure()
+        End Sub
 
         Public Property IsClosed() As Boolean
             Get
@@ -174,17 +254,19 @@ Namespace GraphicObjects
             End Get
             Set(ByVal value As Boolean)
                 m_closed = value
+                SetPoints(Points)
             End Set
         End Property
 
         ''' <summary>The length of the line, the closing segment included when closed.</summary>
         Public ReadOnly Property Length() As Double
             Get
+                Dim pts As List(Of PointF) = Points
                 Dim total As Double
-                For i As Integer = 1 To m_points.Count - 1
-                    total += Distance(m_points(i - 1), m_points(i))
+                For i As Integer = 1 To pts.Count - 1
+                    total += Distance(pts(i - 1), pts(i))
                 Next
-                If m_closed AndAlso m_points.Count > 2 Then total += Distance(m_points(m_points.Count - 1), m_points(0))
+                If m_closed AndAlso pts.Count > 2 Then total += Distance(pts(pts.Count - 1), pts(0))
                 Return total
             End Get
         End Property
@@ -196,52 +278,61 @@ Namespace GraphicObjects
             End Get
         End Property
 
-        ''' <summary>Works out the enclosed area (shoelace formula); 0 for an open line.</summary>
-        Public Sub UpdateArea()
+        ''' <summary>Works out the enclosed area (shoelace formula), 0 for an open line.</summary>
+        Public Sub UpdateArea(Optional ByVal transform As Matrix = Nothing)
+            Dim pts As List(Of PointF) = Points
             Dim a As Double
-            If m_closed AndAlso m_points.Count > 2 Then
-                For i As Integer = 0 To m_points.Count - 1
-                    Dim p1 As PointF = m_points(i)
-                    Dim p2 As PointF = m_points((i + 1) Mod m_points.Count)
+            If m_closed AndAlso pts.Count > 2 Then
+                For i As Integer = 0 To pts.Count - 1
+                    Dim p1 As PointF = pts(i)
+                    Dim p2 As PointF = pts((i + 1) Mod pts.Count)
                     a += CDbl(p1.X) * p2.Y - CDbl(p2.X) * p1.Y
                 Next
             End If
             m_area = Math.Abs(a) / 2
         End Sub
 
-        Public Overrides ReadOnly Property Rectangle() As RectangleF
+        Public Overrides Property Rectangle() As RectangleF
             Get
-                If m_points.Count = 0 Then Return RectangleF.Empty
-                Dim minX As Single = m_points.Min(Function(p) p.X), minY As Single = m_points.Min(Function(p) p.Y)
-                Return New RectangleF(minX, minY, m_points.Max(Function(p) p.X) - minX, m_points.Max(Function(p) p.Y) - minY)
+                If m_gpath.PointCount = 0 Then Return RectangleF.Empty
+                Return m_gpath.GetBounds
             End Get
+            Set(ByVal value As RectangleF)
+                MyBase.Rectangle = value
+            End Set
         End Property
 
+        Public Overrides Function HitTest(ByVal pt As PointF, ByVal tolerance As Single) As Boolean
+            If m_gpath.PointCount = 0 Then Return False
+            Using p As New Pen(Color.Black, Math.Max(tolerance * 2, 1))
+                If m_gpath.IsOutlineVisible(pt, p) Then Return True
+            End Using
+            Return m_closed AndAlso m_gpath.IsVisible(pt)
+        End Function
+
         Public Overrides Sub Move(ByVal dx As Single, ByVal dy As Single)
-            For i As Integer = 0 To m_points.Count - 1
-                m_points(i) = New PointF(m_points(i).X + dx, m_points(i).Y + dy)
-            Next
+            Using m As New Matrix
+                m.Translate(dx, dy)
+                m_gpath.Transform(m)
+            End Using
         End Sub
 
         Public Overrides Function Clone() As SMGraphicObject
             Dim c As SMPathGraphic = CType(MyBase.Clone(), SMPathGraphic)
-            c.m_points = New List(Of PointF)(m_points)
+            c.m_gpath = CType(m_gpath.Clone, GraphicsPath)
+            c.m_gpathTransformed = Nothing
             Return c
         End Function
 
         Public Overrides Sub Draw(ByVal g As Graphics)
-            If m_points.Count < 2 Then Return
+            If m_gpath.PointCount < 2 Then Return
             Using p As Pen = LinePen()
-                If m_closed Then
-                    If GraphicProperties.Fill Then
-                        Using b As New SolidBrush(GraphicProperties.FillColor)
-                            g.FillPolygon(b, m_points.ToArray)
-                        End Using
-                    End If
-                    g.DrawPolygon(p, m_points.ToArray)
-                Else
-                    g.DrawLines(p, m_points.ToArray)
+                If m_closed AndAlso GraphicProperties.Fill Then
+                    Using b As New SolidBrush(GraphicProperties.FillColor)
+                        g.FillPath(b, m_gpath)
+                    End Using
                 End If
+                g.DrawPath(p, m_gpath)
             End Using
         End Sub
 
@@ -450,11 +541,18 @@ Namespace GraphicObjects
             End Set
         End Property
 
-        Public Overrides ReadOnly Property Rectangle() As RectangleF
+        ''' <summary>The frame of the text: as set, else the measured text at its point.</summary>
+        Public Overrides Property Rectangle() As RectangleF
             Get
+                If Not MyBase.Rectangle.IsEmpty Then Return New RectangleF(m_x, m_y, MyBase.Rectangle.Width, MyBase.Rectangle.Height)
                 Dim sz As Size = TextRenderer.MeasureText(If(m_text, ""), m_font)
                 Return New RectangleF(m_x, m_y, sz.Width, sz.Height)
             End Get
+            Set(ByVal value As RectangleF)
+                MyBase.Rectangle = value
+                m_x = value.X
+                m_y = value.Y
+            End Set
         End Property
 
         Public Overrides Sub Move(ByVal dx As Single, ByVal dy As Single)
@@ -494,6 +592,33 @@ Namespace GraphicObjects
         End Sub
     End Class
 
+    ''' <summary>The primitives of a block definition.</summary>
+    Public Class SMGraphicItems
+        Inherits List(Of SMGraphicObject)
+
+        Public ReadOnly Property Items() As List(Of SMGraphicObject)
+            Get
+                Return Me
+            End Get
+        End Property
+
+        ''' <summary>The bounds of all the items.</summary>
+        Public ReadOnly Property GetBounds() As RectangleF
+            Get
+                Return SMDeclarations.GetBounds(Me)
+            End Get
+        End Property
+
+        Public Sub RemoveByKey(ByVal key As String)
+            RemoveAll(Function(o) o.Key = key)
+        End Sub
+    End Class
+
+    Public Enum eBlockDefType
+        eSimpleType = 0
+        eExtendedType = 1
+    End Enum
+
     ''' <summary>A category of block definitions.</summary>
     Public Class SMBlockCategory
         Private m_name As String
@@ -523,11 +648,13 @@ Namespace GraphicObjects
     Public Class SMBasicBlockDefinition
         Private m_name As String
         Private m_category As SMBlockCategory
-        Private m_primitives As New List(Of SMGraphicObject)
+        Private m_primitives As New SMGraphicItems
         Private m_isSystem As Boolean
         Private m_icon As Icon
-        Private m_image As Image
+        Private m_image As Bitmap
         Private m_size As New SizeF(1, 1)
+        Private m_type As eBlockDefType
+        Private m_lastBounds As RectangleF
 
         Public Sub New(ByVal blockName As String, ByVal category As SMBlockCategory)
             m_name = blockName
@@ -553,13 +680,13 @@ Namespace GraphicObjects
         End Property
 
         ''' <summary>The drawing of the block, in block units from its origin.</summary>
-        Public ReadOnly Property Primitives() As List(Of SMGraphicObject)
+        Public ReadOnly Property Primitives() As SMGraphicItems
             Get
                 Return m_primitives
             End Get
         End Property
 
-        Public ReadOnly Property GraphicItems() As List(Of SMGraphicObject)
+        Public ReadOnly Property GraphicItems() As SMGraphicItems
             Get
                 Return m_primitives
             End Get
@@ -583,17 +710,26 @@ Namespace GraphicObjects
             End Set
         End Property
 
-        Public Property Image() As Image
+        Public Property Image() As Bitmap
             Get
                 Return m_image
             End Get
-            Set(ByVal value As Image)
+            Set(ByVal value As Bitmap)
                 m_image = value
             End Set
         End Property
 
+        Public Property Type() As eBlockDefType
+            Get
+                Return m_type
+            End Get
+            Set(ByVal value As eBlockDefType)
+                m_type = value
+            End Set
+        End Property
+
         ''' <summary>The size a reference is drawn at, in map units.</summary>
-        Public Property BlockSize() As SizeF
+        Public Property Size() As SizeF
             Get
                 Return m_size
             End Get
@@ -602,15 +738,14 @@ Namespace GraphicObjects
             End Set
         End Property
 
-        ''' <summary>The bounds of the primitives.</summary>
-        Public ReadOnly Property LastBounds() As RectangleF
+        ''' <summary>The bounds of the primitives when the definition was last edited.</summary>
+        Public Property LastBounds() As RectangleF
             Get
-                Dim r As RectangleF = RectangleF.Empty
-                For Each p As SMGraphicObject In m_primitives
-                    r = If(r.IsEmpty, p.Rectangle, RectangleF.Union(r, p.Rectangle))
-                Next
-                Return r
+                Return m_lastBounds
             End Get
+            Set(ByVal value As RectangleF)
+                m_lastBounds = value
+            End Set
         End Property
 
         Public Overrides Function ToString() As String
@@ -668,11 +803,14 @@ Namespace GraphicObjects
             End Set
         End Property
 
-        Public Overrides ReadOnly Property Rectangle() As RectangleF
+        Public Overrides Property Rectangle() As RectangleF
             Get
-                Dim sz As SizeF = If(m_def Is Nothing, New SizeF(1, 1), m_def.BlockSize)
+                Dim sz As SizeF = If(m_def Is Nothing, New SizeF(1, 1), m_def.Size)
                 Return New RectangleF(m_location.X, m_location.Y, sz.Width * m_xScale, sz.Height * m_yScale)
             End Get
+            Set(ByVal value As RectangleF)
+                MyBase.Rectangle = value
+            End Set
         End Property
 
         Public Overrides Sub Move(ByVal dx As Single, ByVal dy As Single)
@@ -688,7 +826,7 @@ Namespace GraphicObjects
                     p.Draw(g)
                 Next
             Else
-                Dim sz As SizeF = If(m_def Is Nothing, New SizeF(1, 1), m_def.BlockSize)
+                Dim sz As SizeF = If(m_def Is Nothing, New SizeF(1, 1), m_def.Size)
                 Using p As Pen = LinePen()
                     g.DrawRectangle(p, 0, 0, sz.Width, sz.Height)
                 End Using
@@ -714,16 +852,20 @@ Namespace GraphicObjects
             m_type = nodeType
         End Sub
 
-        Public ReadOnly Property NodeType() As eBlockDefNodeType
+        Public Property NodeType() As eBlockDefNodeType
             Get
                 Return m_type
             End Get
+            Set(ByVal value As eBlockDefNodeType)
+                m_type = value
+            End Set
         End Property
     End Class
 
     Public Enum eBlockDefNodeType
         eCategoryType = 0
         ePrimitiveType = 1
+        eEntityType = 2
     End Enum
 
 End Namespace

@@ -219,6 +219,26 @@ Namespace GraphicObjects
 
     Public Class SMNamedStyles
         Inherits SMItemsCollection(Of SMGraphicStyle)
+
+        ''' <summary>A replaced or added style under that name.</summary>
+        Default Public Overloads Property Item(ByVal key As String) As SMGraphicStyle
+            Get
+                Return MyBase.Item(key)
+            End Get
+            Set(ByVal value As SMGraphicStyle)
+                If Contains(key) Then Remove(key)
+                Add(value, key)
+            End Set
+        End Property
+
+        ''' <summary>A copy holding copies of the styles.</summary>
+        Public Function Clone() As SMNamedStyles
+            Dim c As New SMNamedStyles
+            For Each k As String In m_keys
+                c.Add(m_items(k).Clone(), k)
+            Next
+            Return c
+        End Function
     End Class
 
 End Namespace

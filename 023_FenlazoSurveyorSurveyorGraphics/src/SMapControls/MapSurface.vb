@@ -1,5 +1,6 @@
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
+Imports System.Xml.Linq
 Imports Fenlazo.Surveyor.SurveyorGraphics.Tools
 Imports Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects
 Imports Fenlazo.Surveyor.SurveyorGraphics.Database
@@ -15,7 +16,7 @@ Namespace SMapControls
             m_selection = selection
         End Sub
 
-        Public ReadOnly Property Selection() As SMSelection
+        Public ReadOnly Property CurrentSelection() As SMSelection
             Get
                 Return m_selection
             End Get
@@ -70,7 +71,7 @@ Namespace SMapControls
         Public Property Transform As PointF
         Public Property SurfaceMargins As RectangleF
         Public Property PrintAreaBounds As RectangleF
-        Public Property PlotWindowLocation As Point
+        Public Property PlotWindowLocation As PointF
         Public Property PlotWindowWidth As Single
         Public Property PlotWindowHeight As Single
         Public Property PlotScaleInches As Single
@@ -137,6 +138,88 @@ Namespace SMapControls
         End Sub
 #End Region
 
+#Region " Map settings and background "
+        Private WithEvents m_expireTimer As New Timer With {.Interval = 5000}
+
+        ''' <summary>The settings file kept beside the map: the map path with ".xml" added.</summary>
+        Private ReadOnly Property MapXMLPath() As String
+            Get
+                Return MapPath & ".xml"
+            End Get
+        End Property
+
+        ''' <summary>Reads the map's settings file into MapXMLData; new settings when there is none.</summary>
+        Public Sub LoadMapXMLFile(ByVal applySettings As Boolean)
+            Dim data As SMMapXMLData = SMMapXMLData.Load(MapXMLPath)
+            MapXMLData = data
+            If applySettings Then
+                SMDeclarations.COL_CZ_CTLR_HIGHLIGHTED_BORDER = Color.FromArgb(data.HighlightedBorderColor_CTLR_CZ)
+                SMDeclarations.COL_CZ_LOCS_HIGHLIGHTED_BORDER = Color.FromArgb(data.HighlightedBorderColor_LOC_CZ)
+            End If
+        End Sub
+
+        Public Sub SaveMapXMLFile()
+            Dim data As SMMapXMLData = TryCast(MapXMLData, SMMapXMLData)
+            If data Is Nothing OrElse String.IsNullOrEmpty(MapPath) Then Return
+            data.Save(MapXMLPath)
+        End Sub
+
+        ''' <summary>Block sizes are kept in the map file: the map is saved.</summary>
+        Public Sub SaveMapBlockSizes()
+            SaveToFile(MapPath, False)
+        End Sub
+
+        ''' <summary>Lets the user choose the background picture of the map, drawn over the whole map area.</summary>
+        Public Sub SetMapBackGround()
+            If m_activeSite Is Nothing Then Return
+            Using dlg As New OpenFileDialog
+                dlg.Filter = "Images|*.bmp;*.jpg;*.jpeg;*.png;*.gif|All files|*.*"
+                If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+                m_activeSite.Database.BackGroundInfo.Image = Image.FromFile(dlg.FileName)
+            End Using
+            ScaleMapBackGround()
+        End Sub
+
+        ''' <summary>Fits the background picture to the map area.</summary>
+        Public Sub ScaleMapBackGround()
+            If m_activeSite Is Nothing Then Return
+            m_activeSite.Database.BackGroundInfo.Bounds = New RectangleF(PointF.Empty, m_activeSite.Database.Size)
+            Invalidate()
+        End Sub
+
+        ''' <summary>Mirrors every object of the map across the middle of the map area.</summary>
+        Public Sub ConvertMapCoordinates(ByVal flipX As Boolean, ByVal flipY As Boolean)
+            If m_activeSite Is Nothing OrElse Not (flipX OrElse flipY) Then Return
+            Dim sz As SizeF = m_activeSite.Database.Size
+            For Each o As SMGraphicObject In m_activeSite.Database.GraphicObjects.Values
+                Dim r As RectangleF = o.Rectangle
+                Dim dx As Single = If(flipX, sz.Width - r.Right - r.X, 0)
+                Dim dy As Single = If(flipY, sz.Height - r.Bottom - r.Y, 0)
+                o.Move(dx, dy)
+            Next
+            m_activeSite.Database.IsDirty = True
+            Invalidate()
+        End Sub
+
+        ''' <summary>Shows the linked objects highlighted for a while.</summary>
+        Public Sub SetExpireTimer()
+            m_expireTimer.Stop()
+            m_expireTimer.Start()
+            Invalidate()
+        End Sub
+
+        Public Sub StopTimer()
+            m_expireTimer.Stop()
+        End Sub
+
+        Private Sub m_expireTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_expireTimer.Tick
+            m_expireTimer.Stop()
+            m_linkedGraphicsObjects.Clear()
+            m_HighlightedObject = Nothing
+            Invalidate()
+        End Sub
+#End Region
+
 #Region " Maps "
         ''' <summary>The maps opened on the surface, by file path.</summary>
         Public Property CachedSites() As Hashtable
@@ -158,11 +241,14 @@ Namespace SMapControls
             End Set
         End Property
 
-        Public ReadOnly Property MapPath() As String
+        Public Property MapPath() As String
             Get
                 If m_activeSite Is Nothing Then Return ""
                 Return m_activeSite.FilePath
             End Get
+            Set(ByVal value As String)
+                If m_activeSite IsNot Nothing Then m_activeSite.FilePath = value
+            End Set
         End Property
 
         Public ReadOnly Property IsDirty() As Boolean
@@ -258,6 +344,9 @@ Namespace SMapControls
             Dim g As Graphics = e.Graphics
             g.SmoothingMode = If(RenderingQuality = eMapRenderingQuality.SuperHigh, SmoothingMode.AntiAlias, SmoothingMode.HighSpeed)
             g.Transform = GraphicsTransform
+            If db.BackGroundInfo.IsVisible AndAlso db.BackGroundInfo.Image IsNot Nothing Then
+                g.DrawImage(db.BackGroundInfo.Image, db.BackGroundInfo.Bounds)
+            End If
             If db.ShowGrid AndAlso db.GridSpacing > 0 Then
                 Dim x As Single = 0
                 While x <= db.Size.Width
@@ -361,7 +450,9 @@ Namespace SMapControls
         Public Sub ConvertToPath(ByVal go As SMGraphicObject)
             Dim p As SMPathGraphic = TryCast(go, SMPathGraphic)
             If p Is Nothing OrElse p.GetType Is GetType(SMPathGraphic) Then Return
-            Dim path As New SMPathGraphic(p.Points, p.IsClosed)
+            Dim path As New SMPathGraphic
+            path.IsClosed = p.IsClosed
+            path.GPath = CType(p.GPath.Clone, GraphicsPath)
             path.GraphicProperties = p.GraphicProperties.Clone()
             ReplaceObject(p, path)
         End Sub
@@ -407,10 +498,20 @@ Namespace SMapControls
         End Sub
 
         ''' <summary>Every object of the active map.</summary>
-        Public Function GetAllDrawingEntities() As List(Of SMGraphicObject)
-            If m_activeSite Is Nothing Then Return New List(Of SMGraphicObject)
-            Return m_activeSite.Database.GraphicObjects.Values
+        Public Function GetAllDrawingEntities() As SMSelection
+            If m_activeSite Is Nothing Then Return New SMSelection
+            Return New SMSelection(m_activeSite.Database.GraphicObjects.Values)
         End Function
+
+        Public Sub SetMapBackgroundColor(ByVal c As Color)
+            Me.BackColor = c
+        End Sub
+
+        ''' <summary>The colour the map area is drawn in, within the surface.</summary>
+        Public Sub SetMapLimitsColor(ByVal c As Color)
+            If m_activeSite IsNot Nothing Then m_activeSite.Database.BackColor = c
+            Invalidate()
+        End Sub
 
         ''' <summary>A picture of the surface as drawn now.</summary>
         Public Function GetMapSnapShot() As Bitmap
@@ -434,7 +535,7 @@ Namespace SMapControls
                     m_inProgress.GraphicProperties = db.CurrentGraphicProperties.Clone()
                     m_inProgress.GraphicProperties.Layer = db.ActiveLayer
                 End If
-                m_inProgress.Points.Add(pt)
+                m_inProgress.AddPoint(pt)
                 Invalidate()
                 Return
             End If
@@ -486,14 +587,39 @@ Namespace SMapControls
 
     End Class
 
-    ''' <summary>The grid and background settings the map options form edits.</summary>
-    Public Class BackgroundOptions
-        Public Property Gridspacing As Single = 10
-        Public Property ShowGrid As Boolean
-        Public Property GridColor As Color = Color.LightGray
-        Public Property Units As eMapDrawingUnits
-        Public Property BackColor As Color = Color.White
+    ''' <summary>The settings of a map kept beside it in an XML file: the highlight colours of zones.</summary>
+    Public Class SMMapXMLData
+        Public Property HighlightedBorderColor_CTLR_CZ As Integer = Color.Red.ToArgb
+        Public Property HighlightedBorderColor_LOC_CZ As Integer = Color.MediumBlue.ToArgb
+
+        Public Function Clone() As SMMapXMLData
+            Return CType(Me.MemberwiseClone(), SMMapXMLData)
+        End Function
+
+        Public Shared Function Load(ByVal path As String) As SMMapXMLData
+            Dim d As New SMMapXMLData
+            If System.IO.File.Exists(path) Then
+                Dim root As XElement = XDocument.Load(path).Root
+                d.HighlightedBorderColor_CTLR_CZ = CInt(root.@ControllerZoneBorder)
+                d.HighlightedBorderColor_LOC_CZ = CInt(root.@LocationZoneBorder)
+            End If
+            Return d
+        End Function
+
+        Public Sub Save(ByVal path As String)
+            Dim root As New XElement("MapSettings", New XAttribute("ControllerZoneBorder", HighlightedBorderColor_CTLR_CZ),
+                                     New XAttribute("LocationZoneBorder", HighlightedBorderColor_LOC_CZ))
+            root.Save(path)
+        End Sub
     End Class
+
+    ''' <summary>The grid settings the map options form edits.</summary>
+    Public Structure BackgroundOptions
+        Public Property Gridspacing As Single
+        Public Property ShowGrid As Boolean
+        Public Property GridColor As Color
+        Public Property Units As eMapDrawingUnits
+    End Structure
 
     ''' <summary>Edits the background options of a map.</summary>
     Public Class frmMapOptions
@@ -501,7 +627,18 @@ Namespace SMapControls
 
         Private WithEvents m_grid As New PropertyGrid
         Private WithEvents m_ok As New Button
-        Public Property BackgroundOptions As BackgroundOptions
+        Private m_options As BackgroundOptions
+        Public Property ClientDB As IFenlazoCentralDatabase
+        Public Property XMLData As SMMapXMLData = New SMMapXMLData
+
+        Public Property BackgroundOptions() As BackgroundOptions
+            Get
+                Return m_options
+            End Get
+            Set(ByVal value As BackgroundOptions)
+                m_options = value
+            End Set
+        End Property
 
         Public Sub New()
             Me.Text = "Map Options"
@@ -516,8 +653,11 @@ Namespace SMapControls
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
-            If BackgroundOptions Is Nothing Then BackgroundOptions = New BackgroundOptions
-            m_grid.SelectedObject = BackgroundOptions
+            m_grid.SelectedObject = m_options
+        End Sub
+
+        Private Sub m_grid_PropertyValueChanged(ByVal s As Object, ByVal e As PropertyValueChangedEventArgs) Handles m_grid.PropertyValueChanged
+            m_options = CType(m_grid.SelectedObject, BackgroundOptions)
         End Sub
     End Class
 

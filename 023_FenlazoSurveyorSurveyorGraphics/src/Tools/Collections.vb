@@ -36,6 +36,10 @@ Namespace Tools
             Return key IsNot Nothing AndAlso m_items.ContainsKey(key)
         End Function
 
+        Public Function Contains(ByVal item As T) As Boolean
+            Return m_items.ContainsValue(item)
+        End Function
+
         Default Public Overridable ReadOnly Property Item(ByVal key As String) As T
             Get
                 If Not Contains(key) Then Throw New SMItemNotFoundException(key)
@@ -104,6 +108,12 @@ Namespace Tools
             If Not Contains(KeyOf(item)) Then MyBase.Add(item)
         End Sub
 
+        Public ReadOnly Property Items() As List(Of GraphicObjects.SMGraphicObject)
+            Get
+                Return Values
+            End Get
+        End Property
+
         ''' <summary>The object added last, or Nothing.</summary>
         Public ReadOnly Property LastObject() As GraphicObjects.SMGraphicObject
             Get
@@ -120,6 +130,14 @@ Namespace Tools
         Private m_list As New List(Of GraphicObjects.SMGraphicObject)
 
         Public Event SelectionChanged As EventHandler
+
+        Public Sub New()
+        End Sub
+
+        ''' <summary>A set of the given objects, not marked selected.</summary>
+        Public Sub New(ByVal objects As IEnumerable(Of GraphicObjects.SMGraphicObject))
+            m_list.AddRange(objects)
+        End Sub
 
         Public Sub Add(ByVal obj As GraphicObjects.SMGraphicObject)
             If obj Is Nothing OrElse m_list.Contains(obj) Then Return
@@ -239,6 +257,7 @@ Namespace Tools
         Inherits TreeNode
 
         Private m_object As Object
+        Private m_clientKey As String = ""
 
         Public Sub New()
             MyBase.New()
@@ -248,12 +267,22 @@ Namespace Tools
             MyBase.New(text)
         End Sub
 
-        Public Property ExtendedObject() As Object
+        ''' <summary>The map object or host object the node shows.</summary>
+        Public Property MapDBObject() As Object
             Get
                 Return m_object
             End Get
             Set(ByVal value As Object)
                 m_object = value
+            End Set
+        End Property
+
+        Public Property ClientKey() As String
+            Get
+                Return m_clientKey
+            End Get
+            Set(ByVal value As String)
+                m_clientKey = value
             End Set
         End Property
     End Class
@@ -272,6 +301,10 @@ Namespace Tools
         Inherits System.ComponentModel.Component
 
         Private m_primitiveType As eGraphicPrimitiveType = eGraphicPrimitiveType.eNoPrimitive
+
+        ''' <summary>The object being drawn, and the selection it works on.</summary>
+        Public Property GraphicObject As GraphicObjects.SMGraphicObject
+        Public Property Selection As SMSelection
 
         Public Property PrimitiveType() As eGraphicPrimitiveType
             Get

@@ -76,6 +76,22 @@ Namespace Tools
         NameTooShort = TooShort
     End Enum
 
+    Public Enum eLayerValidationCode
+        Valid = 0
+        eIsValid = Valid
+        LayerExist = 1
+        AlreadyExists = LayerExist
+        CodeExists = LayerExist
+        eNewNameAlreadyExists = LayerExist
+        InvalidCharacter = 2
+        ContainsInvalidChar = InvalidCharacter
+        NotValid = 3
+        IsEmptyString = NotValid
+        NoCode = NotValid
+        eIsSystemLayer = 4
+        eSetToZero = 5
+    End Enum
+
     Public Enum eLayerDeletionCode
         CanDeleteLayer = 0
         ExistingLayerDeleted = CanDeleteLayer
@@ -204,6 +220,7 @@ Namespace Tools
         Field = 9
         Interior = 10
         ChataignierMap = 11
+        [Default] = 12
     End Enum
 
     Public Enum MapType

@@ -16,6 +16,7 @@ Namespace Tools
         Sub ClearClientObjectRefs()
         Function GetControllerByKey(ByVal strKey As String, ByVal siteKey As String) As ILinkableControllerObject
         Function GetControllersColl() As ArrayList
+        Function GetControllersBySite(ByVal siteKey As String) As ICollection
         Function GetCurrentCatalogName() As String
         Function GetDRUsColl() As ArrayList
         Function GetHeadsDataColl() As ArrayList
@@ -54,45 +55,50 @@ Namespace Tools
     End Interface
 
     Public Interface ILinkableControllerObject
-        ReadOnly Property Key() As String
-        ReadOnly Property GraphicObjectRef() As Object
-        Property GraphicObjectRefs() As SMKeyedGraphicItemsCollection
+        Inherits ILinkableClientObject
         ReadOnly Property LinkStatus() As Boolean
         Property MapTreeNode() As TreeNode
         Property LastCheckedFlow() As String
         ReadOnly Property ControllerID_Readonly() As Integer
         ReadOnly Property SitePlusControllerName() As String
+        Function GetAddress() As Integer
         Function GetStationsColl() As ArrayList
     End Interface
 
     Public Interface ILinkableIMMSStationObject
-        ReadOnly Property Key() As String
-        ReadOnly Property GraphicObjectRef() As Object
-        Property GraphicObjectRefs() As SMKeyedGraphicItemsCollection
+        Inherits ILinkableClientObject
         ReadOnly Property LinkStatus() As Boolean
         Property MapTreeNode() As TreeNode
     End Interface
 
     Public Interface ILinkableLocationGroupObject
+        Inherits ILinkableClientObject
         ReadOnly Property LocationGroupID_Readonly() As Integer
     End Interface
 
     Public Interface ILinkableSubGroupObject
-        ReadOnly Property Key() As String
+        Inherits ILinkableClientObject
+        ReadOnly Property ManagementGroupID_Readonly() As Integer
+        ReadOnly Property LocationGroupID_Readonly() As Integer
         Function GetManagementGroup() As ILinkableManagementGroupObject
         Function GetLocationGroup() As ILinkableLocationGroupObject
     End Interface
 
     Public Interface ILinkableStationObject
-        ReadOnly Property Key() As String
+        Inherits ILinkableClientObject
         ReadOnly Property LocationGroupID_Readonly() As Integer
         ReadOnly Property ManagementGroupID_Readonly() As Integer
+        ReadOnly Property StationAddress_Readonly() As Integer
+        ReadOnly Property ControllerID_Readonly() As Integer
+        ReadOnly Property ControllerAddress_Readonly() As Integer
+        ReadOnly Property IsInUse() As Boolean
+        Function GetStationName() As String
         Function GetSprinklerType() As String
-        Function GetStationFlow() As Double
+        Function GetStationFlow() As Single
     End Interface
 
     Public Interface ILinkableHeadObject
-        ReadOnly Property Key() As String
+        Inherits ILinkableClientObject
         ReadOnly Property StationRef() As ILinkableStationObject
         Function GetFlow() As Double
         Function GetHeadTypeModel() As String
@@ -104,10 +110,24 @@ Namespace Tools
     End Interface
 
     Public Interface ILinkableManagementGroupObject
+        Inherits ILinkableClientObject
+        ReadOnly Property ManagementGroupID_Readonly() As Integer
     End Interface
 
+    ''' <summary>A map object a host object can be linked to.</summary>
     Public Interface ILinkableGraphicObject
     End Interface
+
+    ''' <summary>
+    ''' The key prefixes of host objects: a key is the four-character prefix of its kind
+    ''' followed by the object's id.
+    ''' </summary>
+    Public NotInheritable Class CentralObjectKeys
+        Public Const ControllerKey As String = "CTL_"
+        Public Const LocationGroupKey As String = "LGR_"
+        Public Const SubGroupKey As String = "SGR_"
+        Public Const StationKey As String = "STA_"
+    End Class
 
     ''' <summary>The database and link kind a linker works for.</summary>
     Public Interface IClientDBLinkerUtility

@@ -83,8 +83,8 @@ Namespace Tools
         Public Const SYSTEM_BLOCKDEFNAME_VIH As String = "VIH"
         Public Const SYSTEM_BLOCKDEFNAME_VSX As String = "VSX"
 
-        Public ReadOnly COL_CZ_CTLR_HIGHLIGHTED_BORDER As Color = Color.Red
-        Public ReadOnly COL_CZ_LOCS_HIGHLIGHTED_BORDER As Color = Color.MediumBlue
+        Public COL_CZ_CTLR_HIGHLIGHTED_BORDER As Color = Color.Red
+        Public COL_CZ_LOCS_HIGHLIGHTED_BORDER As Color = Color.MediumBlue
 
         Private m_toolbars As SMToolbarEntries
 
@@ -130,6 +130,27 @@ Namespace Tools
             If TypeOf obj Is SMControllerBoundaryGraphic Then Return eGraphicsLinkObjectType.LinkableControllerEntity
             If TypeOf obj Is SMPipeGraphic Then Return eGraphicsLinkObjectType.ePipe
             Return eGraphicsLinkObjectType.Undefined
+        End Function
+
+        ''' <summary>The kind of drawing primitive a map object is.</summary>
+        Public Function GetGraphicObjectType(ByVal obj As SMGraphicObject) As eGraphicPrimitiveType
+            If TypeOf obj Is SMBlockReference Then Return eGraphicPrimitiveType.BlockReference
+            If TypeOf obj Is SMTextGraphic Then Return eGraphicPrimitiveType.Text
+            If TypeOf obj Is SMPathGraphic Then
+                If CType(obj, SMPathGraphic).IsClosed Then Return eGraphicPrimitiveType.Polygon
+                If CType(obj, SMPathGraphic).Points.Count = 2 Then Return eGraphicPrimitiveType.Line
+                Return eGraphicPrimitiveType.PolyLine
+            End If
+            Return eGraphicPrimitiveType.eNoPrimitive
+        End Function
+
+        ''' <summary>The bounds of the objects together.</summary>
+        Public Function GetBounds(ByVal objects As IEnumerable) As RectangleF
+            Dim r As RectangleF = RectangleF.Empty
+            For Each o As SMGraphicObject In objects
+                r = If(r.IsEmpty, o.Rectangle, RectangleF.Union(r, o.Rectangle))
+            Next
+            Return r
         End Function
 
         ''' <summary>The kind of host object a block stands for, from its category and name.</summary>
@@ -234,6 +255,7 @@ Namespace Tools
                     If Not TypeOf o Is SMBlockReference Then blockDef.Primitives.Add(o.Clone())
                 Next
             End If
+            blockDef.LastBounds = GetBounds(blockDef.Primitives)
             If db IsNot Nothing Then db.IsDirty = True
         End Sub
 
