@@ -149,7 +149,7 @@ Public Class ctlGraphicProperties
     ''' Assigning CurrentSMapSurface rebinds the WithEvents handlers for SelectionChanged and
     ''' ModifiedViews to the new surface.
     ''' </summary>
-    Public Sub InitToolbar(ByRef smgc As smgopcontrol) Implements Tools.IConfigureToolbars.InitToolbar
+    Public Sub InitToolbar(ByRef smgc As smgopcontrol)
         Try
             Me.cboLayers = smgc.cboLayers
             Me.CurrentSMapSurface = smgc.CurrentSMapSurface
@@ -219,7 +219,7 @@ Public Class ctlGraphicProperties
     ''' <summary>
     ''' GetGraphicProperties and the selection handler allow this to be Nothing.
     ''' </summary>
-    Public Property cboLayers() As SurveyorGraphics.Controls.ctlLayerCombo Implements Tools.IConfigureToolbars.cboLayers
+    Public Property cboLayers() As SurveyorGraphics.Controls.ctlLayerCombo
         Get
             Return Me.m_cboLayers
         End Get
@@ -965,7 +965,7 @@ Public Class ctlGraphicProperties
     ''' Setting this through the WithEvents field detaches handlers from the old surface and
     ''' attaches them to the new one. Nothing leaves the panel unbound.
     ''' </summary>
-    Public Property CurrentSMapSurface() As SMapControls.MapSurface Implements Tools.IConfigureToolbars.CurrentSMapSurface
+    Public Property CurrentSMapSurface() As SMapControls.MapSurface
         Get
             Return Me.m_SMapSurface
         End Get
@@ -1143,7 +1143,7 @@ Public Class ctlGraphicProperties
     ''' <summary>
     ''' Setting a non-null value translates the panel's tooltips and labels again.
     ''' </summary>
-    Public Property ClientDB() As Fenlazo.Surveyor.SurveyorGraphics.Tools.IFenlazoCentralDatabase Implements Tools.IMapTranslation.ClientDB
+    Public Property ClientDB() As Fenlazo.Surveyor.SurveyorGraphics.Tools.IFenlazoCentralDatabase
         Get
             Return Me.bSMDB
         End Get

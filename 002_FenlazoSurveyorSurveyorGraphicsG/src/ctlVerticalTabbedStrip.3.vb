@@ -8,11 +8,11 @@ Imports Fenlazo.Surveyor.SurveyorGraphics.Database
 Partial Public Class ctlVerticalTabbedStrip
     Inherits System.Windows.Forms.UserControl
 
-    Dim cLayerStateImageList As HybridDictionary
+    Dim cLayerStateImageList As New HybridDictionary
     Dim m_ClientDB As Object
     Dim m_CurrentSMapSurface As Object
 
-    Dim m_UnexpectedExHandler As L337Toolkit.UnexpectedExceptionHandler
+    Dim m_UnexpectedExHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlVerticalTabbedStrip")
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  

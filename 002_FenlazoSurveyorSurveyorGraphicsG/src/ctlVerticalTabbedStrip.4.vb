@@ -397,7 +397,7 @@ Partial Public Class ctlVerticalTabbedStrip
   Public Sub InsertMapObject(Optional ByVal oent As Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMGraphicObject = Nothing)
     Try
       ' The tree is rebuilt before the search, so the selection applies to the new nodes.
-      Refresh_mwTVGraphicObjects_Tree()
+      LoadGraphicsObjectsToTreeView()
       ' Only root-level nodes are searched, and the first matching key wins. Because the loop
       ' variable is typed SMExtendedTreeViewNode, a plain TreeNode at root level throws
       ' InvalidCastException, which goes to the handler.
@@ -420,8 +420,8 @@ Partial Public Class ctlVerticalTabbedStrip
     Try
 
       ' The list is loaded before the tree.
-      Load_mwTVGraphicObjectsList_Tree()
-      Load_mwTVGraphicObjectsTV_Tree()
+      LoadStationsFromDatabase(ClientDB)
+      LoadGraphicsObjectsToTreeView()
     Catch ex As Exception
       _ErrorHandler.HandleException(ex, True)
     End Try

@@ -188,7 +188,7 @@ Partial Public Class ctlVerticalTabbedStrip
                 End If
             Else
                 ' The whole tree is rebuilt instead of filing the objects one by one.
-                LoadGraphicObjectsTree()
+                LoadGraphicsObjectsToTreeView()
             End If
 
         Catch ex As Exception

@@ -30,22 +30,22 @@ Partial Public Class ctlVerticalTabbedStrip
                     ' reference. The DirectCast throws for any other type, and that exception
                     ' goes to the handler.
                     If TypeOf sObj.Parent Is SMLocationBoundaries Then
-                        fp(DirectCast(sObj, SMBoundaryGraphic).AsTreeNode, sObj)
+                        Setup_ExtendedTreeViewNode_ImageIndex(DirectCast(sObj, SMBoundaryGraphic).AsTreeNode, sObj)
 
                     ElseIf TypeOf sObj.Parent Is SMControllerBoundaries Then
 
-                        fp(DirectCast(sObj, SMBoundaryGraphic).AsTreeNode, sObj)
+                        Setup_ExtendedTreeViewNode_ImageIndex(DirectCast(sObj, SMBoundaryGraphic).AsTreeNode, sObj)
                     ElseIf TypeOf sObj.Parent Is SMSubGroupBoundaries Then
 
-                        fp(DirectCast(sObj, SMBoundaryGraphic).AsTreeNode, sObj)
+                        Setup_ExtendedTreeViewNode_ImageIndex(DirectCast(sObj, SMBoundaryGraphic).AsTreeNode, sObj)
 
                     ElseIf TypeOf sObj Is SMBlockReference Then
                         ' Pipes are tested inside the block reference branch and passed on as
                         ' SMPipeGraphic.
                         If TypeOf sObj Is SMPipeGraphic Then
-                            fp(DirectCast(sObj, SMPipeGraphic).AsTreeNode, DirectCast(sObj, SMPipeGraphic))
+                            Setup_ExtendedTreeViewNode_ImageIndex(DirectCast(sObj, SMPipeGraphic).AsTreeNode, DirectCast(sObj, SMPipeGraphic))
                         Else
-                            fp(DirectCast(sObj, SMBlockReference).AsTreeNode, sObj)
+                            Setup_ExtendedTreeViewNode_ImageIndex(DirectCast(sObj, SMBlockReference).AsTreeNode, sObj)
                         End If
 
 
@@ -75,19 +75,19 @@ Partial Public Class ctlVerticalTabbedStrip
         Try
             Select Case emct
                 Case eLinkToolboxChangeType.AlarmAction_Add
-                    d(objs)
+                    GraphicObjectHandler(objs)
 
                 Case eLinkToolboxChangeType.LayerAdded
                     Select Case Me.ActiveViewOption
                         Case eUnlinkedViewOptions.ByGraphicObjects
 
-                            fq(eUnlinkedViewOptions.ByGraphicObjects)
+                            mwtvwSetActiveViewRefreshOnly(eUnlinkedViewOptions.ByGraphicObjects)
                         Case eUnlinkedViewOptions.BySurveyorCTLRs
 
-                            fq(eUnlinkedViewOptions.BySurveyorCTLRs)
+                            mwtvwSetActiveViewRefreshOnly(eUnlinkedViewOptions.BySurveyorCTLRs)
                         Case eUnlinkedViewOptions.BySurveyorMGRPs
 
-                            fq(eUnlinkedViewOptions.BySurveyorMGRPs)
+                            mwtvwSetActiveViewRefreshOnly(eUnlinkedViewOptions.BySurveyorMGRPs)
                         Case eUnlinkedViewOptions.None
 
                     End Select
@@ -131,7 +131,7 @@ Partial Public Class ctlVerticalTabbedStrip
                                 If TypeOf sObj Is ILinkableControllerObject Then
                                     If n.ClientKey = CType(sObj, ILinkableControllerObject).Key Then
 
-                                        fp(n, CType(sObj, ILinkableControllerObject))
+                                        Setup_ExtendedTreeViewNode_ImageIndex(n, CType(sObj, ILinkableControllerObject))
                                     End If
                                 ElseIf TypeOf sObj Is ILinkableStationObject Then
                                     For Each subGNode As SMExtendedTreeViewNode In n.Nodes
@@ -145,7 +145,7 @@ Partial Public Class ctlVerticalTabbedStrip
                                             For Each cNode As SMExtendedTreeViewNode In subGNode.Nodes
                                                 If cNode.ClientKey = CType(sObj, ILinkableStationObject).Key Then
 
-                                                    fp(cNode, CType(sObj, ILinkableStationObject))
+                                                    Setup_ExtendedTreeViewNode_ImageIndex(cNode, CType(sObj, ILinkableStationObject))
                                                 End If
                                             Next
                                         End If
@@ -156,7 +156,7 @@ Partial Public Class ctlVerticalTabbedStrip
                                     For Each sNode As SMExtendedTreeViewNode In n.Nodes
                                         If sNode.ClientKey = CType(sObj, ILinkableSubGroupObject).Key Then
 
-                                            fp(sNode, CType(sObj, ILinkableSubGroupObject))
+                                            Setup_ExtendedTreeViewNode_ImageIndex(sNode, CType(sObj, ILinkableSubGroupObject))
                                         End If
                                     Next
                                 End If
@@ -185,7 +185,7 @@ Partial Public Class ctlVerticalTabbedStrip
                                             For Each cNode As SMExtendedTreeViewNode In subGNode.Nodes
                                                 If cNode.ClientKey = CType(sObj, ILinkableStationObject).Key Then
 
-                                                    fp(cNode, CType(sObj, ILinkableStationObject))
+                                                    Setup_ExtendedTreeViewNode_ImageIndex(cNode, CType(sObj, ILinkableStationObject))
                                                 End If
                                             Next
                                         End If
@@ -196,7 +196,7 @@ Partial Public Class ctlVerticalTabbedStrip
                                     For Each sNode As SMExtendedTreeViewNode In n.Nodes
                                         If sNode.ClientKey = CType(sObj, ILinkableSubGroupObject).Key Then
 
-                                            fp(sNode, CType(sObj, ILinkableSubGroupObject))
+                                            Setup_ExtendedTreeViewNode_ImageIndex(sNode, CType(sObj, ILinkableSubGroupObject))
                                         End If
                                     Next
                                 End If
@@ -217,14 +217,14 @@ Partial Public Class ctlVerticalTabbedStrip
             ' Both databases are needed, otherwise the panel is disabled. The step after this
             ' If still runs either way.
             If Not Me.ClientDB Is Nothing AndAlso Not Me.Database Is Nothing Then
-                fq(cr)
+                mwtvwSetActiveViewRefreshOnly(cr)
 
                 panelLayerEdit.Enabled = True
             Else
                 panelLayerEdit.Enabled = False 'make property page inactive
             End If
 
-            fr()
+            LoadLayersList()
 
         Catch ex As Exception
             ep.HandleException(ex, True)
@@ -295,7 +295,7 @@ Partial Public Class ctlVerticalTabbedStrip
     Private Sub LoadSurveyorTree(ByRef sdbLocal As IFenlazoCentralDatabase)
         Try
             Me.SuspendLayout()
-            fx(sdbLocal)
+            LoadStationsFromDatabase(sdbLocal) : ct = zstationSortedList
             mwtvwSurveyorObjects.Nodes.Clear()
 
 
@@ -348,7 +348,7 @@ Partial Public Class ctlVerticalTabbedStrip
 
                                 cNode.MapDBObject = sObj
 
-                                fp(cNode, sObj)
+                                Setup_ExtendedTreeViewNode_ImageIndex(cNode, sObj)
                                 subGNode.Nodes.Add(cNode)
 
                                 AllStationsDone = True

@@ -284,7 +284,7 @@ Partial Public Class ctlVerticalTabbedStrip
             ' LoadAll runs before the layer list is filled. If it throws, the layer list is not
             ' loaded.
             LoadAll()
-            Call LoadLayersToControl()
+            Call LoadLayersList()
 
         Catch ex As Exception
             m_ExceptionHandler.HandleException(ex, True)
@@ -383,7 +383,7 @@ Partial Public Class ctlVerticalTabbedStrip
             ' cancelled.
             m_frmAddNewLayer.ShowDialog()
 
-            Call LoadLayersToControl()
+            Call LoadLayersList()
             Me.m_LMGR.RefreshLayers(Me)
 
         Catch ex As Exception
@@ -398,7 +398,7 @@ Partial Public Class ctlVerticalTabbedStrip
             ' AddLayer already reloads and refreshes, so after this the layer list has been loaded
             ' twice, in both orders.
             Me.m_LMGR.RefreshLayers(Me)
-            Call LoadLayersToControl()
+            Call LoadLayersList()
 
 
         Catch ex As Exception
@@ -436,7 +436,7 @@ Partial Public Class ctlVerticalTabbedStrip
 
                         'Re-Load the layers and the graphic objects back up
                         Me.m_LMGR.RefreshLayers(Me)
-                        Call LoadLayersToControl()
+                        Call LoadLayersList()
 
                         Exit Sub
                     ' Any other validation code ends the rename without a message.
@@ -475,7 +475,7 @@ Partial Public Class ctlVerticalTabbedStrip
                 CType(Me.CurrentSMapSurface, MapSurface).ActiveSite.Database.UserLayers.Remove(strOldName)
                 CType(Me.CurrentSMapSurface, MapSurface).ActiveSite.Database.UserLayers.Add(layer)
 
-                LoadLayersToControl()
+                LoadLayersList()
 
                 ' Update the tagged layer state
                 lvwLayers.SelectedItems.Item(0).Text = strNewName

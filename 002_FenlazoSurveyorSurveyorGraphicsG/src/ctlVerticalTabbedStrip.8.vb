@@ -130,7 +130,7 @@ Partial Public Class ctlVerticalTabbedStrip
                     ' Our own refresh event is ignored at the sender check below, so the list is
                     ' refilled directly on the next line.
                     m_LMGR.RefreshLayers(Me)
-                    FillLayerManagerPanel()
+                    LoadLayersList()
 
                 Case eLayerDeletionCode.LayerInUse
                     MsgBox("You cannot delete In-Use Layers!", MsgBoxStyle.Information)
@@ -146,7 +146,7 @@ Partial Public Class ctlVerticalTabbedStrip
     End Sub
 
     Private Sub RefreshLayerManagerPanel()
-        FillLayerManagerPanel()
+        LoadLayersList()
     End Sub
 
     Private Sub m_LMGR_RefreshAllLayers(ByVal sender As Object) Handles m_LMGR.RefreshAllLayers
@@ -154,7 +154,7 @@ Partial Public Class ctlVerticalTabbedStrip
             ' Skips refreshes this control started, since it refreshes itself after its own
             ' changes.
             If sender.Equals(Me) Then Exit Sub
-            FillLayerManagerPanel()
+            LoadLayersList()
         Catch ex As Exception
             mUnexpectedErrorHandler.HandleException(ex, True)
         End Try
@@ -266,13 +266,13 @@ Partial Public Class ctlVerticalTabbedStrip
         With Me
             Select Case Me.ActiveViewOption
                 Case eUnlinkedViewOptions.ByGraphicObjects
-                    .FillUnlinkedView(eUnlinkedViewOptions.ByGraphicObjects)
+                    .mwtvwSetActiveViewRefreshOnly(eUnlinkedViewOptions.ByGraphicObjects)
 
                 Case eUnlinkedViewOptions.BySurveyorCTLRs
-                    .FillUnlinkedView(eUnlinkedViewOptions.BySurveyorCTLRs)
+                    .mwtvwSetActiveViewRefreshOnly(eUnlinkedViewOptions.BySurveyorCTLRs)
 
                 Case eUnlinkedViewOptions.BySurveyorMGRPs
-                    .FillUnlinkedView(eUnlinkedViewOptions.BySurveyorMGRPs)
+                    .mwtvwSetActiveViewRefreshOnly(eUnlinkedViewOptions.BySurveyorMGRPs)
 
             End Select
         End With

@@ -197,11 +197,11 @@ Partial Public Class ctlVerticalTabbedStrip
     Try
       Select Case vv
         Case eUnlinkedViewOptions.ByGraphicObjects
-          SetupGraphicObjectsList()
+          LoadGraphicsObjectsToTreeView()
           mwTVGraphicObjects.Visible = True
           mwtvwSurveyorObjects.Visible = False
         Case eUnlinkedViewOptions.BySurveyorMGRPs
-          XXXSetupSurveyorDBLinkedObjectsList(ClientDB)
+          LoadSurveyorTree(ClientDB)
           mwTVGraphicObjects.Visible = False
           mwtvwSurveyorObjects.Visible = True
         Case eUnlinkedViewOptions.BySurveyorCTLRs
@@ -211,7 +211,7 @@ Partial Public Class ctlVerticalTabbedStrip
           ' an empty tree.
           mwtvwSurveyorObjects.Nodes.Clear()
           If ClientDB IsNot Nothing Then
-            Dim snc As ICollection = CTLRsViewNodeCollection(ClientDB)
+            Dim snc As ICollection = Load_mwTVGraphicObjects_Tree(ClientDB)
             If snc IsNot Nothing AndAlso snc.Count > 0 Then
               ' The upper bound is Count - 1, so 3 nodes give indices 0 to 2. CopyTo throws if any
               ' element is not an SMExtendedTreeViewNode.
@@ -317,33 +317,6 @@ Partial Public Class ctlVerticalTabbedStrip
         Next
       End If
       lvwLayers.EndUpdate()
-    Catch exc As Exception
-      ep.HandleException(exc, True)
-    End Try
-  End Sub
-
-  Private Sub btnRenameLayer_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-    Try
-      If lvwLayers.Items.Count > 0 AndAlso lvwLayers.SelectedItems.Count > 0 Then
-      End If
-    Catch exc As Exception
-      ep.HandleException(exc, True)
-    End Try
-  End Sub
-
-  Private Sub btnLayerDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-    Try
-      If lvwLayers.Items.Count > 0 AndAlso lvwLayers.SelectedItems.Count > 0 Then
-      End If
-    Catch exc As Exception
-      ep.HandleException(exc, True)
-    End Try
-  End Sub
-
-  Private Sub btnToggleLayerState_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-    Try
-      If lvwLayers.Items.Count > 0 AndAlso lvwLayers.SelectedItems.Count > 0 Then
-      End If
     Catch exc As Exception
       ep.HandleException(exc, True)
     End Try

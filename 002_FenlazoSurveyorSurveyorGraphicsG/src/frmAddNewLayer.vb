@@ -183,7 +183,7 @@ Public Class frmAddNewLayer
     ''' <summary>
     ''' A non-Nothing value retranslates the captions at once; Nothing leaves them as they are.
     ''' </summary>
-    Public Property ClientDB() As IFenlazoCentralDatabase Implements IMapTranslation.ClientDB
+    Public Property ClientDB() As IFenlazoCentralDatabase
         Get
             Return m_ClientDBdriver
         End Get

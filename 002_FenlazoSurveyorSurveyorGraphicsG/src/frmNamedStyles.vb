@@ -678,7 +678,7 @@ Partial Public Class frmNamedStyles
 
     Private _oClientDB As IFenlazoCentralDatabase
 
-    Public Property ClientDB() As IFenlazoCentralDatabase Implements IMapTranslation.ClientDB
+    Public Property ClientDB() As IFenlazoCentralDatabase
         Get
             Return _oClientDB
         End Get
