@@ -12,7 +12,6 @@ Partial Public Class ACCComManager
     ''' </summary>
     Private _modemIdleCount As Integer
 
-    Public Event ControllerModeAlarmsRetrieved As IACCComServer.ControllerModeAlarmsRetrievedEventHandler Implements IACCComServer.ControllerModeAlarmsRetrieved
     ''' <summary>
     ''' Retrieval buffers shared by every controller call; each poll or version read overwrites
     ''' them.
@@ -23,7 +22,6 @@ Partial Public Class ACCComManager
     Private retrSystemLogs() As structSystemEventLog
     Private retrVersion As structVersion
 
-    Private _Handler As UnexpectedExceptionHandler
 #Region "Com commands to handle"
 
     Private Function DisableComToSystem(ByVal acomAction As CommAction) As CommActionResult_e
@@ -46,7 +44,7 @@ Partial Public Class ACCComManager
 
                         ' A site that cannot be connected is skipped without changing
                         ' comSuccessful.
-                        If ConnectToSite(siteComSettings, False) Then
+                        If _connect(siteComSettings, False) Then
                             'if success, disable it
                             For y As Integer = 0 To imsSite.SiteControllers.Count - 1
                                 Dim acc As ACCController = imsSite.SiteControllers(y)
@@ -68,11 +66,11 @@ Partial Public Class ACCComManager
             If comSuccessful Then Return CommActionResult_e.ActionSuccess
             Return CommActionResult_e.ActionFailed
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
-    Private Function SendRainOffDays(ByVal acomAction As CommAction) As CommActionResult_e Handles _accCommServer.PostModemDialCMD
+    Private Function SendRainOffDays(ByVal acomAction As CommAction) As CommActionResult_e
         Try
             If acomAction.DevRef Is Nothing Then Return CommActionResult_e.ActionFailed
             Dim imsSystem As IMMSSystem = CType(acomAction.DevRef, IMMSSystem)
@@ -88,13 +86,13 @@ Partial Public Class ACCComManager
                         ' Only the ACC part of the off days is sent. Each ACC site's result
                         ' replaces the previous one; with no ACC site the initial ActionSuccess is
                         ' returned.
-                        result = SendRainOffDaysToSite(acomAction, CType(imsSite, SiteACC), myRainOffDays.ACCProgrammableOffDays)
+                        result = CancelProgrammableDaysOff(acomAction, CType(imsSite, SiteACC), myRainOffDays.ACCProgrammableOffDays)
                     End If
                 Next
             End If
             Return result
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -113,7 +111,7 @@ Partial Public Class ACCComManager
                 Dim imsSite As SiteBase = imsSystem.SystemSites(i)
 
                 If TypeOf imsSite Is SiteACC Then
-                    ComMessage(String.Format(I18n.GetString("SYNC_SENDING_473"), imsSite.FullName), CommMSGType_e.Information_Message, imsSite, Nothing, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_473"), imsSite.FullName), CommMSGType_e.Information_Message, imsSite, Nothing, False)
                     Dim siteComSettings As PortSettings = IMMSTools.GetACCSitePortSettings(imsSite)
                     ' Overwritten for each ACC site, so after the loop the action holds the last
                     ' ACC site's settings.
@@ -121,17 +119,17 @@ Partial Public Class ACCComManager
                     'if success, Then...
                     Dim mySuccess As Boolean = True
 
-                    If ConnectToSite(siteComSettings, False) Then
+                    If _connect(siteComSettings, False) Then
                         If imsSite.SiteControllers.Count > 0 Then
                             For y As Integer = 0 To imsSite.SiteControllers.Count - 1
                                 'this is the acc controller
                                 Dim aACCController As ACCController = imsSite.SiteControllers(y)
-                                ' ConnectToController runs first; a controller with address 0 or
+                                ' IsValidSiteForUpload runs first; a controller with address 0 or
                                 ' less is connected but gets no data and is not counted as a
                                 ' failure.
-                                If ConnectToController(aACCController) AndAlso aACCController.ControllerAddress > 0 Then
-                                    ComMessage(String.Format(I18n.GetString("SYNC_SENDING_550"), aACCController.FullName), CommMSGType_e.Device_Related_Message, imsSite, aACCController, True)
-                                    Dim tempRes As SendGlobalsResult = GBLConnectToDevice(aACCController)
+                                If IsValidSiteForUpload(aACCController) AndAlso aACCController.ControllerAddress > 0 Then
+                                    UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_550"), aACCController.FullName), CommMSGType_e.Device_Related_Message, imsSite, aACCController, True)
+                                    Dim tempRes As SendGlobalsResult = GlobalSYNCStateMachine(aACCController)
 
                                     If tempRes = SendGlobalsResult.OK Then
                                         ' Mode and alarm state are polled only after the
@@ -141,10 +139,10 @@ Partial Public Class ACCComManager
                                         End If
                                     ElseIf tempRes = SendGlobalsResult.InvalidTimeForFPVer Then
                                         mySuccess = False
-                                        LogUnitCommand(CommActionType_e.COM_Process_Notes_Command, aACCController, aACCController.Site, aACCController, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
+                                        UpdateGUI(CommActionType_e.COM_Process_Notes_Command, aACCController, aACCController.Site, aACCController, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
                                     Else
                                         mySuccess = False
-                                        LogUnitCommand(CommActionType_e.COM_Process_Notes_Command, aACCController, aACCController.Site, aACCController, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
+                                        UpdateGUI(CommActionType_e.COM_Process_Notes_Command, aACCController, aACCController.Site, aACCController, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
                                     End If
                                 End If
 GoNextDevice:
@@ -160,17 +158,17 @@ GoNextDevice:
                     Else
                         mySuccess = False
                     End If
-                    ' Runs whether or not ConnectToSite succeeded.
+                    ' Runs whether or not _connect succeeded.
                     Disconnect(siteComSettings)
                     ' 1500 ms pause after each ACC site before the next connection.
                     delay_ms(1500)
 
                 End If
                 ' Runs for every site, including non-ACC sites that were skipped.
-                ComMessage("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
+                UpdateGUI("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
             Next
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -190,25 +188,25 @@ GoNextDevice:
                 Dim imsSite As SiteBase = imsSystem.SystemSites(i)
 
                 If TypeOf imsSite Is SiteACC Then
-                    ComMessage(String.Format(I18n.GetString("SYNC_SENDING_551"), imsSite.LocalID), CommMSGType_e.Information_Message, imsSite, Nothing, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_551"), imsSite.LocalID), CommMSGType_e.Information_Message, imsSite, Nothing, False)
                     Dim siteComSettings As PortSettings = IMMSTools.GetACCSitePortSettings(imsSite)
                     acomAction.PortSettings = siteComSettings
                     'if success, Then...
                     Dim mySuccess As Boolean = True
-                    If ConnectToSite(siteComSettings, False) Then
+                    If _connect(siteComSettings, False) Then
                         If imsSite.SiteControllers.Count > 0 Then
                             For y As Integer = 0 To imsSite.SiteControllers.Count - 1
                                 'this is the acc controller
                                 Dim aACCController As ACCController = imsSite.SiteControllers(y)
-                                If ConnectToController(aACCController) AndAlso aACCController.ControllerAddress > 0 Then
+                                If IsValidSiteForUpload(aACCController) AndAlso aACCController.ControllerAddress > 0 Then
                                     ' The new value is written to the controller object before
-                                    ' ComandGroupAddress runs, so the object keeps it even when
+                                    ' SetGlobalSeasonalAdjust runs, so the object keeps it even when
                                     ' the send fails.
                                     aACCController.SeasonAdjust = ACCTempSeasonAdjust
-                                    ComMessage(String.Format(I18n.GetString("SYNC_SENDING_552"), IMMSTools.GetFormattedControllerName(aACCController, False), aACCController.SeasonAdjust), CommMSGType_e.Device_Related_Message, imsSite, aACCController, True)
-                                    ' The mode/alarm poll runs only after ComandGroupAddress
+                                    UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_552"), IMMSTools.GetFormattedControllerName(aACCController, False), aACCController.SeasonAdjust), CommMSGType_e.Device_Related_Message, imsSite, aACCController, True)
+                                    ' The mode/alarm poll runs only after SetGlobalSeasonalAdjust
                                     ' returns True.
-                                    If ComandGroupAddress(aACCController) Then
+                                    If SetGlobalSeasonalAdjust(aACCController) Then
                                         If PerformModeAlarmCom(aACCController, Nothing) Then
                                             ' Skips the failure flag for this controller.
                                             Continue For
@@ -223,13 +221,13 @@ GoNextDevice:
                     Else
                         mySuccess = False
                     End If
-                    ' Runs whether or not ConnectToSite succeeded.
+                    ' Runs whether or not _connect succeeded.
                     Disconnect(siteComSettings)
                 End If
-                ComMessage("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
+                UpdateGUI("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
             Next
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -250,20 +248,20 @@ GoNextDevice:
                     ' Unlike the other system-wide commands, this one also skips sites with
                     ' communication disabled.
                     If TypeOf imsSite Is SiteACC AndAlso imsSite.CommEnabled Then
-                        ComMessage(String.Format(I18n.GetString("SYNC_RETRIEV_553"), imsSite.FullName), CommMSGType_e.Information_Message, imsSite, Nothing, False)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_553"), imsSite.FullName), CommMSGType_e.Information_Message, imsSite, Nothing, False)
                         Dim siteComSettings As PortSettings = IMMSTools.GetACCSitePortSettings(imsSite)
                         acomAction.PortSettings = siteComSettings
                         'if success, Then...
 
-                        If ConnectToSite(siteComSettings, False) Then
+                        If _connect(siteComSettings, False) Then
                             If imsSite.SiteControllers.Count > 0 Then
                                 For y As Integer = 0 To imsSite.SiteControllers.Count - 1
                                     'this is the acc or bl controller
                                     Dim acc As ACCController = imsSite.SiteControllers(y)
-                                    If ConnectToController(acc) AndAlso acc.ControllerAddress > 0 Then
+                                    If IsValidSiteForUpload(acc) AndAlso acc.ControllerAddress > 0 Then
                                         ' The mode/alarm poll runs only after the firmware version
                                         ' has been read.
-                                        If RetrieveFirmwareVersion(acc, retrVersion, True, True) Then
+                                        If GetControllerVersion(acc, retrVersion, True, True) Then
                                             If PerformModeAlarmCom(acc, Nothing) Then
                                                 Continue For
                                             End If
@@ -279,7 +277,7 @@ GoNextDevice:
                         End If
                         Disconnect(siteComSettings)
                     End If
-                    ComMessage("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
+                    UpdateGUI("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
                 Next
             End If
             If comSuccessful Then Return CommActionResult_e.ActionSuccess
@@ -287,16 +285,16 @@ GoNextDevice:
             'if any controller failed, report the whole action as failed
             Return CommActionResult_e.ActionFailed
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
 
-    Private Function PerformModeAlarmCom(ByVal cntrlr As ACCController, Optional ByVal flowTotals As FlowTotalsParameters = Nothing) As Boolean Handles _accCommServer.MessageReceived, _accCommServer.MessageOutgoing
+    Private Function PerformModeAlarmCom(ByVal cntrlr As ACCController, Optional ByVal flowTotals As FlowTotalsParameters = Nothing) As Boolean
         Try
-            ComMessage(I18n.GetString("SYNC_RETRIEV_554"), CommMSGType_e.Information_Message, cntrlr.Site, cntrlr, False)
+            UpdateGUI(I18n.GetString("SYNC_RETRIEV_554"), CommMSGType_e.Information_Message, cntrlr.Site, cntrlr, False)
             ' Fills the shared retrModeAlarms and log buffers for this controller.
-            Dim comSuccess As Boolean = CommandGroupModeAlarmEventOriginCnt(cntrlr, retrModeAlarms, retrAlarmLogs, retrStationLogs, retrSystemLogs, False, False, flowTotals, False)
+            Dim comSuccess As Boolean = ReadModeAlarmsViaSerialOrTCP(cntrlr, retrModeAlarms, retrAlarmLogs, retrStationLogs, retrSystemLogs, False, False, flowTotals, False)
 
             If comSuccess Then
                 ' The acknowledge depends on the active command, not on the caller, so a
@@ -316,7 +314,7 @@ GoNextDevice:
                 End Select
                 Dim modeAlarms As New ACCModeAlarms()
                 ' The parsed result replaces the instance created on the previous line.
-                modeAlarms = ParseStructModeAlarms(retrModeAlarms)
+                modeAlarms = ConvertModeAlarms(retrModeAlarms)
                 ' Links the parsed alarms back to the controller they came from.
                 modeAlarms.Controller = cntrlr
                 cntrlr.ModeAlarms = modeAlarms
@@ -331,7 +329,7 @@ GoNextDevice:
             End If
             Return comSuccess
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -340,30 +338,30 @@ GoNextDevice:
         Dim comSettings As PortSettings = acomAction.PortSettings
         Try
             Dim aCntrlr As ACCController = CType(acomAction.DevRef, ACCController)
-            If ConnectToSite(comSettings, False) Then
-                ComMessage(I18n.GetString("SYNC_PERFORM_555"), CommMSGType_e.Information_Message, aCntrlr.Site, aCntrlr, False)
+            If _connect(comSettings, False) Then
+                UpdateGUI(I18n.GetString("SYNC_PERFORM_555"), CommMSGType_e.Information_Message, aCntrlr.Site, aCntrlr, False)
                 ' A blocked command clears the pending command and fails before any controller
                 ' traffic.
-                If IsCommandBlocked(acomAction.Action, acomAction, aCntrlr) Then
-                    CancelPendingCommand()
+                If CheckControllerAddress(acomAction.Action, acomAction, aCntrlr) Then
+                    ProcessWindowsEvents()
                     Return CommActionResult_e.ActionFailed
                 End If
                 ' The version read must succeed before the alarm acknowledge is attempted.
-                If Not RetrieveFirmwareVersion(aCntrlr, retrVersion, True, False) Then
-                    LogUnitCommand(CommActionType_e.COM_Failed_Command, aCntrlr, aCntrlr.Site, aCntrlr, Nothing, "")
+                If Not GetControllerVersion(aCntrlr, retrVersion, True, False) Then
+                    UpdateGUI(CommActionType_e.COM_Failed_Command, aCntrlr, aCntrlr.Site, aCntrlr, Nothing, "")
                     Return CommActionResult_e.ActionFailed
                 End If
                 If CommandAcknowledgeAlarm(aCntrlr, True) Then
                     Return CommActionResult_e.ActionSuccess
                 End If
-                LogUnitCommand(CommActionType_e.COM_Failed_Command, aCntrlr, aCntrlr.Site, aCntrlr, Nothing, "")
+                UpdateGUI(CommActionType_e.COM_Failed_Command, aCntrlr, aCntrlr.Site, aCntrlr, Nothing, "")
                 Return CommActionResult_e.ActionFailed
             End If
             Return CommActionResult_e.ActionFailed
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
-            ' Runs on every path, including the early returns and a failed ConnectToSite, so the
+            ' Runs on every path, including the early returns and a failed _connect, so the
             ' port is always released.
             Disconnect(comSettings)
         End Try
@@ -373,7 +371,7 @@ GoNextDevice:
 
 #Region "EnableModem Commands to Modems"
 
-    Private Function DisableModem(ByVal acomAction As CommAction) As CommActionResult_e Handles _accCommServer.Message
+    Private Function DisableModem(ByVal acomAction As CommAction) As CommActionResult_e
         Dim comSettings As PortSettings = acomAction.PortSettings
         Try
             If acomAction.DevRef Is Nothing Then Return CommActionResult_e.ActionFailed
@@ -393,14 +391,14 @@ GoNextDevice:
             ' of the modem from the timer, we do that via the dialer thread itself (you can change the status
             ' settings in the dialer thread only)
             If mySuccess Then
-                ComMessage(I18n.GetString("FORM_HANGUP_39") & ": " & I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Message_Successful, CType(acomAction.DevRef, SiteBase), Nothing, False)
+                UpdateGUI(I18n.GetString("FORM_HANGUP_39") & ": " & I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Message_Successful, CType(acomAction.DevRef, SiteBase), Nothing, False)
                 Return CommActionResult_e.ActionSuccess
             Else
-                ComMessage(I18n.GetString("FORM_HANGUP_39") & ": " & I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Message_Unsuccessful, CType(acomAction.DevRef, SiteBase), Nothing, False)
+                UpdateGUI(I18n.GetString("FORM_HANGUP_39") & ": " & I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Message_Unsuccessful, CType(acomAction.DevRef, SiteBase), Nothing, False)
                 Return CommActionResult_e.ActionFailed
             End If
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
         End Try
     End Function
@@ -415,7 +413,7 @@ GoNextDevice:
             ' Set before dialing, and stays set even if the connection fails.
             ModemLockEnabled = True
             'or maybe we just set the property and let the timer handle it???  I think this is cleaner...
-            If ConnectToSite(comSettings, False) Then
+            If _connect(comSettings, False) Then
                 ' Idle count restarts only when the modem link opens.
                 _modemIdleCount = 0
             Else
@@ -423,14 +421,14 @@ GoNextDevice:
             End If
 
             If mySuccess Then
-                ComMessage(I18n.GetString("FORM_MODEMCO_40") & ": " & I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Message_Successful, CType(acomAction.DevRef, SiteBase), Nothing, False)
+                UpdateGUI(I18n.GetString("FORM_MODEMCO_40") & ": " & I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Message_Successful, CType(acomAction.DevRef, SiteBase), Nothing, False)
                 Return CommActionResult_e.ActionSuccess
             Else
-                ComMessage(I18n.GetString("FORM_MODEMCO_40") & ": " & I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Message_Unsuccessful, CType(acomAction.DevRef, SiteBase), Nothing, False)
+                UpdateGUI(I18n.GetString("FORM_MODEMCO_40") & ": " & I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Message_Unsuccessful, CType(acomAction.DevRef, SiteBase), Nothing, False)
                 Return CommActionResult_e.ActionFailed
             End If
         Catch ex As Exception
-            _Handler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
         End Try
     End Function

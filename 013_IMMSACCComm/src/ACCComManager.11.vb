@@ -31,14 +31,12 @@ Partial Public Class ACCComManager
   ''' </summary>
   Private currentControllerSyncState As Integer
 
-  Public Event ControllerModeAlarmsRetrieved As IACCComServer.ControllerModeAlarmsRetrievedEventHandler Implements IACCComServer.ControllerModeAlarmsRetrieved
 
   Private NewCurrentAccFlowTotals As structFlowTotals
   Private NewCurrentAccProgramFlowTotals As structFlowTotals
   Private NewCurrentAccStnFlowTotals As structFlowTotals
   Private NewCurrentAccSSGFlowTotals As structFlowTotals
   Private controllerVersion As structVersion
-  Private CurrentErrSource As L337Toolkit.UnexpectedExceptionHandler
 
 #End Region
 
@@ -76,9 +74,9 @@ Partial Public Class ACCComManager
         conReadData = CType(o.CmdData, SeasonAdjustValues)
 
         ' Start
-        If ConnectToSerialPort(Port, False) Then
+        If _connect(Port, False) Then
 
-          NotifyUser(String.Format(I18n.GetString("SYNC_SENDING_556"), conSite.SiteName), CommMSGType_e.Information, conSite, Nothing, False)
+          UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_556"), conSite.SiteName), CommMSGType_e.Information, conSite, Nothing, False)
 
           ' Perform the season adjustment on all controllers of the site
           If conSite.SiteControllers.Count > 0 Then
@@ -86,34 +84,34 @@ Partial Public Class ACCComManager
               ' v3.0.59 now use mctrlFound instead of conSite.SiteControllers.Item(iCPtr)
               mctrlFound = conSite.SiteControllers.Item(iCPtr)
               ' Controllers not on the ACC network are skipped and have no effect on the result.
-              If ConnectedToAccNetwork(mctrlFound) Then
+              If IsValidSiteForUpload(mctrlFound) Then
                 currentControllerSyncState = 2
-                NotifyUser(String.Format(I18n.GetString("SYNC_SENDING_552"), GetFormattedControllerName(mctrlFound, False), conReadData.AccSeasonAdjust), CommMSGType_e.Information, conSite, mctrlFound, False)
-                ' Work on a controller runs only when RequestForAction returns False. A True
-                ' result skips the controller and marks the whole run as failed. ResetManagerState
+                UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_552"), GetFormattedControllerName(mctrlFound, False), conReadData.AccSeasonAdjust), CommMSGType_e.Information, conSite, mctrlFound, False)
+                ' Work on a controller runs only when CheckControllerAddress returns False. A True
+                ' result skips the controller and marks the whole run as failed. ProcessWindowsEvents
                 ' runs on both branches.
-                If Not RequestForAction(CommActionType_e.ACC_T_GetAccVariableFlowTotals, o, mctrlFound) Then
-                  ResetManagerState()
+                If Not CheckControllerAddress(CommActionType_e.ACC_T_GetAccVariableFlowTotals, o, mctrlFound) Then
+                  ProcessWindowsEvents()
 
                   ' The new value is stored on the controller object before the version request
                   ' and the connection, so it stays set even when those later steps fail.
                   mctrlFound.SeasonAdjust = conReadData.AccSeasonAdjust
-                  If Not RequestControllerVersion(CType(mctrlFound, ACCController), controllerVersion, True, True) Then
+                  If Not GetControllerVersion(CType(mctrlFound, ACCController), controllerVersion, True, True) Then
                     m_HasNoErrors = False
 
                   'v4.0.12
                   'ESTABLISH CONNECTION TO ACC CONTROLLER
                   ElseIf EstablishConnection(CType(mctrlFound, ACCController)) Then
-                    NotifyUser(I18n.GetString("SYNC_SEASONA_557"), CommMSGType_e.Success, mctrlFound.Site, mctrlFound, False)
-                    SaveFlowTotals(CType(mctrlFound, ACCController), Nothing)
+                    UpdateGUI(I18n.GetString("SYNC_SEASONA_557"), CommMSGType_e.Success, mctrlFound.Site, mctrlFound, False)
+                    PerformModeAlarmCom(CType(mctrlFound, ACCController), Nothing)
                   Else
                     ' v3.0.14
-                    OnCommServerMessage(CommActionType_e.ACC_T_Disconnect, mctrlFound, mctrlFound.Site, mctrlFound, Nothing, "")
-                    NotifyUser(I18n.GetString("SYNC_SEASONA_558"), CommMSGType_e.ErrorMessage, mctrlFound.Site, mctrlFound, False)
+                    UpdateGUI(CommActionType_e.ACC_T_Disconnect, mctrlFound, mctrlFound.Site, mctrlFound, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_SEASONA_558"), CommMSGType_e.ErrorMessage, mctrlFound.Site, mctrlFound, False)
                     m_HasNoErrors = False
                   End If
                 Else
-                  ResetManagerState()
+                  ProcessWindowsEvents()
                   m_HasNoErrors = False
 
                 End If
@@ -135,7 +133,7 @@ Partial Public Class ACCComManager
       Catch ex As Exception
         ' The exception is handled here, so the function returns the default enum value and the
         ' sync state is not reset to 0.
-        CurrentErrSource.HandleException(ex, True)
+        mUnknownExceptionHandler.HandleException(ex, True)
       End Try
     Finally
       ' Attempt disconnect from the port
@@ -172,8 +170,8 @@ Partial Public Class ACCComManager
         ' Device reference must be a site
         Dim ConSite As SiteACC = CType(o.DevRef, SiteACC)
 
-        If ConnectToSerialPort(Port, False) Then
-          NotifyUser(String.Format(I18n.GetString("SYNC_PERFORM_559"), ConSite.SiteName), CommMSGType_e.Information, ConSite, Nothing, False)
+        If _connect(Port, False) Then
+          UpdateGUI(String.Format(I18n.GetString("SYNC_PERFORM_559"), ConSite.SiteName), CommMSGType_e.Information, ConSite, Nothing, False)
           If ConSite.SiteControllers.Count > 0 Then
 
             Dim iPtr As Integer ' General purpose integer index variable
@@ -181,26 +179,26 @@ Partial Public Class ACCComManager
 
             For iPtr = 0 To ConSite.SiteControllers.Count - 1
               mctrl = ConSite.SiteControllers.Item(iPtr)
-              If ConnectedToAccNetwork(mctrl) Then
+              If IsValidSiteForUpload(mctrl) Then
                 currentControllerSyncState = 2
 
-                NotifyUser(String.Format(I18n.GetString("SYNC_PERFORM_559"), GetFormattedControllerName(mctrl, False)), CommMSGType_e.Information, ConSite, mctrl, False)
-                If Not RequestForAction(CommActionType_e.ACC_T_GetAccVariableFlowTotals, o, mctrl) Then
-                  ResetManagerState()
+                UpdateGUI(String.Format(I18n.GetString("SYNC_PERFORM_559"), GetFormattedControllerName(mctrl, False)), CommMSGType_e.Information, ConSite, mctrl, False)
+                If Not CheckControllerAddress(CommActionType_e.ACC_T_GetAccVariableFlowTotals, o, mctrl) Then
+                  ProcessWindowsEvents()
 
                   ' Version is read first; the status is requested only if the version succeeds.
                   ' Either failure raises SyncFailed for that controller and continues with the
                   ' next.
-                  If Not RequestControllerVersion(CType(mctrl, ACCController), controllerVersion, True, False) Then
-                    OnCommServerMessage(CommActionType_e.ACC_T_SyncFailed, mctrl, mctrl.Site, mctrl, Nothing, "")
+                  If Not GetControllerVersion(CType(mctrl, ACCController), controllerVersion, True, False) Then
+                    UpdateGUI(CommActionType_e.ACC_T_SyncFailed, mctrl, mctrl.Site, mctrl, Nothing, "")
                     m_HasNoErrors = False
                   ElseIf Not GetControllerStatus(CType(mctrl, ACCController), True) Then
                     ' Request for status failed
-                    OnCommServerMessage(CommActionType_e.ACC_T_SyncFailed, mctrl, mctrl.Site, mctrl, Nothing, "")
+                    UpdateGUI(CommActionType_e.ACC_T_SyncFailed, mctrl, mctrl.Site, mctrl, Nothing, "")
                     m_HasNoErrors = False
                   End If
                 Else
-                  ResetManagerState()
+                  ProcessWindowsEvents()
                   m_HasNoErrors = False
 
                 End If
@@ -221,7 +219,7 @@ Partial Public Class ACCComManager
           PerformSynchronization = CommActionResult_e.Unsuccessful
         End If
       Catch ex As Exception
-        CurrentErrSource.HandleException(ex, True)
+        mUnknownExceptionHandler.HandleException(ex, True)
 
       End Try
     Finally
@@ -253,8 +251,8 @@ Partial Public Class ACCComManager
         Dim ConSite As SiteACC = CType(o.DevRef, SiteACC)
         m_HasNoErrors = True
 
-        If ConnectToSerialPort(Port, False) Then
-          NotifyUser(String.Format(I18n.GetString("SYNC_SENDING_560"), ConSite.SiteName), CommMSGType_e.Information, ConSite, Nothing, False)
+        If _connect(Port, False) Then
+          UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_560"), ConSite.SiteName), CommMSGType_e.Information, ConSite, Nothing, False)
           If ConSite.SiteControllers.Count > 0 Then
 
             Dim iPtr As Integer
@@ -263,19 +261,19 @@ Partial Public Class ACCComManager
 
             For iPtr = 0 To ConSite.SiteControllers.Count - 1
               mctrl = CType(ConSite.SiteControllers.Item(iPtr), ACCController)
-              If ConnectedToAccNetwork(mctrl) Then
+              If IsValidSiteForUpload(mctrl) Then
                 currentControllerSyncState = 2
 
                 ' The incoming action type is requested here, unlike the other site-wide actions,
                 ' which request the flow totals action.
-                If Not RequestForAction(o.Action, o, mctrl) Then
-                  ResetManagerState()
+                If Not CheckControllerAddress(o.Action, o, mctrl) Then
+                  ProcessWindowsEvents()
 
-                  If Not RequestControllerVersion(mctrl, controllerVersion, True, True) Then
+                  If Not GetControllerVersion(mctrl, controllerVersion, True, True) Then
                     m_HasNoErrors = False
                   Else
                     ' Retrieve the mode alarms and logs
-                    m_HasNoErrors = RetrieveControllerLogs(mctrl, currModeAlarmsLogs, cStationsActivatedLogs, cStationEventLogs, cSystemEventLogs, False, False, Nothing, False)
+                    m_HasNoErrors = ReadModeAlarmsViaSerialOrTCP(mctrl, currModeAlarmsLogs, cStationsActivatedLogs, cStationEventLogs, cSystemEventLogs, False, False, Nothing, False)
                     If m_HasNoErrors Then
                       retrievedModeAlarms = New ACCModeAlarms
                       retrievedModeAlarms = ConvertModeAlarms(currModeAlarmsLogs)
@@ -291,7 +289,7 @@ Partial Public Class ACCComManager
                     End If
                   End If
                 Else
-                  ResetManagerState()
+                  ProcessWindowsEvents()
                   m_HasNoErrors = False
                 End If
 
@@ -310,7 +308,7 @@ Partial Public Class ACCComManager
           RetrieveModeAlarmsAllControllers = CommActionResult_e.Unsuccessful
         End If
       Catch ex As Exception
-        CurrentErrSource.HandleException(ex, True)
+        mUnknownExceptionHandler.HandleException(ex, True)
       End Try
     Finally
       ' Attempt disconnect from the port
@@ -331,7 +329,7 @@ Partial Public Class ACCComManager
         RetrieveControllerActiveStations = False
       End If
     Catch ex As Exception
-      CurrentErrSource.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
     End Try
   End Function
 
@@ -369,7 +367,7 @@ Partial Public Class ACCComManager
 
     Catch ex As Exception
       ' On any exception no value is returned, so the function returns False.
-      CurrentErrSource.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
     End Try
 
   End Function
@@ -390,17 +388,17 @@ Partial Public Class ACCComManager
 
 
 
-      NotifyUser(I18n.GetString("SYNC_RETRIEV_561"), CommMSGType_e.Information, o.Site, o, True)
+      UpdateGUI(I18n.GetString("SYNC_RETRIEV_561"), CommMSGType_e.Information, o.Site, o, True)
 
       ' A True result means this controller is not synced: the manager state is reset and the
       ' method returns False without fetching any flow totals.
-      If RequestForAction(T.Action, T, o) Then
-        ResetManagerState()
+      If CheckControllerAddress(T.Action, T, o) Then
+        ProcessWindowsEvents()
         SyncSettingsSingleController = False
         Exit Function
       End If
 
-      ResetManagerState()
+      ProcessWindowsEvents()
 
 
       ' Sync and alarm-and-status commands take the fixed path below. Other commands use the
@@ -414,7 +412,7 @@ Partial Public Class ACCComManager
           ' Check if the flow totals at alarm sync is activated
           If o.Site.System.GetFlowTotalsAtAlarmSync Then
             ' Start sync flow
-            SyncFlowTotals(o, isSyncingAllActiveStations)
+            SYNC_FLOWTOT(o, isSyncingAllActiveStations)
             ' Check if sync was cancelled
             If ComCancelled Then
               ' Cancellation is checked before the comm error, so a cancelled run returns False
@@ -472,7 +470,7 @@ Partial Public Class ACCComManager
           Else
             ' v3.0.62
             ' Flow totals at alarm sync not activated: sync controller flow only
-            SyncFlowTotals(o, isSyncingAllActiveStations)
+            SYNC_FLOWTOT(o, isSyncingAllActiveStations)
             ' Check if sync was cancelled
             If ComCancelled Then
               SyncSettingsSingleController = False
@@ -487,7 +485,7 @@ Partial Public Class ACCComManager
           End If
         Else
           ' Sync flow
-          SyncFlowTotals(o, isSyncingAllActiveStations)
+          SYNC_FLOWTOT(o, isSyncingAllActiveStations)
           ' Check if sync was cancelled
           If ComCancelled Then
             SyncSettingsSingleController = False
@@ -547,7 +545,7 @@ Partial Public Class ACCComManager
         If Not FlowTParams Is Nothing Then
           If FlowTParams.Categories.ForController Then
             ' Sync flow
-            SyncFlowTotals(o, isSyncingAllActiveStations)
+            SYNC_FLOWTOT(o, isSyncingAllActiveStations)
             ' Check if sync was cancelled
             If ComCancelled Then
               SyncSettingsSingleController = False
@@ -608,7 +606,7 @@ Partial Public Class ACCComManager
           End If
         Else
           ' Sync flow
-          SyncFlowTotals(o, isSyncingAllActiveStations)
+          SYNC_FLOWTOT(o, isSyncingAllActiveStations)
           ' Check if sync was cancelled
           If ComCancelled Then
             SyncSettingsSingleController = False
@@ -626,7 +624,7 @@ Partial Public Class ACCComManager
       End If
 
       ' The manager state is reset again after the last flow step, before reporting success.
-      ResetManagerState()
+      ProcessWindowsEvents()
 
       SyncSettingsSingleController = True
 
@@ -634,7 +632,7 @@ Partial Public Class ACCComManager
     Catch ex As Exception
       ' cnt is never assigned in this method, so this resets the sync state to 0.
       currentControllerSyncState = cnt
-      CurrentErrSource.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
       SyncSettingsSingleController = False
     End Try
   End Function
@@ -646,12 +644,12 @@ Partial Public Class ACCComManager
 
       ' Totals are stored only when the retrieve succeeds and LastComStatusSnapshot is set.
       ' Otherwise the fetched values are not written to the controller.
-      If RetrieveControllerSSGFlowTotals(o, NewCurrentAccSSGFlowTotals) Then
-        NotifyUser(I18n.GetString("SYNC_GETFLOW_562"), CommMSGType_e.Success, Nothing, Nothing, False)
+      If CustomerFlowData(o, NewCurrentAccSSGFlowTotals) Then
+        UpdateGUI(I18n.GetString("SYNC_GETFLOW_562"), CommMSGType_e.Success, Nothing, Nothing, False)
 
         ' The date and time request runs before the timestamps are set, but the stamps below come
         ' from the local clock.
-        SendRequestDateTime(o)
+        ResetTimeoutCounter(o)
         If Not o.LastComStatusSnapshot Is Nothing Then
 
           ' ALWAYS SET THE FLOW TOTAL DATE AND TIME TO THE SAME VALUE AS THE COMM OBJECT
@@ -664,13 +662,13 @@ Partial Public Class ACCComManager
 
         End If
       Else
-        NotifyUser(I18n.GetString("SYNC_GETFLOW_563"), CommMSGType_e.ErrorMessage, Nothing, Nothing, False)
+        UpdateGUI(I18n.GetString("SYNC_GETFLOW_563"), CommMSGType_e.ErrorMessage, Nothing, Nothing, False)
         ' On a failed retrieve the connection is dropped, and the caller then checks
         ' CommErrorOccurred before going on to the next step.
-        DropConnection(o)
+        SetTimeoutToFailure(o)
       End If
     Catch ex As Exception
-      CurrentErrSource.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
     End Try
   End Sub
 
@@ -687,10 +685,10 @@ Partial Public Class ACCComManager
       ' only after the retrieve.
       o.LastComStatusSnapshot.LastFlowSummaryStations = x1
 
-      If RetrieveControllerStationGroupFlowTotals(o, NewCurrentAccStnFlowTotals) Then
-        NotifyUser(I18n.GetString("SYNC_GETFLOW_564"), CommMSGType_e.Success, Nothing, Nothing, False)
+      If FieldTechnicianFlowData(o, NewCurrentAccStnFlowTotals) Then
+        UpdateGUI(I18n.GetString("SYNC_GETFLOW_564"), CommMSGType_e.Success, Nothing, Nothing, False)
 
-        SendRequestDateTime(o)
+        ResetTimeoutCounter(o)
         If Not o.LastComStatusSnapshot Is Nothing Then
 
           ' ALWAYS SET THE FLOW TOTAL DATE AND TIME TO THE SAME VALUE AS THE COMM OBJECT
@@ -702,11 +700,11 @@ Partial Public Class ACCComManager
           o.StationLevelFlowTotals = NewCurrentAccStnFlowTotals
         End If
       Else
-        NotifyUser(I18n.GetString("SYNC_GETFLOW_565"), CommMSGType_e.ErrorMessage, Nothing, Nothing, False)
-        DropConnection(o)
+        UpdateGUI(I18n.GetString("SYNC_GETFLOW_565"), CommMSGType_e.ErrorMessage, Nothing, Nothing, False)
+        SetTimeoutToFailure(o)
       End If
     Catch ex As Exception
-      CurrentErrSource.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
     End Try
 
   End Sub
@@ -717,10 +715,10 @@ Partial Public Class ACCComManager
     Try
       Dim tempProgram As ACCProgram
 
-      If RetrieveProgramFlowTotals(o, NewCurrentAccProgramFlowTotals) Then
-        NotifyUser(I18n.GetString("SYNC_GETFLOW_566"), CommMSGType_e.Success, Nothing, Nothing, False)
+      If StoreFlowData(o, NewCurrentAccProgramFlowTotals) Then
+        UpdateGUI(I18n.GetString("SYNC_GETFLOW_566"), CommMSGType_e.Success, Nothing, Nothing, False)
 
-        SendRequestDateTime(o)
+        ResetTimeoutCounter(o)
         If Not o.LastComStatusSnapshot Is Nothing Then
 
           ' ALWAYS SET THE FLOW TOTAL DATE AND TIME TO THE SAME VALUE AS THE COMM OBJECT
@@ -743,11 +741,11 @@ Partial Public Class ACCComManager
           o.Site.System.DataStatus = DataStatus_e.PartAvailable
         End If
       Else
-        NotifyUser(I18n.GetString("SYNC_GETFLOW_567"), CommMSGType_e.ErrorMessage, Nothing, Nothing, False)   ' Comm Error!
-        DropConnection(o)
+        UpdateGUI(I18n.GetString("SYNC_GETFLOW_567"), CommMSGType_e.ErrorMessage, Nothing, Nothing, False)   ' Comm Error!
+        SetTimeoutToFailure(o)
       End If
     Catch ex As Exception
-      CurrentErrSource.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
     End Try
   End Sub
 

@@ -20,7 +20,6 @@ Partial Public Class ACCComManager
     ''' take their own ByRef parameter of the same name, which hides this field.
     ''' </summary>
     Private MyVersion As AccCoreFramework.structVersion
-    Private m_excephandler As UnexpectedExceptionHandler
     ''' <summary>
     ''' Main comm debug log. WriteToCommLog always appends here and rotates it when it passes
     ''' 5,000,000 bytes.
@@ -81,9 +80,9 @@ Partial Public Class ACCComManager
 
             ' On success the controller copy is overwritten. On failure it keeps its previous
             ' totals and the line is reset.
-            If Me.READACCCURRENTFLOW(DestinationCtlr, FlowTotals) Then
-                Me.EXEC_INTERRUPT(I18n.GetString("SYNC_GETFLOW_568"), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
-                Me.SENDESCBREAK(DestinationCtlr)
+            If Me.GetFlowTotals(DestinationCtlr, FlowTotals) Then
+                Me.UpdateGUI(I18n.GetString("SYNC_GETFLOW_568"), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
+                Me.ResetTimeoutCounter(DestinationCtlr)
 
                 ' Slot order 0 to 7 is Today, Yesterday, ThisWeek, LastWeek, ThisMonth, LastMonth,
                 ' ThisYear, LastYear. Consumers index this array by position.
@@ -102,31 +101,31 @@ Partial Public Class ACCComManager
                     Dim Slot As Integer = 0
 
                     ' output flow detail to logger - get unit of measure
-                    LOG_INTERRUPT("", CommMSGType_e.NoMessage, Nothing, Nothing, False) ' output blank line
-                    LOG_INTERRUPT(I18n.GetString("SYNC_FLOWTOT_569"), CommMSGType_e.NoDisplay, DestinationCtlr.Site, DestinationCtlr, True)    ' echo message
+                    UpdateGUI("", CommMSGType_e.NoMessage, Nothing, Nothing, False) ' output blank line
+                    UpdateGUI(I18n.GetString("SYNC_FLOWTOT_569"), CommMSGType_e.NoDisplay, DestinationCtlr.Site, DestinationCtlr, True)    ' echo message
                     'ML
-                    LOG_INTERRUPT(String.Format(I18n.GetString("SYNC_SYSTEMU_570"), flowunit), CommMSGType_e.NoDisplay, DestinationCtlr.Site, DestinationCtlr, True)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_SYSTEMU_570"), flowunit), CommMSGType_e.NoDisplay, DestinationCtlr.Site, DestinationCtlr, True)
                     sCurrentFlowLine = "TODAY = " & (FlowTotals.Flow(Slot).Today * multiplier).ToString("N", culture)
                     ' Pads the first pair to 35 characters so the second column lines up. If the
                     ' first pair is already 35 or longer, PadRight leaves it as is and the two
                     ' pairs run together with no space.
                     sDestFlowLine = sCurrentFlowLine.PadRight(35, Convert.ToChar(" "))
                     sDestFlowLine = sDestFlowLine & "YESTERDAY = " & (FlowTotals.Flow(Slot).Yesterday * multiplier).ToString("N", culture)
-                    LOG_INTERRUPT(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
+                    UpdateGUI(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
                     sCurrentFlowLine = "WEEK-TO-DATE = " & (FlowTotals.Flow(Slot).ThisWeek * multiplier).ToString("N", culture)
                     sDestFlowLine = sCurrentFlowLine.PadRight(35, Convert.ToChar(" "))
                     sDestFlowLine = sDestFlowLine & "LAST WEEK = " & (FlowTotals.Flow(Slot).LastWeek * multiplier).ToString("N", culture)
-                    LOG_INTERRUPT(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
+                    UpdateGUI(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
                     sCurrentFlowLine = "MONTH-TO-DATE = " & (FlowTotals.Flow(Slot).ThisMonth * multiplier).ToString("N", culture)
                     sDestFlowLine = sCurrentFlowLine.PadRight(35, Convert.ToChar(" "))
                     sDestFlowLine = sDestFlowLine & "LAST MONTH = " & (FlowTotals.Flow(Slot).LastMonth * multiplier).ToString("N", culture)
-                    LOG_INTERRUPT(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
+                    UpdateGUI(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
                     sCurrentFlowLine = "YEAR-TO-DATE = " & (FlowTotals.Flow(Slot).ThisYear * multiplier).ToString("N", culture)
                     sDestFlowLine = sCurrentFlowLine.PadRight(35, Convert.ToChar(" "))
                     sDestFlowLine = sDestFlowLine & "LAST YEAR = " & (FlowTotals.Flow(Slot).LastYear * multiplier).ToString("N", culture)
-                    LOG_INTERRUPT(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
+                    UpdateGUI(sDestFlowLine, CommMSGType_e.LogAndDisplay, DestinationCtlr.Site, DestinationCtlr, True)
 
-                    LOG_INTERRUPT("", CommMSGType_e.NoMessage, Nothing, Nothing, False)
+                    UpdateGUI("", CommMSGType_e.NoMessage, Nothing, Nothing, False)
                     Devel = Devel - 2
 
                 End If
@@ -147,12 +146,12 @@ Partial Public Class ACCComManager
                 ' ###################################################################################
 
             Else
-                Me.EXEC_INTERRUPT(I18n.GetString("SYNC_GETCURR_571"), CommMSGType_e.LogOnly, Nothing, Nothing, False)
-                Me.BREAKACCWSENDRESET(DestinationCtlr)
+                Me.UpdateGUI(I18n.GetString("SYNC_GETCURR_571"), CommMSGType_e.LogOnly, Nothing, Nothing, False)
+                Me.SetTimeoutToFailure(DestinationCtlr)
             End If
 
         Catch ex As Exception
-            m_excephandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -173,31 +172,31 @@ Partial Public Class ACCComManager
             If MyVersion.ModuleInfo.Length > 0 Then
                 For Inx = 0 To MyVersion.ModuleInfo.Length - 1
                     Select Case MyVersion.ModuleInfo(Inx).ModType
-                        Case AccCoreFramework.enumModuleTypes.ETSensor '3
+                        Case AccCoreFramework.enumModuleTypes.ETModule '3
                             If MyVersion.ModuleInfo(Inx).ModVersion < 2550 Then
                                 ' Builds "major.minor.eng". For example, ModVersion 412 and
                                 ' ModEngRev 7 give 4.12 and 0.007, and Right keeps the last three
                                 ' characters, giving "4.12.007". N2 and N3 follow the current
                                 ' culture, so separators vary by locale.
                                 S = Format(Val(MyVersion.ModuleInfo(Inx).ModVersion) / 100, "N2") & "." & Right(Format(MyVersion.ModuleInfo(Inx).ModEngRev / 1000, "N3"), 3)
-                                Call EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_ETSENSO_572"), S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, True)
+                                Call UpdateGUI(String.Format(I18n.GetString("SYNC_ETSENSO_572"), S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, True)
                             Else
-                                Call EXEC_INTERRUPT(I18n.GetString("SYNC_ETSENSO_573"), CommMSGType_e.QuickError, Nothing, Nothing, True)
+                                Call UpdateGUI(I18n.GetString("SYNC_ETSENSO_573"), CommMSGType_e.QuickError, Nothing, Nothing, True)
                             End If
-                        Case AccCoreFramework.enumModuleTypes.Master '0
+                        Case AccCoreFramework.enumModuleTypes.MasterModule '0
                             S = Format(Val(MyVersion.ModuleInfo(Inx).ModVersion) / 100, "N2") & "." & Right(Format(MyVersion.ModuleInfo(Inx).ModEngRev / 1000, "N3"), 3)
-                            EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_MASTERM_574"), S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
+                            UpdateGUI(String.Format(I18n.GetString("SYNC_MASTERM_574"), S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
                         Case AccCoreFramework.enumModuleTypes.AdMirrSlave
                             S = Format(Val(MyVersion.ModuleInfo(Inx).ModVersion) / 100, "N2") & "." & Right(Format(MyVersion.ModuleInfo(Inx).ModEngRev / 1000, "N3"), 3)
-                            EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_ADMSLOT_1987"), MyVersion.ModuleInfo(Inx).SlotNumber, S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
+                            UpdateGUI(String.Format(I18n.GetString("SYNC_ADMSLOT_1987"), MyVersion.ModuleInfo(Inx).SlotNumber, S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
                         Case AccCoreFramework.enumModuleTypes.AdMirrAux
                             ' A zero version and engineering revision together mean no version
                             ' data, so only the slot number is reported.
                             If (MyVersion.ModuleInfo(Inx).ModVersion + MyVersion.ModuleInfo(Inx).ModEngRev) > 0 Then
                                 S = Format(Val(MyVersion.ModuleInfo(Inx).ModVersion) / 100, "N2") & "." & Right(Format(MyVersion.ModuleInfo(Inx).ModEngRev / 1000, "N3"), 3)
-                                EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_ADMAUXS_1988"), MyVersion.ModuleInfo(Inx).SlotNumber, S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
+                                UpdateGUI(String.Format(I18n.GetString("SYNC_ADMAUXS_1988"), MyVersion.ModuleInfo(Inx).SlotNumber, S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
                             Else
-                                EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_ADMAUXS_575"), MyVersion.ModuleInfo(Inx).SlotNumber), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
+                                UpdateGUI(String.Format(I18n.GetString("SYNC_ADMAUXS_575"), MyVersion.ModuleInfo(Inx).SlotNumber), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
                             End If
                         ' Listed so these module types stay silent. Any type not listed is also
                         ' skipped.
@@ -209,7 +208,7 @@ Partial Public Class ACCComManager
                             S = Format(Val(MyVersion.ModuleInfo(Inx).ModVersion) / 100, "N2") & "." & Right(Format(MyVersion.ModuleInfo(Inx).ModEngRev / 1000, "N3"), 3)
 
                             'ML
-                            EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_STATION_576"), MyVersion.ModuleInfo(Inx).SlotNumber, S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
+                            UpdateGUI(String.Format(I18n.GetString("SYNC_STATION_576"), MyVersion.ModuleInfo(Inx).SlotNumber, S), CommMSGType_e.LogAndDisplay, Nothing, Nothing, False)
 
 
                     End Select
@@ -217,7 +216,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch Ex As Exception
-            m_excephandler.HandleException(Ex, True)
+            mUnknownExceptionHandler.HandleException(Ex, True)
         End Try
 
     End Sub
@@ -237,7 +236,7 @@ Partial Public Class ACCComManager
 
             ' Decides whether ET debug lines go to the controller's own debug file.
             Dim bUseAccommDir As Boolean = CTLR.HasSeparateDebugFile
-            Me.DebugETLogging(CTLR.Site.FullName & ", " & CTLR.FullName & ": Performing ET Hardware Readiness check.", False, bUseAccommDir)
+            Me.WriteToCommLog(CTLR.Site.FullName & ", " & CTLR.FullName & ": Performing ET Hardware Readiness check.", False, bUseAccommDir)
             Try
 
 
@@ -248,8 +247,8 @@ Partial Public Class ACCComManager
                 If MyVersion.FirmwareVersion >= 400 Then
                     ET_Cap.FPOK = True
                 Else
-                    Call EXEC_INTERRUPT(I18n.GetString("SYNC_ACCFACE_577"), CommMSGType_e.QuickError, CTLR.Site, CTLR, False)
-                    Me.DebugETLogging(CTLR.Site.FullName & ", " & CTLR.FullName & ": ACC facepack is not ET capable. Version < 400", False, bUseAccommDir)
+                    Call UpdateGUI(I18n.GetString("SYNC_ACCFACE_577"), CommMSGType_e.QuickError, CTLR.Site, CTLR, False)
+                    Me.WriteToCommLog(CTLR.Site.FullName & ", " & CTLR.FullName & ": ACC facepack is not ET capable. Version < 400", False, bUseAccommDir)
                 End If
 
                 ET_Cap.Versions = MyVersion
@@ -258,8 +257,8 @@ Partial Public Class ACCComManager
                     For i As Integer = 0 To MyVersion.ModuleInfo.Length - 1
                         ' check sensor and master modules
                         Select Case MyVersion.ModuleInfo(i).ModType
-                            Case AccCoreFramework.enumModuleTypes.ETSensor
-                                EXEC_INTERRUPT(I18n.GetString("SYNC_ACCISET_578"), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
+                            Case AccCoreFramework.enumModuleTypes.ETModule
+                                UpdateGUI(I18n.GetString("SYNC_ACCISET_578"), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
                                 ' Presence alone marks the sensor OK. The version test below only
                                 ' chooses which message is shown, so an ET sensor at version 2550
                                 ' or above still counts towards an OK result.
@@ -271,18 +270,18 @@ Partial Public Class ACCComManager
 
                                     S = Format(Val(MyVersion.ModuleInfo(i).ModVersion) / 100, "N2") & "." & _
                                                  Right(Format(MyVersion.ModuleInfo(i).ModEngRev / 1000, "N3"), 3)
-                                    Call EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_ETSENSO_572"), S), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
+                                    Call UpdateGUI(String.Format(I18n.GetString("SYNC_ETSENSO_572"), S), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
                                 Else
                                     ' FAIL
-                                    Call EXEC_INTERRUPT(I18n.GetString("SYNC_ETSENSO_573"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
+                                    Call UpdateGUI(I18n.GetString("SYNC_ETSENSO_573"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
                                 End If
-                            Case AccCoreFramework.enumModuleTypes.Master
+                            Case AccCoreFramework.enumModuleTypes.MasterModule
                                 If MyVersion.ModuleInfo(i).ModVersion >= 400 Then
                                     MasterModOK = True
                                     ET_Cap.MasterModOK = True
                                 Else
                                     ' FAIL
-                                    Call EXEC_INTERRUPT(I18n.GetString("SYNC_ACCMAST_579"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
+                                    Call UpdateGUI(I18n.GetString("SYNC_ACCMAST_579"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
                                 End If
                             Case Else  ' do nothing
                         End Select
@@ -292,19 +291,19 @@ Partial Public Class ACCComManager
                 If MasterModOK And ETSensorOK Then
                     READACCETVERSION = ETRetrievalResult.OK
                 Else
-                    Me.DebugETLogging(CTLR.Site.FullName & ", " & CTLR.FullName & ": ET Hardware Readiness Check = NOT SUPPORTED", False, bUseAccommDir)
+                    Me.WriteToCommLog(CTLR.Site.FullName & ", " & CTLR.FullName & ": ET Hardware Readiness Check = NOT SUPPORTED", False, bUseAccommDir)
                     READACCETVERSION = ETRetrievalResult.NotSupported
                 End If
 
             Catch ex As Exception
                 ' After an exception the function returns the default value of ETRetrievalResult,
                 ' not Failed or NotSupported.
-                m_excephandler.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
 
 
         Catch Ex As Exception
-            m_excephandler.HandleException(Ex, True)
+            mUnknownExceptionHandler.HandleException(Ex, True)
 
         End Try
     End Function
@@ -325,7 +324,7 @@ Partial Public Class ACCComManager
             Result = CommServer.GetVersion(CShort(CTLR.ControllerAddress), MyVersion, AccCoreFramework.AccCore.CommErrors.NoError)
 
             Dim bUseAccommDir As Boolean = CTLR.HasSeparateDebugFile
-            Me.DebugETLogging(CTLR.Site.FullName & ", " & CTLR.FullName & ": Performing ET Hardware Readiness check.", False, bUseAccommDir)
+            Me.WriteToCommLog(CTLR.Site.FullName & ", " & CTLR.FullName & ": Performing ET Hardware Readiness check.", False, bUseAccommDir)
             Try
 
 
@@ -336,8 +335,8 @@ Partial Public Class ACCComManager
                 If MyVersion.FirmwareVersion >= 400 Then
                     ET_Cap.FPOK = True
                 Else
-                    Call EXEC_INTERRUPT(I18n.GetString("SYNC_ACCFACE_577"), CommMSGType_e.QuickError, CTLR.Site, CTLR, False)
-                    Me.DebugETLogging(CTLR.Site.FullName & ", " & CTLR.FullName & ": ACC facepack is not ET capable. Version < 400", False, bUseAccommDir)
+                    Call UpdateGUI(I18n.GetString("SYNC_ACCFACE_577"), CommMSGType_e.QuickError, CTLR.Site, CTLR, False)
+                    Me.WriteToCommLog(CTLR.Site.FullName & ", " & CTLR.FullName & ": ACC facepack is not ET capable. Version < 400", False, bUseAccommDir)
                 End If
 
                 ET_Cap.Versions = MyVersion
@@ -346,8 +345,8 @@ Partial Public Class ACCComManager
                     For i As Integer = 0 To MyVersion.ModuleInfo.Length - 1
                         ' check sensor and master modules
                         Select Case MyVersion.ModuleInfo(i).ModType
-                            Case AccCoreFramework.enumModuleTypes.ETSensor
-                                EXEC_INTERRUPT(I18n.GetString("SYNC_ACCISET_578"), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
+                            Case AccCoreFramework.enumModuleTypes.ETModule
+                                UpdateGUI(I18n.GetString("SYNC_ACCISET_578"), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
                                 ETSensorOK = True
                                 ET_Cap.ETSensorOK = True
                                 ' if new sensor module
@@ -355,19 +354,19 @@ Partial Public Class ACCComManager
                                     Dim S As String
                                     S = Format(Val(MyVersion.ModuleInfo(i).ModVersion) / 100, "N2") & "." & _
                                                  Right(Format(MyVersion.ModuleInfo(i).ModEngRev / 1000, "N3"), 3)
-                                    Call EXEC_INTERRUPT(String.Format(I18n.GetString("SYNC_ETSENSO_581"), S), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
+                                    Call UpdateGUI(String.Format(I18n.GetString("SYNC_ETSENSO_581"), S), CommMSGType_e.LogAndDisplay, CTLR.Site, CTLR, False)
                                 Else
                                     ' FAIL
-                                    Call EXEC_INTERRUPT(I18n.GetString("SYNC_ETSENSO_573"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
+                                    Call UpdateGUI(I18n.GetString("SYNC_ETSENSO_573"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
                                 End If
 
-                            Case AccCoreFramework.enumModuleTypes.Master
+                            Case AccCoreFramework.enumModuleTypes.MasterModule
                                 If MyVersion.ModuleInfo(i).ModVersion >= 400 Then
                                     MasterModOK = True
                                     ET_Cap.MasterModOK = True
                                 Else
                                     ' FAIL
-                                    Call EXEC_INTERRUPT(I18n.GetString("SYNC_ACCMAST_579"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
+                                    Call UpdateGUI(I18n.GetString("SYNC_ACCMAST_579"), CommMSGType_e.QuickError, CTLR.Site, CTLR, True)
                                 End If
                             Case Else  ' do nothing
                         End Select
@@ -379,17 +378,17 @@ Partial Public Class ACCComManager
                 If MasterModOK And ETSensorOK Then
                     READACCETVERSION = ETRetrievalResult.OK
                 Else
-                    Me.DebugETLogging(CTLR.Site.FullName & ", " & CTLR.FullName & ": ET Hardware Readiness Check = NOT SUPPORTED", False, bUseAccommDir)
+                    Me.WriteToCommLog(CTLR.Site.FullName & ", " & CTLR.FullName & ": ET Hardware Readiness Check = NOT SUPPORTED", False, bUseAccommDir)
                     READACCETVERSION = ETRetrievalResult.NotSupported
                 End If
 
             Catch ex As Exception
-                m_excephandler.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
 
 
         Catch Ex As Exception
-            m_excephandler.HandleException(Ex, True)
+            mUnknownExceptionHandler.HandleException(Ex, True)
 
         End Try
     End Function
@@ -425,7 +424,7 @@ Partial Public Class ACCComManager
             ' Sets ETCoast on the controller as a side effect before the event is returned. If
             ' ctlr does not implement IETController, DirectCast throws, the handler runs, and the
             ' function returns Nothing.
-            ctlr.ETCoast = Me.ACCCalculateETCoast(3, DirectCast(ctlr, ControllerEmulation.IETController), retData)
+            ctlr.ETCoast = Me.GetAveragedET(3, DirectCast(ctlr, ControllerEmulation.IETController), retData)
             Return retData
         Catch ex As Exception
             Dim m_excephandler As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("SyncMGR")
@@ -458,7 +457,7 @@ Partial Public Class ACCComManager
             retData.Revision = "INVALID"
             retData.Controller = ctlr
             ' call to shared function to calculate et coast (clearsky)
-            ctlr.ETCoast = Me.ACCCalculateETCoast(3, DirectCast(ctlr, ControllerEmulation.IETController), retData)
+            ctlr.ETCoast = Me.GetAveragedET(3, DirectCast(ctlr, ControllerEmulation.IETController), retData)
 
 
             Return retData
@@ -518,7 +517,7 @@ Partial Public Class ACCComManager
                 fmtDate = "00"
                 If f.Exists Then
                     If f.Length > 5000000 Then ' 5M
-                        RotateLogFiles(sACCCommDebugPath)
+                        BackupACCCommLogFile(sACCCommDebugPath)
                     End If
                 End If
                 ' The second file is checked on every call, even when bWriteAccCommOnlyAsWell is
@@ -526,7 +525,7 @@ Partial Public Class ACCComManager
                 f = New System.IO.FileInfo(sACCCommDebugPathCurrent)
                 If f.Exists Then
                     If f.Length > 5000000 Then ' 5M
-                        RotateLogFiles(sACCCommDebugPathCurrent)
+                        BackupACCCommLogFile(sACCCommDebugPathCurrent)
                     End If
                 End If
             Catch e As Exception

@@ -81,13 +81,13 @@ Partial Public Class ACCComManager
                     dc.MoveTo(filepath & "\ETComm_" & DateTime.Now.Month & "." & DateTime.Now.Day & "." & DateTime.Now.Year & "_" & s & m & "." & HHMMSS & "." & PostFix & ".log")
 
                 Catch excpt As Exception
-                    df.HandleException(excpt, True)
+                    mUnknownExceptionHandler.HandleException(excpt, True)
                 End Try
 
             End If
 
         Catch excpt As Exception
-            df.HandleException(excpt, True)
+            mUnknownExceptionHandler.HandleException(excpt, True)
         End Try
 
     End Sub
@@ -193,7 +193,7 @@ Partial Public Class ACCComManager
 
             ' Building an event also changes the controller, because ETCoast is recomputed
             ' from this event every time past the revision check.
-            ctlr.ETCoast = ComputeETCoast(3, ctlr, EV)
+            ctlr.ETCoast = GetAveragedET(3, ctlr, EV)
 
             Return EV
 
@@ -222,11 +222,11 @@ Partial Public Class ACCComManager
             Dim RainON As Boolean = ctlr.HasSeparateDebugFile
 
             If blnAsWarning Then
-                ShowMessageToPanel(I18n.GetString("SYNC_RUNNING_582"), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, False)
+                UpdateGUI(I18n.GetString("SYNC_RUNNING_582"), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, False)
             Else
-                ShowMessageToPanel(I18n.GetString("SYNC_RUNNING_582"), CommMSGType_e.Normal, ctlr.Site, ctlr, False)
+                UpdateGUI(I18n.GetString("SYNC_RUNNING_582"), CommMSGType_e.Normal, ctlr.Site, ctlr, False)
             End If
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Running ET in Manual Mode", False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Running ET in Manual Mode", False, RainON)
 
             Dim waterFlowConvFact As Double
             waterFlowConvFact = 1.0#
@@ -244,16 +244,16 @@ Partial Public Class ACCComManager
             If blnUseETCoast Then
                 ETRainRate = ctlr.ETCoast
                 ctlr.ETandRainRetrievalPoint.Mode = ETMode.COAST
-                ShowMessageToPanel(String.Format(I18n.GetString("SYNC_USINGET_583"), Math.Round((ETRainRate * waterFlowConvFact), 2), strETRate), CommMSGType_e.Information, ctlr.Site, ctlr, False) ' [Sync] Using ET Coast rate of # in/24 hours
-                ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Using ET Coast rate = " & ctlr.ETCoast, False, RainON)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_USINGET_583"), Math.Round((ETRainRate * waterFlowConvFact), 2), strETRate), CommMSGType_e.Information, ctlr.Site, ctlr, False) ' [Sync] Using ET Coast rate of # in/24 hours
+                WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Using ET Coast rate = " & ctlr.ETCoast, False, RainON)
                 rainfall = 0
 
             Else ' use rolling 24 ET rate
                 ETRainRate = ctlr.ETRate24Hour ' This is the rolling 24 hour ET rate
                 ctlr.ETandRainRetrievalPoint.Mode = ETMode.NonCoast
-                ShowMessageToPanel(String.Format(I18n.GetString("SYNC_USUALET_584"), Math.Round((ctlr.ETRate24Hour * waterFlowConvFact), 2), strETRate), CommMSGType_e.Information, ctlr.Site, ctlr, False) ' [Sync] Using Site's usual ET rate of # in/24 hours
+                UpdateGUI(String.Format(I18n.GetString("SYNC_USUALET_584"), Math.Round((ctlr.ETRate24Hour * waterFlowConvFact), 2), strETRate), CommMSGType_e.Information, ctlr.Site, ctlr, False) ' [Sync] Using Site's usual ET rate of # in/24 hours
                 rainfall = ctlr.Rainfall
-                ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Using Manual ET rate = " & ctlr.ETRate24Hour, False, RainON)
+                WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Using Manual ET rate = " & ctlr.ETRate24Hour, False, RainON)
 
             End If
 
@@ -264,20 +264,20 @@ Partial Public Class ACCComManager
             blnReconcileStaLog = False
 
             Try
-                ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Computing Pro-rated ET amount", False, RainON)
+                WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Computing Pro-rated ET amount", False, RainON)
 
                 ' An unset time, or one before 2005, is treated as unknown. ETVal becomes 0,
                 ' but the code below still resets RetrievalTime to Now. The next run then has
                 ' a valid starting point.
                 If IsDate(ctlr.ETandRainRetrievalPoint.RetrievalTime) AndAlso ctlr.ETandRainRetrievalPoint.RetrievalTime >= DateValue("2005-01-01 00:00:00") Then
 
-                    ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Last ET Retrieval time = " & ctlr.ETandRainRetrievalPoint.RetrievalTime, False, ctlr.HasSeparateDebugFile)
+                    WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Last ET Retrieval time = " & ctlr.ETandRainRetrievalPoint.RetrievalTime, False, ctlr.HasSeparateDebugFile)
 
                     ' DateDiff counts minute boundaries crossed, not elapsed seconds. A
                     ' retrieval time later than Now gives a negative delta.
                     RetrievalDelta = DateDiff(DateInterval.Minute, ctlr.ETandRainRetrievalPoint.RetrievalTime, Now)
 
-                    ShowMessageToPanel(String.Format(I18n.GetString("SYNC_LASTETS_585"), ctlr.ETandRainRetrievalPoint.RetrievalTime), CommMSGType_e.Information2, ctlr.Site, ctlr, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_LASTETS_585"), ctlr.ETandRainRetrievalPoint.RetrievalTime), CommMSGType_e.Information2, ctlr.Site, ctlr, False)
                     If RetrievalDelta > 0 Then
 
                         ' Example: a 24-hour rate of 0.24 gives 0.01 per hour. 200 minutes is
@@ -290,18 +290,18 @@ Partial Public Class ACCComManager
                         ' 1.92, which is cut to 1.75.
                         If ETVal > 1.75 Then
                             ETVal = 1.75
-                            ShowMessageToPanel("Computed ET = " & Math.Round(ETVal * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, CommMSGType_e.Information2, ctlr.Site, ctlr, False)
-                            ShowMessageToPanel("Computed ET limit of " & Math.Round(1.75 * waterFlowConvFact, 4) & " enforced", CommMSGType_e.Information2, ctlr.Site, ctlr, False)
-                            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": ET being restriced to " & Math.Round(1.75 * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, False, RainON)
+                            UpdateGUI("Computed ET = " & Math.Round(ETVal * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, CommMSGType_e.Information2, ctlr.Site, ctlr, False)
+                            UpdateGUI("Computed ET limit of " & Math.Round(1.75 * waterFlowConvFact, 4) & " enforced", CommMSGType_e.Information2, ctlr.Site, ctlr, False)
+                            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": ET being restriced to " & Math.Round(1.75 * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, False, RainON)
 
                         End If
 
                         RetrievalDeltaMinutes = DHMS(CType(Now, DateTime), CType(ctlr.ETandRainRetrievalPoint.RetrievalTime, DateTime), False)
 
-                        ShowMessageToPanel("Time since last ET Retrieve = " & RetrievalDeltaMinutes, False, RainON)
+                        WriteToCommLog("Time since last ET Retrieve = " & RetrievalDeltaMinutes, False, RainON)
 
-                        ShowMessageToPanel("Computed ET Accumulation = " & Math.Round(ETVal * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, CommMSGType_e.Information2, ctlr.Site, ctlr, False)
-                        ShowMessageToPanel("Computed ET Accumulation = " & Math.Round(ETVal * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, False, RainON)
+                        UpdateGUI("Computed ET Accumulation = " & Math.Round(ETVal * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, CommMSGType_e.Information2, ctlr.Site, ctlr, False)
+                        WriteToCommLog("Computed ET Accumulation = " & Math.Round(ETVal * waterFlowConvFact, 4) & ctlr.ETUnitsDisplayText, False, RainON)
 
 
                     ElseIf RetrievalDelta = 0 Then
@@ -309,17 +309,17 @@ Partial Public Class ACCComManager
                         ETVal = 0.0
 
 
-                        ShowMessageToPanel(String.Format(I18n.GetString("SYNC_LASTETS_585"), ctlr.ETandRainRetrievalPoint.RetrievalTime), CommMSGType_e.Information2, ctlr.Site, ctlr, True)
-                        ShowMessageToPanel("Last ET Sync Time = " & ctlr.ETandRainRetrievalPoint.RetrievalTime, False, False)
-                        ShowMessageToPanel(I18n.GetString("SYNC_NOETACC_586"), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, True) ' No ET accrual since last Sync
-                        ShowMessageToPanel("No ET accrual since last Sync", False, RainON)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_LASTETS_585"), ctlr.ETandRainRetrievalPoint.RetrievalTime), CommMSGType_e.Information2, ctlr.Site, ctlr, True)
+                        WriteToCommLog("Last ET Sync Time = " & ctlr.ETandRainRetrievalPoint.RetrievalTime, False, False)
+                        UpdateGUI(I18n.GetString("SYNC_NOETACC_586"), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, True) ' No ET accrual since last Sync
+                        WriteToCommLog("No ET accrual since last Sync", False, RainON)
 
                     Else
                         RetrievalDeltaInHours = CDbl(RetrievalDelta / 60.0#)
                         ETVal = 0.0
-                        ShowMessageToPanel(String.Format(I18n.GetString("SYNC_LASTSYN_587"), Math.Round(RetrievalDeltaInHours, 4)), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, False) 'Last Sync Time exceeds current time by # hours
-                        ShowMessageToPanel("Last Sync Time exceeds current time by " & Math.Round(RetrievalDeltaInHours, 4) & " hours", False, RainON)
-                        ShowMessageToPanel("Exiting DoETInManualMode", False, RainON)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_LASTSYN_587"), Math.Round(RetrievalDeltaInHours, 4)), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, False) 'Last Sync Time exceeds current time by # hours
+                        WriteToCommLog("Last Sync Time exceeds current time by " & Math.Round(RetrievalDeltaInHours, 4) & " hours", False, RainON)
+                        WriteToCommLog("Exiting DoETInManualMode", False, RainON)
                         ' A retrieval time in the future exits before anything on the
                         ' controller is written. RetrievalTime stays in the future, so every
                         ' call keeps landing here until the clock passes it.
@@ -330,36 +330,36 @@ Partial Public Class ACCComManager
                     blnReconcileStaLog = True
 
 
-                    ShowMessageToPanel("blnReconcileStaLog = True", False, RainON)
+                    WriteToCommLog("blnReconcileStaLog = True", False, RainON)
 
                 Else
-                    ShowMessageToPanel(I18n.GetString("SYNC_LASTETS_588"), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, True) ' Computed ET Accumulation = 0, since last Sync Time is unknown
-                    ShowMessageToPanel("Computed ET Accumulation = 0, since last Sync Time is unknown", CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, True)
-                    ShowMessageToPanel("Computed ET Accumulation = 0, since last Sync Time is unknown", False, RainON)
+                    UpdateGUI(I18n.GetString("SYNC_LASTETS_588"), CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, True) ' Computed ET Accumulation = 0, since last Sync Time is unknown
+                    UpdateGUI("Computed ET Accumulation = 0, since last Sync Time is unknown", CommMSGType_e.ACCWarning2, ctlr.Site, ctlr, True)
+                    WriteToCommLog("Computed ET Accumulation = 0, since last Sync Time is unknown", False, RainON)
 
 
                     ETVal = 0
                 End If
             Catch excpt As Exception
-                ShowMessageToPanel("Error in DoETInManualMode: Manual ET accrual calculation section", False, RainON)
+                WriteToCommLog("Error in DoETInManualMode: Manual ET accrual calculation section", False, RainON)
             End Try
 
             ctlr.ETAmount = ETVal
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": ETAmount = " & ETVal, False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": ETAmount = " & ETVal, False, RainON)
             ctlr.Rainfall = rainfall
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Rainfall = " & rainfall, False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Rainfall = " & rainfall, False, RainON)
 
             ctlr.ETandRainRetrievalPoint.LastETAccumulation = ETVal
             ctlr.ETandRainRetrievalPoint.lastRainAccumulation = rainfall
 
             ctlr.ETandRainRetrievalPoint.Last24HourETRate = ETRainRate
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": ET Rate used = " & ETRainRate, False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": ET Rate used = " & ETRainRate, False, RainON)
 
             ' Both times are set to Now after the amount is stored. The next manual run
             ' accrues only from this point, so the same interval is not counted twice.
             ctlr.ETandRainRetrievalPoint.LastRetrievalTime = Now
             ctlr.ETandRainRetrievalPoint.RetrievalTime = Now
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Updating ET RetrievalTime property (DoETInManualMode) = " & ctlr.ETandRainRetrievalPoint.RetrievalTime, False, ctlr.HasSeparateDebugFile)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Updating ET RetrievalTime property (DoETInManualMode) = " & ctlr.ETandRainRetrievalPoint.RetrievalTime, False, ctlr.HasSeparateDebugFile)
 
 
             ' These totals only ever grow here. Each run adds its ETVal and rainfall,
@@ -371,14 +371,14 @@ Partial Public Class ACCComManager
             comErr = ComErrs
 
 
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Resetting WaterAppliedMinutes for stations to zero", False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Resetting WaterAppliedMinutes for stations to zero", False, RainON)
             For Each sta As Station In ctlr.StationList
                 sta.WaterAppliedMinutes = 0.0
             Next
 
 
             If TypeOf ctlr Is ACCController Then
-                ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Resetting WaterAppliedMinutes for ssgs to zero", False, RainON)
+                WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Resetting WaterAppliedMinutes for ssgs to zero", False, RainON)
                 For Each ssg As SSG In CType(ctlr, ACCController).SSGList
                     ssg.WaterAppliedMinutes = 0D
                 Next
@@ -393,22 +393,22 @@ Partial Public Class ACCComManager
                 ' The station log is fetched only while the shared port is open. When it is
                 ' closed the step is skipped and the method still returns True.
                 If AccCommServer.ComPortRef.IsOpen Then
-                    ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Executing Get Station Log", False, RainON)
+                    WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Executing Get Station Log", False, RainON)
 
 
-                    If GetStationLogs(CType(ctlr, ACCController), stlog, comErr) Then
-                        ReconcilePrevStationLog(CType(ctlr, ACCController), stlog, True)
+                    If ReadStationLogFromAccController(CType(ctlr, ACCController), stlog, comErr) Then
+                        ProcessStationLog(CType(ctlr, ACCController), stlog, True)
                     End If
 
                 Else
 
-                    ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Unable to retrieve station log, AccCommServer connection is currently closed", False, RainON)
+                    WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Unable to retrieve station log, AccCommServer connection is currently closed", False, RainON)
 
                 End If
 
             End If
 
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Resetting runtimes", False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Resetting runtimes", False, RainON)
             ' Only ET programs have their station and SSG runtime durations zeroed. This
             ' happens before the two shared update calls below.
             For Each cprg As ProgramBase In ctlr.ProgramsList
@@ -425,17 +425,17 @@ Partial Public Class ACCComManager
             Next
 
 
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Calling shared function UpdateControllerProgramsForET", False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Calling shared function UpdateControllerProgramsForET", False, RainON)
             ControllerBase.UpdateControllerProgramsForET(ctlr)
 
-            ShowMessageToPanel(ctlr.Site.FullName & ", " & ctlr.FullName & ": Calling shared function UpdateControllerCycleAndSoakForET", False, RainON)
+            WriteToCommLog(ctlr.Site.FullName & ", " & ctlr.FullName & ": Calling shared function UpdateControllerCycleAndSoakForET", False, RainON)
             ControllerBase.UpdateControllerCycleAndSoakForET(ctlr)
 
             Return True
 
 
         Catch excpt As Exception
-            df.HandleException(excpt, True)
+            mUnknownExceptionHandler.HandleException(excpt, True)
 
             Return False
         End Try
@@ -477,7 +477,7 @@ Partial Public Class ACCComManager
                             Catch e As Exception
                                 ' Delete failures are reported to the handler and not
                                 ' rethrown; the caller carries on either way.
-                                df.HandleException(e, True)
+                                mUnknownExceptionHandler.HandleException(e, True)
                             End Try
 
                         End Using
@@ -490,7 +490,7 @@ Partial Public Class ACCComManager
             End Using
 
         Catch e As Exception
-            df.HandleException(e, True)
+            mUnknownExceptionHandler.HandleException(e, True)
         End Try
 
     End Sub

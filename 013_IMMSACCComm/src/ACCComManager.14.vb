@@ -12,7 +12,6 @@ Imports DraraRen
 Partial Public Class ACCComManager
     Implements GenericCommManager.mdlDeclarations.IACCComServer
 
-    Public WithEvents AccCommServer As AccServerCore.ACCCommServer
 
 #Region "Sync Manager"
 
@@ -48,7 +47,7 @@ Partial Public Class ACCComManager
                 Return False
             End If
             '
-            ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & ": Retrieving Todays ET Detail Data", False, controllerIn.HasSeparateDebugFile)
+            WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & ": Retrieving Todays ET Detail Data", False, controllerIn.HasSeparateDebugFile)
             '
             If AccCommServer.GetETDetailData(controllerIn.ControllerAddress, reportCookieDateTime, myData, lastErrObj) Then
                 Dim datamarkerHour As Integer = 0
@@ -56,7 +55,7 @@ Partial Public Class ACCComManager
                 If ComCancelled Then
                     Return False
                 End If
-                ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                                           ": RetrieveTodaysETDetailData = OK", False, controllerIn.HasSeparateDebugFile)
                 '
                 ' fix of Case 12385
@@ -67,7 +66,7 @@ Partial Public Class ACCComManager
                     ' The day's stored rows are deleted only when the reply has at most 24
                     ' entries; a longer reply leaves them in place. Hours that are then skipped or
                     ' fail to write stay missing.
-                    ComDeleteHourlyRecords(controllerIn, reportCookieDateTime.Date)
+                    CreateETDailyDetailRec(controllerIn, reportCookieDateTime.Date)
                     Using tmpConnection As New SqlConnection(ApplicationFeaturesManager.CurrentConnectionString)
                         For Each aDetailObject As structETDetailData In myData
                             Dim pointtmp As New ETDetailDataPoint
@@ -113,14 +112,14 @@ Partial Public Class ACCComManager
                     End Using
                 End If
             Else
-                ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                                           ": RetrieveTodaysETDetailData = Failed", False, controllerIn.HasSeparateDebugFile)
             End If
             '
             Return True
             '
         Catch ex As Exception
-            _UnexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -140,7 +139,7 @@ Partial Public Class ACCComManager
             Dim dt As DataTable
             Dim timeNowlocal As Date = Now
 
-            ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+            WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                                       ": Entering function RetrieveETDetailData", False, controllerIn.HasSeparateDebugFile)
 
             Using conETDATAPOINT As New SqlConnection(ApplicationFeaturesManager.CurrentConnectionString)
@@ -222,7 +221,7 @@ Partial Public Class ACCComManager
             End Using
             '
             If BAnyOutOfData.Count <> 0 Then
-                ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                                           ": ET Detail Data - Days to Retrieve = " & BAnyOutOfData.Count, False, controllerIn.HasSeparateDebugFile)
             End If
 
@@ -247,7 +246,7 @@ Partial Public Class ACCComManager
                         Return False
                     End If
 
-                    ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                    WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                               ": CommServer.GetETDetailData for " & reportCookieDateTime, False, controllerIn.HasSeparateDebugFile)
 
                     If AccCommServer.GetETDetailData(controllerIn.ControllerAddress, reportCookieDateTime, myData, lastErrObj) Then
@@ -260,13 +259,13 @@ Partial Public Class ACCComManager
                         ' delete existing ET Detail Data 
                         If myData.Length <= 24 Then
                             ' delete existing ET Detail Data 
-                            ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                            WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                                       ": Deleting ET Detail Data for " & reportCookieDateTime.Date, controllerIn.HasSeparateDebugFile, False)
                             ' As for today, the stored day is deleted only when the reply has at
                             ' most 24 entries.
-                            ComDeleteHourlyRecords(controllerIn, reportCookieDateTime.Date)
+                            CreateETDailyDetailRec(controllerIn, reportCookieDateTime.Date)
 
-                            ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & ": Retrieving ET Detail Data: Date = (" & _
+                            WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & ": Retrieving ET Detail Data: Date = (" & _
                                   reportCookieDateTime.Date.ToShortDateString() & " ) Time: (" & _
                                   reportCookieDateTime.Date.ToLongTimeString() & ")", False, False)
 
@@ -296,7 +295,7 @@ Partial Public Class ACCComManager
 
                                             End Try
                                         Else
-                                            ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                                            WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                                                                       ": Invalid ET Detail Data Point: " & .HourMarker, controllerIn.HasSeparateDebugFile, False)
                                         End If
                                     Else
@@ -309,7 +308,7 @@ Partial Public Class ACCComManager
                     Else
                         ' A failed read is only logged. The day stays listed, so the function can
                         ' still return True.
-                        ComunicationSequenceDebug(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                        WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
                             ": Invalid ET Detail Data Point: GetETDetailData failed. Last error = " & _
                             AccCommServer.LastCommError, False, controllerIn.HasSeparateDebugFile)
                         ' fix for case 12234 -- do not fail

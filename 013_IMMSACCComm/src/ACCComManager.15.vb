@@ -22,30 +22,29 @@ Partial Public Class ACCComManager
     ''' </summary>
     Private Function SendControllerGetET(ByVal o As GenericCommManager.mdlDeclarations.CommAction, _
                                          ByVal t As ACCController, ByVal g As Boolean, _
-                                         ByRef p As structETSensorReadings) As Boolean _
-                                         Implements GenericCommManager.mdlDeclarations.IACCComServer.SendControllerGetET
+                                         ByRef p As structETSensorReadings) As Boolean
         Try
             ' Exit Function returns the default False, and the Finally block skips its database
             ' work because it checks t again.
             If t Is Nothing Then
                 Exit Function
             End If
-            DebugM("Retrieving ET for Controller " & t.FullName & ", in function SendControllerGetET", False, t.HasSeparateDebugFile)
+            WriteToCommLog("Retrieving ET for Controller " & t.FullName & ", in function SendControllerGetET", False, t.HasSeparateDebugFile)
             ' The Finally block reads this flag to choose between the mode-based retrieval event
             ' and the generic one. It is set here, after the null check, so all later exits take
             ' the mode-based branch.
             t.ETandRainRetrievalPoint.IsValid = True
 
             'check addressed controller here
-            If DoCheckAddressing(o.Action, o, t) Then
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Invalid Address", False, t.HasSeparateDebugFile)
-                AccessComStat()
+            If CheckControllerAddress(o.Action, o, t) Then
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Invalid Address", False, t.HasSeparateDebugFile)
+                ProcessWindowsEvents()
                 Return False
             End If
             ' AccessComStat runs on both the failed and the passing address path.
-            AccessComStat()
-            If Not DoCheckComModules(t, Me.cp, g, True) Then
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Com module check failed", False, t.HasSeparateDebugFile)
+            ProcessWindowsEvents()
+            If Not GetControllerVersion(t, Me.cp, g, True) Then
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Com module check failed", False, t.HasSeparateDebugFile)
                 Return False
             End If
             Dim m As ETMode = t.ETMode
@@ -54,7 +53,7 @@ Partial Public Class ACCComManager
             Dim et_accum, rain_accum As Double
             Dim rain_unitstext As String = t.ETUnitsDisplayText
             Dim bIsDate As Boolean = IsDate(t.ETandRainRetrievalPoint.RetrievalTime)
-            DebugM(t.Site.FullName & ", " & t.FullName & ": IsDate(ctlr.ETandRainRetrievalPoint.RetrievalTime) = " & CStr(IIf(IsDate(t.ETandRainRetrievalPoint.RetrievalTime) = True, "True", "False")), False, t.HasSeparateDebugFile)
+            WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": IsDate(ctlr.ETandRainRetrievalPoint.RetrievalTime) = " & CStr(IIf(IsDate(t.ETandRainRetrievalPoint.RetrievalTime) = True, "True", "False")), False, t.HasSeparateDebugFile)
             ' This has its own Try so an error while queuing dependent controllers is logged and
             ' the ET retrieval still goes on.
             Try
@@ -109,7 +108,7 @@ Partial Public Class ACCComManager
                     End If
                 End If
             Catch ex As Exception
-                HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
 
             ' The readings start from 255. The ET24Hour check below treats that value as a failed
@@ -123,39 +122,39 @@ Partial Public Class ACCComManager
             'ET Gage and ACC new 2/25
 
             If t.IsETConnected Then
-                DebugM(t.Site.FullName & ", " & t.FullName & " ET Sensor is connected to controller", False, t.HasSeparateDebugFile)
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Retrieving ET and Rain Accumulations", False, t.HasSeparateDebugFile)
-                AlarmAndEventManager(I18n.GetString("SYNC_RETRIEV_589"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, True)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & " ET Sensor is connected to controller", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Retrieving ET and Rain Accumulations", False, t.HasSeparateDebugFile)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_589"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, True)
             Else
-                DebugM(t.Site.FullName & ", " & t.FullName & " ET Sensor is not connected to controller", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & " ET Sensor is not connected to controller", False, t.HasSeparateDebugFile)
             End If
 
             ' Manual mode returns before any controller traffic. Mode is stored first so the
             ' Finally block writes a MANUAL event.
             If m = ETMode.Manual Then
                 t.ETandRainRetrievalPoint.Mode = m
-                DebugM(t.Site.FullName & ", " & t.FullName & ": ETMode = <Manual>", False, t.HasSeparateDebugFile)
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Doing ET in manual mode", False, t.HasSeparateDebugFile)
-                AlarmAndEventManager(I18n.GetString("SYNC_ETMODE_590"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ETMode = <Manual>", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Doing ET in manual mode", False, t.HasSeparateDebugFile)
+                UpdateGUI(I18n.GetString("SYNC_ETMODE_590"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
                 Me.DoETInManualMode(o, t, et_accum, False, False)
-                AlarmAndEventManager(I18n.GetString("SYNC_ETANDRA_591"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                UpdateGUI(I18n.GetString("SYNC_ETANDRA_591"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                 Return True
             Else
                 ' Mode is set to Auto before the sensor checks, so the not-connected False return
                 ' below still records an Auto event.
                 t.ETandRainRetrievalPoint.Mode = ETMode.Auto
                 If Not t.IsETConnected Then
-                    AlarmAndEventManager(I18n.GetString("SYNC_ACCNOTC_592"), GenericCommManager.mdlDeclarations.CommMSGType_e.msgalarm, t.Site, t, False)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": ACC not configured to use ET Sensor", False, t.HasSeparateDebugFile)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                    UpdateGUI(I18n.GetString("SYNC_ACCNOTC_592"), GenericCommManager.mdlDeclarations.CommMSGType_e.msgalarm, t.Site, t, False)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC not configured to use ET Sensor", False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                     Return False
                 Else
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": ACC is configured to use ET Sensor", False, t.HasSeparateDebugFile)
-                    AlarmAndEventManager(I18n.GetString("SYNC_ETMODE_593"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": ET Mode = <Auto>", False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC is configured to use ET Sensor", False, t.HasSeparateDebugFile)
+                    UpdateGUI(I18n.GetString("SYNC_ETMODE_593"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ET Mode = <Auto>", False, t.HasSeparateDebugFile)
                     'Run auto retrieval properly here for 20
-                    Dim tmpRetVal As ETRetrievalResult = Me.PerformETCapabilityCheck(o, t, retCheck, Me.cp)
+                    Dim tmpRetVal As ETRetrievalResult = Me.READACCETVERSION(o, t, retCheck, Me.cp)
                     Dim mOverride As SharedLib.ETMode = SharedLib.ETMode.Manual
                     ' Cancellation is checked before the capability results are read, so a
                     ' cancelled check is never treated as a failed FP or master module.
@@ -166,14 +165,14 @@ Partial Public Class ACCComManager
                             If retCheck.MasterModOK Then
                                 mOverride = SharedLib.ETMode.Auto
                             Else
-                                DebugM(t.Site.FullName & ", " & t.FullName & ": Invalid Master Mod Version, unable to run in Auto ET mode.", False, t.HasSeparateDebugFile)
+                                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Invalid Master Mod Version, unable to run in Auto ET mode.", False, t.HasSeparateDebugFile)
                                 ' A bad master module version falls back to manual mode and still
                                 ' reports success to the caller.
                                 DoETInManualMode(o, t, et_accum, True, False)
                                 Return True
                             End If
                         Else
-                            DebugM(t.Site.FullName & ", " & t.FullName & ": Invalid FP, unable to run in Auto ET mode.", False, t.HasSeparateDebugFile)
+                            WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Invalid FP, unable to run in Auto ET mode.", False, t.HasSeparateDebugFile)
                             ' A bad FP also falls back to manual mode and returns True, not False.
                             DoETInManualMode(o, t, et_accum, True, False)
                             Return True
@@ -192,7 +191,7 @@ Partial Public Class ACCComManager
                 tmpMult = ControllerBase.InchesToMillimeters(1.0)
             End If
 
-            DebugM(t.Site.FullName & ", " & t.FullName & ": Executing CommServer function GetETUsageSettings", False, t.HasSeparateDebugFile)
+            WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Executing CommServer function GetETUsageSettings", False, t.HasSeparateDebugFile)
             Dim m_noResponse As AccCore.CommErrors
             Dim useETConfig As Boolean
             ' A True return is not enough on its own. A nonzero m_noResponse still means the
@@ -200,38 +199,38 @@ Partial Public Class ACCComManager
             If CommServer.GetETUsageSettings(CType(t.ControllerAddress, Short), useETConfig, m_noResponse, Nothing) Then
 
                 If m_noResponse Then
-                    AlarmAndEventManager(I18n.GetString("SYNC_ACCETSE_598"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration could not be retrieved", False, t.HasSeparateDebugFile)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                    UpdateGUI(I18n.GetString("SYNC_ACCETSE_598"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration could not be retrieved", False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                     Return False
                 Else
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": GetETUsageSettings OK", False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": GetETUsageSettings OK", False, t.HasSeparateDebugFile)
 
                     ' A controller that is not set to use the ET sensor is reconfigured here. If
                     ' that fails, the whole retrieval ends with False.
                     If useETConfig = False Then
-                        AlarmAndEventManager(I18n.GetString("SYNC_ACCCURR_594"), GenericCommManager.mdlDeclarations.CommMSGType_e.msgalarm, t.Site, t, True)
-                        AlarmAndEventManager(I18n.GetString("SYNC_ACCBEIN_595"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
-                        DebugM(t.Site.FullName & ", " & t.FullName & ": ACC being configured to use ET Sensor", False, t.HasSeparateDebugFile)
+                        UpdateGUI(I18n.GetString("SYNC_ACCCURR_594"), GenericCommManager.mdlDeclarations.CommMSGType_e.msgalarm, t.Site, t, True)
+                        UpdateGUI(I18n.GetString("SYNC_ACCBEIN_595"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
+                        WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC being configured to use ET Sensor", False, t.HasSeparateDebugFile)
 
                         ' The error is cleared before reuse so a value left from the previous call
                         ' cannot be read as this call's result.
                         m_noResponse = Nothing
                         If CommServer.ConfigureETUsageSettings(CType(t.ControllerAddress, Short), True, False, m_noResponse) Then
                             If m_noResponse = 0 Then
-                                AlarmAndEventManager(I18n.GetString("SYNC_ACCETSE_596"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
-                                DebugM(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration succeeded", False, t.HasSeparateDebugFile)
+                                UpdateGUI(I18n.GetString("SYNC_ACCETSE_596"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+                                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration succeeded", False, t.HasSeparateDebugFile)
                                 'goon
                             Else
-                                AlarmAndEventManager(I18n.GetString("SYNC_ACCETSE_597"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
-                                DebugM(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration failed", False, t.HasSeparateDebugFile)
-                                DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                                UpdateGUI(I18n.GetString("SYNC_ACCETSE_597"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
+                                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration failed", False, t.HasSeparateDebugFile)
+                                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                                 Return False
                             End If
                         Else
-                            AlarmAndEventManager(I18n.GetString("SYNC_ACCETSE_597"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
-                            DebugM(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration failed", False, t.HasSeparateDebugFile)
-                            DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                            UpdateGUI(I18n.GetString("SYNC_ACCETSE_597"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
+                            WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration failed", False, t.HasSeparateDebugFile)
+                            WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                             Return False
                         End If
                     Else
@@ -239,9 +238,9 @@ Partial Public Class ACCComManager
                     End If
                 End If
             Else
-                AlarmAndEventManager(I18n.GetString("SYNC_ACCSENS_599"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
-                DebugM(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration could not be retrieved", False, t.HasSeparateDebugFile)
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                UpdateGUI(I18n.GetString("SYNC_ACCSENS_599"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ACC ET Sensor configuration could not be retrieved", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                 Return False
             End If
             If Me.ComCancelled Then
@@ -250,8 +249,8 @@ Partial Public Class ACCComManager
 
             Dim get_et_sensor_readings_success As Boolean = True
             'Execute retrieval of ET sensor readings here
-            AlarmAndEventManager(I18n.GetString("SYNC_RETRIEV_600"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
-            DebugM(t.Site.FullName & ", " & t.FullName & ": Executing GetETSensorReadings", False, t.HasSeparateDebugFile)
+            UpdateGUI(I18n.GetString("SYNC_RETRIEV_600"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
+            WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Executing GetETSensorReadings", False, t.HasSeparateDebugFile)
 
             ' t.ETSensorReadings takes p whenever the call returns True, even when the reading
             ' turns out to be invalid.
@@ -259,26 +258,26 @@ Partial Public Class ACCComManager
                 t.ETSensorReadings = p
                 If m_noResponse = 0 Then
                     If Not p.ET24Hour = 255 Then
-                        DebugM(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings OK", False, t.HasSeparateDebugFile)
+                        WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings OK", False, t.HasSeparateDebugFile)
                     Else
                         get_et_sensor_readings_success = False
-                        DebugM(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings Error or Failure", False, t.HasSeparateDebugFile)
+                        WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings Error or Failure", False, t.HasSeparateDebugFile)
                     End If
                 Else
                     get_et_sensor_readings_success = False
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings Error or Failure", False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings Error or Failure", False, t.HasSeparateDebugFile)
                 End If
             Else
                 get_et_sensor_readings_success = False
-                DebugM(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings Error or Failure", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": GetETSensorReadings Error or Failure", False, t.HasSeparateDebugFile)
             End If
 
             ' A failed sensor-reading fetch only raises an alarm. The accumulation retrieval below
             ' goes ahead anyway.
             If get_et_sensor_readings_success Then
-                AlarmAndEventManager(I18n.GetString("SYNC_ETSENSO_601"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+                UpdateGUI(I18n.GetString("SYNC_ETSENSO_601"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
             Else
-                AlarmAndEventManager(I18n.GetString("SYNC_UNABLET_602"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
+                UpdateGUI(I18n.GetString("SYNC_UNABLET_602"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
             End If
 
             m_noResponse = Nothing
@@ -287,26 +286,26 @@ Partial Public Class ACCComManager
 
             Dim lastETandRainRetrieval As New List(Of Date)
 
-            AlarmAndEventManager(I18n.GetString("SYNC_RETRIEV_603"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
+            UpdateGUI(I18n.GetString("SYNC_RETRIEV_603"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
             ' Log and current-status failures here are reported as messages only and never end the
             ' retrieval.
-            If Me.GetControllerLogs(o, t, lastETandRainRetrieval, 6) Then
-                AlarmAndEventManager(I18n.GetString("SYNC_ETDETAI_604"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+            If Me.AccComSyncETDetailData(o, t, lastETandRainRetrieval, 6) Then
+                UpdateGUI(I18n.GetString("SYNC_ETDETAI_604"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
             Else
-                AlarmAndEventManager(I18n.GetString("SYNC_HISTORI_605"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+                UpdateGUI(I18n.GetString("SYNC_HISTORI_605"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
             End If
-            If Me.GetControllerCurrentStatus(o, t) Then
-                AlarmAndEventManager(I18n.GetString("SYNC_CURRENT_606"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+            If Me.ComBuildETDetailDataHourlyGraphs(o, t) Then
+                UpdateGUI(I18n.GetString("SYNC_CURRENT_606"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
             Else
-                AlarmAndEventManager(I18n.GetString("SYNC_TODAYSH_607"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+                UpdateGUI(I18n.GetString("SYNC_TODAYSH_607"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
             End If
 
-            DebugM(t.Site.FullName & ", " & t.FullName & ": Executing CommServer.GetETandRainfallAccumulation", False, t.HasSeparateDebugFile)
+            WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Executing CommServer.GetETandRainfallAccumulation", False, t.HasSeparateDebugFile)
 
             ' The controller returns rainfall first and ET second.
             If CommServer.GetETandRainfallAccumulation(CType(t.ControllerAddress, Short), rain_accum, et_accum, m_noResponse) Then
 
-                DebugM(t.Site.FullName & ", " & t.FullName & ": GetETandRainfallAccumulation succeeded", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": GetETandRainfallAccumulation succeeded", False, t.HasSeparateDebugFile)
 
                 ' The reset comes right after the read. Its outcome is not checked, and processing
                 ' continues either way.
@@ -338,25 +337,25 @@ Partial Public Class ACCComManager
                                 'if rate < min set to min
                                 If (t.ETRateMin > 0.0 AndAlso (tCalRate < t.ETRateMin)) Then
                                     'recompute using min
-                                    AlarmAndEventManager(String.Format(I18n.GetString("SYNC_ETRATEM_608"), System.Math.Round((t.ETRateMin * tmpMult), 4)), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
+                                    UpdateGUI(String.Format(I18n.GetString("SYNC_ETRATEM_608"), System.Math.Round((t.ETRateMin * tmpMult), 4)), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
                                     ' This holds the clamped ET total, not rainfall. It is the
                                     ' limit rate spread over the elapsed hours.
                                     Dim tRainResults As Double = tTimeDiffHours * (t.ETRateMin / 24)
-                                    AlarmAndEventManager("Computed ET = " & Math.Round((tRainResults * tmpMult), 4) & " " & et_unitstext, GenericCommManager.mdlDeclarations.CommMSGType_e.msgwarn, t.Site, t, False)
+                                    UpdateGUI("Computed ET = " & Math.Round((tRainResults * tmpMult), 4) & " " & et_unitstext, GenericCommManager.mdlDeclarations.CommMSGType_e.msgwarn, t.Site, t, False)
                                     et_accum = tRainResults
                                     invalidETDetected = True
-                                    DebugM(t.Site.FullName & ", " & t.FullName & ": ET Accumulation Computed = " & Math.Round((et_accum * tmpMult), 4) & " " & et_unitstext, False, t.HasSeparateDebugFile)
+                                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ET Accumulation Computed = " & Math.Round((et_accum * tmpMult), 4) & " " & et_unitstext, False, t.HasSeparateDebugFile)
                                     'if rate > max set to max
                                 ElseIf (t.ETRateMax > 0.0 AndAlso (tCalRate > t.ETRateMax)) Then
                                     'recompute using max
-                                    AlarmAndEventManager(String.Format(I18n.GetString("SYNC_ETRATEM_609"), System.Math.Round((t.ETRateMax * tmpMult), 4)), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
+                                    UpdateGUI(String.Format(I18n.GetString("SYNC_ETRATEM_609"), System.Math.Round((t.ETRateMax * tmpMult), 4)), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgWarn, t.Site, t, False)
                                     ' Same as the minimum case: 36 hours at a maximum of 0.3 per
                                     ' day gives 36 * (0.3 / 24) = 0.45.
                                     Dim tRainResults As Double = tTimeDiffHours * (t.ETRateMax / 24)
-                                    AlarmAndEventManager("Computed ET = " & Math.Round((tRainResults * tmpMult), 4) & " " & et_unitstext, GenericCommManager.mdlDeclarations.CommMSGType_e.msgwarn, t.Site, t, False)
+                                    UpdateGUI("Computed ET = " & Math.Round((tRainResults * tmpMult), 4) & " " & et_unitstext, GenericCommManager.mdlDeclarations.CommMSGType_e.msgwarn, t.Site, t, False)
                                     et_accum = tRainResults
                                     invalidETDetected = True
-                                    DebugM(t.Site.FullName & ", " & t.FullName & ": ET Accumulation Computed = " & Math.Round((et_accum * tmpMult), 4) & " " & et_unitstext, False, t.HasSeparateDebugFile)
+                                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ET Accumulation Computed = " & Math.Round((et_accum * tmpMult), 4) & " " & et_unitstext, False, t.HasSeparateDebugFile)
                                 End If
                             End If
                         End If
@@ -365,14 +364,14 @@ Partial Public Class ACCComManager
                     ' When ET was clamped, the raw ET and rainfall events are not raised. The
                     ' computed ET message above stands in for them.
                     If Not invalidETDetected Then
-                        AlarmAndEventManager(String.Format(I18n.GetString("SYNC_ETACCUM_610"), Math.Round((et_accum * tmpMult), 4), et_unitstext), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, True)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_ETACCUM_610"), Math.Round((et_accum * tmpMult), 4), et_unitstext), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, True)
                     End If
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": ET Accumulation = " & Math.Round((et_accum * tmpMult), 4) & " " & et_unitstext, False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ET Accumulation = " & Math.Round((et_accum * tmpMult), 4) & " " & et_unitstext, False, t.HasSeparateDebugFile)
 
                     If Not invalidETDetected Then
-                        AlarmAndEventManager(String.Format(I18n.GetString("SYNC_RAINACC_611"), Math.Round((rain_accum * tmpMult), 4), rain_unitstext), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, True)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_RAINACC_611"), Math.Round((rain_accum * tmpMult), 4), rain_unitstext), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, True)
                     End If
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": Rain Accumulation = " & Math.Round((rain_accum * tmpMult), 4) & " " & rain_unitstext, False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Rain Accumulation = " & Math.Round((rain_accum * tmpMult), 4) & " " & rain_unitstext, False, t.HasSeparateDebugFile)
                     ' These fields get the clamped ET where a limit applied. Rainfall is stored as
                     ' read.
                     t.ETAmount = et_accum
@@ -401,25 +400,25 @@ Partial Public Class ACCComManager
                     ' retrieval, the next rate check measures from the last good one.
                     t.ETandRainRetrievalPoint.RetrievalTime = Now()
                     t.ETandRainRetrievalPoint.LastRetrievalTime = Now()
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": Updating ET RetrievalTime property (SendControllerGetET) = " & t.ETandRainRetrievalPoint.RetrievalTime, False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Updating ET RetrievalTime property (SendControllerGetET) = " & t.ETandRainRetrievalPoint.RetrievalTime, False, t.HasSeparateDebugFile)
 
                 Else
                     ' This is the lost-communication branch. The fallback below uses the parent's
                     ' active command rather than o.
-                    AlarmAndEventManager(I18n.GetString("SYNC_ETSENSO_612"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": ET Sensor Status = <LOST COMM>", False, t.HasSeparateDebugFile)
-                    AlarmStatus(GenericCommManager.mdlDeclarations.CommActionType_e.GetETandRain, t, t.Site, t, Nothing, I18n.GetString("SYNC_FAILEDT_613"))
+                    UpdateGUI(I18n.GetString("SYNC_ETSENSO_612"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ET Sensor Status = <LOST COMM>", False, t.HasSeparateDebugFile)
+                    UpdateGUI(GenericCommManager.mdlDeclarations.CommActionType_e.GetETandRain, t, t.Site, t, Nothing, I18n.GetString("SYNC_FAILEDT_613"))
 
-                    AlarmAndEventManager(I18n.GetString("SYNC_ETANDRA_614"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": ET and Rain Totals Retrieve failed", False, t.HasSeparateDebugFile)
+                    UpdateGUI(I18n.GetString("SYNC_ETANDRA_614"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ET and Rain Totals Retrieve failed", False, t.HasSeparateDebugFile)
 
                     ' Retrieve failed therefore we are running in ET manual mode for now
                     ' if required we can also use ET coasting mode here
                     If Me.DoETInManualMode(Me.Parent.ActiveCommand, t, et_accum, True, True) Then
-                        DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                        WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                         Return True
                     Else
-                        DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
+                        WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting SendControllerGetET", False, t.HasSeparateDebugFile)
                         Return False
                     End If
                 End If
@@ -434,20 +433,20 @@ Partial Public Class ACCComManager
                 Events = Nothing
                 Dim stationLogs() As structStationEventLog = Nothing
 
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Executing Get Station Log", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Executing Get Station Log", False, t.HasSeparateDebugFile)
                 ' The call with True runs only after this fetch succeeds. A failed fetch leaves
                 ' the applied minutes at zero.
-                If Me.GetStationLog(t, stationLogs, m_noResponse) Then
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": Get Station Log succeeded", False, t.HasSeparateDebugFile)
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": Processing Station Log", False, t.HasSeparateDebugFile)
-                    Me.GetStationLog(t, stationLogs, True)
+                If Me.ReadStationLogFromAccController(t, stationLogs, m_noResponse) Then
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Get Station Log succeeded", False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Processing Station Log", False, t.HasSeparateDebugFile)
+                    Me.ProcessStationLog(t, stationLogs, True)
                 Else
-                    DebugM(t.Site.FullName & ", " & t.FullName & ": Station Log was not retrieved", False, t.HasSeparateDebugFile)
+                    WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Station Log was not retrieved", False, t.HasSeparateDebugFile)
                 End If
 
                 'reset runtimes for et programs
                 'should have been called before reset ret totals
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Resetting program runtimes for ET Programs", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Resetting program runtimes for ET Programs", False, t.HasSeparateDebugFile)
                 ' ET program runtimes, for stations and SSGs alike, are zeroed before the shared
                 ' ET update calls below run.
                 For Each ET_pg As ACCProgram In t.ProgramsList
@@ -461,20 +460,20 @@ Partial Public Class ACCComManager
                     End If
                 Next
 
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Calling shared function UpdateControllerProgramsForET", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Calling shared function UpdateControllerProgramsForET", False, t.HasSeparateDebugFile)
                 IMSCore.CoreFramework.ControllerBase.UpdateControllerProgramsForET(t)
 
                 '''''''''''''''''''Mainly for Cycle and Soak ACC''''''''''''''''''''''''
-                DebugM(t.Site.FullName & ", " & t.FullName & ": Calling shared function UpdateControllerCycleAndSoakForET", False, t.HasSeparateDebugFile)
+                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Calling shared function UpdateControllerCycleAndSoakForET", False, t.HasSeparateDebugFile)
                 IMSCore.CoreFramework.ControllerBase.UpdateControllerCycleAndSoakForET(t)
 
-                AlarmAndEventManager(I18n.GetString("SYNC_ETANDRA_591"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
+                UpdateGUI(I18n.GetString("SYNC_ETANDRA_591"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgDefault, t.Site, t, False)
                 Return True
             Else
                 ' Reached when the accumulation request itself fails, as distinct from the 255
                 ' lost-communication marker.
-                AlarmStatus(GenericCommManager.mdlDeclarations.CommActionType_e.GetETandRain, t, t.Site, t, Nothing, I18n.GetString("SYNC_FAILEDT_613"))
-                AlarmAndEventManager(I18n.GetString("SYNC_ETANDRA_614"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
+                UpdateGUI(GenericCommManager.mdlDeclarations.CommActionType_e.GetETandRain, t, t.Site, t, Nothing, I18n.GetString("SYNC_FAILEDT_613"))
+                UpdateGUI(I18n.GetString("SYNC_ETANDRA_614"), GenericCommManager.mdlDeclarations.CommMSGType_e.Alarm, t.Site, t, False)
                 'put controller in manual ET Mode
                 'need empty command object with one argument
                 If Me.DoETInManualMode(Me.Parent.ActiveCommand, t, et_accum, True, True) Then
@@ -484,7 +483,7 @@ Partial Public Class ACCComManager
                 End If
             End If
         Catch ex As Exception
-            HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             ' The Finally block runs on every Return inside the Try, so an event is written for
             ' success, fallback, failure and exception alike.
@@ -539,12 +538,12 @@ Partial Public Class ACCComManager
                                         If Not o.ParentCommand.ControllersLogsGathered.ContainsKey(Manager.ControllerID) Then
                                             'retrieve logs here
                                             If DirectCast(Manager, ACCController).CommEnabled Then
-                                                DebugM(t.Site.FullName & ", " & t.FullName & ": Executing Get Station Log", False, t.HasSeparateDebugFile)
+                                                WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Executing Get Station Log", False, t.HasSeparateDebugFile)
 
                                                 ' The port state is checked first, so no log request
                                                 ' is sent on a closed port.
-                                                If Me.AccCommServer.ComPortRef.IsOpen AndAlso Me.GetStationLog(DirectCast(Manager, ACCController), stationLogs, commErr) Then
-                                                    Me.GetStationLog(DirectCast(Manager, ACCController), stationLogs, True)
+                                                If Me.AccCommServer.ComPortRef.IsOpen AndAlso Me.ReadStationLogFromAccController(DirectCast(Manager, ACCController), stationLogs, commErr) Then
+                                                    Me.ProcessStationLog(DirectCast(Manager, ACCController), stationLogs, True)
                                                     '  Do not cherry pick events and do not monitor ET prior to CF
                                                     'reset runtimes for et programs
                                                     'should have been called before reset ret totals
@@ -585,9 +584,9 @@ Partial Public Class ACCComManager
                                 t.ETandRainRetrievalPoint.CumulativeRainfall = 0
                         End Select
 
-                        DebugM(t.Site.FullName & ", " & t.FullName & ": Exiting function SendControllerGetET", False, t.HasSeparateDebugFile)
+                        WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Exiting function SendControllerGetET", False, t.HasSeparateDebugFile)
                     Catch ex As Exception
-                        HandleException(ex, True)
+                        mUnknownExceptionHandler.HandleException(ex, True)
                     End Try
                 End Using
             End If

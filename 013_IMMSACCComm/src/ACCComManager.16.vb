@@ -11,7 +11,7 @@ Partial Public Class ACCComManager
 
 #Region " Local Variables "
     ''' <summary>
-    ''' These buffers are class fields shared by every action here that calls GetDataFromACC, so
+    ''' These buffers are class fields shared by every action here that calls ReadModeAlarmsViaSerialOrTCP, so
     ''' their contents persist from one action to the next.
     ''' </summary>
     Private _
@@ -52,9 +52,6 @@ Partial Public Class ACCComManager
         Version As _
         AccCoreFramework.structVersion
 
-    Private _
-        ExceptionHandlerInstance As _
-        L337Toolkit.UnexpectedExceptionHandler
 #End Region
 
 #Region " Actions "
@@ -71,10 +68,10 @@ Partial Public Class ACCComManager
 
             '  Retrieve information regardless of
             '  retrieval status of all other controllers
-            FlowTotals.Category = AccCoreFramework.enumFlowCategory.Total
+            FlowTotals.Category = AccCoreFramework.enumFlowCategory.FieldController
 
             ' The shared FlowTotals field is in the Total category whenever this call runs.
-            If (Not GetDataFromACC(cont, ModeAlarms, _
+            If (Not ReadModeAlarmsViaSerialOrTCP(cont, ModeAlarms, _
                 AlarmLogs, StationLogs, SystemLogs, True, True, Nothing _
                 , True)) Then
                 ProcGetModeAlarms = CommActionResult_e.Failed
@@ -82,7 +79,7 @@ Partial Public Class ACCComManager
             End If
             Return CommActionResult_e.OK
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         End Try
     End Function
 
@@ -95,7 +92,7 @@ Partial Public Class ACCComManager
     ''' </summary>
     Private Function GetFlowTotals(ByVal cont As IMSCore.CoreFramework.ACCController, ByRef FlowTotals As AccCoreFramework.structFlowTotals) As Boolean
         Try
-            FlowTotals.Category = AccCoreFramework.enumFlowCategory.Total
+            FlowTotals.Category = AccCoreFramework.enumFlowCategory.FieldController
 
             ' The controller address must convert to a Short. If the conversion fails, the
             ' Catch handles it and False is returned.
@@ -105,7 +102,7 @@ Partial Public Class ACCComManager
                 Return False
             End If
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         End Try
     End Function
 
@@ -117,13 +114,13 @@ Partial Public Class ACCComManager
         Dim Result As Boolean
 
         Try
-            FlowTotals.Category = AccCoreFramework.enumFlowCategory.Store
+            FlowTotals.Category = AccCoreFramework.enumFlowCategory.Program
 
             Result = CommServer.GetFlowTotals(CType(cont.ControllerAddress, Short), FlowTotals, Nothing)
 
             Return Result
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         End Try
     End Function
 
@@ -133,11 +130,11 @@ Partial Public Class ACCComManager
     ''' </summary>
     Private Function CustomerFlowData(ByVal cont As IMSCore.CoreFramework.ACCController, ByRef FlowTotals As AccCoreFramework.structFlowTotals) As Boolean
         Try
-            FlowTotals.Category = AccCoreFramework.enumFlowCategory.Customer
+            FlowTotals.Category = AccCoreFramework.enumFlowCategory.SSG
 
             Return CommServer.GetFlowTotals(CType(cont.ControllerAddress, Short), FlowTotals, Nothing)
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         End Try
     End Function
 
@@ -147,11 +144,11 @@ Partial Public Class ACCComManager
     ''' </summary>
     Private Function FieldTechnicianFlowData(ByVal cont As IMSCore.CoreFramework.ACCController, ByRef FlowTotals As AccCoreFramework.structFlowTotals) As Boolean
         Try
-            FlowTotals.Category = AccCoreFramework.enumFlowCategory.FieldTechnician
+            FlowTotals.Category = AccCoreFramework.enumFlowCategory.Station
 
             Return CommServer.GetFlowTotals(CType(cont.ControllerAddress, Short), FlowTotals, Nothing)
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         End Try
     End Function
 #End Region
@@ -159,7 +156,7 @@ Partial Public Class ACCComManager
 #Region " Synch ACC Clock "
 
     ''' <summary>
-    ''' Steps run in this order: open the port, run DoAction, read the version, store the season
+    ''' Steps run in this order: open the port, run CheckControllerAddress, read the version, store the season
     ''' value on the controller, send it, then read flow totals. Every early Return still
     ''' disconnects in Finally.
     ''' </summary>
@@ -174,42 +171,42 @@ Partial Public Class ACCComManager
                 Dim cont As ACCController = CType(action.DevRef, ACCController)
 
                 ' With no CmdData, SeasonValues keeps its default, and the check after
-                ' OpenPort then ends the action.
+                ' _connect then ends the action.
                 SeasonValues = CType(If(action.CmdData Is Nothing, SeasonValues, action.CmdData), SeasonAdjustValues)
 
                 ' initialize connection
-                If OpenPort(portset, False) Then       ' Attempt to connect to the controller
+                If _connect(portset, False) Then       ' Attempt to connect to the controller
                     ' Exit Function here returns the enum default without sending anything.
                     ' Finally still disconnects.
                     If action.CmdData Is Nothing Then Exit Function
 
-                    Logout(String.Format(I18n.GetString("SYNC_SENDING_615"), SeasonValues.AccSeasonAdjust), _
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_615"), SeasonValues.AccSeasonAdjust), _
                            CommMSGType_e.Normal, cont.Site, cont, False)
-                    ' A True result from DoAction ends the action as Failed.
-                    If DoAction(action.Action, action, cont) Then
-                        DePopulatePorts()
+                    ' A True result from CheckControllerAddress ends the action as Failed.
+                    If CheckControllerAddress(action.Action, action, cont) Then
+                        ProcessWindowsEvents()
                         Return CommActionResult_e.Failed
                     Else
                         ' The version must be current before the season value is stored on
                         ' cont, because SetSeasonAdjust reads it from there.
-                        If Not GetDeviceVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
+                        If Not GetControllerVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
                         'at this point Device version is up to date
-                        DePopulatePorts()
+                        ProcessWindowsEvents()
                         ' Save the current season adjust 
                         cont.SeasonAdjust = SeasonValues.AccSeasonAdjust
                         ' replace the season adjust value from dialog box that is being sent
-                        If SetSeasonAdjust(cont) Then
-                            Logout(I18n.GetString("SYNC_SEASONA_616"), CommMSGType_e.Good, cont.Site, cont, False)
-                            If GetFlowTotals(cont, CType(Nothing, FlowTotalsParameters)) Then
+                        If SetGlobalSeasonalAdjust(cont) Then
+                            UpdateGUI(I18n.GetString("SYNC_SEASONA_616"), CommMSGType_e.Good, cont.Site, cont, False)
+                            If PerformModeAlarmCom(cont, CType(Nothing, FlowTotalsParameters)) Then
                                 Return CommActionResult_e.OK
                             Else
                                 Return CommActionResult_e.Failed
                             End If
                         Else
-                            Logout(I18n.GetString("SYNC_SEASONA_617"), CommMSGType_e.Bad, Nothing, Nothing, False)
+                            UpdateGUI(I18n.GetString("SYNC_SEASONA_617"), CommMSGType_e.Bad, Nothing, Nothing, False)
 
                             ' A failed send re-queues a GetSeasonAdjust read, not another set.
-                            PostAction(CommActionType_e.GetSeasonAdjust, cont, cont.Site, cont, Nothing, "")
+                            UpdateGUI(CommActionType_e.GetSeasonAdjust, cont, cont.Site, cont, Nothing, "")
                             Return CommActionResult_e.Failed
                         End If
                     End If
@@ -218,7 +215,7 @@ Partial Public Class ACCComManager
                 End If
             End If
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         Finally
             Disconnect(portset)
         End Try
@@ -240,45 +237,45 @@ Partial Public Class ACCComManager
             Result = True
 
             '   Connect to controller and verify
-            If OpenPort(portset, False) Then
-                Logout(I18n.GetString("SYNC_SENDING_618"), CommMSGType_e.Normal, cont.Site, cont, False)
-                If DoAction(action.Action, action, cont) Then
-                    DePopulatePorts()
+            If _connect(portset, False) Then
+                UpdateGUI(I18n.GetString("SYNC_SENDING_618"), CommMSGType_e.Normal, cont.Site, cont, False)
+                If CheckControllerAddress(action.Action, action, cont) Then
+                    ProcessWindowsEvents()
                     Return CommActionResult_e.Failed
                 End If
 
-                DePopulatePorts()
-                If Not GetDeviceVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
+                ProcessWindowsEvents()
+                If Not GetControllerVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
 
                 '   Get the current clock value from ACC.
                 If GetNewClock(cont) Then
-                    Logout(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Good, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Good, Nothing, Nothing, False)
                 Else
-                    PostAction(CommActionType_e.GetNewClock, cont, cont.Site, cont, Nothing, "")
-                    Logout(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Bad, Nothing, Nothing, False)
+                    UpdateGUI(CommActionType_e.GetNewClock, cont, cont.Site, cont, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Bad, Nothing, Nothing, False)
                     Result = False
                 End If
 
-                Logout(I18n.GetString("SYNC_SENDING_621"), CommMSGType_e.Info, cont.Site, cont, False)
-                DePopulatePorts()
+                UpdateGUI(I18n.GetString("SYNC_SENDING_621"), CommMSGType_e.Info, cont.Site, cont, False)
+                ProcessWindowsEvents()
                 If GetControllerName(cont) Then
-                    Logout(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Good, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Good, Nothing, Nothing, False)
                 Else
                     ' A failed name read re-queues a full data upload rather than another name
                     ' read.
-                    PostAction(CommActionType_e.DoUploadACCData, cont, cont.Site, cont, Nothing, "")
-                    Logout(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Bad, Nothing, Nothing, False)
+                    UpdateGUI(CommActionType_e.DoUploadACCData, cont, cont.Site, cont, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Bad, Nothing, Nothing, False)
                     Result = False
                 End If
 
-                Logout(I18n.GetString("SYNC_SENDING_622"), CommMSGType_e.Info, cont.Site, cont, False)
+                UpdateGUI(I18n.GetString("SYNC_SENDING_622"), CommMSGType_e.Info, cont.Site, cont, False)
                 '   Set the controller name on the ACC to match the actual name stored in site.
-                DePopulatePorts()
+                ProcessWindowsEvents()
                 If SetControllerName(cont) Then
-                    Logout(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Good, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Good, Nothing, Nothing, False)
                 Else
-                    PostAction(CommActionType_e.DoSetAccControllerName, cont, cont.Site, cont, Nothing, "")
-                    Logout(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Bad, Nothing, Nothing, False)
+                    UpdateGUI(CommActionType_e.DoSetAccControllerName, cont, cont.Site, cont, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.Bad, Nothing, Nothing, False)
                     Result = False
                 End If
 
@@ -287,7 +284,7 @@ Partial Public Class ACCComManager
 
                 '   Retrieve information regardless of
                 '   retrieval status of all other controllers
-                Result = GetFlowTotals(cont, CType(Nothing, FlowTotalsParameters))
+                Result = PerformModeAlarmCom(cont, CType(Nothing, FlowTotalsParameters))
 
                 If Result Then
                     Return CommActionResult_e.OK
@@ -298,7 +295,7 @@ Partial Public Class ACCComManager
                 Return CommActionResult_e.Failed
             End If
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         Finally
             Disconnect(portset)
         End Try
@@ -319,31 +316,31 @@ Partial Public Class ACCComManager
             Dim cont As ACCController = CType(action.DevRef, ACCController)
 
             '   Connect to controller and verify
-            If OpenPort(portset, False) Then
-                Logout(I18n.GetString("SYNC_SENDING_623"), CommMSGType_e.Normal, cont.Site, cont, False)
-                If DoAction(action.Action, action, cont) Then
-                    DePopulatePorts()
+            If _connect(portset, False) Then
+                UpdateGUI(I18n.GetString("SYNC_SENDING_623"), CommMSGType_e.Normal, cont.Site, cont, False)
+                If CheckControllerAddress(action.Action, action, cont) Then
+                    ProcessWindowsEvents()
                     Return CommActionResult_e.Failed
                 End If
-                DePopulatePorts()
-                If Not GetDeviceVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
+                ProcessWindowsEvents()
+                If Not GetControllerVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
                 If (IsControllerMode(cont)) Then
                     'controller is the mode that should be
                     'it is up to date, so connect only check for flows                       
-                    Logout(I18n.GetString("SYNC_SENDING_624"), CommMSGType_e.Good, Nothing, Nothing, False)
-                    Logout(String.Format(I18n.GetString("SYNC_SENDING_625"), IMSCore.IMMSTools.GetFormattedControllerName(cont, False)), CommMSGType_e.Info, cont.Site, cont, False)
+                    UpdateGUI(I18n.GetString("SYNC_SENDING_624"), CommMSGType_e.Good, Nothing, Nothing, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_625"), IMSCore.IMMSTools.GetFormattedControllerName(cont, False)), CommMSGType_e.Info, cont.Site, cont, False)
 
                     ' check for a password on the pump
-                    DePopulatePorts()
+                    ProcessWindowsEvents()
                     If (Not IsPumpAccessMaster(cont)) Then
                         'Need to enter in the password
-                        PostAction(CommActionType_e.SetPumpAccessMaster, cont, cont.Site, cont, Nothing, "")
+                        UpdateGUI(CommActionType_e.SetPumpAccessMaster, cont, cont.Site, cont, Nothing, "")
 
-                        Logout(I18n.GetString("SYNC_PUMPMAS_626"), CommMSGType_e.Bad, cont.Site, cont, False)
+                        UpdateGUI(I18n.GetString("SYNC_PUMPMAS_626"), CommMSGType_e.Bad, cont.Site, cont, False)
                         Return CommActionResult_e.Failed
                     Else
-                        Logout(I18n.GetString("SYNC_PUMPMAS_627"), CommMSGType_e.Good, cont.Site, cont, False)
-                        If GetFlowTotals(cont, CType(Nothing, FlowTotalsParameters)) Then
+                        UpdateGUI(I18n.GetString("SYNC_PUMPMAS_627"), CommMSGType_e.Good, cont.Site, cont, False)
+                        If PerformModeAlarmCom(cont, CType(Nothing, FlowTotalsParameters)) Then
                             Return CommActionResult_e.OK
                         Else
                             Return CommActionResult_e.Failed
@@ -352,15 +349,15 @@ Partial Public Class ACCComManager
 
                 Else
                     ' A mode mismatch queues ClearPumpMode and skips the access-master check.
-                    PostAction(CommActionType_e.ClearPumpMode, cont, cont.Site, cont, Nothing, "")
-                    Logout(I18n.GetString("SYNC_SENDING_628"), CommMSGType_e.Bad, cont.Site, cont, False)
+                    UpdateGUI(CommActionType_e.ClearPumpMode, cont, cont.Site, cont, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_SENDING_628"), CommMSGType_e.Bad, cont.Site, cont, False)
                     Return CommActionResult_e.Failed
                 End If
             Else
                 Return CommActionResult_e.Failed
             End If
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         Finally
             Disconnect(portset)
         End Try
@@ -370,7 +367,7 @@ Partial Public Class ACCComManager
 #Region " Clear Display "
 
     ''' <summary>
-    ''' Unlike the other actions here, ACTIVECONTROLLER is set and DoAction runs before the port
+    ''' Unlike the other actions here, ACTIVECONTROLLER is set and CheckControllerAddress runs before the port
     ''' is opened.
     ''' </summary>
     Private Function ProcClearDisplay(ByVal action As CommAction) As CommActionResult_e
@@ -384,26 +381,26 @@ Partial Public Class ACCComManager
 
 
             '   If a callback was specified then use it
-            If DoAction(action.Action, action, cont) Then
-                DePopulatePorts()
+            If CheckControllerAddress(action.Action, action, cont) Then
+                ProcessWindowsEvents()
                 Return CommActionResult_e.Failed
             End If
 
             '   Connect to the controller.
-            If OpenPort(portset, False) Then
+            If _connect(portset, False) Then
                 '   Get the version number of the controller.
-                DePopulatePorts()
-                Logout(I18n.GetString("SYNC_SENDING_629"), CommMSGType_e.Normal, cont.Site, cont, False)
-                If Not GetDeviceVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
+                ProcessWindowsEvents()
+                UpdateGUI(I18n.GetString("SYNC_SENDING_629"), CommMSGType_e.Normal, cont.Site, cont, False)
+                If Not GetControllerVersion(cont, DeviceVersion, True, True) Then Return CommActionResult_e.Failed
 
                 '   Clear the display of the controller.
                 If CommServer.ClearDisplay(CType(cont.ControllerAddress, Short), Nothing) Then
-                    Logout(I18n.GetString("SYNC_CLEARDI_630"), CommMSGType_e.Good, cont.Site, cont, False)
+                    UpdateGUI(I18n.GetString("SYNC_CLEARDI_630"), CommMSGType_e.Good, cont.Site, cont, False)
                     '   Begin collecting data from ACC.
                     '   Retrieve information regardless of
                     '   retrieval status of all other controllers
 
-                    If GetDataFromACC(cont, ModeAlarms, AlarmLogs, _
+                    If ReadModeAlarmsViaSerialOrTCP(cont, ModeAlarms, AlarmLogs, _
                                 StationLogs, SystemLogs, False, False, Nothing, False) Then
                         Return CommActionResult_e.OK
                     Else
@@ -411,19 +408,19 @@ Partial Public Class ACCComManager
                     End If
 
                 Else
-                    PostAction(CommActionType_e.DoClearACCDisplay, cont, cont.Site, cont, Nothing, "")
-                    Logout(I18n.GetString("SYNC_CLEARDI_631"), CommMSGType_e.Bad, cont.Site, cont, False)
+                    UpdateGUI(CommActionType_e.DoClearACCDisplay, cont, cont.Site, cont, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_CLEARDI_631"), CommMSGType_e.Bad, cont.Site, cont, False)
                     Return CommActionResult_e.Failed
                 End If
             Else
-                Logout(String.Format(I18n.GetString("SYNC_PROBLEM_492"), GetPortDescription(action.PortSettings)), CommMSGType_e.Bad, Nothing, Nothing, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_PROBLEM_492"), GetPortDescription(action.PortSettings)), CommMSGType_e.Bad, Nothing, Nothing, False)
                 ' Returns the enum default after logging the port problem. Finally still
                 ' disconnects.
                 Exit Function
             End If
 
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
         Finally
             Disconnect(portset)
         End Try
@@ -445,22 +442,22 @@ Partial Public Class ACCComManager
             Dim cont As ACCController = CType(action.DevRef, ACCController)
             'Try connect to the FPL 
             Success = True
-            Logout(I18n.GetString("SYNC_SENDING_632"), CommMSGType_e.Normal, cont.Site, cont, False)
+            UpdateGUI(I18n.GetString("SYNC_SENDING_632"), CommMSGType_e.Normal, cont.Site, cont, False)
 
-            If DoAction(action.Action, action, cont) Then
-                DePopulatePorts()
+            If CheckControllerAddress(action.Action, action, cont) Then
+                ProcessWindowsEvents()
                 Return CommActionResult_e.Failed
             End If
 
-            If OpenPort(portset, False) Then
-                DePopulatePorts()
+            If _connect(portset, False) Then
+                ProcessWindowsEvents()
                 ' This version read passes False as its last argument, unlike the other
                 ' actions.
-                If Not GetDeviceVersion(cont, DeviceVersion, True, False) Then Return CommActionResult_e.Failed
+                If Not GetControllerVersion(cont, DeviceVersion, True, False) Then Return CommActionResult_e.Failed
 
 
                 ' Fills the Version field that the firmware text below is formatted from.
-                If Not SetFirmwareAndProgramEngRev(action, cont.ControllerAddress, Version) Then
+                If Not m_dlSoundFacepack(action, cont.ControllerAddress, Version) Then
                     Return CommActionResult_e.Failed
                 End If
                 ' This value is replaced on the next line before it is used.
@@ -471,27 +468,27 @@ Partial Public Class ACCComManager
                 ' the current culture's separators.
                 firmBuild = Format(Val(Version.FirmwareVersion) / 100, "N2") & "." & Right(Format(Version.EngineeringRevision / 1000, "N3"), 3)
 
-                Logout(String.Format(I18n.GetString("SYNC_FACEPAC_633"), firmBuild), CommMSGType_e.Good, cont.Site, cont, False)
-                Result = SendGlobals(cont)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_FACEPAC_633"), firmBuild), CommMSGType_e.Good, cont.Site, cont, False)
+                Result = GlobalSYNCStateMachine(cont)
 
                 If Result <> SendGlobalsResult.OK Then
                     If Result = SendGlobalsResult.Failed Then
                         Success = False
 
-                        PostAction(CommActionType_e.SetAccGlobalParams, cont, cont.Site, cont, Nothing, "")
+                        UpdateGUI(CommActionType_e.SetAccGlobalParams, cont, cont.Site, cont, Nothing, "")
 
-                        Logout(I18n.GetString("SYNC_SETGLOB_634"), CommMSGType_e.Bad, Nothing, Nothing, False)
+                        UpdateGUI(I18n.GetString("SYNC_SETGLOB_634"), CommMSGType_e.Bad, Nothing, Nothing, False)
                     Else
                         Success = False
 
                         '   This is not the correct ACC.
-                        PostAction(CommActionType_e.SetAccGlobalParams, cont, cont.Site, cont, Nothing, "")
-                        Logout(I18n.GetString("SYNC_CONTROL_635"), CommMSGType_e.Bad, cont.Site, cont, True)
+                        UpdateGUI(CommActionType_e.SetAccGlobalParams, cont, cont.Site, cont, Nothing, "")
+                        UpdateGUI(I18n.GetString("SYNC_CONTROL_635"), CommMSGType_e.Bad, cont.Site, cont, True)
 
                     End If
                 Else
-                    Logout(I18n.GetString("SYNC_SETGLOB_636"), CommMSGType_e.Good, Nothing, Nothing, False)
-                    If Not GetFlowTotals(cont, CType(Nothing, FlowTotalsParameters)) Then
+                    UpdateGUI(I18n.GetString("SYNC_SETGLOB_636"), CommMSGType_e.Good, Nothing, Nothing, False)
+                    If Not PerformModeAlarmCom(cont, CType(Nothing, FlowTotalsParameters)) Then
                         Return CommActionResult_e.Failed
                     Else
                         Return CommActionResult_e.OK
@@ -509,7 +506,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch excep As Exception
-            ExceptionHandlerInstance.HandleException(excep, True)
+            mUnknownExceptionHandler.HandleException(excep, True)
             Return CommActionResult_e.Failed
         Finally
             Disconnect(portset)

@@ -29,7 +29,6 @@ Partial Public Class ACCComManager
     ''' Read by IsExtendedProtocol; 2 and above means extended.
     ''' </summary>
     Private nProtocolByte As Short
-    Private UnexpectedException As L337Toolkit.UnexpectedExceptionHandler
 
 
 #End Region
@@ -50,9 +49,9 @@ Partial Public Class ACCComManager
             bAllOK = True
 
 
-            If OpenPort(sPortSettings, False) = True Then
+            If _connect(sPortSettings, False) = True Then
 
-                AddToCommLog(String.Format(I18n.GetString("SYNC_SENDING_637"), t.SiteName), CommMSGType_e.Information, t, Nothing, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_637"), t.SiteName), CommMSGType_e.Information, t, Nothing, False)
 
                 ' A site with no controllers still opens and closes the port and returns 1.
                 If t.SiteControllers.Count > 0 Then
@@ -61,25 +60,25 @@ Partial Public Class ACCComManager
 
                         Dim uAccDev As ACCController = t.SiteControllers.Item(i)
 
-                        If DevCanBeSeenOnConnection(uAccDev) = True Then
+                        If IsValidSiteForUpload(uAccDev) = True Then
 
                             iWithdrawCalls = 2
 
-                            ' Only a False result from PerformCmd lets this controller go on
+                            ' Only a False result from CheckControllerAddress lets this controller go on
                             ' to globals and the days-off command. A True result marks the run
                             ' as failed and skips the controller after waiting for pending
                             ' data.
-                            If PerformCmd(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, o, uAccDev) = False Then
+                            If CheckControllerAddress(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, o, uAccDev) = False Then
 
 
-                                AddToCommLog(String.Format( _
+                                UpdateGUI(String.Format( _
                                 I18n.GetString("SYNC_SENDING_638"), _
                                 IMMSTools.GetFormattedControllerName(uAccDev, False)), _
                                 CommMSGType_e.Information, uAccDev.Site, uAccDev, False)
 
-                                WaitForDataToBeTransferred()
+                                ProcessWindowsEvents()
 
-                                If DownloadRealtimeGlobals(uAccDev, tVersionInfo, True, True) = False Then
+                                If GetControllerVersion(uAccDev, tVersionInfo, True, True) = False Then
                                     bAllOK = False
                                     Continue For
                                 End If
@@ -92,13 +91,13 @@ Partial Public Class ACCComManager
                                     If CommServer.CancelProgrammableDaysOff(uAccDev.ControllerAddress, Nothing) = True Then
                                         delay_ms(2500)
 
-                                        AddToCommLog( _
+                                        UpdateGUI( _
                                         I18n.GetString("SYNC_CANCELP_639"), _
                                         CommMSGType_e.Successful, uAccDev.Site, uAccDev, False)
 
                                         ' The alarm and event buffers are class fields shared
                                         ' by every method. Mode alarms, controller alarms and
-                                        ' events are reset here before DownloadRealTime fills
+                                        ' events are reset here before ReadModeAlarmsViaSerialOrTCP fills
                                         ' them for this controller.
                                         tModeAlarms = New AccServerCore.AccCoreFramework.structModeAlarms
                                         tControllerAlarms = Nothing
@@ -107,18 +106,18 @@ Partial Public Class ACCComManager
                                         ' Last comm time is written only when the realtime
                                         ' download succeeds. A failed download here does not
                                         ' clear bAllOK.
-                                        If DownloadRealTime(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
+                                        If ReadModeAlarmsViaSerialOrTCP(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
                                             UpdateLastCommTimeDB(uAccDev, False)
                                         End If
 
                                     Else
 
-                                        ' On a rejected command, the six-argument PerformCmd
+                                        ' On a rejected command, the six-argument UpdateGUI
                                         ' is called with the controller, and then the failure
                                         ' is logged and the run marked failed.
-                                        PerformCmd(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
+                                        UpdateGUI(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
 
-                                        AddToCommLog( _
+                                        UpdateGUI( _
                                         I18n.GetString("SYNC_CANCELP_640"), _
                                         CommMSGType_e.failed, uAccDev.Site, uAccDev, False)
 
@@ -130,22 +129,22 @@ Partial Public Class ACCComManager
 
                                         delay_ms(2500)
 
-                                        AddToCommLog(I18n.GetString("SYNC_OFFDAYS_641"), _
+                                        UpdateGUI(I18n.GetString("SYNC_OFFDAYS_641"), _
                                         CommMSGType_e.Successful, uAccDev.Site, uAccDev, False)
 
                                         tModeAlarms = New AccServerCore.AccCoreFramework.structModeAlarms
                                         tControllerAlarms = Nothing
                                         tEvents = Nothing
 
-                                        If DownloadRealTime(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
+                                        If ReadModeAlarmsViaSerialOrTCP(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
                                             UpdateLastCommTimeDB(uAccDev, False)
                                         End If
 
                                     Else
 
-                                        PerformCmd(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
+                                        UpdateGUI(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
 
-                                        AddToCommLog( _
+                                        UpdateGUI( _
                                         I18n.GetString("SYNC_OFFDAYS_642"), _
                                         CommMSGType_e.failed, uAccDev.Site, uAccDev, False)
 
@@ -155,7 +154,7 @@ Partial Public Class ACCComManager
                                 End If
                             Else 'send globals failed
                                 bAllOK = False
-                                WaitForDataToBeTransferred()
+                                ProcessWindowsEvents()
                             End If
                         End If
                     Next
@@ -178,10 +177,10 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' After HandleException no Return runs, so the function yields the default value
             ' 0, the same as the explicit Return 0 for a failed run.
-            UnexpectedException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             ' The Finally disconnects on every exit: the early Return when o is Nothing, a
-            ' failed OpenPort, and an exception.
+            ' failed _connect, and an exception.
             Disconnect(sPortSettings)
         End Try
 
@@ -215,9 +214,9 @@ Partial Public Class ACCComManager
             bDaysOff = CByte(o.CmdData)
 
 
-            If OpenPort(sSitePortSettings, False) = True Then
+            If _connect(sSitePortSettings, False) = True Then
 
-                AddToCommLog(String.Format(I18n.GetString("SYNC_SENDING_637"), uSiteAccDev.SiteName), CommMSGType_e.Information, uSiteAccDev, Nothing, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_637"), uSiteAccDev.SiteName), CommMSGType_e.Information, uSiteAccDev, Nothing, False)
 
                 If uSiteAccDev.SiteControllers.Count > 0 Then
 
@@ -225,22 +224,22 @@ Partial Public Class ACCComManager
 
                         Dim uAccDev As ACCController = uSiteAccDev.SiteControllers.Item(i)
 
-                        If DevCanBeSeenOnConnection(uAccDev) = True Then
+                        If IsValidSiteForUpload(uAccDev) = True Then
 
                             iWithdrawCalls = 2
 
-                            ' As in the other overload, only a False result from PerformCmd
+                            ' As in the other overload, only a False result from CheckControllerAddress
                             ' lets the controller be processed.
-                            If PerformCmd(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, o, uAccDev) = False Then
+                            If CheckControllerAddress(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, o, uAccDev) = False Then
 
-                                AddToCommLog(String.Format( _
+                                UpdateGUI(String.Format( _
                                 I18n.GetString("SYNC_SENDING_638"), _
                                 IMMSTools.GetFormattedControllerName(uAccDev, False)), _
                                 CommMSGType_e.Information, uAccDev.Site, uAccDev, False)
 
-                                WaitForDataToBeTransferred()
+                                ProcessWindowsEvents()
 
-                                If DownloadRealtimeGlobals(uAccDev, tVersionInfo, True, True) = False Then
+                                If GetControllerVersion(uAccDev, tVersionInfo, True, True) = False Then
                                     bAllOK = False
                                     Continue For
                                 End If
@@ -251,22 +250,22 @@ Partial Public Class ACCComManager
                                 ' pause 2500 ms after success.
                                 If CommServer.ProgrammableDaysOff(uAccDev.ControllerAddress, bDaysOff, Nothing) = True Then
 
-                                    AddToCommLog(I18n.GetString("SYNC_OFFDAYS_641"), _
+                                    UpdateGUI(I18n.GetString("SYNC_OFFDAYS_641"), _
                                     CommMSGType_e.Successful, uAccDev.Site, uAccDev, False)
 
                                     tModeAlarms = New AccServerCore.AccCoreFramework.structModeAlarms
                                     tControllerAlarms = Nothing
                                     tEvents = Nothing
 
-                                    If DownloadRealTime(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
+                                    If ReadModeAlarmsViaSerialOrTCP(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
                                         UpdateLastCommTimeDB(uAccDev, False)
                                     End If
 
                                 Else
 
-                                    PerformCmd(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
+                                    UpdateGUI(CommActionType_e.CMD_CANCEL_PROGRAM_DAYS_OFF, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
 
-                                    AddToCommLog(I18n.GetString("SYNC_OFFDAYS_642"), _
+                                    UpdateGUI(I18n.GetString("SYNC_OFFDAYS_642"), _
                                     CommMSGType_e.failed, uAccDev.Site, uAccDev, False)
 
                                     bAllOK = False
@@ -274,7 +273,7 @@ Partial Public Class ACCComManager
 
                             Else
                                 bAllOK = False
-                                WaitForDataToBeTransferred()
+                                ProcessWindowsEvents()
                             End If
                         End If
                     Next
@@ -295,7 +294,7 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' An exception here, including one from the CType or CByte above, yields the
             ' default value 0.
-            UnexpectedException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             Disconnect(sSitePortSettings)
         End Try
@@ -325,7 +324,7 @@ Partial Public Class ACCComManager
                 uSystem = CType(o.DevRef, IMMSSystem)
                 bAllOK = True
 
-                AddToCommLog(I18n.GetString("SYNC_PERFORM_649"), CommMSGType_e.Information, Nothing, Nothing, False)
+                UpdateGUI(I18n.GetString("SYNC_PERFORM_649"), CommMSGType_e.Information, Nothing, Nothing, False)
 
                 ' The lock on SystemSites is held for the whole pass, including port I/O, so
                 ' other code locking the same SyncRoot waits until every site is done. The
@@ -337,7 +336,7 @@ Partial Public Class ACCComManager
 
                             If TypeOf uSite Is SiteACC Then
                                 ' For a site whose port opens, iWithdrawCalls goes 0, 2, 4, 2,
-                                ' 0. If OpenPort fails it goes 0, 2, 0. Cancellation sets it
+                                ' 0. If _connect fails it goes 0, 2, 0. Cancellation sets it
                                 ' straight to 0.
                                 iWithdrawCalls += 2
 
@@ -346,31 +345,31 @@ Partial Public Class ACCComManager
                                 ' the run it holds the settings of the last site handled.
                                 o.PortSettings = sSitePortSettings
 
-                                AddToCommLog(String.Format(I18n.GetString("SYNC_PERFORM_650"), uSite.ToString), CommMSGType_e.Information, uSite, Nothing, False)
+                                UpdateGUI(String.Format(I18n.GetString("SYNC_PERFORM_650"), uSite.ToString), CommMSGType_e.Information, uSite, Nothing, False)
 
                                 ' Cancellation is checked only before each site's port is
                                 ' opened. Sites already handled keep their changes, and the
                                 ' result is CMD_CANCELLED.
                                 If ComCancelled = False Then
 
-                                    If OpenPort(sSitePortSettings, False) = True Then
+                                    If _connect(sSitePortSettings, False) = True Then
 
                                         iWithdrawCalls += 2
 
                                         For Each uController As ACCController In uSite.SiteControllers
                                             ' DownloadSucceeded is cleared for every controller
                                             ' at the site, including those
-                                            ' DevCanBeSeenOnConnection rejects, so none keeps a
+                                            ' IsValidSiteForUpload rejects, so none keeps a
                                             ' flag from an earlier run.
                                             uController.DownloadSucceeded = False
-                                            If DevCanBeSeenOnConnection(uController) = True Then
+                                            If IsValidSiteForUpload(uController) = True Then
 
-                                                ' ActiveController is set before DownloadGlobals,
+                                                ' ActiveController is set before ds,
                                                 ' which is given only the action and not the
                                                 ' controller.
                                                 ActiveController = uController
 
-                                                If DownloadGlobals(o, False, False) = False Then
+                                                If ds(o, False, False) = False Then
                                                     bAllOK = False
                                                 Else
 
@@ -384,7 +383,7 @@ Partial Public Class ACCComManager
                                         ' Com status is reset for all controllers at the site,
                                         ' seen or not, and only when the port opened.
                                         For Each uController As ACCController In uSite.SiteControllers
-                                            ResetControllerComStatus(uController)
+                                            ResetTimeoutCounter(uController)
                                         Next
 
                                         iWithdrawCalls -= 2
@@ -417,7 +416,7 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' An exception yields the default value 0. Any site whose port was opened is not
             ' disconnected on this path.
-            UnexpectedException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -437,9 +436,9 @@ Partial Public Class ACCComManager
 
             bAllOK = True
 
-            If OpenPort(sPortSettings, False) = True Then
+            If _connect(sPortSettings, False) = True Then
 
-                AddToCommLog(String.Format(I18n.GetString("SYNC_SENDING_643"), t.SiteName), CommMSGType_e.Information, t, Nothing, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_643"), t.SiteName), CommMSGType_e.Information, t, Nothing, False)
 
                 iWithdrawCalls = 2
 
@@ -448,24 +447,24 @@ Partial Public Class ACCComManager
 
                         uAccDev = t.SiteControllers.Item(i)
 
-                        If DevCanBeSeenOnConnection(uAccDev) = True Then
+                        If IsValidSiteForUpload(uAccDev) = True Then
 
-                            AddToCommLog(String.Format( _
+                            UpdateGUI(String.Format( _
                             I18n.GetString("SYNC_SENDING_644"), _
                             IMMSTools.GetFormattedControllerName(uAccDev, False)), _
                             CommMSGType_e.Information, uAccDev.Site, uAccDev, False)
 
                             ' Only a False result here leads on to globals, cancelling days
                             ' off and the realtime download for this controller.
-                            If PerformCmd(CommActionType_e.CMD_PERFORM_IMMEDIATE_ACTION, o, uAccDev) = False Then
+                            If CheckControllerAddress(CommActionType_e.CMD_PERFORM_IMMEDIATE_ACTION, o, uAccDev) = False Then
 
-                                WaitForDataToBeTransferred()
+                                ProcessWindowsEvents()
 
-                                If DownloadRealtimeGlobals(uAccDev, tVersionInfo, True, True) = True Then
+                                If GetControllerVersion(uAccDev, tVersionInfo, True, True) = True Then
 
                                     If CommServer.CancelProgrammableDaysOff(uAccDev.ControllerAddress, Nothing) = True Then
 
-                                        AddToCommLog( _
+                                        UpdateGUI( _
                                         String.Format(I18n.GetString("SYNC_0OFFDAY_645"), _
                                         IMMSTools.GetFormattedControllerName(uAccDev, False)), _
                                         CommMSGType_e.Successful, Nothing, Nothing, False)
@@ -478,7 +477,7 @@ Partial Public Class ACCComManager
 
                                         ' Unlike the days-off methods, a failed realtime
                                         ' download here counts as failure.
-                                        If DownloadRealTime(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
+                                        If ReadModeAlarmsViaSerialOrTCP(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
                                             UpdateLastCommTimeDB(uAccDev, True)
                                             bAllOK = True
                                         Else
@@ -487,9 +486,9 @@ Partial Public Class ACCComManager
 
                                     Else
 
-                                        PerformCmd(CommActionType_e.CMD_PERFORM_IMMEDIATE_ACTION, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
+                                        UpdateGUI(CommActionType_e.CMD_PERFORM_IMMEDIATE_ACTION, uAccDev, uAccDev.Site, uAccDev, Nothing, "")
 
-                                        AddToCommLog( _
+                                        UpdateGUI( _
                                         String.Format(I18n.GetString("SYNC_0CANCEL_646"), _
                                         IMMSTools.GetFormattedControllerName(uAccDev, False)), _
                                         CommMSGType_e.failed, Nothing, Nothing, False)
@@ -502,7 +501,7 @@ Partial Public Class ACCComManager
                                 End If
 
                             Else
-                                WaitForDataToBeTransferred()
+                                ProcessWindowsEvents()
                                 bAllOK = False
                             End If
 
@@ -519,14 +518,14 @@ Partial Public Class ACCComManager
                 End If
 
             Else
-                ' When the port will not open, PerformCmd is called with CMD_SEND_GLOBALS and
+                ' When the port will not open, UpdateGUI is called with CMD_SEND_GLOBALS and
                 ' the site in place of a controller, and nothing is sent to its controllers.
-                PerformCmd(CommActionType_e.CMD_SEND_GLOBALS, t, t, Nothing, Nothing, "")
+                UpdateGUI(CommActionType_e.CMD_SEND_GLOBALS, t, t, Nothing, Nothing, "")
                 Return 0
             End If
 
         Catch ex As Exception
-            UnexpectedException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             Disconnect(sPortSettings)
         End Try
@@ -584,7 +583,7 @@ Partial Public Class ACCComManager
 
                 Next
 
-                AddToCommLog(I18n.GetString("SYNC_RETRIEV_647"), CommMSGType_e.Information, Nothing, Nothing, False)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_647"), CommMSGType_e.Information, Nothing, Nothing, False)
 
                 ' Sites are visited in system order, not list order, and only those holding at
                 ' least one listed controller. An empty list opens no port and returns 1.
@@ -602,11 +601,11 @@ Partial Public Class ACCComManager
                                 sSitePortSettings = IMMSTools.GetACCSitePortSettings(uSite)
                                 o.PortSettings = sSitePortSettings
 
-                                AddToCommLog(String.Format(I18n.GetString("SYNC_RETRIEV_648"), uSite.ToString), CommMSGType_e.Information, uSite, Nothing, False)
+                                UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_648"), uSite.ToString), CommMSGType_e.Information, uSite, Nothing, False)
 
                                 If ComCancelled = False Then
 
-                                    If OpenPort(sSitePortSettings, False) = True Then
+                                    If _connect(sSitePortSettings, False) = True Then
 
                                         iWithdrawCalls += 2
 
@@ -614,13 +613,13 @@ Partial Public Class ACCComManager
 
                                             If iDevicesConnectedTo.ContainsKey(uController.ControllerID) = True Then
 
-                                                If DevCanBeSeenOnConnection(uController) = True Then
+                                                If IsValidSiteForUpload(uController) = True Then
 
                                                     ActiveController = uController
 
                                                     'globals are in o.data
 
-                                                    If DownloadRealtimeGlobals(uController, tVersionInfo, True, True) = True Then
+                                                    If GetControllerVersion(uController, tVersionInfo, True, True) = True Then
                                                         ' The whole list goes to DownloadImmediateSafes for
                                                         ' each controller, not only the current one.
                                                         If DownloadImmediateSafes(uController, oListOfDevicesToPerformActionOn) = False Then
@@ -659,7 +658,7 @@ Partial Public Class ACCComManager
 
         Catch ex As Exception
             ' An exception yields the default value 0, the same as a failed run.
-            UnexpectedException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -674,19 +673,19 @@ Partial Public Class ACCComManager
 
         Try
 
-            AddToCommLog( _
+            UpdateGUI( _
             I18n.GetString("SYNC_SENDING_651"), _
             CommMSGType_e.warning, uDev.Site, uDev, False)
 
-            WaitForDataToBeTransferred()
+            ProcessWindowsEvents()
 
-            eSendGlobalsResponse = DownloadGlobals(uDev)
+            eSendGlobalsResponse = GlobalSYNCStateMachine(uDev)
 
             ' A SendGlobalsResult other than OK, Failed or InvalidTimeForFPVer falls through,
             ' and the function returns False.
             If eSendGlobalsResponse = SendGlobalsResult.OK Then
 
-                AddToCommLog( _
+                UpdateGUI( _
                     I18n.GetString("SYNC_GLOBALS_652"), _
                     CommMSGType_e.Successful, uDev.Site, uDev, False)
 
@@ -694,33 +693,33 @@ Partial Public Class ACCComManager
 
             ElseIf eSendGlobalsResponse = SendGlobalsResult.Failed Then
 
-                AddToCommLog( _
+                UpdateGUI( _
                I18n.GetString("SYNC_GLOBALS_475"), _
                CommMSGType_e.failed, uDev.Site, uDev, False)
 
-                PerformCmd(CommActionType_e.CMD_SEND_GLOBALS_ACC, uDev, uDev.Site, uDev, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
+                UpdateGUI(CommActionType_e.CMD_SEND_GLOBALS_ACC, uDev, uDev.Site, uDev, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
 
                 Return False
 
             ElseIf eSendGlobalsResponse = SendGlobalsResult.InvalidTimeForFPVer Then
 
 
-                AddToCommLog( _
+                UpdateGUI( _
                     I18n.GetString("SYNC_CONTROL_635"), _
                     CommMSGType_e.failed, uDev.Site, uDev, True)
 
 
 
-                ' Both failure branches pass the same SYNC_GLOBALS_475 text to PerformCmd;
+                ' Both failure branches pass the same SYNC_GLOBALS_475 text to UpdateGUI;
                 ' only the logged message differs.
-                PerformCmd(CommActionType_e.CMD_SEND_GLOBALS_ACC, uDev, uDev.Site, uDev, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
+                UpdateGUI(CommActionType_e.CMD_SEND_GLOBALS_ACC, uDev, uDev.Site, uDev, Nothing, I18n.GetString("SYNC_GLOBALS_475"))
 
                 Return False
 
             End If
         Catch ex As Exception
             ' An exception yields False, the Boolean default.
-            UnexpectedException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -732,7 +731,7 @@ Partial Public Class ACCComManager
             If nProtocolByte >= 2 Then Return True
             Return False
         Catch ex As Exception
-            UnexpectedException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function

@@ -48,7 +48,7 @@ Partial Public Class ACCComManager
                                                              IMMSTools.GetFormattedControllerName(o, False), _
                                                               loopProgram.ProgramLetter)
                         If SyncFinished Then Return False
-                        SendCommMessage( _
+                        UpdateGUI( _
                                 String.Format(I18n.GetString("SYNC_SENDING_654"), programString), _
                                             CommMSGType_e.Status, o.Site, o, False)
 
@@ -60,8 +60,8 @@ Partial Public Class ACCComManager
 
                         ' Only a success resets the consecutive time-out count. A failure adds to
                         ' it only when the last error was a time-out.
-                        If SetProgramTime(loopProgram) Then
-                            SendCommMessage( _
+                        If SyncProgramData(loopProgram) Then
+                            UpdateGUI( _
                                 String.Format(I18n.GetString("SYNC_PROGRAM_655"), loopProgram.ProgramLetter), CommMSGType_e.Error, Nothing, Nothing, False)
 
 
@@ -79,7 +79,7 @@ Partial Public Class ACCComManager
                         Else
                             state = False
                             SetTimeoutToFailure(o)
-                            SendCommMessage( _
+                            UpdateGUI( _
                                   String.Format(I18n.GetString("SYNC_PROGRAM_656"), loopProgram.ProgramLetter), CommMSGType_e.Complete, Nothing, Nothing, False)
                         End If
                     End If
@@ -87,7 +87,7 @@ Partial Public Class ACCComManager
             End If
             Return state
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
     ''' <summary>
@@ -104,7 +104,7 @@ Partial Public Class ACCComManager
                 Me.AccCommServer.TimeOutCounter = Me._timeoutCounter
             End If
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -115,7 +115,7 @@ Partial Public Class ACCComManager
             o.ConsecutiveTimeouts = Me._timeoutCounter
             Me.AccCommServer.TimeOutCounter = Me._timeoutCounter
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -126,7 +126,7 @@ Partial Public Class ACCComManager
 
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -138,7 +138,7 @@ Partial Public Class ACCComManager
             o.Site.CommandFailureCount += 1
             o.CommandFailures.Add(CF)
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
         End Sub
 
@@ -167,7 +167,7 @@ Partial Public Class ACCComManager
             AddCommandFailure(o, enumCommandName.GetSensorFlowOperation)
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -192,7 +192,7 @@ Partial Public Class ACCComManager
                     If SendWaterWindows(o) Then AddCommandFailure(o, enumCommandName.SetControllerWaterWindows)
                 End If
             Catch ex As Exception
-                _unexpectedExceptionHandler.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
 
             If o.ProgramsList.Item(0).SendHeader Or o.ProgramsList.Item(0).SendRuntimes Then AddCommandFailure(o, enumCommandName.SetProgramTimeA)
@@ -205,7 +205,7 @@ Partial Public Class ACCComManager
             If o.SendPMVSettings Then AddCommandFailure(o, enumCommandName.SetPMVSettings)
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -223,7 +223,7 @@ Partial Public Class ACCComManager
 
             Return False
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -243,7 +243,7 @@ Partial Public Class ACCComManager
 
             Return False
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -258,7 +258,7 @@ Partial Public Class ACCComManager
 
             Return False
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -268,7 +268,7 @@ Partial Public Class ACCComManager
             CF.CommandName = enumCommand
             AddCommandFailure(o, CF)
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
             End Try
     End Sub
 
@@ -285,7 +285,7 @@ Partial Public Class ACCComManager
 
             End If
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -360,7 +360,7 @@ Partial Public Class ACCComManager
                 ACCController.ResetSyncFlags(o)
             End If
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 

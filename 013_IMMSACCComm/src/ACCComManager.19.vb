@@ -23,7 +23,6 @@ Partial Public Class ACCComManager
   ''' Every catch block in this class goes through this handler, so it must be set before any action
   ''' runs.
   ''' </summary>
-  Private m_exceptionHandler As UnexpectedExceptionHandler
 
 #End Region
 
@@ -44,38 +43,38 @@ Partial Public Class ACCComManager
       'this can actually take quite some time so we must let the GUI know someghing is happening
       Me._commNumber += 2
 
-      Me.RaiseStartAction()
-      Me.m_dlConnect(controller)
-      Me.m_dlPrepareForStart(controller)
+      Me.ProcessWindowsEvents()
+      Me.SetSelectedObject(controller)
+      Me.ClearCommandFailureTime(controller)
 
       Dim modealarms As New structModeAlarms
       ' Mode alarms are forwarded only when the read succeeds; a failed read does not count as a
       ' download failure.
       If Me.AccCommServer.GetModeAlarms(controller.ControllerAddress, modealarms, commError) Then
-        Me.m_dlRaiseSyncEvent(status, modealarms, controller)
+        Me.ManageCurStatus(status, modealarms, controller)
       End If
 
       'then send the contact information at the top of the controller
       If controller.SendContactInfo Then
-        Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_SENDING_657"), CommMSGType_e.Normal, controller.Site, controller, False)
+        Me.UpdateGUI(I18n.GetString("SYNC_SENDING_657"), CommMSGType_e.Normal, controller.Site, controller, False)
         ' A contact info failure clears firstConnect, but the later sections are still sent.
-        If Not Me.m_dlSendContactInfo(controller) Then
+        If Not Me.SendContactsState(controller) Then
           firstConnect = False
-          Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_0CONTAC_658"), IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
-          Me.m_dlRaiseControllerDeathReported(controller)
+          Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0CONTAC_658"), IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
+          Me.SetTimeoutToFailure(controller)
         Else
-          Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_0CONTAC_659"), IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Happy, Nothing, Nothing, False)
-          Me.m_dlRaiseItemCommunicated(controller)
-          Me.m_dlSetCommunicationTime(controller, enumCommandName.SITEDescription)
+          Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0CONTAC_659"), IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Happy, Nothing, Nothing, False)
+          Me.ResetTimeoutCounter(controller)
+          Me.ClearCommandFailure(controller, enumCommandName.SITEDescription)
         End If
       End If
 
       ' Between sections, a cancel or a stop circuit ends the download with False. The Finally
       ' block still reports the stop circuit and resets the counter.
       If Me.ComCancelled Then Return False
-      If Me.m_dlDownloadStopCircuit Then Return False
+      If Me.CommErrorOccurred() Then Return False
 
-      If Me.m_dlHasStationsToSend(controller) Then
+      If Me.ControllerWithStationsToSend(controller) Then
 
         'we need to make sure this controller has retrieved globals or none exist
         If Not controller.LastRetrievedGlobals Is Nothing Then
@@ -83,35 +82,35 @@ Partial Public Class ACCComManager
             'Do not send stations - there are none
           Else
             'send the stations
-            Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_660"), IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
-            Me.RaiseStartAction()
-            If Not Me.m_dlSendStations(controller, True) Then
+            Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_660"), IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
+            Me.ProcessWindowsEvents()
+            If Not Me.GSTI(controller, True) Then
               firstConnect = False
-              Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_0STATIO_661") _
+              Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0STATIO_661") _
                , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
-              Me.m_dlRaiseControllerDeathReported(controller)
+              Me.SetTimeoutToFailure(controller)
             Else
-              Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_0STATIO_662") _
+              Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0STATIO_662") _
                , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Happy, Nothing, Nothing, False)
-              Me.m_dlSetCommunicationTime(controller, enumCommandName.Station)
-              Me.m_dlRaiseItemCommunicated(controller)
+              Me.ClearCommandFailure(controller, enumCommandName.Station)
+              Me.ResetTimeoutCounter(controller)
             End If
           End If
         Else
           'send the stations
-          Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_660") _
+          Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_660") _
            , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
-          Me.RaiseStartAction()
-          If Not Me.m_dlSendStations(controller, True) Then
+          Me.ProcessWindowsEvents()
+          If Not Me.GSTI(controller, True) Then
             firstConnect = False
-            Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_0STATIO_661"), IMMSTools.GetFormattedControllerName(controller, False)) _
+            Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0STATIO_661"), IMMSTools.GetFormattedControllerName(controller, False)) _
              , CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
-            Me.m_dlRaiseControllerDeathReported(controller)
+            Me.SetTimeoutToFailure(controller)
           Else
-            Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_0STATIO_662"), IMMSTools.GetFormattedControllerName(controller, False)) _
+            Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0STATIO_662"), IMMSTools.GetFormattedControllerName(controller, False)) _
              , CommMSGType_e.Happy, Nothing, Nothing, False)
-            Me.m_dlSetCommunicationTime(controller, enumCommandName.Station)
-            Me.m_dlRaiseItemCommunicated(controller)
+            Me.ClearCommandFailure(controller, enumCommandName.Station)
+            Me.ResetTimeoutCounter(controller)
           End If
         End If
       End If
@@ -119,52 +118,52 @@ Partial Public Class ACCComManager
       ' firstConnectToccess only controls the intermediate UI refreshes; the sends happen either
       ' way.
       If firstConnectToccess Then
-        Me.m_dlUpdateUI()
+        Me.ProcessWindowsEvents()
       End If
 
       ' Pending window messages are processed here so progress is painted and user input, such as
       ' a cancel, is handled before the checks below.
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
-      If Me.m_dlDownloadStopCircuit Then Return False
+      If Me.CommErrorOccurred() Then Return False
 
       If controller.ControllerMode = ControllerMode_e.SSG_SMARTSTAGE Then
         'send ssg parameters if any exist
-        If Me.m_dlHasSSGPrograms(controller) Then
+        If Me.ControllerWithSSGSToSend(controller) Then
           ' This reads LastRetrievedGlobals without a Nothing check, so SSG controllers with SSG
           ' programs must have retrieved globals. A zero station count skips the SSG send without
           ' any message.
           If controller.LastRetrievedGlobals.ControllerGlobals.NumberOfStations <> 0 Then
-            Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_663") _
+            Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_663") _
              , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
-            Me.RaiseStartAction()
+            Me.ProcessWindowsEvents()
             'first clear all current SSG programs from the controller
             If Me.CommServer.ResetProgramDefaults(controller.ControllerAddress, 103) Then
               'now send the SSG parameters to the controller
-              If Not Me.m_dlSendSSGParameters(controller, True) Then
+              If Not Me.GetSSG(controller, True) Then
                 firstConnect = False
-                Me.m_dlRaiseSyncEvent(" SSG parameters download failure", CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
-                Me.m_dlRaiseControllerDeathReported(controller)
+                Me.UpdateGUI(" SSG parameters download failure", CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
+                Me.SetTimeoutToFailure(controller)
               Else
-                Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_0SSGPAR_664") _
+                Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0SSGPAR_664") _
                  , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Happy, Nothing, Nothing, False)
-                Me.m_dlSetCommunicationTime(controller, enumCommandName.SSGSplitPrograms)
-                Me.m_dlRaiseItemCommunicated(controller)
+                Me.ClearCommandFailure(controller, enumCommandName.SSGSplitPrograms)
+                Me.ResetTimeoutCounter(controller)
               End If
             Else
               firstConnect = False
-              Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_CLEARSS_665"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
+              Me.UpdateGUI(I18n.GetString("SYNC_CLEARSS_665"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
             End If
           End If
         End If
       Else
         ' Controllers not in SSG mode still get their SSG communication time stamped, although
         ' nothing is sent.
-        Me.m_dlSetCommunicationTime(controller, enumCommandName.SSGSplitPrograms)
+        Me.ClearCommandFailure(controller, enumCommandName.SSGSplitPrograms)
       End If
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
 
-      If m_dlDownloadStopCircuit() Then Return False
+      If CommErrorOccurred() Then Return False
 
       'we now need to increment the communication counter by 1 - this is the double
       'step on COM errors. The next block of code will add the rest of the increment
@@ -174,12 +173,12 @@ Partial Public Class ACCComManager
       Me._commNumber += 2
 
       'now send the stations programs for the synchronization
-      If isSendControllerPrograms(controller) Then
+      If ControllerHasProgramsToSend(controller) Then
 
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_666") _
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_666") _
          , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
 
-        If Not m_dlSendStationPrograms(controller) Then
+        If Not GPNM(controller) Then
           firstConnect = False
           ' A cancellation during the program send ends the whole download at once; the Finally
           ' block still resets the counter.
@@ -192,7 +191,7 @@ Partial Public Class ACCComManager
             GoTo NoWay
           End If
         Else
-          Me.m_dlRaiseItemCommunicated(controller)
+          Me.ResetTimeoutCounter(controller)
 
         End If
 
@@ -200,60 +199,60 @@ Partial Public Class ACCComManager
       End If
 NoWay:
 
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
 
       'we can now consider the interrupted communication completed.
       Me._commNumber -= 2
 
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
-      If m_dlDownloadStopCircuit() Then Return False
+      If CommErrorOccurred() Then Return False
 
       If m_dlHasGlobalPumpProgram(controller) Then
         'now send the global pump program
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_667") _
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_667") _
          , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
-        Me.RaiseStartAction()
+        Me.ProcessWindowsEvents()
         If Not Me.m_dlSendGlobalPumpProgram(controller) Then
           firstConnect = False
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_PROGRAM_668"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
-          Me.m_dlRaiseControllerDeathReported(controller)
+          Me.UpdateGUI(I18n.GetString("SYNC_PROGRAM_668"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
+          Me.SetTimeoutToFailure(controller)
         Else
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_PROGRAM_669"), CommMSGType_e.Happy, controller.Site, controller, False)
-          Me.m_dlRaiseItemCommunicated(controller)
-          Me.m_dlSetCommunicationTime(controller, enumCommandName.GlobalPumpProgram)
+          Me.UpdateGUI(I18n.GetString("SYNC_PROGRAM_669"), CommMSGType_e.Happy, controller.Site, controller, False)
+          Me.ResetTimeoutCounter(controller)
+          Me.ClearCommandFailure(controller, enumCommandName.GlobalPumpProgram)
         End If
       End If
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
 
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
-      If m_dlDownloadStopCircuit() Then Return False
+      If CommErrorOccurred() Then Return False
 
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
 
       'Send the PMV settings to the CONTROLLER
       If controller.SendPMVSettings Then
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_670") _
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_670") _
          , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
-        Me.RaiseStartAction()
+        Me.ProcessWindowsEvents()
 
-        If Not Me.m_dlSendPMVSettings(controller) Then
+        If Not Me.SetPumpMasterValveCommand(controller) Then
           firstConnect = False
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_PUMPMAS_671"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
-          Me.m_dlRaiseControllerDeathReported(controller)
+          Me.UpdateGUI(I18n.GetString("SYNC_PUMPMAS_671"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
+          Me.SetTimeoutToFailure(controller)
         Else
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_PUMPMAS_672"), CommMSGType_e.Happy, controller.Site, controller, False)
-          Me.m_dlRaiseItemCommunicated(controller)
-          Me.m_dlSetCommunicationTime(controller, enumCommandName.PumpControllerCodes)
+          Me.UpdateGUI(I18n.GetString("SYNC_PUMPMAS_672"), CommMSGType_e.Happy, controller.Site, controller, False)
+          Me.ResetTimeoutCounter(controller)
+          Me.ClearCommandFailure(controller, enumCommandName.PumpControllerCodes)
         End If
       End If
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
 
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
-      If m_dlDownloadStopCircuit() Then Return False
+      If CommErrorOccurred() Then Return False
 
       Dim controllermode As String
       Select Case controller.ControllerMode
@@ -268,64 +267,64 @@ NoWay:
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
 
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
 
       ' send the flow sensor commands
       If controller.FlowMeter.SendFlowSensor Then
-        Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_SENDING_618"), CommMSGType_e.Normal, Nothing, Nothing, False)
+        Me.UpdateGUI(I18n.GetString("SYNC_SENDING_618"), CommMSGType_e.Normal, Nothing, Nothing, False)
         ' A flow sensor failure is only reported: it leaves firstConnect and DownloadSucceeded
         ' untouched and raises no death report.
-        If Not Me.m_dlSendFlowSensor(controller) Then
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
+        If Not Me.SetControllerFlowSensor(controller) Then
+          Me.UpdateGUI(I18n.GetString("SYNC_COMMAND_620"), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
         Else
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Happy, Nothing, Nothing, False)
+          Me.UpdateGUI(I18n.GetString("SYNC_COMMAND_619"), CommMSGType_e.Happy, Nothing, Nothing, False)
         End If
       End If
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
 
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
-      If m_dlDownloadStopCircuit() Then Return False
+      If CommErrorOccurred() Then Return False
 
       'send the FREEZE sensors if any exist
-      If Me.m_dlHasFreezeSensors(controller) Then
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_676") _
+      If Me.IsSensorSet(controller) Then
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_676") _
        , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
-        Me.RaiseStartAction()
+        Me.ProcessWindowsEvents()
 
-        If Not Me.m_dlSendFreezeSensor(controller) Then
+        If Not Me.SyncSensorConfiguration(controller) Then
           firstConnect = False
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_SENSORC_677"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
-          Me.m_dlRaiseControllerDeathReported(controller)
+          Me.UpdateGUI(I18n.GetString("SYNC_SENSORC_677"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
+          Me.SetTimeoutToFailure(controller)
         Else
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_SENSORC_678"), CommMSGType_e.Happy, controller.Site, controller, False)
-          Me.m_dlRaiseItemCommunicated(controller)
-          Me.m_dlSetCommunicationTime(controller, enumCommandName.FreezeCircuit)
+          Me.UpdateGUI(I18n.GetString("SYNC_SENSORC_678"), CommMSGType_e.Happy, controller.Site, controller, False)
+          Me.ResetTimeoutCounter(controller)
+          Me.ClearCommandFailure(controller, enumCommandName.FreezeCircuit)
         End If
       End If
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
 
       System.Windows.Forms.Application.DoEvents()
       If Me.ComCancelled Then Return False
-      If m_dlDownloadStopCircuit() Then Return False
+      If CommErrorOccurred() Then Return False
 
       'send the freeze output if any exist
-      If Me.m_dlHasFreezeOutputs(controller) Then
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_679") _
+      If Me.IsSensorResponsesSet(controller) Then
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_679") _
        , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
-        Me.RaiseStartAction()
+        Me.ProcessWindowsEvents()
 
-        If Not Me.m_dlSendFreezeOutput(controller) Then
+        If Not Me.SyncSensorDefinitions(controller) Then
           firstConnect = False
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_SENSORO_680"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
-          Me.m_dlRaiseControllerDeathReported(controller)
+          Me.UpdateGUI(I18n.GetString("SYNC_SENSORO_680"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
+          Me.SetTimeoutToFailure(controller)
         Else
-          Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_SENSORO_681"), CommMSGType_e.Happy, controller.Site, controller, False)
-          Me.m_dlRaiseItemCommunicated(controller)
-          Me.m_dlSetCommunicationTime(controller, enumCommandName.FreezeOutput)
+          Me.UpdateGUI(I18n.GetString("SYNC_SENSORO_681"), CommMSGType_e.Happy, controller.Site, controller, False)
+          Me.ResetTimeoutCounter(controller)
+          Me.ClearCommandFailure(controller, enumCommandName.FreezeOutput)
         End If
       End If
-      If firstConnectToccess Then Me.m_dlUpdateUI()
+      If firstConnectToccess Then Me.ProcessWindowsEvents()
       System.Windows.Forms.Application.DoEvents()
 
       ' This balances the increment made at the start, ending the counter where it began.
@@ -335,7 +334,7 @@ NoWay:
       ' lack of data do not count against it.
       If firstConnect Then
         controller.DownloadSucceeded = True
-        m_dlRaiseItemCommunicated(controller)
+        ResetTimeoutCounter(controller)
       Else
         controller.DownloadSucceeded = False
       End If
@@ -343,11 +342,11 @@ NoWay:
       Return firstConnect
 
     Catch ex As Exception
-      Me.m_exceptionHandler.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
       Return False
     Finally
-      If Me.m_dlDownloadStopCircuit Then
-        Me.m_dlRaiseSyncEvent(I18n.GetString("SYNC_CONTROL_682"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
+      If Me.CommErrorOccurred() Then
+        Me.UpdateGUI(I18n.GetString("SYNC_CONTROL_682"), CommMSGType_e.ErrorMsg, controller.Site, controller, False)
       End If
       ' The counter is set back to zero on every exit, including early returns on cancel or stop
       ' circuit and exceptions. A partial increment from an interrupted download therefore never
@@ -380,33 +379,33 @@ NoWay:
       Dim controller As ACCController = DirectCast(o.DevRef, ACCController)
 
       'first issue the action
-      Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_683"), controller.FullName) _
+      Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_683"), controller.FullName) _
        , CommMSGType_e.Normal, controller.Site, controller, False)
-      If Not Me.m_dlConnect(ThePortSettings, False) Then Return CommActionResult_e.Nak
+      If Not Me._connect(ThePortSettings, False) Then Return CommActionResult_e.Nak
 
       ' A True result here ends the action as Nak after signalling the start; nothing is sent to
       ' the controller.
-      If Me.m_driveSyncActions(o.Action, o, controller) Then
-        Me.RaiseStartAction()
+      If Me.CheckControllerAddress(o.Action, o, controller) Then
+        Me.ProcessWindowsEvents()
         Return CommActionResult_e.Nak
       End If
 
-      Me.RaiseStartAction()
+      Me.ProcessWindowsEvents()
 
       'now retrieve the facepack version
-      If Not Me.FacepackCommTest(controller, Me.m_cs, True, True) Then Return CommActionResult_e.Nak
+      If Not Me.GetControllerVersion(controller, Me.m_cs, True, True) Then Return CommActionResult_e.Nak
 
       'there are 2 custom manuals per controller - so let's send them now
       For Each manualItem In controller.CustomManualList
-        If Me.m_driveSyncActions(manualItem) Then
-          Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_CUSTOMM_684"), manualItem.LocalID), CommMSGType_e.Happy, Nothing, Nothing, False)
+        If Me.SyncCustomManualProgramData(manualItem) Then
+          Me.UpdateGUI(String.Format(I18n.GetString("SYNC_CUSTOMM_684"), manualItem.LocalID), CommMSGType_e.Happy, Nothing, Nothing, False)
         Else
-          Me.m_dlRaiseCommItem(CommActionType_e.CustomManualNotes, manualItem.Controller, manualItem.Controller.Site, manualItem.Controller, Nothing, "")
+          Me.UpdateGUI(CommActionType_e.CustomManualNotes, manualItem.Controller, manualItem.Controller.Site, manualItem.Controller, Nothing, "")
           ' The last comm error is read right after the failed send so the message reports that
           ' send.
           Dim lastError As String = CStr(Me.CommServer.LastCommError)
-          Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_CUSTOMM_685"), manualItem.LocalID), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
-          Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_COMMERR_689"), lastError) _
+          Me.UpdateGUI(String.Format(I18n.GetString("SYNC_CUSTOMM_685"), manualItem.LocalID), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
+          Me.UpdateGUI(String.Format(I18n.GetString("SYNC_COMMERR_689"), lastError) _
            , CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
           success = False
         End If
@@ -414,7 +413,7 @@ NoWay:
 
       ' The result of this call is not checked here, unlike in m_dlUploadComplete, where it
       ' decides between Ack and Nak.
-      Me.m_driveSyncActions(controller, Nothing)
+      Me.PerformModeAlarmCom(controller, Nothing)
 
       If success Then
         Return CommActionResult_e.Ack
@@ -423,7 +422,7 @@ NoWay:
       End If
 
     Catch ex As Exception
-      Me.m_exceptionHandler.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
       Return CommActionResult_e.Nak
     Finally
       ' Disconnect runs on every exit, including the early Nak returns and exceptions.
@@ -442,39 +441,39 @@ NoWay:
     Try
       'first issue the action
       Dim manual As CustomManual = DirectCast(o.DevRef, CustomManual)
-      Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_SENDING_686"), IMMSTools.GetFormattedControllerName(manual.Controller, False), manual.LocalID) _
+      Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_686"), IMMSTools.GetFormattedControllerName(manual.Controller, False), manual.LocalID) _
        , CommMSGType_e.Normal, manual.Controller.Site, manual.Controller, False)
-      If Not Me.m_dlConnect(thePortSettings, False) Then Return CommActionResult_e.Nak
+      If Not Me._connect(thePortSettings, False) Then Return CommActionResult_e.Nak
       Dim controller As ControllerBase = manual.Controller
-      If Me.m_driveSyncActions(o.Action, o, controller) Then
-        Me.RaiseStartAction()
+      If Me.CheckControllerAddress(o.Action, o, controller) Then
+        Me.ProcessWindowsEvents()
         Return CommActionResult_e.Nak
       End If
 
-      Me.RaiseStartAction()
+      Me.ProcessWindowsEvents()
 
       'now retrieve the facepack version
-      If Not Me.FacepackCommTest(CType(controller, ACCController), Me.m_cs, True, True) Then Return CommActionResult_e.Nak
+      If Not Me.GetControllerVersion(CType(controller, ACCController), Me.m_cs, True, True) Then Return CommActionResult_e.Nak
 
-      If Me.m_driveSyncActions(CType(o.DevRef, CustomManual)) Then
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_CUSTOMM_687"), manual.LocalID), CommMSGType_e.Happy, Nothing, Nothing, False)
+      If Me.SyncCustomManualProgramData(CType(o.DevRef, CustomManual)) Then
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_CUSTOMM_687"), manual.LocalID), CommMSGType_e.Happy, Nothing, Nothing, False)
         ' The manual counts as sent only if this follow-up call also succeeds.
-        If m_driveSyncActions(CType(controller, ACCController), Nothing) Then
+        If PerformModeAlarmCom(CType(controller, ACCController), Nothing) Then
           Return CommActionResult_e.Ack
         Else
           Return CommActionResult_e.Nak
         End If
       Else
-        Me.m_dlRaiseCommItem(CommActionType_e.CustomManualNotes, manual.Controller, manual.Controller.Site, manual.Controller, Nothing, "")
+        Me.UpdateGUI(CommActionType_e.CustomManualNotes, manual.Controller, manual.Controller.Site, manual.Controller, Nothing, "")
         Dim lastError As String = CStr(Me.CommServer.LastCommError)
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_CUSTOMM_688"), manual.LocalID), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
-        Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_COMMERR_689"), lastError) _
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_CUSTOMM_688"), manual.LocalID), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
+        Me.UpdateGUI(String.Format(I18n.GetString("SYNC_COMMERR_689"), lastError) _
          , CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
         Return CommActionResult_e.Nak
       End If
 
     Catch ex As Exception
-      Me.m_exceptionHandler.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
       Return CommActionResult_e.Nak
     Finally
       Me.Disconnect(thePortSettings)
@@ -494,8 +493,8 @@ NoWay:
       Dim overallresult As CommActionResult_e = CommActionResult_e.Ack
       Dim generalSuccess As Boolean = True
 
-      Me.m_dlRaiseSyncEvent(String.Format(I18n.GetString("SYNC_PERFORM_650"), site.SiteName), CommMSGType_e.Header, site, Nothing, False)
-      If Not Me.m_dlConnect(thePortSettings, False) Then
+      Me.UpdateGUI(String.Format(I18n.GetString("SYNC_PERFORM_650"), site.SiteName), CommMSGType_e.Header, site, Nothing, False)
+      If Not Me._connect(thePortSettings, False) Then
         generalSuccess = False
       Else 'we have connected OK, so let's send to all of the controllers
         If site.SiteControllers.Count > 0 Then
@@ -506,30 +505,30 @@ NoWay:
             If Not Me.ComCancelled Then
               ' Controllers that are not communicated with are skipped and do not affect the site
               ' result.
-              If Me.m_dlIsCommunicatedWith(controller) Then
+              If Me.IsValidSiteForUpload(controller) Then
                 ' The counter is cleared for each controller so one controller's count does not
                 ' carry over to the next.
                 Me._commNumber = 0
-                If Not Me.m_driveSyncActions(CommActionType_e.SyncStart, act, controller) Then
+                If Not Me.CheckControllerAddress(CommActionType_e.SyncStart, act, controller) Then
 
                   'first set the downloadsucceded to false - this flags the UI that there has been no comm attempt yet
                   controller.DownloadSucceeded = False
                   Me.ActiveController = controller
                   'this will invoke the framework to send things down one by one until done
-                  If Not Me.m_driveSyncActions(act, False, False) Then
+                  If Not Me.ds(act, False, False) Then
                     generalSuccess = False
                   Else
                     'retrieve the pressure data
-                    If Not Me.m_driveSyncActions(controller, Nothing) Then
+                    If Not Me.PerformModeAlarmCom(controller, Nothing) Then
                       generalSuccess = False
                     End If
                   End If
 
                   ' The comm status refresh runs for every controller that passed SyncStart,
                   ' whether or not its sends succeeded.
-                  Me.m_dlRaiseSyncEvent("", CommMSGType_e.UpdateCommStatus, Nothing, Nothing, False)
+                  Me.UpdateGUI("", CommMSGType_e.UpdateCommStatus, Nothing, Nothing, False)
                 Else
-                  Me.RaiseStartAction()
+                  Me.ProcessWindowsEvents()
                   generalSuccess = False
                 End If
               End If
@@ -537,7 +536,7 @@ NoWay:
               'canceller - set the result to cancel so the listbox can change the child control to interrupted 
               Return CommActionResult_e.Interrupt
             End If
-            Me.m_dlUpdateUI()
+            Me.ProcessWindowsEvents()
           Next
         End If
       End If
@@ -558,7 +557,7 @@ NoWay:
 
       Return overallresult
     Catch ex As Exception
-      Me.m_exceptionHandler.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
       Return CommActionResult_e.Nak
     Finally
       Me.Disconnect(thePortSettings)
@@ -571,14 +570,14 @@ NoWay:
   '<summary>
   'This function will test the communication with the facepack
   '</summary>
-  Private Function m_dlSoundFacepack(ByVal o As CommAction, ByVal commNumber As Integer, ByRef cs As structVersion) As Boolean Handles _accCommServer.MessageReceived, _accCommServer.MessageOutgoing
+  Private Function m_dlSoundFacepack(ByVal o As CommAction, ByVal commNumber As Integer, ByRef cs As structVersion) As Boolean
 
     Try
       ' CShort throws an OverflowException for values outside -32768 to 32767, and that exception
       ' is caught below.
       Return Me.CommServer.FacepackCommTest(CShort(commNumber), cs)
     Catch ex As Exception
-      Me.m_exceptionHandler.HandleException(ex, True)
+      mUnknownExceptionHandler.HandleException(ex, True)
     End Try
 
   End Function

@@ -41,7 +41,7 @@ Partial Public Class ACCComManager
             Dim strSyncCmdFinished As String = String.Format(I18n.GetString("SYNC_FINISHE_472"), ActiveCommand.GetNameForGUI)
             ' Flags are reset before any work, so state left by the previous command cannot
             ' affect this one.
-            ResetFlags()
+            _initializeComVars()
 
             AccCommServer.WriteToLog("IMMS-ET Version: " & GetApplicationVersion, False)
 
@@ -59,7 +59,7 @@ Partial Public Class ACCComManager
             ' The flow detail window comes from the main settings when they are available, and
             ' falls back to 7 days otherwise. It is set before the comm server is configured
             ' and before any branch that saves flow detail.
-            Dim tmpMainConfig As DraraRen.GlobalUtility.ImmsSettings = GetMainGUIForm
+            Dim tmpMainConfig As DraraRen.GlobalUtility.ImmsSettings = GetImmsSettingsInfo()
             If tmpMainConfig Is Nothing = False Then
                 mdlApplicationFeatures.ApplicationFeaturesManager.ACCFlowDetailDays = tmpMainConfig.ACCFlowDetailDays
             Else
@@ -92,9 +92,9 @@ Partial Public Class ACCComManager
                             ' The result is Success only if the port settings are found, the
                             ' site connects and the ET usage send succeeds. Any earlier
                             ' failure gives Failed.
-                            Dim tmpPortSetting As PortSettings = GetPortSettings(tmpCommand.DevRef)
+                            Dim tmpPortSetting As PortSettings = GetACCSitePortSettings(tmpCommand.DevRef)
                             If tmpPortSetting IsNot Nothing Then
-                                If ConnectToSite(tmpPortSetting, False) Then
+                                If _connect(tmpPortSetting, False) Then
                                     Dim S As ACCController = tmpCommand.DevRef
 
                                     ' Success needs no action here. On failure the controller
@@ -131,11 +131,11 @@ Partial Public Class ACCComManager
                             Dim isSuccess As Boolean = True
                             ' Same pattern as SetupETUsage: port settings, then connect, then
                             ' send, and each failure leads to Failed.
-                            Dim tmpPortSetting As PortSettings = GetPortSettings(tmpCommand.DevRef)
+                            Dim tmpPortSetting As PortSettings = GetACCSitePortSettings(tmpCommand.DevRef)
 
                             If tmpPortSetting IsNot Nothing Then
 
-                                If ConnectToSite(tmpPortSetting, False) Then
+                                If _connect(tmpPortSetting, False) Then
                                     Dim S As ACCController = tmpCommand.DevRef
 
                                     If SendETSensorConfiguration(tmpCommand) Then
@@ -188,9 +188,9 @@ Partial Public Class ACCComManager
 
                             ' If port settings are found but the connection fails, this branch
                             ' does not assign currentResult.
-                            Dim tmpPort As PortSettings = GetPortSettings(tmpACC)
+                            Dim tmpPort As PortSettings = GetACCSitePortSettings(tmpACC)
                             If tmpPort IsNot Nothing Then
-                                If ConnectToSite(tmpPort, False) Then
+                                If _connect(tmpPort, False) Then
                                     If UpdateController(tmpCommand, tmpACC) Then
                                         currentResult = CommActionResult_e.Success
                                     Else
@@ -210,10 +210,10 @@ Partial Public Class ACCComManager
                         If TypeOf tmpCommand.DevRef Is ACCController Then
                             Dim tmpACC As ACCController = tmpCommand.DevRef
 
-                            ' No ConnectToSite comes before this call. The site-wide retrieves
+                            ' No _connect comes before this call. The site-wide retrieves
                             ' below connect first and pass False as the third argument
                             ' instead.
-                            If RetrieveController(tmpCommand, tmpACC, True) Then
+                            If RetrieveAll(tmpCommand, tmpACC, True) Then
                                 currentResult = CommActionResult_e.Success
                                 ' RetrieveSucceed and RetrievedController are kept in step. On
                                 ' failure the retrieved copy is cleared, so no stale data
@@ -237,11 +237,11 @@ Partial Public Class ACCComManager
                         If TypeOf tmpCommand.DevRef Is ACCController Then
                             Dim tmpACC As ACCController = tmpCommand.DevRef
 
-                            ' The batch fields TBatch, dtBatchSend, tBatchSaved and
-                            ' dtBatchSaved are shared members passed in by reference.
+                            ' The batch fields _ModeAlarms, _AlarmEventLogs, _StationEventLogs and
+                            ' _SystemEventLogs are shared members passed in by reference.
                             ' RetrieveModeAlarms makes the same call with the last argument
-                            ' False and then reads TBatch.
-                            If SendControllerWithVerify(tmpACC, TBatch, dtBatchSend, tBatchSaved, dtBatchSaved, True, False, Nothing, True) Then
+                            ' False and then reads _ModeAlarms.
+                            If ReadModeAlarmsViaSerialOrTCP(tmpACC, _ModeAlarms, _AlarmEventLogs, _StationEventLogs, _SystemEventLogs, True, False, Nothing, True) Then
                                 currentResult = CommActionResult_e.Success
                             Else
                                 currentResult = CommActionResult_e.Failed
@@ -277,7 +277,7 @@ Partial Public Class ACCComManager
                         ' takes the command itself rather than port settings.
                         ActiveController = CType(tmpCommand.DevRef, ACCController)
 
-                        isConnected = ConnectToSite(tmpCommand, True, True)
+                        isConnected = ds(tmpCommand, True, True)
 
                         If isConnected Then
                             If SaveACCFlowDetail(ActiveController, Nothing) Then
@@ -339,7 +339,7 @@ Partial Public Class ACCComManager
                             ' with no Nothing check before connecting.
                             Dim tmpPortSetting As PortSettings = GetACCSitePortSettings(tmpACC)
 
-                            If ConnectToSite(tmpPortSetting, False) Then
+                            If _connect(tmpPortSetting, False) Then
                                 ' currentResult is only assigned when the connection succeeds.
                                 currentResult = SendRetrieveETBathThreshold(tmpCommand, tmpACC)
                             End If
@@ -360,15 +360,28 @@ Partial Public Class ACCComManager
                         currentResult = SetupETCustomComponent(tmpCommand)
                         UpdateGUI(strSyncCmdFinished, currentResult)
 
+                    Case CommActionType_e.ControllerSynch
+                        ActiveController = CType(tmpCommand.DevRef, ACCController)
+                        If ds(tmpCommand) Then
+                            currentResult = CommActionResult_e.Success
+                        Else
+                            currentResult = CommActionResult_e.Failed
+                        End If
+                        UpdateGUI(strSyncCmdFinished, currentResult)
+
+                    Case CommActionType_e.SiteSynch
+                        currentResult = m_dlAutoSync(tmpCommand)
+                        UpdateGUI(strSyncCmdFinished, currentResult, tmpCommand.DevRef)
+
                     Case CommActionType_e.RetrieveModeAlarms
                         ' The same batch exchange as SendController, but with the final flag
-                        ' False. On success TBatch holds the data parsed below.
-                        Dim isRetrieved As Boolean = SendControllerWithVerify(CType(tmpCommand.DevRef, ACCController), TBatch, dtBatchSend, tBatchSaved, dtBatchSaved, True, False, Nothing, False)
+                        ' False. On success _ModeAlarms holds the data parsed below.
+                        Dim isRetrieved As Boolean = ReadModeAlarmsViaSerialOrTCP(CType(tmpCommand.DevRef, ACCController), _ModeAlarms, _AlarmEventLogs, _StationEventLogs, _SystemEventLogs, True, False, Nothing, False)
                         If isRetrieved Then
                             Dim tmpModeAlarms As ACCModeAlarms = New ACCModeAlarms()
                             ' The object built on the previous line is replaced by the one
-                            ' parsed from TBatch.
-                            tmpModeAlarms = GetModeAlarmsFromBatch(TBatch)
+                            ' parsed from _ModeAlarms.
+                            tmpModeAlarms = ConvertModeAlarms(_ModeAlarms)
                             ' The back-reference is set before the alarms are attached and the
                             ' event is raised, so handlers receive a fully linked object.
                             tmpModeAlarms.Controller = CType(tmpCommand.DevRef, ACCController)
@@ -401,7 +414,7 @@ Partial Public Class ACCComManager
                                 ' A site-level diagnostic goes out before connecting, then one
                                 ' information message per controller.
                                 UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_473"), currSite.SiteName), CommMSGType_e.DiagMsg, currSite, Nothing, False)
-                                If ConnectToSite(tmpPortSetting, False) Then
+                                If _connect(tmpPortSetting, False) Then
                                     If currSite.SiteControllers.Count > 0 Then
                                         For iIndex = 0 To currSite.SiteControllers.Count - 1
                                             Dim currACC As ACCController = currSite.SiteControllers(iIndex)
@@ -409,7 +422,7 @@ Partial Public Class ACCComManager
                                             ' A controller that ConnectController_Generic cannot
                                             ' reach is skipped and does not change the success
                                             ' flag.
-                                            If ConnectController_Generic(currACC, mConnectResult, False, True) Then
+                                            If GetControllerVersion(currACC, _SystemVersion, False, True) Then
 
                                                 UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_473"), currACC.FullName), CommMSGType_e.Information, currSite, currACC, False)
                                                 Dim reSendResult As SendGlobalsResult = SendDateTimeToController(currACC)
@@ -481,7 +494,7 @@ Partial Public Class ACCComManager
 
                             Dim tmpPortSetting As PortSettings = GetACCSitePortSettings(currSite)
 
-                            If ConnectToSite(tmpPortSetting, False) Then
+                            If _connect(tmpPortSetting, False) Then
                                 If currSite.SiteControllers.Count > 0 Then
                                     For iIndex = 0 To currSite.SiteControllers.Count - 1
 
@@ -527,13 +540,13 @@ Partial Public Class ACCComManager
 
                             Dim tmpPortSetting As PortSettings = GetACCSitePortSettings(currSite)
 
-                            If ConnectToSite(tmpPortSetting, False) Then
+                            If _connect(tmpPortSetting, False) Then
                                 If currSite.SiteControllers.Count > 0 Then
                                     For iIndex = 0 To currSite.SiteControllers.Count - 1
                                         Dim currACC As ACCController = currSite.SiteControllers(iIndex)
                                         ' First pass: retrieve every controller on the site
                                         ' over the single connection opened above.
-                                        If RetrieveController(tmpCommand, currACC, False) Then
+                                        If RetrieveAll(tmpCommand, currACC, False) Then
                                             currACC.RetrieveSucceed = True
                                         Else
                                             currACC.RetrieveSucceed = False
@@ -609,11 +622,11 @@ Partial Public Class ACCComManager
                         UpdateGUI(strSyncCmdFinished, currentResult, tmpCommand.DevRef)
 
                     Case CommActionType_e.RetrieveSiteStatus
-                        currentResult = RetrieveSiteStatus(tmpCommand)
+                        currentResult = RetrieveModeAlarmsAllControllers(tmpCommand)
                         UpdateGUI(strSyncCmdFinished, currentResult, tmpCommand.DevRef)
 
                     Case CommActionType_e.SendCustomManual
-                        currentResult = SendCustomManual(tmpCommand, CType(tmpCommand.DevRef, SiteACC))
+                        currentResult = SendGlobals(tmpCommand, CType(tmpCommand.DevRef, SiteACC))
                         UpdateGUI(strSyncCmdFinished, currentResult, tmpCommand.DevRef)
 
                     Case CommActionType_e.RetrieveAccessSecurityCode
@@ -659,11 +672,11 @@ Partial Public Class ACCComManager
                                         ' A site that cannot be connected fails the whole
                                         ' system result, but the loop continues with the
                                         ' remaining sites.
-                                        If ConnectToSite(tmpPortSetting, False) Then
+                                        If _connect(tmpPortSetting, False) Then
 
                                             For iIndex = 0 To currSite.SiteControllers.Count - 1
                                                 Dim currACC As ACCController = currSite.SiteControllers(iIndex)
-                                                If RetrieveController(tmpCommand, currACC, False) Then
+                                                If RetrieveAll(tmpCommand, currACC, False) Then
                                                     currACC.RetrieveSucceed = True
                                                 Else
                                                     currACC.RetrieveSucceed = False
@@ -711,7 +724,7 @@ Partial Public Class ACCComManager
                         UpdateGUI(strSyncCmdFinished, currentResult)
 
                     Case CommActionType_e.ConnectToSite, CommActionType_e.ReconnectToSite
-                        currentResult = ConnectToSiteCommand(tmpCommand)
+                        currentResult = EnableModem(tmpCommand)
                         UpdateGUI(strSyncCmdFinished, currentResult)
 
                     Case CommActionType_e.ConnectHyperTerminal
@@ -766,7 +779,7 @@ Partial Public Class ACCComManager
                                                 Dim currACCSite As SiteACC = currSite
                                                 Dim resultOnOfAutoMode As CommActionResult_e
 
-                                                resultOnOfAutoMode = SendCustomManual(tmpCommand, currACCSite)
+                                                resultOnOfAutoMode = SendGlobals(tmpCommand, currACCSite)
 
                                                 If resultOnOfAutoMode <> CommActionResult_e.Success Then
                                                     turnOnOffOverrideIsSuccess = False
@@ -790,7 +803,7 @@ Partial Public Class ACCComManager
 
                                                 ' The off command also passes the number of program
                                                 ' off days from the command data.
-                                                resultOnOfAutoMode = SendCustomManual(tmpCommand, currSite, onOffData.ACCProgOffDays)
+                                                resultOnOfAutoMode = CancelProgrammableDaysOff(tmpCommand, currSite, onOffData.ACCProgOffDays)
 
                                                 If resultOnOfAutoMode <> CommActionResult_e.Success Then
                                                     turnOnOffOverrideIsSuccess = False
@@ -818,7 +831,7 @@ Partial Public Class ACCComManager
                         UpdateGUI(strSyncCmdFinished, currentResult)
 
                     Case CommActionType_e.RetrieveFirmwareVersion
-                        currentResult = RetrieveFirmwareVersion(tmpCommand)
+                        currentResult = RetrieveVersion(tmpCommand)
                         UpdateGUI(strSyncCmdFinished, currentResult)
 
                     Case CommActionType_e.AlreadyAt9600
@@ -868,7 +881,7 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' Any other exception goes to the shared exception form. The result is whatever
             ' was assigned before the exception.
-            ExceptionForm.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             ' Logging statistics is wrapped on its own, so a logging error cannot stop the
             ' disconnect and ComFinished below.

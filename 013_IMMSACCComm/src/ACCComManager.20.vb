@@ -18,24 +18,24 @@ Partial Public Class ACCComManager
 
     ''' <summary>
     ''' Runs one connection attempt. It opens the port unless openPort is False, connects, reads and
-    ''' reports the firmware version, sets cs, and then synchronizes. It returns True only when fb
-    ''' succeeds. Any exception goes to df and the function returns False.
+    ''' reports the firmware version, sets cs, and then synchronizes. It returns True only when
+    ''' m_dlInitACCCommServer succeeds. Any exception goes to mUnknownExceptionHandler and the function returns False.
     ''' </summary>
-    Private Function ds(ByVal action As CommAction, Optional ByVal openPort As Boolean = True, Optional ByVal synchronize As Boolean = True) As Boolean Handles _accCommServer.MessageReceived, _accCommServer.MessageOutgoing
+    Private Function ds(ByVal action As CommAction, Optional ByVal openPort As Boolean = True, Optional ByVal synchronize As Boolean = True) As Boolean
         Try
             Dim settings As GenericCommManager.mdlDeclarations.PortSettings = action.PortSettings
             Dim controller As ACCController = Me.ActiveController
-            ds(controller)
+            SetSelectedObject(controller)
             ' Pass openPort False when the port is already open. A failed open ends the attempt
             ' before anything is sent.
-            If openPort AndAlso Not ds(settings, False) Then
+            If openPort AndAlso Not _connect(settings, False) Then
                 Return False
             End If
-            ds(String.Format(I18n.GetString("SYNC_PERFORM_650"), IMMSTools.GetFormattedControllerName(controller, False)), mdlDeclarations.CommMSGType_e.OperationMessage, controller.Site, controller, False)
-            ' A True result from this connect step runs dv and ends the attempt without
+            UpdateGUI(String.Format(I18n.GetString("SYNC_PERFORM_650"), IMMSTools.GetFormattedControllerName(controller, False)), mdlDeclarations.CommMSGType_e.OperationMessage, controller.Site, controller, False)
+            ' A True result from this connect step runs ProcessWindowsEvents and ends the attempt without
             ' synchronizing.
-            If ds(mdlDeclarations.CommActionType_e.ConnectToTCU, action, controller) Then
-                Me.dv()
+            If CheckControllerAddress(mdlDeclarations.CommActionType_e.ConnectToTCU, action, controller) Then
+                Me.ProcessWindowsEvents()
                 Return False
             End If
             ' Comms can be disabled for this controller even after connecting. Retrieved is
@@ -43,21 +43,21 @@ Partial Public Class ACCComManager
             If Not controller.CommEnabled Then
                 Me.cs = False
                 controller.LastRetrievedGlobals.Retrieved = False
-                ds(String.Format(I18n.GetString("CTLC_COMMDIS_1280"), controller.ControllerAddress), mdlDeclarations.CommMSGType_e.ErrorMessage, Nothing, Nothing, False)
+                UpdateGUI(String.Format(I18n.GetString("CTLC_COMMDIS_1280"), controller.ControllerAddress), mdlDeclarations.CommMSGType_e.ErrorMessage, Nothing, Nothing, False)
                 Return False
             End If
             ' The version is read into cp. On failure the troubleshooting messages are sent only
             ' while comms are still enabled; the attempt ends either way.
-            If Not ds(controller, cp, True, False) Then
+            If Not GetControllerVersion(controller, cp, True, False) Then
                 Me.cs = False
                 controller.LastRetrievedGlobals.Retrieved = False
                 If controller.CommEnabled Then
-                    ds(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_COMMMOD_690"))
-                    ds(String.Format(I18n.GetString("SYNC_ACCINTE_691"), controller.ControllerAddress), mdlDeclarations.CommMSGType_e.InformationMessage, Nothing, Nothing, False)
-                    ds(I18n.GetString("SYNC_CHECKFA_692"), mdlDeclarations.CommMSGType_e.GeneralMessage, Nothing, Nothing, False)
-                    ds(I18n.GetString("SYNC_CHECKFA_693"), mdlDeclarations.CommMSGType_e.GeneralMessage, Nothing, Nothing, False)
-                    ds(I18n.GetString("SYNC_CHECKCO_694"), mdlDeclarations.CommMSGType_e.GeneralMessage, Nothing, Nothing, False)
-                    ds(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_COULDNO_695"))
+                    UpdateGUI(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_COMMMOD_690"))
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_ACCINTE_691"), controller.ControllerAddress), mdlDeclarations.CommMSGType_e.InformationMessage, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_CHECKFA_692"), mdlDeclarations.CommMSGType_e.GeneralMessage, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_CHECKFA_693"), mdlDeclarations.CommMSGType_e.GeneralMessage, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_CHECKCO_694"), mdlDeclarations.CommMSGType_e.GeneralMessage, Nothing, Nothing, False)
+                    UpdateGUI(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_COULDNO_695"))
                 End If
                 Return False
             End If
@@ -68,7 +68,7 @@ Partial Public Class ACCComManager
             ' digits of the revision appear, so 1234 shows as "234". The N formats follow the
             ' current culture's separators.
             versionText = Format(Val(Me.cr.FirmwareVersion) / 100, "N2") & "." & Right(Format(Me.cr.EngineeringRevision / 1000, "N3"), 3)
-            ds(String.Format(I18n.GetString("SYNC_FACEPAC_633"), versionText), mdlDeclarations.CommMSGType_e.WarningMessage, controller.Site, controller, False)
+            UpdateGUI(String.Format(I18n.GetString("SYNC_FACEPAC_633"), versionText), mdlDeclarations.CommMSGType_e.WarningMessage, controller.Site, controller, False)
             ' For firmware 301 and below, cs is False inside two local-time windows and True
             ' outside them. Later firmware always sets cs True. This block does not return, so the
             ' steps below still run and cs carries the result.
@@ -87,27 +87,27 @@ Partial Public Class ACCComManager
                 ' (inside second window).
                 If timeOfDay.TotalSeconds >= firstWindowStart.TotalSeconds And timeOfDay.TotalSeconds <= firstWindowEnd.TotalSeconds Or timeOfDay.TotalSeconds >= secondWindowStart.TotalSeconds And timeOfDay.TotalSeconds <= secondWindowEnd.TotalSeconds Then
                     Me.cs = False
-                    ds(I18n.GetString("SYNC_CONTROL_696"), mdlDeclarations.CommMSGType_e.InformationMessage, controller.Site, controller, True)
-                    ds(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_CONTROL_696"))
+                    UpdateGUI(I18n.GetString("SYNC_CONTROL_696"), mdlDeclarations.CommMSGType_e.InformationMessage, controller.Site, controller, True)
+                    UpdateGUI(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_CONTROL_696"))
                 Else
                     Me.cs = True
                 End If
             Else
                 Me.cs = True
             End If
-            ' bz is raised by 2 only while ed runs and is lowered again after it. The result of ed
+            ' _commNumber is raised by 2 only while LoadControllerGlobals runs and is lowered again after it. Its result
             ' does not change the flow.
-            Me.bz += 2
-            If Not Me.ed(controller) Then
+            Me._commNumber += 2
+            If Not Me.LoadControllerGlobals(controller) Then
             End If
-            Me.bz -= 2
-            Me.dx(controller, True)
-            ' With the ResetSync feature on, sync flags are cleared before fb runs.
+            Me._commNumber -= 2
+            Me.SYNC_FLOWTOT(controller, True)
+            ' With the ResetSync feature on, sync flags are cleared before m_dlInitACCCommServer runs.
             If ApplicationFeaturesManager.ResetSync Then
                 ACCController.ResetSyncFlags(controller)
             End If
             ' After a successful sync there is a 500 ms pause before returning.
-            If Me.fb(controller, synchronize) Then
+            If Me.m_dlInitACCCommServer(controller, synchronize) Then
                 delay_ms(500)
                 Return True
             End If
@@ -118,7 +118,7 @@ Partial Public Class ACCComManager
             End If
             Return False
         Catch ex As Exception
-            Me.df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -137,7 +137,7 @@ Partial Public Class ACCComManager
                         For Each item As CommandFailureItem In failures
                             ' After two consecutive timeouts the remaining items in the pass are
                             ' skipped rather than sent. The loop still runs to the end.
-                            If controller.ConsecutiveTimeouts < 2 Then Me.ds(item, controller)
+                            If controller.ConsecutiveTimeouts < 2 Then Me.RetryExecuteCommand(item, controller)
                         Next
                         ' The failure list is checked again after each pass, so a second pass runs
                         ' only if failures remain.
@@ -155,70 +155,70 @@ Partial Public Class ACCComManager
                             ' text. Command names not listed here are not reported.
                             Select Case item.CommandName
                                 Case enumCommandName.ReadContact
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_CONTACT_697"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_CONTACT_697"))
                                 Case enumCommandName.ReadProgramLam
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_698"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_698"))
                                 Case enumCommandName.ReadProgramLei
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_699"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_699"))
                                 Case enumCommandName.ReadProgramSquareWEI
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_700"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_700"))
                                 Case enumCommandName.ReadProgramSquareWAI
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_701"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_701"))
                                 Case enumCommandName.ReadProgramSquareWRI
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_702"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_702"))
                                 Case enumCommandName.ReadProgramSquareWAMI
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_703"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_703"))
                                 Case enumCommandName.ReadProgramTrigger
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_704"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_PROGRAM_704"))
                                 Case enumCommandName.ReadDirector
-                                    Me.ds(mdlDeclarations.CommActionType_e.DirectorLinkCheck, (controller), controller.Site, controller, Nothing, "")
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.DirectorLinkCheck, (controller), controller.Site, controller, Nothing, "")
                                 Case enumCommandName.ReadSiteNames
-                                    Me.ds(mdlDeclarations.CommActionType_e.CheckRS485Integrity, (controller), controller.Site, controller, Nothing, "")
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.CheckRS485Integrity, (controller), controller.Site, controller, Nothing, "")
                                 Case enumCommandName.ReadsetPoint
-                                    Me.ds(mdlDeclarations.CommActionType_e.ConvertTo2306, (controller), controller.Site, controller, Nothing, "")
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ConvertTo2306, (controller), controller.Site, controller, Nothing, "")
 
                                 Case enumCommandName.ReadLZDL
-                                    Me.ds(mdlDeclarations.CommActionType_e.SendStableSetPoints, (controller), controller.Site, controller, Nothing, "")
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.SendStableSetPoints, (controller), controller.Site, controller, Nothing, "")
                                 Case enumCommandName.ReadI_O_Stable
-                                    Me.ds(mdlDeclarations.CommActionType_e.PetDog, (controller), controller.Site, controller, Nothing, "")
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.PetDog, (controller), controller.Site, controller, Nothing, "")
                                 Case enumCommandName.ReadLamSound
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_705"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_705"))
                                 Case enumCommandName.ReadContact_2050
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_706"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_706"))
                                 Case enumCommandName.ReadVolume
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_707"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_707"))
                                 Case enumCommandName.ReadAGOrTheater_TembelStart
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_708"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_708"))
                                 Case enumCommandName.ReadAGOrTheater_TembelEnd
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_709"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_709"))
                                 Case enumCommandName.ReadAGOrTheater_DembelStart
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_710"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_710"))
                                 Case enumCommandName.ReadAGOrTheater_DembelEnd
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_711"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_711"))
                                 Case enumCommandName.ReadAGOrTheater_WembelStart
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_712"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_712"))
                                 Case enumCommandName.ReadAGOrTheater_WembelEnd
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_713"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_713"))
 
                                 Case enumCommandName.ReadLamSound_2050
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_714"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_714"))
                                 Case enumCommandName.ReadLamZoneShift
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_715"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_715"))
                                 Case enumCommandName.ReadLamSound_0593
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_716"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_716"))
                                 Case enumCommandName.ReadLamZoneShift_0593
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_717"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_717"))
                                 Case enumCommandName.ReadContact_0593
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_718"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_718"))
                                 Case enumCommandName.ReadVolume_0593
-                                    Me.ds(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_719"))
+                                    Me.UpdateGUI(mdlDeclarations.CommActionType_e.ReadSpecific, (controller), controller.Site, controller, Nothing, I18n.GetString("SYNC_RETRIEV_719"))
                             End Select
                         Next
                     End If
                 End If
             End If
         Catch ex As Exception
-            Me.df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 

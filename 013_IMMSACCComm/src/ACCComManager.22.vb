@@ -12,7 +12,6 @@ Partial Public Class ACCComManager
 
 #Region "Member Variables"
     Private _accServerFWVer As AccServerCore.AccCoreFramework.structVersion
-    Private uHandler As L337Toolkit.UnexpectedExceptionHandler
 #End Region
 
 #Region "Private Functions"
@@ -155,14 +154,14 @@ Partial Public Class ACCComManager
             Next i
             Return SendGlobalsResult.OK
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             ' The retry count is restored here even after an early Return or an exception.
             CommServer.CommRetries = retryCountOld
 
             ' The progress message shows the time actually sent, which may be the shifted value.
             If returnResult = True Then
-                reportProgress(String.Format(I18n.GetString("SYNC_PCTIMES_751"), dtPCTime.ToString), CommMSGType_e.Operation, Nothing, Nothing, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_PCTIMES_751"), dtPCTime.ToString), CommMSGType_e.Operation, Nothing, Nothing, False)
             End If
         End Try
     End Function
@@ -191,11 +190,11 @@ Partial Public Class ACCComManager
                 Return False
             End If
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
-    Private Function GetSSG(ByVal o As ACCController, Optional ByVal immediateSend As Boolean = False) As Boolean Handles _accCommServer.PostModemCMD, _accCommServer.PostPortProblemMSG, _accCommServer.ACCLEDchange
+    Private Function GetSSG(ByVal o As ACCController, Optional ByVal immediateSend As Boolean = False) As Boolean
         Try
             ' Exit Function returns the Boolean default, so a controller that is not in SmartStack
             ' mode yields False without sending.
@@ -277,7 +276,7 @@ Partial Public Class ACCComManager
                         ' A non-zero code leaves every SendSSGParameters flag set, so the groups
                         ' are sent again later.
                         If ssgRetCode <> 0 Then
-                            reportProgress(String.Format(I18n.GetString("SYNC_ERRORSE_752"), ssgRetCode.ToString), CommMSGType_e.Warning, o.Site, o, False)
+                            UpdateGUI(String.Format(I18n.GetString("SYNC_ERRORSE_752"), ssgRetCode.ToString), CommMSGType_e.Warning, o.Site, o, False)
                             Return False
                         End If
 
@@ -295,11 +294,11 @@ Partial Public Class ACCComManager
             ' With no groups, nothing is sent and the result is success.
             Return True
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
-    Private Function GSTI(ByVal o As ACCController, Optional ByVal immediateSend As Boolean = False) As Boolean Handles _accCommServer.PostModemDialCMD
+    Private Function GSTI(ByVal o As ACCController, Optional ByVal immediateSend As Boolean = False) As Boolean
 
         'Create a station parameters record for the entire controller in one hit and send
         Try
@@ -315,8 +314,8 @@ Partial Public Class ACCComManager
 
             ' A mismatch between StationCount and the list size is only logged at Debug level.
             If stationsInController <> o.StationList.Count Then
-                reportProgress(String.Format(I18n.GetString("SYNC_STATION_753"), stationsInController), CommMSGType_e.Debug, o.Site, o, False)
-                reportProgress(String.Format(I18n.GetString("SYNC_STATION_754"), o.StationList.Count), CommMSGType_e.Debug, o.Site, o, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_STATION_753"), stationsInController), CommMSGType_e.Debug, o.Site, o, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_STATION_754"), o.StationList.Count), CommMSGType_e.Debug, o.Site, o, False)
             End If
 
             ' The loop below reads no more entries than the list holds. List entries beyond
@@ -407,7 +406,7 @@ Partial Public Class ACCComManager
                 ' The return code is checked even when the call reports success. A non-zero code
                 ' turns the result into a failure.
                 If retCode <> 0 Then
-                    reportProgress(String.Format(I18n.GetString("SYNC_STATION_755"), retCode.ToString), CommMSGType_e.Warning, o.Site, o, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_STATION_755"), retCode.ToString), CommMSGType_e.Warning, o.Site, o, False)
                     bRet = False
                 End If
 
@@ -415,7 +414,7 @@ Partial Public Class ACCComManager
                 ' picked up on the next sync.
                 If bRet Then
                     'Mark stations as done
-                    reportProgress(I18n.GetString("SYNC_STATION_756"), CommMSGType_e.Operation, o.Site, o, False)
+                    UpdateGUI(I18n.GetString("SYNC_STATION_756"), CommMSGType_e.Operation, o.Site, o, False)
 
                     For Each s As StationACC In sc
                         s.SendStationParameters = False
@@ -429,7 +428,7 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' After an exception the function returns the Boolean default, False. The other
             ' handlers in this class behave the same way.
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -443,7 +442,7 @@ Partial Public Class ACCComManager
             Next
             Return False
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -456,7 +455,7 @@ Partial Public Class ACCComManager
             Next
             Return False
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -468,7 +467,7 @@ Partial Public Class ACCComManager
             Next
             Return False
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -509,7 +508,7 @@ Partial Public Class ACCComManager
                 Return False
             End If
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -541,7 +540,7 @@ Partial Public Class ACCComManager
                 Return False
             End If
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -555,7 +554,7 @@ Partial Public Class ACCComManager
                 Return False
             End If
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -603,7 +602,7 @@ Partial Public Class ACCComManager
 
             Return retVal
         Catch ex As Exception
-            uHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 

@@ -18,7 +18,6 @@ Partial Public Class ACCComManager
     ''' Every Catch in this class passes the exception here and then falls out of the function,
     ''' so a Boolean function that throws returns False.
     ''' </summary>
-    Private ACCException As L337Toolkit.UnexpectedExceptionHandler
 
     ''' <summary>
     ''' Builds one hardware sensor configuration from all sensors on the controller and sends it
@@ -52,7 +51,7 @@ Partial Public Class ACCComManager
                         End If
                     End If
 
-                    SetSensorConfigData(sn, structHWConfig)
+                    FillSensorConfiguration(sn, structHWConfig)
 
                 Next
 
@@ -82,7 +81,7 @@ Partial Public Class ACCComManager
 
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -164,7 +163,7 @@ Partial Public Class ACCComManager
 
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -255,7 +254,7 @@ Partial Public Class ACCComManager
             Select Case Prg.ProgramSchedule.SchedMode
 
                 Case IMMSEnums.ScheduleMode.Weekday
-                    fcpPrg.SchedType = AccCoreFramework.enumScheduleType.weekday
+                    fcpPrg.SchedType = AccCoreFramework.enumScheduleType.DayOfWeek
 
                     ' Index 0 is Sunday through index 6 Saturday, the same order the bit
                     ' patterns below use.
@@ -285,9 +284,9 @@ Partial Public Class ACCComManager
 
                     ' OddEvenDay maps to Even and OddEvenXDay maps to Odd.
                     If Prg.ProgramSchedule.SchedMode = IMMSEnums.ScheduleMode.OddEvenDay Then
-                        fcpPrg.OddEven = AccCoreFramework.enumOddEvenType.Even
+                        fcpPrg.OddEven = AccCoreFramework.enumOddEvenType.EvenDays
                     ElseIf Prg.ProgramSchedule.SchedMode = IMMSEnums.ScheduleMode.OddEvenXDay Then
-                        fcpPrg.OddEven = AccCoreFramework.enumOddEvenType.Odd
+                        fcpPrg.OddEven = AccCoreFramework.enumOddEvenType.OddDays
                     End If
 
                 Case IMMSEnums.ScheduleMode.Interval
@@ -311,9 +310,9 @@ Partial Public Class ACCComManager
                         Case IMMSEnums.OddEvenDayExclusion.UseNoCalendar
                             fcpPrg.OddEven = AccServerCore.AccCoreFramework.enumOddEvenType.None
                         Case IMMSEnums.OddEvenDayExclusion.UseEvenDays
-                            fcpPrg.OddEven = AccServerCore.AccCoreFramework.enumOddEvenType.Even
+                            fcpPrg.OddEven = AccServerCore.AccCoreFramework.enumOddEvenType.EvenDays
                         Case IMMSEnums.OddEvenDayExclusion.UseOddDays
-                            fcpPrg.OddEven = AccServerCore.AccCoreFramework.enumOddEvenType.Odd
+                            fcpPrg.OddEven = AccServerCore.AccCoreFramework.enumOddEvenType.OddDays
                     End Select
 
 
@@ -410,7 +409,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -418,7 +417,7 @@ Partial Public Class ACCComManager
     ''' The hardware slot is 20 + (LocalID - 1), e.g. LocalID 3 uses slot 22; with no events the
     ''' slot is only reset to defaults and nothing else is sent.
     ''' </summary>
-    Private Function SyncCustomManualProgramData(ByVal cmProgram As IMSCore.CoreFramework.CustomManual) As Boolean Handles _accCommServer.MessageReceived, _accCommServer.MessageOutgoing
+    Private Function SyncCustomManualProgramData(ByVal cmProgram As IMSCore.CoreFramework.CustomManual) As Boolean
         Try
 
             Dim cpEvent As CoreFramework.CustomManualEvent
@@ -502,7 +501,7 @@ Partial Public Class ACCComManager
 
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -511,7 +510,7 @@ Partial Public Class ACCComManager
         Try
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -532,7 +531,7 @@ Partial Public Class ACCComManager
             If ApplicationFeaturesManager.IsDemo Then
                 'demo does not have a communication module
                 If Not cAddress = 1 Then
-                    SendMSG(GenericCommManager.I18n.GetString("SYNC_DEMOMOD_757"), GenericCommManager.mdlDeclarations.CommMSGType_e.Communication, Nothing, Nothing, True)
+                    UpdateGUI(GenericCommManager.I18n.GetString("SYNC_DEMOMOD_757"), GenericCommManager.mdlDeclarations.CommMSGType_e.Communication, Nothing, Nothing, True)
                     Return False
                 End If
             End If
@@ -546,7 +545,7 @@ Partial Public Class ACCComManager
             If Not bolResult Then
                 If Not CommServer.LoopBackDeviceDetected Then
                     'don't send this message if a loopback device is detected.
-                    SendMSG(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), cAddress), GenericCommManager.mdlDeclarations.CommMSGType_e.Communication, Nothing, Nothing, False)
+                    UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), cAddress), GenericCommManager.mdlDeclarations.CommMSGType_e.Communication, Nothing, Nothing, False)
                 End If
             Else
                 If bShowMSG Then
@@ -586,13 +585,13 @@ Partial Public Class ACCComManager
                             sModel = "ACC-P2P-GPRS-E  "
                     End Select
 
-                    SendMSG(String.Format(GenericCommManager.I18n.GetString("SYNC_0VERSIO_762"), sModel, strHardwareVersion, strEngineeringRevision), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, Nothing, Nothing, False)
+                    UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_0VERSIO_762"), sModel, strHardwareVersion, strEngineeringRevision), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, Nothing, Nothing, False)
 
                     ' An all-zero hardware version gets its own message instead of "0.00.000".
                     If (comVersion.HVerH = 0 And comVersion.HVerL = 0 And comVersion.HEng = 0) Then
-                        SendMSG(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_761"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, Nothing, Nothing, False)
+                        UpdateGUI(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_761"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, Nothing, Nothing, False)
                     Else
-                        SendMSG(String.Format(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_766"), strCombinedVersion), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, Nothing, Nothing, False)
+                        UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_766"), strCombinedVersion), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, Nothing, Nothing, False)
                     End If
                 End If
 
@@ -606,19 +605,19 @@ Partial Public Class ACCComManager
                 End If
 
                 If Not blnSuccess Then
-                    SendMSG(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), cAddress), GenericCommManager.mdlDeclarations.CommMSGType_e.Communication, Nothing, Nothing, False)
+                    UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), cAddress), GenericCommManager.mdlDeclarations.CommMSGType_e.Communication, Nothing, Nothing, False)
                     Return False
                 End If
 
                 ' Publishing follows the message flag, so a silent call never publishes.
                 If bShowMSG Then
-                    PublishControllerIMM(tVersion)
+                    SYNC_VERSION(tVersion)
                 End If
 
             End If
             Return blnSuccess
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -628,11 +627,11 @@ Partial Public Class ACCComManager
             Return True
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
-    Private Function IsValidSiteForUpload(ByVal ct As IMSCore.CoreFramework.ControllerBase) As Boolean Handles _accCommServer.PostModemDialCMD
+    Private Function IsValidSiteForUpload(ByVal ct As IMSCore.CoreFramework.ControllerBase) As Boolean
         Try
 
             ' Only ELM and HMC are refused; any other type passes, and a null controller
@@ -644,7 +643,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -659,7 +658,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            ACCException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 

@@ -15,7 +15,6 @@ Partial Public Class ACCComManager
     ''' Holds the controller globals. LoadControllerGlobals and LoadGlobals read it only after their
     ''' read call returns True.
     ''' </summary>
-    Private cj As AccCoreFramework.structEventModeGlobals
 
 #Region "Device Utilities"
     '  Command: Retrieve Version Number
@@ -41,14 +40,14 @@ Partial Public Class ACCComManager
             If mdlApplicationFeatures.ApplicationFeaturesManager.IsDemo Then
                 If o_Controller.ControllerAddress <> 1 OrElse o_Controller.Site.LocalID <> 1 Then
                     If o_Controller.ControllerAddress <> 1 Then
-                        ShowCommMessage( _
+                        UpdateGUI( _
                          GenericCommManager.I18n.GetString("SYNC_DEMOMOD_769"), _
                          mdlDeclarations.CommMSGType_e.cmerror, o_Controller.Site, _
                          o_Controller, _
                          True)
                         ' ACC+1 ONLY
                     Else
-                        ShowCommMessage( _
+                        UpdateGUI( _
                          GenericCommManager.I18n.GetString("SYNC_DEMOMOD_770"), _
                          mdlDeclarations.CommMSGType_e.cmerror, o_Controller.Site, _
                          o_Controller, _
@@ -75,7 +74,7 @@ Partial Public Class ACCComManager
             Else
                 ' A controller with communication disabled gets a warning and no request at all.
                 If Not o_Controller.CommEnabled Then
-                    Me.ShowCommMessage(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMUNI_771"), o_Controller.FullName), mdlDeclarations.CommMSGType_e.cmwarning, o_Controller.Site, o_Controller, True)
+                    Me.UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMUNI_771"), o_Controller.FullName), mdlDeclarations.CommMSGType_e.cmwarning, o_Controller.Site, o_Controller, True)
                     Return False
                 End If
             End If
@@ -86,10 +85,10 @@ Partial Public Class ACCComManager
                 ' When the comm server reports a loopback device, the failure is silent: no error
                 ' message is shown and the action is not completed.
                 If Not Me.CommServer.LoopBackDeviceDetected Then
-                    Me.ShowCommMessage(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), o_Controller.ControllerAddress), _
+                    Me.UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), o_Controller.ControllerAddress), _
                      mdlDeclarations.CommMSGType_e.cmerror, o_Controller.Site, o_Controller, False)
 
-                    Me.ReportActionComplete(ActiveCommand.Action, o_Controller, o_Controller.Site, o_Controller, Nothing, "")
+                    Me.UpdateGUI(ActiveCommand.Action, o_Controller, o_Controller.Site, o_Controller, Nothing, "")
                 End If
                 Return False
             End If
@@ -160,13 +159,13 @@ Partial Public Class ACCComManager
 
                 End Select
 
-                Me.ShowCommMessage(String.Format(GenericCommManager.I18n.GetString("SYNC_0VERSIO_762"), strModelName, strFirmwareVer, strRevision), mdlDeclarations.CommMSGType_e.cminfo, o_Controller.Site, o_Controller, False)
+                Me.UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_0VERSIO_762"), strModelName, strFirmwareVer, strRevision), mdlDeclarations.CommMSGType_e.cminfo, o_Controller.Site, o_Controller, False)
 
                 'print hardware version
                 If objModuleVersion.HVerH = 0 And objModuleVersion.HVerL = 0 And objModuleVersion.HEng = 0 Then
-                    Me.ShowCommMessage(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_761"), mdlDeclarations.CommMSGType_e.cminfo, o_Controller.Site, o_Controller, False)
+                    Me.UpdateGUI(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_761"), mdlDeclarations.CommMSGType_e.cminfo, o_Controller.Site, o_Controller, False)
                 Else
-                    Me.ShowCommMessage(String.Format(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_766"), str2), mdlDeclarations.CommMSGType_e.cminfo, o_Controller.Site, o_Controller, False)
+                    Me.UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_ACCHWIM_766"), str2), mdlDeclarations.CommMSGType_e.cminfo, o_Controller.Site, o_Controller, False)
                 End If
 
             End If
@@ -180,13 +179,13 @@ Partial Public Class ACCComManager
             End If
 
             If Not version Then
-                Me.ShowCommMessage(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), o_Controller.ControllerAddress), mdlDeclarations.CommMSGType_e.cmerror, o_Controller.Site, o_Controller, False)
-                Me.ReportActionComplete(ActiveCommand.Action, o_Controller, o_Controller.Site, o_Controller, Nothing, "")
+                Me.UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_COMMMOD_759"), o_Controller.ControllerAddress), mdlDeclarations.CommMSGType_e.cmerror, o_Controller.Site, o_Controller, False)
+                Me.UpdateGUI(ActiveCommand.Action, o_Controller, o_Controller.Site, o_Controller, Nothing, "")
                 Return False
             End If
 
             If t_FacePackVersion Then
-                Me.ShowVersion(objVersion)
+                Me.SYNC_VERSION(objVersion)
             End If
 
             ' The result of LoadControllerGlobals is not checked, so this function still returns
@@ -198,7 +197,7 @@ Partial Public Class ACCComManager
             Return version
         Catch ex As Exception
             ' Any exception is handed to the handler and reported as a failed retrieval.
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -245,7 +244,7 @@ Partial Public Class ACCComManager
             End If
         Catch ex As Exception
             ' After a handled exception the function returns Nothing.
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -278,40 +277,40 @@ Partial Public Class ACCComManager
         Try
 
             ' Check facepack response
-            s_CheckVersion = ReadControllerGlobals(o_Controller)
+            s_CheckVersion = LoadControllerGlobals(o_Controller)
 
             If s_CheckVersion Then
 
-                ' The snapshot and the current globals are both set from cj before any field is
+                ' The snapshot and the current globals are both set from _EventModeGlobals before any field is
                 ' read below, so a later exception still leaves them recorded.
                 o_Controller.LastRetrievedGlobals.Retrieved = True
-                o_Controller.LastRetrievedGlobals.ControllerGlobals = cj
+                o_Controller.LastRetrievedGlobals.ControllerGlobals = _EventModeGlobals
                 o_Controller.LastCommTimeRaw = Now
-                o_Controller.ControllerGlobals = CType(cj, Object)
+                o_Controller.ControllerGlobals = CType(_EventModeGlobals, Object)
 
                 ' In direct mode the station count comes from the local station list rather than
                 ' from the controller.
                 If Me.DirectMode Then
                     o_Controller.StationCount = o_Controller.StationList.Count
                 Else
-                    o_Controller.StationCount = CType(cj.NumberOfStations, Integer)
+                    o_Controller.StationCount = CType(_EventModeGlobals.NumberOfStations, Integer)
                 End If
 
-                o_Controller.ProgrammableOffDays = CType(cj.ProgrammedShutdownDays, Integer)
+                o_Controller.ProgrammableOffDays = CType(_EventModeGlobals.ProgrammedShutdownDays, Integer)
 
                 'build the version string from its parts (as opposed to parsing from binary firmware_version)
-                s_Version = CStr(cj.FirmwareVersion)
+                s_Version = CStr(_EventModeGlobals.FirmwareVersion)
                 ' Firmware 215 with engineering revision 7 gives "2.15.007".
                 s_Version = Format(Val(s_Version) / 100, "N2") & "." & _
-                        Right(Format(cj.EngineeringRevision / 1000, "N3"), 3)
+                        Right(Format(_EventModeGlobals.EngineeringRevision / 1000, "N3"), 3)
 
                 If t_ShowSuccessMessages Then
-                    Me.ShowCommMessage(String.Format( _
+                    Me.UpdateGUI(String.Format( _
                         GenericCommManager.I18n.GetString("SYNC_FACEPAC_633"), s_Version), _
                         mdlDeclarations.CommMSGType_e.cminfo, o_Controller.Site, o_Controller, False)
                 End If
 
-                s_FacepackTime = cj.CurrentDate
+                s_FacepackTime = _EventModeGlobals.CurrentDate
                 l_LocalFacepackTimeDiff = Math.Abs(DateDiff(DateInterval.Second, Now, s_FacepackTime))
 
                 ' The check is strictly greater-than on the absolute drift in seconds, so a clock
@@ -322,25 +321,25 @@ Partial Public Class ACCComManager
                     s_TimeDifference = DHMS(Now(), s_FacepackTime, False)
 
                     If t_ShowSuccessMessages Then
-                        Me.ShowCommMessage(String.Format( _
+                        Me.UpdateGUI(String.Format( _
                             GenericCommManager.I18n.GetString("SYNC_FACEPAC_775"), s_FacepackTime.ToString()), _
                             mdlDeclarations.CommMSGType_e.cmwarning, Nothing, Nothing, False)
                     End If
 
                     If t_ShowSuccessMessages Then
-                        Me.ShowCommMessage(String.Format( _
+                        Me.UpdateGUI(String.Format( _
                             GenericCommManager.I18n.GetString("SYNC_TIMEVAR_776"), s_TimeDifference), _
                             mdlDeclarations.CommMSGType_e.cmwarning, Nothing, Nothing, False)
                     End If
 
                     ' This runs even when t_ShowSuccessMessages is False, so the drift still
                     ' reaches the action result when the messages are suppressed.
-                    Me.ReportActionComplete(ActiveCommand.Action, CType(ActiveCommand, mdlDeclarations.BasicAction).DevRef, o_Controller.Site, o_Controller, Nothing, _
+                    Me.UpdateGUI(ActiveCommand.Action, CType(ActiveCommand, mdlDeclarations.BasicAction).DevRef, o_Controller.Site, o_Controller, Nothing, _
                      String.Format( _
                             GenericCommManager.I18n.GetString("SYNC_FACEPAC_777"), s_TimeDifference))
                 Else
                     If t_ShowSuccessMessages Then
-                        Me.ShowCommMessage( _
+                        Me.UpdateGUI( _
                          String.Format( _
                            GenericCommManager.I18n.GetString("SYNC_FACEPAC_775"), s_FacepackTime.ToString()), _
                             mdlDeclarations.CommMSGType_e.cminfo, _
@@ -348,13 +347,13 @@ Partial Public Class ACCComManager
                     End If
                 End If
                 If t_ShowSuccessMessages Then
-                    Me.ShowCommMessage(String.Format( _
-                        GenericCommManager.I18n.GetString("SYNC_STATION_778"), cj.NumberOfStations), _
+                    Me.UpdateGUI(String.Format( _
+                        GenericCommManager.I18n.GetString("SYNC_STATION_778"), _EventModeGlobals.NumberOfStations), _
                         mdlDeclarations.CommMSGType_e.cminfo, Nothing, Nothing, False)
                 End If
 
-                o_Controller.FirmwareVersion = cj.FirmwareVersion
-                o_Controller.EngineeringVersion = cj.EngineeringRevision
+                o_Controller.FirmwareVersion = _EventModeGlobals.FirmwareVersion
+                o_Controller.EngineeringVersion = _EventModeGlobals.EngineeringRevision
 
                 ' s_Version is reused here to hold the local timestamp of this successful
                 ' communication.
@@ -398,20 +397,20 @@ Partial Public Class ACCComManager
                 ' Troubleshooting hints are shown only for controllers with communication enabled.
                 ' Unlike LoadGlobals, this path shows nothing for a disabled controller.
                 If o_Controller.CommEnabled Then
-                    Me.ShowCommMessage(String.Format( _
+                    Me.UpdateGUI(String.Format( _
                      GenericCommManager.I18n.GetString("SYNC_ACCINTE_691"), _
                      o_Controller.ControllerAddress), _
                      mdlDeclarations.CommMSGType_e.cmerror, _
                      Nothing, Nothing, False)
-                    Me.ShowCommMessage( _
+                    Me.UpdateGUI( _
                      GenericCommManager.I18n.GetString("SYNC_CHECKFA_692"), _
                       mdlDeclarations.CommMSGType_e.cmnormal, _
                       Nothing, Nothing, False)
-                    Me.ShowCommMessage( _
+                    Me.UpdateGUI( _
                      GenericCommManager.I18n.GetString("SYNC_CHECKFA_693"), _
                       mdlDeclarations.CommMSGType_e.cmnormal, _
                       Nothing, Nothing, False)
-                    Me.ShowCommMessage( _
+                    Me.UpdateGUI( _
                      GenericCommManager.I18n.GetString("SYNC_CHECKCO_694"), _
                       mdlDeclarations.CommMSGType_e.cmnormal, _
                       Nothing, Nothing, False)
@@ -420,7 +419,7 @@ Partial Public Class ACCComManager
                 Return False
             End If
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -432,7 +431,7 @@ Partial Public Class ACCComManager
             ' responsive.
             Application.DoEvents()
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -442,7 +441,7 @@ Partial Public Class ACCComManager
             ' handled, and the count stays at 32767.
             Me.FailedCount = CShort(Me.FailedCount + 1)
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -465,43 +464,43 @@ Partial Public Class ACCComManager
         Dim strTimeDiff As String
 
         Try
-            If ReadGlobals(intControllerAddress) Then
-                strVersion = CStr(cj.FirmwareVersion / 100)
+            If RefreshSystemGlobals(intControllerAddress) Then
+                strVersion = CStr(_EventModeGlobals.FirmwareVersion / 100)
                 ' Same format as in LoadControllerGlobals: firmware 215 with revision 7 gives
                 ' "2.15.007".
-                strVersion = Format(Val(cj.FirmwareVersion) / 100, "N2") & "." & Right(Format(cj.EngineeringRevision / 1000, "N3"), 3)
+                strVersion = Format(Val(_EventModeGlobals.FirmwareVersion) / 100, "N2") & "." & Right(Format(_EventModeGlobals.EngineeringRevision / 1000, "N3"), 3)
 
-                Me.ShowCommMessage(String.Format( _
+                Me.UpdateGUI(String.Format( _
                     GenericCommManager.I18n.GetString("SYNC_FACEPAC_633"), strVersion), _
                     mdlDeclarations.CommMSGType_e.cminfo, Nothing, Nothing, False)
 
-                tempDate = cj.CurrentDate
+                tempDate = _EventModeGlobals.CurrentDate
                 dtTimeDiff = Math.Abs(DateDiff(DateInterval.Second, Now, tempDate))
 
                 If dtTimeDiff > FACEPACK_TIMEOFFSET_WARNING Then
                     strTimeDiff = DHMS(Now, tempDate, False)
 
-                    Me.ShowCommMessage(String.Format( _
+                    Me.UpdateGUI(String.Format( _
                         GenericCommManager.I18n.GetString("SYNC_FACEPAC_775"), tempDate.ToString()), _
                         mdlDeclarations.CommMSGType_e.cmwarning, Nothing, Nothing, False)
 
-                    Me.ShowCommMessage(String.Format( _
+                    Me.UpdateGUI(String.Format( _
                         GenericCommManager.I18n.GetString("SYNC_TIMEVAR_776"), strTimeDiff), _
                         mdlDeclarations.CommMSGType_e.cmwarning, Nothing, Nothing, False)
 
                     ' No device, site or controller is passed here because only the address is
                     ' known.
-                    Me.ReportActionComplete(ActiveCommand.Action, Nothing, Nothing, Nothing, Nothing, _
+                    Me.UpdateGUI(ActiveCommand.Action, Nothing, Nothing, Nothing, Nothing, _
                      String.Format( _
                         GenericCommManager.I18n.GetString("SYNC_FACEPAC_777"), strTimeDiff))
                 Else
-                    Me.ShowCommMessage(String.Format( _
+                    Me.UpdateGUI(String.Format( _
                         GenericCommManager.I18n.GetString("SYNC_FACEPAC_775"), tempDate.ToString()), _
                         mdlDeclarations.CommMSGType_e.cminfo, Nothing, Nothing, False)
                 End If
 
-                Me.ShowCommMessage(String.Format( _
-                    GenericCommManager.I18n.GetString("SYNC_STATION_778"), cj.NumberOfStations), _
+                Me.UpdateGUI(String.Format( _
+                    GenericCommManager.I18n.GetString("SYNC_STATION_778"), _EventModeGlobals.NumberOfStations), _
                     mdlDeclarations.CommMSGType_e.cminfo, Nothing, Nothing, False)
 
                 ' Mute failures are ignored so that a successful read still returns True.
@@ -526,27 +525,27 @@ Partial Public Class ACCComManager
 
             ' Reached only when ReadGlobals fails. These messages are always shown because this
             ' function has no switch to suppress them.
-            Me.ShowCommMessage(String.Format( _
+            Me.UpdateGUI(String.Format( _
              GenericCommManager.I18n.GetString("SYNC_ACCINTE_691"), _
              intControllerAddress), _
              mdlDeclarations.CommMSGType_e.cmerror, _
              Nothing, Nothing, False)
-            Me.ShowCommMessage( _
+            Me.UpdateGUI( _
              GenericCommManager.I18n.GetString("SYNC_CHECKFA_692"), _
               mdlDeclarations.CommMSGType_e.cmnormal, _
               Nothing, Nothing, False)
-            Me.ShowCommMessage( _
+            Me.UpdateGUI( _
              GenericCommManager.I18n.GetString("SYNC_CHECKFA_693"), _
               mdlDeclarations.CommMSGType_e.cmnormal, _
               Nothing, Nothing, False)
-            Me.ShowCommMessage( _
+            Me.UpdateGUI( _
              GenericCommManager.I18n.GetString("SYNC_CHECKCO_694"), _
               mdlDeclarations.CommMSGType_e.cmnormal, _
               Nothing, Nothing, False)
 
             Return False
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -564,17 +563,17 @@ Partial Public Class ACCComManager
             ' address is rejected, and returns False when it passes or when an exception is
             ' handled.
             If Controller.ControllerAddress = 0 Or Controller.ControllerAddress > 999 Then
-                Me.ShowCommMessage(String.Format( _
+                Me.UpdateGUI(String.Format( _
                   GenericCommManager.I18n.GetString("SYNC_INVALID_779"), _
                    Controller.ControllerAddress, IMSCore.IMMSTools.GetFormattedControllerName(Controller, False)), _
                   mdlDeclarations.CommMSGType_e.cmerror, Controller.Site, _
                   Controller, False)
 
-                Me.ReportActionComplete(Action, CType(Activity, mdlDeclarations.BasicAction).DevRef, Controller.Site, Controller, Nothing, "")
+                Me.UpdateGUI(Action, CType(Activity, mdlDeclarations.BasicAction).DevRef, Controller.Site, Controller, Nothing, "")
                 Return True
             End If
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -626,7 +625,7 @@ Partial Public Class ACCComManager
 
             Return objACCModeAlarmStruct
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 #End Region

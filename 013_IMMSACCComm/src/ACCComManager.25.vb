@@ -20,13 +20,9 @@ Imports L337Toolkit
 Partial Public Class ACCComManager
     Implements IACCComServer
 
-    Public Event ControllerModeAlarmsRetrieved As IACCComServer.ControllerModeAlarmsRetrievedEventHandler Implements IACCComServer.ControllerModeAlarmsRetrieved
 
-    Private EventModeGlobals As structEventModeGlobals
     Private CurrentTotalFlow As Single
-    Private ExceptionHandler As UnexpectedExceptionHandler
 
-    Public Property CommServer As ACCCommServer
 
     ''' <summary>
     ''' Copies the stored sensor settings in ConfigData onto each sensor of the controller, matched
@@ -199,7 +195,7 @@ Partial Public Class ACCComManager
 
             Next
         Catch ex As Exception
-            ExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -219,7 +215,7 @@ Partial Public Class ACCComManager
                     ' handler then runs, and only the fields set before this line keep their new
                     ' values.
                     ConfigData.Sensor1_Address = CByte(CurrentSensor.Address)
-                    ConfigData.Sensor1_Location = CurrentSensor.SensorLocation
+                    ConfigData.Sensor1_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
                         Case SensorTypes_e.Rain
@@ -244,7 +240,7 @@ Partial Public Class ACCComManager
                     End If
                 Case 2
                     ConfigData.Sensor2_Address = CByte(CurrentSensor.Address)
-                    ConfigData.Sensor2_Location = CurrentSensor.SensorLocation
+                    ConfigData.Sensor2_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
                         Case SensorTypes_e.Rain
@@ -268,7 +264,7 @@ Partial Public Class ACCComManager
 
                 Case 3
                     ConfigData.Sensor3_Address = CByte(CurrentSensor.Address)
-                    ConfigData.Sensor3_Location = CurrentSensor.SensorLocation
+                    ConfigData.Sensor3_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
                         Case SensorTypes_e.Rain
@@ -292,7 +288,7 @@ Partial Public Class ACCComManager
 
                 Case 4
                     ConfigData.Sensor4_Address = CByte(CurrentSensor.Address)
-                    ConfigData.Sensor4_Location = CurrentSensor.SensorLocation
+                    ConfigData.Sensor4_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
                         Case SensorTypes_e.Rain
@@ -316,7 +312,7 @@ Partial Public Class ACCComManager
                     End If
             End Select
         Catch ex As Exception
-            ExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -341,13 +337,13 @@ Partial Public Class ACCComManager
             blnSuccess = True
             Return blnSuccess
         Catch ex As Exception
-            ExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
 
     ''' <summary>
-    ''' Reads the controller's system globals into EventModeGlobals, replacing whatever another
+    ''' Reads the controller's system globals into _EventModeGlobals, replacing whatever another
     ''' controller left there. A nonzero errCode counts as failure even if the call itself returned
     ''' True.
     ''' </summary>
@@ -356,14 +352,14 @@ Partial Public Class ACCComManager
         Try
             ' CShort throws if the address is above 32767; the handler runs and the function
             ' returns False.
-            Dim blnSuccess As Boolean = CommServer.GetSystemGlobals(CShort(ControllerAddress), EventModeGlobals, errCode)
+            Dim blnSuccess As Boolean = CommServer.GetSystemGlobals(CShort(ControllerAddress), _EventModeGlobals, errCode)
             If errCode <> 0 Then
                 blnSuccess = False
-                ShowComTerminalMessage(String.Format(GenericCommManager.I18n.GetString("SYNC_ERRORRE_780"), errCode.ToString()), CommMSGType_e.Error_Red, Nothing, Nothing, False)
+                UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_ERRORRE_780"), errCode.ToString()), CommMSGType_e.Error_Red, Nothing, Nothing, False)
             End If
             Return blnSuccess
         Catch ex As Exception
-            ExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -374,19 +370,19 @@ Partial Public Class ACCComManager
     Private Function LoadControllerGlobals(ByVal CurrentController As ACCController) As Boolean
         Dim errCode As AccCore.CommErrors
         Try
-            Dim blnSuccess As Boolean = CommServer.GetSystemGlobals(CShort(CurrentController.ControllerAddress), EventModeGlobals, errCode)
+            Dim blnSuccess As Boolean = CommServer.GetSystemGlobals(CShort(CurrentController.ControllerAddress), _EventModeGlobals, errCode)
             ' The controller is updated only when errCode is 0, so a failed read leaves its
             ' previous globals in place.
             If errCode = 0 Then
-                CurrentController.TrueStationSize = CStr(EventModeGlobals.NumberOfStations)
-                CurrentController.ControllerGlobals = EventModeGlobals
+                CurrentController.TrueStationSize = CStr(_EventModeGlobals.NumberOfStations)
+                CurrentController.ControllerGlobals = _EventModeGlobals
             Else
                 blnSuccess = False
-                ShowComTerminalMessage(String.Format(GenericCommManager.I18n.GetString("SYNC_ERRORRE_780"), errCode.ToString()), CommMSGType_e.Error_Red, CurrentController.Site, CurrentController, False)
+                UpdateGUI(String.Format(GenericCommManager.I18n.GetString("SYNC_ERRORRE_780"), errCode.ToString()), CommMSGType_e.Error_Red, CurrentController.Site, CurrentController, False)
             End If
             Return blnSuccess
         Catch ex As Exception
-            ExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -404,9 +400,9 @@ Partial Public Class ACCComManager
             CurrentAction.DevRef = CurrentController
             CurrentAction.PortSettings = IMMSTools.GetACCSitePortSettings(CurrentController)
             CurrentAction.Action = CommActionType_e.GetActiveStations
-            ' Taken from the shared EventModeGlobals, so the globals for this same controller must
+            ' Taken from the shared _EventModeGlobals, so the globals for this same controller must
             ' have been loaded first, or the values belong to whichever controller was read last.
-            CurrentController.ProgrammableOffDays = EventModeGlobals.ProgrammedShutdownDays
+            CurrentController.ProgrammableOffDays = _EventModeGlobals.ProgrammedShutdownDays
 
             ' Flow from the controller is treated as GPM and scaled only for display. For example
             ' 10 GPM shows as 37.85 with the LPM factor and as about 2.27 with the M3PH factor.
@@ -426,14 +422,14 @@ Partial Public Class ACCComManager
             If CurrentController.FlowMeter IsNot Nothing AndAlso CurrentController.FlowMeter.FlowMeterType <> FlowMeterType_e.None Then
                 ' A flow-totals failure is reported and logged but does not stop the
                 ' active-station read; it only makes the final result False.
-                blnFlowOK = GetFlowTotals(CurrentController, CurrentAction, IncludeFlowTotals, FlowParams)
+                blnFlowOK = SyncSettingsSingleController(CurrentController, CurrentAction, IncludeFlowTotals, FlowParams)
                 If Not blnFlowOK Then
-                    ShowComTerminalMessage(GenericCommManager.I18n.GetString("SYNC_GETFLOW_781"), CommMSGType_e.Error_Red, CurrentController.Site, CurrentController, False)
-                    LogCommActionFailure(CommActionType_e.SyncError, CurrentController, CurrentController.Site, CurrentController, Nothing, GenericCommManager.I18n.GetString("SYNC_GETFLOW_781"))
+                    UpdateGUI(GenericCommManager.I18n.GetString("SYNC_GETFLOW_781"), CommMSGType_e.Error_Red, CurrentController.Site, CurrentController, False)
+                    UpdateGUI(CommActionType_e.SyncError, CurrentController, CurrentController.Site, CurrentController, Nothing, GenericCommManager.I18n.GetString("SYNC_GETFLOW_781"))
                 End If
             End If
 
-            Dim blnGotActive As Boolean = GetActiveStations(CurrentAction, ActiveData)
+            Dim blnGotActive As Boolean = RetrieveControllerActiveStations(CurrentAction, ActiveData)
             If blnGotActive Then
                 Dim NewAlarms As New ACCModeAlarms()
                 blnGotAlarms = True
@@ -452,10 +448,10 @@ Partial Public Class ACCComManager
                 Dim CurCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
                 ' "N" formatting uses the thread culture for separators, for example 1234.5 shows
                 ' as "1,234.50" under en-US.
-                Me.ShowComTerminalMessage("ACTUAL FLOW = " & (CurrentTotalFlow * FlowFactor).ToString("N", CurCulture), CommMSGType_e.Info_Blue, CurrentController.Site, CurrentController, True)
+                Me.UpdateGUI("ACTUAL FLOW = " & (CurrentTotalFlow * FlowFactor).ToString("N", CurCulture), CommMSGType_e.Info_Blue, CurrentController.Site, CurrentController, True)
             Else
-                ShowComTerminalMessage(GenericCommManager.I18n.GetString("SYNC_GETACTI_782"), CommMSGType_e.Error_Red, CurrentController.Site, CurrentController, False)
-                LogCommActionFailure(CommActionType_e.SyncError, CurrentController, CurrentController.Site, CurrentController, Nothing, GenericCommManager.I18n.GetString("SYNC_GETACTI_782"))
+                UpdateGUI(GenericCommManager.I18n.GetString("SYNC_GETACTI_782"), CommMSGType_e.Error_Red, CurrentController.Site, CurrentController, False)
+                UpdateGUI(CommActionType_e.SyncError, CurrentController, CurrentController.Site, CurrentController, Nothing, GenericCommManager.I18n.GetString("SYNC_GETACTI_782"))
             End If
 
             ' The list is cleared even when the read failed. In that case ActiveStations is
@@ -481,13 +477,13 @@ Partial Public Class ACCComManager
             End If
 
             ' Set from the shared globals whether or not the reads above succeeded.
-            CurrentController.TrueStationSize = CStr(EventModeGlobals.NumberOfStations)
+            CurrentController.TrueStationSize = CStr(_EventModeGlobals.NumberOfStations)
             If Not blnGotAlarms Or Not blnFlowOK Then
                 Return False
             End If
             Return True
         Catch ex As Exception
-            ExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 

@@ -79,11 +79,11 @@ Partial Public Class ACCComManager
 
             'Connect to device
             'ONLY IF COM Port
-            If (oCommAction.PortSettings.ConnectionType <> GlobalUtility.CommConnectionType.TCP) And (oCommAction.PortSettings.ConnectionType <> GlobalUtility.CommConnectionType.UDP) Then
+            If (oCommAction.PortSettings.ConnectionType <> GlobalUtility.CommConnectionType.TCPIP) And (oCommAction.PortSettings.ConnectionType <> GlobalUtility.CommConnectionType.UDP) Then
                 ' The serial path reuses an already open port and connects only when it is closed.
                 ' A failed connect ends the read with False.
                 If Not AccCommServer.ComPortRef.IsOpen Then
-                    If Not ConnectToDevice(oCommAction.PortSettings, False) Then
+                    If Not _connect(oCommAction.PortSettings, False) Then
                         Return False
                     End If
                 End If
@@ -102,14 +102,14 @@ Partial Public Class ACCComManager
             ' A failed revision read aborts before any alarm data is read or cleared.
             If getVersion Then
                 'Some ACC syncs DO NOT reinitialize this data; go and get again for this one
-                If Not ReadRevisionViaSerialOrTCP(controller, revision, True, True) Then
+                If Not GetControllerVersion(controller, revision, True, True) Then
                     'NOT OK !!! Stop the SYNC
                     Return False
                 End If
             End If
 
             'Should power check be performed?
-            If ACCPowerEmulationOn() Then
+            If CommErrorOccurred() Then
 
                 'Power is not ok
                 Return False
@@ -134,11 +134,11 @@ Partial Public Class ACCComManager
             If ActiveCommand.IsForAlarmAndStatus Or ActiveCommand.IsForSync Then
                 ' Alarm-and-status and full syncs also fetch station and system event logs. Other
                 ' commands fetch alarms only. Results are saved whatever syncAlarmsWasOk is.
-                syncAlarmsWasOk = AlarmSyncSubModule(controller, alarmL, _CurrentStationEventLogs, _CurrentSystemEventLogs)
-                saveAlarmsAndEventHistory(controller, alarmL, _CurrentStationEventLogs, _CurrentSystemEventLogs)
+                syncAlarmsWasOk = ReadSystemLogsFromAccController(controller, alarmL, _CurrentStationEventLogs, _CurrentSystemEventLogs)
+                ProcessEvents(controller, alarmL, _CurrentStationEventLogs, _CurrentSystemEventLogs)
             Else
-                syncAlarmsWasOk = AlarmSyncSubModule(controller, alarmL)
-                saveAlarmsAndEventHistory(controller, alarmL)
+                syncAlarmsWasOk = ReadAlarmLogFromAccController(controller, alarmL)
+                ProcessAlarmEventLog(controller, alarmL)
             End If
 
             'Change the water flow unit for display in description box
@@ -166,7 +166,7 @@ Partial Public Class ACCComManager
                 Return False
             End If
 
-            If ACCPowerEmulationOn() Then
+            If CommErrorOccurred() Then
                 Return False
             End If
 
@@ -194,8 +194,8 @@ Partial Public Class ACCComManager
                                     ' are not requested again.
                                     For i As Integer = ApplicationFeaturesManager.ACCFlowDetailDays To 1 Step -1
                                         Dim missingReadDt As Date = Now.Date.AddDays(-i)
-                                        If IsAccFlowDataMissing(controller, missingReadDt) Then
-                                            Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = ExecuteETCommandFlowAccSync(oCommAction, controller, missingReadDt)
+                                        If RecordExists(controller, missingReadDt) Then
+                                            Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = ds(oCommAction, controller, missingReadDt)
                                         End If
                                     Next i
                                 End If
@@ -204,8 +204,8 @@ Partial Public Class ACCComManager
                             If controller.FlowMeter.FlowMeterType <> IMSCore.IMMSEnums.FlowMeterType_e.NONE Then
                                 For i As Integer = ApplicationFeaturesManager.ACCFlowDetailDays To 1 Step -1
                                     Dim missingReadDt As Date = Now.Date.AddDays(-i)
-                                    If IsAccFlowDataMissing(controller, missingReadDt) Then
-                                        Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = ExecuteETCommandFlowAccSync(oCommAction, controller, missingReadDt)
+                                    If RecordExists(controller, missingReadDt) Then
+                                        Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = ds(oCommAction, controller, missingReadDt)
                                     End If
                                 Next i
                             End If
@@ -216,7 +216,7 @@ Partial Public Class ACCComManager
                 If controller.FlowMeter.FlowMeterType <> IMSCore.IMMSEnums.FlowMeterType_e.NONE Then
                     ' Runs for every action, not only the ones listed above, whenever a meter type
                     ' is set. Its result feeds the overall success.
-                    difSuccess = FlowSyncSubModule(controller, oCommAction, syncAlarms, flowTotalsSettings)
+                    difSuccess = SyncSettingsSingleController(controller, oCommAction, syncAlarms, flowTotalsSettings)
                 End If
 
             End If
@@ -225,7 +225,7 @@ Partial Public Class ACCComManager
             Dim cActiveStations As AccServerCore.AccCoreFramework.structActiveStations
             ' Read even when alarm or flow sync failed. The station list below is rebuilt from
             ' whatever this returns.
-            Dim successAS As Boolean = ActiveStationsSyncSubModule(CType(oCommAction, CommAction), cActiveStations)
+            Dim successAS As Boolean = RetrieveControllerActiveStations(CType(oCommAction, CommAction), cActiveStations)
 
             If successAS Then
 
@@ -237,7 +237,7 @@ Partial Public Class ACCComManager
 
                 cma = cActiveStations.ModeAlarm
 
-                ctrlModeAlarms = ControllerModeAlarmPrepFromACC(cma)
+                ctrlModeAlarms = ConvertModeAlarms(cma)
 
                 'Save alarms to controller
                 ctrlModeAlarms.Controller = controller
@@ -258,7 +258,7 @@ Partial Public Class ACCComManager
 
                 ' "N" uses the thread culture's grouping and default decimals, e.g. 1234.5 shows
                 ' as 1,234.50 under en-US.
-                ShowSyncStatus("ACTUAL FLOW = " & CStr((_LastCheckedCurrentFlow * conv).ToString("N", culture)), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, True)
+                UpdateGUI("ACTUAL FLOW = " & CStr((_LastCheckedCurrentFlow * conv).ToString("N", culture)), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, True)
 
             End If
 
@@ -295,10 +295,10 @@ Partial Public Class ACCComManager
 
                 If ActiveCommand.IsForAlarmAndStatus Then
                     'SYNCUI
-                    ShowSyncStatus(I18n.GetString("SYNC_RETRIEV_783"), CommMSGType_e.COMM_TYPE_ERROR, controller.Site, controller, False)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_783"), CommMSGType_e.COMM_TYPE_ERROR, controller.Site, controller, False)
                 Else
                     'SYNCUI
-                    ShowSyncStatus(I18n.GetString("SYNC_RETRIEV_784"), CommMSGType_e.COMM_TYPE_ERROR, controller.Site, controller, False)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_784"), CommMSGType_e.COMM_TYPE_ERROR, controller.Site, controller, False)
                 End If
 
                 Return False
@@ -306,15 +306,15 @@ Partial Public Class ACCComManager
 
             'SYNCUI
             If ActiveCommand.IsForAlarmAndStatus Then
-                ShowSyncStatus(I18n.GetString("SYNC_RETRIEV_785"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_785"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
             Else
-                ShowSyncStatus(I18n.GetString("SYNC_RETRIEV_786"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_786"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
             End If
 
             Return True
         Catch ex As Exception
             ' Nothing is returned on this path, so the function yields False.
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -340,22 +340,22 @@ Partial Public Class ACCComManager
             Dim CustomManual As CustomManual = CType(oCommand.DevRef, CustomManual)
 
             'Update the status box
-            ShowSyncStatus(String.Format(I18n.GetString("SYNC_SENDING_788"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_INFO, controller.Site, controller, False)
+            UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_788"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_INFO, controller.Site, controller, False)
 
-            ' Here the link is opened before ExecuteAction. The station and program starts call
-            ' ExecuteAction before connecting.
-            If ConnectToDevice(PortSettings, False) Then
+            ' Here the link is opened before CheckControllerAddress. The station and program starts call
+            ' CheckControllerAddress before connecting.
+            If _connect(PortSettings, False) Then
 
                 'Requested command error, sending stop irrigation command
-                If ExecuteAction(oCommand.Action, oCommand, controller) Then
-                    StopLibraryCommand()
+                If CheckControllerAddress(oCommand.Action, oCommand, controller) Then
+                    ProcessWindowsEvents()
                     Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
                 End If
 
-                StopLibraryCommand()
+                ProcessWindowsEvents()
                 ' The revision is read on every command, overwriting _accRevision. A failure stops
                 ' the command before anything is started.
-                If Not ReadRevisionViaSerialOrTCP(controller, _accRevision, True, True) Then
+                If Not GetControllerVersion(controller, _accRevision, True, True) Then
                     Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
                 End If
 
@@ -366,25 +366,25 @@ Partial Public Class ACCComManager
                     'Controller requested is supported for the custom manual,
 
                     'Update the status box
-                    ShowSyncStatus(String.Format(I18n.GetString("SYNC_0CUSTOM_789"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_0CUSTOM_789"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
 
                     ' When onlyConnect is False no start command is sent. The same success message
                     ' is shown and only the flow sync runs.
                     If onlyConnect Then
 
                         'Execute the action
-                        ShowSyncStatus(I18n.GetString("SYNC_SENDING_790"), CommMSGType_e.COMM_TYPE_WARNING, controller.Site, controller, False)
+                        UpdateGUI(I18n.GetString("SYNC_SENDING_790"), CommMSGType_e.COMM_TYPE_WARNING, controller.Site, controller, False)
 
-                        StopLibraryCommand()
+                        ProcessWindowsEvents()
 
                         ' The address must fit in a Short and LocalID in a Byte (0 to 255). A
                         ' larger value throws in the conversion.
                         If CommServer.CustomManualStart(CType(controller.ControllerAddress, Short), CType(CustomManual.LocalID, Byte), 1, Nothing) Then
 
                             'SYNCUI
-                            ShowSyncStatus(String.Format(I18n.GetString("SYNC_0CUSTOM_791"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
+                            UpdateGUI(String.Format(I18n.GetString("SYNC_0CUSTOM_791"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
 
-                            If ExecuteFlowSync(controller, Nothing) Then
+                            If PerformModeAlarmCom(controller, Nothing) Then
                                 Return CommActionResult_e.COMM_ACTION_RESULT_OK_HAS_SYNCED_FLOW_TOTALS
                             Else
                                 Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
@@ -392,14 +392,14 @@ Partial Public Class ACCComManager
 
                         End If
 
-                        SetCommStatusDictionary(CommActionType_e.COMM_ACTION_CUSTOM_MANUAL_START, controller, controller.Site, controller, Nothing, "")
-                        ShowSyncStatus(String.Format(I18n.GetString("SYNC_0CUSTOM_792"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
+                        UpdateGUI(CommActionType_e.COMM_ACTION_CUSTOM_MANUAL_START, controller, controller.Site, controller, Nothing, "")
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_0CUSTOM_792"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
                         Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
                     Else
 
-                        ShowSyncStatus(String.Format(I18n.GetString("SYNC_0CUSTOM_791"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_0CUSTOM_791"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
 
-                        If ExecuteFlowSync(controller, Nothing) Then
+                        If PerformModeAlarmCom(controller, Nothing) Then
                             Return CommActionResult_e.COMM_ACTION_RESULT_OK_HAS_SYNCED_FLOW_TOTALS
 
                         Else
@@ -411,10 +411,10 @@ Partial Public Class ACCComManager
                 Else
 
                     'Controller requested is NOT supported for the custom manual
-                    SetCommStatusDictionary(CommActionType_e.COMM_ACTION_CUSTOM_MANUAL, controller, controller.Site, controller, Nothing, "")
+                    UpdateGUI(CommActionType_e.COMM_ACTION_CUSTOM_MANUAL, controller, controller.Site, controller, Nothing, "")
 
                     'Update the status box
-                    ShowSyncStatus(String.Format(I18n.GetString("SYNC_0CUSTOM_794"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_0CUSTOM_794"), GetFormattedControllerName(CustomManual.Controller, False), CustomManual.LocalID), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
 
                     Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
 
@@ -425,7 +425,7 @@ Partial Public Class ACCComManager
             Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             ' Runs on every path, including early returns, so each command ends with the link
             ' closed.
@@ -491,18 +491,18 @@ Partial Public Class ACCComManager
             End If
 
             'Update the status box
-            ShowSyncStatus(String.Format(I18n.GetString("SYNC_SENDING_795"), nbr), CommMSGType_e.COMM_TYPE_INFO, controller.Site, controller, False)
+            UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_795"), nbr), CommMSGType_e.COMM_TYPE_INFO, controller.Site, controller, False)
 
             ' Runs before the link is opened. A True result ends the command as an error.
-            If ExecuteAction(oCommand.Action, oCommand, controller) Then
-                StopLibraryCommand()
+            If CheckControllerAddress(oCommand.Action, oCommand, controller) Then
+                ProcessWindowsEvents()
                 Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
             End If
 
-            If ConnectToDevice(PortSettings, False) Then
+            If _connect(PortSettings, False) Then
 
-                StopLibraryCommand()
-                If Not ReadRevisionViaSerialOrTCP(controller, _accRevision, True, True) Then
+                ProcessWindowsEvents()
+                If Not GetControllerVersion(controller, _accRevision, True, True) Then
                     Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
                 End If
 
@@ -513,18 +513,18 @@ Partial Public Class ACCComManager
                     delay_ms(2500)
 
                     'SYNCUI
-                    ShowSyncStatus(I18n.GetString("SYNC_STARTST_796"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
+                    UpdateGUI(I18n.GetString("SYNC_STARTST_796"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
 
 
-                    If ExecuteFlowSync(controller, Nothing) Then
+                    If PerformModeAlarmCom(controller, Nothing) Then
                         Return CommActionResult_e.COMM_ACTION_RESULT_OK_HAS_SYNCED_FLOW_TOTALS
                     Else
                         Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
                     End If
 
                 Else
-                    SetCommStatusDictionary(CommActionType_e.COMM_ACTION_MANUAL_STATION_START, controller, controller.Site, controller, Nothing, "")
-                    ShowSyncStatus(I18n.GetString("SYNC_STARTST_797"), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
+                    UpdateGUI(CommActionType_e.COMM_ACTION_MANUAL_STATION_START, controller, controller.Site, controller, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_STARTST_797"), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
                     Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
 
                 End If
@@ -535,7 +535,7 @@ Partial Public Class ACCComManager
 
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             Disconnect(PortSettings)
         End Try
@@ -587,18 +587,18 @@ Partial Public Class ACCComManager
 
 
             'Update the status box
-            ShowSyncStatus(I18n.GetString("SYNC_SENDING_798"), CommMSGType_e.COMM_TYPE_INFO, controller.Site, controller, False)
+            UpdateGUI(I18n.GetString("SYNC_SENDING_798"), CommMSGType_e.COMM_TYPE_INFO, controller.Site, controller, False)
 
 
-            If ExecuteAction(oCommand.Action, oCommand, controller) Then
-                StopLibraryCommand()
+            If CheckControllerAddress(oCommand.Action, oCommand, controller) Then
+                ProcessWindowsEvents()
                 Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
             End If
 
-            If ConnectToDevice(PortSettings, False) Then
+            If _connect(PortSettings, False) Then
 
-                StopLibraryCommand()
-                If Not ReadRevisionViaSerialOrTCP(controller, _accRevision, True, True) Then
+                ProcessWindowsEvents()
+                If Not GetControllerVersion(controller, _accRevision, True, True) Then
                     Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
                 End If
 
@@ -613,19 +613,19 @@ Partial Public Class ACCComManager
 
                 If CommServer.ManualProgramStart(CType(controller.ControllerAddress, Short), CType(programIndex, Byte), program_station_id, Nothing) Then
 
-                    ShowSyncStatus(I18n.GetString("SYNC_MANUALP_799"), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_MANUALP_799"), CommMSGType_e.COMM_TYPE_DEBUG, Nothing, Nothing, False)
 
                     delay_ms(2500)
 
-                    If ExecuteFlowSync(controller, Nothing) Then
+                    If PerformModeAlarmCom(controller, Nothing) Then
                         Return CommActionResult_e.COMM_ACTION_RESULT_OK_HAS_SYNCED_FLOW_TOTALS
                     Else
                         Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
                     End If
 
                 Else
-                    SetCommStatusDictionary(CommActionType_e.COMM_ACTION_RUN_PROGRAM, controller, controller.Site, controller, Nothing, "")
-                    ShowSyncStatus(I18n.GetString("SYNC_MANUALP_800"), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
+                    UpdateGUI(CommActionType_e.COMM_ACTION_RUN_PROGRAM, controller, controller.Site, controller, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_MANUALP_800"), CommMSGType_e.COMM_TYPE_ERROR, Nothing, Nothing, False)
                     Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
 
                 End If
@@ -634,12 +634,12 @@ Partial Public Class ACCComManager
 
             ' Only this command reports a failed connect through HandleConnectionFailure. The
             ' others just return an error.
-            HandleConnectionFailure(PortSettings, oCommand, controller.Site, controller)
+            LogActionResults(PortSettings, oCommand, controller.Site, controller)
 
             Return CommActionResult_e.COMM_ACTION_RESULT_ERROR
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             Disconnect(PortSettings)
         End Try
@@ -655,16 +655,16 @@ Partial Public Class ACCComManager
 
         Try
 
-            StopLibraryCommand()
+            ProcessWindowsEvents()
 
             'Execute the stop irrigation
             If CommServer.StopIrrigation(CType(controller.ControllerAddress, Short), Nothing) Then
 
-                ShowSyncStatus(I18n.GetString("SYNC_STOPIRR_801"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
+                UpdateGUI(I18n.GetString("SYNC_STOPIRR_801"), CommMSGType_e.COMM_TYPE_DEBUG, controller.Site, controller, False)
 
                 delay_ms(2500)
 
-                If ExecuteFlowSync(controller, Nothing) Then
+                If PerformModeAlarmCom(controller, Nothing) Then
                     Return True
                 Else
                     Return False
@@ -672,17 +672,17 @@ Partial Public Class ACCComManager
 
             Else
 
-                SetCommStatusDictionary(CommActionType_e.COMM_ACTION_STOP_IRRIGATION, controller, controller.Site, controller, Nothing, "")
+                UpdateGUI(CommActionType_e.COMM_ACTION_STOP_IRRIGATION, controller, controller.Site, controller, Nothing, "")
 
                 'SYNCUI
-                ShowSyncStatus(I18n.GetString("SYNC_STOPIRR_802"), CommMSGType_e.COMM_TYPE_ERROR, controller.Site, controller, False)
+                UpdateGUI(I18n.GetString("SYNC_STOPIRR_802"), CommMSGType_e.COMM_TYPE_ERROR, controller.Site, controller, False)
 
                 Return False
 
             End If
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
 

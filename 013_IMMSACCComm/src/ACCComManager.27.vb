@@ -25,7 +25,6 @@ Partial Public Class ACCComManager
 	Private m_StationEventLog() As AccCoreFramework.structStationEventLog
 	Private m_SystemEventLog() As AccCoreFramework.structSystemEventLog
 	Private m_cVersion As AccCoreFramework.structVersion
-	Private m_icErrorHandler As UnexpectedExceptionHandler
 
 #End Region
 #Region " Methods "
@@ -45,37 +44,37 @@ Partial Public Class ACCComManager
 			Dim ac As ACCController = CType(ar.DevRef, CustomManual).Controller
 			Dim cManual As CustomManual = ar.DevRef
 
-			If ConfigureCommProtocol(settings, False) Then
+			If _connect(settings, False) Then
 
-				' When RunAction reports True, no command is sent from here. Pending commands are
+				' When CheckControllerAddress reports True, no command is sent from here. Pending commands are
 				' dropped and the action is reported complete.
-				If RunAction(action.Action, action, ac) Then
+				If CheckControllerAddress(action.Action, action, ac) Then
 					'cancel any pending ...
-					CancelPendingCommands()
+					ProcessWindowsEvents()
 					Return CommActionResult_e.COMPLETE
 				Else
-					CancelPendingCommands()
+					ProcessWindowsEvents()
 					' A failed sync ends the action as COMPLETE. No failure event or error message
 					' is posted.
-					If Not SyncAccController(ac, m_cVersion, True, True) Then Return CommActionResult_e.COMPLETE
-					PostMessageItem(I18n.GetString("SYNC_SENDING_790"), CommMSGType_e.INFO, ac.Site, ac, False)
-					CancelPendingCommands()
+					If Not GetControllerVersion(ac, m_cVersion, True, True) Then Return CommActionResult_e.COMPLETE
+					UpdateGUI(I18n.GetString("SYNC_SENDING_790"), CommMSGType_e.INFO, ac.Site, ac, False)
+					ProcessWindowsEvents()
 					If ( _
 						CommServer.CustomManualStart(ac.ControllerAddress,
 																		 cManual.LocalID, 1, Nothing)) Then
-						PostMessageItem(String.Format(I18n.GetString("SYNC_0CUSTOM_803"), GetFormattedControllerName(cManual.Controller, False), cManual.LocalID), CommMSGType_e.EXCEPTION, Nothing, Nothing, False)
+						UpdateGUI(String.Format(I18n.GetString("SYNC_0CUSTOM_803"), GetFormattedControllerName(cManual.Controller, False), cManual.LocalID), CommMSGType_e.EXCEPTION, Nothing, Nothing, False)
 
 						' Waits 2.5 s after the controller accepts the start, then reads its state
 						' back.
 						delay_ms(2500)
-                        If IsFenlazoControllerCurrent(ac, Nothing) Then
+                        If PerformModeAlarmCom(ac, Nothing) Then
                             Return CommActionResult_e.COMPLETE_CHECKED 'report BACK an update to the calling function
                         Else
                             Return CommActionResult_e.COMPLETE
                         End If
 					Else
-					  PostFailureEvent(CommActionType_e.CustomManualStart, ac, ac.Site, ac, Nothing, "")
-					  PostMessageItem(String.Format(I18n.GetString("SYNC_0CUSTOM_804"), GetFormattedControllerName(cManual.Controller, False), cManual.LocalID), CommMSGType_e.ERR, Nothing, Nothing, False)
+					  UpdateGUI(CommActionType_e.CustomManualStart, ac, ac.Site, ac, Nothing, "")
+					  UpdateGUI(String.Format(I18n.GetString("SYNC_0CUSTOM_804"), GetFormattedControllerName(cManual.Controller, False), cManual.LocalID), CommMSGType_e.ERR, Nothing, Nothing, False)
 					  Return CommActionResult_e.COMPLETE
 					End If
 				End If
@@ -86,7 +85,7 @@ Partial Public Class ACCComManager
 		Catch ex As Exception
 			' After the handler runs, the function falls off the end and returns the zero value of
 			' CommActionResult_e. The Finally block still disconnects.
-			m_icErrorHandler.HandleException(ex, True)
+			mUnknownExceptionHandler.HandleException(ex, True)
 		Finally
 			' This runs on every exit from the Try, including the early returns. The Nothing check
 			' above is outside the Try, so a null action returns without disconnecting.
@@ -102,24 +101,24 @@ Partial Public Class ACCComManager
     Private Function SyncAccControllerWorker(ByVal action As CommAction, ByVal controller As ACCController) As CommActionResult_e
         Try
             If action Is Nothing Then Return CommActionResult_e.COMPLETE
-            PostMessageItem(I18n.GetString("SYNC_SENDING_805"), CommMSGType_e.COMMAND, controller.Site, controller, False)
+            UpdateGUI(I18n.GetString("SYNC_SENDING_805"), CommMSGType_e.COMMAND, controller.Site, controller, False)
 
             'this communication DOES concern a non-listener ACC....
-            If RunAction(action.Action, action, controller) Then
+            If CheckControllerAddress(action.Action, action, controller) Then
                 'cancel any pending ...
-                CancelPendingCommands()
+                ProcessWindowsEvents()
                 Return CommActionResult_e.COMPLETE
             Else
-                If Not SyncAccController(controller, m_cVersion, True, False) Then
+                If Not GetControllerVersion(controller, m_cVersion, True, False) Then
                     Return CommActionResult_e.COMPLETE
                 Else
-                    CancelPendingCommands()
+                    ProcessWindowsEvents()
                     ' ConfigureFenlazoCurrent alone decides between COMPLETE_CHECKED and COMPLETE.
                     Return IIf(ConfigureFenlazoCurrent(controller), CommActionResult_e.COMPLETE_CHECKED, CommActionResult_e.COMPLETE)
                 End If
             End If
         Catch ex As Exception
-            m_icErrorHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally   'DON'T disconnect as the non-listener ACC needs to STAY ON THE AIR!!!
         End Try
     End Function
@@ -132,29 +131,29 @@ Partial Public Class ACCComManager
 		If action Is Nothing Then Return CommActionResult_e.COMPLETE
 		Dim settings = action.PortSettings
 		' This cast is outside the Try, so a DevRef that is not an ACCController throws straight
-		' to the caller. It is not passed to m_icErrorHandler, and Disconnect is not called.
+		' to the caller. It is not passed to mUnknownExceptionHandler, and Disconnect is not called.
 		Dim cMainACC As ACCController = CType(action, BasicAction).DevRef
 		Try
-			PostMessageItem(String.Format(I18n.GetString("SYNC_SENDING_806"), GetFormattedControllerName(cMainACC, False)), CommMSGType_e.COMMAND, cMainACC.Site, cMainACC, False)
+			UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_806"), GetFormattedControllerName(cMainACC, False)), CommMSGType_e.COMMAND, cMainACC.Site, cMainACC, False)
 
-			If RunAction(action.Action, action, cMainACC) Then
-				CancelPendingCommands()
+			If CheckControllerAddress(action.Action, action, cMainACC) Then
+				ProcessWindowsEvents()
 				Return CommActionResult_e.COMPLETE
 			Else
-				If ConfigureCommProtocol(settings, False) Then
-					CancelPendingCommands()
+				If _connect(settings, False) Then
+					ProcessWindowsEvents()
 
 					If CommServer.CancelPauseIrrigation(cMainACC.ControllerAddress, Nothing) Then
-						PostMessageItem(I18n.GetString("SYNC_CANCELP_807"), CommMSGType_e.EXCEPTION, cMainACC.Site, cMainACC, False)
+						UpdateGUI(I18n.GetString("SYNC_CANCELP_807"), CommMSGType_e.EXCEPTION, cMainACC.Site, cMainACC, False)
 
-						If IsFenlazoControllerCurrent(cMainACC, Nothing) Then
+						If PerformModeAlarmCom(cMainACC, Nothing) Then
 							Return CommActionResult_e.COMPLETE_CHECKED 'report BACK an update to the calling function
 						Else
 							Return CommActionResult_e.COMPLETE
 						End If
 					Else
-						PostFailureEvent(CommActionType_e.CancelPauseIrrigation, cMainACC, cMainACC.Site, cMainACC, Nothing, "")
-						PostMessageItem(I18n.GetString("SYNC_CANCELP_808"), CommMSGType_e.ERR, cMainACC.Site, cMainACC, False)
+						UpdateGUI(CommActionType_e.CancelPauseIrrigation, cMainACC, cMainACC.Site, cMainACC, Nothing, "")
+						UpdateGUI(I18n.GetString("SYNC_CANCELP_808"), CommMSGType_e.ERR, cMainACC.Site, cMainACC, False)
 						Return CommActionResult_e.COMPLETE
 					End If
 				Else
@@ -162,7 +161,7 @@ Partial Public Class ACCComManager
 				End If
 			End If
 		Catch ex As Exception
-			m_icErrorHandler.HandleException(ex, True)
+			mUnknownExceptionHandler.HandleException(ex, True)
 		Finally
 			Me.Disconnect(settings)
 		End Try
@@ -178,28 +177,28 @@ Partial Public Class ACCComManager
 		Dim settings = action.PortSettings
 		Try
 			Dim controller = DirectCast(DirectCast(action, BasicAction).DevRef, ACCController)
-			PostMessageItem(I18n.GetString("SYNC_SENDING_809"), CommMSGType_e.COMMAND, controller.Site, controller, False)
+			UpdateGUI(I18n.GetString("SYNC_SENDING_809"), CommMSGType_e.COMMAND, controller.Site, controller, False)
 
-			If RunAction(action.Action, action, controller) Then
-				CancelPendingCommands()
+			If CheckControllerAddress(action.Action, action, controller) Then
+				ProcessWindowsEvents()
 				Return CommActionResult_e.COMPLETE
 			Else
-				If ConfigureCommProtocol(settings, False) Then
-					CancelPendingCommands()
-					If Not SyncAccController(controller, m_cVersion, True, True) Then
+				If _connect(settings, False) Then
+					ProcessWindowsEvents()
+					If Not GetControllerVersion(controller, m_cVersion, True, True) Then
 						Return CommActionResult_e.COMPLETE
 					End If
 
 					If CommServer.SetPause(controller.ControllerAddress, Nothing) Then
-						PostMessageItem(I18n.GetString("SYNC_PAUSEIR_810"), CommMSGType_e.EXCEPTION, controller.Site, controller, False)
-						If IsFenlazoControllerCurrent(controller, Nothing) Then
+						UpdateGUI(I18n.GetString("SYNC_PAUSEIR_810"), CommMSGType_e.EXCEPTION, controller.Site, controller, False)
+						If PerformModeAlarmCom(controller, Nothing) Then
 							Return CommActionResult_e.COMPLETE_CHECKED
 						Else
 							Return CommActionResult_e.COMPLETE
 						End If
 					Else
-						PostFailureEvent(CommActionType_e.SetPause, controller, controller.Site, controller, Nothing, "")
-						PostMessageItem(I18n.GetString("SYNC_PAUSEIR_811"), CommMSGType_e.ERR, controller.Site, controller, False)
+						UpdateGUI(CommActionType_e.SetPause, controller, controller.Site, controller, Nothing, "")
+						UpdateGUI(I18n.GetString("SYNC_PAUSEIR_811"), CommMSGType_e.ERR, controller.Site, controller, False)
 						Return CommActionResult_e.COMPLETE
 					End If
 				Else
@@ -207,7 +206,7 @@ Partial Public Class ACCComManager
 				End If
 			End If
 		Catch ex As Exception
-			m_icErrorHandler.HandleException(ex, True)
+			mUnknownExceptionHandler.HandleException(ex, True)
 		Finally
 			Disconnect(settings)
 		End Try
@@ -225,23 +224,23 @@ Partial Public Class ACCComManager
 		Try
 			controller = DirectCast(DirectCast(action, BasicAction).DevRef, ACCController)
 
-			PostMessageItem(I18n.GetString("SYNC_SENDING_812"), CommMSGType_e.COMMAND, controller.Site, controller, False)
+			UpdateGUI(I18n.GetString("SYNC_SENDING_812"), CommMSGType_e.COMMAND, controller.Site, controller, False)
 
-			If RunAction(action.Action, action, controller) Then
-				CancelPendingCommands()
+			If CheckControllerAddress(action.Action, action, controller) Then
+				ProcessWindowsEvents()
 				Return CommActionResult_e.COMPLETE
 			Else
-				If ConfigureCommProtocol(settings, False) Then
-					CancelPendingCommands()
+				If _connect(settings, False) Then
+					ProcessWindowsEvents()
 					If CommServer.CancelProgrammableDaysOff(controller.ControllerAddress, Nothing) Then
-						PostMessageItem(I18n.GetString("SYNC_OFFDAYS_813"), CommMSGType_e.EXCEPTION, controller.Site, controller, False)
+						UpdateGUI(I18n.GetString("SYNC_OFFDAYS_813"), CommMSGType_e.EXCEPTION, controller.Site, controller, False)
 
                         'clear the out of date possibly retrieved alarms when retrieving the controllers info
                         m_ModeAlarms = New AccCoreFramework.structModeAlarms()
                         m_AlarmEventLog = Nothing
                         m_SystemEventLog = Nothing
                         'SET FINAL VALUE TO TRUE TO EXCLUDE FROM UPDATE
-                        If LoadExternACCData(controller, m_ModeAlarms, m_AlarmEventLog, m_StationEventLog, m_SystemEventLog, False, False, Nothing, False) Then
+                        If ReadModeAlarmsViaSerialOrTCP(controller, m_ModeAlarms, m_AlarmEventLog, m_StationEventLog, m_SystemEventLog, False, False, Nothing, False) Then
                             SyncSiteClientInfo(controller, True)
                             Return CommActionResult_e.COMPLETE_CHECKED
                         Else
@@ -250,7 +249,7 @@ Partial Public Class ACCComManager
                             Return Nothing
                         End If
 					Else
-						PostMessageItem(I18n.GetString("SYNC_CANCELO_814"), CommMSGType_e.ERR, controller.Site, controller, False)
+						UpdateGUI(I18n.GetString("SYNC_CANCELO_814"), CommMSGType_e.ERR, controller.Site, controller, False)
 						Return CommActionResult_e.COMPLETE
 					End If
 				Else
@@ -258,7 +257,7 @@ Partial Public Class ACCComManager
 				End If
 			End If
 		Catch ex As Exception
-			m_icErrorHandler.HandleException(ex, True)
+			mUnknownExceptionHandler.HandleException(ex, True)
 		Finally
 			Disconnect(settings)
 		End Try
@@ -280,33 +279,33 @@ Partial Public Class ACCComManager
 			' passed unchanged to ProgrammableDaysOff.
 			Dim igNumDays As Integer = CInt(CType(action, BasicAction).CmdData)
 
-			PostMessageItem(String.Format(I18n.GetString("SYNC_SENDING_815"), GetFormattedControllerName(controller, False), CType(action, BasicAction).CmdData), CommMSGType_e.COMMAND, controller.Site, controller, False)
+			UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_815"), GetFormattedControllerName(controller, False), CType(action, BasicAction).CmdData), CommMSGType_e.COMMAND, controller.Site, controller, False)
 
-			If RunAction(action.Action, action, controller) Then
-				CancelPendingCommands()
+			If CheckControllerAddress(action.Action, action, controller) Then
+				ProcessWindowsEvents()
 				Return CommActionResult_e.COMPLETE
 			Else
-				If ConfigureCommProtocol(settings, False) Then
-					CancelPendingCommands()
-					If Not SyncAccController(controller, m_cVersion, True, True) Then
+				If _connect(settings, False) Then
+					ProcessWindowsEvents()
+					If Not GetControllerVersion(controller, m_cVersion, True, True) Then
 						Return CommActionResult_e.COMPLETE
 					End If
 					If igNumDays = 0 Then 'cancel a programmable days off
 						If CommServer.CancelProgrammableDaysOff(controller.ControllerAddress, Nothing) Then
-							PostMessageItem(I18n.GetString("SYNC_CANCELP_639"), CommMSGType_e.EXCEPTION, controller.Site, controller, False)
+							UpdateGUI(I18n.GetString("SYNC_CANCELP_639"), CommMSGType_e.EXCEPTION, controller.Site, controller, False)
 							commandAccepted = True
 						Else
-							PostFailureEvent(CommActionType_e.ProgrammableDaysOff, controller, controller.Site, controller, Nothing, "")
-							PostMessageItem(I18n.GetString("SYNC_CANCELP_640"), CommMSGType_e.ERR, controller.Site, controller, False)
+							UpdateGUI(CommActionType_e.ProgrammableDaysOff, controller, controller.Site, controller, Nothing, "")
+							UpdateGUI(I18n.GetString("SYNC_CANCELP_640"), CommMSGType_e.ERR, controller.Site, controller, False)
 							Return CommActionResult_e.COMPLETE
 						End If
 					Else
 						If CommServer.ProgrammableDaysOff(controller.ControllerAddress, igNumDays, Nothing) Then
-							PostMessageItem(String.Format(I18n.GetString("SYNC_0OFFDAY_816"), GetFormattedControllerName(controller, False)), CommMSGType_e.EXCEPTION, Nothing, Nothing, False)
+							UpdateGUI(String.Format(I18n.GetString("SYNC_0OFFDAY_816"), GetFormattedControllerName(controller, False)), CommMSGType_e.EXCEPTION, Nothing, Nothing, False)
 							commandAccepted = True
 						Else
-							PostFailureEvent(CommActionType_e.ProgrammableDaysOff, controller, controller.Site, controller, Nothing, "")
-							PostMessageItem(String.Format(I18n.GetString("SYNC_0OFFDAY_817"), GetFormattedControllerName(controller, False)), CommMSGType_e.ERR, Nothing, Nothing, False)
+							UpdateGUI(CommActionType_e.ProgrammableDaysOff, controller, controller.Site, controller, Nothing, "")
+							UpdateGUI(String.Format(I18n.GetString("SYNC_0OFFDAY_817"), GetFormattedControllerName(controller, False)), CommMSGType_e.ERR, Nothing, Nothing, False)
 							Return CommActionResult_e.COMPLETE
 						End If
 					End If
@@ -320,7 +319,7 @@ Partial Public Class ACCComManager
                         m_AlarmEventLog = Nothing
                         m_SystemEventLog = Nothing
                         'SET FINAL VALUE TO TRUE TO EXCLUDE FROM UPDATE
-                        If LoadExternACCData(controller, m_ModeAlarms, m_AlarmEventLog, m_StationEventLog, m_SystemEventLog, False, False, Nothing, False) Then
+                        If ReadModeAlarmsViaSerialOrTCP(controller, m_ModeAlarms, m_AlarmEventLog, m_StationEventLog, m_SystemEventLog, False, False, Nothing, False) Then
                             SyncSiteClientInfo(controller, False)
                             Return CommActionResult_e.COMPLETE_CHECKED
                         Else
@@ -333,7 +332,7 @@ Partial Public Class ACCComManager
                 End If
 			End If
 		Catch ex As Exception
-			m_icErrorHandler.HandleException(ex, True)
+			mUnknownExceptionHandler.HandleException(ex, True)
 		Finally
 			Disconnect(settings)
 		End Try
@@ -362,10 +361,10 @@ Partial Public Class ACCComManager
         RaiseEvent Message(Me, mes)
     End Sub
 
-    Private Sub UpdateRepeaterLCD(ByVal txobuffer() As Byte) Handles _accCommServer.MessageReceived
+    Private Sub UpdateRepeaterLCD(ByVal txobuffer() As Byte)
     End Sub
 
-    Private Sub ClosingRepeaterLCD(ByVal txobuffer() As Byte, ByVal b As Boolean) Handles _accCommServer.MessageOutgoing
+    Private Sub ClosingRepeaterLCD(ByVal txobuffer() As Byte, ByVal b As Boolean)
     End Sub
 
     Private Sub OnCommServerNotice(ByVal sender As Object, ByVal e As Object) Handles _accCommServer.PostModemCMD, _accCommServer.PostPortProblemMSG
@@ -394,7 +393,7 @@ Partial Public Class ACCComManager
             ' also cast to ACCETandRainRetrievalPoint.
             etDependent.ETandRainRetrievalPoint = CType(etSource.ETandRainRetrievalPoint.Clone(), ACCETandRainRetrievalPoint)
         Catch ex As Exception
-            ' This method is Shared and cannot reach m_icErrorHandler, so it builds its own
+            ' This method is Shared and cannot reach mUnknownExceptionHandler, so it builds its own
             ' handler.
             Dim handler As New UnexpectedExceptionHandler("SyncMGR")
             handler.HandleException(ex, True)
@@ -405,7 +404,6 @@ Partial Public Class ACCComManager
 
 #End Region
 #Region " Public Properties "
-	Public Property CommServer() As AccServerCore.ACCCommServer Implements GenericCommManager.mdlDeclarations.IACCComServer.CommServer
 
 #End Region
 #End Region

@@ -119,7 +119,7 @@ Partial Public Class ACCComManager
     ''' </summary>
     ''' <param name="sysDevice"></param>
     ''' <remarks></remarks>
-    Public Sub SetSelectedObject(ByVal sysDevice As Object)
+    Public Sub SetSelectedObject(ByVal sysDevice As Object) Implements ICommServer.SetSelectedObject
         Try
             ' A controller also sets its site, and a program also sets its controller and site.
             ' The other types set only their own reference and leave the remaining active objects
@@ -146,7 +146,7 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' Exceptions are passed to the toolkit handler rather than rethrown, so callers see no
             ' error.
-            _utilExHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -186,7 +186,7 @@ Partial Public Class ACCComManager
     ''' <summary>UPDATED EACH TIME COM IS ATTEMPTED</summary>
     ''' <value>number of com attempts (retries)</value>
     ''' <remarks></remarks>
-    Public Property CommAttemptCount() As Short Implements GenericCommManager.mdlDeclarations.IACCComServer.CommAttemptCount
+    Public Property CommAttemptCount() As Short
         Get
             Return totalCommAttempts
         End Get
@@ -215,7 +215,7 @@ Partial Public Class ACCComManager
     ''' initialize communication properties for a new command
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub _initializeComVars() Implements GenericCommManager.mdlDeclarations.IACCComServer.InitializeComVars
+    Private Sub _initializeComVars()
         Try
             ' The ComCancelled setter also writes CommServer.CommCancelled. Setting it to False
             ' raises no PostCommCancelled event.
@@ -273,7 +273,7 @@ Partial Public Class ACCComManager
 
 
         Catch ex As Exception
-            _utilExHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
 
@@ -286,7 +286,7 @@ Partial Public Class ACCComManager
     ''' Needed for timing
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub _increaseComAttempt() Implements GenericCommManager.mdlDeclarations.IACCComServer.IncreaseComAttempt
+    Private Sub _increaseComAttempt()
         ' The count is a Short and is reset to 0 for each new command by InitializeComVars.
         CommAttemptCount += 1
     End Sub
@@ -347,7 +347,7 @@ Partial Public Class ACCComManager
             RaiseEvent LEDStatusCh(Me, LEDCommStatus_e.CommDisconnected)
 
         Catch ex As Exception
-            _utilExHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -378,7 +378,6 @@ Partial Public Class ACCComManager
             _lastCommsesslog = Value
         End Set
     End Property
-    Private _utilExHandler As L337Toolkit.UnexpectedExceptionHandler
 #End Region
 
 
@@ -391,7 +390,7 @@ Partial Public Class ACCComManager
     ''' <param name="o">command holding the ET sites</param>
     ''' <returns><c>true</c> if all sources were retrieved</returns>
     ''' <remarks></remarks>
-    Private Function _getETandRainFromSources(ByVal o As GenericCommManager.mdlDeclarations.CommAction) As Boolean Handles _accCommServer.PostModemCMD, _accCommServer.PostPortProblemMSG, _accCommServer.ACCLEDchange
+    Private Function _getETandRainFromSources(ByVal o As GenericCommManager.mdlDeclarations.CommAction) As Boolean
         Dim readings As AccServerCore.AccCoreFramework.structETSensorReadings
         Dim blnAllRetrieved As Boolean
         Dim ps As PortSettings
@@ -412,7 +411,7 @@ Partial Public Class ACCComManager
                     ' Each ET site must also be a SiteBase. Any other type throws here, and the
                     ' catch returns False.
                     st = CType(kv.Value, SiteBase)
-                    ps = IMSCore.IMMSTools.GetPortSettings(st)
+                    ps = IMSCore.IMMSTools.GetACCSitePortSettings(st)
                     ' The command's PortSettings is replaced with those of the site being
                     ' contacted, so after the loop it holds the last site tried.
                     o.PortSettings = ps
@@ -422,10 +421,10 @@ Partial Public Class ACCComManager
                             ' The flag is cleared before each attempt, so a source keeps True only
                             ' if this run succeeded. RetrievalTime moves forward only on success.
                             ctrl.ETandRainRetrieved = False
-                            If _retrieveETandRain(o, CType(ctrl, ACCController), True, readings) Then
+                            If SendControllerGetET(o, CType(ctrl, ACCController), True, readings) Then
                                 ctrl.ETandRainRetrieved = True
                                 ctrl.ETandRainRetrievalPoint.RetrievalTime = ctrl.ETandRainRetrievalPoint.LastRetrievalTime
-                                WriteDebugLog(ctrl.Site.FullName & ", " & ctrl.FullName &
+                                WriteToCommLog(ctrl.Site.FullName & ", " & ctrl.FullName &
                                     ": Updating ET RetrievalTime property (GetETandRainFromSources) = " &
                                     ctrl.ETandRainRetrievalPoint.RetrievalTime, False, ctrl.HasSeparateDebugFile)
                             Else
@@ -451,7 +450,7 @@ Partial Public Class ACCComManager
 
         Catch ex As Exception
             _getETandRainFromSources = False
-            _utilExHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -463,7 +462,7 @@ Partial Public Class ACCComManager
 
     'WHEN EXPORTING DATABASE WITH MODEM CONNECTION
     'MODEM PORT-MONITOR WOULD FAIL
-    Public Sub Disconnect(ByVal ps As PortSettings)
+    Public Sub Disconnect(Optional ByVal ps As PortSettings = Nothing)
         Try
             ' The disconnect happens before the timeout reset. The inner Try lets a failure in the
             ' reset be handled separately. If Disconnect itself throws, the reset is skipped.
@@ -479,10 +478,10 @@ Partial Public Class ACCComManager
                     Next
                 End If
             Catch ex As Exception
-                _utilExHandler.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
         Catch ex As Exception
-            _utilExHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -501,7 +500,7 @@ Partial Public Class ACCComManager
     ''' <param name="o"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function _checkComEnabledBeforeDial(ByVal o As PortSettings) As Boolean Handles _accCommServer.MessageReceived, _accCommServer.MessageOutgoing
+    Private Function _checkComEnabledBeforeDial(ByVal o As PortSettings) As Boolean
         Dim intCount As Integer
 
         Try
@@ -553,7 +552,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            _utilExHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -569,7 +568,7 @@ Partial Public Class ACCComManager
     ''' <remarks></remarks>
     Private boolModemLockEnabled As Boolean
 
-    Public Property ModemLockEnabled() As Boolean Implements GenericCommManager.mdlDeclarations.IACCComServer.ModemLockEnabled
+    Public Property ModemLockEnabled() As Boolean
         Get
             Return boolModemLockEnabled
         End Get
@@ -596,7 +595,7 @@ Partial Public Class ACCComManager
             ' tried.
             If ActiveCommand.Action <> CommActionType_e.RequestStation_StartCurrent AndAlso o.SiteRef.commenabled = False Then
                 'DO NOT EXECUTE THE COMMAND
-                LogEvent("Site Communications is Disabled", CommMSGType_e.ReportedActionFailed, CType(o.SiteRef, SiteBase), Nothing, True)
+                UpdateGUI("Site Communications is Disabled", CommMSGType_e.ReportedActionFailed, CType(o.SiteRef, SiteBase), Nothing, True)
                 blnFailIsCancelled = True
                 _connect = False
                 Exit Function
@@ -606,7 +605,7 @@ Partial Public Class ACCComManager
             ' connect by IP address and port. This exit writes no log of its own; the Finally
             ' block logs the failure because blnSuccess is still False.
             If Not o.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.TcpIP And
-                   Not o.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.GPRS AndAlso
+                   Not o.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.GPRSProxy AndAlso
                    o.PortNumber = 0 Then
                 _connect = False
                 Exit Function
@@ -617,11 +616,11 @@ Partial Public Class ACCComManager
             ' is logged as not attempted and no dial happens.
             If Not _checkComEnabledBeforeDial(o) Then
                 'controller disablement has forced check to fail
-                LogEvent("Controller(s) on Site are disabled", CommMSGType_e.ReportedActionFailed, CType(o.SiteRef, SiteBase), Nothing, True)
+                UpdateGUI("Controller(s) on Site are disabled", CommMSGType_e.ReportedActionFailed, CType(o.SiteRef, SiteBase), Nothing, True)
 
-                LogEvent("--> Com not attempted for Site", CommMSGType_e.ReportedActionFailed, CType(o.SiteRef, SiteBase), Nothing, True)
+                UpdateGUI("--> Com not attempted for Site", CommMSGType_e.ReportedActionFailed, CType(o.SiteRef, SiteBase), Nothing, True)
 
-                LogEvent(ActiveCommand.Action, ActiveCommand.DevRef, CType(o.SiteRef, SiteBase), Nothing, Nothing, "")
+                UpdateGUI(ActiveCommand.Action, ActiveCommand.DevRef, CType(o.SiteRef, SiteBase), Nothing, Nothing, "")
 
                 _connect = False
                 Exit Function
@@ -634,7 +633,7 @@ Partial Public Class ACCComManager
                 AccCommServer.WriteToLog("Trying to Connect to " & CType(o.SiteRef, SiteBase).FullName, False)
                 AccCommServer.WriteToLog("------------------------------------------------------------------------", False)
             Catch ex As Exception
-                _utilExHandler.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
 
             ' The proxy flag is cleared on every connect, so a GPRS flag from an earlier site
@@ -645,14 +644,14 @@ Partial Public Class ACCComManager
             If o.IsModem Then
                 'MODEM CONNECTION
                 If Len(o.PhoneNumber) > 0 Then
-                    LogEvent("Dialing " & o.SiteRef.ToString, CommMSGType_e.GeneralMessage, CType(o.SiteRef, SiteBase), Nothing, False)
+                    UpdateGUI("Dialing " & o.SiteRef.ToString, CommMSGType_e.GeneralMessage, CType(o.SiteRef, SiteBase), Nothing, False)
 
                     Dim sComPortDescriptSrt As String = "#: " & o.PhoneNumber &
                         ", Baud: " & o.BaudRate &
                         ", " & GetPortDescription(o)
 
                     ' The port settings are logged as a debug entry before dialling.
-                    LogEvent("Settings = <" + sComPortDescriptSrt + ">",
+                    UpdateGUI("Settings = <" + sComPortDescriptSrt + ">",
                              CommMSGType_e.GeneralMessageDebug, CType(o.SiteRef, SiteBase), Nothing, True)
 
 
@@ -679,7 +678,7 @@ Partial Public Class ACCComManager
                         ' lock is enabled. The clamped timeout is still passed to OpenPortModem
                         ' below.
                         If ModemLockEnabled Then
-                            LogEvent(
+                            UpdateGUI(
                                 GenericCommManager.I18n.GetString("MODEM_PERSIST_CON_2343") & ", " &
                                     GenericCommManager.I18n.GetString("FORM_TIMEOUT_42") & "=" & modemlockSeconds, CommMSGType_e.ReportedActionFailed, CType(o.SiteRef, SiteBase), Nothing, True)
                         End If
@@ -718,7 +717,7 @@ Partial Public Class ACCComManager
                         o.ErrorObject = resp
                         LogActionResults(o, RootCommand, Nothing, Nothing)
                     Else
-                        LogEvent("Connected to Site '" & o.SiteRef.ToString & "'",
+                        UpdateGUI("Connected to Site '" & o.SiteRef.ToString & "'",
                                  CommMSGType_e.ReportedActionSuccess, CType(o.SiteRef, SiteBase), Nothing, True)
 
                         ' The connect text is only logged here, and a failure while parsing it is
@@ -741,14 +740,14 @@ Partial Public Class ACCComManager
                                             Try
                                                 strResult2 = Right(strResult2, Len(strResult2) -
                                                     InStr(strResult2, "CONNECT", CompareMethod.Text) + 1)
-                                                LogEvent(strResult2, CommMSGType_e.GeneralMessageDebug, Nothing, Nothing, False)
+                                                UpdateGUI(strResult2, CommMSGType_e.GeneralMessageDebug, Nothing, Nothing, False)
                                             Catch ex As Exception
                                                 'trivial if fails
                                             End Try
                                         End If
                                     End If
                                 Else
-                                    LogEvent(CommServer.ModemConnectedAt, CommMSGType_e.GeneralMessageDebug, CType(o.SiteRef, SiteBase), Nothing, True)
+                                    UpdateGUI(CommServer.ModemConnectedAt, CommMSGType_e.GeneralMessageDebug, CType(o.SiteRef, SiteBase), Nothing, True)
                                 End If
 
                             Catch ex As Exception
@@ -770,20 +769,20 @@ Partial Public Class ACCComManager
             ' below, which serves both GPRS and TCP/IP.
             If o.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.hardwire Then
 
-                LogEvent("Connecting to " + o.SiteRef.ToString +
+                UpdateGUI("Connecting to " + o.SiteRef.ToString +
                          " via hardwire", CommMSGType_e.GeneralMessage, CType(o.SiteRef, SiteBase), Nothing, False)
 
                 Dim strBaud As String
                 strBaud = "Baud: " & o.BaudRate & ", " & GetPortDescription(o)
 
-                ' For a hardwire connection, success is the return value of OpenPort. The baud
+                ' For a hardwire connection, success is the return value of _connect. The baud
                 ' description is used only in the success message.
                 blnSuccess = CommServer.OpenPort(o.BaudRate, o.PortNumber, o.UseWriteDelay, False)
 
                 If Not blnSuccess Then
                     LogActionResults(o, RootCommand, Nothing, Nothing)
                 Else
-                    LogEvent("Connected :   <" + strBaud + ">",
+                    UpdateGUI("Connected :   <" + strBaud + ">",
                              CommMSGType_e.ReportedActionSuccess, CType(o.SiteRef, SiteBase), Nothing, False)
                 End If
 
@@ -791,7 +790,7 @@ Partial Public Class ACCComManager
                 Exit Function
             End If
 
-            If o.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.GPRS Then
+            If o.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.GPRSProxy Then
                 CommServer.UseGPRSProxy = True
 
                 ' The proxy address, port and URL are read from application features on each GPRS
@@ -800,10 +799,10 @@ Partial Public Class ACCComManager
                 _accCommServer.GPRSProxyPort = ApplicationFeaturesManager.GPRSProxyPort
                 _accCommServer.GPRSurl = ApplicationFeaturesManager.GPRSProxyURL
 
-                LogEvent("Connecting to " + o.SiteRef.ToString + " - GPRSProxy: " +
+                UpdateGUI("Connecting to " + o.SiteRef.ToString + " - GPRSProxy: " +
                          o.ToString, CommMSGType_e.GeneralMessage, CType(o.SiteRef, SiteBase), Nothing, False)
             Else
-                LogEvent("Connecting to " + o.SiteRef.ToString + " - TCPIP: " +
+                UpdateGUI("Connecting to " + o.SiteRef.ToString + " - TCPIP: " +
                          o.ToString, CommMSGType_e.GeneralMessage, CType(o.SiteRef, SiteBase), Nothing, False)
             End If
 
@@ -815,7 +814,7 @@ Partial Public Class ACCComManager
                 LogActionResults(o, RootCommand, Nothing, Nothing)
                 blnSuccess = False
             Else
-                LogEvent("Connected :   <" + o.IpAddress.ToString + ">",
+                UpdateGUI("Connected :   <" + o.IpAddress.ToString + ">",
                          CommMSGType_e.ReportedActionSuccess, CType(o.SiteRef, SiteBase), Nothing, False)
                 blnSuccess = True
             End If
@@ -823,7 +822,7 @@ Partial Public Class ACCComManager
 
         Catch ex As Exception
             ' After an exception the function returns the Boolean default False.
-            _utilExHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
 
 
         Finally
@@ -832,13 +831,13 @@ Partial Public Class ACCComManager
                 ' unsuccessful path therefore gets one "Unable to open" entry, except the
                 ' disabled-site exit.
                 If Not blnSuccess And Not blnFailIsCancelled Then
-                    LogEvent(CommActionType_e.RequestConnection, o.SiteRef,
+                    UpdateGUI(CommActionType_e.RequestConnection, o.SiteRef,
                         CType(o.SiteRef, SiteBase), Nothing, Nothing, "Unable to open: " &
                         [Enum].GetName(GetType(CommType_e), o.ConnectionType))
                 End If
 
             Catch ex As Exception
-                _utilExHandler.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
 
         End Try

@@ -10,7 +10,6 @@ Imports ControllerEmulation
 Partial Public Class ACCComManager
     Implements GenericCommManager.mdlDeclarations.IACCComServer
 
-    Private bz As Integer
 
     Private cf As AccServerCore.AccCoreFramework.structModeAlarms
     Private cg() As AccServerCore.AccCoreFramework.structAlarmEventLog
@@ -19,10 +18,7 @@ Partial Public Class ACCComManager
 
     Private cp As AccServerCore.AccCoreFramework.structVersion
 
-    Private df As L337Toolkit.UnexpectedExceptionHandler
 
-    Private Event _PostCommListenerItem As ICommServer.PostCommListenerItemEventHandler Implements ICommServer.PostCommListenerItem
-    Private Event _PostCommFailureItem As ICommServer.PostCommFailureItemEventHandler Implements ICommServer.PostCommFailureItem
 
 
     Private Function ds(ByVal command As GenericCommManager.mdlDeclarations.CommAction) As GenericCommManager.mdlDeclarations.CommActionResult_e
@@ -53,15 +49,15 @@ Partial Public Class ACCComManager
             address = CType(command.CmdData, Integer)
 
             ' Each step must succeed before the next; the first False ends with Failure.
-            If Not ds(settings, False) Then
+            If Not _connect(settings, False) Then
                 Return CommActionResult_e.Failure
             End If
 
-            If Not ds(address, version, True) Then
+            If Not SyncVersion(address, version, True) Then
                 Return CommActionResult_e.Failure
             End If
 
-            If Not ds(address, False) Then
+            If Not LoadGlobals(address, False) Then
                 Return CommActionResult_e.Failure
             End If
 
@@ -89,7 +85,7 @@ Partial Public Class ACCComManager
     ''' <param name="controller"></param>
     ''' <param name="programRef"></param>
     ''' <param name="overrideMessage"></param>
-    Private Sub ds(ByVal action As GenericCommManager.mdlDeclarations.CommActionType_e, ByVal devRef As Object, ByVal site As IMSCore.CoreFramework.SiteBase, ByVal controller As IMSCore.CoreFramework.ControllerBase, Optional ByVal programRef As Object = Nothing, Optional ByVal overrideMessage As String = "")
+    Private Sub UpdateGUI(ByVal action As GenericCommManager.mdlDeclarations.CommActionType_e, ByVal devRef As Object, ByVal site As IMSCore.CoreFramework.SiteBase, ByVal controller As IMSCore.CoreFramework.ControllerBase, Optional ByVal programRef As Object = Nothing, Optional ByVal overrideMessage As String = "")
         ' Records a communication failure in the listener event and in the last communication
         ' report.
         Dim commError As New GenericCommError
@@ -98,7 +94,7 @@ Partial Public Class ACCComManager
         Dim failureItem As CommFailureItem
         Try
 
-            ef()
+            IncrementFailedCount()
 
             failedCommand.Action = action
             failedCommand.DevRef = devRef
@@ -128,13 +124,13 @@ Partial Public Class ACCComManager
             failureItem = commError.AsCommFailureItem
 
             ' Listeners receive the item before it is added to the report.
-            RaiseEvent _PostCommFailureItem(Me, failureItem)
+            RaiseEvent PostCommFailureItem(Me, failureItem)
             Parent.LastCommReport.CommFailures.Add(failureItem)
 
 
         Catch ex As Exception
             ' Exceptions are handled here so posting a failure never breaks the calling operation.
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -145,7 +141,7 @@ Partial Public Class ACCComManager
     ''' <param name="result"></param>
     ''' <param name="siteRef"></param>
     ''' <param name="controllerRef"></param>
-    Private Sub ds(ByVal message As String, ByVal result As CommActionResult_e, Optional ByVal siteRef As Object = Nothing, Optional ByVal controllerRef As Object = Nothing)
+    Private Sub UpdateGUI(ByVal message As String, ByVal result As CommActionResult_e, Optional ByVal siteRef As Object = Nothing, Optional ByVal controllerRef As Object = Nothing)
         ' Posts the result line and then always a Stop line that closes the activity.
         Dim controller As IMSCore.CoreFramework.ControllerBase
         Dim site As IMSCore.CoreFramework.SiteBase
@@ -164,12 +160,12 @@ Partial Public Class ACCComManager
             ' After cancellation the result line is suppressed and only the Stop line is posted.
             If Not ComCancelled Then
                 ' Success maps to ResultSuccess and every other result to ResultFailure.
-                ds(message, CType(IIf(result = CommActionResult_e.Success, CommMSGType_e.ResultSuccess, CommMSGType_e.ResultFailure), CommMSGType_e), site, controller, False)
+                UpdateGUI(message, CType(IIf(result = CommActionResult_e.Success, CommMSGType_e.ResultSuccess, CommMSGType_e.ResultFailure), CommMSGType_e), site, controller, False)
             End If
-            ds("", CommMSGType_e.Stop, Nothing, Nothing, False)
+            UpdateGUI("", CommMSGType_e.Stop, Nothing, Nothing, False)
 
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -182,9 +178,7 @@ Partial Public Class ACCComManager
     ''' <param name="site"></param>
     ''' <param name="controller"></param>
     ''' <param name="isDetail"></param>
-    Private Sub ds(ByVal message As String, ByVal msgType As GenericCommManager.mdlDeclarations.CommMSGType_e, Optional ByVal site As IMSCore.CoreFramework.SiteBase = Nothing, Optional ByVal controller As IMSCore.CoreFramework.ControllerBase = Nothing, Optional ByVal isDetail As Boolean = False) Handles _accCommServer.MessageReceived, _accCommServer.MessageOutgoing
-        ' Also handles the server's incoming and outgoing message events, so raw traffic reaches
-        ' the log too.
+    Private Sub UpdateGUI(ByVal message As String, ByVal msgType As GenericCommManager.mdlDeclarations.CommMSGType_e, Optional ByVal site As IMSCore.CoreFramework.SiteBase = Nothing, Optional ByVal controller As IMSCore.CoreFramework.ControllerBase = Nothing, Optional ByVal isDetail As Boolean = False)
         Dim indent As Integer
 
         Dim item As CommListenerItem
@@ -195,11 +189,11 @@ Partial Public Class ACCComManager
 
             ' A negative indent is reset to zero and stored back, so later lines never indent
             ' below zero.
-            If bz < 0 Then
-                bz = 0
+            If _commNumber < 0 Then
+                _commNumber = 0
             End If
 
-            indent = bz
+            indent = _commNumber
 
             item = New CommListenerItem
 
@@ -256,10 +250,10 @@ Partial Public Class ACCComManager
 
             item.Indent = indent
 
-            RaiseEvent _PostCommListenerItem(Me, item, CommServerActivityType_e.CommentaryMessage)
+            RaiseEvent PostCommListenerItem(Me, item, CommServerActivityType_e.CommentaryMessage)
 
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -280,18 +274,18 @@ Partial Public Class ACCComManager
     ''' Explains a failed connection: a failure item first, then at most one warning describing the
     ''' port.
     ''' </summary>
-    Private Sub ds(ByVal settings As PortSettings, ByVal command As CommAction, ByVal site As IMSCore.CoreFramework.SiteBase, ByVal controller As IMSCore.CoreFramework.ControllerBase)
+    Private Sub LogActionResults(ByVal settings As PortSettings, ByVal command As CommAction, ByVal site As IMSCore.CoreFramework.SiteBase, ByVal controller As IMSCore.CoreFramework.ControllerBase)
         Try
             Dim invalidPort As Boolean
 
 
-            ds(command.Action, command.DevRef, site, controller, Nothing, "")
+            UpdateGUI(command.Action, command.DevRef, site, controller, Nothing, "")
 
             ' OS direct and OS comm ports report this warning and return before the port number is
             ' checked.
             If settings.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.OSDirectPort Or _
                     settings.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.OSCommPort Then
-                ds(I18n.GetString("SYNC_COULDNO_2345") & ": " & GetPortDescription(settings), CommMSGType_e.Warning, Nothing, Nothing)
+                UpdateGUI(I18n.GetString("SYNC_COULDNO_2345") & ": " & GetPortDescription(settings), CommMSGType_e.Warning, Nothing, Nothing)
                 Return
             End If
 
@@ -301,7 +295,7 @@ Partial Public Class ACCComManager
             End If
 
             If invalidPort = True Then
-                ds(String.Format(I18n.GetString("SYNC_INVALID_488"), GetPortDescription(settings)), CommMSGType_e.Warning, Nothing, Nothing)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_INVALID_488"), GetPortDescription(settings)), CommMSGType_e.Warning, Nothing, Nothing)
                 Return
             End If
 
@@ -310,7 +304,7 @@ Partial Public Class ACCComManager
 
                 ' The site's name is used here, so site must be set for modem ports.
                 If settings.PhoneNumber.Length = 0 Then
-                    ds(String.Format(I18n.GetString("SYNC_PHONENU_489"), site.FullName), CommMSGType_e.Warning, Nothing, Nothing)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_PHONENU_489"), site.FullName), CommMSGType_e.Warning, Nothing, Nothing)
                     Return
                 End If
 
@@ -322,10 +316,10 @@ Partial Public Class ACCComManager
                         ' Removes "_e" from the response name, ignoring case, so "NoCarrier_e" is
                         ' shown as "NoCarrier".
                         responseText = Replace(settings.ErrorObject.ToString, "_e", "", 1, , CompareMethod.Text)
-                        ds(String.Format(I18n.GetString("SYNC_MODEMRE_490"), responseText), CommMSGType_e.Warning, Nothing, Nothing)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_MODEMRE_490"), responseText), CommMSGType_e.Warning, Nothing, Nothing)
                         Return
                     Else
-                        ds(I18n.GetString("SYNC_PROBLEM_491"), CommMSGType_e.Warning, Nothing, Nothing)
+                        UpdateGUI(I18n.GetString("SYNC_PROBLEM_491"), CommMSGType_e.Warning, Nothing, Nothing)
                         Return
                     End If
                 End If
@@ -335,15 +329,15 @@ Partial Public Class ACCComManager
             End If
 
             If settings.ConnectionType = DraraRen.GlobalUtility.CommConnectionType.NoConnection Then
-                ds(String.Format(I18n.GetString("SYNC_PROBLEM_492"), GetPortDescription(settings)), CommMSGType_e.Warning, Nothing, Nothing)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_PROBLEM_492"), GetPortDescription(settings)), CommMSGType_e.Warning, Nothing, Nothing)
                 Return
             Else
                 ' Any other connection type posts just the port description as a warning.
-                ds(GetPortDescription(settings), CommMSGType_e.Warning, Nothing, Nothing)
+                UpdateGUI(GetPortDescription(settings), CommMSGType_e.Warning, Nothing, Nothing)
             End If
 
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -362,7 +356,7 @@ Partial Public Class ACCComManager
 
 
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -395,17 +389,17 @@ Partial Public Class ACCComManager
 
             ' tell user what we are doing
             '
-            ds(I18n.GetString("SYNC_RETRIEV_493"), CommMSGType_e.Command, controller.Site, controller)
+            UpdateGUI(I18n.GetString("SYNC_RETRIEV_493"), CommMSGType_e.Command, controller.Site, controller)
 
             ' A True result here ends the download with Failure.
-            If ds(command.Action, command, controller) Then
-                dv()
+            If CheckControllerAddress(command.Action, command, controller) Then
+                ProcessWindowsEvents()
                 Return CommActionResult_e.Failure
             End If
 
             ' The download proceeds only when this returns True; otherwise the result is Failure.
-            If ds(settings, False) Then
-                dv()
+            If _connect(settings, False) Then
+                ProcessWindowsEvents()
 
 
                 ' we may reach this point and have the ACC set to 
@@ -413,7 +407,7 @@ Partial Public Class ACCComManager
                 ' to be reset for every communication while the 
                 ' custom manual is received
                 '
-                If Not ds(controller, cp, True, True) Then
+                If Not GetControllerVersion(controller, cp, True, True) Then
                     Return CommActionResult_e.Failure
                 End If
 
@@ -423,7 +417,7 @@ Partial Public Class ACCComManager
                 manualData.ProgramNo = manual.LocalID
                 If CommServer.GetCustomManual(controller.ControllerAddress, manualData) = True Then
 
-                    ds(I18n.GetString("SYNC_CUSTOMM_494"), CommMSGType_e.Success, controller.Site, controller)
+                    UpdateGUI(I18n.GetString("SYNC_CUSTOMM_494"), CommMSGType_e.Success, controller.Site, controller)
 
                     ' The manual is stored only after the server returned it successfully.
                     manual.RetrievedCustomManual = manualData
@@ -431,7 +425,7 @@ Partial Public Class ACCComManager
 
                     ' Compile the MC30 description table command with the new retrieved data
                     '
-                    If ds(controller, CType(Nothing, FlowTotalsParameters)) Then
+                    If PerformModeAlarmCom(controller, CType(Nothing, FlowTotalsParameters)) Then
                         Return CommActionResult_e.Success
                     Else
                         Return CommActionResult_e.Failure
@@ -440,8 +434,8 @@ Partial Public Class ACCComManager
                 Else  ' GetCustomManual
                     ' A failure item is posted before the warning line, so both the failure list
                     ' and the log show it.
-                    ds(CommActionType_e.GetCustomManual, controller, controller.Site, controller, Nothing, "")
-                    ds(I18n.GetString("SYNC_CUSTOMM_495"), CommMSGType_e.Warning, controller.Site, controller)
+                    UpdateGUI(CommActionType_e.GetCustomManual, controller, controller.Site, controller, Nothing, "")
+                    UpdateGUI(I18n.GetString("SYNC_CUSTOMM_495"), CommMSGType_e.Warning, controller.Site, controller)
                     Return CommActionResult_e.Failure
                 End If
 
@@ -479,7 +473,7 @@ Partial Public Class ACCComManager
             request = New AccServerCore.AccCoreFramework.structFlowDataPoints
             request.FlowDate = dayOnly
 
-            ds(String.Format(I18n.GetString("SYNC_RETRIEV_496"), flowDay.ToShortDateString), CommMSGType_e.Command, controller.Site, controller, True)
+            UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_496"), flowDay.ToShortDateString), CommMSGType_e.Command, controller.Site, controller, True)
 
             If CommServer.GetFlowDataPoints(controller.ControllerAddress, request, errCode) Then
                 ' After cancellation the points are neither stored nor returned.
@@ -487,9 +481,9 @@ Partial Public Class ACCComManager
                     Return Nothing
                 End If
 
-                ds(" ... Get Flow Detail succeeded", CommMSGType_e.Success, controller.Site, controller)
+                UpdateGUI(" ... Get Flow Detail succeeded", CommMSGType_e.Success, controller.Site, controller)
 
-                points = ds(controller, request)
+                points = QueryFlowData(controller, request)
 
                 ' Only non-empty sets are stored.
                 If points.Count > 0 Then
@@ -506,12 +500,12 @@ Partial Public Class ACCComManager
                     ' A missing date or a program missing from the custom manual counts as
                     ' information, and no failure item is posted.
                     Case AccServerCore.AccCoreFramework.AccCore.CommErrors.NoFlowDataForDate
-                        ds(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
+                        UpdateGUI(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
                     Case AccServerCore.AccCoreFramework.AccCore.CommErrors.CustomManualDoesNotContainProgram
-                        ds(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
+                        UpdateGUI(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
 
                     Case Else
-                        ds(" ... Get Flow Detail failed", CommMSGType_e.Warning, controller.Site, controller)
+                        UpdateGUI(" ... Get Flow Detail failed", CommMSGType_e.Warning, controller.Site, controller)
 
                 End Select
 
@@ -523,7 +517,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
 
         End Try
     End Function
@@ -591,18 +585,18 @@ Partial Public Class ACCComManager
                     Dim allOk As Boolean
                     allOk = True
 
-                    If ds(command.Action, command, controller) Then
-                        dv()
+                    If CheckControllerAddress(command.Action, command, controller) Then
+                        ProcessWindowsEvents()
                         Return False
                     End If
 
                     ' this only works if we are connected to a latest Acc firmware 
                     '
-                    If Not ds(controller, cp, True, True) Then
+                    If Not GetControllerVersion(controller, cp, True, True) Then
                         Return False
                     End If
 
-                    ds(I18n.GetString("SYNC_RETRIEV_497"), CommMSGType_e.Command, controller.Site, controller)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_497"), CommMSGType_e.Command, controller.Site, controller)
 
                     Dim today As Date
                     today = Now().Date
@@ -642,15 +636,15 @@ Partial Public Class ACCComManager
 
                             request.FlowDate = currentDate
 
-                            dateKey = Month(currentDate) & "-" & Day(currentDate) & "-" & Year(currentDate)
+                            dateKey = Month(currentDate) & "-" & DateAndTime.Day(currentDate) & "-" & Year(currentDate)
 
                             Dim errCode As AccServerCore.AccCoreFramework.AccCore.CommErrors
 
                             ' A day for which this returns False is skipped with no message and
                             ' does not affect allOk.
-                            If ds(controller, currentDate) Then
+                            If RecordExists(controller, currentDate) Then
 
-                                ds(String.Format(I18n.GetString("SYNC_RETRIEV_499"), dateText), CommMSGType_e.SubCommand, controller.Site, controller, True)
+                                UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_499"), dateText), CommMSGType_e.SubCommand, controller.Site, controller, True)
 
                                 If CommServer.GetFlowDataPoints(controller.ControllerAddress, request, errCode) Then
                                     If ComCancelled = True Then
@@ -659,7 +653,7 @@ Partial Public Class ACCComManager
 
 
                                     Dim points As ControllerEmulation.SharedLib.ACCFlowDataPoints
-                                    points = ds(controller, request)
+                                    points = QueryFlowData(controller, request)
                                     If Not points Is Nothing Then
 
                                         ' This accumulates returned daily flow data values if multiple dates were requested
@@ -672,17 +666,17 @@ Partial Public Class ACCComManager
                                         IMSCore.CoreFramework.ACCController.AddDetailFlowDataPoints(controller, points, ApplicationFeaturesManager.CurrentConnectionString)
                                     End If
 
-                                    ds(" ... Get Flow Detail succeeded", CommMSGType_e.Success, controller.Site, controller)
+                                    UpdateGUI(" ... Get Flow Detail succeeded", CommMSGType_e.Success, controller.Site, controller)
                                 Else
                                     ' Here to handle the situation where flow data may not be available yet
                                     '
                                     Select Case errCode
                                         Case AccServerCore.AccCoreFramework.AccCore.CommErrors.NoFlowDataForDate
-                                            ds(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
+                                            UpdateGUI(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
                                         Case AccServerCore.AccCoreFramework.AccCore.CommErrors.CustomManualDoesNotContainProgram
-                                            ds(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
+                                            UpdateGUI(" ... No Flow data for specified date", CommMSGType_e.Information, controller.Site, controller)
                                         Case Else
-                                            ds(" ... Get Flow Detail failed", CommMSGType_e.Warning, controller.Site, controller)
+                                            UpdateGUI(" ... Get Flow Detail failed", CommMSGType_e.Warning, controller.Site, controller)
                                             ' Only unexpected errors clear allOk; a day with no
                                             ' flow data does not make the whole run fail.
                                             allOk = False
@@ -717,7 +711,7 @@ Partial Public Class ACCComManager
                         ' The final step must succeed too; True is returned only when it does and
                         ' no day failed unexpectedly. Flow points already stored stay stored when
                         ' False is returned.
-                        If ds(controller, cf, cg, ch, ci, False, True, Nothing, False) Then
+                        If ReadModeAlarmsViaSerialOrTCP(controller, cf, cg, ch, ci, False, True, Nothing, False) Then
                             If allOk Then
                                 Return True
                             Else
@@ -729,7 +723,7 @@ Partial Public Class ACCComManager
 
 
                     Catch ex As Exception
-                        df.HandleException(ex, True)
+                        mUnknownExceptionHandler.HandleException(ex, True)
                     End Try
 
                 End If  ' controller is nothing
@@ -737,7 +731,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            df.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
         ' Reached when command or controller is Nothing, or after an exception.

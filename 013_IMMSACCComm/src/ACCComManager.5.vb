@@ -14,9 +14,7 @@ Imports L337Toolkit
 Partial Public Class ACCComManager
     Implements GenericCommManager.mdlDeclarations.IACCComServer
 
-    Private HandleException As UnexpectedExceptionHandler
 
-    Public Property CommServer As AccServerCore.ACCCommServer
 
 
 #Region " Point-by-Point retrieval "
@@ -112,7 +110,7 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' If the handler returns, the function falls through and returns Nothing, so callers
             ' must allow for a missing result.
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -142,29 +140,29 @@ Partial Public Class ACCComManager
                 acc_objRet.ContactInfo(2) = acc_curInfo.Line3
                 acc_objRet.ContactInfo(3) = acc_curInfo.Line4
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_500"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_500"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
 
                 acc_objRet.RAW_ContactInfo.Add(acc_curInfo)
 
-                FinishSuccessfulAction(acc_contr)
-                OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_CONTACT)
+                ResetTimeoutCounter(acc_contr)
+                ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_CONTACT)
                 Return True
 
             Else
 
                 ' On cancellation the function returns without posting an error or calling
-                ' FailAction.
+                ' SetTimeoutToFailure.
                 If ComCancelled = True Then Return False
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_501"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                FailAction(acc_contr)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_501"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                SetTimeoutToFailure(acc_contr)
                 Return False
 
             End If
         Catch ex As Exception
             ' If the handler returns, the function falls through and returns False, the default
             ' Boolean value. The same holds for the other retrieval functions below.
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -198,7 +196,7 @@ Partial Public Class ACCComManager
 
                     If CommServer.GetProgramNames(CShort(ContAddr), ProgramNames) = True Then
                         acc_objRet.RAW_ProgramNames.Add(ProgramNames.ProgNames(0))
-                        PostEvent(String.Format(I18n.GetString("SYNC_RETRIEV_502"), [templist].ProgramLetter, IMSCore.IMMSTools.GetFormattedControllerName(acc_contr, False)), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_502"), [templist].ProgramLetter, IMSCore.IMMSTools.GetFormattedControllerName(acc_contr, False)), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
 
                         If ProgramNames.ProgNames(0).ProgName IsNot Nothing Then
                             ' ProgramIndex is one-based, so the retrieved list is indexed with
@@ -207,8 +205,8 @@ Partial Public Class ACCComManager
                         Else
                             acc_objRet.ProgramsList(templist.ProgramIndex - 1).ProgramName = ""
                         End If
-                        FinishSuccessfulAction(acc_contr)
-                        OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_PROGNAME)
+                        ResetTimeoutCounter(acc_contr)
+                        ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_PROGNAME)
 
                     Else
 
@@ -217,15 +215,15 @@ Partial Public Class ACCComManager
                         ' One failed program does not stop the loop. The remaining programs are
                         ' still requested, and the function returns False at the end.
                         allRetrieved = False
-                        PostEvent(String.Format(I18n.GetString("SYNC_RETRIEV_502"), [templist].ProgramLetter, IMSCore.IMMSTools.GetFormattedControllerName(acc_contr, False)), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
-                        FailAction(acc_contr)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_502"), [templist].ProgramLetter, IMSCore.IMMSTools.GetFormattedControllerName(acc_contr, False)), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                        SetTimeoutToFailure(acc_contr)
                     End If
                 Next
                 If Not allRetrieved Then Return False
                 Return True
             End If
         Catch ex As Exception
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -249,27 +247,27 @@ Partial Public Class ACCComManager
             Try
 
                 If SetupACCStationParameters(myGlobals, StationParam, ARACnt) = True Then
-                    PostEvent(I18n.GetString("SYNC_RETRIEV_503"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_503"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
 
                     myGlobals.RAW_StationParameters.Add(StationParam)
                     ' Station names are set up from the same StationParam, so this must run after
                     ' the parameters have been read successfully.
-                    SetupACCStationNames(myGlobals, StationParam, ARACnt)
+                    ResolveStations(myGlobals, StationParam, ARACnt)
 
-                    FinishSuccessfulAction(acc_contr)
-                    OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_STATSPCEL)
+                    ResetTimeoutCounter(acc_contr)
+                    ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_STATSPCEL)
 
                     Return True
                 Else
 
                     If ComCancelled = True Then Return False
 
-                    PostEvent(I18n.GetString("SYNC_RETRIEV_504"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                    FailAction(acc_contr)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_504"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                    SetTimeoutToFailure(acc_contr)
                     Return False
                 End If
             Catch ex As Exception
-                HandleException.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
         End With
     End Function
@@ -289,24 +287,24 @@ Partial Public Class ACCComManager
 
                     retrievedcontroller.RAW_SSGParameters.Add(SSGParam)
 
-                    PostEvent(I18n.GetString("SYNC_RETRIEV_505"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_505"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
                     ' Master stations are derived from the SSG parameters just stored, so this
                     ' must follow a successful read.
-                    SetupACCMasterStations(retrievedcontroller, SSGParam)
+                    ResolveSSGs(retrievedcontroller, SSGParam)
 
-                    FinishSuccessfulAction(acc_contr)
-                    OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_SSG)
+                    ResetTimeoutCounter(acc_contr)
+                    ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_SSG)
                     Return True
                 Else
 
                     If ComCancelled = True Then Return False
 
-                    PostEvent(I18n.GetString("SYNC_RETRIEV_506"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                    FailAction(acc_contr)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_506"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                    SetTimeoutToFailure(acc_contr)
                     Return False
                 End If
             Catch ex As Exception
-                HandleException.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
         End With
     End Function
@@ -325,25 +323,25 @@ Partial Public Class ACCComManager
             Try
 
                 If CommServer.GetPumpMasterValve(CShort(ControllerAddress), PMVOperation) = True Then
-                    PostEvent(I18n.GetString("SYNC_RETRIEV_507"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_507"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
 
                     acc_objRet.RAW_PMVOperation.Add(PMVOperation)
                     ' Master valve settings are applied from the same PMVOperation that was just
                     ' added to the raw list.
-                    SetupACCMasterValves(acc_objRet, PMVOperation)
+                    ResolveControllerPMV(acc_objRet, PMVOperation)
 
-                    FinishSuccessfulAction(acc_contr)
-                    OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_PMV)
+                    ResetTimeoutCounter(acc_contr)
+                    ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_PMV)
                     Return True
                 Else
 
                     If ComCancelled = True Then Return False
 
-                    PostEvent(I18n.GetString("SYNC_RETRIEV_508"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                    UpdateGUI(I18n.GetString("SYNC_RETRIEV_508"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
                     Return False
                 End If
             Catch ex As Exception
-                HandleException.HandleException(ex, True)
+                mUnknownExceptionHandler.HandleException(ex, True)
             End Try
         End With
     End Function
@@ -360,27 +358,27 @@ Partial Public Class ACCComManager
 
         Try
             If CommServer.GetControllerStartTimeOptions(CShort(ControllerAddress), StartTime) = True Then
-                PostEvent(I18n.GetString("SYNC_RETRIEV_509"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_509"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
 
                 acc_objRet.RAW_StartTimeOptions.Add(StartTime)
 
                 ' The start-time settings are applied only after a successful read, so a failed
                 ' read leaves the earlier values in place.
-                SetupControllerStartTime(acc_objRet, StartTime)
+                ResolveControllerStartTimeOptions(acc_objRet, StartTime)
 
-                FinishSuccessfulAction(acc_contr)
-                OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_VARSTARTTM)
+                ResetTimeoutCounter(acc_contr)
+                ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_VARSTARTTM)
                 Return True
             Else
 
                 If ComCancelled = True Then Return False
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_510"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                FailAction(acc_contr)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_510"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                SetTimeoutToFailure(acc_contr)
                 Return False
             End If
         Catch ex As Exception
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -400,26 +398,26 @@ Partial Public Class ACCComManager
 
                 acc_objRet.RAW_FlowSensor.Add(FlowSensor)
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_511"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_511"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
 
                 ' The flow sensor settings are applied only after a successful read. The raw list
                 ' was already cleared above.
-                SetupControllerFlowSensor(acc_objRet, FlowSensor)
+                ResolveControllerFlowSensor(acc_objRet, FlowSensor)
 
-                FinishSuccessfulAction(acc_contr)
-                OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_FLOWSENS)
+                ResetTimeoutCounter(acc_contr)
+                ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_FLOWSENS)
                 Return True
 
             Else
 
                 If ComCancelled = True Then Return False
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_512"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                FailAction(acc_contr)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_512"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                SetTimeoutToFailure(acc_contr)
                 Return False
             End If
         Catch ex As Exception
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -439,23 +437,23 @@ Partial Public Class ACCComManager
 
                 acc_objRet.RAW_SensorConfiguration.Add(SensorConfig)
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_513"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
-                SetupControllerSensorConfig(acc_objRet, SensorConfig)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_513"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                ApplySensorConfiguration(acc_objRet, SensorConfig)
 
-                FinishSuccessfulAction(acc_contr)
-                OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_SENSORCFG)
+                ResetTimeoutCounter(acc_contr)
+                ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_SENSORCFG)
                 Return True
 
             Else
 
                 If ComCancelled = True Then Return False
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_514"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                FailAction(acc_contr)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_514"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                SetTimeoutToFailure(acc_contr)
                 Return False
             End If
         Catch ex As Exception
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -475,25 +473,25 @@ Partial Public Class ACCComManager
 
                 acc_objRet.RAW_SensorOperation.Add(SensorOperation)
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_515"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_515"), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
                 ' This call resolves to the overload taking the retrieved controller and the
                 ' sensor operation structure. It does not recurse into this function.
-                SetupControllerSensorOperation(acc_objRet, SensorOperation)
+                ResolveSensorResponses(acc_objRet, SensorOperation)
 
-                FinishSuccessfulAction(acc_contr)
-                OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_RET_SENSOROP)
+                ResetTimeoutCounter(acc_contr)
+                ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_RET_SENSOROP)
                 Return True
 
             Else
 
                 If ComCancelled = True Then Return False
 
-                PostEvent(I18n.GetString("SYNC_RETRIEV_516"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                FailAction(acc_contr)
+                UpdateGUI(I18n.GetString("SYNC_RETRIEV_516"), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                SetTimeoutToFailure(acc_contr)
                 Return False
             End If
         Catch ex As Exception
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -533,25 +531,25 @@ retry:
 
                 acc_objRet.RAW_FCPPrograms.Add(param)
 
-                PostEvent(String.Format(I18n.GetString("SYNC_RETRIEV_517"), acc_prog.ProgramLetter), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
-                SetupFCPProgramState(acc_objRet, param)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_517"), acc_prog.ProgramLetter), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                ProcessPrograms(acc_objRet, param)
 
-                FinishSuccessfulAction(acc_contr)
+                ResetTimeoutCounter(acc_contr)
                 'performance tag
                 Select Case progNo
 
                     Case 0
-                        OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_GETPRGA)
+                        ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_GETPRGA)
                     Case 1
-                        OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_GETPRGB)
+                        ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_GETPRGB)
                     Case 2
-                        OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_GETPRGC)
+                        ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_GETPRGC)
                     Case 3
-                        OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_GETPRGD)
+                        ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_GETPRGD)
                     Case 4
-                        OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_GETPRGE)
+                        ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_GETPRGE)
                     Case 5
-                        OnCommandExecuted(acc_contr, enumCommandName.CMD_ACC_GETPRGF)
+                        ClearCommandFailure(acc_contr, enumCommandName.CMD_ACC_GETPRGF)
 
                 End Select
                 Return True
@@ -569,14 +567,14 @@ retry:
                     currAttempt += 1
                     GoTo retry
                 Else
-                    PostEvent(String.Format(I18n.GetString("SYNC_RETRIEV_518"), acc_prog.ProgramLetter), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
-                    FailAction(acc_contr)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_518"), acc_prog.ProgramLetter), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
+                    SetTimeoutToFailure(acc_contr)
                 End If
 
                 Return False
             End If
         Catch ex As Exception
-            HandleException.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 

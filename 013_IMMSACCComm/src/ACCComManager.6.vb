@@ -13,9 +13,7 @@ Imports GenericCommManager.DbOperation
 Partial Public Class ACCComManager
     Implements GenericCommManager.mdlDeclarations.IACCComServer
 
-    Public WithEvents CommServer As AccServerCore.ACCCommServer
 
-    Private UEH As L337Toolkit.UnexpectedExceptionHandler
 
 
     ''' <summary>
@@ -66,25 +64,25 @@ Partial Public Class ACCComManager
                     Dim CommErr As CommErrors = 0
                     If CommServer.GetFCPProgram(PA, FCPProgram, CommErr) Then
                         ACCCntrl.RAW_FCPPrograms.Add(FCPProgram)
-                        LogMessage(String.Format(I18n.GetString("SYNC_RETRIEV_517"), Prog.ProgramLetter), CommMSGType_e.Successful, Controller.Site, Controller, False)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_517"), Prog.ProgramLetter), CommMSGType_e.Successful, Controller.Site, Controller, False)
 
-                        RetrieveProgramTimes(ACCCntrl, FCPProgram)
-                        SaveFCProgramFromACC(Controller)
+                        ProcessPrograms(ACCCntrl, FCPProgram)
+                        ResetTimeoutCounter(Controller)
                         ' Sub-states follow the position in ProgramsList, not ProgramIndex. Only
                         ' the first six positions advance one.
                         Select Case ProgramNumber
                             Case 0
-                                ActivateSubState(Controller, enumCommandName.enumCmdDDSDataA)
+                                ClearCommandFailure(Controller, enumCommandName.enumCmdDDSDataA)
                             Case 1
-                                ActivateSubState(Controller, enumCommandName.enumCmdDDSDataB)
+                                ClearCommandFailure(Controller, enumCommandName.enumCmdDDSDataB)
                             Case 2
-                                ActivateSubState(Controller, enumCommandName.enumCmdDDSDataC)
+                                ClearCommandFailure(Controller, enumCommandName.enumCmdDDSDataC)
                             Case 3
-                                ActivateSubState(Controller, enumCommandName.enumCmdDDSDataD)
+                                ClearCommandFailure(Controller, enumCommandName.enumCmdDDSDataD)
                             Case 4
-                                ActivateSubState(Controller, enumCommandName.enumCmdDDSDataE)
+                                ClearCommandFailure(Controller, enumCommandName.enumCmdDDSDataE)
                             Case 5
-                                ActivateSubState(Controller, enumCommandName.enumCmdDDSDataF)
+                                ClearCommandFailure(Controller, enumCommandName.enumCmdDDSDataF)
                         End Select
                         ' Success skips the failure logging below and moves to the next program.
                         Continue For
@@ -94,7 +92,7 @@ Partial Public Class ACCComManager
                     If ComCancelled Then
                         Return False
                     End If
-                    If IsMaintInProgress() Then
+                    If CommErrorOccurred() Then
                         Return False
                     End If
 
@@ -105,8 +103,8 @@ Partial Public Class ACCComManager
                     RetryCount = RetryCount + 1
                 End While
                 AllProgramsRetrieved = False
-                LogMessage(String.Format(I18n.GetString("SYNC_RETRIEV_518"), Prog.ProgramLetter), CommMSGType_e.Failed, Controller.Site, Controller, False)
-                ShowCurrentStep(Controller)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_518"), Prog.ProgramLetter), CommMSGType_e.Failed, Controller.Site, Controller, False)
+                SetTimeoutToFailure(Controller)
             Next
 
             If AllProgramsRetrieved Then
@@ -117,7 +115,7 @@ Partial Public Class ACCComManager
 
         Catch ex As Exception
             ' After the exception is handled, the function returns the Boolean default, False.
-            UEH.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 

@@ -58,24 +58,24 @@ Partial Public Class ACCComManager
             Dim NewCType As IMMSEnums.ControllerType_e = IMMSEnums.ControllerType_e.ACCSingleStation
 
             ' A True result from this overload means the transfer could not start.
-            If StartTransfer(ComAction.Action, ComAction, Controller) Then
+            If CheckControllerAddress(ComAction.Action, ComAction, Controller) Then
                 'stop because we errored doing this
-                EndTransfer()
+                ProcessWindowsEvents()
                 Return False
             End If
 
-            StartTransfer(GetString("SYNC_RETRIEV_519"), CommMSGType_e.Normal, Controller.Site, Controller)
+            UpdateGUI(GetString("SYNC_RETRIEV_519"), CommMSGType_e.Normal, Controller.Site, Controller)
 
             ' This method opens the connection only when UpdateController is True. A failed
             ' connect returns False.
             If UpdateController Then
-                If Not CurrentConnect(TempPortSettings) Then
+                If Not _connect(TempPortSettings) Then
                     Return False
                 End If
             End If
 
             ' ######retrieve controller all seasonal adjustments (in Mem as RAW_GlobalCON struct #########
-            If Not Retrieve(Controller, RAW_GlobalCON, True, True) Then
+            If Not LoadControllerGlobals(Controller, True) Then
                 Return False
             End If
 
@@ -87,7 +87,7 @@ Partial Public Class ACCComManager
             Dim sCount As Integer = Controller.StationCount
 
             If sCount = 0 Then
-                StartTransfer(GetString("SYNC_FULLRET_521"), CommMSGType_e.Err, Controller.Site, Controller)
+                UpdateGUI(GetString("SYNC_FULLRET_521"), CommMSGType_e.Err, Controller.Site, Controller)
                 Return False
             End If
 
@@ -110,7 +110,7 @@ Partial Public Class ACCComManager
             '########## complete controller data ##########
             TempController.ReferenceController = Controller
             TempController.Reset()
-            TempController.RAW_Globals = Me.RetrievedRAWControllerGlobalData
+            TempController.RAW_Globals = _EventModeGlobals
 
             TempController.Emulator = New Emulator(TempController)
             TempController.EmulationReactor = Controller.EmulationReactor
@@ -120,15 +120,15 @@ Partial Public Class ACCComManager
 
             ' These stored thresholds are placeholders. They are replaced only when the sensor
             ' alarm read below succeeds.
-            TempController.TempShreshold = Controller.TempShreshold
-            TempController.WindShreshhold = Controller.WindShreshhold
-            TempController.RainShreshold = Controller.RainShreshold
+            TempController.Tempthreshold = Controller.Tempthreshold
+            TempController.Windthreshold = Controller.Windthreshold
+            TempController.Rainthreshold = Controller.Rainthreshold
             TempController.ControllerName = Controller.ControllerName
             TempController.Site = Controller.Site
             ''##### write controller setup to AccMemoryController #########
             Dim ConWaterFlowUnits As WaterFlowSetting_e
 
-            If Not RetrievedRAWControllerGlobalData.UseMetric Then
+            If Not _EventModeGlobals.UseMetric Then
                 ConWaterFlowUnits = WaterFlowSetting_e.US
                 TempController.WaterFlowUnits = ConWaterFlowUnits
             Else
@@ -164,12 +164,12 @@ Partial Public Class ACCComManager
                             TempController.StationList(i).PctETAdjustment = Controller.StationList(i).PctETAdjustment
                             TempController.StationList(i).Plant = Controller.StationList(i).Plant
                         Catch ex As Exception
-                            df.HandleException(ex, True)
+                            mUnknownExceptionHandler.HandleException(ex, True)
                         End Try
 
                     End If
                 Catch ex As Exception
-                    df.HandleException(ex, True)
+                    mUnknownExceptionHandler.HandleException(ex, True)
                 End Try
             Next
 
@@ -200,7 +200,7 @@ Partial Public Class ACCComManager
                 Next
             End If
 
-            TempController.SetSeasonAdjust(RetrievedRAWControllerGlobalData.GlobalSeasonalAdjust)
+            TempController.SetSeasonAdjust(_EventModeGlobals.GlobalSeasonalAdjust)
 
             ' ########## allocate programms in controller and retrieve informations ##########
             TempController.CreateEmptyPrograms_RETRIEVE()
@@ -320,96 +320,96 @@ Partial Public Class ACCComManager
             ' in place.
             Controller.RetrievedController = TempController
 
-            ' LastID runs two higher for the steps that follow. It is set back before the normal
+            ' _commNumber runs two higher for the steps that follow. It is set back before the normal
             ' return and in the Catch.
-            tRevNum = LastID
-            LastID += 2
+            tRevNum = _commNumber
+            _commNumber += 2
 
             InformTransfered(TempController, Controller)
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
             ' Return Nothing in a Boolean function yields False, so the caller sees a cancel the
             ' same way as a failure.
             If ComCancelled Then Return Nothing
 
-            ' A True result from Disconnect ends the retrieve with False. The Finally block makes
+            ' A comm error ends the retrieve with False. The Finally block makes
             ' the same test and reports it.
-            If Disconnect() Then
+            If CommErrorOccurred() Then
                 Return False
             End If
 
-            RetrieveDiagnostics(Controller)
+            SetupACCContactInfo(TempController, Controller)
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
-            ConvertAccDiagsToImmsDiags(Controller)
+            SetupACCProgramNames(Controller)
 
             If ComCancelled Then Return Nothing
 
-            If Disconnect() Then
+            If CommErrorOccurred() Then
                 Return Nothing
             End If
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
-            RetrieveGlobals(Controller)
+            SetupACCTXStationParameters(Controller)
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
             If ComCancelled Then Return Nothing
 
-            If Disconnect() Then
+            If CommErrorOccurred() Then
                 Return Nothing
             End If
 
-            RetrieveWeatherGlobals(Controller)
+            SetupACCSSGParameters(Controller)
 
             If ComCancelled Then Return Nothing
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
-            RetrieveFlowGlobals(Controller)
+            SetupACCMasterValveSetting(Controller)
 
             If ComCancelled Then Return Nothing
 
-            If Disconnect() Then
+            If CommErrorOccurred() Then
                 Return Nothing
             End If
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
-            RetrieveInputs(Controller)
-
-            If ComCancelled Then Return Nothing
-
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
-
-            RetrieveOutputs(Controller)
+            SetupStartControllerTimeSettings(Controller)
 
             If ComCancelled Then Return Nothing
 
-            If Disconnect() Then
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+
+            SetupControllerFlowSensorSettings(Controller)
+
+            If ComCancelled Then Return Nothing
+
+            If CommErrorOccurred() Then
                 Return Nothing
             End If
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
-            RetrieveMainLines(Controller)
+            SetupControllerSensorConfiguration(Controller)
 
             If ComCancelled Then Return Nothing
 
-            If Disconnect() Then
+            If CommErrorOccurred() Then
                 Return Nothing
             End If
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
-            RetrieveWaterUsage(Controller)
+            SetupControllerSensorOperation(Controller)
 
             If ComCancelled Then Return Nothing
 
-            StartTransfer("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
+            UpdateGUI("- - - - - - - - - -", CommMSGType_e.Debug, Nothing, Nothing)
 
             If Not rs.Programs Then
                 Dim StringMsg As String = GetString("SYNC_RETRIEV_522")
@@ -427,7 +427,7 @@ Partial Public Class ACCComManager
 
                 Dim ETCheck As ETCapabilityCheck
 
-                tETResult = CheckET(ActiveCommand, Controller, ETCheck)
+                tETResult = READACCETVERSION(ActiveCommand, Controller, ETCheck)
 
                 If (Controller.ETSource IsNot Nothing AndAlso Controller.IsETSource) Then
 
@@ -446,39 +446,39 @@ Partial Public Class ACCComManager
                         Dim ETuse As Boolean
                         Dim CommError As AccCore.CommErrors
                         If CommServer.GetETUsageSettings(Controller.ControllerAddress, ETuse, CommError) Then
-                            If CommError = AccCore.CommErrors.OK Then
+                            If CommError = AccCore.CommErrors.NoError Then
 
                                 TempController.RAW_ETUsage.UseSensorCMDPassed = True
 
-                                StartTransfer(GetString("SYNC_RETRIEV_523"), CommMSGType_e.Settings, Controller.Site, Controller)
+                                UpdateGUI(GetString("SYNC_RETRIEV_523"), CommMSGType_e.Settings, Controller.Site, Controller)
 
                                 If ETuse = True Then
-                                    StartTransfer(GetString("SYNC_USESENS_524"), CommMSGType_e.Settings, Controller.Site, Controller)
+                                    UpdateGUI(GetString("SYNC_USESENS_524"), CommMSGType_e.Settings, Controller.Site, Controller)
                                 Else
-                                    StartTransfer(GetString("SYNC_USESENS_525"), CommMSGType_e.Settings, Controller.Site, Controller)
+                                    UpdateGUI(GetString("SYNC_USESENS_525"), CommMSGType_e.Settings, Controller.Site, Controller)
                                 End If
 
                                 TempController.RAW_ETUsage.UseETSensor = ETuse
                                 TempController.IsETConnected = ETuse
 
                                 If Controller.IsETConnected <> ETuse Then
-                                    StartTransfer(GetString("SYNC_VALUEIN_526"), CommMSGType_e.Emulation)
+                                    UpdateGUI(GetString("SYNC_VALUEIN_526"), CommMSGType_e.Emulation)
                                 End If
 
 
                             Else
 
-                                StartTransfer(GetString("SYNC_RETRIEV_527"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
+                                UpdateGUI(GetString("SYNC_RETRIEV_527"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
 
                             End If
                         Else
-                            StartTransfer(GetString("SYNC_RETRIEV_527"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
+                            UpdateGUI(GetString("SYNC_RETRIEV_527"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
 
                         End If
 
                         ' Reset so that an error left by the usage read cannot be taken as the
                         ' result of the alarm read.
-                        CommError = AccCore.CommErrors.OK
+                        CommError = AccCore.CommErrors.NoError
 
                         Dim Rain As Single
                         Dim Temp As Byte
@@ -489,65 +489,65 @@ Partial Public Class ACCComManager
                         ' the copy.
                         If CommServer.GetETSensorAlarms(Controller.ControllerAddress, Rain, Temp, Wind, CommError) Then
 
-                            If CommError = AccCore.CommErrors.OK Then
+                            If CommError = AccCore.CommErrors.NoError Then
 
                                 TempController.RAW_ETUsage.AlarmThresholdsCMDPassed = True
                                 TempController.RAW_ETUsage.RainThreshold = Rain
-                                TempController.RainShreshold = Rain
+                                TempController.Rainthreshold = Rain
 
                                 TempController.RAW_ETUsage.TempThreshold = Temp
-                                TempController.TempShreshold = Temp
+                                TempController.Tempthreshold = Temp
 
                                 TempController.RAW_ETUsage.WindThreshold = Wind
-                                TempController.WindShreshhold = Wind
+                                TempController.Windthreshold = Wind
 
-                                StartTransfer(GetString("SYNC_RETRIEV_528"), CommMSGType_e.Settings, Controller.Site, Controller)
+                                UpdateGUI(GetString("SYNC_RETRIEV_528"), CommMSGType_e.Settings, Controller.Site, Controller)
 
-                                StartTransfer(GetString("SYNC_ETSENSO_529"), CommMSGType_e.Settings, Controller.Site, Controller)
+                                UpdateGUI(GetString("SYNC_ETSENSO_529"), CommMSGType_e.Settings, Controller.Site, Controller)
 
                                 ' Rain is compared as Single but shown rounded to two places, so
                                 ' 0.254 against 0.25 is reported as a difference although both
                                 ' print as 0.25.
-                                If CSng(Rain) <> CSng(Controller.RainShreshold) Then
-                                    StartTransfer(String.Format(GetString("SYNC_RAINALA_530"), Math.Round(CDbl(Rain), 2)), CommMSGType_e.Emulation, Controller.Site, Controller)
-                                    StartTransfer(String.Format(GetString("SYNC_VALUEIN_531"), Math.Round(Controller.RainShreshold, 2)), CommMSGType_e.Emulation)
+                                If CSng(Rain) <> CSng(Controller.Rainthreshold) Then
+                                    UpdateGUI(String.Format(GetString("SYNC_RAINALA_530"), Math.Round(CDbl(Rain), 2)), CommMSGType_e.Emulation, Controller.Site, Controller)
+                                    UpdateGUI(String.Format(GetString("SYNC_VALUEIN_531"), Math.Round(Controller.Rainthreshold, 2)), CommMSGType_e.Emulation)
                                 Else
-                                    StartTransfer(String.Format(GetString("SYNC_RAINALA_530"), Math.Round(CDbl(Rain), 2)), CommMSGType_e.Settings, Controller.Site, Controller)
+                                    UpdateGUI(String.Format(GetString("SYNC_RAINALA_530"), Math.Round(CDbl(Rain), 2)), CommMSGType_e.Settings, Controller.Site, Controller)
                                 End If
 
                                 Try
                                     ' Both sides are compared as Byte. A stored value outside 0 to
                                     ' 255 makes the conversion throw, and the Catch logs it
                                     ' instead of reporting either value.
-                                    If CType(Temp, Byte) <> CType(Controller.TempShreshold, Byte) Then
-                                        StartTransfer(String.Format(GetString("SYNC_TEMPALA_532"), Temp), CommMSGType_e.Emulation, Controller.Site, Controller)
-                                        StartTransfer(String.Format(GetString("SYNC_VALUEIN_531"), Controller.TempShreshold), CommMSGType_e.Emulation)
+                                    If CType(Temp, Byte) <> CType(Controller.Tempthreshold, Byte) Then
+                                        UpdateGUI(String.Format(GetString("SYNC_TEMPALA_532"), Temp), CommMSGType_e.Emulation, Controller.Site, Controller)
+                                        UpdateGUI(String.Format(GetString("SYNC_VALUEIN_531"), Controller.Tempthreshold), CommMSGType_e.Emulation)
                                     Else
-                                        StartTransfer(String.Format(GetString("SYNC_TEMPALA_532"), Temp), CommMSGType_e.Settings, Controller.Site, Controller)
+                                        UpdateGUI(String.Format(GetString("SYNC_TEMPALA_532"), Temp), CommMSGType_e.Settings, Controller.Site, Controller)
                                     End If
                                 Catch ex As Exception
-                                    df.HandleException(ex, True)
+                                    mUnknownExceptionHandler.HandleException(ex, True)
                                 End Try
 
                                 Try
-                                    If CType(Wind, Byte) <> CType(Controller.WindShreshhold, Byte) Then
-                                        StartTransfer(String.Format(GetString("SYNC_WINDALA_533"), Wind), CommMSGType_e.Emulation, Controller.Site, Controller)
-                                        StartTransfer(String.Format(GetString("SYNC_VALUEIN_531"), Controller.WindShreshhold), CommMSGType_e.Emulation)
+                                    If CType(Wind, Byte) <> CType(Controller.Windthreshold, Byte) Then
+                                        UpdateGUI(String.Format(GetString("SYNC_WINDALA_533"), Wind), CommMSGType_e.Emulation, Controller.Site, Controller)
+                                        UpdateGUI(String.Format(GetString("SYNC_VALUEIN_531"), Controller.Windthreshold), CommMSGType_e.Emulation)
                                     Else
-                                        StartTransfer(String.Format(GetString("SYNC_WINDALA_535"), Wind), CommMSGType_e.Settings, Controller.Site, Controller)
+                                        UpdateGUI(String.Format(GetString("SYNC_WINDALA_535"), Wind), CommMSGType_e.Settings, Controller.Site, Controller)
                                     End If
                                 Catch ex As Exception
-                                    df.HandleException(ex, True)
+                                    mUnknownExceptionHandler.HandleException(ex, True)
                                 End Try
 
                             End If
 
                         Else
-                            StartTransfer(GetString("SYNC_RETRIEV_536"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
+                            UpdateGUI(GetString("SYNC_RETRIEV_536"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
                         End If
                     Else
 
-                        StartTransfer(GetString("SYNC_ETHARDW_537"), CommMSGType_e.Emulation, Controller.Site, Controller)
+                        UpdateGUI(GetString("SYNC_ETHARDW_537"), CommMSGType_e.Emulation, Controller.Site, Controller)
                         TempController.RAW_ETUsage.HardwareCheckCMDPassed = False
 
                     End If
@@ -603,7 +603,7 @@ Partial Public Class ACCComManager
 
             If Not rs.CustomManuals Then
                 Dim StringMsg As String = GetString("SYNC_RETRIEV_538")
-                ReportError(CommActionType_e.CustomManuals, Controller, Controller.Site, Controller, StringMsg)
+                UpdateGUI(CommActionType_e.CustomManuals, Controller, Controller.Site, Controller, StringMsg)
                 Return False
 
             End If
@@ -612,7 +612,7 @@ Partial Public Class ACCComManager
             ' call returns normally.
             If Parent.ActiveCommand.CommandLevel = CommandLevel_e.Programs Then
                 ' ########### check controller reaction ##############################################
-                ControllerReaction(Controller)
+                CheckControllerCommandFailures(Controller)
                 If Controller.CommandFailures.Count > 0 Then
                     FactCodeResult = False
                 End If
@@ -620,7 +620,7 @@ Partial Public Class ACCComManager
             End If
 
             ' ########### complete controller data #################################################
-            LastID = tRevNum
+            _commNumber = tRevNum
 
             TempController.TrueStationSize = sCount
 
@@ -629,11 +629,11 @@ Partial Public Class ACCComManager
             Return FactCodeResult
 
         Catch ex As Exception
-            LastID = tRevNum
-            df.HandleException(ex, True)
+            _commNumber = tRevNum
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
-            If Disconnect() Then
-                StartTransfer(GetString("SYNC_CONTROL_539"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
+            If CommErrorOccurred() Then
+                UpdateGUI(GetString("SYNC_CONTROL_539"), CommMSGType_e.ErrAttention, Controller.Site, Controller)
             End If
             SharedLib.LoadStatusManager.IsLoading = False
         End Try

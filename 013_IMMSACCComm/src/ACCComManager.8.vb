@@ -32,7 +32,6 @@ Partial Public Class ACCComManager
     ''' Every method here sends caught exceptions to this handler and does not rethrow, so a
     ''' function that fails this way returns its type's default value (False or Nothing).
     ''' </summary>
-    Private _unexpectedExceptionHandler As UnexpectedExceptionHandler
 
 
 #End Region
@@ -60,22 +59,22 @@ Partial Public Class ACCComManager
             ' read attempt is counted.
             If (retVal = False) Then
                 errorCount = 1
-                LogMessage(GetString("SYNC_ALARMLO_540"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False)
-                HandleComErrors(irrigationController)
+                UpdateGUI(GetString("SYNC_ALARMLO_540"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False)
+                SetTimeoutToFailure(irrigationController)
             Else
-                LogMessage(GetString("SYNC_ALARMLO_541"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False)
-                UpdateComStatsSuccessCount(irrigationController)
+                UpdateGUI(GetString("SYNC_ALARMLO_541"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False)
+                ResetTimeoutCounter(irrigationController)
             End If
 
             If (errorCount > 0) Then
-                LogEvent(CommActionType_e.ReadData, irrigationController, irrigationController.Site, irrigationController, Nothing, "")
+                UpdateGUI(CommActionType_e.ReadData, irrigationController, irrigationController.Site, irrigationController, Nothing, "")
                 Return False
             End If
 
             Return True
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -96,18 +95,18 @@ Partial Public Class ACCComManager
                 ' errorState is passed ByRef so the caller sees the comm error from this read.
                 Dim result As Boolean = AccCommServer.GetStationEventLog(irrigationController.ControllerAddress, stationEventLogArray, errorState)
                 If (result = False) Then
-                    LogMessage(GetString("SYNC_GETSTAT_542"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False) 'Sync Advisory
-                    LogDebugMessage(irrigationController.Site.FullName & ", " & irrigationController.FullName & ": Get Station Log failed", False, isETController)
+                    UpdateGUI(GetString("SYNC_GETSTAT_542"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False) 'Sync Advisory
+                    WriteToCommLog(irrigationController.Site.FullName & ", " & irrigationController.FullName & ": Get Station Log failed", False, isETController)
                     Return False
                 Else
-                    LogMessage(GetString("SYNC_STATION_543"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False) 'Sync
-                    LogDebugMessage(irrigationController.Site.FullName & ", " & irrigationController.FullName & ": Get Station Log succeeded", False, isETController)
+                    UpdateGUI(GetString("SYNC_STATION_543"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False) 'Sync
+                    WriteToCommLog(irrigationController.Site.FullName & ", " & irrigationController.FullName & ": Get Station Log succeeded", False, isETController)
                     Return True
                 End If
             End If 'If (irrigationController.FirmwareVersion > 312)
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -125,33 +124,33 @@ Partial Public Class ACCComManager
 
         ' Posted before any read so the operator sees the sync has started even if the first read
         ' hangs or fails.
-        LogMessage(GetString("SYNC_RETRIEV_544"), CommMSGType_e.Advise, irrigationController.Site, irrigationController, False) 'Sync Advisory
+        UpdateGUI(GetString("SYNC_RETRIEV_544"), CommMSGType_e.Advise, irrigationController.Site, irrigationController, False) 'Sync Advisory
 
         Try
             'Read Alarm Log
             Dim result As Boolean = CommServer.GetAlarmEventLog(irrigationController.ControllerAddress, alarmEventLogArray, commError)
             If (result = False) Then
                 errorCount = 1
-                LogMessage(GetString("SYNC_GETALAR_545"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False) 'Sync Advisory
-                HandleComErrors(irrigationController)
+                UpdateGUI(GetString("SYNC_GETALAR_545"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False) 'Sync Advisory
+                SetTimeoutToFailure(irrigationController)
             Else
-                LogMessage(GetString("SYNC_ALARMLO_541"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False) 'Sync
-                UpdateComStatsSuccessCount(irrigationController)
+                UpdateGUI(GetString("SYNC_ALARMLO_541"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False) 'Sync
+                ResetTimeoutCounter(irrigationController)
             End If
 
             ' Cancellation is checked between controller reads, so a cancelled run stops before
             ' the next log is requested. An early return skips the ReadData event logging at the
             ' end.
             If ComCancelled Then Return False
-            If IsETComCancelled() Then Return False
+            If CommErrorOccurred() Then Return False
 
             'Read Station Log
-            LogDebugMessage(irrigationController.Site.FullName & ", " & irrigationController.FullName & ": Executing Get Station Log", False, isETController)
+            WriteToCommLog(irrigationController.Site.FullName & ", " & irrigationController.FullName & ": Executing Get Station Log", False, isETController)
             ' A failed or skipped station read does not add to errorCount, so on its own it does
             ' not make this method return False. Saving and the ET updates below run only after a
             ' successful read.
             If (ReadStationLogFromAccController(irrigationController, stationEventLogArray, commError)) Then
-                SaveEventLogInfo(irrigationController, stationEventLogArray, True)
+                ProcessStationLog(irrigationController, stationEventLogArray, True)
 
                 ' Runtimes and SSG runtimes of ET programs are set to zero every time a station
                 ' log is saved, whether or not ET is enabled. With ET enabled they are then
@@ -179,28 +178,28 @@ Partial Public Class ACCComManager
             ' not counted as an error.
             If irrigationController.FirmwareVersion >= 400 Then
                 If ComCancelled Then Return False
-                If IsETComCancelled() Then Return False
+                If CommErrorOccurred() Then Return False
                 'Read Control (System) Log
                 result = AccCommServer.GetSystemEventLog(irrigationController.ControllerAddress, systemEventLogArray, commError)
                 If (result = False) Then
                     ' errorCount is at most 2 here (alarm and system), well within Byte range.
                     errorCount += CByte(1)
-                    LogMessage(GetString("SYNC_GETCONT_546"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False) 'Sync Advisory
-                    HandleComErrors(irrigationController)
+                    UpdateGUI(GetString("SYNC_GETCONT_546"), CommMSGType_e.ConMsg, irrigationController.Site, irrigationController, False) 'Sync Advisory
+                    SetTimeoutToFailure(irrigationController)
                 Else
-                    LogMessage(GetString("SYNC_CONTROL_547"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False) 'Sync
-                    UpdateComStatsSuccessCount(irrigationController)
+                    UpdateGUI(GetString("SYNC_CONTROL_547"), CommMSGType_e.Normal, irrigationController.Site, irrigationController, False) 'Sync
+                    ResetTimeoutCounter(irrigationController)
                 End If
             End If
 
             If (errorCount > 0) Then
-                LogEvent(CommActionType_e.ReadData, irrigationController, irrigationController.Site, irrigationController, Nothing, "")
+                UpdateGUI(CommActionType_e.ReadData, irrigationController, irrigationController.Site, irrigationController, Nothing, "")
                 Return False
             End If
 
             Return True
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -246,28 +245,28 @@ Partial Public Class ACCComManager
                     programSSG.Controller = irrigationController
                     programSSG.Name = accSSG.Name
                     Dim stationIndex As Integer = accSSG.Station1
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     stationIndex = accSSG.Station2
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     stationIndex = accSSG.Station3
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     stationIndex = accSSG.Station4
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     stationIndex = accSSG.Station5
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     stationIndex = accSSG.Station6
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     stationIndex = accSSG.Station7
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     stationIndex = accSSG.Station8
-                    AssignStationToSSG(irrigationController, stationIndex, programSSG)
+                    AddStationToSSG(irrigationController, stationIndex, programSSG)
                     programSSG.SoakTime = accSSG.SoakTime
                     programSSG.CycleTime = accSSG.CycleTime
                 End If
                 contIndex += 1
             Next
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -314,11 +313,11 @@ Partial Public Class ACCComManager
                     If (Not m_AccEmulationOptions.UseMetric) Then
                         'Use non metric
                         CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.Station).WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPM
-                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.Station).WaterFlowUnits = ControllerEmulation.FlowUnit_e.GPM
+                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.Station).WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM
                     Else
                         'Use metric
                         CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.Station).WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM
-                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.Station).WaterFlowUnits = ControllerEmulation.FlowUnit_e.LPM
+                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.Station).WaterFlowUnit = ControllerEmulation.FlowUnit_e.LPM
                     End If
                 End If
 
@@ -326,7 +325,7 @@ Partial Public Class ACCComManager
 
             Next
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -357,7 +356,7 @@ Partial Public Class ACCComManager
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
                                 Case AccSvrCore.enumSensorOperation.Skip
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
-                                Case AccSvrCore.enumSensorOperation.Pause
+                                Case AccSvrCore.enumSensorOperation.PauseProgram
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
                             End Select
 
@@ -369,7 +368,7 @@ Partial Public Class ACCComManager
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
                                 Case AccSvrCore.enumSensorOperation.Skip
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
-                                Case AccSvrCore.enumSensorOperation.Pause
+                                Case AccSvrCore.enumSensorOperation.PauseProgram
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
                             End Select
                         Case 3
@@ -379,7 +378,7 @@ Partial Public Class ACCComManager
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
                                 Case AccSvrCore.enumSensorOperation.Skip
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
-                                Case AccSvrCore.enumSensorOperation.Pause
+                                Case AccSvrCore.enumSensorOperation.PauseProgram
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
                             End Select
                         Case 4
@@ -390,14 +389,14 @@ Partial Public Class ACCComManager
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
                                 Case AccSvrCore.enumSensorOperation.Skip
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
-                                Case AccSvrCore.enumSensorOperation.Pause
+                                Case AccSvrCore.enumSensorOperation.PauseProgram
                                     sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
                             End Select
                     End Select 'Sensor Number
                 Next 'Sensor Controllers
             Next 'Programs List
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -449,7 +448,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -466,7 +465,7 @@ Partial Public Class ACCComManager
             irrigationController.PMV2SettingType = controllerPMV.PMV2State
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -481,11 +480,11 @@ Partial Public Class ACCComManager
 
             Select Case controllerStartTimeOptions.StackMode
                 ' A stack mode other than these three leaves ControllerMode unchanged.
-                Case AccSvrCore.enumControllerMode.Cascade
+                Case AccSvrCore.enumControllerMode.StackOverlap
                     irrigationController.ControllerMode = ControllerEmulation.ControllerMode_e.CascadeMode
-                Case AccSvrCore.enumControllerMode.Smart_Stack
+                Case AccSvrCore.enumControllerMode.SmartStack
                     irrigationController.ControllerMode = ControllerEmulation.ControllerMode_e.SmartstackMode
-                Case AccSvrCore.enumControllerMode.Use_SSG
+                Case AccSvrCore.enumControllerMode.SSG_Smartstack
                     irrigationController.ControllerMode = ControllerEmulation.ControllerMode_e.SSGMode
             End Select
 
@@ -496,7 +495,7 @@ Partial Public Class ACCComManager
             irrigationController.SmartStackProgrammableStations = controllerStartTimeOptions.StackThreshold
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -510,13 +509,12 @@ Partial Public Class ACCComManager
     ''' Returns Nothing if building the options throws, because the exception is handled here and
     ''' not rethrown.
     ''' </summary>
-    Public Function GetEventLogEntryDecodeOptions(ByVal obj As Object) As IMSCore.CoreFramework.EventLogEntryDecodeOptions _
-        Implements GenericCommManager.mdlDeclarations.IACCComServer.GetEventLogEntryDecodeOptions
+    Public Function GetEventLogEntryDecodeOptions(ByVal obj As Object) As IMSCore.CoreFramework.EventLogEntryDecodeOptions
         Try
             Dim decodeOptions As New EventLogEntryDecodeOptions(obj)
             Return decodeOptions
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 

@@ -47,8 +47,8 @@ Partial Public Class ACCComManager
                     ' value and the next one gets the following number. With NextID at 100, this
                     ' alarm gets 100 and the counter becomes 101. Entries skipped by the date
                     ' check above never use up an ID.
-                    oAlarm.AlarmID = accController.Site.System.NextID(TableNames.Alarms_table)
-                    accController.Site.System.NextID(TableNames.Alarms_table) += 1
+                    oAlarm.AlarmID = accController.Site.System.NextID(IMSCore.IMMSEnums.TableType.Alarm_tt_e)
+                    accController.Site.System.NextID(IMSCore.IMMSEnums.TableType.Alarm_tt_e) += 1
 
                     ' If decoding or a cast fails, the alarm is still added with its ID and
                     ' whatever fields were set before the failure.
@@ -59,7 +59,7 @@ Partial Public Class ACCComManager
                         'here and don't change it anywhere else.  Change what needs to be changed for this Alarm at this level.
                         Dim commManagerDecode As IMSCore.CoreFramework.EventLogEntryDecodeOptions
                         commManagerDecode = Me.GetEventLogEntryDecodeOptions(oAlarmEventLogEntry)
-                        oAlarm.LogType = LogTypeID.Alarm 'event log type
+                        oAlarm.LogType = AccServerCore.AccCoreFramework.enumLogType.AlarmEventLog 'event log type
                         oAlarm.Controller = accController
                         oAlarm.StartTime = oAlarmEventLogEntry.EventDate
                         oAlarm.AlarmDate = oAlarmEventLogEntry.EventDate
@@ -100,7 +100,7 @@ Partial Public Class ACCComManager
                         End If
 
                     Catch ex As Exception
-                        _unexpectedExceptionHandler.HandleException(ex, True)
+                        mUnknownExceptionHandler.HandleException(ex, True)
                     End Try
 
                     'adds the alarm to the controller's alarm list
@@ -111,7 +111,7 @@ Partial Public Class ACCComManager
         Catch ex As Exception
             ' Anything thrown outside the inner Try, such as the ID lookup or the list add, stops
             ' processing of the remaining entries. Alarms already added stay in the list.
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -135,7 +135,7 @@ Partial Public Class ACCComManager
 
             If Not StationEventLogArray Is Nothing AndAlso StationEventLogArray.Length > 0 Then
                 'For CoreProcessing functions
-                Writemsg(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": Processing Station Log entries.  Total count = ", StationEventLogArray.Length), False, ProcessStationLogItemWriteAllStatements_Flag)
+                WriteToCommLog(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": Processing Station Log entries.  Total count = ", StationEventLogArray.Length), False, ProcessStationLogItemWriteAllStatements_Flag)
 
                 Dim intStationEventLogLoop As Integer
                 Dim oStationEventLogEntry As AccServerCore.AccCoreFramework.structStationEventLog
@@ -167,8 +167,8 @@ Partial Public Class ACCComManager
                         'This may create some discrepancies in the information which comes up on the reports, but it will guarantee that the alarm gets
                         'created, and well-documented conditions will be noticed.
 
-                        oStationAlarm.AlarmID = accController.Site.System.NextID(TableNames.Alarms_table)
-                        accController.Site.System.NextID(TableNames.Alarms_table) += 1
+                        oStationAlarm.AlarmID = accController.Site.System.NextID(IMSCore.IMMSEnums.TableType.Alarm_tt_e)
+                        accController.Site.System.NextID(IMSCore.IMMSEnums.TableType.Alarm_tt_e) += 1
 
                         Try
                             'Error handling strategy:
@@ -182,7 +182,7 @@ Partial Public Class ACCComManager
                             ' starts at 06:15:00. All three date fields below get this start time,
                             ' while the alarm and system logs store the raw EventDate.
                             Dim vCalculatedStartDate = oStationEventLogEntry.EventDate.AddSeconds(-1 * oStationEventLogEntry.RunTime)
-                            oStationAlarm.LogType = LogTypeID.Station 'event log type
+                            oStationAlarm.LogType = AccServerCore.AccCoreFramework.enumLogType.StationEventLog 'event log type
                             oStationAlarm.Controller = accController
                             oStationAlarm.StartTime = vCalculatedStartDate
                             oStationAlarm.AlarmDate = vCalculatedStartDate
@@ -207,7 +207,7 @@ Partial Public Class ACCComManager
                             ' always counted.
                             Select Case oStationEventLogEntry.ModeID
 
-                                Case AccServerCore.AccCoreFramework.enumModeID.manualrun_sta
+                                Case AccServerCore.AccCoreFramework.enumModeID.ManualOneStationMode
                                     oStationAlarm.ProgramIndex = -1
                                     If Not accController.ETManualIrrigationDeficitRules.MaintenanceRadioManualSingleStationMode Then
                                         ExecuteRuntimeProcessing_Flag = False
@@ -219,7 +219,7 @@ Partial Public Class ACCComManager
                                         ExecuteRuntimeProcessing_Flag = False
                                     End If
 
-                                Case AccServerCore.AccCoreFramework.enumModeID.icr_manualrun_sta 'ICR Single Station
+                                Case AccServerCore.AccCoreFramework.enumModeID.ICRManualSingleStationMode 'ICR Single Station
                                     oStationAlarm.ProgramIndex = -1
                                     If Not accController.ETManualIrrigationDeficitRules.ICRManualSingleStationMode Then
                                         ExecuteRuntimeProcessing_Flag = False
@@ -232,17 +232,17 @@ Partial Public Class ACCComManager
                                         ExecuteRuntimeProcessing_Flag = False
                                     End If
 
-                                Case AccServerCore.AccCoreFramework.enumModeID.ManualRun_Program
+                                Case AccServerCore.AccCoreFramework.enumModeID.ManualProgramMode
                                     If Not accController.ETManualIrrigationDeficitRules.ManualProgramMode Then
                                         ExecuteRuntimeProcessing_Flag = False
                                     End If
 
-                                Case AccServerCore.AccCoreFramework.enumModeID.icr_ManualRun_Program
+                                Case AccServerCore.AccCoreFramework.enumModeID.ICRManualProgramMode
                                     If Not accController.ETManualIrrigationDeficitRules.ICRManualProgramMode Then
                                         ExecuteRuntimeProcessing_Flag = False
                                     End If
 
-                                Case AccServerCore.AccCoreFramework.enumModeID.manualrun_custom_program
+                                Case AccServerCore.AccCoreFramework.enumModeID.CustomManualProgramMode
                                     If Not accController.ETManualIrrigationDeficitRules.CustomManualProgramMode Then
                                         ExecuteRuntimeProcessing_Flag = False
                                     End If
@@ -293,7 +293,7 @@ Partial Public Class ACCComManager
                                                                 ' than being truncated.
                                                                 accSSG.WaterAppliedMinutes += oStationEventLogEntry.RunTime / 60
 
-                                                                Writemsg(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": WaterAppliedMinutes increased by ", Round(oStationEventLogEntry.RunTime / 60, 1), " (min) for <ssg> ", accSSG.NumberAndName, ": Cummulative Total = ", Round(accSSG.WaterAppliedMinutes, 1)), False, ProcessStationLogItemWriteAllStatements_Flag)
+                                                                WriteToCommLog(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": WaterAppliedMinutes increased by ", Round(oStationEventLogEntry.RunTime / 60, 1), " (min) for <ssg> ", accSSG.NumberAndName, ": Cummulative Total = ", Round(accSSG.WaterAppliedMinutes, 1)), False, ProcessStationLogItemWriteAllStatements_Flag)
                                                             End If
                                                         End If
 
@@ -302,7 +302,7 @@ Partial Public Class ACCComManager
                                                             'when we display the minutes run by ssg
                                                             accController.StationList.Item(oStationEventLogEntry.Station).WaterAppliedMinutes += oStationEventLogEntry.RunTime / 60
 
-                                                            Writemsg(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": WaterAppliedMinutes increased by ", Round(oStationEventLogEntry.RunTime / 60, 1), " (min) for <station> ", accController.StationList.Item(oStationEventLogEntry.Station).FullName, ": Total = ", Round(accController.StationList.Item(oStationEventLogEntry.Station).WaterAppliedMinutes, 1)), False, ProcessStationLogItemWriteAllStatements_Flag)
+                                                            WriteToCommLog(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": WaterAppliedMinutes increased by ", Round(oStationEventLogEntry.RunTime / 60, 1), " (min) for <station> ", accController.StationList.Item(oStationEventLogEntry.Station).FullName, ": Total = ", Round(accController.StationList.Item(oStationEventLogEntry.Station).WaterAppliedMinutes, 1)), False, ProcessStationLogItemWriteAllStatements_Flag)
                                                         End If
 
                                                     Else
@@ -310,26 +310,26 @@ Partial Public Class ACCComManager
                                                         If ExecuteRuntimeProcessing_Flag Then
                                                             accController.StationList.Item(oStationEventLogEntry.Station).WaterAppliedMinutes += oStationEventLogEntry.RunTime / 60
 
-                                                            Writemsg(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": WaterAppliedMinutes increased by ", Round(oStationEventLogEntry.RunTime / 60, 1), " (min) for <station> ", accController.StationList.Item(oStationEventLogEntry.Station).FullName, ": Cummulative Total = ", Round(accController.StationList.Item(oStationEventLogEntry.Station).WaterAppliedMinutes, 1)), False, ProcessStationLogItemWriteAllStatements_Flag)
+                                                            WriteToCommLog(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": WaterAppliedMinutes increased by ", Round(oStationEventLogEntry.RunTime / 60, 1), " (min) for <station> ", accController.StationList.Item(oStationEventLogEntry.Station).FullName, ": Cummulative Total = ", Round(accController.StationList.Item(oStationEventLogEntry.Station).WaterAppliedMinutes, 1)), False, ProcessStationLogItemWriteAllStatements_Flag)
                                                         End If
                                                     End If
                                                 Else
-                                                    Writemsg("ProcessStationLog: Invalid station number of " & CStr(oStationEventLogEntry.Station), False, accController.HasSeparateDebugFile)
+                                                    WriteToCommLog("ProcessStationLog: Invalid station number of " & CStr(oStationEventLogEntry.Station), False, accController.HasSeparateDebugFile)
                                                     ' This leaves only this inner Try. The entry still
                                                     ' becomes a log item and is saved below.
                                                     Exit Try
                                                 End If
 
                                             Catch ex As Exception
-                                                Writemsg("ProcessStationLog Error: Line 4046 Catch block", False, accController.HasSeparateDebugFile)
-                                                _unexpectedExceptionHandler.HandleException(ex, True)
+                                                WriteToCommLog("ProcessStationLog Error: Line 4046 Catch block", False, accController.HasSeparateDebugFile)
+                                                mUnknownExceptionHandler.HandleException(ex, True)
                                             End Try
 
 
                                         End If
 
                                     Catch ex As Exception
-                                        _unexpectedExceptionHandler.HandleException(ex, True)
+                                        mUnknownExceptionHandler.HandleException(ex, True)
                                     End Try
 
                             End Select
@@ -352,7 +352,7 @@ Partial Public Class ACCComManager
 
                         Catch ex As Exception
                             ' The item is still added to the collection after a failure here.
-                            _unexpectedExceptionHandler.HandleException(ex, True)
+                            mUnknownExceptionHandler.HandleException(ex, True)
                         End Try
 
                         CollectionOfACCStationLogItems.Add(oStationAlarm)
@@ -396,7 +396,7 @@ Partial Public Class ACCComManager
                         ' no station has that ID, the header is never written.
                         If accStation.LocalID = 1 Then
                             If ShowStationRuntimeTotals_Flag Then
-                                WriteMsg(GenericCommManager.I18n.GetString("SYNC_LISTING_548"), CommMSGType_e.MSG_EVNT, accController.Site, accController, False)
+                                UpdateGUI(GenericCommManager.I18n.GetString("SYNC_LISTING_548"), CommMSGType_e.MSG_EVNT, accController.Site, accController, False)
                             End If
                         End If
 
@@ -438,9 +438,9 @@ Partial Public Class ACCComManager
                     End If
 
                     If listOfWaterAppliedMinutes.Count > 0 Then
-                        WriteMsg(String.Concat(" --> ", Join(arrWaterAppliedMinutes, ",")), CommMSGType_e.MSG_EVNT, accController.Site, accController, False)
-                        Writemsg(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": Listing station runtime totals --> Sta#-Minutes"), False, ProcessStationLogItemWriteAllStatements_Flag)
-                        Writemsg(String.Concat(accController.Site.FullName, ", ", accController.FullName, " --> ", Join(arrWaterAppliedMinutes, ",")), False, ProcessStationLogItemWriteAllStatements_Flag)
+                        UpdateGUI(String.Concat(" --> ", Join(arrWaterAppliedMinutes, ",")), CommMSGType_e.MSG_EVNT, accController.Site, accController, False)
+                        WriteToCommLog(String.Concat(accController.Site.FullName, ", ", accController.FullName, ": Listing station runtime totals --> Sta#-Minutes"), False, ProcessStationLogItemWriteAllStatements_Flag)
+                        WriteToCommLog(String.Concat(accController.Site.FullName, ", ", accController.FullName, " --> ", Join(arrWaterAppliedMinutes, ",")), False, ProcessStationLogItemWriteAllStatements_Flag)
 
                     End If
 
@@ -449,7 +449,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -482,8 +482,8 @@ Partial Public Class ACCComManager
 
                     Dim oAlarm As New AlarmACC
 
-                    oAlarm.AlarmID = accController.Site.System.NextID(TableNames.Alarms_table)
-                    accController.Site.System.NextID(TableNames.Alarms_table) += 1
+                    oAlarm.AlarmID = accController.Site.System.NextID(IMSCore.IMMSEnums.TableType.Alarm_tt_e)
+                    accController.Site.System.NextID(IMSCore.IMMSEnums.TableType.Alarm_tt_e) += 1
 
                     Try
                         'Error handling strategy:
@@ -492,7 +492,7 @@ Partial Public Class ACCComManager
                         'here and don't change it anywhere else.  Change what needs to be changed for this Alarm at this level.
                         Dim commManagerDecode As IMSCore.CoreFramework.EventLogEntryDecodeOptions
                         commManagerDecode = Me.GetEventLogEntryDecodeOptions(oSystemEventLogEntry)
-                        oAlarm.LogType = LogTypeID.Message 'event log type
+                        oAlarm.LogType = AccServerCore.AccCoreFramework.enumLogType.SystemEventLog 'event log type
                         oAlarm.Controller = accController
                         oAlarm.StartTime = oSystemEventLogEntry.EventDate
                         oAlarm.AlarmDate = oSystemEventLogEntry.EventDate
@@ -538,7 +538,7 @@ Partial Public Class ACCComManager
                         End If
 
                     Catch ex As Exception
-                        _unexpectedExceptionHandler.HandleException(ex, True)
+                        mUnknownExceptionHandler.HandleException(ex, True)
                     End Try
 
                     ' Each version is set in its own Try, so a failed cast loses only that field.
@@ -546,13 +546,13 @@ Partial Public Class ACCComManager
                     Try
                         oAlarm.FacepackEngineeringVersion = CType(accController.ControllerGlobals, AccServerCore.AccCoreFramework.structEventModeGlobals).EngineeringRevision
                     Catch ex As Exception
-                        _unexpectedExceptionHandler.HandleException(ex, True)
+                        mUnknownExceptionHandler.HandleException(ex, True)
                     End Try
 
                     Try
                         oAlarm.FacepackFirmwareVersion = CType(accController.ControllerGlobals, AccServerCore.AccCoreFramework.structEventModeGlobals).FirmwareVersion
                     Catch ex As Exception
-                        _unexpectedExceptionHandler.HandleException(ex, True)
+                        mUnknownExceptionHandler.HandleException(ex, True)
                     End Try
 
                     'Don't add the sync complete message
@@ -580,7 +580,7 @@ Partial Public Class ACCComManager
             ProcessSystemEventLog(accController, SystemEventLogArray)
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -600,7 +600,7 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-            _unexpectedExceptionHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub

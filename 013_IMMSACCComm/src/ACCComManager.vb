@@ -33,14 +33,6 @@ Partial Public Class ACCComManager
     'ACC CHANGES
     Public Event Message As MessageEventHandler
     Public Event ControllerModeAlarmsRetrieved As GenericCommManager.mdlDeclarations.IACCComServer.ControllerModeAlarmsRetrievedEventHandler Implements GenericCommManager.mdlDeclarations.IACCComServer.ControllerModeAlarmsRetrieved
-    Public Property RootCommand() As GenericCommManager.mdlDeclarations.CommAction Implements GenericCommManager.mdlDeclarations.IACCComServer.RootCommand
-        Get
-            Return _rootCommand
-        End Get
-        Set(ByVal Value As GenericCommManager.mdlDeclarations.CommAction)
-            _rootCommand = Value
-        End Set
-    End Property
 
     'EVENT VARIABLES
     '********************************************************************************
@@ -168,26 +160,26 @@ Partial Public Class ACCComManager
             blnOn = CBool(cmd.CmdData)
 
             ' A blank message separates this action from earlier output in the message list.
-            RaiseEvent Message("", GenericCommManager.mdlDeclarations.CommMSGType_e.Blank, Nothing, Nothing, False)
-            RaiseEvent Message("Sending ET Sensor Usage = " & IIf(blnOn = True, "(Yes)", "(No)"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, devObj.Site, devObj, False)
+            UpdateGUI("", GenericCommManager.mdlDeclarations.CommMSGType_e.Blank, Nothing, Nothing, False)
+            UpdateGUI("Sending ET Sensor Usage = " & IIf(blnOn = True, "(Yes)", "(No)"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, devObj.Site, devObj, False)
 
             Dim errCode As AccServerCore.AccCoreFramework.AccCore.CommErrors
 
             ' The call can return True and still set errCode, so both results are checked. Both
             ' failure paths raise the same two warnings.
             If Me.CommServer.ConfigureETUsageSettings(devObj.ControllerAddress, blnOn, False, errCode) Then
-                If errCode = CommErrors.ERROR_NO_ERROR Then
-                    RaiseEvent Message(I18n.GetString("SYNC_ACCETSE_466"), GenericCommManager.mdlDeclarations.CommMSGType_e.Success, devObj.Site, devObj, False)
+                If errCode = CommErrors.NoError Then
+                    UpdateGUI(I18n.GetString("SYNC_ACCETSE_466"), GenericCommManager.mdlDeclarations.CommMSGType_e.Success, devObj.Site, devObj, False)
                     Return True
                 Else
-                    RaiseEvent Message(String.Format(I18n.GetString("SYNC_ACCETSE_467"), errCode.ToString), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
-                    RaiseEvent Message(I18n.GetString("SYNC_SENSORM_468"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
+                    UpdateGUI(String.Format(I18n.GetString("SYNC_ACCETSE_467"), errCode.ToString), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
+                    UpdateGUI(I18n.GetString("SYNC_SENSORM_468"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
 
                     Return False
                 End If
             Else
-                RaiseEvent Message(String.Format(I18n.GetString("SYNC_ACCETSE_467"), errCode.ToString), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
-                RaiseEvent Message(I18n.GetString("SYNC_SENSORM_468"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
+                UpdateGUI(String.Format(I18n.GetString("SYNC_ACCETSE_467"), errCode.ToString), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
+                UpdateGUI(I18n.GetString("SYNC_SENSORM_468"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devObj.Site, devObj, False)
 
                 Return False
             End If
@@ -216,12 +208,12 @@ Partial Public Class ACCComManager
             devRef = cmd.DevRef
             If devRef Is Nothing Then Return False
 
-            RaiseEvent Message("", GenericCommManager.mdlDeclarations.CommMSGType_e.Blank, Nothing, Nothing, False)
-            RaiseEvent Message(I18n.GetString("SYNC_SENDING_469"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, devRef.Site, devRef, False)
+            UpdateGUI("", GenericCommManager.mdlDeclarations.CommMSGType_e.Blank, Nothing, Nothing, False)
+            UpdateGUI(I18n.GetString("SYNC_SENDING_469"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, devRef.Site, devRef, False)
 
             'Call the Comm Layer
-            If Me.SendCommand(cmd.Action, cmd, devRef) Then
-                Call GetDifferentialET()
+            If Me.CheckControllerAddress(cmd.Action, cmd, devRef) Then
+                Call ProcessWindowsEvents()
                 returnValue = False
                 boolreturn = False
                 Return boolreturn
@@ -229,7 +221,7 @@ Partial Public Class ACCComManager
 
             ' The irrigator version is read into _SystemVersion before the thresholds are sent; if
             ' that read fails, no alarms are configured.
-            If Not GetIrrigatorVersion(devRef, _SystemVersion, True, True) Then returnValue = False : boolreturn = False : Return boolreturn
+            If Not GetControllerVersion(devRef, _SystemVersion, True, True) Then returnValue = False : boolreturn = False : Return boolreturn
 
             Dim accerror As AccServerCore.AccCoreFramework.AccCore.CommErrors
 
@@ -237,7 +229,7 @@ Partial Public Class ACCComManager
 
             ' Threshold order is rain, temperature, wind. Only a True result from the server
             ' counts as success; accerror is not inspected here.
-            bol = AccCommServer.ConfigureETSensorAlarms(devRef.ControllerAddress, devRef.RainShreshold, devRef.TempShreshold, devRef.WindShreshhold, accerror)
+            bol = AccCommServer.ConfigureETSensorAlarms(devRef.ControllerAddress, devRef.Rainthreshold, devRef.Tempthreshold, devRef.Windthreshold, accerror)
             If bol = True Then
                 boolreturn = True
                 Return boolreturn
@@ -255,12 +247,12 @@ Partial Public Class ACCComManager
             ' before its assignment returned early, so the message is sent without a site.
             If returnValue = False Then
                 If devRef IsNot Nothing Then
-                    RaiseEvent Message(I18n.GetString("SYNC_SENDING_470"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devRef.Site, devRef, False)
+                    UpdateGUI(I18n.GetString("SYNC_SENDING_470"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, devRef.Site, devRef, False)
                 Else
-                    RaiseEvent Message(I18n.GetString("SYNC_SENDING_470"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, Nothing, Nothing, False)
+                    UpdateGUI(I18n.GetString("SYNC_SENDING_470"), GenericCommManager.mdlDeclarations.CommMSGType_e.Warning, Nothing, Nothing, False)
                 End If
             ElseIf devRef IsNot Nothing Then
-                RaiseEvent Message(I18n.GetString("SYNC_SENDING_471"), GenericCommManager.mdlDeclarations.CommMSGType_e.Success, devRef.Site, devRef, False)
+                UpdateGUI(I18n.GetString("SYNC_SENDING_471"), GenericCommManager.mdlDeclarations.CommMSGType_e.Success, devRef.Site, devRef, False)
             End If
         End Try
         Return boolreturn

@@ -6,7 +6,6 @@ Imports ControllerEmulation.SharedLib
 Partial Public Class ACCComManager
 
     Private m_objSynchronizingObject As Object
-    Private UnExpectedErrorHandler As L337Toolkit.UnexpectedExceptionHandler
 
 #Region "Enumerations"
 #Region "Communication"
@@ -88,7 +87,7 @@ Partial Public Class ACCComManager
 #End Region
 
 #Region "Properties"
-    Public Property SynchronizingObject() As Object
+    Public Property SynchronizingObject() As Object Implements IACCComServer.SynchronizingObject
         Get
             Return m_objSynchronizingObject
         End Get
@@ -109,7 +108,7 @@ Partial Public Class ACCComManager
     ''' The Waiting state turns the communication LED off.
     ''' </summary>
     Private Sub m_com_waiting() Handles _accCommServer.Waiting
-        RaiseEvent LEDStatusChange(Me, LEDCommStatus_e.OFF)
+        RaiseEvent LEDStatusCh(Me, LEDCommStatus_e.OFF)
     End Sub
 
     ''' <summary>
@@ -121,9 +120,9 @@ Partial Public Class ACCComManager
         Try
             'Write a message to the Modem Monitor.
             Dim strModemCMD As String = I18n.GetString("CTLS_MODEM_1671") & " --> " & strMessage
-            PostToMessageLog(strModemCMD, CommMSGType_e.normal, Nothing, Nothing, False)
+            UpdateGUI(strModemCMD, CommMSGType_e.normal, Nothing, Nothing, False)
         Catch ex As Exception
-            UnExpectedErrorHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -132,29 +131,29 @@ Partial Public Class ACCComManager
         Try
             'Write a message to the Modem Monitor.
             Dim strModemDialCMD As String = I18n.GetString("FORM_DIALING_120") & " --> " & strMessage
-            PostToMessageLog(strModemDialCMD, CommMSGType_e.normal, Nothing, Nothing, False)
+            UpdateGUI(strModemDialCMD, CommMSGType_e.normal, Nothing, Nothing, False)
         Catch ex As Exception
-            UnExpectedErrorHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
 
 #Region "Events"
 
-    Public Sub SetModemLockValue(ByVal blnVal As Boolean, ByVal iModLockTimeout As Integer)
+    Public Sub SetModemLockValue(ByVal blnVal As Boolean, ByVal iModLockTimeout As Integer) Implements IACCComServer.SetModemLockValue
         Try
         Catch ex As Exception
-            UnExpectedErrorHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
-    Public Function IsModemConnected(ByVal strModem As String) As Boolean
+    Public Function IsModemConnected(ByVal strModem As String) As Boolean Implements IACCComServer.IsModemConnected
         Try
             ' If the call throws, for example when AccCommServer is Nothing, the handler runs and
             ' the function returns False.
             IsModemConnected = AccCommServer.ACoreRef.IsModemConnected(strModem)
         Catch ex As Exception
-            UnExpectedErrorHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
     End Function
 #End Region
@@ -171,7 +170,7 @@ Partial Public Class ACCComManager
     End Sub
 
 #Region "Controller ET Retreival/Trickle Down to Satellites"
-    Public Sub DoETTrickleDown(ByVal ctDep As ControllerEmulation.IETController)
+    Public Sub DoETTrickleDown(ByVal ctDep As ControllerEmulation.IETController) Implements IACCComServer.DoETTrickleDown
         Try
             If ctDep Is Nothing Then Exit Sub
             Dim ETvalue As Double
@@ -188,7 +187,7 @@ Partial Public Class ACCComManager
                 ctDep.ETandRainRetrievalPoint.RetrievalTime = Now
                 ' Both times are set from one Now reading, so they hold the same value.
                 ctDep.ETandRainRetrievalPoint.LastRetrievalTime = ctDep.ETandRainRetrievalPoint.RetrievalTime
-                PostToMessageLog(cbDep.Site.FullName & ", " & cbDep.FullName & ": " & "Updating ET RetrievalTime property (SendControllerGetET) = " & CStr(ctDep.ETandRainRetrievalPoint.RetrievalTime), False, ctDep.HasSeparateDebugFile)
+                WriteToCommLog(cbDep.Site.FullName & ", " & cbDep.FullName & ": " & "Updating ET RetrievalTime property (SendControllerGetET) = " & CStr(ctDep.ETandRainRetrievalPoint.RetrievalTime), False, ctDep.HasSeparateDebugFile)
 
                 ' ET and rainfall are copied from the source before the program and cycle-and-soak
                 ' updates run.
@@ -206,7 +205,7 @@ Partial Public Class ACCComManager
                 ctDep.ETandRainRetrievalPoint.RetrievalTime = Now
                 ctDep.ETandRainRetrievalPoint.LastRetrievalTime = ctDep.ETandRainRetrievalPoint.RetrievalTime
 
-                PostToMessageLog(cbDep.Site.FullName & ", " & cbDep.FullName & ": " & "Updating ET RetrievalTime property (SendControllerGetET) = " & CStr(ctDep.ETandRainRetrievalPoint.RetrievalTime), False, ctDep.HasSeparateDebugFile)
+                WriteToCommLog(cbDep.Site.FullName & ", " & cbDep.FullName & ": " & "Updating ET RetrievalTime property (SendControllerGetET) = " & CStr(ctDep.ETandRainRetrievalPoint.RetrievalTime), False, ctDep.HasSeparateDebugFile)
                 ctDep.ETAmount = ctDep.ETSource.ETandRainRetrievalPoint.LastETAccumulation
                 ctDep.Rainfall = ctDep.ETSource.ETandRainRetrievalPoint.lastRainAccumulation
 
@@ -250,7 +249,7 @@ Partial Public Class ACCComManager
             End Try
 
         Catch ex As Exception
-            UnExpectedErrorHandler.HandleException(ex, True)
+            mUnknownExceptionHandler.HandleException(ex, True)
         Finally
             ' This Finally also runs after every Exit Sub inside the Try. That includes the early
             ' return for an ET source, so a source controller's ETAmount is zeroed too. The
@@ -259,7 +258,7 @@ Partial Public Class ACCComManager
                 'Initialize ET to 0
                 If Not ctDep Is Nothing Then ctDep.ETAmount = (0)
             Catch exp As Exception
-                UnExpectedErrorHandler.HandleException(exp, True)
+                mUnknownExceptionHandler.HandleException(exp, True)
             End Try
         End Try
     End Sub
