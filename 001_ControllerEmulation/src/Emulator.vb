@@ -1262,6 +1262,9 @@
 
     End Function
 
+    ''' <summary>Raised when a run ends, Finished or Errored_e.</summary>
+    Public Event SendStatusMessage(ByVal sender As Object)
+
     Public Sub RunEmulator(ByRef guiCallBack As NotifyGUI, Optional ByVal emuOpt As EmulationOptions_e = _
     EmulationOptions_e.EMU_CreateEvents_e, Optional ByVal startDate As String = "", Optional ByVal endDate As String = "") _
     Implements ControllerEmulation.IEmulator.RunEmulator
@@ -1300,9 +1303,11 @@
             End If
 
             Status = EmulatorStatus_e.Finished
+            RaiseEvent SendStatusMessage(Me)
 
         Catch err As Exception
             Status = EmulatorStatus_e.Errored_e
+            RaiseEvent SendStatusMessage(Me)
             UnexpectedExceptionHandler.HandleException(err, False)
 
         End Try

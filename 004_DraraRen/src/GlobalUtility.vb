@@ -82,6 +82,12 @@ Public Module GlobalUtility
         Modem = 1
         TCPIP = 2
         GPRSProxy = 3
+        ' The other connection kinds 013 ACCComManager and 016 IMMSSmartMenu name
+        UDP = 4
+        OSDirectPort = 5
+        OSCommPort = 6
+        NoConnection = 7
+        TCPDIRECT = TCPIP
     End Enum
 
     Public Class ConnectData

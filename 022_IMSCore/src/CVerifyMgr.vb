@@ -53,7 +53,7 @@ Option Explicit On
 
     ''' <summary>
     ''' These instance tables are replaced on each init. AddViolation and ClearViolationDics work on
-    ''' the tables exposed by IMSController.mgrDatabase instead.
+    ''' the tables exposed by Globals.VerifyMgr instead.
     ''' </summary>
     Private gFlowViolationsByController As Hashtable
     Private gFlowViolationsBySite As Hashtable
@@ -72,12 +72,12 @@ Option Explicit On
     Public Sub ClearViolationDics()
         ' Clear out the violation dictionaries so that violations from an earlier
         ' verification are removed during the subsequent verifications.
-        IMSController.mgrDatabase.FlowViolationsByController.Clear()
-        IMSController.mgrDatabase.FlowViolationsBySite.Clear()
-        IMSController.mgrDatabase.FlowViolationsBySystem.Clear()
-        IMSController.mgrDatabase.NWWViolationsByController.Clear()
-        IMSController.mgrDatabase.NWWViolationsBySite.Clear()
-        IMSController.mgrDatabase.NWWViolationsBySystem.Clear()
+        Globals.VerifyMgr.FlowViolationsByController.Clear()
+        Globals.VerifyMgr.FlowViolationsBySite.Clear()
+        Globals.VerifyMgr.FlowViolationsBySystem.Clear()
+        Globals.VerifyMgr.NWWViolationsByController.Clear()
+        Globals.VerifyMgr.NWWViolationsBySite.Clear()
+        Globals.VerifyMgr.NWWViolationsBySystem.Clear()
     End Sub
 
     Public Property LastVerificationXML() As String
@@ -318,15 +318,15 @@ Option Explicit On
             ' Reboot HashTable variables every time verifications are run
             ' to avoid duplicate violation records in the List boxes of the Verification...Dialog
 
-            IMSController.mgrDatabase.ControllerLostFocus = False
+            Globals.VerifyMgr.ControllerLostFocus = False
 
             ' Each new verification starts with warnings turned on and any earlier abort request
             ' cleared.
-            IMSController.mgrDatabase.DisplayWarning = True
+            Globals.VerifyMgr.DisplayWarning = True
 
-            IMSController.mgrDatabase.Abort = False
+            Globals.VerifyMgr.Abort = False
 
-            IMSController.mgrDatabase.RunForSynch = False
+            Globals.VerifyMgr.RunForSynch = False
 
             ' New tables are created rather than cleared, so a table handed out earlier keeps its
             ' old entries.
@@ -345,7 +345,7 @@ Option Explicit On
 
     Public Sub New()
         MyBase.New()
-        ' Resets the shared flags on IMSController.mgrDatabase as well as this instance's tables.
+        ' Resets the shared flags on Globals.VerifyMgr as well as this instance's tables.
         ' Exceptions during the reset are swallowed, so construction does not fail.
         Me.cInitVariables()
     End Sub
@@ -374,16 +374,16 @@ Option Explicit On
                 Select Case violType
                     Case eViolationType.eViolFlow
                         ' There was flow violation -- add to the collection
-                        If IMSController.mgrDatabase.FlowViolationsBySystem.ContainsKey(objectID) = False Then
+                        If Globals.VerifyMgr.FlowViolationsBySystem.ContainsKey(objectID) = False Then
                             ' Hashtable.Add throws on a duplicate key, so the check keeps a
                             ' repeated report from raising an error. Key and value are both the
                             ' ID, so the table works as a set.
-                            IMSController.mgrDatabase.FlowViolationsBySystem.Add(objectID, objectID)
+                            Globals.VerifyMgr.FlowViolationsBySystem.Add(objectID, objectID)
                         End If
 
                     Case Else
-                        If IMSController.mgrDatabase.NWWViolationsBySystem.ContainsKey(objectID) = False Then
-                            IMSController.mgrDatabase.NWWViolationsBySystem.Add(objectID, objectID)
+                        If Globals.VerifyMgr.NWWViolationsBySystem.ContainsKey(objectID) = False Then
+                            Globals.VerifyMgr.NWWViolationsBySystem.Add(objectID, objectID)
                         End If
                 End Select
 
@@ -391,13 +391,13 @@ Option Explicit On
                 Select Case violType
                     Case eViolationType.eViolFlow
                         '   There was Site violation - add to the collection
-                        If IMSController.mgrDatabase.FlowViolationsBySite.ContainsKey(objectID) = False Then
-                            IMSController.mgrDatabase.FlowViolationsBySite.Add(objectID, objectID)
+                        If Globals.VerifyMgr.FlowViolationsBySite.ContainsKey(objectID) = False Then
+                            Globals.VerifyMgr.FlowViolationsBySite.Add(objectID, objectID)
                         End If
 
                     Case Else
-                        If IMSController.mgrDatabase.NWWViolationsBySite.ContainsKey(objectID) = False Then
-                            IMSController.mgrDatabase.NWWViolationsBySite.Add(objectID, objectID)
+                        If Globals.VerifyMgr.NWWViolationsBySite.ContainsKey(objectID) = False Then
+                            Globals.VerifyMgr.NWWViolationsBySite.Add(objectID, objectID)
                         End If
                 End Select
 
@@ -405,13 +405,13 @@ Option Explicit On
                 Select Case violType
                     Case eViolationType.eViolFlow
                         ' There was a controller violation - add to the collection
-                        If IMSController.mgrDatabase.FlowViolationsByController.ContainsKey(objectID) = False Then
-                            IMSController.mgrDatabase.FlowViolationsByController.Add(objectID, objectID)
+                        If Globals.VerifyMgr.FlowViolationsByController.ContainsKey(objectID) = False Then
+                            Globals.VerifyMgr.FlowViolationsByController.Add(objectID, objectID)
                         End If
 
                     Case Else
-                        If IMSController.mgrDatabase.NWWViolationsByController.ContainsKey(objectID) = False Then
-                            IMSController.mgrDatabase.NWWViolationsByController.Add(objectID, objectID)
+                        If Globals.VerifyMgr.NWWViolationsByController.ContainsKey(objectID) = False Then
+                            Globals.VerifyMgr.NWWViolationsByController.Add(objectID, objectID)
                         End If
                 End Select
 
@@ -433,7 +433,7 @@ Option Explicit On
         '           at startup.
         '**********************************************************************************
 
-        IMSController.mgrDatabase.ReminderForm = Nothing
+        Globals.VerifyMgr.ReminderForm = Nothing
 
     End Sub
 

@@ -49,15 +49,15 @@ Public Class DBCreation
                 ldf = GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbname & ".ldf"
                 ' Both files must be present; only one of them counts as NotExists.
                 If IO.File.Exists(mdf) = True And IO.File.Exists(ldf) = True Then
-                    Return SQLMOTools.SMODeclarations.DBExistsEnum.ExistsWithFiles
+                    Return SQLMOTools.SMODeclarations.DBExistsEnum.DataFileExist
                 Else
-                    Return SQLMOTools.SMODeclarations.DBExistsEnum.NotExists
+                    Return SQLMOTools.SMODeclarations.DBExistsEnum.DoesNotExist
                 End If
             End If
 
 
         Catch ex As Exception
-            Return SQLMOTools.SMODeclarations.DBExistsEnum.errorOccurred
+            Return SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
         End Try
 
 

@@ -9,16 +9,6 @@ Partial Public Module SQLVersionUpdate
         ''' </summary>
         Public Const CURRENT_VERSION As String = "1.86"
 
-        ''' <summary>
-        ''' Every update step shares this connection. Each step opens it only when it is Closed, and
-        ''' no step here closes it, so it stays open after a step finishes.
-        ''' </summary>
-        Private m_cn As SqlClient.SqlConnection
-        ''' <summary>
-        ''' Every failure in these steps goes to HandleException with True instead of being rethrown
-        ''' to the caller.
-        ''' </summary>
-        Private m_eh As L337Toolkit.UnexpectedExceptionHandler
 
 #Region "v 1.79 Update"
         ''' <summary>
@@ -29,14 +19,14 @@ Partial Public Module SQLVersionUpdate
         Function Update179() As String
             Try
 
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     ' The timeout comes from GlobalUtility, so long script batches are not held to
                     ' SqlCommand's default of 30 seconds.
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    cmd.Connection = bac
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Dim cmdText As String = ""
 
                     ' CREATE PROCEDURE fails when the procedure already exists, so it is dropped
@@ -66,7 +56,7 @@ Partial Public Module SQLVersionUpdate
                                 ' batches still run. The version is then stamped anyway.
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End If
@@ -75,7 +65,7 @@ Partial Public Module SQLVersionUpdate
                 ' attempted.
                 Return UpdatingDBVersion("1.79")
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -87,12 +77,12 @@ Partial Public Module SQLVersionUpdate
         Function Update180() As String
             Try
 
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    cmd.Connection = bac
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spInsert_ETDataPoint]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spInsert_ETDataPoint]"
@@ -109,14 +99,14 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End If
                 End Using
                 Return UpdatingDBVersion("1.80")
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -129,12 +119,12 @@ Partial Public Module SQLVersionUpdate
         Function Update181() As String
             Try
 
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    cmd.Connection = bac
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spGet_AlarmCounts]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spGet_AlarmCounts]"
@@ -151,14 +141,14 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End If
                 End Using
                 Return UpdatingDBVersion("1.81")
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -170,12 +160,12 @@ Partial Public Module SQLVersionUpdate
         Function Update182() As String
             Try
 
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    cmd.Connection = bac
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spGet_AlarmCounts]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spGet_AlarmCounts]"
@@ -192,14 +182,14 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End If
                 End Using
                 Return UpdatingDBVersion("1.82")
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -212,12 +202,12 @@ Partial Public Module SQLVersionUpdate
         Function Update183() As String
             Try
 
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    cmd.Connection = bac
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Dim cmdText As String = ""
 
 
@@ -235,14 +225,14 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End If
                 End Using
                 Return UpdatingDBVersion("1.83")
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -256,12 +246,12 @@ Partial Public Module SQLVersionUpdate
         Function Update184() As String
             Try
 
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    cmd.Connection = bac
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Dim cmdText As String = ""
 
 
@@ -279,14 +269,14 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End If
                 End Using
                 Return UpdatingDBVersion("1.84")
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -298,12 +288,12 @@ Partial Public Module SQLVersionUpdate
         Function Update185() As String
             Try
 
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    cmd.Connection = bac
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spGet_AlarmCountsForRange]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spGet_AlarmCountsForRange]"
@@ -320,14 +310,14 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End If
                 End Using
                 Return UpdatingDBVersion("1.85")
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -342,27 +332,26 @@ Partial Public Module SQLVersionUpdate
             Try
 
                 Dim cmdText As String = ""
-                If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = m_cn
-                    ' For each column, the three-argument AddColumnToTable call runs only when the
-                    ' two-argument call for that name returns False. IPAddress is CHAR(45), which
+                    cmd.Connection = bac
+                    ' Each column is added only when the table lacks it. IPAddress is CHAR(45), which
                     ' is long enough for the longest IPv6 text form with an embedded IPv4 address.
                     ' CHAR pads shorter values with trailing spaces.
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    If bac.State = ConnectionState.Closed Then bac.Open()
 
                     '
                     'Locations
                     '
-                    If Not AddColumnToTable("Locations", "IPAddress") Then AddColumnToTable("Locations", "IPAddress", "CHAR(45)")
+                    isColumnExist("Locations", "IPAddress", "CHAR(45)")
                     ' The connection is reopened between column calls, so the next call finds it
-                    ' open whatever the previous AddColumnToTable left.
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                    ' open whatever the previous isColumnExist left.
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     ' An INTEGER holds any TCP or UDP port from 0 to 65535.
-                    If Not AddColumnToTable("Locations", "IPPort") Then AddColumnToTable("Locations", "IPPort", "INTEGER")
-                    If m_cn.State = ConnectionState.Closed Then m_cn.Open()
-                    If Not AddColumnToTable("Locations", "ComPort") Then AddColumnToTable("Locations", "ComPort", "INTEGER")
+                    isColumnExist("Locations", "IPPort", "INTEGER")
+                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    isColumnExist("Locations", "ComPort", "INTEGER")
 
                 End Using
 
@@ -375,8 +364,8 @@ Partial Public Module SQLVersionUpdate
                 ' default applies to these batches.
                 If Len(cmdText) > 0 Then
                     Using cmd As New SqlClient.SqlCommand
-                        cmd.Connection = m_cn
-                        If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                        cmd.Connection = bac
+                        If bac.State = ConnectionState.Closed Then bac.Open()
                         Dim SQL As String() = cmdText.Split(New String() {"GO"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim sqlLine As String
                         For Each sqlLine In SQL
@@ -384,7 +373,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     End Using
@@ -399,8 +388,8 @@ Partial Public Module SQLVersionUpdate
                     ' command as a Using block would.
                     Dim cmd As New SqlClient.SqlCommand
                     Try
-                        cmd.Connection = m_cn
-                        If m_cn.State = ConnectionState.Closed Then m_cn.Open()
+                        cmd.Connection = bac
+                        If bac.State = ConnectionState.Closed Then bac.Open()
                         Dim SQL As String() = cmdText.Split(New String() {"GO"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim sqlLine As String
                         For Each sqlLine In SQL
@@ -408,7 +397,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                m_eh.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next sqlLine
                     Finally
@@ -420,7 +409,7 @@ Partial Public Module SQLVersionUpdate
                 ' steps.
                 Return UpdatingDBVersion(CURRENT_VERSION)
             Catch ex As Exception
-                m_eh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 #End Region
@@ -448,6 +437,14 @@ Public Module IMMSEnums
         IgnoreFlowData = 65519
         FlowNotMonitored = 65520
         FlowNotLearned = 65535
+        ' Other spellings the other parts use for the same values
+        Calculated = FlowNotMonitored
+        DeleteDesignation = IgnoreFlowData
+        Learned = UseLearnedFlow
+        NewDesignation = FlowNotLearned
+        OffMaintenance = UseLearnedFlow
+        Unassigned = FlowNotLearned
+        UserEntered = IgnoreFlowData
     End Enum
 
 
@@ -462,6 +459,9 @@ Public Module IMMSEnums
     Public Enum ACCPMVSettingType_e
         Normally_Closed 'this relay is off- potentially shutting down or has never been turned on. Toggled to ON when a station turns on and vice versa
         Normally_On 'this relay is on - normally pressurizing or no need to shutdown the system unless emergency occurs. Toggled to OFF when a station turns on and vice versa
+        ' Other spellings the other parts use for the same values
+        [Normal] = Normally_Closed
+        NotAllowed = Normally_On
     End Enum
 
     Public Enum ACCRuntimeResolution_e
@@ -474,6 +474,9 @@ Public Module IMMSEnums
         Weekly
         Monthly
         Yearly
+        ' Other spellings the other parts use for the same values
+        [None] = Once
+        Onetime = Once
     End Enum
 
     Public Enum EnumSensorNum
@@ -499,6 +502,13 @@ Public Module IMMSEnums
         standard
         alarm
         verification
+        ' Other spellings the other parts use for the same values
+        FolderMenu = none
+        IMMSItem = standard
+        ItemMenu = standard
+        ItemMenuHome = standard
+        RequestReport = verification
+        SiteOrControllerAlarm = alarm
     End Enum
 
     Public Enum EnumAlarmType
@@ -521,6 +531,13 @@ Public Module IMMSEnums
         eAlarmSens2Clear = 130      'tfs3461 - network downlaods/upload required
         eAlarmSens3Clear = 131      'tfs3461 - network downlaods/upload required
         eAlarmHubCommunicating = 133    'tfs3461 - network downlaods/upload required
+        ' Used by the other parts, each a value of its own
+        HighTemperatureAdvisory
+        HighTemperatureAdvisoryCleared
+        LowDOAdvisory
+        LowDOAdvisoryCleared
+        LowTemperatureAdvisory
+        LowTemperatureAdvisoryCleared
     End Enum
 
     Public Enum EnumDayNames
@@ -554,6 +571,123 @@ Public Module IMMSEnums
         eSRRCommand  'command set
         ACCDecoder_Controller
         Other_Controller
+        ' Used by the other parts, each a value of its own
+        ACC1
+        ACC16
+        ACC1Conversion
+        ACC2
+        ACC3
+        ACC_Ranging
+        ACCELLUS
+        Accent
+        ACCII
+        ACCPD12X12
+        ACCPump
+        ACCR1DI
+        ACCSingleStation
+        ACCSSG
+        ACCSSIU
+        B
+        BaseController
+        Basemini
+        BITRONICS_e
+        Bl400
+        Bl4000
+        BOB_1200
+        CCH_16I
+        CCH_8I
+        CENTRACON_e
+        CentralWeb
+        CI
+        Cn3200
+        Commander10Pro
+        Commander42Station
+        CompatibleSeries
+        ControllerMirrorBase
+        ControllerType_MCC4000
+        ControllerType_MCC4004
+        ControllerType_PC
+        Decoder
+        eAcromag
+        ECC
+        eEurotherm
+        eIMMSIIIe
+        eIPac
+        ELM
+        EMFLEX_e
+        ePLC4K
+        ePLCE
+        ESPME3
+        ETermSsg
+        ETPlus
+        FC_Controller
+        FenlazoPro_C
+        FreezeProtect
+        Gin4_Type_3050_GPS_Type
+        Gin4_Type_3050_GPS_Type_2875
+        HMC
+        HUB
+        I2
+        I8
+        Ibex_Interface
+        icc_BL_Controller
+        ICCB
+        ICI
+        ICMSL
+        IMC
+        IML
+        IMMS
+        IMMS5000_Controller
+        IMT_Controller
+        Intelligent_comparator_site
+        IPC
+        IrriVision
+        local_ctrlr
+        MALF_e
+        Maxicom4
+        Maxicom6
+        MC3000
+        MKSsg
+        ML32
+        MOISTURE_S
+        MPT1327
+        nbe_100
+        nbe_500
+        NON_IMMS_Controller
+        Omni_site
+        PCC
+        PCI
+        PRCB
+        QuickStick
+        RainBird
+        SECONDARYCONTROLLER
+        SIM
+        SMARTNet_Site
+        SRCB
+        SSC3000
+        Switch_8
+        SYSTEMTYPE
+        TEC_Series_4
+        TempComp_Cycle
+        UObspm
+        WLCPoly
+        WPC_Controller
+        X20
+        ' Other spellings the other parts use for the same values
+        ACC = ACC_Controller
+        ACCDecoder = ACCDecoder_Controller
+        ControllerType_ICC = ICC_Controller
+        ControllerType_SRC = SRC_Controller
+        ICC = ICC_Controller
+        INVALID_CONTROLLER = No_Controller
+        [None] = No_Controller
+        NullEntry = No_Controller
+        [Other] = Other_Controller
+        PROC = ProC_Controller
+        SRC = SRC_Controller
+        SRRCommander = eSRRCommand
+        [Unknown] = No_Controller
+        Unknown_e = No_Controller
     End Enum
 
     Public Enum CommType_e
@@ -561,6 +695,9 @@ Public Module IMMSEnums
         Modem
         TCPIP
         GPRS    'enable ability to communicate with controller over GPRS network
+        ' Other spellings the other parts use for the same values
+        Direct = Hardwire
+        HardWired = Hardwire
     End Enum
 
     Public Enum IMMSAddType
@@ -568,6 +705,15 @@ Public Module IMMSEnums
         AddSite_e
         AddController_e
         AddStations_e
+        ' Other spellings the other parts use for the same values
+        [Add] = AddNone_e
+        [Controller] = AddController_e
+        controllerAdd = AddController_e
+        IMMS_ADD_CONTROLLER = AddController_e
+        [Site] = AddSite_e
+        siteAdd = AddSite_e
+        [Station] = AddStations_e
+        stationAdd = AddStations_e
     End Enum
 
     Public Enum IMMSCommandType_e
@@ -579,6 +725,33 @@ Public Module IMMSEnums
         System_e = 1
         Site_e = 2
         Controller_e = 4
+        ' Used by the other parts, each a value of its own
+        Commander
+        Manual
+        mSubRoutine
+        outputx
+        Synchro_e
+        ' Other spellings the other parts use for the same values
+        [Controller] = Controller_e
+        ControllerControl = Controller_e
+        ControllerProgramming_e = Controller_e
+        ControllerType = Controller_e
+        [Device] = Controller_e
+        IMMS_CONTROLLER = Controller_e
+        IMMS_SITE = Site_e
+        IMMS_SYSTEM = System_e
+        mController = Controller_e
+        mSite = Site_e
+        msys = System_e
+        mUnknown = None_e
+        [Site] = Site_e
+        SiteControl = Site_e
+        SiteProgramming_e = Site_e
+        SiteType = Site_e
+        STSystem = System_e
+        [System] = System_e
+        SystemControl = System_e
+        SystemProgramming_e = System_e
     End Enum
 
     Public Enum IMMSDeleteType
@@ -600,12 +773,18 @@ Public Module IMMSEnums
         HFSFCT308
         HFSFCT400
         OTHER
+        ' Used by the other parts, each a value of its own
+        PMFF
     End Enum
 
     Public Enum eACCSensorResponse
         Ignore
         Suspend
         Pause
+        ' Other spellings the other parts use for the same values
+        eLeave = Ignore
+        ePause = Pause
+        eSkipToNextStation = Suspend
     End Enum
 
     Public Enum ControllerProperties_e
@@ -647,6 +826,15 @@ Public Module IMMSEnums
         Wind_Clik
         MWS
         Flow_Clik                   'flow clik sensor
+        ' Other spellings the other parts use for the same values
+        FLOWCLICK = Flow_Clik
+        FlowLevel = Flow_Clik
+        FlowSensor = Flow_Clik
+        FREEZECLICK = Freeze_Clik
+        MoisturePlus = MWS
+        [Rain] = Rain_Clik
+        RAINCLICK = Rain_Clik
+        WINDCLICK = Wind_Clik
     End Enum
 
     'odd & even day exclusion
@@ -654,6 +842,18 @@ Public Module IMMSEnums
         None
         Odd
         Even
+        ' Other spellings the other parts use for the same values
+        EvenDays = Even
+        ExcludeEven = Even
+        ExcludeOdd = Odd
+        NoExclusion = [None]
+        NotSet = [None]
+        NoWaterOnEvenDays = Even
+        NoWaterOnOddDAys = Odd
+        OddDays = Odd
+        UseEvenDays = Even
+        UseNoCalendar = [None]
+        UseOddDays = Odd
     End Enum
 
     Public Enum ControlUsage_e
@@ -664,17 +864,43 @@ Public Module IMMSEnums
     Public Enum RetrieveViewMode_e
         ActiveController
         RetrievedController
+        ' Other spellings the other parts use for the same values
+        CurrentOnly = ActiveController
+        NotRetrieving = ActiveController
+        NotSet_e = ActiveController
+        Observe_e = ActiveController
+        ProjectInformation = RetrievedController
+        Retrieve = RetrievedController
+        RetrieveView = RetrievedController
+        Retrieving = RetrievedController
     End Enum
 
     Public Enum AnalysisType_e
         Flow
         WaterCost
         Time
+        ' Other spellings the other parts use for the same values
+        FLOW_TOTALS = Flow
+        OVERALL_MIN = Time
+        TIME_ESTIMATES = Time
+        WATER_COST = WaterCost
+        WATER_COSTS = WaterCost
+    End Enum
+
+    ''' <summary>
+    ''' The log type stored with an alarm that does not come from an ACC log.
+    ''' </summary>
+    Public Enum LogType
+        eTwoWire = 0
     End Enum
 
     Public Enum SiteType_e
         ConventionalSite_e
         AccSite_e
+        ' Other spellings the other parts use for the same values
+        ACC = AccSite_e
+        Conventional = ConventionalSite_e
+        SiteACC = AccSite_e
     End Enum
 
     Public Enum ScheduleMode
@@ -682,6 +908,24 @@ Public Module IMMSEnums
         odd_sm
         even_sm
         interval_sm
+        ' Used by the other parts, each a value of its own
+        Off
+        ' Other spellings the other parts use for the same values
+        Custom_Daily = weekday_sm
+        Custom_Monthly = interval_sm
+        DayOfWeek = weekday_sm
+        [Even] = even_sm
+        EvenDays = even_sm
+        [Interval] = interval_sm
+        [Normal] = weekday_sm
+        [Odd] = odd_sm
+        OddDays = odd_sm
+        OddEven = odd_sm
+        OddEvenDay = odd_sm
+        OddEvenXDay = odd_sm
+        WaterInterval = interval_sm
+        [Week] = weekday_sm
+        Weekday = weekday_sm
     End Enum
 
     ''' <summary>
@@ -775,6 +1019,221 @@ Public Module IMMSEnums
         CommControllerSendCustomManuals_e
         ControllerReport                'display controller report
         CommAutoSync_e
+        ' Used by the other parts, each a value of its own
+        AcknowledgeAlarm
+        [Add]
+        Add_
+        Add_Flow_Alarm
+        AddEquipment
+        [Advance]
+        AWT
+        Breikeeper
+        btnAddSensor
+        btnAllMasterON
+        btnAllMasterONSys
+        btnAllStop
+        btnAllStopACC
+        btnAllStopSys
+        btnClearAllET_SiteHiFlowLock_SensorDeviceAlerts
+        btnClearAllFaults
+        btnClearETFault
+        btnClearETHiFlowMP
+        btnClearSiteHiFlow
+        btnClickDoorLatch
+        btnCntrlCommOnOff
+        btnCntrLockOffDays
+        btnCntrlOffDays
+        btnCntrlProgAdvance
+        btnCntrlReadCurrents
+        btnCntrlSeasonalAdjust
+        btnCntrReqTest
+        btnCntrSetClockBy
+        btnCntrSetClockTo
+        btnCntrVarySystemVoltage
+        btnCommStat
+        btnDiagFlow
+        btnDiagnostic
+        btnDiagProgram
+        btnDiagStation
+        btnEnableET
+        btnEnableFlow
+        btnEnablePressure
+        btnEnableSensor
+        btnFloMV
+        btnGoOut
+        btnGOut1
+        btnGOut2
+        btnGOut3
+        btnHIstop
+        btnImmediate
+        btnMasterVOnOFF
+        btnPOut2
+        btnPurgeSystem
+        btnReadFloMV
+        btnResetPumpDelay
+        btnRTuploadAll
+        btnRTuploading
+        btnSeasonalAdjust
+        btnSetAlert
+        btnSetClock
+        btnSetStartTime
+        btnShowFlowPoints
+        btnSiteClearFaults
+        btnSiteLockOffDays
+        btnSiteReadCurrents
+        btnSyncAddr
+        btnSynch
+        BypassPoint
+        Calculate_All
+        Calibration
+        [Cancel]
+        ClearField
+        CManage
+        Communicate
+        ControllerFlowTotals
+        CutTraffic
+        CutTrafficWithExceptions
+        [Delete]
+        DeleteDevice
+        DeleteEquipment
+        DisplayChannelTiming
+        DisplayRationData
+        DisplayStationTiming
+        ExportConfig
+        Flow_Override
+        FlowCmd
+        FlowConfig
+        GetNewStation
+        GetNewStationExpert
+        ImportConfig
+        MasterValveCancel
+        MoistureSensorOverrideCancel
+        NOTMaster
+        OneValveMonitorCancel
+        OneValveNormalCancel
+        PreExpertControllerCmd
+        PreExpertStationCmd
+        PrintConfig
+        ProgramValveCancel
+        Pump
+        PumpStartCancel
+        PumpStopCancel
+        RainStatus
+        ReadDeviceTiming
+        ReadDynamicStatus2
+        ReadFuseStatus
+        ReadProgramStepTiming
+        ReadSiteFlow
+        ReadStationTiming
+        ReadStationType
+        ReadStatus
+        ReadWhoHasSWFW
+        RepeatLastCommand
+        RESPONSE_RUN_CUSTOM_RESPONSE
+        RestoreTraffic
+        RetrieveHistoricalAlarms
+        RetrieveHistoricalData
+        RetrieveHistoricalData_FirstPass
+        RetrieveHistoricalData_SecondPass
+        RetrieveHistoricalEventData
+        ReturnToService
+        SensorInput
+        SetContrast
+        SetDeviceTiming
+        SetReleaseSWFW
+        [Signature]
+        SmartFlow
+        StartNewController
+        StartNewSite
+        StationAdjCmd
+        SuppressRainShutdown
+        Sync_Now
+        TestValve
+        ViewSettings
+        WaterBudget
+        WeatherSenDayOff
+        WeatherSenDayOn
+        ' Other spellings the other parts use for the same values
+        ACC_FLOW_SENSOR_CONFIG = CommControllerConfigureFlowSensor_e
+        Add_Controller = AddController_e
+        Add_Site = AddSite_e
+        Add_Station = AddStations_e
+        AddController = AddController_e
+        AddSite = AddSite_e
+        AddStation = AddStations_e
+        AlarmInfo = ViewAlarms
+        Alarms = NavToAlarms_e
+        CancelControllerOffDays = CommControllerCancelProgrammableOff_e
+        CancelPause = CommControllerCancelPauseMode_e
+        Cancels = CommSiteCancelProgrammableOff_e
+        CancelSiteOffDays = CommSiteCancelProgrammableOff_e
+        ClearAlarm = ClearAlarms
+        ClearMessages = CommControllerClearDisplayMessages_e
+        CommCheck = CommControllerCommCheck_e
+        Configuration = NavToConfigureHardware
+        ControllerEntityEditor = CommControllerOnOff_e
+        ControllerETRain = CommControllerRetrieveETandRainAccumulations
+        ControllerOffDays = CommControllerProgrammableOff_e
+        ControllerOnOff = CommControllerOnOff_e
+        ControllerRainOff = CommControllerRainOff_e
+        ControllerSetDateTime = CommControllerDateTime_e
+        ControllerSynchronize = CommControllerSynch_e
+        ContSeasonAdjust = CommControllerSeasonAdjust_e
+        CRepair = CommControllerRepair_e
+        CurrentFlow = CommControllerGetCurrentFlow_e
+        CurrentFLowDetailData = CommControllerGetFlowDetailData_e
+        Delete_Controller = DeleteController_e
+        Delete_site = DeleteSite_e
+        Delete_Station = DeleteStations_e
+        DeleteController = DeleteController_e
+        DeleteSite = DeleteSite_e
+        DeleteStation = DeleteStations_e
+        FlowDetail = CommControllerGetFlowDetailData_e
+        FLowDetailData = CommControllerGetFlowDetailData_e
+        NEW_CONTROLLER = AddController_e
+        Overview = NavToOverview_e
+        [Pause] = CommControllerSetPauseMode_e
+        PauseIrrigation = CommControllerSetPauseMode_e
+        ProgramDayOff = CommControllerProgrammableOff_e
+        Programming = NavToScheduling
+        ProgramRun = CommControllerRunProgram_e
+        RainOff = CommSystemRainOff_e
+        ResetSensors = CommControllerResetSensors_e
+        RESPONSE_RUN_CUSTOM_MANUAL = CommControllerRunCustomManual_e
+        RESPONSE_RUN_PROGRAM = CommControllerRunProgram_e
+        RESPONSE_SEND_CUSTOM_MANUAL = CommControllerSendCustomManual_e
+        ResumeIrrigation = CommControllerCancelPauseMode_e
+        RunProgram = CommControllerRunProgram_e
+        RunStation = CommControllerRunStation_e
+        SEND_ALL_SETTINGS = CommControllerConfigure_e
+        SetControllerGlobals = CommControllerConfigure_e
+        SetDateTime = CommControllerDateTime_e
+        SetSiteDateTime = CommSiteDateTime_e
+        SiteACCOnOff = CommSiteOnOff_e
+        SiteCommCheck = CommSiteCommCheck_e
+        SiteOffDays = CommSiteProgrammableOff_e
+        SiteOnOff = CommSiteOnOff_e
+        SiteRainOff = CommSiteRainOff_e
+        SiteSeasonAdjust = CommSiteSeasonAdjust_e
+        SiteSetDateTime = CommSiteDateTime_e
+        SiteStopIrrigation = CommSiteStopIrrigation_e
+        SiteStopStations = CommSiteStopIrrigation_e
+        SiteSynchronize = CommSiteSynch_e
+        START_SYSTEM = CommSystemOnOff_e
+        StartCustomManual = CommControllerStartCustomManual_e
+        StationRun = CommControllerRunStation_e
+        [STOP] = CommControllerStopStations_e
+        StopIrrigation = CommControllerStopStations_e
+        Synchronize_e = CommAutoSync_e
+        SyncroController = CommControllerSynch_e
+        SyncroSite = CommSiteSynch_e
+        SystemOnOff = CommSystemOnOff_e
+        SystemSeasonAdjust = CommSystemSeasonAdjust_e
+        SystemSetDateTime = CommSystemDateTime_e
+        SystemStopStations = CommSystemStopStations_e
+        SystemSynchronize = CommSystemSynch_e
+        ViewOverview = NavToOverview_e
+        ViewPrograms = NavToScheduling
     End Enum
 
     'retrieve station/SSG control mode
@@ -782,6 +1241,14 @@ Public Module IMMSEnums
         Both
         StationParameters
         SSGParameters
+        ' Other spellings the other parts use for the same values
+        AllStations = Both
+        BasicSettings = Both
+        NoSelection = Both
+        RetrieveSSGParameters = SSGParameters
+        RetrieveSSGStations = SSGParameters
+        RetrieveStations = StationParameters
+        [Station] = StationParameters
     End Enum
     '
     ' ACC Program Summary
@@ -789,6 +1256,10 @@ Public Module IMMSEnums
     Public Enum ACCSeasonAdjustMode
         ControllerLevelSeasonAdjust_e      'Season Adjust - Color Code
         ProgramLevelSeasonAdjust_e      'Season Adjust - Mode Code
+        ' Other spellings the other parts use for the same values
+        GlobalSetting = ControllerLevelSeasonAdjust_e
+        UseGlobal = ControllerLevelSeasonAdjust_e
+        UseLocalValue = ProgramLevelSeasonAdjust_e
     End Enum
     '
     ' IMMS Table Enumeration (used with Sync Service)
@@ -822,6 +1293,30 @@ Public Module IMMSEnums
         FlowSensors_tt_e
         Maps_tt_e
         ACCFlowTotals_tt_e
+        ' Other spellings the other parts use for the same values
+        SMMapReference = Maps_tt_e
+        SMMapReferences = Maps_tt_e
+        [Alarm] = Alarm_tt_e
+        eAlarmSensor = ACCSensorResponses_tt_e
+        eController = Controllers_tt_e
+        eFlowMeterTable = FlowSensors_tt_e
+        eRuntime = RunTimes_tt_e
+        eSensor = ACCSensors_tt_e
+        eSite = Sites_tt_e
+        eSSG = SSGs_tt_e
+        eSSGRuntime = RunTimesSSGs_tt_e
+        eStation = Stations_tt_e
+        Maps = Maps_tt_e
+        NonWaterWindow = NonWaterWindow_tt_e
+        Note_tt = Notes_tt_e
+        OverviewRuntimes = RunTimes_tt_e
+        RuntimesSSGs_O = RunTimesSSGs_tt_e
+        RuntimeSta = RunTimes_tt_e
+        SMMapList = Maps_tt_e
+        SSGRuntimes = RunTimesSSGs_tt_e
+        SSGs_O = SSGs_tt_e
+        [Station] = Stations_tt_e
+        tblMap = Maps_tt_e
     End Enum
 
 End Module

@@ -144,6 +144,34 @@ Public Module IMMSTools
         Return ival
     End Function
 
+    ''' <summary>
+    ''' The port settings of an ACC site, or of the site of an ACC controller: its connection
+    ''' type, port, phone number, IP address and write delay, at the system's baud rate (4800
+    ''' when none is set). A hardwire site without a port of its own uses the system's ACC
+    ''' hardwire port, a modem site the system's modem port.
+    ''' </summary>
+    Private Function GetPortSettings(ByVal obj As Object) As GenericCommManager.mdlDeclarations.PortSettings
+        Dim site As SiteBase
+        If TypeOf obj Is ControllerBase Then
+            site = CType(obj, ControllerBase).Site
+        Else
+            site = CType(obj, SiteBase)
+        End If
+        Dim connType As DraraRen.GlobalUtility.CommConnectionType = DraraRen.GlobalUtility.CommConnectionType.Hardwire
+        Dim port As Short = If(site.ComPort > 0, site.ComPort, CShort(site.System.ACCHardwirePort))
+        Select Case site.CommType
+            Case IMMSEnums.CommType_e.Modem
+                connType = DraraRen.GlobalUtility.CommConnectionType.Modem
+                port = CShort(site.System.ModemPort)
+            Case IMMSEnums.CommType_e.TCPIP
+                connType = DraraRen.GlobalUtility.CommConnectionType.TCPIP
+            Case IMMSEnums.CommType_e.GPRS
+                connType = DraraRen.GlobalUtility.CommConnectionType.GPRSProxy
+        End Select
+        Dim useWriteDelay As Boolean = TypeOf site Is SiteACC AndAlso CType(site, SiteACC).UseWriteDelay
+        Return New GenericCommManager.mdlDeclarations.PortSettings(If(site.System.BaudRateFromRegistry > 0, site.System.BaudRateFromRegistry, 4800), port, connType = DraraRen.GlobalUtility.CommConnectionType.Modem, site.PhoneNumber, site, useWriteDelay, False, connType, site.IPAddress, site.IPPort)
+    End Function
+
     Public Function GetACCSitePortSettings(ByVal obj As Object) As GenericCommManager.mdlDeclarations.PortSettings
         Try
             Return GetPortSettings(obj)

@@ -6,12 +6,6 @@ Partial Public Module SQLVersionUpdate
 
     Partial Public Class DBVersionUpdate
 
-        ''' <summary>
-        ''' A single connection shared by every step below. Each step opens it if needed, and every
-        ''' command runs on it.
-        ''' </summary>
-        Private m_sqlConn As SqlConnection
-        Private m_objUnhandledException As L337Toolkit.UnexpectedExceptionHandler
 
 
 #Region "Update Methods"
@@ -27,13 +21,13 @@ Partial Public Module SQLVersionUpdate
                 ' and the inner catch discards that error.
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
                 ' [Flow Units] contains a space, so any query against this view must bracket that
                 ' column name.
                 strSQL = "CREATE VIEW dbo.vw_SRCStations AS SELECT     StationName, WaterFlow AS Flow, WaterFlowUnits AS [Flow Units], ControllerID FROM         dbo.Stations"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -43,7 +37,7 @@ Partial Public Module SQLVersionUpdate
                 ' not stop this step from recording version 1.7.
                 strNewDBVersion = UpdatingDBVersion("1.7")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             ' If an exception reaches the outer handler, strNewDBVersion is never assigned.
             ' Nothing is returned once the handler returns.
@@ -60,13 +54,13 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
                 ' The view exposes OverviewReport columns in export order. Renaming a column in
                 ' OverviewReport breaks this view.
                 strSQL = "CREATE VIEW dbo.vw_Overview AS SELECT     EventType, SiteName, ControllerName, StationName, StartDate, StartTime, EndTime, RunTime, Description, Mode, EstimatedFlow FROM         dbo.OverviewReport"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -74,7 +68,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.8")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             Return strNewDBVersion
 
@@ -88,7 +82,7 @@ Partial Public Module SQLVersionUpdate
             Dim strNewDBVersion As String
             Try
                 Dim dbAccess As New IMSCore.IMMSSQLDBAccess.ZombieIslandSQL
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 Dim sqlCmd As System.Data.IDbCommand
                 Dim cmd As SqlCommand
@@ -106,9 +100,9 @@ Partial Public Module SQLVersionUpdate
                         vbTab & "[ThisMonthFlow] [float] NULL," & vbTab & "[LastMonthFlow] [float] NULL," &
                         vbTab & "[ThisYearFlow] [float] NULL," & vbTab & "[LastYearFlow] [float] NULL," &
                         "CONSTRAINT [PK_ACCStationLevelFlowHistories] PRIMARY KEY CLUSTERED ([ID] ASC)) "
-                    cmd = New SqlCommand(strSql, m_sqlConn)
+                    cmd = New SqlCommand(strSql, bac)
                     sqlCmd = cmd
-                    dbAccess.DBExecuteSQL(m_sqlConn, sqlCmd, False)
+                    dbAccess.DBExecuteSQL(bac, sqlCmd, False)
                     cmd = sqlCmd
                 End If
 
@@ -121,16 +115,16 @@ Partial Public Module SQLVersionUpdate
                         vbTab & "[ThisMonthFlow] [float] NULL," & vbTab & "[LastMonthFlow] [float] NULL," &
                         vbTab & "[ThisYearFlow] [float] NULL," & vbTab & "[LastYearFlow] [float] NULL," &
                         "CONSTRAINT [PK_ACCSSGLevelFlowHistories] PRIMARY KEY CLUSTERED ([ID] ASC)) "
-                    cmd = New SqlCommand(strSql, m_sqlConn)
+                    cmd = New SqlCommand(strSql, bac)
                     sqlCmd = cmd
-                    dbAccess.DBExecuteSQL(m_sqlConn, sqlCmd, False)
+                    dbAccess.DBExecuteSQL(bac, sqlCmd, False)
                     cmd = sqlCmd
                 End If
 
                 strNewDBVersion = UpdatingDBVersion("1.9")
 
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             Return strNewDBVersion
         End Function
@@ -141,21 +135,21 @@ Partial Public Module SQLVersionUpdate
         Private Function UpdateAlarmsTable() As String
             Dim strNewDBVersion As String
             Try
-                AddColsToTable("Alarms", "LogType", "[int]")
+                isColumnExist("Alarms", "LogType", "[int]")
 
-                AddColsToTable("Alarms", "Address", "[int]")
+                isColumnExist("Alarms", "Address", "[int]")
 
 
-                AddColsToTable("Alarms", "AddressType", "[int]")
+                isColumnExist("Alarms", "AddressType", "[int]")
 
-                AddColsToTable("Alarms", "ProgramIndex", "[int]")
+                isColumnExist("Alarms", "ProgramIndex", "[int]")
 
                 ' Versions here run 1.9, 1.10, 1.11. Compared as plain text, "1.10" sorts before
                 ' "1.9", so these strings must not be ordered as text.
                 strNewDBVersion = UpdatingDBVersion("1.10")
 
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             Return strNewDBVersion
         End Function
@@ -167,10 +161,10 @@ Partial Public Module SQLVersionUpdate
         Private Function UpdateAlarmsLogAndStoredProcs() As String
             Dim strNewDBVersion As String
             Try
-                If m_sqlConn.State = ConnectionState.Closed Then m_sqlConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Dim cmd As New SqlCommand
                 cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                cmd.Connection = m_sqlConn
+                cmd.Connection = bac
 
                 Dim strQueries As String = My.Resources.UpdateAlarmsTableAndSprocs
 
@@ -198,7 +192,7 @@ Partial Public Module SQLVersionUpdate
                 strNewDBVersion = UpdatingDBVersion("1.11")
 
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             Return strNewDBVersion
         End Function
@@ -209,10 +203,10 @@ Partial Public Module SQLVersionUpdate
         Private Function UpdateAlarmModifySproc() As String
             Dim strNewDBVersion As String
             Try
-                If m_sqlConn.State = ConnectionState.Closed Then m_sqlConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Dim cmd As New SqlCommand
                 cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                cmd.Connection = m_sqlConn
+                cmd.Connection = bac
 
                 Dim strQueries As String = My.Resources.UpdateAlarmModifySproc
 
@@ -230,7 +224,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.12")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -246,7 +240,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 objCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 ' The table is created only when it is absent. The version is recorded either way.
                 If TableExists("Plants") = False Then
@@ -270,7 +264,7 @@ Partial Public Module SQLVersionUpdate
 
                     objCmd.CommandText = strSQL
                     objCmd.CommandType = CommandType.Text
-                    objCmd.Connection = m_sqlConn
+                    objCmd.Connection = bac
                     Try
                         objCmd.ExecuteNonQuery()
                     Catch ex As Exception
@@ -278,7 +272,7 @@ Partial Public Module SQLVersionUpdate
                 End If
                 strNewDBVersion = UpdatingDBVersion("1.13")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -294,14 +288,14 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
-                theCmd.Connection = m_sqlConn
+                OpenSQLConnection()
+                theCmd.Connection = bac
 
                 'Stored procedure for updating plant data in the Plants table.
                 strSQL = "DROP PROCEDURE [dbo].[spUpdate_Plant]"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -327,7 +321,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.14")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -340,7 +334,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 strSQL = "CREATE PROCEDURE [dbo].[spInsert_Plant] (@Name nvarchar(50), @Type int, "
                 strSQL = strSQL & "@Variety int, @CropCoefficient decimal(18,2), @RootDepth decimal(18,2), @IsInUse bit, @NewID int OUT ) "
@@ -352,7 +346,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = strSQL & " SET" & vbTab & "@NewID = SCOPE_IDENTITY() "
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -362,7 +356,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.15")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -378,7 +372,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 strSQL = "CREATE PROCEDURE [dbo].[spDelete_Plant] " & vbCrLf
                 strSQL = strSQL & "(" & vbCrLf
@@ -394,7 +388,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = strSQL & "end"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -404,7 +398,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.16")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -423,7 +417,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 ' This is one ALTER statement, and SQL Server applies it all or not at all. If any
                 ' one of these columns already exists, none of them is added. The error is then
@@ -431,7 +425,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "Alter Table Stations ADD [PlantID] [int] NULL, [Maturity] [int] NULL, [Slope] [int] NULL, [SunExposure] [int] NULL, [SoilType] [int] NULL, [SprinklerType] [int] NULL, [PrecipRate] [decimal](18, 2) NULL, [Deficit] [decimal](18, 2) NULL, [program] [int] NULL, [ETAdjustPct] [int] NULL, [ETAmount] [decimal](18, 2) NULL"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -441,7 +435,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.17")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -457,14 +451,14 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 ' The DROP fails when the procedure does not exist yet. That error is discarded so
                 ' the CREATE below still runs on a fresh database.
                 strSQL = "DROP PROCEDURE [dbo].[spUpdate_Station]"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -497,7 +491,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = strSQL & "WHERE  StationID =@StationID"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -507,7 +501,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.18")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -524,14 +518,14 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 ' The DROP fails when the procedure is absent. That error is discarded so the
                 ' CREATE still runs.
                 strSQL = "DROP PROCEDURE [dbo].[spInsert_Station]"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -593,7 +587,7 @@ Partial Public Module SQLVersionUpdate
 
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -603,7 +597,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.19")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -619,14 +613,14 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
+                OpenSQLConnection()
 
                 ' The new column is nullable with no default, so existing program rows get NULL
                 ' rather than 0.
                 strSQL = "Alter Table Programs ADD [IsETProgram] [bit] NULL"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -636,7 +630,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.20")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -653,8 +647,8 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
-                theCmd.Connection = m_sqlConn
+                OpenSQLConnection()
+                theCmd.Connection = bac
 
                 strSQL = My.Resources.ModifyUpdateProgramProcedure
 
@@ -672,7 +666,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.21")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -690,8 +684,8 @@ Partial Public Module SQLVersionUpdate
             Try
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
-                EnsureConnectionOpen()
-                theCmd.Connection = m_sqlConn
+                OpenSQLConnection()
+                theCmd.Connection = bac
 
                 strSQL = My.Resources.ModifyInsertProgramProcedure
 
@@ -708,7 +702,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.22")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
             Return strNewDBVersion
@@ -723,7 +717,7 @@ Partial Public Module SQLVersionUpdate
             Dim strSQL As String
             Dim strNewDBVersion As String
             Try
-                EnsureConnectionOpen()
+                OpenSQLConnection()
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
                 ' The new column is nullable with no default, so existing station rows get NULL
@@ -731,7 +725,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "Alter Table Stations ADD [Efficiency] [decimal](18, 2) NULL"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = m_sqlConn
+                theCmd.Connection = bac
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -741,7 +735,7 @@ Partial Public Module SQLVersionUpdate
 
                 strNewDBVersion = UpdatingDBVersion("1.23")
             Catch ex As Exception
-                m_objUnhandledException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             Return strNewDBVersion
         End Function

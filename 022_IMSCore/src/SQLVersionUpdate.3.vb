@@ -12,11 +12,6 @@ Partial Public Module SQLVersionUpdate
 
     Partial Public Class DBVersionUpdate
 
-        ''' <summary>
-        ''' Every step shares this one connection and opens it before sending commands.
-        ''' </summary>
-        Private IMSConnection As SqlConnection
-        Private IMSException As L337Toolkit.UnexpectedExceptionHandler
 
 #Region "Modify Stored Procedures"
 
@@ -36,9 +31,9 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                OpenConnection()
+                OpenSQLConnection()
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyUpdateStationProcedure
 
@@ -70,7 +65,7 @@ Partial Public Module SQLVersionUpdate
 
                 ' After a handled exception the function returns Nothing, because its result was
                 ' never assigned, and the version is not recorded.
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -87,14 +82,14 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.25"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 ' no need to add sitename we got ssg next
 
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertStationProcedure
 
@@ -114,7 +109,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -127,7 +122,7 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.26"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
@@ -137,7 +132,7 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandText = sql
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -151,7 +146,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -166,14 +161,14 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.27"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 ' no need to add sitename we got ssg next
 
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyUpdateControllerProc
 
@@ -194,7 +189,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -209,14 +204,14 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.28"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 ' no need to add sitename we got ssg next
 
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertControllerProc
 
@@ -236,7 +231,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -255,14 +250,14 @@ Partial Public Module SQLVersionUpdate
 
                 ' ControllerID is added as INTEGER in both tables so that history rows can be
                 ' filtered per controller by the delete procedures of 1.30.
-                AddColumnIfNotExist("ACCStationLevelFlowHistories", "ControllerID", "INTEGER")
-                AddColumnIfNotExist("ACCSSGLevelFlowHistories", "ControllerID", "INTEGER")
+                isColumnExist("ACCStationLevelFlowHistories", "ControllerID", "INTEGER")
+                isColumnExist("ACCSSGLevelFlowHistories", "ControllerID", "INTEGER")
 
                 UpdateSupportForFlowAlarms = UpdatingDBVersion(TARGET_VERSION)
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -279,7 +274,7 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                OpenConnection()
+                OpenSQLConnection()
 
                 Dim spcmd As SqlCommand
                 Dim spstring As String
@@ -302,7 +297,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 ' CREATE fails when the procedure already exists. That error is swallowed, so an
                 ' existing procedure keeps its old body and is not replaced.
@@ -329,7 +324,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -354,7 +349,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -378,7 +373,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -391,7 +386,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -408,17 +403,17 @@ Partial Public Module SQLVersionUpdate
             Try
                 ' Must come before the two ALTER PROCEDURE statements, because both name
                 ' GetFlowTotalsAtAlarmSync and would fail to compile without the column.
-                AddColumnIfNotExist("Systems", "GetFlowTotalsAtAlarmSync", "BIT")
+                isColumnExist("Systems", "GetFlowTotalsAtAlarmSync", "BIT")
 
 
                 Dim spcmd As SqlCommand
                 Dim stcmd As String
 
                 Try
-                    ' This step opens the connection itself instead of calling OpenConnection, and
+                    ' This step opens the connection itself instead of calling OpenSQLConnection, and
                     ' it ignores any error from Open.
-                    If IMSConnection.State <> ConnectionState.Open Then
-                        IMSConnection.Open()
+                    If bac.State <> ConnectionState.Open Then
+                        bac.Open()
                     End If
                 Catch ex As Exception
                 End Try
@@ -466,7 +461,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd = New SqlCommand
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
                 spcmd.CommandType = CommandType.Text
                 spcmd.CommandText = stcmd
 
@@ -477,8 +472,8 @@ Partial Public Module SQLVersionUpdate
 
 
                 Try
-                    If IMSConnection.State <> ConnectionState.Open Then
-                        IMSConnection.Open()
+                    If bac.State <> ConnectionState.Open Then
+                        bac.Open()
                     End If
                 Catch ex As Exception
                 End Try
@@ -537,7 +532,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd = New SqlCommand
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
                 spcmd.CommandType = CommandType.Text
                 spcmd.CommandText = stcmd
 
@@ -550,7 +545,7 @@ Partial Public Module SQLVersionUpdate
                 UpdateBackupSystemSettingsChanges = UpdatingDBVersion(TARGET_VERSION)
 
             Catch ex As Exception
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
 
         End Function
@@ -566,16 +561,16 @@ Partial Public Module SQLVersionUpdate
             Dim dt As New DataTable("Table")
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 ' TableName is placed into the SQL text as is, so it must be a plain table name.
                 ' Every row of the table is read only to learn its columns.
                 Dim sql As String = "select * from " & TableName
-                spcmd = New SqlCommand(sql, IMSConnection)
+                spcmd = New SqlCommand(sql, bac)
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 da = New SqlDataAdapter(spcmd)
                 da.Fill(dt)
-                FillTableSchema(da, dt)
+                FillDataTable(da, dt)
 
                 ' DataColumnCollection.Contains matches names without regard to case, so "plantid"
                 ' also counts as PlantID.
@@ -587,7 +582,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -605,7 +600,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                OpenConnection()
+                OpenSQLConnection()
 
                 ' PlantID stands for the whole group. The eleven columns are added by one ALTER
                 ' statement, which either adds all of them or none, so checking one column is
@@ -620,7 +615,7 @@ Partial Public Module SQLVersionUpdate
 
                     spcmd.CommandText = UpdateSystemSQL
                     spcmd.CommandType = CommandType.Text
-                    spcmd.Connection = IMSConnection
+                    spcmd.Connection = bac
 
 
                     Try
@@ -636,7 +631,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -654,9 +649,9 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.33"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
@@ -679,7 +674,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -694,9 +689,9 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.34"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertSSGProcedure
@@ -718,7 +713,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -734,7 +729,7 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.35"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
@@ -747,7 +742,7 @@ Partial Public Module SQLVersionUpdate
 
                     spcmd.CommandText = UpdateSystemSQL
                     spcmd.CommandType = CommandType.Text
-                    spcmd.Connection = IMSConnection
+                    spcmd.Connection = bac
 
 
                     Try
@@ -762,7 +757,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -779,11 +774,11 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.36"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyUpdateControllerProc2
 
@@ -803,7 +798,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -819,11 +814,11 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.37"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = IMSConnection
+                spcmd.Connection = bac
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertControllerProc2
 
@@ -843,7 +838,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -860,7 +855,7 @@ Partial Public Module SQLVersionUpdate
             Const TARGET_VERSION As String = "1.38"
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
@@ -888,7 +883,7 @@ Partial Public Module SQLVersionUpdate
 
                     spcmd.CommandText = UpdateSystemSQL
                     spcmd.CommandType = CommandType.Text
-                    spcmd.Connection = IMSConnection
+                    spcmd.Connection = bac
 
 
                     Try
@@ -904,7 +899,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                IMSException.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 

@@ -12,17 +12,6 @@ Partial Public Module SQLVersionUpdate
 
 #Region "Global Private Class Fields"
 
-        ''' <summary>
-        ''' A single connection is shared by every step, and each step points its own command at it.
-        ''' UpdateTo42 and UpdateTo51 close it when they finish, so any later step must open it
-        ''' again before use.
-        ''' </summary>
-        Private cnIMMS As SqlConnection
-        ''' <summary>
-        ''' This receives every exception a step does not swallow itself. In this file its second
-        ''' argument is always True.
-        ''' </summary>
-        Private ueh As UnexpectedExceptionHandler
 
 #End Region
 
@@ -42,12 +31,12 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
                 ' Must set the timeout
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
                 ' Working with stored procedures
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 'New Stored Procedure spInsert_ETDataPoint  
                 spString = My.Resources.spInsert_ETDataPoint
@@ -84,7 +73,7 @@ Partial Public Module SQLVersionUpdate
             Catch ex As Exception
 
                 ' On this path the version write is skipped, so sNewDBVersion stays Nothing.
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -107,9 +96,9 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
                 ' Working with stored procedures
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
                 ' Must set the timeout
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
@@ -137,7 +126,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -158,11 +147,11 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
                 ' Must set the timeout
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
 
                 'New Stored Procedure spDelete_ETDataPoint  
@@ -189,7 +178,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -210,22 +199,22 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
                 ' Must set the timeout
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 ' The columns are added before either procedure script runs, and the version is
                 ' written only after both scripts.
-                AddTableColumn("Controllers", "LastETRetrieveTime", "varchar(255)")
-                AddTableColumn("Controllers", "ETMode", "INT")
-                AddTableColumn("Controllers", "ETCoast", "decimal(8,2)")
-                AddTableColumn("Controllers", "ETManual", "decimal(8,2)")
-                AddTableColumn("Controllers", "LastETAccumulation", "decimal(8,2)")
-                AddTableColumn("Controllers", "LastRainAccumulation", "decimal(8,2)")
-                AddTableColumn("Controllers", "ETAccumulationSinceLastETSync", "decimal(8,2)")
-                AddTableColumn("Controllers", "RainAccumulationSinceLastETSync", "decimal(8,2)")
+                isColumnExist("Controllers", "LastETRetrieveTime", "varchar(255)")
+                isColumnExist("Controllers", "ETMode", "INT")
+                isColumnExist("Controllers", "ETCoast", "decimal(8,2)")
+                isColumnExist("Controllers", "ETManual", "decimal(8,2)")
+                isColumnExist("Controllers", "LastETAccumulation", "decimal(8,2)")
+                isColumnExist("Controllers", "LastRainAccumulation", "decimal(8,2)")
+                isColumnExist("Controllers", "ETAccumulationSinceLastETSync", "decimal(8,2)")
+                isColumnExist("Controllers", "RainAccumulationSinceLastETSync", "decimal(8,2)")
 
                 'New Stored Procedure ModifyUpdateControllerProc3
                 spString = My.Resources.ModifyUpdateControllerProc3
@@ -265,7 +254,7 @@ Partial Public Module SQLVersionUpdate
                     Try
                         sqlCmd.Connection.Open()
                     Catch ex As Exception
-                        ueh.HandleException(ex, True)
+                        ehl.HandleException(ex, True)
 
                     End Try
                 End If
@@ -292,14 +281,14 @@ Partial Public Module SQLVersionUpdate
                 Try
                     ' The connection is closed only after the version is recorded. A close failure
                     ' is reported but does not change the returned version.
-                    cnIMMS.Close()
+                    bac.Close()
                 Catch ex As Exception
-                    ueh.HandleException(ex, True)
+                    ehl.HandleException(ex, True)
                 End Try
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -321,10 +310,10 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                OpenConnection()
+                OpenSQLConnection()
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 If Not TableExists("ETRetrievalEvent") Then
 
@@ -353,7 +342,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -362,8 +351,8 @@ Partial Public Module SQLVersionUpdate
         End Function
 
         ''' <summary>
-        ''' This installs spDelete_ETRetrievalEvent and records 1.44. It opens cnIMMS directly
-        ''' instead of calling OpenConnection.
+        ''' This installs spDelete_ETRetrievalEvent and records 1.44. It opens bac directly
+        ''' instead of calling OpenSQLConnection.
         ''' </summary>
         Private Function UpdateTo44() As String
             ' Create our SQL Command
@@ -375,16 +364,16 @@ Partial Public Module SQLVersionUpdate
 
                 ' Open errors are ignored here. Every command below then fails inside its own Try,
                 ' and the version write is still reached.
-                If cnIMMS.State <> ConnectionState.Open Then
+                If bac.State <> ConnectionState.Open Then
                     Try
-                        cnIMMS.Open()
+                        bac.Open()
                     Catch ex As Exception
 
                     End Try
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 spString = My.Resources.spDelete_ETRetrievalEvent
 
@@ -410,7 +399,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -434,24 +423,24 @@ Partial Public Module SQLVersionUpdate
                 ' The timeout can be set before the connection opens because it applies only when
                 ' the command executes.
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                If cnIMMS.State <> ConnectionState.Open Then
+                If bac.State <> ConnectionState.Open Then
                     Try
-                        cnIMMS.Open()
+                        bac.Open()
                     Catch ex As Exception
 
                     End Try
                 End If
                 ' Working with stored procedures
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 ' The columns are added before the procedure scripts run, matching the order used
                 ' in UpdateTo42.
-                AddTableColumn("ETRetrievalEvent", "Temp", "decimal(8,2)")
-                AddTableColumn("ETRetrievalEvent", "Humidity", "decimal(8,2)")
-                AddTableColumn("ETRetrievalEvent", "Solar", "decimal(8,2)")
-                AddTableColumn("ETRetrievalEvent", "WindHour", "int")
-                AddTableColumn("ETRetrievalEvent", "WindMinute", "int")
-                AddTableColumn("ETRetrievalEvent", "Revision", "varchar(20)")
+                isColumnExist("ETRetrievalEvent", "Temp", "decimal(8,2)")
+                isColumnExist("ETRetrievalEvent", "Humidity", "decimal(8,2)")
+                isColumnExist("ETRetrievalEvent", "Solar", "decimal(8,2)")
+                isColumnExist("ETRetrievalEvent", "WindHour", "int")
+                isColumnExist("ETRetrievalEvent", "WindMinute", "int")
+                isColumnExist("ETRetrievalEvent", "Revision", "varchar(20)")
 
 
                 spString = My.Resources.spInsert_ETRetrievalEvent
@@ -515,7 +504,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -538,12 +527,12 @@ Partial Public Module SQLVersionUpdate
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Only a Closed connection is opened. If Open throws, the outer handler runs and
                 ' no version is recorded.
-                If cnIMMS.State = ConnectionState.Closed Then
-                    cnIMMS.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
                 ' Working with stored procedures
 
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 ' Only SlopePct is checked, and both columns go in one ALTER, so they are added
                 ' together or not at all. If SlopePct already exists, CycleSoadMode is not added
@@ -569,7 +558,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -592,12 +581,12 @@ Partial Public Module SQLVersionUpdate
 
             Try
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                If cnIMMS.State = ConnectionState.Closed Then
-                    cnIMMS.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
                 ' Working with stored procedures
 
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 'New Stored Procedure ModifyInsertStationProc2
                 spString = My.Resources.ModifyInsertStationProc2
@@ -642,7 +631,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -663,18 +652,18 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                If cnIMMS.State = ConnectionState.Closed Then
-                    cnIMMS.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
 
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
 
                 ' The column is added before the procedure scripts run, and the version is written
                 ' only after both scripts.
-                AddTableColumn("Controllers", "LockWithETSource", "BIT")
+                isColumnExist("Controllers", "LockWithETSource", "BIT")
 
                 spString = My.Resources.ModifyInsertControllerProc4
                 If sqlCmd.Connection.State <> ConnectionState.Open Then
@@ -730,7 +719,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -751,13 +740,13 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                If cnIMMS.State = ConnectionState.Closed Then
-                    cnIMMS.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
 
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
 
                 ' Unlike UpdateTo43, no TableExists check guards this script, so it runs every
@@ -811,7 +800,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -830,30 +819,30 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                If cnIMMS.State = ConnectionState.Closed Then
-                    cnIMMS.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
 
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
 
-                AddTableColumn("Alarms", "FacepackFirmwareVersion", "INT")
-                AddTableColumn("Alarms", "FacepackEngineeringVersion", "INT")
+                isColumnExist("Alarms", "FacepackFirmwareVersion", "INT")
+                isColumnExist("Alarms", "FacepackEngineeringVersion", "INT")
                 ' StationLogItems is created in UpdateTo49, so these two calls depend on that step
                 ' having run first.
-                AddTableColumn("StationLogItems", "FacepackFirmwareVersion", "INT")
-                AddTableColumn("StationLogItems", "FacepackEngineeringVersion", "INT")
+                isColumnExist("StationLogItems", "FacepackFirmwareVersion", "INT")
+                isColumnExist("StationLogItems", "FacepackEngineeringVersion", "INT")
 
 
                 'New Stored Procedure ModifyInsertAlarm
                 spString = My.Resources.ModifyInsertAlarm
 
-                If cnIMMS.State = ConnectionState.Closed Then
-                    cnIMMS.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
-                sqlCmd.Connection = cnIMMS
+                sqlCmd.Connection = bac
 
                 If Len(spString) > 0 Then
                     ' GO is an MS SQL Server Keyword, not a regular SQL thing.
@@ -901,7 +890,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch ex As Exception
 
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 
@@ -924,12 +913,12 @@ Partial Public Module SQLVersionUpdate
             Try
 
                 ' The Using block disposes the command on every exit, including an exception.
-                ' Disposing the command does not close cnIMMS.
+                ' Disposing the command does not close bac.
                 Using sqlCmd As New SqlCommand
                     sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     sqlCmd.CommandType = CommandType.Text
                     ' Working with stored procedures
-                    sqlCmd.Connection = cnIMMS
+                    sqlCmd.Connection = bac
                     ' An Open failure here is not caught inside the block. It leaves the Using
                     ' block, disposes the command and reaches the outer handler, so no version is
                     ' recorded.
@@ -938,8 +927,8 @@ Partial Public Module SQLVersionUpdate
                     End If
                     ' The columns are added before the procedure scripts run, and the version is
                     ' written only after both scripts.
-                    AddTableColumn("Controllers", "FirmwareVersion", "INT")
-                    AddTableColumn("Controllers", "EngineeringVersion", "INT")
+                    isColumnExist("Controllers", "FirmwareVersion", "INT")
+                    isColumnExist("Controllers", "EngineeringVersion", "INT")
 
                     If sqlCmd.Connection.State = ConnectionState.Closed Then
                         sqlCmd.Connection.Open()
@@ -992,15 +981,15 @@ Partial Public Module SQLVersionUpdate
                 ' The close runs only after the Using block, so the connection stays open across
                 ' both scripts and the version write. If an exception is thrown, this close is
                 ' skipped and the connection keeps whatever state it had.
-                If cnIMMS.State = ConnectionState.Open Then
-                    cnIMMS.Close()
+                If bac.State = ConnectionState.Open Then
+                    bac.Close()
                 End If
 
             Catch ex As Exception
 
                 ' On this path sNewDBVersion stays Nothing unless the exception came after the
                 ' version write, for example from Close.
-                ueh.HandleException(ex, True)
+                ehl.HandleException(ex, True)
 
             End Try
 

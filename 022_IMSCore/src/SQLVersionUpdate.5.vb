@@ -9,16 +9,6 @@ Imports System.IO
 Partial Public Module SQLVersionUpdate
 
     Partial Public Class DBVersionUpdate
-        ''' <summary>
-        ''' Shared by every step and opened on demand. The steps never close it, so it stays open
-        ''' across successive steps.
-        ''' </summary>
-        Dim sqlConnection As SqlClient.SqlConnection
-        ''' <summary>
-        ''' Must be assigned before any step runs. It is called from inside the Catch, so a Nothing
-        ''' value would throw out of the step instead of returning an empty string.
-        ''' </summary>
-        Private UnexpectedExceptionHandler1 As L337Toolkit.UnexpectedExceptionHandler
 
         ''' <summary>
         ''' Step to 1.52: adds EtRetrievalEvent.IsValid, runs the two ETRetrievalEvent procedure
@@ -33,23 +23,23 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                ' A Nothing sqlConnection throws here inside the Try, so the step ends in the
+                ' A Nothing bac throws here inside the Try, so the step ends in the
                 ' handler with an empty result.
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
-                ' Disposing the command at End Using leaves sqlConnection open for the next step.
+                ' Disposing the command at End Using leaves bac open for the next step.
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     ' The timeout applies to each batch separately, not to the whole script.
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
                     ' The column is added before the procedure scripts, so any script that names
                     ' it finds it in place.
-                    AddColumnToTable("EtRetrievalEvent", "IsValid", "BIT")
+                    isColumnExist("EtRetrievalEvent", "IsValid", "BIT")
                     ' The state is rechecked before each script so the script runs on an open
                     ' connection whatever the previous call left. Only the Closed state is
                     ' reopened.
@@ -111,7 +101,7 @@ Partial Public Module SQLVersionUpdate
 
             Catch exc As Exception
 
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -132,17 +122,17 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
-                    AddColumnToTable("Controllers", "DepletionPercentage", "INT")
+                    isColumnExist("Controllers", "DepletionPercentage", "INT")
                     If sqlComm.Connection.State = ConnectionState.Closed Then
                         sqlComm.Connection.Open()
                     End If
@@ -184,7 +174,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.53")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -203,20 +193,20 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
-                    AddColumnToTable("FlowMeters", "Offset", "decimal(8,2)")
-                    ' Each AddColumnToTable call is separate, so KFactor is still attempted
+                    isColumnExist("FlowMeters", "Offset", "decimal(8,2)")
+                    ' Each isColumnExist call is separate, so KFactor is still attempted
                     ' whatever happened with Offset.
-                    AddColumnToTable("FlowMeters", "KFactor", "decimal(8,2)")
+                    isColumnExist("FlowMeters", "KFactor", "decimal(8,2)")
                     If sqlComm.Connection.State = ConnectionState.Closed Then
                         sqlComm.Connection.Open()
                     End If
@@ -258,7 +248,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.54")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -277,17 +267,17 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
-                    AddColumnToTable("SSGs", "CycleSoakMode", "int")
+                    isColumnExist("SSGs", "CycleSoakMode", "int")
                     If sqlComm.Connection.State = ConnectionState.Closed Then
                         sqlComm.Connection.Open()
                     End If
@@ -329,7 +319,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.55")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -347,13 +337,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -398,7 +388,7 @@ Partial Public Module SQLVersionUpdate
 
                 ResultString = UpdatingDBVersion("1.56")
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
             End Try
 
             Return ResultString
@@ -417,13 +407,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -472,7 +462,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.57")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -490,17 +480,17 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
-                    AddColumnToTable("Alarms", "SSGNumber", "INT")
+                    isColumnExist("Alarms", "SSGNumber", "INT")
                     If sqlComm.Connection.State = ConnectionState.Closed Then
                         sqlComm.Connection.Open()
                     End If
@@ -524,7 +514,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.58")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -543,17 +533,17 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
-                    AddColumnToTable("StationLogItems", "SSGIndex", "INT")
+                    isColumnExist("StationLogItems", "SSGIndex", "INT")
                     If sqlComm.Connection.State = ConnectionState.Closed Then
                         sqlComm.Connection.Open()
                     End If
@@ -577,7 +567,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.59")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -596,17 +586,17 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
-                    AddColumnToTable("HistoricalEvents", "WaterDeficitReconciled", "INT")
+                    isColumnExist("HistoricalEvents", "WaterDeficitReconciled", "INT")
                     If sqlComm.Connection.State = ConnectionState.Closed Then
                         sqlComm.Connection.Open()
                     End If
@@ -630,7 +620,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.60")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -650,13 +640,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -683,7 +673,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.61")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -703,13 +693,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -754,7 +744,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.62")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 
@@ -774,13 +764,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If sqlConnection.State = ConnectionState.Closed Then
-                    sqlConnection.Open()
+                If bac.State = ConnectionState.Closed Then
+                    bac.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = sqlConnection
+                    sqlComm.Connection = bac
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -809,7 +799,7 @@ Partial Public Module SQLVersionUpdate
                 ResultString = UpdatingDBVersion("1.63")
 
             Catch exc As Exception
-                UnexpectedExceptionHandler1.HandleException(exc, True)
+                ehl.HandleException(exc, True)
 
             End Try
 

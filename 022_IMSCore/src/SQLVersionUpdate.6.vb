@@ -8,12 +8,6 @@ Imports DraraRen
 
 Partial Public Module SQLVersionUpdate
     Partial Public Class DBVersionUpdate
-        ''' <summary>
-        ''' Shared by every upgrade step. Each step opens it when it is closed, and none of these
-        ''' steps close it again.
-        ''' </summary>
-        Private _srvConn As SqlConnection
-        Private _exHandler As UnexpectedExceptionHandler
 
         ''' <summary>
         ''' Step to 1.64. Runs the embedded create, update and delete scripts for the ET manual
@@ -24,10 +18,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
 
@@ -92,7 +86,7 @@ Partial Public Module SQLVersionUpdate
             Catch ex As Exception
                 ' Falls through to End Function, so the caller gets Nothing instead of the
                 ' UpdatingDBVersion result.
-                Me._exHandler.HandleException(ex, True)
+                Me.ehl.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -104,15 +98,15 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     ' Repeated before each step so that no step runs on a closed shared
                     ' connection.
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
-                    AddColumnToTable("Plants", "IsFullET", "BIT")
+                    isColumnExist("Plants", "IsFullET", "BIT")
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     strSql = My.Resources.Alter_spInsert_Plant
 
@@ -146,7 +140,7 @@ Partial Public Module SQLVersionUpdate
                 End Using
                 Return UpdatingDBVersion("1.65")
             Catch ex As Exception
-                Me._exHandler.HandleException(ex, True)
+                Me.ehl.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -157,10 +151,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     strSql = My.Resources.AlterETColumns_4DecimalPlaces
@@ -180,7 +174,7 @@ Partial Public Module SQLVersionUpdate
                 End Using
                 Return UpdatingDBVersion("1.66")
             Catch ex As Exception
-                Me._exHandler.HandleException(ex, True)
+                Me.ehl.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -192,10 +186,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     strSql = My.Resources.Alter_spInsert_ETRetrievalEvent
@@ -208,7 +202,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 Cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                Me._exHandler.HandleException(ex, True)
+                                Me.ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -223,7 +217,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 Cmd.ExecuteNonQuery()
                             Catch ex As Exception
-                                Me._exHandler.HandleException(ex, True)
+                                Me.ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -232,7 +226,7 @@ Partial Public Module SQLVersionUpdate
                 End Using
                 Return UpdatingDBVersion("1.67")
             Catch ex As Exception
-                Me._exHandler.HandleException(ex, True)
+                Me.ehl.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -244,19 +238,19 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
-                    AddColumnToTable("Controllers", "ETRateMinMaxEnforced", "BIT")
+                    isColumnExist("Controllers", "ETRateMinMaxEnforced", "BIT")
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     ' decimal(8,2) keeps 8 digits with 2 after the point. That allows -999999.99
                     ' to 999999.99, and a larger value is rejected on write.
-                    AddColumnToTable("Controllers", "ETRateMin", "decimal(8,2)")
+                    isColumnExist("Controllers", "ETRateMin", "decimal(8,2)")
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
-                    AddColumnToTable("Controllers", "ETRateMax", "decimal(8,2)")
+                    isColumnExist("Controllers", "ETRateMax", "decimal(8,2)")
                     strSql = My.Resources.Alter_spInsert_Controller
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
 
@@ -292,7 +286,7 @@ Partial Public Module SQLVersionUpdate
 
                 Return UpdatingDBVersion("1.68")
             Catch ex As Exception
-                Me._exHandler.HandleException(ex, True)
+                Me.ehl.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -304,9 +298,9 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     ' Drops the old point procedure only if present. Type P is a T-SQL procedure
@@ -337,7 +331,7 @@ Partial Public Module SQLVersionUpdate
 
                 Return UpdatingDBVersion("1.69")
             Catch ex As Exception
-                Me._exHandler.HandleException(ex, True)
+                Me.ehl.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -349,13 +343,13 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
 
-                    AddColumnToTable("Locations", "UseWriteDelay", "BIT")
+                    isColumnExist("Locations", "UseWriteDelay", "BIT")
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     strSql = My.Resources.Alter_spUpdate_Site
                     If Len(strSql) > 0 Then
@@ -386,7 +380,7 @@ Partial Public Module SQLVersionUpdate
                 End Using
                 Return UpdatingDBVersion("1.70")
             Catch ex As Exception
-                Me._exHandler.HandleException(ex, True)
+                Me.ehl.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -418,9 +412,9 @@ Partial Public Module SQLVersionUpdate
                     Dim sr As New StreamReader(My.Application.Info.DirectoryPath & strSqlStatements(i))
                     Dim strSql As String = sr.ReadToEnd()
                     sr.Close()
-                    If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                    If bac.State = ConnectionState.Closed Then bac.Open()
                     Using Cmd As New SqlClient.SqlCommand
-                        Cmd.Connection = _srvConn
+                        Cmd.Connection = bac
                         Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                         ' String.Compare here is case-sensitive, so the skip only matches this
                         ' exact spelling of the path.
@@ -436,7 +430,7 @@ Partial Public Module SQLVersionUpdate
                                 ' SQL errors are printed and reported for each file, and the next
                                 ' file still runs.
                                 Console.Out.WriteLine("Error: " & ex.ToString)
-                                _exHandler.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         End If
                     End Using
@@ -444,7 +438,7 @@ Partial Public Module SQLVersionUpdate
                 Return UpdatingDBVersion("1.71")
             Catch ex As Exception
                 Console.Out.WriteLine("Error: " & ex.ToString)
-                _exHandler.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 
@@ -455,7 +449,7 @@ Partial Public Module SQLVersionUpdate
         ''' </summary>
         Public Function Update172() As String
             Try
-                If _srvConn.State = ConnectionState.Closed Then _srvConn.Open()
+                If bac.State = ConnectionState.Closed Then bac.Open()
                 Using Cmd As New SqlClient.SqlCommand
                     'update null values with 1900-01-01 00:00:00.000
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
@@ -464,12 +458,12 @@ Partial Public Module SQLVersionUpdate
                     ' are replaced as well. 1900-01-01 00:00:00.000 is the datetime value for
                     ' zero.
                     Dim strSql1 As String = "update controllers set lastetretrievetime = '1900-01-01 00:00:00.000' where isdate(lastetretrievetime) <> 1"
-                    Cmd.Connection = _srvConn
+                    Cmd.Connection = bac
                     Cmd.CommandText = strSql1
                     Try
                         Cmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        _exHandler.HandleException(ex, True)
+                        ehl.HandleException(ex, True)
                     End Try
 
                     ' Same replacement for the second column, for the same reason.
@@ -478,7 +472,7 @@ Partial Public Module SQLVersionUpdate
                     Try
                         Cmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        _exHandler.HandleException(ex, True)
+                        ehl.HandleException(ex, True)
                     End Try
 
                     'Change column data types
@@ -489,7 +483,7 @@ Partial Public Module SQLVersionUpdate
                     Try
                         Cmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        _exHandler.HandleException(ex, True)
+                        ehl.HandleException(ex, True)
                     End Try
 
                     Dim strSql4 As String = "ALTER TABLE controllers ALTER COLUMN retrievedtime datetime "
@@ -497,7 +491,7 @@ Partial Public Module SQLVersionUpdate
                     Try
                         Cmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        _exHandler.HandleException(ex, True)
+                        ehl.HandleException(ex, True)
                     End Try
 
                     ' The procedure scripts run after the column change, so they are created
@@ -537,7 +531,7 @@ Partial Public Module SQLVersionUpdate
                 ' Recorded even when the statements above reported errors.
                 Return UpdatingDBVersion("1.72")
             Catch ex As Exception
-                _exHandler.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
         End Function
 

@@ -8,10 +8,8 @@ Partial Public Module SQLVersionUpdate
 
     Partial Public Class DBVersionUpdate
 
-        Dim bad As UnexpectedExceptionHandler
-
         ''' <summary>
-        ''' Brings the schema to 1.73. It makes the bag calls first, then runs eight procedure
+        ''' Brings the schema to 1.73. It makes the isColumnExist calls first, then runs eight procedure
         ''' scripts batch by batch in a fixed order, then records the version. The Using block
         ''' disposes only the command, and bac is left open when the method returns.
         ''' </summary>
@@ -28,13 +26,13 @@ Partial Public Module SQLVersionUpdate
                     sqcCommand.Connection = bac
 
                     'Modify Table fields
-                    bag("Controllers", "SendContactInfo", "BIT")
-                    bag("Controllers", "SendPMVSettings", "BIT")
-                    bag("Stations", "SendStationParameters", "BIT")
-                    bag("SSGs", "SendSSGParameters", "BIT")
-                    bag("Programs", "SendHeader", "BIT")
-                    bag("Programs", "SendRuntimes", "BIT")
-                    bag("Programs", "SendProgramName", "BIT")
+                    isColumnExist("Controllers", "SendContactInfo", "BIT")
+                    isColumnExist("Controllers", "SendPMVSettings", "BIT")
+                    isColumnExist("Stations", "SendStationParameters", "BIT")
+                    isColumnExist("SSGs", "SendSSGParameters", "BIT")
+                    isColumnExist("Programs", "SendHeader", "BIT")
+                    isColumnExist("Programs", "SendRuntimes", "BIT")
+                    isColumnExist("Programs", "SendProgramName", "BIT")
 
                     'Update spInsert_Controller stored procedure
                     If bac.State = ConnectionState.Closed Then bac.Open()
@@ -61,7 +59,7 @@ Partial Public Module SQLVersionUpdate
                                 ' A failed batch is reported here and the loop moves on to the
                                 ' next batch and then the next script. One bad batch stops neither
                                 ' the remaining steps nor the version record.
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -88,7 +86,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -102,7 +100,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -116,7 +114,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -130,7 +128,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -144,7 +142,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -158,7 +156,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -169,7 +167,7 @@ Partial Public Module SQLVersionUpdate
                 ' reading a resource.
                 stSucceeded = UpdatingDBVersion("1.73")
             Catch ex As Exception
-                bad.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             ' When the outer catch ran, stSucceeded was never assigned and the method returns
             ' Nothing. Callers must handle Nothing as well as the value from UpdatingDBVersion.
@@ -190,9 +188,9 @@ Partial Public Module SQLVersionUpdate
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
                     'Modify Table fields
-                    bag("FlowMeters", "SendFlowSensor", "BIT")
-                    bag("ACCSensors", "SendSensor", "BIT")
-                    bag("ACCSensorResponses", "SendSensorOperation", "BIT")
+                    isColumnExist("FlowMeters", "SendFlowSensor", "BIT")
+                    isColumnExist("ACCSensors", "SendSensor", "BIT")
+                    isColumnExist("ACCSensorResponses", "SendSensorOperation", "BIT")
 
                     'Update spInsert_FlowMeter stored procedure
                     If bac.State = ConnectionState.Closed Then bac.Open()
@@ -206,7 +204,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -220,7 +218,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -234,7 +232,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -248,7 +246,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -262,7 +260,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -276,7 +274,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -286,7 +284,7 @@ Partial Public Module SQLVersionUpdate
                 ' mean every script applied.
                 stSucceeded = UpdatingDBVersion("1.74")
             Catch ex As Exception
-                bad.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             Return stSucceeded
         End Function
@@ -304,7 +302,7 @@ Partial Public Module SQLVersionUpdate
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
                     'Modify Table fields
-                    bag("Systems", "RootMapURI", "nvarchar(500)")
+                    isColumnExist("Systems", "RootMapURI", "nvarchar(500)")
 
                     'Update spInsert_System stored procedure
                     If bac.State = ConnectionState.Closed Then bac.Open()
@@ -316,7 +314,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -330,7 +328,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -340,7 +338,7 @@ Partial Public Module SQLVersionUpdate
                 ' mean every script applied.
                 stSucceeded = UpdatingDBVersion("1.75")
             Catch ex As Exception
-                bad.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             End Try
             Return stSucceeded
         End Function
@@ -361,7 +359,7 @@ Partial Public Module SQLVersionUpdate
 
                     'Modify Table fields
                     If bac.State = ConnectionState.Closed Then bac.Open()
-                    bag("Locations", "MapID", "INT")
+                    isColumnExist("Locations", "MapID", "INT")
 
                     'Create Maps table
                     If bac.State = ConnectionState.Closed Then bac.Open()
@@ -376,7 +374,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -390,7 +388,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -404,7 +402,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -418,7 +416,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -432,7 +430,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -446,7 +444,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -456,7 +454,7 @@ Partial Public Module SQLVersionUpdate
                 ' mean every script applied.
                 stSucceeded = UpdatingDBVersion("1.76")
             Catch ex As Exception
-                bad.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             Finally
 
             End Try
@@ -480,7 +478,7 @@ Partial Public Module SQLVersionUpdate
                     ' the check before the first ExecuteNonQuery matters to the scripts.
                     If bac.State = ConnectionState.Closed Then bac.Open()
                     ' Modify Table fields
-                    bag("Maps", "IsRootMap", "BIT")
+                    isColumnExist("Maps", "IsRootMap", "BIT")
 
                     ' Update spInsert_Map stored procedure
                     If bac.State = ConnectionState.Closed Then bac.Open()
@@ -492,7 +490,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -506,7 +504,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -516,7 +514,7 @@ Partial Public Module SQLVersionUpdate
                 ' mean every script applied.
                 stSucceeded = UpdatingDBVersion("1.77")
             Catch ex As Exception
-                bad.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             Finally
 
             End Try
@@ -539,7 +537,7 @@ Partial Public Module SQLVersionUpdate
 
                     ' Modify Table fields
                     If bac.State = ConnectionState.Closed Then bac.Open()
-                    bag("Controllers", "MapID", "INT")
+                    isColumnExist("Controllers", "MapID", "INT")
 
                     'Update spInsert_Controller stored procedure
                     If bac.State = ConnectionState.Closed Then bac.Open()
@@ -553,7 +551,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -567,7 +565,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
-                                bad.HandleException(ex, True)
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
@@ -577,7 +575,7 @@ Partial Public Module SQLVersionUpdate
                 ' mean every script applied.
                 stSucceeded = UpdatingDBVersion("1.78")
             Catch ex As Exception
-                bad.HandleException(ex, True)
+                ehl.HandleException(ex, True)
             Finally
 
             End Try

@@ -59,198 +59,198 @@ Partial Public Module SQLVersionUpdate
                     ptrVer = Update1_6()
                     Return True
                 Case "1.6"
-                    ptrVer = Update1_7()
+                    ptrVer = CreateVWSRCStationsView()
                     Return True
                 Case "1.7"
-                    ptrVer = Update1_8()
+                    ptrVer = CreateVWOverview()
                     Return True
                 Case "1.8"
-                    ptrVer = Update1_9()
+                    ptrVer = CreateACCStationAndSSGDataTables()
                     Return True
                 Case "1.9"
-                    ptrVer = Update1_10()
+                    ptrVer = UpdateAlarmsTable()
                     Return True
                 Case "1.10"
-                    ptrVer = Update1_11()
+                    ptrVer = UpdateAlarmsLogAndStoredProcs()
                     Return True
                 Case "1.11"
-                    ptrVer = Update1_12()
+                    ptrVer = UpdateAlarmModifySproc()
                     Return True
                 Case "1.12"
-                    ptrVer = Update1_13()
+                    ptrVer = CreatePlantsTable()
                     Return True
                 Case "1.13"
-                    ptrVer = Update1_14()
+                    ptrVer = UpdateDeletePlantsSproc()
                     Return True
                 Case "1.14"
-                    ptrVer = Update1_15()
+                    ptrVer = InsertPlantSproc()
                     Return True
                 Case "1.15"
-                    ptrVer = Update1_16()
+                    ptrVer = DeleteSpecificPlantSproc()
                     Return True
                 Case "1.16"
-                    ptrVer = Update1_17()
+                    ptrVer = UpdateStationsTable()
                     Return True
                 Case "1.17"
-                    ptrVer = Update1_18()
+                    ptrVer = UpdateUpdateStationSproc()
                     Return True
                 Case "1.18"
-                    ptrVer = Update1_19()
+                    ptrVer = UpdateInsertStationSproc()
                     Return True
                 Case "1.19"
-                    ptrVer = Update1_20()
+                    ptrVer = UpdatingProgramsTable()
                     Return True
                 Case "1.20"
-                    ptrVer = Update1_21()
+                    ptrVer = UpdateModifyUpdateProgramProcedure()
                     Return True
                 Case "1.21"
-                    ptrVer = Update1_22()
+                    ptrVer = UpdateModifyInsertProgramProcedure()
                     Return True
                 Case "1.22"
-                    ptrVer = Update1_23()
+                    ptrVer = UpdatingStationsWithEfficiency()
                     Return True
                 Case "1.23"
-                    ptrVer = Update1_24()
+                    ptrVer = UpdateMakeRouteChangesSystemWide()
                     Return True
                 Case "1.24"
-                    ptrVer = Update1_25()
+                    ptrVer = UpdateAddSiteName()
                     Return True
                 Case "1.25"
-                    ptrVer = Update1_26()
+                    ptrVer = UpdateSupportForETSourceSerialNumber()
                     Return True
                 Case "1.26"
-                    ptrVer = Update1_27()
+                    ptrVer = UpdateSupportForkWatt()
                     Return True
                 Case "1.27"
-                    ptrVer = Update1_28()
+                    ptrVer = UpdateSupportForkWatt2()
                     Return True
                 Case "1.28"
-                    ptrVer = Update1_29()
+                    ptrVer = UpdateSupportForFlowAlarms()
                     Return True
                 Case "1.29"
-                    ptrVer = Update1_30()
+                    ptrVer = UpdateProceduresForFlowAlarms()
                     Return True
                 Case "1.30"
-                    ptrVer = Update1_31()
+                    ptrVer = UpdateBackupSystemSettingsChanges()
                     Return True
                 Case "1.31"
-                    ptrVer = Update1_32()
+                    ptrVer = UpdateSupportForPulsePerUnit()
                     Return True
                 Case "1.32"
-                    ptrVer = Update1_33()
+                    ptrVer = UpdateModifyUpdateSSGProcedure()
                     Return True
                 Case "1.33"
-                    ptrVer = Update1_34()
+                    ptrVer = UpdateModifyInsertSSGProcedure()
                     Return True
                 Case "1.34"
-                    ptrVer = Update1_35()
+                    ptrVer = UpdateSupportForReadRainWindTemp()
                     Return True
                 Case "1.35"
-                    ptrVer = Update1_36()
+                    ptrVer = UpdateModifyUpdateControllerProc2()
                     Return True
                 Case "1.36"
-                    ptrVer = Update1_37()
+                    ptrVer = UpdateModifyInsertControllerProc2()
                     Return True
                 Case "1.37"
-                    ptrVer = Update1_38()
+                    ptrVer = UpdateETDetailDataPointsTable()
                     Return True
                 Case "1.38"
-                    ptrVer = Update1_39()
+                    ptrVer = UpdateTo39()
                     Return True
                 Case "1.39"
-                    ptrVer = Update1_40()
+                    ptrVer = UpdateTo40()
                     Return True
                 Case "1.40"
-                    ptrVer = Update1_41()
+                    ptrVer = UpdateTo41()
                     Return True
                 Case "1.41"
-                    ptrVer = Update1_42()
+                    ptrVer = UpdateTo42()
                     Return True
                 Case "1.42"
-                    ptrVer = Update1_43()
+                    ptrVer = UpdateTo43()
                     Return True
                 Case "1.43"
-                    ptrVer = Update1_44()
+                    ptrVer = UpdateTo44()
                     Return True
                 Case "1.44"
-                    ptrVer = Update1_45()
+                    ptrVer = UpdateTo45()
                     Return True
                 Case "1.45"
-                    ptrVer = Update1_46()
+                    ptrVer = UpdateTo46()
                     Return True
                 Case "1.46"
-                    ptrVer = Update1_47()
+                    ptrVer = UpdateTo47()
                     Return True
                 Case "1.47"
-                    ptrVer = Update1_48()
+                    ptrVer = UpdateTo48()
                     Return True
                 Case "1.48"
-                    ptrVer = Update1_49()
+                    ptrVer = UpdateTo49()
                     Return True
                 Case "1.49"
-                    ptrVer = Update1_50()
+                    ptrVer = UpdateTo50()
                     Return True
                 Case "1.50"
-                    ptrVer = Update1_51()
+                    ptrVer = UpdateTo51()
                     Return True
                 Case "1.51"
-                    ptrVer = Update1_52()
+                    ptrVer = UpdatingDatabaseVersion152()
                     Return True
                 Case "1.52"
-                    ptrVer = Update1_53()
+                    ptrVer = UpdatingDatabaseVersion153()
                     Return True
                 Case "1.53"
-                    ptrVer = Update1_54()
+                    ptrVer = UpdatingDatabaseVersion154()
                     Return True
                 Case "1.54"
-                    ptrVer = Update1_55()
+                    ptrVer = UpdatingDatabaseVersion155()
                     Return True
                 Case "1.55"
-                    ptrVer = Update1_56()
+                    ptrVer = UpdatingDatabaseVersion156()
                     Return True
                 Case "1.56"
-                    ptrVer = Update1_57()
+                    ptrVer = UpdatingDatabaseVersion157()
                     Return True
                 Case "1.57"
-                    ptrVer = Update1_58()
+                    ptrVer = UpdatingDatabaseVersion158()
                     Return True
                 Case "1.58"
-                    ptrVer = Update1_59()
+                    ptrVer = UpdatingDatabaseVersion159()
                     Return True
                 Case "1.59"
-                    ptrVer = Update1_60()
+                    ptrVer = UpdatingDatabaseVersion160()
                     Return True
                 Case "1.60"
-                    ptrVer = Update1_61()
+                    ptrVer = UpdatingDatabaseVersion161()
                     Return True
                 Case "1.61"
-                    ptrVer = Update1_62()
+                    ptrVer = UpdatingDatabaseVersion162()
                     Return True
                 Case "1.62"
-                    ptrVer = Update1_63()
+                    ptrVer = UpdatingDatabaseVersion163()
                     Return True
                 Case "1.63"
-                    ptrVer = Update1_64()
+                    ptrVer = MigrateETManualIrrigationDeficitRuleData()
                     Return True
                 Case "1.64"
-                    ptrVer = Update1_65()
+                    ptrVer = AlterPlantTable()
                     Return True
                 Case "1.65"
-                    ptrVer = Update1_66()
+                    ptrVer = AlterETColumns_4DecimalPlaces()
                     Return True
                 Case "1.66"
-                    ptrVer = Update1_67()
+                    ptrVer = AlterET_spRetrieval()
                     Return True
                 Case "1.67"
-                    ptrVer = Update1_68()
+                    ptrVer = AlterControllerForETSettingsOnIWS()
                     Return True
                 Case "1.68"
-                    ptrVer = Update1_69()
+                    ptrVer = ModifySpInsertACCFlowDetailData()
                     Return True
                 Case "1.69"
                     ' Steps from here on use different method names, but each one still advances
                     ' one version.
-                    ptrVer = UpdateDBVersion1_70()
+                    ptrVer = AddColumnWriteDelayToSiteTable()
                     Return True
                 Case "1.70"
                     ptrVer = Update171()

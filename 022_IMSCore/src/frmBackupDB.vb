@@ -19,7 +19,7 @@ Public Class frmBackupDB
 
     Private Sub InitializeElements()  ' Convenience method for InitializeComponent
         Try
-            With GenericCommManager.I18n
+            With New GenericCommManager.I18n
                 btnOK.Text = .GetString("FRMA_CANCEL_149")
                 CtlProgressBar1.Message = .GetString("FRMB_BACKING_1906")
                 Me.Text = .GetString("FRMB_CREATEB_1907")

@@ -29,7 +29,7 @@ Public Class frmFlowUnitDialog
             ' Enum values, shown by name, are what Init searches by.
             cboFlowUnits.Items.Clear()
             cboFlowUnits.Items.Add(FlowUnit_e.None)
-            cboFlowUnits.Items.Add(FlowUnit_e.gpm)
+            cboFlowUnits.Items.Add(FlowUnit_e.LPM)
             cboFlowUnits.Items.Add(FlowUnit_e.Igpm)
         Catch ex As Exception
             UnexpectedExHandler.HandleException(ex, True)

@@ -46,6 +46,11 @@ Namespace AccCoreFramework
             CommandIncomplete = 453
             BadCRC = 454
             UnknownCommand = 455
+
+            ErrorTimeout = NoResponse
+            HW_FW_Mismatch = 456
+            NoFlowDataForDate = 457
+            CustomManualDoesNotContainProgram = 458
         End Enum
 
         Public Enum phxCommErrors

@@ -220,6 +220,22 @@ Namespace AccCoreFramework
 		NonWaterWindowViolation = 12
 		CANInitFailure = 13
 		SolarSyncSensor = 14
+		' Alarm codes 022 reads that follow on after the codes above.
+		CustomerModifierActivated = 15
+		CustomerModifierAdded = 16
+		CustomerModifierDeactivated = 17
+		CustomerModifierDeleted = 18
+		LocalBypassActivated = 19
+		LocalBypassAutoTerminated = 20
+		LocalBypassDeactivated = 21
+		LocalBypassExpired = 22
+		LocalPmxBypassActivated = 23
+		PmxBypassExpired = 24
+		RemoteBypassActivated = 25
+		RemoteBypassDeactivated = 26
+		RemoteBypassExpired = 27
+		SystemFault = 28
+		SystemFaultCleared = 29
 	End Enum
 
 	Public Enum enumAlarmFailurePoint
@@ -268,6 +284,7 @@ Namespace AccCoreFramework
 		SensorDecoderAlarmPolling = 15
 		LithiumFailure = 16
 		ClockFailure = 17
+		Delay = 18
 		''' <summary>
 		''' Unknown, not NotApplicable, is the 0 value. A freshly created phxStructAlarmEventLog
 		''' reads Reason = Unknown until it is set, so NotApplicable has to be assigned explicitly.
@@ -336,6 +353,12 @@ Namespace AccCoreFramework
 		IgnoreFlowData = 65519
 		FlowNotMonitored = 65520
 		FlowNotLearned = 65535
+		' The designations 013 ACCComManager reads and writes under their other names
+		NewFlow = FlowNotLearned
+		Delete = IgnoreFlowData
+		OnMaintenance = FlowNotMonitored
+		LearnNormal = UseLearnedFlow
+		LearnUnDef = FlowNotLearned
 	End Enum
 
 	''' <summary>
@@ -345,6 +368,11 @@ Namespace AccCoreFramework
 		SystemEventLog = 1
 		StationEventLog = 2
 		AlarmEventLog = 3
+		' 022's alarms name the logs by their contents; Basic is any other log type, above the three.
+		System = SystemEventLog
+		Communication = StationEventLog
+		Alarm = AlarmEventLog
+		Basic = 4
 	End Enum
 
 	Public Enum enumModeID
@@ -370,6 +398,9 @@ Namespace AccCoreFramework
 		ManualMode = 18
 		MeterOnMode = 19
 		UTCMode = 20
+		' The manual-run names 013 ACCComManager reads station logs under
+		manualrun_ssg = MaintenanceRadioManualSSGMode
+		manualrun_timed = MaintenanceRadioManualSingleStationMode
 	End Enum
 
 	Public Enum enumModuleTypes
@@ -380,6 +411,12 @@ Namespace AccCoreFramework
 		Station = 4
 		ADM = 5
 		ADMAuxilliary = 6
+		' The names 013 ACCComManager reports module versions under
+		AdMirrSlave = ADM
+		AdMirrAux = ADMAuxilliary
+		Slave = Station
+		ATDMSBus = 7
+		ATDMSMirror = 8
 	End Enum
 
 #Region " phxStructSchedule & Supporting Enums"
@@ -448,12 +485,14 @@ Namespace AccCoreFramework
 	Public Enum enumProgramMode
 		Stack = 0
 		Overlap = 1
+		Disabled = Stack
 	End Enum
 
 	Public Enum enumResponseMode
 		FullResponse = 0
 		PartialReponse = 1
 		NoResponse = 2
+		ModeFixThenFix = 3
 	End Enum
 
 	Public Enum enumScheduleType
@@ -482,12 +521,22 @@ Namespace AccCoreFramework
 		ETWind = 5
 		SolarSyncRain = 6
 		SolarSyncTemp = 7
+		' Decoder sensor roles (013 ACCComManager)
+		enumSensorLocationType_Off = 8
+		enumSensorLocationType_Generic = 9
+		enumSensorLocationType_HighFlow = 10
+		enumSensorLocationType_FlowSensor = 11
+		enumSensorLocationType_LowFlow = 12
+		enumSensorLocationType_Moisture = 13
 	End Enum
 
 	Public Enum enumSensorOperation
 		TurnProgramOff = 0
 		SuspendProgram = 1
 		PauseProgram = 2
+		' The names 013 ACCComManager gives the same actions (Leave = the ignore value 0)
+		Leave = TurnProgramOff
+		Skip = SuspendProgram
 	End Enum
 
 	Public Enum enumSensorType
@@ -503,6 +552,7 @@ Namespace AccCoreFramework
 		HFSFCT308 = 9
 		HFSFCT400 = 10
 		OTHER = 11
+		K_Factor = OTHER
 	End Enum
 
 	''' <summary>

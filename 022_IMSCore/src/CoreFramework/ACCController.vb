@@ -271,6 +271,14 @@ Namespace CoreFramework
 
         End Sub
 
+        ''' <summary>
+        ''' The type also picks the controller's rules.
+        ''' </summary>
+        Public Sub New(ByVal ct As IMMSEnums.ControllerType_e)
+            MyBase.New()
+            Me.ControllerType = ct
+        End Sub
+
 
         Public Property TrueStationSize() As String
             Get
@@ -348,7 +356,7 @@ Namespace CoreFramework
         ''' Works on the ctlr argument, not on Me, and has no error handling, so exceptions reach
         ''' the caller.
         ''' </summary>
-        Public Sub DeleteStationMember(ByVal ctlr As ACCController, ByVal ssgItem As SSG, ByVal sta As StationBase)
+        Public Sub DeleteStationMember(ByVal ctlr As ACCController, ByVal ssgItem As SSG, ByVal sta As Object)
             If sta Is Nothing Then
                 Exit Sub
             Else
@@ -356,9 +364,9 @@ Namespace CoreFramework
                     Dim intIndex As Int16
                     ' Walks backwards so RemoveAt does not skip the entry after a removed one. The
                     ' Int16 index limits this to 32767 entries.
-                    For intIndex = CType(ctlr.StationList, StationACCs).Count To 1 Step -1
-                        If CType(ctlr.StationList, StationACCs)(intIndex - 1) Is sta Then
-                            CType(ctlr.StationList, StationACCs).RemoveAt(intIndex - 1)
+                    For intIndex = CType(ctlr.StationList, Stations).Count To 1 Step -1
+                        If CType(ctlr.StationList, Stations)(intIndex - 1) Is sta Then
+                            CType(ctlr.StationList, Stations).RemoveAt(intIndex - 1)
                         End If
                     Next
                     'remove station from program runtimes
@@ -388,7 +396,7 @@ Namespace CoreFramework
                             ' set to 0 rather than removed.
                             If CType(ctlr.SSGList, SSGs)(intIndex - 1).Count = 0 Then
                                 'remove ssg runtimes from each program
-                                For Each p As ProgramBase In ctlr.ProgramsList
+                                For Each p As ACCProgram In ctlr.ProgramsList
                                     For i1 As Int16 = CType(p.RuntimesSSGs, Runtimes).Count - 1 To 0 Step -1
                                         If TypeOf (CType(p.RuntimesSSGs, Runtimes)(i1).StationDevice) Is SSG Then
                                             If CType(CType(p.RuntimesSSGs, Runtimes)(i1).StationDevice, SSG).SSGID = DirectCast(ssgItem, SSG).SSGID Then
@@ -549,7 +557,7 @@ Namespace CoreFramework
                         For Each ssgItem As SSG In SSGList
                             ' Membership is matched by StationID, so the station leaves every
                             ' group it belongs to.
-                            Dim staBase1 As StationBase = CType(ssgItem.GetStationMemberByStaID(DirectCast(sta, StationACC).StationID), StationBase)
+                            Dim staBase1 As Station = CType(ssgItem.GetStationMemberByStaID(DirectCast(sta, StationACC).StationID), Station)
                             If staBase1 Is Nothing = False Then
                                 ssgItem.Remove(staBase1)
                             End If

@@ -99,7 +99,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property NonWaterWindowACC() As NonWaterWindowACC Implements IACCProgram.NonWaterWindowACC
+    Public Property NonWaterWindowACC() As NonWaterWindowACC
         Get
             Return _NonWaterWindowACC
         End Get
@@ -112,7 +112,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property SeasonAdjust() As Integer Implements IACCProgram.SeasonAdjust
+    Public Property SeasonAdjust() As Integer
         Get
             Return _SeasonAdjust
         End Get
@@ -165,7 +165,7 @@ Namespace CoreFramework
     ''' </summary>
     ''' <value></value>
     ''' <remarks></remarks>
-    Public Property RuntimesSSGs() As Runtimes Implements IACCProgram.RuntimesSSGs
+    Public Property RuntimesSSGs() As Runtimes
         Get
             Return _RuntimesSSGs
         End Get
@@ -181,7 +181,7 @@ Namespace CoreFramework
     ''' <param name="blnNotZero"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetAllRuntimesForMode(ByVal blnNotZero As Boolean) As Runtimes Implements IACCProgram.GetAllRuntimesForMode
+    Public Function GetAllRuntimesForMode(ByVal blnNotZero As Boolean) As Runtimes
         Dim rts As New Runtimes()
 
         ' Only runtimes with a positive duration are returned, station runtimes first and then SSG
@@ -285,13 +285,13 @@ Namespace CoreFramework
 
     Public Overrides ReadOnly Property TotalProgramRunTimePerProgram() As Integer
         Get
-            Return _ProgramTotalRunTime
+            Return myTotalProgramRuntimePerProgram
         End Get
     End Property
 
     Public Overrides ReadOnly Property TotalProgramRunTimePerStart() As Integer
         Get
-            Return _TotalProgramRunTimePerStart
+            Return myTotalProgramRuntimePerStart
         End Get
     End Property
 
@@ -301,7 +301,7 @@ Namespace CoreFramework
             Dim programHours As String
             Dim programMinutes As String
             Dim programSeconds As String
-            Dim TotalProgramTime As TimeSpan = TimeSpan.FromSeconds(_TotalProgramRunTimePerStart)
+            Dim TotalProgramTime As TimeSpan = TimeSpan.FromSeconds(myTotalProgramRuntimePerStart)
             If TotalProgramTime.TotalHours >= 10 Then
                 ' Hours come from TotalHours, so they do not wrap at 24. Example: 3725 s gives
                 ' "1:02:05" and 45000 s gives "12:30:00".
@@ -322,7 +322,7 @@ Namespace CoreFramework
             Dim programHours As String
             Dim programMinutes As String
             Dim programSeconds As String
-            Dim TotalProgramTime As TimeSpan = TimeSpan.FromSeconds(_ProgramTotalRunTime)
+            Dim TotalProgramTime As TimeSpan = TimeSpan.FromSeconds(myTotalProgramRuntimePerProgram)
             If TotalProgramTime.TotalHours >= 10 Then
                 ' Same rule as the per-start text: hours below 10 are not zero-padded, and hours
                 ' past 24 are not wrapped.
@@ -405,8 +405,8 @@ Namespace CoreFramework
             If filteredRuntimes.Count = 0 Then
                 ' With no runtimes, both totals are zeroed. The Finally block still runs after
                 ' this Return, so UpdateProgramTotals is called on this path too.
-                _TotalProgramRunTimePerStart = 0
-                _ProgramTotalRunTime = 0
+                myTotalProgramRuntimePerStart = 0
+                myTotalProgramRuntimePerProgram = 0
                 Return 0
             End If
 
@@ -518,7 +518,7 @@ Namespace CoreFramework
                 prevCycleCurrentTime = prevCycleCurrentTime - stnDelay
             End If
 
-            _TotalProgramRunTimePerStart = prevCycleCurrentTime
+            myTotalProgramRuntimePerStart = prevCycleCurrentTime
 
             For Each sst As StartTime In ProgramStartTimes
                 If Not sst.IsOFF Then numStaredCycles += 1S
@@ -526,7 +526,7 @@ Namespace CoreFramework
 
             ' The total is the per-start time multiplied by the number of start times not set to
             ' OFF. Example: 3 active starts × 610 s = 1830 s.
-            _ProgramTotalRunTime = numStaredCycles * prevCycleCurrentTime
+            myTotalProgramRuntimePerProgram = numStaredCycles * prevCycleCurrentTime
 
             Return prevCycleCurrentTime
         Catch ex As Exception
@@ -572,7 +572,7 @@ Namespace CoreFramework
     Public Overrides Sub ClearProgramTotals()
         ' Only the per-program total is reset. The per-start total keeps its value until the next
         ' duration calculation.
-        _ProgramTotalRunTime = 0
+        myTotalProgramRuntimePerProgram = 0
     End Sub
 
 #End Region

@@ -14,7 +14,7 @@ Public Class ACCSensorResponse
     ''' <summary>
     ''' SiteResponse is a plain value. Setting it never marks the object Changed.
     ''' </summary>
-    Private _sideResp As CoreFramework.IMMSEnums.eACCSensorResponse = IMMSEnums.eACCSensorResponse.Ignore
+    Private _sideResp As IMMSEnums.eACCSensorResponse = IMMSEnums.eACCSensorResponse.Ignore
 
     ''' <summary>
     ''' ProgramResponse and ControllerResponse both read and write this one field.
@@ -49,11 +49,11 @@ Public Class ACCSensorResponse
         End Set
     End Property
 
-    Public Property SiteResponse() As CoreFramework.IMMSEnums.eACCSensorResponse
+    Public Property SiteResponse() As IMMSEnums.eACCSensorResponse
         Get
             Return _sideResp
         End Get
-        Set(ByVal Value As CoreFramework.IMMSEnums.eACCSensorResponse)
+        Set(ByVal Value As IMMSEnums.eACCSensorResponse)
             _sideResp = Value
         End Set
     End Property
@@ -171,7 +171,7 @@ Public Class ACCSensorResponse
         End Get
         Set(ByVal Value As ControllerEmulation.SharedLib.DataStatus_e)
             ' A change the rule rejects is dropped without any error.
-            If CoreFramework.IMMSTools.IsNewstatusValid(m_DataStatus, Value) Then
+            If IMMSTools.IsNewstatusValid(m_DataStatus, Value) Then
                 m_DataStatus = Value
                 ' Only a change to Changed is passed up. Other statuses stay on this object.
                 If m_DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Changed Then

@@ -253,7 +253,7 @@ Public Class Alarm
     ''' <summary>
     ''' Without a controller this returns the enum's zero value, not a null.
     ''' </summary>
-    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e
+    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e Implements GenericCommManager.mdlDeclarations.ISystemDevice.GetFlowUnits
         If Me.Controller IsNot Nothing Then
             Return Me.Controller.Site.System.WaterFlowUnit
         Else

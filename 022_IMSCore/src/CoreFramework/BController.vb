@@ -505,13 +505,13 @@ Public Class BProgram : Inherits ProgramBase
 
     Public Overrides ReadOnly Property TotalProgramRunTimePerProgram() As Integer
         Get
-            Return Me.runtimeinseconds
+            Return Me.myTotalProgramRuntimePerProgram
         End Get
     End Property
 
     Public Overrides ReadOnly Property TotalProgramRunTimePerStart() As Integer
         Get
-            Return Me.runtimeperstart
+            Return Me.myTotalProgramRuntimePerStart
         End Get
     End Property
 
@@ -520,7 +520,7 @@ Public Class BProgram : Inherits ProgramBase
     ''' </summary>
     Public Overrides ReadOnly Property TotalProgramRuntimePerStartFormatted() As String
         Get
-            Dim ts As TimeSpan = TimeSpan.FromSeconds(Me.runtimeperstart)
+            Dim ts As TimeSpan = TimeSpan.FromSeconds(Me.myTotalProgramRuntimePerStart)
             Dim hrs, mins As String
             Dim fulltime As String
 
@@ -544,7 +544,7 @@ Public Class BProgram : Inherits ProgramBase
     ''' </summary>
     Public Overrides ReadOnly Property TotalProgramRuntimePerProgramFormatted() As String
         Get
-            Dim ts As TimeSpan = TimeSpan.FromSeconds(Me.runtimeinseconds)
+            Dim ts As TimeSpan = TimeSpan.FromSeconds(Me.myTotalProgramRuntimePerProgram)
             Dim hrs, mins As String
             Dim fulltime As String
 
@@ -621,7 +621,7 @@ Public Class BProgram : Inherits ProgramBase
                     'If the option is run the test wizard test then we do not need to create all of the cycles
                     If Me.HasDuration AndAlso mOption = ControllerEmulation.EmulationOptions_e.EMUL_TEST Then
                         ' In test mode this returns a fixed 120 at the first runtime with nonzero
-                        ' duration. No cycles are generated and runtimeperstart is not updated;
+                        ' duration. No cycles are generated and myTotalProgramRuntimePerStart is not updated;
                         ' the Finally block still runs.
                         Return 120
                     Else
@@ -744,7 +744,7 @@ Public Class BProgram : Inherits ProgramBase
             End If
 
             ' Stored before the per-program total so both totals come from the same pass.
-            Me.runtimeperstart = SAM
+            Me.myTotalProgramRuntimePerStart = SAM
 
             Dim ProgramStartTimesCount As Int16
             Dim st As StartTime
@@ -758,7 +758,7 @@ Public Class BProgram : Inherits ProgramBase
             Next
 
             ' Int16 count times SAM is computed as Integer.
-            Me.runtimeinseconds = ProgramStartTimesCount * SAM
+            Me.myTotalProgramRuntimePerProgram = ProgramStartTimesCount * SAM
 
 
             Return SAM
@@ -796,7 +796,7 @@ Public Class BProgram : Inherits ProgramBase
 
     Public Overrides Sub ClearProgramTotals()
         ' Only the per-program total is reset to 0; the per-start total is kept.
-        Me.runtimeinseconds = Nothing
+        Me.myTotalProgramRuntimePerProgram = Nothing
     End Sub
 
 End Class

@@ -67,7 +67,7 @@ Public Class StationSettingsColl
                         ' Forces the live station's flow unit to match the controller-wide
                         ' setting. This writes to the station itself, not only to the list item.
                         Select Case ctlr.WaterFlowUnits
-                            Case WaterFlowSetting_e.Gpm_x60
+                            Case WaterFlowSetting_e.GPH
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.Gallons Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.Gallons
                                 End If
@@ -75,11 +75,11 @@ Public Class StationSettingsColl
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.Gallons Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.Gallons
                                 End If
-                            Case WaterFlowSetting_e.CFM
+                            Case WaterFlowSetting_e.LPM
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.CubicFeet Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.CubicFeet
                                 End If
-                            Case WaterFlowSetting_e.CFM100
+                            Case WaterFlowSetting_e.M3PH
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.HCF Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.HCF
                                 End If
@@ -89,16 +89,16 @@ Public Class StationSettingsColl
                         ' and only CFM or CFM100 becomes GPM.
                         Select Case currentStation.WaterFlowUnit
                             Case FlowUnit_e.HCF
-                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.CFM100 Then
-                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.CFM100
+                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.M3PH Then
+                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.M3PH
                                 End If
                             Case FlowUnit_e.Gallons
-                                If currentStation.WaterFlowSetting = WaterFlowSetting_e.CFM Or currentStation.WaterFlowSetting = WaterFlowSetting_e.CFM100 Then
+                                If currentStation.WaterFlowSetting = WaterFlowSetting_e.LPM Or currentStation.WaterFlowSetting = WaterFlowSetting_e.M3PH Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.GPM
                                 End If
                             Case FlowUnit_e.CubicFeet
-                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.CFM Then
-                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.CFM
+                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.LPM Then
+                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.LPM
                                 End If
                         End Select
                         Dim vitem As New BasicStationSettingsItem(currentStation)
@@ -111,7 +111,7 @@ Public Class StationSettingsColl
                     Dim currentStation As Station = acc.StationList.Item(idx)
                     If Not currentStation Is Nothing Then
                         Select Case ctlr.WaterFlowUnits
-                            Case WaterFlowSetting_e.Gpm_x60
+                            Case WaterFlowSetting_e.GPH
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.Gallons Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.Gallons
                                 End If
@@ -119,11 +119,11 @@ Public Class StationSettingsColl
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.Gallons Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.Gallons
                                 End If
-                            Case WaterFlowSetting_e.CFM
+                            Case WaterFlowSetting_e.LPM
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.CubicFeet Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.CubicFeet
                                 End If
-                            Case WaterFlowSetting_e.CFM100
+                            Case WaterFlowSetting_e.M3PH
                                 If currentStation.WaterFlowUnit <> FlowUnit_e.HCF Then
                                     currentStation.WaterFlowUnit = FlowUnit_e.HCF
                                 End If
@@ -133,20 +133,20 @@ Public Class StationSettingsColl
                         ' CFM100.
                         Select Case currentStation.WaterFlowUnit
                             Case FlowUnit_e.HCF
-                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.CFM100 Then
-                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.CFM100
+                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.M3PH Then
+                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.M3PH
                                 End If
                             Case FlowUnit_e.Gallons
-                                If currentStation.WaterFlowSetting = WaterFlowSetting_e.Gpm_x60 Then
-                                    If currentStation.WaterFlowSetting <> WaterFlowSetting_e.Gpm_x60 Then
-                                        currentStation.WaterFlowSetting = WaterFlowSetting_e.Gpm_x60
+                                If currentStation.WaterFlowSetting = WaterFlowSetting_e.GPH Then
+                                    If currentStation.WaterFlowSetting <> WaterFlowSetting_e.GPH Then
+                                        currentStation.WaterFlowSetting = WaterFlowSetting_e.GPH
                                     End If
                                 ElseIf currentStation.WaterFlowSetting <> WaterFlowSetting_e.GPM Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.GPM
                                 End If
                             Case FlowUnit_e.CubicFeet
-                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.CFM Then
-                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.CFM
+                                If currentStation.WaterFlowSetting <> WaterFlowSetting_e.LPM Then
+                                    currentStation.WaterFlowSetting = WaterFlowSetting_e.LPM
                                 End If
                         End Select
                         Dim vitem As New ACCStationSettingsItem(currentStation)
@@ -402,7 +402,7 @@ Public Class ACCStationSettingsItem
             If objACCref IsNot Nothing Then CallByName(objACCref, "MasterValve", CallType.Set, Value)
         End Set
     End Property
-    Property MasterValve2() As Boolean
+    Property MasterValve2() As Boolean Implements IACCStationProperties.MasterValve2
         Get
             Return mv2
         End Get
@@ -480,13 +480,13 @@ Public Class BasicStationSettingsItem
             ' only rounded, never converted.
             If TypeOf StationRef.Controller Is BController Then
                 Select Case Units
-                    Case WaterFlowSetting_e.Gpm_x60
+                    Case WaterFlowSetting_e.GPH
                         sflowdisplayed = Math.Round(Flow, 1)
                     Case WaterFlowSetting_e.GPM
                         sflowdisplayed = Math.Round(Flow, 1)
-                    Case WaterFlowSetting_e.CFM
+                    Case WaterFlowSetting_e.LPM
                         sflowdisplayed = Math.Round(Flow, 1)
-                    Case WaterFlowSetting_e.CFM100
+                    Case WaterFlowSetting_e.M3PH
                         sflowdisplayed = Math.Round(Flow, 2)
                 End Select
             Else
@@ -494,13 +494,13 @@ Public Class BasicStationSettingsItem
                 ' 2.5 shows as 150.0 in Gpm_x60, 2 shows as 7.6 in CFM, and 10 shows as 2.27 in
                 ' CFM100. A unit not listed leaves the displayed value unchanged.
                 Select Case Units
-                    Case WaterFlowSetting_e.Gpm_x60
+                    Case WaterFlowSetting_e.GPH
                         sflowdisplayed = Math.Round(Flow * 60.0, 1)
                     Case WaterFlowSetting_e.GPM
                         sflowdisplayed = Math.Round(Flow, 1)
-                    Case WaterFlowSetting_e.CFM
+                    Case WaterFlowSetting_e.LPM
                         sflowdisplayed = Math.Round(Flow * 3.785, 1)
-                    Case WaterFlowSetting_e.CFM100
+                    Case WaterFlowSetting_e.M3PH
                         sflowdisplayed = Math.Round(Flow * 0.22712470704, 2)
                 End Select
             End If
@@ -508,13 +508,13 @@ Public Class BasicStationSettingsItem
             ' ACCStationSettingsItem sets only ACCObjectRef, so its items land here unless
             ' StationRef is assigned. The same conversions as for non-B controllers apply.
             Select Case Units
-                Case WaterFlowSetting_e.Gpm_x60
+                Case WaterFlowSetting_e.GPH
                     sflowdisplayed = Math.Round(Flow * 60.0, 1)
                 Case WaterFlowSetting_e.GPM
                     sflowdisplayed = Math.Round(Flow, 1)
-                Case WaterFlowSetting_e.CFM
+                Case WaterFlowSetting_e.LPM
                     sflowdisplayed = Math.Round(Flow * 3.785, 1)
-                Case WaterFlowSetting_e.CFM100
+                Case WaterFlowSetting_e.M3PH
                     sflowdisplayed = Math.Round(Flow * 0.22712470704, 2)
             End Select
         End If
@@ -538,32 +538,32 @@ Public Class BasicStationSettingsItem
             If Me.StationRef IsNot Nothing Then
                 If TypeOf StationRef.Controller Is BController Then
                     Select Case Units
-                        Case WaterFlowSetting_e.Gpm_x60
+                        Case WaterFlowSetting_e.GPH
                             Flow = Math.Round(Value, 1)
                             sflowdisplayed = Math.Round(Value, 1)
                         Case WaterFlowSetting_e.GPM
                             Flow = Math.Round(Value, 1)
                             sflowdisplayed = Math.Round(Value, 1)
-                        Case WaterFlowSetting_e.CFM
+                        Case WaterFlowSetting_e.LPM
                             Flow = Math.Round(Value, 1)
                             sflowdisplayed = Math.Round(Value, 1)
-                        Case WaterFlowSetting_e.CFM100
+                        Case WaterFlowSetting_e.M3PH
                             Flow = Math.Round(Value, 1)
                             sflowdisplayed = Math.Round(Value, 2)
                     End Select
 
                 Else
                     Select Case Units
-                        Case WaterFlowSetting_e.Gpm_x60
+                        Case WaterFlowSetting_e.GPH
                             Flow = Math.Round(Value * (1 / 60), 1)
                             sflowdisplayed = Math.Round(Value, 1)
                         Case WaterFlowSetting_e.GPM
                             Flow = Math.Round(Value, 1)
                             sflowdisplayed = Math.Round(Value, 1)
-                        Case WaterFlowSetting_e.CFM
+                        Case WaterFlowSetting_e.LPM
                             Flow = Math.Round(Value * (1 / 3.785), 1)
                             sflowdisplayed = Math.Round(Value, 1)
-                        Case WaterFlowSetting_e.CFM100
+                        Case WaterFlowSetting_e.M3PH
                             ' Flow is rounded to one decimal even though the display keeps two, so
                             ' values do not round-trip exactly. Entering 2.27 in CFM100 stores
                             ' 10.0 (2.27 / 0.22712470704 ≈ 9.9945).
@@ -573,16 +573,16 @@ Public Class BasicStationSettingsItem
                 End If
             Else
                 Select Case Units
-                    Case WaterFlowSetting_e.Gpm_x60
+                    Case WaterFlowSetting_e.GPH
                         Flow = Math.Round(Value * (1 / 60), 1)
                         sflowdisplayed = Math.Round(Value, 1)
                     Case WaterFlowSetting_e.GPM
                         Flow = Math.Round(Value, 1)
                         sflowdisplayed = Math.Round(Value, 1)
-                    Case WaterFlowSetting_e.CFM
+                    Case WaterFlowSetting_e.LPM
                         Flow = Math.Round(Value * (1 / 3.785), 1)
                         sflowdisplayed = Math.Round(Value, 1)
-                    Case WaterFlowSetting_e.CFM100
+                    Case WaterFlowSetting_e.M3PH
                         Flow = Math.Round(Value * (1 / 0.22712470704), 1)
                         sflowdisplayed = Math.Round(Value, 2)
                 End Select

@@ -45,17 +45,17 @@ Namespace CoreFramework
 
         ''' <summary>
         ''' Each controller gets its own emulator, starting as NeverRun. Its status messages are
-        ''' routed to UpdateControllerData. EmulationReactor is bound to
+        ''' routed to CallForEmulatorRan. EmulationReactor is bound to
         ''' IsaterThreadManager.queueDelegate, and RunEmulator calls it through that binding.
         ''' </summary>
         Public Sub New()
 
             MyBase.New()
 
-            Emulator = New Emulator
+            Emulator = New Emulator(Me)
             With Emulator
                 .Status = EmulatorStatus_e.NeverRun
-                AddHandler .SendStatusMessage, AddressOf Me.UpdateControllerData
+                AddHandler .SendStatusMessage, AddressOf Me.CallForEmulatorRan
             End With
 
             EmulationReactor = New IMMSDelegates.ControllerEmulatorDelegate(AddressOf IsaterThreadManager.queueDelegate)
@@ -66,7 +66,7 @@ Namespace CoreFramework
 
 #Region "Abstract members"
 
-        Public MustOverride Sub CreateEmptyPrograms(ByVal priam As IMMSSystem) Implements IIMMSCommander.CreateEmptyPrograms
+        Public MustOverride Sub CreateEmptyPrograms(ByVal priam As IMMSSystem)
 
         ''' <summary>
         ''' Resets the controller back to its original state.
@@ -184,17 +184,17 @@ Namespace CoreFramework
                                     Dim objETCalc As New ETCalc.ETCalc
 
                                     objETCalc.PlantType = Sta.Plant.Type
-                                    If Sta.Plant.Type = ETCalc.ETCalc.ePlantType.pt_Grass Then
-                                        objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_CoolSeason_KentuckyBluegrass
+                                    If Sta.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                                        objETCalc.Variety = ETCalc.ETCalc.eVariety.GRASS_BLUE
                                     Else
-                                        objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_Specific_Shrubs
+                                        objETCalc.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                                     End If
                                     objETCalc.Slope = Sta.Slope
                                     objETCalc.SunExposure = Sta.Sun
 
                                     objETCalc.CustomKc = Sta.Plant.CustomKc
                                     objETCalc.SoilType = Sta.Soil
-                                    objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.stUniversal_Formula 'so we can use any sprinkler manufacturer and type.
+                                    objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.CUSTOM 'so we can use any sprinkler manufacturer and type.
                                     objETCalc.Maturity = Sta.Maturity
                                     objETCalc.CustomPrecipRate = Sta.PrecipRate
                                     objETCalc.CustomRootDepth = Sta.Plant.RootDepth
@@ -216,7 +216,7 @@ Namespace CoreFramework
                                     ' GetChanges(DataRowState.Modified) below selects rows on that
                                     ' state, so only the rows reached here are sent back to the
                                     ' database.
-                                    row("WaterDeficitReconciled") = StationWaterDeficitReconciled.None_swdr
+                                    row("WaterDeficitReconciled") = StationWaterDeficitReconciled.NotApplicable
                                 End If
                             End If
                         Next
@@ -231,7 +231,7 @@ Namespace CoreFramework
                         ' controller.
                         If Not tabModfiedHistoricalEventsToReconcile Is Nothing AndAlso tabModfiedHistoricalEventsToReconcile.Rows.Count > 0 Then
                             For Each row As DataRow In tabModfiedHistoricalEventsToReconcile.Rows
-                                IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifyHistoricalEvent(ctlr, CType(row("HistID"), Integer), StationWaterDeficitReconciled.None_swdr)
+                                IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifyHistoricalEvent(ctlr, CType(row("HistID"), Integer), StationWaterDeficitReconciled.NotApplicable)
                             Next row
                             'if datatables were updated then we need to redo the programs and runtimes.
                             UpdateControllerProgramsForET(ctlr)
@@ -260,7 +260,7 @@ Namespace CoreFramework
         'This method clears the subevents to all the programs for this controller so that we can force the programs to reorder them
         'correctly the next time that they are written to the db.
 
-        Public Sub ClearSubEvents()
+        Public Sub ClearSubEvents() Implements IETController.ClearSubEvents
             Try
                 For Each prog As ProgramBase In Me.ProgramsList()
                     prog.ClearAllSubEvents()
@@ -744,10 +744,10 @@ Namespace CoreFramework
 
                     If staHasCS AndAlso sta.ProgramIndex > 0 Then
                         objETCalc.PlantType = sta.Plant.Type
-                        If sta.Plant.Type = ETCalc.ETCalc.ePlantType.pt_Grass Then
-                            objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_CoolSeason_KentuckyBluegrass
+                        If sta.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                            objETCalc.Variety = ETCalc.ETCalc.eVariety.GRASS_BLUE
                         Else
-                            objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_Specific_Shrubs
+                            objETCalc.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                         End If
                         objETCalc.Slope = sta.Slope
                         objETCalc.SunExposure = sta.Sun
@@ -781,16 +781,16 @@ Namespace CoreFramework
 
                         If staHasCS AndAlso objSSG.ProgramIndex > 0 Then
                             objETCalc.PlantType = objSSG.Plant.Type
-                            If objSSG.Plant.Type = ETCalc.ETCalc.ePlantType.pt_Grass Then
-                                objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_CoolSeason_KentuckyBluegrass
+                            If objSSG.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                                objETCalc.Variety = ETCalc.ETCalc.eVariety.GRASS_BLUE
                             Else
-                                objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_Specific_Shrubs
+                                objETCalc.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                             End If
                             objETCalc.Slope = objSSG.Slope
                             objETCalc.SunExposure = objSSG.Sun
                             objETCalc.CustomKc = objSSG.Plant.CustomKc
                             objETCalc.SoilType = objSSG.Soil
-                            objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.stUniversal_Formula 'so we can use any sprinkler manufacturer and type.
+                            objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.CUSTOM 'so we can use any sprinkler manufacturer and type.
                             objETCalc.Maturity = objSSG.Maturity
                             objETCalc.CustomPrecipRate = objSSG.PrecipRate
                             objETCalc.CustomRootDepth = objSSG.Plant.RootDepth
@@ -910,10 +910,10 @@ Namespace CoreFramework
 
                     If sta.ProgramIndex > 0 Then
                         objETCalc.PlantType = sta.Plant.Type
-                        If sta.Plant.Type = ETCalc.ETCalc.ePlantType.pt_Grass Then
-                            objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_CoolSeason_KentuckyBluegrass
+                        If sta.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                            objETCalc.Variety = ETCalc.ETCalc.eVariety.GRASS_BLUE
                         Else
-                            objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_Specific_Shrubs
+                            objETCalc.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                         End If
                         objETCalc.Slope = sta.Slope
                         objETCalc.SunExposure = sta.Sun
@@ -921,7 +921,7 @@ Namespace CoreFramework
                         objETCalc.SoilType = sta.Soil
                         ' The deficit path always uses the universal formula, unlike the station
                         ' cycle-and-soak path, which uses the station's own sprinkler type.
-                        objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.stUniversal_Formula 'so we can use any sprinkler manufacturer and type.
+                        objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.CUSTOM 'so we can use any sprinkler manufacturer and type.
                         objETCalc.Maturity = sta.Maturity
                         objETCalc.CustomPrecipRate = sta.PrecipRate
                         objETCalc.CustomRootDepth = sta.Plant.RootDepth
@@ -982,16 +982,16 @@ Namespace CoreFramework
 
                         If objSSG.ProgramIndex > 0 Then
                             objETCalc.PlantType = objSSG.Plant.Type
-                            If objSSG.Plant.Type = ETCalc.ETCalc.ePlantType.pt_Grass Then
-                                objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_CoolSeason_KentuckyBluegrass
+                            If objSSG.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                                objETCalc.Variety = ETCalc.ETCalc.eVariety.GRASS_BLUE
                             Else
-                                objETCalc.Variety = ETCalc.ETCalc.eVariety.ev_Specific_Shrubs
+                                objETCalc.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                             End If
                             objETCalc.Slope = objSSG.Slope
                             objETCalc.SunExposure = objSSG.Sun
                             objETCalc.CustomKc = objSSG.Plant.CustomKc
                             objETCalc.SoilType = objSSG.Soil
-                            objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.stUniversal_Formula 'so we can use any sprinkler manufacturer and type.
+                            objETCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.CUSTOM 'so we can use any sprinkler manufacturer and type.
                             objETCalc.Maturity = objSSG.Maturity
                             objETCalc.CustomPrecipRate = objSSG.PrecipRate
                             objETCalc.CustomRootDepth = objSSG.Plant.RootDepth
@@ -1082,7 +1082,7 @@ Namespace CoreFramework
         End Property
         Private m_blnETandRainRetrieved As Boolean
 
-        Public Property Rainthreshold() As Double
+        Public Property Rainthreshold() As Double Implements IETController.Rainthreshold
             Get
                 Return mp_dblRainthreshold
             End Get
@@ -1094,7 +1094,7 @@ Namespace CoreFramework
             End Set
         End Property
         Private mp_dblRainthreshold As Double
-        Public Property Windthreshold() As Double
+        Public Property Windthreshold() As Double Implements IETController.Windthreshold
             Get
                 Return mp_dblWindthreshold
             End Get
@@ -1106,7 +1106,7 @@ Namespace CoreFramework
             End Set
         End Property
         Private mp_dblWindthreshold As Double
-        Public Property Tempthreshold() As Double
+        Public Property Tempthreshold() As Double Implements IETController.Tempthreshold
             Get
                 Return mp_dblTempthreshold
             End Get
@@ -1319,7 +1319,7 @@ Namespace CoreFramework
 
         End Sub
 
-        Public Sub CallForRefreshGUI() Implements IIMMSCommander.CallForRefreshGUI
+        Public Sub CallForRefreshGUI()
 
             ' Unlike the units-change variant, an exception thrown by a handler reaches the caller
             ' here.
@@ -1327,7 +1327,7 @@ Namespace CoreFramework
 
         End Sub
 
-        Public Sub CallForEmulatorRan() Implements IIMMSCommander.CallForEmulatorRan
+        Public Sub CallForEmulatorRan()
 
             RaiseEvent EmulatorRan(Me)
 
@@ -1540,7 +1540,7 @@ Namespace CoreFramework
         Private mp_datUpdateDate As Date
 
 
-        Public Property ControllerMode() As ControllerMode_e Implements IIMMSCommander.ControllerMode
+        Public Property ControllerMode() As ControllerMode_e Implements IController.ControllerMode
             Get
                 Return cntrlMode
             End Get
@@ -1844,7 +1844,7 @@ Namespace CoreFramework
             End Get
         End Property
 
-        Public ReadOnly Property IMMSType() As IMMSEnums.IMMSCommandType_e Implements IIMMSCommander.IMMSType
+        Public ReadOnly Property IMMSType() As ControllerEmulation.SharedLib.IMMSCommandType_e Implements IIMMSCommander.IMMSType
             Get
                 Return IMMSEnums.IMMSCommandType_e.Controller_e
             End Get
@@ -1915,7 +1915,7 @@ Namespace CoreFramework
 
 #Region "CONTROLLER Table"
 
-        Public Property ControllerName() As String Implements IIMMSCommander.ControllerName
+        Public Property ControllerName() As String Implements IController.ControllerName
             Get
                 Return mp_strControllerName
             End Get
@@ -2004,7 +2004,7 @@ Namespace CoreFramework
             Return v
         End Function
 
-        Public Property Violations() As VerificationViolations Implements IIMMSCommander.Violations
+        Public Property Violations() As VerificationViolations Implements IVerify.Violations
             Get
                 Return m_colVerificationViolations
             End Get
@@ -2023,7 +2023,7 @@ Namespace CoreFramework
 
 #Region "ILinkableControllerObject"
 
-        Public Function GetHistoricalFlowDetails(ByVal daysBack As Integer) As ICollection
+        Public Function GetHistoricalFlowDetails(ByVal daysBack As Integer) As ICollection Implements IETController.GetHistoricalFlowDetails
             ' Non-ACC controllers get an empty list. An ACC controller without ArchivedFlowDetails
             ' falls out of the If and returns Nothing, so callers must handle both results.
             If TypeOf Me Is ACCController Then
@@ -2062,7 +2062,7 @@ Namespace CoreFramework
         End Function
 
 
-        Public Function GetFlowDetailsForMonth(ByVal dtMonth As Date) As ICollection
+        Public Function GetFlowDetailsForMonth(ByVal dtMonth As Date) As ICollection Implements IETController.GetFlowDetailsForMonth
             ' Same rules as GetHistoricalFlowDetails: an empty list for non-ACC controllers, and
             ' Nothing for an ACC controller without archived details.
             If TypeOf Me Is ACCController Then
@@ -2087,7 +2087,7 @@ Namespace CoreFramework
         ''' Sets the status directly. It skips the transition check, the System flag and the
         ''' HasRunEmulator reset that the DataStatus setter performs.
         ''' </summary>
-        Public Sub SetDataStatus(ByVal ds As DataStatus_e) Implements ControllerEmulation.SharedLib.IDataObject.SetDataStatus
+        Public Sub SetDataStatus(ByVal ds As DataStatus_e)
             enuDS = ds
         End Sub
 
@@ -2142,7 +2142,7 @@ Namespace CoreFramework
 
 #Region "Convert Units"
 
-        Public Function GetFlowUnits() As FlowUnit_e
+        Public Function GetFlowUnits() As FlowUnit_e Implements ISystemDevice.GetFlowUnits
             Try
                 ' With no Site, the default FlowUnit_e value is returned. GetSystemWaterFlowUnit
                 ' behaves the same way.
@@ -2157,7 +2157,7 @@ Namespace CoreFramework
 #End Region
 
 #Region "IStationDevice"
-        Public ReadOnly Property ControllerFamily() As ControllerEmulation.ControllerFamily_e Implements IIMMSCommander.ControllerFamily
+        Public ReadOnly Property ControllerFamily() As ControllerEmulation.ControllerFamily_e Implements IController.ControllerFamily
             Get
                 ' Every controller that is not a BController counts as the ACC family.
                 If TypeOf Me Is BController Then
@@ -2171,11 +2171,11 @@ Namespace CoreFramework
 
 #Region "Database access"
 
-        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean
+        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
 
         End Function
 
-        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean
+        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
 
         End Function
 
@@ -2184,7 +2184,7 @@ Namespace CoreFramework
         ''' </summary>
         ''' <param name="Conn">Provide an open connection</param>
         ''' <remarks></remarks>
-        Public Function WriteToDB(ByRef Conn As System.Data.IDbConnection) As Boolean
+        Public Function WriteToDB(ByRef Conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.WriteToDB
             Try
 
                 ' Normal is handled like Modified, so every save rewrites the controller row and
@@ -2944,7 +2944,7 @@ Namespace CoreFramework
 #Region "IGraphicComponent Members"
 
 
-        Public Property GraphicObject() As ControllerEmulation.EmuRectangleGraphic Implements IIMMSCommander.GraphicObject
+        Public Property GraphicObject() As ControllerEmulation.EmuRectangleGraphic Implements IDrawableItem.GraphicObject
             Get
                 Return CType(m_objGraphicObject, EmuRectangleGraphic)
             End Get
@@ -2957,14 +2957,14 @@ Namespace CoreFramework
         ''' </summary>
         <NonSerialized()> Private m_objGraphicObject As BrivanixGraphicObject
 
-        Public Function GetPosition() As PointF
+        Public Function GetPosition() As PointF Implements IETController.GetPosition
             If Me.m_objGraphicObject IsNot Nothing Then
                 Return Me.m_objGraphicObject.GetPosition
             Else : Return New PointF
             End If
         End Function
 
-        Public Function GetParentSite() As ControllerEmulation.ISiteObject
+        Public Function GetParentSite() As ControllerEmulation.ISiteObject Implements IETController.GetParentSite
             Try
                 Return Me.Site
             Catch ex As Exception
@@ -2975,7 +2975,7 @@ Namespace CoreFramework
 
 #Region "Verification"
 
-        Public Property Ver_SimFlow() As Single Implements IIMMSCommander.Ver_SimFlow
+        Public Property Ver_SimFlow() As Single Implements IVerify.Ver_SimFlow
             Get
                 Return m_sngVer_SimFlow
             End Get
@@ -2985,7 +2985,7 @@ Namespace CoreFramework
         End Property
         Private m_sngVer_SimFlow As Single
 
-        Public Property Ver_Exclude() As Boolean Implements IIMMSCommander.Ver_Exclude
+        Public Property Ver_Exclude() As Boolean Implements IVerify.Ver_Exclude
             Get
                 Return m_blnVer_Exclude
             End Get
@@ -2996,7 +2996,7 @@ Namespace CoreFramework
         End Property
         Private m_blnVer_Exclude As Boolean
 
-        Public Property Ver_FlowViolation() As Boolean Implements IIMMSCommander.Ver_FlowViolation
+        Public Property Ver_FlowViolation() As Boolean Implements IVerify.Ver_FlowViolation
             Get
                 Return m_blnVer_FlowViolation
             End Get
@@ -3007,7 +3007,7 @@ Namespace CoreFramework
         End Property
         Private m_blnVer_FlowViolation As Boolean
 
-        Public Property Ver_FlowViolationStart() As Date Implements IIMMSCommander.Ver_FlowViolationStart
+        Public Property Ver_FlowViolationStart() As Date Implements IVerify.Ver_FlowViolationStart
             Get
                 Return m_datVer_FlowViolationStart
             End Get
@@ -3018,7 +3018,7 @@ Namespace CoreFramework
         End Property
         Private m_datVer_FlowViolationStart As Date
 
-        Public Property Ver_FlowViolationEnd() As Date Implements IIMMSCommander.Ver_FlowViolationEnd
+        Public Property Ver_FlowViolationEnd() As Date Implements IVerify.Ver_FlowViolationEnd
             Get
                 Return m_datVer_FlowViolationEnd
             End Get
@@ -3029,7 +3029,7 @@ Namespace CoreFramework
         End Property
         Private m_datVer_FlowViolationEnd As Date
 
-        Public ReadOnly Property Ver_WaterFlow() As Single Implements IIMMSCommander.Ver_WaterFlow
+        Public ReadOnly Property Ver_WaterFlow() As Single Implements IVerify.Ver_WaterFlow
 
             Get
                 Try
@@ -3042,17 +3042,17 @@ Namespace CoreFramework
 
                     Select Case WaterFlowUnits
 
-                        Case WaterFlowSetting_e.gpm
+                        Case WaterFlowSetting_e.GPH
 
                             dblMultiplier = 1.0 / 60.0
 
-                        Case WaterFlowSetting_e.gps
+                        Case WaterFlowSetting_e.GPM
 
-                        Case WaterFlowSetting_e.lpm
+                        Case WaterFlowSetting_e.LPM
 
                             dblMultiplier = 1.0 / 3.785
 
-                        Case WaterFlowSetting_e.lps
+                        Case WaterFlowSetting_e.M3PH
 
                             dblMultiplier = 4.40286753930247
 
@@ -3065,7 +3065,7 @@ Namespace CoreFramework
 
             End Get
         End Property
-        Public Property Ver_WindowViolation() As Boolean Implements IIMMSCommander.Ver_WindowViolation
+        Public Property Ver_WindowViolation() As Boolean Implements IVerify.Ver_WindowViolation
             Get
                 Return m_blnVer_WindowViolation
             End Get
@@ -3075,7 +3075,7 @@ Namespace CoreFramework
         End Property
         Private m_blnVer_WindowViolation As Boolean
 
-        Public Property Ver_WindowViolationEnd() As Date Implements IIMMSCommander.Ver_WindowViolationEnd
+        Public Property Ver_WindowViolationEnd() As Date Implements IVerify.Ver_WindowViolationEnd
             Get
                 Return m_datVer_WindowViolationEnd
             End Get
@@ -3085,7 +3085,7 @@ Namespace CoreFramework
         End Property
         Private m_datVer_WindowViolationEnd As Date
 
-        Public Property Ver_WindowViolationStart() As Date Implements IIMMSCommander.Ver_WindowViolationStart
+        Public Property Ver_WindowViolationStart() As Date Implements IVerify.Ver_WindowViolationStart
             Get
                 Return m_datVer_WindowViolationStart
             End Get
@@ -3095,7 +3095,7 @@ Namespace CoreFramework
         End Property
         Private m_datVer_WindowViolationStart As Date
 
-        Public Property Ver_IsRunning() As Boolean Implements IIMMSCommander.Ver_IsRunning
+        Public Property Ver_IsRunning() As Boolean Implements IVerify.Ver_IsRunning
             Get
                 Return m_blnVer_IsRunning
             End Get
@@ -3114,7 +3114,7 @@ Namespace CoreFramework
         ''' <value></value>
         ''' <returns>Nothing if the controller has no programs</returns>
         ''' <remarks></remarks>
-        ReadOnly Property EmulatorPrograms() As ArrayList Implements IIMMSCommander.EmulatorPrograms
+        ReadOnly Property EmulatorPrograms() As ArrayList Implements IController.EmulatorPrograms
             Get
                 Dim alNewList As New ArrayList
                 For Each prg As ProgramBase In Me.ProgramsList
@@ -3216,7 +3216,7 @@ Namespace CoreFramework
         ''' </summary>
         ''' <value></value>
         ''' <remarks></remarks>
-        Public Property ControllerID() As Integer Implements IIMMSCommander.ControllerID
+        Public Property ControllerID() As Integer Implements IController.ControllerID
             Get
                 Return mp_intControllerID
             End Get
@@ -3289,7 +3289,7 @@ Namespace CoreFramework
             End Get
 
         End Property
-        Public ReadOnly Property ProgramSlots() As Integer Implements IStationCounter.ProgramSlots
+        Public ReadOnly Property ProgramSlots() As Integer Implements IStationCounter.ProgramSlots, IETController.ProgramSlots
             Get
 
 
@@ -3325,7 +3325,7 @@ Namespace CoreFramework
             End Set
         End Property
         Private i_SmartStackProgrammableStations As Integer
-        Public Property SmartstackSSGMode() As ACCSmartstackSSGMode_e Implements IIMMSCommander.SmartstackSSGMode
+        Public Property SmartstackSSGMode() As ACCSmartstackSSGMode_e Implements IController.SmartstackSSGMode
             Get
                 Return m_enuSmartstackSSGMode
             End Get
@@ -3345,7 +3345,7 @@ Namespace CoreFramework
 
 #Region "Exclusion"
 
-        Public Function GetMaxAvailableSlots() As Integer
+        Public Function GetMaxAvailableSlots() As Integer Implements IETController.GetMaxAvailableSlots
             ' In NonStackManual mode a BController has one slot and any other type has one slot
             ' per program. In StackManual mode the slots come from SmartStackProgrammableStations,
             ' which is 1 to 5. In the remaining mode they depend on the SSG mode: all stations in
@@ -3452,9 +3452,9 @@ Namespace CoreFramework
                 ' gps and gpm show inch units, and lpm and lps show millimetre units. Any other
                 ' setting returns Nothing. ETUnitsDisplayText below follows the same split.
                 Select Case WaterFlowUnits
-                    Case WaterFlowSetting_e.gps, WaterFlowSetting_e.gpm
+                    Case WaterFlowSetting_e.GPM, WaterFlowSetting_e.GPH
                         Return "(in/day)"
-                    Case WaterFlowSetting_e.lpm, WaterFlowSetting_e.lps
+                    Case WaterFlowSetting_e.LPM, WaterFlowSetting_e.M3PH
                         Return "(mm/day)"
                 End Select
             End Get
@@ -3463,9 +3463,9 @@ Namespace CoreFramework
         Public ReadOnly Property ETUnitsDisplayText() As String Implements IETController.ETUnitsDisplayText
             Get
                 Select Case WaterFlowUnits
-                    Case WaterFlowSetting_e.gps, WaterFlowSetting_e.gpm
+                    Case WaterFlowSetting_e.GPM, WaterFlowSetting_e.GPH
                         Return "(in)"
-                    Case WaterFlowSetting_e.lpm, WaterFlowSetting_e.lps
+                    Case WaterFlowSetting_e.LPM, WaterFlowSetting_e.M3PH
                         Return "(mm)"
                 End Select
             End Get
@@ -3474,7 +3474,7 @@ Namespace CoreFramework
         ''' <summary>
         ''' Returns the non water windows in use from the system, the site, the controller and its ACC programs.
         ''' </summary>
-        Public Function GetNonWaterWindows() As List(Of IIMMSNonWaterWindow)
+        Public Function GetNonWaterWindows() As List(Of IIMMSNonWaterWindow) Implements IETController.GetNonWaterWindows
             ' Collects windows in this order: system, site, controller, then each ACC program's
             ' own window. A window counts only when it is InUse and its start and end differ in
             ' time of day; a window from 06:00 to 06:00 is left out as empty. On an ACC controller
@@ -3586,7 +3586,7 @@ Namespace CoreFramework
         End Property
         Private mp_blnETRateMinMaxEnforced As Boolean
 
-        Public Function GetSystemWaterFlowUnit() As FlowUnit_e
+        Public Function GetSystemWaterFlowUnit() As FlowUnit_e Implements IETController.GetSystemWaterFlowUnit
             Try
                 If Me.Site IsNot Nothing Then
                     Return Me.Site.System.WaterFlowUnit
@@ -3595,11 +3595,11 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetFullName() As String
+        Public Function GetFullName() As String Implements IETController.GetFullName
             Return FullName
         End Function
 
-        Public Function GetControllerWaterFlowSetting() As WaterFlowSetting_e
+        Public Function GetControllerWaterFlowSetting() As WaterFlowSetting_e Implements IETController.GetControllerWaterFlowSetting
             Try
                 Return WaterFlowUnits
             Catch ex As Exception
@@ -3610,7 +3610,7 @@ Namespace CoreFramework
 
 #Region "Flow summaries"
 
-        Public Function GetLastMonthFlow() As String
+        Public Function GetLastMonthFlow() As String Implements IETController.GetLastMonthFlow
             ' Non-ACC controllers get an empty string. So does an ACC controller whose snapshot or
             ' flow summary is missing, because the resulting exception is caught. The flow getters
             ' below follow the same rule.
@@ -3624,7 +3624,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetLastWeekFlow() As String
+        Public Function GetLastWeekFlow() As String Implements IETController.GetLastWeekFlow
             Try
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastFlowSummary.LastWeek
@@ -3635,7 +3635,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetLastYearFlow() As String
+        Public Function GetLastYearFlow() As String Implements IETController.GetLastYearFlow
             Try
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastFlowSummary.LastYear
@@ -3646,7 +3646,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetThisMonthFlow() As String
+        Public Function GetThisMonthFlow() As String Implements IETController.GetThisMonthFlow
             Try
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastFlowSummary.ThisMonth
@@ -3657,7 +3657,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetThisWeekFlow() As String
+        Public Function GetThisWeekFlow() As String Implements IETController.GetThisWeekFlow
             Try
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastFlowSummary.ThisWeek
@@ -3668,7 +3668,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetThisYearFlow() As String
+        Public Function GetThisYearFlow() As String Implements IETController.GetThisYearFlow
             Try
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastFlowSummary.ThisYear
@@ -3679,7 +3679,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetTodayFlow() As String
+        Public Function GetTodayFlow() As String Implements IETController.GetTodayFlow
             Try
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastFlowSummary.Today
@@ -3690,7 +3690,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Function GetYesterdayFlow() As String
+        Public Function GetYesterdayFlow() As String Implements IETController.GetYesterdayFlow
             Try
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastFlowSummary.YesterDay
@@ -3705,7 +3705,7 @@ Namespace CoreFramework
         ''' The getter returns Nothing for non-ACC controllers. The setter casts without a type
         ''' check, so it throws for any other type.
         ''' </summary>
-        Public Property LastCheckedFlow() As String Implements ILinkableControllerObject.LastCheckedFlow
+        Public Property LastCheckedFlow() As String Implements ILinkableControllerObject.LastCheckedFlow, IETController.LastCheckedFlow
             Get
                 If TypeOf Me Is ACCController Then
                     Return CType(Me, ACCController).LastComStatusSnapshot.LastCheckedCurrentFlow
@@ -3720,7 +3720,7 @@ Namespace CoreFramework
 
 #Region "Links and maps"
 
-        Public Function GetName() As String
+        Public Function GetName() As String Implements ILinkableControllerObject.GetName
             Return FullName
         End Function
 
@@ -3770,11 +3770,11 @@ Namespace CoreFramework
             End Get
         End Property
 
-        Public Function GetAddress() As Integer
+        Public Function GetAddress() As Integer Implements ILinkableControllerObject.GetAddress
             Return ControllerAddress
         End Function
 
-        Public Function GetStationsColl() As ArrayList
+        Public Function GetStationsColl() As ArrayList Implements ILinkableControllerObject.GetStationsColl
             Try
                 Dim alStations As ArrayList = StationList.ToArray()
                 Return alStations
@@ -3833,7 +3833,7 @@ Namespace CoreFramework
             Return MapReference
         End Function
 
-        Public Function GetMapText() As String
+        Public Function GetMapText() As String Implements ILinkableControllerObject.GetMapText
             Try
                 Return GetName()
             Catch ex As Exception

@@ -276,7 +276,7 @@ Namespace CoreFramework
         ''' Sets the status directly. It bypasses the transition check and does not mark the system
         ''' dirty.
         ''' </summary>
-        Public Sub SetDataStatus(ByVal ds As DataStatus_e) Implements SharedLib.IDataObject.SetDataStatus
+        Public Sub SetDataStatus(ByVal ds As DataStatus_e)
             dsCustmanualEvent = ds
         End Sub
 
@@ -726,7 +726,7 @@ Namespace CoreFramework
         ''' <summary>
         ''' Bypasses both the transition check and the system-dirty propagation.
         ''' </summary>
-        Public Sub SetDataStatus(ByVal ds As DataStatus_e) Implements SharedLib.IDataObject.SetDataStatus
+        Public Sub SetDataStatus(ByVal ds As DataStatus_e)
             _DataStatus = ds
         End Sub
 
@@ -784,7 +784,7 @@ Namespace CoreFramework
 
 #End Region
 
-        Public Function GetFlowUnits() As FlowUnit_e
+        Public Function GetFlowUnits() As FlowUnit_e Implements ISystemDevice.GetFlowUnits
             Try
                 ' If the controller, site or system is missing, the exception is swallowed and the
                 ' enum's zero value is returned.

@@ -132,7 +132,7 @@ Public Module DatabaseFunctions
                 masterConn.Close()
                 Dim existDB As SQLMOTools.SMODeclarations.DBExistsEnum = dbCreate.DoesSQLDBExist(dbName, serverName)
                 Select Case existDB
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.NoServerInstance
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
                         Dim bkupName As String
                         Dim featureTools As New SQLMOTools.SQLSMOFramework(settingsObj.SQLServerName)
                         bkupName = "dbCopy.bak"
@@ -150,7 +150,7 @@ Public Module DatabaseFunctions
                         settingsObj.ActiveDatabasePath = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbName & ".mdf"
                         settingsObj.ActiveDatabaseName = dbName
                         Return True
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DBExists_Detached
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DataFileExist
                         Dim sMDFFile As String = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbName & ".mdf"
                         Dim sLDFFile As String = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbName & ".ldf"
                         ' For dbName "Park" these are "...\Data\Park.mdf" and "...\Data\Park.ldf",
@@ -171,13 +171,13 @@ Public Module DatabaseFunctions
 
                     ' The database is already online, so nothing is copied; only the settings and
                     ' the system are pointed at it.
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DBExists_Online
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.Exists
                         settingsObj.ActiveDatabaseName = dbName
                         settingsObj.ActiveDatabasePath = dbFolder & "\" & dbName & ".mdf"
                         priam.DatabasePath = settingsObj.ActiveDatabasePath
                         Return True
 
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.UnknownError
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
                         Return False
 
                     Case Else
@@ -207,7 +207,7 @@ Public Module DatabaseFunctions
                 Dim dbCreate As New DBCreation(ApplicationFeaturesManager.ConvertConnString("Data Source =" & serverName & "; Integrated Security=SSPI; Pooling='true'; Initial Catalog=master"))
                 Dim existDB As SQLMOTools.SMODeclarations.DBExistsEnum = dbCreate.DoesSQLDBExist(dbName, serverName)
                 Select Case existDB
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.NoServerInstance
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
                         If dbCreate.CreateDB(dbFolder, dbName) Then
                             settingsObj.ActiveDatabasePath = dbCreate.NewMDFPath
                             settingsObj.ActiveDatabaseName = dbName
@@ -262,7 +262,7 @@ Public Module DatabaseFunctions
                         Else
                             Return False
                         End If
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DBExists_Detached
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DataFileExist
 
 
                         Dim sMDFFile As String = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbName & ".mdf"
@@ -281,14 +281,14 @@ Public Module DatabaseFunctions
                             Return False
                         End If
 
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DBExists_Online
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.Exists
                         'Set directory
                         settingsObj.ActiveDatabaseName = dbName
                         settingsObj.ActiveDatabasePath = dbFolder & "\" & dbName & ".mdf"
                         priam.DatabasePath = settingsObj.ActiveDatabasePath
                         Return True
 
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.UnknownError
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
                         Return False
 
                     Case Else

@@ -75,13 +75,13 @@ Public Class ETEnumStringConversion
                     Return GenericCommManager.I18n.GetString("TEST_GROUNDC_191")
                 Case ETCalc.ETCalc.ePlantType.Desert
                     Return GenericCommManager.I18n.GetString("TEST_DESERT_195")
-                Case ETCalc.ETCalc.ePlantType.Perennials
+                Case ETCalc.ETCalc.ePlantType.PERENNIAL
                     Return GenericCommManager.I18n.GetString("TEST_PERENNI_194")
-                Case ETCalc.ETCalc.ePlantType.Shrubs
+                Case ETCalc.ETCalc.ePlantType.SHRUB
                     Return GenericCommManager.I18n.GetString("TEST_SHRUB_190")
-                Case ETCalc.ETCalc.ePlantType.trees
+                Case ETCalc.ETCalc.ePlantType.TREE
                     Return GenericCommManager.I18n.GetString("TEST_TREE_193")
-                Case ETCalc.ETCalc.ePlantType.vines
+                Case ETCalc.ETCalc.ePlantType.VINE
                     Return GenericCommManager.I18n.GetString("TEST_VINE_192")
             End Select
         Catch ex As Exception
@@ -108,13 +108,13 @@ Public Class ETEnumStringConversion
                 Case GenericCommManager.I18n.GetString("TEST_DESERT_195")
                     selType = ETCalc.ETCalc.ePlantType.Desert
                 Case GenericCommManager.I18n.GetString("TEST_PERENNI_194")
-                    selType = ETCalc.ETCalc.ePlantType.Perennials
+                    selType = ETCalc.ETCalc.ePlantType.PERENNIAL
                 Case GenericCommManager.I18n.GetString("TEST_SHRUB_190")
-                    selType = ETCalc.ETCalc.ePlantType.Shrubs
+                    selType = ETCalc.ETCalc.ePlantType.SHRUB
                 Case GenericCommManager.I18n.GetString("TEST_TREE_193")
-                    selType = ETCalc.ETCalc.ePlantType.trees
+                    selType = ETCalc.ETCalc.ePlantType.TREE
                 Case GenericCommManager.I18n.GetString("TEST_VINE_192")
-                    selType = ETCalc.ETCalc.ePlantType.vines
+                    selType = ETCalc.ETCalc.ePlantType.VINE
             End Select
 
             Return selType
@@ -132,13 +132,13 @@ Public Class ETEnumStringConversion
     Public Function GetNonTurfVarietyTypeString(ByVal var As ETCalc.ETCalc.eVariety) As String
         Try
             Select Case var
-                Case ETCalc.ETCalc.eVariety.High
+                Case ETCalc.ETCalc.eVariety.PLANT_HIGH
                     Return GenericCommManager.I18n.GetString("TEST_HIGH_239")
-                Case ETCalc.ETCalc.eVariety.Low
+                Case ETCalc.ETCalc.eVariety.PLANT_LOW
                     Return GenericCommManager.I18n.GetString("TEST_LOW_198")
-                Case ETCalc.ETCalc.eVariety.Medium
+                Case ETCalc.ETCalc.eVariety.PLANT_MED
                     Return GenericCommManager.I18n.GetString("TEST_MEDIUM_199")
-                Case ETCalc.ETCalc.eVariety.Minimum
+                Case ETCalc.ETCalc.eVariety.PLANT_VLOW
                     Return GenericCommManager.I18n.GetString("IMMS_MINIMUM_2064")
 
             End Select
@@ -159,13 +159,13 @@ Public Class ETEnumStringConversion
             Select Case selValue
 
                 Case GenericCommManager.I18n.GetString("TEST_HIGH_239")
-                    var = ETCalc.ETCalc.eVariety.High
+                    var = ETCalc.ETCalc.eVariety.PLANT_HIGH
                 Case GenericCommManager.I18n.GetString("TEST_LOW_198")
-                    var = ETCalc.ETCalc.eVariety.Low
+                    var = ETCalc.ETCalc.eVariety.PLANT_LOW
                 Case GenericCommManager.I18n.GetString("TEST_MEDIUM_199")
-                    var = ETCalc.ETCalc.eVariety.Medium
+                    var = ETCalc.ETCalc.eVariety.PLANT_MED
                 Case GenericCommManager.I18n.GetString("IMMS_MINIMUM_2064")
-                    var = ETCalc.ETCalc.eVariety.Minimum
+                    var = ETCalc.ETCalc.eVariety.PLANT_VLOW
             End Select
 
             Return var
@@ -183,45 +183,45 @@ Public Class ETEnumStringConversion
     Public Function GetVarietyTypeString(ByVal var As ETCalc.ETCalc.eVariety) As String
         Try
             Select Case var
-                Case ETCalc.ETCalc.eVariety.Bahia
+                Case ETCalc.ETCalc.eVariety.GRASS_BAHIA
                     Return GenericCommManager.I18n.GetString("TEST_BAHIA_205")
-                Case ETCalc.ETCalc.eVariety.BentGrass
+                Case ETCalc.ETCalc.eVariety.GRASS_BENT
                     Return GenericCommManager.I18n.GetString("IMMS_BENTGRA_2065")
-                Case ETCalc.ETCalc.eVariety.Bermuda
+                Case ETCalc.ETCalc.eVariety.GRASS_BERMUDA
                     Return GenericCommManager.I18n.GetString("TEST_BERMUDA_202")
-                Case ETCalc.ETCalc.eVariety.BlueGrass
+                Case ETCalc.ETCalc.eVariety.GRASS_BLUE
                     Return GenericCommManager.I18n.GetString("IMMS_BLUEGRA_2066")
-                Case ETCalc.ETCalc.eVariety.Buffalo
+                Case ETCalc.ETCalc.eVariety.GRASS_BUFFALO
                     Return GenericCommManager.I18n.GetString("TEST_BUFFALO_207")
-                Case ETCalc.ETCalc.eVariety.Carpet
+                Case ETCalc.ETCalc.eVariety.GRASS_CARPET
                     Return GenericCommManager.I18n.GetString("TEST_CARPET_208")
-                Case ETCalc.ETCalc.eVariety.Centipede
+                Case ETCalc.ETCalc.eVariety.GRASS_CENTIPEDE
                     Return GenericCommManager.I18n.GetString("TEST_CENTIPE_206")
-                Case ETCalc.ETCalc.eVariety.Fescue
+                Case ETCalc.ETCalc.eVariety.GRASS_FESCUE
                     Return GenericCommManager.I18n.GetString("TEST_FESCUE_210")
-                Case ETCalc.ETCalc.eVariety.Kikuyu
+                Case ETCalc.ETCalc.eVariety.GRASS_KIKUYU
                     Return GenericCommManager.I18n.GetString("TEST_KIKUYU_209")
-                Case ETCalc.ETCalc.eVariety.Rye
+                Case ETCalc.ETCalc.eVariety.GRASS_RYE
                     Return GenericCommManager.I18n.GetString("TEST_RYE_211")
-                Case ETCalc.ETCalc.eVariety.Stauging
+                Case ETCalc.ETCalc.eVariety.GRASS_STAUGUSTINE
                     Return GenericCommManager.I18n.GetString("TEST_STAUGUS_203")
-                Case ETCalc.ETCalc.eVariety.Zoysia
+                Case ETCalc.ETCalc.eVariety.GRASS_ZOYSIA
                     Return GenericCommManager.I18n.GetString("TEST_ZOYSIA_204")
-                Case ETCalc.ETCalc.eVariety.CustomGrass
+                Case ETCalc.ETCalc.eVariety.GRASS_CUSTOM
                     Return GenericCommManager.I18n.GetString("IMMS_CUSTOMG_2067")
 
                     'non turf values
-                Case ETCalc.ETCalc.eVariety.High
+                Case ETCalc.ETCalc.eVariety.PLANT_HIGH
                     Return GenericCommManager.I18n.GetString("TEST_HIGH_239")
-                Case ETCalc.ETCalc.eVariety.Low
+                Case ETCalc.ETCalc.eVariety.PLANT_LOW
                     Return GenericCommManager.I18n.GetString("TEST_LOW_198")
-                Case ETCalc.ETCalc.eVariety.Medium
+                Case ETCalc.ETCalc.eVariety.PLANT_MED
                     Return GenericCommManager.I18n.GetString("TEST_MEDIUM_199")
-                Case ETCalc.ETCalc.eVariety.Minimum
+                Case ETCalc.ETCalc.eVariety.PLANT_VLOW
                     Return GenericCommManager.I18n.GetString("IMMS_MINIMUM_2064")
 
                 'Custom Non Turf Variety duplicate value
-                Case ETCalc.ETCalc.eVariety.CustomNonTurf
+                Case ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                     Return GenericCommManager.I18n.GetString("TEST_CUSTOM_172")
 
             End Select
@@ -246,44 +246,44 @@ Public Class ETEnumStringConversion
             Select Case selValue
 
                 Case GenericCommManager.I18n.GetString("TEST_BAHIA_205")
-                    var = ETCalc.ETCalc.eVariety.Bahia
+                    var = ETCalc.ETCalc.eVariety.GRASS_BAHIA
                 Case GenericCommManager.I18n.GetString("IMMS_BENTGRA_2065")
-                    var = ETCalc.ETCalc.eVariety.BentGrass
+                    var = ETCalc.ETCalc.eVariety.GRASS_BENT
                 Case GenericCommManager.I18n.GetString("TEST_BERMUDA_202")
-                    var = ETCalc.ETCalc.eVariety.Bermuda
+                    var = ETCalc.ETCalc.eVariety.GRASS_BERMUDA
                 Case GenericCommManager.I18n.GetString("IMMS_BLUEGRA_2066")
-                    var = ETCalc.ETCalc.eVariety.BlueGrass
+                    var = ETCalc.ETCalc.eVariety.GRASS_BLUE
                 Case GenericCommManager.I18n.GetString("TEST_BUFFALO_207")
-                    var = ETCalc.ETCalc.eVariety.Buffalo
+                    var = ETCalc.ETCalc.eVariety.GRASS_BUFFALO
                 Case GenericCommManager.I18n.GetString("TEST_CARPET_208")
-                    var = ETCalc.ETCalc.eVariety.Carpet
+                    var = ETCalc.ETCalc.eVariety.GRASS_CARPET
                 Case GenericCommManager.I18n.GetString("TEST_CENTIPE_206")
-                    var = ETCalc.ETCalc.eVariety.Centipede
+                    var = ETCalc.ETCalc.eVariety.GRASS_CENTIPEDE
                 Case GenericCommManager.I18n.GetString("TEST_FESCUE_210")
-                    var = ETCalc.ETCalc.eVariety.Fescue
+                    var = ETCalc.ETCalc.eVariety.GRASS_FESCUE
                 Case GenericCommManager.I18n.GetString("TEST_KIKUYU_209")
-                    var = ETCalc.ETCalc.eVariety.Kikuyu
+                    var = ETCalc.ETCalc.eVariety.GRASS_KIKUYU
                 Case GenericCommManager.I18n.GetString("TEST_RYE_211")
-                    var = ETCalc.ETCalc.eVariety.Rye
+                    var = ETCalc.ETCalc.eVariety.GRASS_RYE
                 Case GenericCommManager.I18n.GetString("TEST_STAUGUS_203")
-                    var = ETCalc.ETCalc.eVariety.Stauging
+                    var = ETCalc.ETCalc.eVariety.GRASS_STAUGUSTINE
                 Case GenericCommManager.I18n.GetString("TEST_ZOYSIA_204")
-                    var = ETCalc.ETCalc.eVariety.Zoysia
+                    var = ETCalc.ETCalc.eVariety.GRASS_ZOYSIA
                 Case GenericCommManager.I18n.GetString("IMMS_CUSTOMG_2067")
-                    var = ETCalc.ETCalc.eVariety.CustomGrass
+                    var = ETCalc.ETCalc.eVariety.GRASS_CUSTOM
 
                     'non turf values
                 Case GenericCommManager.I18n.GetString("TEST_HIGH_239")
-                    var = ETCalc.ETCalc.eVariety.High
+                    var = ETCalc.ETCalc.eVariety.PLANT_HIGH
                 Case GenericCommManager.I18n.GetString("TEST_LOW_198")
-                    var = ETCalc.ETCalc.eVariety.Low
+                    var = ETCalc.ETCalc.eVariety.PLANT_LOW
                 Case GenericCommManager.I18n.GetString("TEST_MEDIUM_199")
-                    var = ETCalc.ETCalc.eVariety.Medium
+                    var = ETCalc.ETCalc.eVariety.PLANT_MED
                 Case GenericCommManager.I18n.GetString("IMMS_MINIMUM_2064")
-                    var = ETCalc.ETCalc.eVariety.Minimum
+                    var = ETCalc.ETCalc.eVariety.PLANT_VLOW
                 ' Custom Non Turf Duplicate From String
                 Case GenericCommManager.I18n.GetString("TEST_CUSTOM_172")
-                    var = ETCalc.ETCalc.eVariety.CustomNonTurf
+                    var = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
             End Select
 
             Return var
@@ -301,13 +301,13 @@ Public Class ETEnumStringConversion
     Public Function GetSlopeTypeString(ByVal slopeT As ETCalc.ETCalc.eSlope) As String
         Try
             Select Case slopeT
-                Case ETCalc.ETCalc.eSlope.Flat
+                Case ETCalc.ETCalc.eSlope.SLOPE_FLAT
                     Return GenericCommManager.I18n.GetString("TEST_FLAT_197")
-                Case ETCalc.ETCalc.eSlope.Low
+                Case ETCalc.ETCalc.eSlope.SLOPE_LOW
                     Return GenericCommManager.I18n.GetString("TEST_LOW_198")
-                Case ETCalc.ETCalc.eSlope.Medium
+                Case ETCalc.ETCalc.eSlope.SLOPE_MEDIUM
                     Return GenericCommManager.I18n.GetString("TEST_MEDIUM_199")
-                Case ETCalc.ETCalc.eSlope.Steep
+                Case ETCalc.ETCalc.eSlope.SLOPE_STEEP
                     Return GenericCommManager.I18n.GetString("TEST_STEEP_200")
             End Select
 
@@ -326,13 +326,13 @@ Public Class ETEnumStringConversion
             Select Case selValue
 
                 Case GenericCommManager.I18n.GetString("TEST_FLAT_197")
-                    slopeT = ETCalc.ETCalc.eSlope.Flat
+                    slopeT = ETCalc.ETCalc.eSlope.SLOPE_FLAT
                 Case GenericCommManager.I18n.GetString("TEST_LOW_198")
-                    slopeT = ETCalc.ETCalc.eSlope.Low
+                    slopeT = ETCalc.ETCalc.eSlope.SLOPE_LOW
                 Case GenericCommManager.I18n.GetString("TEST_MEDIUM_199")
-                    slopeT = ETCalc.ETCalc.eSlope.Medium
+                    slopeT = ETCalc.ETCalc.eSlope.SLOPE_MEDIUM
                 Case GenericCommManager.I18n.GetString("TEST_STEEP_200")
-                    slopeT = ETCalc.ETCalc.eSlope.Steep
+                    slopeT = ETCalc.ETCalc.eSlope.SLOPE_STEEP
             End Select
 
             Return slopeT
@@ -352,11 +352,11 @@ Public Class ETEnumStringConversion
             Select Case spr
                 Case ETCalc.ETCalc.eSprinklerType.Bubbler
                     Return GenericCommManager.I18n.GetString("TEST_BUBBLER_171")
-                Case ETCalc.ETCalc.eSprinklerType.MiniRotation
+                Case ETCalc.ETCalc.eSprinklerType.MP_ROTATOR
                     Return GenericCommManager.I18n.GetString("TEST_MPROTAT_168")
                 Case ETCalc.ETCalc.eSprinklerType.Custom
                     Return GenericCommManager.I18n.GetString("TEST_CUSTOM_172")
-                Case ETCalc.ETCalc.eSprinklerType.DripLine
+                Case ETCalc.ETCalc.eSprinklerType.DRIP
                     Return GenericCommManager.I18n.GetString("TEST_DRIP_170")
                 Case ETCalc.ETCalc.eSprinklerType.Rotor
                     Return GenericCommManager.I18n.GetString("TEST_ROTOR_167")
@@ -370,7 +370,7 @@ Public Class ETEnumStringConversion
     End Function
 
     ''' <summary>
-    ''' Custom shares its text with eVariety.CustomNonTurf. Text that matches no key returns
+    ''' Custom shares its text with eVariety.PLANT_CUSTOM. Text that matches no key returns
     ''' eSprinklerType's zero value.
     ''' </summary>
     Public Function GetSelectedSprinklerType(ByVal selVal As String) As ETCalc.ETCalc.eSprinklerType
@@ -382,11 +382,11 @@ Public Class ETEnumStringConversion
                 Case GenericCommManager.I18n.GetString("TEST_BUBBLER_171")
                     spr = ETCalc.ETCalc.eSprinklerType.Bubbler
                 Case GenericCommManager.I18n.GetString("TEST_MPROTAT_168")
-                    spr = ETCalc.ETCalc.eSprinklerType.MiniRotation
+                    spr = ETCalc.ETCalc.eSprinklerType.MP_ROTATOR
                 Case GenericCommManager.I18n.GetString("TEST_CUSTOM_172")
                     spr = ETCalc.ETCalc.eSprinklerType.Custom
                 Case GenericCommManager.I18n.GetString("TEST_DRIP_170")
-                    spr = ETCalc.ETCalc.eSprinklerType.DripLine
+                    spr = ETCalc.ETCalc.eSprinklerType.DRIP
                 Case GenericCommManager.I18n.GetString("TEST_ROTOR_167")
                     spr = ETCalc.ETCalc.eSprinklerType.Rotor
                 Case GenericCommManager.I18n.GetString("TEST_SPRAY_169")
@@ -407,21 +407,21 @@ Public Class ETEnumStringConversion
     Public Function GetSoilTypeString(ByVal soilT As ETCalc.ETCalc.eSoilType) As String
         Try
             Select Case soilT
-                Case ETCalc.ETCalc.eSoilType.Sand
+                Case ETCalc.ETCalc.eSoilType.SOIL_SAND
                     Return GenericCommManager.I18n.GetString("TEST_SAND_174")
-                Case ETCalc.ETCalc.eSoilType.LoamySand
+                Case ETCalc.ETCalc.eSoilType.SOIL_LOAMSAND
                     Return GenericCommManager.I18n.GetString("TEST_LOAMSAN_175")
-                Case ETCalc.ETCalc.eSoilType.SandyLoam
+                Case ETCalc.ETCalc.eSoilType.SOIL_SANDLOAM
                     Return GenericCommManager.I18n.GetString("TEST_SANDLOA_176")
-                Case ETCalc.ETCalc.eSoilType.Loam
+                Case ETCalc.ETCalc.eSoilType.SOIL_LOAM
                     Return GenericCommManager.I18n.GetString("TEST_LOAM_177")
-                Case ETCalc.ETCalc.eSoilType.ClayLoam
+                Case ETCalc.ETCalc.eSoilType.SOIL_CLAYLOAM
                     Return GenericCommManager.I18n.GetString("TEST_CLAYLOA_178")
-                Case ETCalc.ETCalc.eSoilType.Silt
+                Case ETCalc.ETCalc.eSoilType.SOIL_SILT
                     Return GenericCommManager.I18n.GetString("TEST_SILT_179")
-                Case ETCalc.ETCalc.eSoilType.SiltClayLoam
+                Case ETCalc.ETCalc.eSoilType.SOIL_SILTCLAY
                     Return GenericCommManager.I18n.GetString("TEST_SILTCLA_180")
-                Case ETCalc.ETCalc.eSoilType.Clay
+                Case ETCalc.ETCalc.eSoilType.SOIL_CLAY
                     Return GenericCommManager.I18n.GetString("TEST_CLAY_181")
             End Select
 
@@ -439,21 +439,21 @@ Public Class ETEnumStringConversion
         Try
             Select Case SelValue
                 Case GenericCommManager.I18n.GetString("TEST_SAND_174")
-                    soilT = ETCalc.ETCalc.eSoilType.Sand
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_SAND
                 Case GenericCommManager.I18n.GetString("TEST_LOAMSAN_175")
-                    soilT = ETCalc.ETCalc.eSoilType.LoamySand
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_LOAMSAND
                 Case GenericCommManager.I18n.GetString("TEST_SANDLOA_176")
-                    soilT = ETCalc.ETCalc.eSoilType.SandyLoam
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_SANDLOAM
                 Case GenericCommManager.I18n.GetString("TEST_LOAM_177")
-                    soilT = ETCalc.ETCalc.eSoilType.Loam
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_LOAM
                 Case GenericCommManager.I18n.GetString("TEST_CLAYLOA_178")
-                    soilT = ETCalc.ETCalc.eSoilType.ClayLoam
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_CLAYLOAM
                 Case GenericCommManager.I18n.GetString("TEST_SILT_179")
-                    soilT = ETCalc.ETCalc.eSoilType.Silt
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_SILT
                 Case GenericCommManager.I18n.GetString("TEST_SILTCLA_180")
-                    soilT = ETCalc.ETCalc.eSoilType.SiltClayLoam
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_SILTCLAY
                 Case GenericCommManager.I18n.GetString("TEST_CLAY_181")
-                    soilT = ETCalc.ETCalc.eSoilType.Clay
+                    soilT = ETCalc.ETCalc.eSoilType.SOIL_CLAY
             End Select
 
             Return soilT
@@ -470,13 +470,13 @@ Public Class ETEnumStringConversion
     Public Function GetSunTypeString(ByVal sunT As ETCalc.ETCalc.eSunExposure) As String
         Try
             Select Case sunT
-                Case ETCalc.ETCalc.eSunExposure.FullShade
+                Case ETCalc.ETCalc.eSunExposure.SHADE_FULL
                     Return GenericCommManager.I18n.GetString("TEST_FULLSHA_187")
-                Case ETCalc.ETCalc.eSunExposure.PartialShade
+                Case ETCalc.ETCalc.eSunExposure.SHADE_PART
                     Return GenericCommManager.I18n.GetString("IMMS_PARTSHA_2068")
-                Case ETCalc.ETCalc.eSunExposure.FullSun
+                Case ETCalc.ETCalc.eSunExposure.SUN_FULL
                     Return GenericCommManager.I18n.GetString("TEST_FULLSUN_184")
-                Case ETCalc.ETCalc.eSunExposure.PartialSun
+                Case ETCalc.ETCalc.eSunExposure.SUN_PART
                     Return GenericCommManager.I18n.GetString("IMMS_PARTSUN_2069")
             End Select
 
@@ -494,13 +494,13 @@ Public Class ETEnumStringConversion
         Try
             Select Case selValue
                 Case GenericCommManager.I18n.GetString("TEST_FULLSHA_187")
-                    sunT = ETCalc.ETCalc.eSunExposure.FullShade
+                    sunT = ETCalc.ETCalc.eSunExposure.SHADE_FULL
                 Case GenericCommManager.I18n.GetString("IMMS_PARTSHA_2068")
-                    sunT = ETCalc.ETCalc.eSunExposure.PartialShade
+                    sunT = ETCalc.ETCalc.eSunExposure.SHADE_PART
                 Case GenericCommManager.I18n.GetString("TEST_FULLSUN_184")
-                    sunT = ETCalc.ETCalc.eSunExposure.FullSun
+                    sunT = ETCalc.ETCalc.eSunExposure.SUN_FULL
                 Case GenericCommManager.I18n.GetString("IMMS_PARTSUN_2069")
-                    sunT = ETCalc.ETCalc.eSunExposure.PartialSun
+                    sunT = ETCalc.ETCalc.eSunExposure.SUN_PART
             End Select
 
             Return sunT
@@ -517,11 +517,11 @@ Public Class ETEnumStringConversion
     Public Function GetMaturiyTypeString(ByVal mat As ETCalc.ETCalc.eMaturity) As String
         Try
             Select Case mat
-                Case ETCalc.ETCalc.eMaturity.Established
+                Case ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
                     Return GenericCommManager.I18n.GetString("TEST_ESTABLI_225")
                 ' New is bracketed because it is a Visual Basic keyword and cannot appear bare as
                 ' a member name.
-                Case ETCalc.ETCalc.eMaturity.[New]
+                Case ETCalc.ETCalc.eMaturity.NEW_PLANT
                     Return GenericCommManager.I18n.GetString("TEST_NEW_224")
             End Select
 
@@ -539,9 +539,9 @@ Public Class ETEnumStringConversion
         Try
             Select Case selValue
                 Case GenericCommManager.I18n.GetString("TEST_ESTABLI_225")
-                    mat = ETCalc.ETCalc.eMaturity.Established
+                    mat = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
                 Case GenericCommManager.I18n.GetString("TEST_NEW_224")
-                    mat = ETCalc.ETCalc.eMaturity.[New]
+                    mat = ETCalc.ETCalc.eMaturity.NEW_PLANT
             End Select
 
             Return mat

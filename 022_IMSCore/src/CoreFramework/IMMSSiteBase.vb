@@ -12,7 +12,6 @@ Imports System.Collections.ObjectModel
 Imports GenericCommManager.mdlDeclarations
 Imports GenericCommManager
 Imports Fenlazo.Surveyor.SurveyorGraphics.Tools
-Imports Fenlazo.Surveyor.SurveyorGraphics.Tools.ILinkableLocationGroupObject
 Imports IMSCore.CoreFramework.Enumerations
 
 Imports IMSCore.CoreFramework.Statics
@@ -297,13 +296,13 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public ReadOnly Property DisplayText() As String Implements ISystemDevice.DisplayText
+    Public ReadOnly Property DisplayText() As String Implements IIMMSCommander.DisplayText
         Get
             Return FullName
         End Get
     End Property
 
-    Public ReadOnly Property IMMSType() As IMMSEnums.IMMSCommandType_e Implements ISystemDevice.IMMSType
+    Public ReadOnly Property IMMSType() As ControllerEmulation.SharedLib.IMMSCommandType_e Implements IIMMSCommander.IMMSType
         Get
             Return IMMSEnums.IMMSCommandType_e.Site_e
         End Get
@@ -327,7 +326,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property SiteID() As Integer
+    Public Property SiteID() As Integer Implements ControllerEmulation.IETSite.SiteID
         Get
             Return m_SiteID
         End Get
@@ -492,7 +491,7 @@ Public MustInherit Class SiteBase
         Return Nothing
     End Function
 
-    Public Property Violations() As VerificationViolations
+    Public Property Violations() As VerificationViolations Implements IVerify.Violations
         Get
             Return m_VerViolations
         End Get
@@ -526,7 +525,7 @@ Public MustInherit Class SiteBase
     ''' </summary>
     ''' <returns>ControllerEmulation.FlowUnit_e</returns>
     ''' <remarks></remarks>
-    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e
+    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e Implements ISystemDevice.GetFlowUnits
 
         Try
             ' When System is Nothing, the exception is swallowed and the default enum value is
@@ -541,17 +540,17 @@ Public MustInherit Class SiteBase
 
 #Region "Database functions"
 
-    Public Function RefreshFromDB(ByRef conn As IDbConnection) As Boolean
+    Public Function RefreshFromDB(ByRef conn As IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
 
         Return False
     End Function
 
-    Public Function RefreshFromDB(ByRef conn As IDbConnection, ByVal getParam As Object) As Boolean
+    Public Function RefreshFromDB(ByRef conn As IDbConnection, ByVal getParam As Object) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
 
         Return False
     End Function
 
-    Public Function WriteToDB(ByRef Conn As IDbConnection) As Boolean Implements IIMMSCommander.WriteToDB
+    Public Function WriteToDB(ByRef Conn As IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.WriteToDB
 
         Try
 
@@ -649,7 +648,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Function GetPosition() As System.Drawing.PointF Implements ControllerEmulation.SharedLib.ILinkableObject.GetPosition
+    Public Function GetPosition() As System.Drawing.PointF Implements ControllerEmulation.IDrawableItem.GetPosition
 
         ' With no graphic, the position is the origin (0, 0).
         If m_SiteGraphicObject IsNot Nothing Then
@@ -685,7 +684,7 @@ Public MustInherit Class SiteBase
 
 #Region "Flow Verification"
 
-    Public Property Ver_SimFlow() As Single
+    Public Property Ver_SimFlow() As Single Implements IVerify.Ver_SimFlow
         Get
             Return m_SimFlow
         End Get
@@ -694,7 +693,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property Ver_Exclude() As Boolean
+    Public Property Ver_Exclude() As Boolean Implements IVerify.Ver_Exclude
         Get
             Return m_FlowVerExclude
         End Get
@@ -703,7 +702,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property Ver_FlowViolation() As Boolean
+    Public Property Ver_FlowViolation() As Boolean Implements IVerify.Ver_FlowViolation
         Get
             Return m_FlowViolation
         End Get
@@ -712,7 +711,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property Ver_FlowViolationStart() As DateTime
+    Public Property Ver_FlowViolationStart() As DateTime Implements IVerify.Ver_FlowViolationStart
         Get
             Return m_FlowViolationStart
         End Get
@@ -721,7 +720,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property Ver_FlowViolationEnd() As DateTime
+    Public Property Ver_FlowViolationEnd() As DateTime Implements IVerify.Ver_FlowViolationEnd
         Get
             Return m_FlowViolationEnd
         End Get
@@ -730,7 +729,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public ReadOnly Property Ver_WaterFlow() As Single
+    Public ReadOnly Property Ver_WaterFlow() As Single Implements IVerify.Ver_WaterFlow
         Get
             Try
                 Dim convRate As Double = 1
@@ -744,7 +743,7 @@ Public MustInherit Class SiteBase
                         convRate = 1
                     Case ControllerEmulation.WaterFlowSetting_e.LPM
                         convRate = 1 / 3.785
-                    Case ControllerEmulation.WaterFlowSetting_e.CMH
+                    Case ControllerEmulation.WaterFlowSetting_e.M3PH
                         convRate = 4.40286753930247
                 End Select
 
@@ -757,7 +756,7 @@ Public MustInherit Class SiteBase
         End Get
     End Property
 
-    Public Property Ver_WindowViolation() As Boolean
+    Public Property Ver_WindowViolation() As Boolean Implements IVerify.Ver_WindowViolation
         Get
             Return m_WindowViolation
         End Get
@@ -766,7 +765,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property Ver_WindowViolationEnd() As DateTime
+    Public Property Ver_WindowViolationEnd() As DateTime Implements IVerify.Ver_WindowViolationEnd
         Get
             Return m_WindowViolationEnd
         End Get
@@ -775,7 +774,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property Ver_WindowViolationStart() As DateTime
+    Public Property Ver_WindowViolationStart() As DateTime Implements IVerify.Ver_WindowViolationStart
         Get
             Return m_WindowViolationStart
         End Get
@@ -784,7 +783,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property Ver_IsRunning() As Boolean
+    Public Property Ver_IsRunning() As Boolean Implements IVerify.Ver_IsRunning
         Get
             Return m_IsRunning
         End Get
@@ -802,7 +801,7 @@ Public MustInherit Class SiteBase
     ''' </summary>
     ''' <returns>String</returns>
     ''' <remarks></remarks>
-    Public Function GetName() As String Implements ControllerEmulation.SharedLib.INamedEntity.GetName
+    Public Function GetName() As String Implements ILinkableLocationGroupObject.GetName
         Return FullName
     End Function
 
@@ -811,7 +810,7 @@ Public MustInherit Class SiteBase
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetMapText() As String Implements ControllerEmulation.SharedLib.IMappable.GetMapText
+    Public Function GetMapText() As String Implements ILinkableLocationGroupObject.GetMapText
         Try
             Return GetName()
         Catch ex As Exception
@@ -820,14 +819,14 @@ Public MustInherit Class SiteBase
     End Function
 
 
-    Public ReadOnly Property GraphicObjectRef() As Object Implements ControllerEmulation.SharedLib.IMappable.GraphicObjectRef
+    Public ReadOnly Property GraphicObjectRef() As Object Implements ILinkableLocationGroupObject.GraphicObjectRef
         Get
             ' This is the most recently added graphic. GraphicObjectRefs must be set first.
             Return GraphicObjectRefs.LastObject
         End Get
     End Property
 
-    Public Property GraphicObjectRefs() As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMKeyedGraphicItemsCollection Implements ControllerEmulation.SharedLib.IMappable.GraphicObjectRefs
+    Public Property GraphicObjectRefs() As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMKeyedGraphicItemsCollection Implements ILinkableLocationGroupObject.GraphicObjectRefs
         Get
             Return m_SMGraphicObjects
         End Get
@@ -837,7 +836,7 @@ Public MustInherit Class SiteBase
     End Property
 
 
-    Public Function GetMapURI() As String Implements IMapReference.GetMapURI, ControllerEmulation.SharedLib.IMappable.GetMapURI
+    Public Function GetMapURI() As String Implements IMapReference.GetMapURI
         ' The empty string comes back only when neither the site nor its System has a map
         ' reference.
         If Not Me.MapReference Is Nothing Then
@@ -847,11 +846,11 @@ Public MustInherit Class SiteBase
         Return ""
     End Function
 
-    Public Function GetMapRef() As SMMapReference Implements IMapReference.GetMapRef, ControllerEmulation.SharedLib.IMappable.GetMapRef
+    Public Function GetMapRef() As SMMapReference Implements IMapReference.GetMapRef
         Return MapReference
     End Function
 
-    Public ReadOnly Property Key() As String Implements ControllerEmulation.SharedLib.INamedEntity.Key
+    Public ReadOnly Property Key() As String Implements ILinkableLocationGroupObject.Key
         Get
             ' With SiteID 42, this is LocationGroupKey followed by "42". The key is unique only
             ' while SiteID is unique.
@@ -859,14 +858,14 @@ Public MustInherit Class SiteBase
         End Get
     End Property
 
-    Public ReadOnly Property LinkStatus() As Boolean Implements ControllerEmulation.SharedLib.IMappable.LinkStatus
+    Public ReadOnly Property LinkStatus() As Boolean
         Get
             ' A site counts as linked once at least one map graphic is attached.
             Return Me.GraphicObjectRefs.Count > 0
         End Get
     End Property
 
-    Public Property MapTreeNode() As TreeNode Implements ControllerEmulation.SharedLib.IMappable.MapTreeNode
+    Public Property MapTreeNode() As TreeNode
         Get
             Return m_TreeNode
         End Get
@@ -881,7 +880,7 @@ Public MustInherit Class SiteBase
         End Get
     End Property
 
-    Public Function GetCentralObjectType() As SMDeclarations.CentralObjectTypes Implements ControllerEmulation.SharedLib.IMapReference.GetCentralObjectType
+    Public Function GetCentralObjectType() As SMDeclarations.CentralObjectTypes
         Return SMDeclarations.CentralObjectTypes.LocationGroup
     End Function
 
@@ -889,7 +888,7 @@ Public MustInherit Class SiteBase
 
 #Region "IMapReference"
 
-    Public Property IPAddress As String Implements ControllerEmulation.SharedLib.IMapReference.IPAddress
+    Public Property IPAddress As String
         Get
             Return m_IPAddress
         End Get
@@ -902,7 +901,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property IPPort As Integer Implements ControllerEmulation.SharedLib.IMapReference.IPPort
+    Public Property IPPort As Integer
         Get
             Return m_IPPort
         End Get
@@ -914,7 +913,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Property ComPort As Short Implements ControllerEmulation.SharedLib.IMapReference.ComPort
+    Public Property ComPort As Short
         Get
             Return m_ComPort
         End Get
@@ -926,7 +925,7 @@ Public MustInherit Class SiteBase
         End Set
     End Property
 
-    Public Sub SetDataStatus(ds As ControllerEmulation.SharedLib.DataStatus_e) Implements ControllerEmulation.SharedLib.IDataObject.SetDataStatus
+    Public Sub SetDataStatus(ds As ControllerEmulation.SharedLib.DataStatus_e)
         ' This bypasses IsNewstatusValid and never marks System as modified.
         m_dataStatus = ds
     End Sub
@@ -1017,6 +1016,13 @@ End Class
 ''' </summary>
 Public Class StartTimeIMMS
     Inherits ControllerEmulation.StartTime
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal start As String, ByVal id As Integer, ByVal ilocID As Integer, ByVal prog As ControllerEmulation.IProgram)
+        MyBase.New(start, id, ilocID, prog)
+    End Sub
 
     Public Overrides Property StartTime As String
         Get

@@ -113,7 +113,7 @@ Public Class IMMSSystem
         Return p
     End Function
 
-    Public Sub ClearETSiteETSources()
+    Public Sub ClearETSiteETSources() Implements ControllerEmulation.IETSystem.ClearETSiteETSources
         Try
             For Each siteobj As SiteBase In SystemSites
                 ' Every site must implement IETSite. The first site that fails the cast ends the
@@ -238,7 +238,7 @@ Public Class IMMSSystem
         Dim rtnidbMap As String
         Try
             'Maps
-            For Each r As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMMapReference In Maps
+            For Each r As SMMapReference In Maps
                 ' The first map flagged IsRootMap wins. Returns "" when none is flagged, and
                 ' Nothing if Maps itself is Nothing.
                 If r.IsRootMap Then
@@ -508,7 +508,7 @@ Public Class IMMSSystem
                     ' type. Every other iCtType counts all typed controllers, whatever their
                     ' class.
                     Select Case iCtType
-                        Case IMMSEnums.ControllerType_e.ACC
+                        Case IMMSEnums.ControllerType_e.ACC_Controller
                             If TypeOf c Is ACCController AndAlso c.ControllerType <> IMMSEnums.ControllerType_e.No_Controller Then cCount += 1
                         Case IMMSEnums.ControllerType_e.B
                             If TypeOf c Is BController AndAlso c.ControllerType <> IMMSEnums.ControllerType_e.No_Controller Then cCount += 1
@@ -679,11 +679,9 @@ Public Class IMMSSystem
 
     End Sub
 
-    Private m_arNextIDs() As Integer
+    Private m_arNextIDs(IMMSEnums.TableType.ACCFlowTotals_tt_e) As Integer
     ''' <summary>
-    ''' The array is indexed by the TableType value, so it must be allocated large enough for every
-    ''' TableType before use. There is no guard; an unallocated array or an out-of-range index
-    ''' throws to the caller.
+    ''' The array is indexed by the TableType value and holds one next ID for every TableType.
     ''' </summary>
     Default Public Property NextID(ByVal tt As IMMSEnums.TableType) As Integer
         Get
@@ -849,12 +847,12 @@ Public Class IMMSSystem
                 For Each tsk As GenericCommManager.SystemTask In ComMGR.TaskMGR.SystemTasks
                     If TypeOf tsk Is GenericCommManager.AlarmSyncTask Then
                         CType(tsk, GenericCommManager.AlarmSyncTask).IntervalValue = value
-                        ' OneDay maps to a Daily interval type, None maps to IntervalType.None,
+                        ' Daily maps to a Daily interval type, UseAutoSync leaves the type as it is,
                         ' and every other interval uses the type value given in the Case Else.
                         ' IntervalValue is written first in every case.
-                        If value <> GenericCommManager.mdlDeclarations.AlarmSyncInterval_e.None Then
+                        If value <> GenericCommManager.mdlDeclarations.AlarmSyncInterval_e.UseAutoSync Then
                             Select Case value
-                                Case GenericCommManager.mdlDeclarations.AlarmSyncInterval_e.OneDay
+                                Case GenericCommManager.mdlDeclarations.AlarmSyncInterval_e.Daily
                                     CType(tsk, GenericCommManager.AlarmSyncTask).IntervalType = GenericCommManager.IntervalType.Daily
                                 Case Else
                                     CType(tsk, GenericCommManager.AlarmSyncTask).IntervalType = CType(1, GenericCommManager.IntervalType)
@@ -880,11 +878,11 @@ Public Class IMMSSystem
                     If TypeOf tsk Is GenericCommManager.AutoSyncTask Then
                         CType(tsk, GenericCommManager.AutoSyncTask).IntervalValue = value
                         ' For None, only IntervalValue is updated; the task's IntervalType keeps
-                        ' whatever it held before. OneDay maps to Daily and every other value to
+                        ' whatever it held before. Daily maps to Daily and every other value to
                         ' Hourly.
                         If value <> GenericCommManager.mdlDeclarations.SyncInterval_e.None Then
                             Select Case value
-                                Case GenericCommManager.mdlDeclarations.SyncInterval_e.OneDay
+                                Case GenericCommManager.mdlDeclarations.SyncInterval_e.Daily
                                     CType(tsk, GenericCommManager.AutoSyncTask).IntervalType = GenericCommManager.IntervalType.Daily
                                 Case Else
                                     CType(tsk, GenericCommManager.AutoSyncTask).IntervalType = GenericCommManager.IntervalType.Hourly
@@ -1011,13 +1009,13 @@ Public Class IMMSSystem
 
 #Region " ILinkableClientObject Implementation - Note System Obj does not directly Implement ILinkableClientObject "
 
-    Public ReadOnly Property DisplayText() As String Implements GenericCommManager.mdlDeclarations.ISystemDevice.DisplayText
+    Public ReadOnly Property DisplayText() As String Implements IIMMSCommander.DisplayText
         Get
             Return m_strSystemName
         End Get
     End Property
 
-    Public ReadOnly Property IMMSType() As IMMSEnums.IMMSCommandType_e Implements GenericCommManager.mdlDeclarations.ISystemDevice.IMMSType
+    Public ReadOnly Property IMMSType() As ControllerEmulation.SharedLib.IMMSCommandType_e Implements IIMMSCommander.IMMSType
         Get
             Return IMMSEnums.IMMSCommandType_e.System_e
         End Get
@@ -1080,7 +1078,7 @@ Public Class IMMSSystem
         End Try
     End Function
 
-    Public Function GetETSource(ByVal iSourceID As Integer) As IETController
+    Public Function GetETSource(ByVal iSourceID As Integer) As IETController Implements ControllerEmulation.IETSystem.GetETSource
         Try
             For Each s As SiteBase In Me.SystemSites
                 For Each ctrlr As ControllerBase In CType(s, SiteBase).SiteControllers
@@ -1096,7 +1094,7 @@ Public Class IMMSSystem
     End Function
 
 
-    Public Function GetAllETDependents(ByVal ctlrID As Integer) As System.Collections.ObjectModel.Collection(Of IETController)
+    Public Function GetAllETDependents(ByVal ctlrID As Integer) As System.Collections.ObjectModel.Collection(Of IETController) Implements IETSystem.GetAllETDependents
         Try
             Dim colETExcludedControllers As ObjectModel.Collection(Of IETController) = New ObjectModel.Collection(Of IETController)
             For Each s As SiteBase In SystemSites
@@ -1118,7 +1116,7 @@ Public Class IMMSSystem
     End Function
 
     'It is assumed that with no ID param, we want all ET dependents associated with the system
-    Public Function GetAllETDependents() As System.Collections.ObjectModel.Collection(Of IETController)
+    Public Function GetAllETDependents() As System.Collections.ObjectModel.Collection(Of IETController) Implements IETSystem.GetAllETDependents
 
         ' get a list of controllers that are dependents -- remember that a source only has itself
         'as a source. 
@@ -1141,7 +1139,7 @@ Public Class IMMSSystem
         End Try
 
     End Function
-    Public Function GetAllETSources() As System.Collections.ObjectModel.Collection(Of IETController)
+    Public Function GetAllETSources() As System.Collections.ObjectModel.Collection(Of IETController) Implements ControllerEmulation.IETSystem.GetAllETSources
         Try
             Dim colETSources As ObjectModel.Collection(Of IETController) = New ObjectModel.Collection(Of IETController)
             For Each s As SiteBase In SystemSites
@@ -1159,7 +1157,7 @@ Public Class IMMSSystem
             uEx.HandleException(ex, True)
         End Try
     End Function
-    Public Function GetAllETControllers() As System.Collections.ObjectModel.Collection(Of IETController)
+    Public Function GetAllETControllers() As System.Collections.ObjectModel.Collection(Of IETController) Implements ControllerEmulation.IETSystem.GetAllETControllers
         Try
             Dim colETControllers As ObjectModel.Collection(Of IETController) = New ObjectModel.Collection(Of IETController)
             For Each s As SiteBase In SystemSites
@@ -1206,7 +1204,7 @@ Public Class IMMSSystem
 
 #Region " IVerify Implementation "
 
-    Public Function AddViolation(ByVal EntityType As String, ByVal entityID As Long, ByVal ViolationLevel As ControllerEmulation.ViolationLevel_e, ByVal ViolationType As ControllerEmulation.ViolationType_e, ByVal ViolationStart As Date, ByVal ViolationEnd As Date) As Object Implements IVerify.AddViolation
+    Public Function AddViolation(ByVal EntityType As String, ByVal entityID As Long, ByVal ViolationLevel As ViolationLevel_e, ByVal ViolationType As ViolationType_e, ByVal ViolationStart As Date, ByVal ViolationEnd As Date) As Object Implements IVerify.AddViolation
         Dim v As VerificationViolation = New VerificationViolation
         v.EntityName = EntityType
         v.ViolationLevel = ViolationLevel
@@ -1241,7 +1239,7 @@ Public Class IMMSSystem
     End Function
 
     Dim m_objViolations As VerificationViolations
-    Public Property Violations() As VerificationViolations
+    Public Property Violations() As VerificationViolations Implements IVerify.Violations
         Get
             Return m_objViolations
         End Get
@@ -1289,14 +1287,14 @@ Public Class IMMSSystem
             uex.HandleException(ex, True)
         End Try
     End Sub
-    Public ReadOnly Property IsLoading() As Boolean Implements IIMMSCommander.IsLoading
+    Public ReadOnly Property IsLoading() As Boolean
         Get
             ' Reads the shared LoadStatusManager flag, not state owned by this instance.
             Return SharedLib.LoadStatusManager.IsLoading
         End Get
     End Property
     Dim m_blnIsLoaded As Boolean
-    Public Property IsLoaded() As Boolean Implements IIMMSCommander.IsLoaded
+    Public Property IsLoaded() As Boolean
         Get
             Return m_blnIsLoaded
         End Get
@@ -1305,7 +1303,7 @@ Public Class IMMSSystem
         End Set
     End Property
     Dim m_blnIsSaving As Boolean
-    Public Property IsSaving() As Boolean Implements IIMMSCommander.IsSaving
+    Public Property IsSaving() As Boolean
         Get
             Return m_blnIsSaving
         End Get
@@ -1314,7 +1312,7 @@ Public Class IMMSSystem
         End Set
     End Property
     Dim m_blnIsCommunicating As Boolean
-    Public ReadOnly Property IsCommunicating() As Boolean Implements IIMMSCommander.IsCommunicating
+    Public ReadOnly Property IsCommunicating() As Boolean
         Get
             Return m_blnIsCommunicating
         End Get
@@ -1359,7 +1357,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e Implements IIMMSCommander.GetFlowUnits
+    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e Implements GenericCommManager.mdlDeclarations.ISystemDevice.GetFlowUnits
         Return m_eWaterFlowUnit
     End Function
 
@@ -1407,7 +1405,7 @@ Public Class IMMSSystem
 
 #Region " IIMMSCommander Implementation "
 
-    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements IIMMSCommander.RefreshFromDB
+    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
         Try
             ' Sites, notes, non-water windows and plants are emptied before GetSystem reloads
             ' them, so a reload does not append duplicates. DeletedSystemSites and
@@ -1423,12 +1421,12 @@ Public Class IMMSSystem
             uEx.HandleException(ex, True)
         End Try
     End Function
-    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean Implements IIMMSCommander.RefreshFromDB
+    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
     End Function
 #End Region
     Public Function SaveMaps(ByVal conn As SqlConnection) As Boolean
         Try
-            For Each m As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMMapReference In Me.Maps
+            For Each m As SMMapReference In Me.Maps
                 ' Only New_Data, Deleted and Modified maps are written; maps in any other state
                 ' are left alone.
                 Select Case m.DataStatus
@@ -1464,7 +1462,7 @@ Public Class IMMSSystem
                 End If
             End If
 
-            For Each m As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMMapReference In Me.Maps
+            For Each m As SMMapReference In Me.Maps
                 Select Case m.DataStatus
                     Case SharedLib.DataStatus_e.New_Data
                         IMMSSQLDBAccess.IMMSSQL2005DBAccess.AddMap(sqlConn, m)
@@ -1499,7 +1497,7 @@ Public Class IMMSSystem
                 End If
             End If
 
-            For Each m As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMMapReference In Me.Maps
+            For Each m As SMMapReference In Me.Maps
                 Select Case m.DataStatus
                     Case SharedLib.DataStatus_e.New_Data
                         Call IMMSSQLDBAccess.IMMSSQL2005DBAccess.AddMap(oleConn, m)
@@ -1526,7 +1524,7 @@ Public Class IMMSSystem
 
     Public Function WriteToDB( _
     ByRef Conn As System.Data.IDbConnection) _
-    As Boolean Implements IIMMSCommander.WriteToDB
+    As Boolean Implements ControllerEmulation.SharedLib.IDataObject.WriteToDB
         Dim blnSaved As Boolean
         Try
             If Conn Is Nothing Then Return False
@@ -1585,7 +1583,7 @@ Public Class IMMSSystem
     End Function
 #Region " Fenlazo SystemBin Shared System Interface Implementation "
     Dim m_objGraphicObject As ControllerEmulation.BrivanixGraphicObject
-    Public Property GraphicObject() As ControllerEmulation.EmuRectangleGraphic
+    Public Property GraphicObject() As ControllerEmulation.EmuRectangleGraphic Implements ControllerEmulation.IETSystem.GraphicObject
         Get
             Return m_objGraphicObject
         End Get
@@ -1594,14 +1592,14 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Public Function GetPosition() As System.Drawing.PointF
+    Public Function GetPosition() As System.Drawing.PointF Implements ControllerEmulation.IETSystem.GetPosition
         ' Returns the graphic's position, or (0,0) when no graphic is attached.
         If m_objGraphicObject IsNot Nothing Then Return m_objGraphicObject.GetPosition()
         Return New System.Drawing.PointF
     End Function
 
     Dim m_sngVer_SimFlow As Single
-    Public Property Ver_SimFlow() As Single
+    Public Property Ver_SimFlow() As Single Implements IVerify.Ver_SimFlow
         Get
             Return m_sngVer_SimFlow
         End Get
@@ -1611,7 +1609,7 @@ Public Class IMMSSystem
     End Property
 
     Dim m_blnVer_Exclude As Boolean
-    Public Property Ver_Exclude() As Boolean
+    Public Property Ver_Exclude() As Boolean Implements IVerify.Ver_Exclude
         Get
             Return m_blnVer_Exclude
         End Get
@@ -1621,7 +1619,7 @@ Public Class IMMSSystem
     End Property
 
     Dim m_datVer_FlowViolationStart As DateTime
-    Public Property Ver_FlowViolationStart() As Date
+    Public Property Ver_FlowViolationStart() As Date Implements IVerify.Ver_FlowViolationStart
         Get
             Return m_datVer_FlowViolationStart
         End Get
@@ -1630,7 +1628,7 @@ Public Class IMMSSystem
         End Set
     End Property
     Dim m_blnVer_FlowViolation As Boolean
-    Public Property Ver_FlowViolation() As Boolean
+    Public Property Ver_FlowViolation() As Boolean Implements IVerify.Ver_FlowViolation
         Get
             Return m_blnVer_FlowViolation
         End Get
@@ -1640,7 +1638,7 @@ Public Class IMMSSystem
     End Property
 
     Dim m_datVer_FlowViolationEnd As DateTime
-    Public Property Ver_FlowViolationEnd() As Date
+    Public Property Ver_FlowViolationEnd() As Date Implements IVerify.Ver_FlowViolationEnd
         Get
             Return m_datVer_FlowViolationEnd
         End Get
@@ -1649,18 +1647,17 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Public Property Ver_WaterFlow() As Single
+    Public ReadOnly Property Ver_WaterFlow() As Single Implements IVerify.Ver_WaterFlow
         Get
             Try
                 Dim MultiplyBy As Double = 1
-                ' MaxWaterFlow is scaled by the factor for the current WaterFlowUnit. For example,
-                ' 100 with Gallons returns 26.42, 100 with ImperialGallons returns 440.29, and
-                ' CubicMeters returns 100 unchanged. Assignments are ignored.
+                ' MaxWaterFlow is scaled by the factor for the current WaterFlowUnit. For
+                ' example, 100 with LPM returns 26.42, 100 with ImperialGallons returns 440.29, and
+                ' GPM returns 100 unchanged.
                 Select Case WaterFlowUnit
-                    Case ControllerEmulation.FlowUnit_e.CubicMeters
-                        'Nothing to do, clearly this case is only stated to show
-                        'that MaxWaterFlow units was originally Cubic Meters.
-                    Case ControllerEmulation.FlowUnit_e.Gallons
+                    Case ControllerEmulation.FlowUnit_e.GPM
+                        'Nothing to do.
+                    Case ControllerEmulation.FlowUnit_e.LPM
                         MultiplyBy = 0.2642007926023778
                     Case ControllerEmulation.FlowUnit_e.ImperialGallons
                         MultiplyBy = 4.40286753930247
@@ -1669,9 +1666,6 @@ Public Class IMMSSystem
             Catch ex As Exception
             End Try
         End Get
-        Set(ByVal value As Single)
-            '**** discontinued
-        End Set
     End Property
     Dim m_intMaxWaterFlow As Integer
     Public Property MaxWaterFlow() As Integer
@@ -1684,7 +1678,7 @@ Public Class IMMSSystem
     End Property
 
     Dim m_blnVer_WindowViolation As Boolean
-    Public Property Ver_WindowViolation() As Boolean
+    Public Property Ver_WindowViolation() As Boolean Implements IVerify.Ver_WindowViolation
         Get
             Return m_blnVer_WindowViolation
         End Get
@@ -1694,7 +1688,7 @@ Public Class IMMSSystem
     End Property
 
     Dim m_datVer_WindowViolationEnd As DateTime
-    Public Property Ver_WindowViolationEnd() As Date
+    Public Property Ver_WindowViolationEnd() As Date Implements IVerify.Ver_WindowViolationEnd
         Get
             Return m_datVer_WindowViolationEnd
         End Get
@@ -1704,7 +1698,7 @@ Public Class IMMSSystem
     End Property
 
     Dim m_datVer_WindowViolationStart As Date
-    Public Property Ver_WindowViolationStart() As Date
+    Public Property Ver_WindowViolationStart() As Date Implements IVerify.Ver_WindowViolationStart
         Get
             Return m_datVer_WindowViolationStart
         End Get
@@ -1714,7 +1708,7 @@ Public Class IMMSSystem
     End Property
 
     Dim m_blnVer_IsRunning As Boolean
-    Public Property Ver_IsRunning() As Boolean
+    Public Property Ver_IsRunning() As Boolean Implements IVerify.Ver_IsRunning
         Get
             Return m_blnVer_IsRunning
         End Get
@@ -1765,7 +1759,7 @@ Public Class IMMSSystem
     Private Sub ComMGR_PostDetailedProgressInfo(ByVal sender As Object, ByVal info As String) Handles _comMGR.PostDetailedProgressInfo
     End Sub
 
-    Public Function HasACCControllers() As Boolean
+    Public Function HasACCControllers() As Boolean Implements ControllerEmulation.IETSystem.HasACCControllers
         Try
             For Each obj As SiteBase In SystemSites
                 ' Only comm-enabled ACC sites are considered. The first controller found returns
@@ -1781,7 +1775,7 @@ Public Class IMMSSystem
         End Try
     End Function
 
-    Public Function HasSiCiControllers() As Boolean
+    Public Function HasSiCiControllers() As Boolean Implements ControllerEmulation.IETSystem.HasSiCiControllers
         Try
             For Each obj As SiteBase In SystemSites
                 ' Same test as HasACCControllers, for comm-enabled conventional sites.
@@ -1796,7 +1790,7 @@ Public Class IMMSSystem
         End Try
     End Function
 
-    Public Sub AddCmdToQueue(ByVal cmd As Object)
+    Public Sub AddCmdToQueue(ByVal cmd As Object) Implements ControllerEmulation.IETSystem.AddCmdToQueue
         Try
             If cmd IsNot Nothing AndAlso TypeOf cmd Is GenericCommManager.mdlDeclarations.CommAction Then
                 ' Only one command can wait at a time. A CommAction is queued only when the queue
@@ -1834,7 +1828,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Public Function RemoveCmdFromQueue() As Object
+    Public Function RemoveCmdFromQueue() As Object Implements ControllerEmulation.IETSystem.RemoveCmdFromQueue
         Try
             SyncLock CType(m_colQueuedCommands, ICollection).SyncRoot
                 ' Returns Nothing when the queue is empty or unassigned.
@@ -2792,7 +2786,7 @@ Public Class IMMSSystem
         End Try
     End Function
 
-    Public Function GetControllersBySite(ByVal siteKey As String) As System.Collections.Generic.List(Of Fenlazo.Surveyor.SurveyorGraphics.Tools.ILinkableControllerObject)
+    Public Function GetControllersBySite(ByVal siteKey As String) As ICollection Implements IFenlazoCentralDatabase.GetControllersBySite
         Try
             Dim ctlrList As System.Collections.Generic.List(Of Fenlazo.Surveyor.SurveyorGraphics.Tools.ILinkableControllerObject) = New System.Collections.Generic.List(Of Fenlazo.Surveyor.SurveyorGraphics.Tools.ILinkableControllerObject)
 
@@ -2847,7 +2841,7 @@ Public Class IMMSSystem
 
 #Region " IETSystem implementation "
 
-    Public Sub ClearETSources() Implements ControllerEmulation.IETSystem.ClearETSources
+    Public Sub ClearETSources()
         Try
 
         Catch ex As Exception

@@ -302,7 +302,7 @@ Namespace CoreFramework
         ''' <param name="dtDate2">End of time period</param>
         ''' <returns>True if active, False if not</returns>
         ''' <remarks></remarks>
-        Public Function IsActiveAtTime(ByVal dtDate1 As Date, ByVal dtDate2 As Date) As Boolean
+        Public Function IsActiveAtTime(ByVal dtDate1 As Date, ByVal dtDate2 As Date) As Boolean Implements ControllerEmulation.IIMMSNonWaterWindow.IsActiveAtTime
             Dim startTime1, endTime1, startTime2, endTime2 As Date
             Dim LastStartTime As Date
             Dim LastEndTime As Date
@@ -390,7 +390,7 @@ Namespace CoreFramework
             End Get
         End Property
 
-        Public Property NonWaterWindowID() As Integer Implements IIMMSNonWaterWindow.NonWaterWindowID
+        Public Property NonWaterWindowID() As Integer
             Get
                 Return m_intNonWaterWindowID
             End Get
@@ -447,7 +447,7 @@ Namespace CoreFramework
 
             End Set
         End Property
-        Public Property GraphicObject() As EmuRectangleGraphic
+        Public Property GraphicObject() As EmuRectangleGraphic Implements ControllerEmulation.IIMMSNonWaterWindow.GraphicObject
             Get
                 Return DirectCast(m_graphicObject, EmuRectangleGraphic)
             End Get
@@ -455,7 +455,7 @@ Namespace CoreFramework
                 m_graphicObject = Value
             End Set
         End Property
-        Public Function GetPosition() As System.Drawing.PointF
+        Public Function GetPosition() As System.Drawing.PointF Implements ControllerEmulation.IIMMSNonWaterWindow.GetPosition
             ' Without a graphic the position is (0,0).
             If Not Me.m_graphicObject Is Nothing Then
                 Return Me.m_graphicObject.GetPosition
@@ -484,7 +484,7 @@ Namespace CoreFramework
         End Property
 
 
-        Public Overridable Property RepeatType() As RepeatType_rt Implements IIMMSNonWaterWindow.RepeatType
+        Public Overridable Property RepeatType() As RepeatType_rt
             Get
                 Return m_rtRepeat
             End Get
@@ -500,7 +500,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Property Note() As String Implements IIMMSNonWaterWindow.Note
+        Public Property Note() As String
 
             Get
                 Return m_strNote
@@ -518,7 +518,7 @@ Namespace CoreFramework
         End Property
 
         Private m_dsDataStatus As DataStatus_e
-        Public Property DataStatus() As DataStatus_e
+        Public Property DataStatus() As DataStatus_e Implements ControllerEmulation.SharedLib.IDataObject.DataStatus
             Get
                 Return m_dsDataStatus
             End Get
@@ -556,7 +556,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Sub SetDataStatus(ByVal ds As DataStatus_e) Implements ControllerEmulation.SharedLib.IDataObject.SetDataStatus
+        Public Sub SetDataStatus(ByVal ds As DataStatus_e)
             Try
                 ' Only ACC windows are affected. This path skips IsNewstatusValid, so any
                 ' different status is taken, and for other windows the call does nothing.

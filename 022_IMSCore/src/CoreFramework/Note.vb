@@ -34,7 +34,7 @@ Namespace CoreFramework
             End Set
 
         End Property
-        Public Property SystemDevice() As ISystemDevice Implements IDataObject.SystemDevice
+        Public Property SystemDevice() As ISystemDevice
             Get
                 Return mISystemDevice
             End Get
@@ -134,7 +134,7 @@ Namespace CoreFramework
                 End If
             End Set
         End Property
-        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements IDataObject.RefreshFromDB
+        Public Overloads Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements IDataObject.RefreshFromDB
 
         End Function
         Public Overloads Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean Implements IDataObject.RefreshFromDB
@@ -274,7 +274,7 @@ Namespace CoreFramework
                                 ' is due on 31 Mar but on no day in April.
                                 If DateValue(CType(dtVal, String)) = DateValue(CType(dtEventDate.Date, String)) Then
                                     retVal.Add(tmp)
-                                ElseIf Day(dtVal) = Day(dtEventDate.Date) Then
+                                ElseIf DateAndTime.Day(dtVal) = DateAndTime.Day(dtEventDate.Date) Then
                                     retVal.Add(tmp)
                                 End If
                             Case EnumNoteRecurrence.Yearly
@@ -284,7 +284,7 @@ Namespace CoreFramework
                                 If Year(dtVal) >= Year(dtEventDate) Then
                                     'same month and day
                                     If Month(dtVal) = Month(dtEventDate) And _
-                                        Day(dtVal) = Day(dtEventDate) Then
+                                        DateAndTime.Day(dtVal) = DateAndTime.Day(dtEventDate) Then
                                         retVal.Add(tmp)
                                     End If
                                 End If
@@ -313,14 +313,14 @@ Namespace CoreFramework
                             Case EnumNoteRecurrence.Monthly
                                 If DateValue(CType(dtVal, String)) = DateValue(CType(dtEventDate, String)) Then
                                     Return objNotes
-                                ElseIf Day(dtVal) = Day(dtEventDate) Then
+                                ElseIf DateAndTime.Day(dtVal) = DateAndTime.Day(dtEventDate) Then
                                     Return objNotes
                                 End If
                             Case EnumNoteRecurrence.Yearly
                                 If Year(dtVal) >= Year(dtEventDate) Then
                                     'same month and day
                                     If Month(dtVal) = Month(dtEventDate) And _
-                                        Day(dtVal) = Day(dtEventDate) Then
+                                        DateAndTime.Day(dtVal) = DateAndTime.Day(dtEventDate) Then
                                         Return objNotes
                                     End If
                                 End If
@@ -383,7 +383,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
+        Public Overloads Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
 
         End Function
         Public Overloads Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
@@ -481,7 +481,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
+        Public Overloads Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
             Try
 
             Catch ex As Exception
@@ -546,7 +546,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
+        Public Overloads Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
             Try
 
             Catch ex As Exception

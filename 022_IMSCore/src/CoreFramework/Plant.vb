@@ -21,8 +21,8 @@ Namespace CoreFramework
 #Region "Member Variables"
 
     Private m_PlantID As Integer
-    Private m_PlantType As ETCalc.ETCalc.ePlantType = ETCalc.ETCalc.ePlantType.Generic
-    Private m_Variety As ETCalc.ETCalc.eVariety = ETCalc.ETCalc.eVariety.Generic
+    Private m_PlantType As ETCalc.ETCalc.ePlantType = ETCalc.ETCalc.ePlantType.GRASS
+    Private m_Variety As ETCalc.ETCalc.eVariety = ETCalc.ETCalc.eVariety.GRASS_BERMUDA
     Private m_Name As String = ""
     ''' <summary>
     ''' Defaults are a Kc of 0.7 and a root depth of 0.6 ft.

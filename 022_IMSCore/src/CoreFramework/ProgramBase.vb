@@ -71,7 +71,7 @@ Namespace CoreFramework
             RaiseEvent RefreshProgramTotals()
         End Sub
 
-        Public Property IsETProgram As Boolean Implements IETProgram.IsETProgram
+        Public Property IsETProgram As Boolean
             Get
                 Return _IsETProgramStatus
             End Get
@@ -111,7 +111,7 @@ Namespace CoreFramework
         ''' and is not ET-enabled reaches the end without a Return and gets 0.0. Any exception gives
         ''' 1.0.
         ''' </summary>
-        Public Function GetRuntimeScaleFactor() As Double Implements IETProgram.GetRuntimeScaleFactor
+        Public Function GetRuntimeScaleFactor() As Double
 
             Try
 
@@ -239,7 +239,7 @@ Namespace CoreFramework
                 Me.myModifiedFlag = Value
             End Set
         End Property
-        Public Property ProgramStackOverlapSetting() As ProgramStackOverlapSetting
+        Public Property ProgramStackOverlapSetting() As ProgramStackOverlapSetting Implements IETProgram.ProgramStackOverlapSetting
             Get
                 Return myProg_SOS_Setting
             End Get
@@ -448,7 +448,7 @@ Namespace CoreFramework
             End Try
         End Sub
 
-        Public ReadOnly Property AllSubEvents() As EMUSubEvents
+        Public ReadOnly Property AllSubEvents() As EMUSubEvents Implements IETProgram.AllSubEvents
             Get
                 Return GetAllSubEvents()
             End Get
@@ -480,7 +480,7 @@ Namespace CoreFramework
             End Try
         End Function 'GetAllSubEvents()
 
-        Public Property StartTimeProgramBands() As StartTimeProgramBands
+        Public Property StartTimeProgramBands() As StartTimeProgramBands Implements IETProgram.StartTimeProgramBands
             Get
                 Return Me.mySTPB
             End Get
@@ -493,7 +493,7 @@ Namespace CoreFramework
         ''' The "1/1/1900" default means today. An unknown schedule mode returns Nothing; otherwise
         ''' the result is a date string or "NONE".
         ''' </summary>
-        Public Function NextWaterDate(Optional ByVal fromDate As String = "1/1/1900") As String
+        Public Function NextWaterDate(Optional ByVal fromDate As String = "1/1/1900") As String Implements IETProgram.NextWaterDate
             'Gets date in String format
             If fromDate = "1/1/1900" Then fromDate = CType(Now, System.DateTime).ToShortDateString
             Select Case ProgramSchedule.SchedMode
@@ -715,7 +715,7 @@ Namespace CoreFramework
             If fromDate.Day Mod 2 <> 0 And DateAdd(DateInterval.Day, -1, fromDate).Day Mod 2 <> 0 Then
                 Return CStr(fromDate)
             Else
-                Return CStr(If(Day(fromDate) Mod 2 <> 0, fromDate, DateAdd("d", 1, fromDate)))
+                Return CStr(If(DateAndTime.Day(fromDate) Mod 2 <> 0, fromDate, DateAdd("d", 1, fromDate)))
             End If
 
         End Function 'NextODDRun 12252014 - SRC Based ODD ET
@@ -725,7 +725,7 @@ Namespace CoreFramework
             fromDate = fromDate.Date
             ' An odd day moves one day on, so the 31st yields the 1st of the next month, also an
             ' odd day; RunsToday then rejects the 31st because the result differs from it.
-            RetVAL = CStr(If(Day(fromDate) Mod 2 <> 0, DateAdd("d", 1, fromDate), fromDate))
+            RetVAL = CStr(If(DateAndTime.Day(fromDate) Mod 2 <> 0, DateAdd("d", 1, fromDate), fromDate))
 
 
             Return RetVAL
@@ -788,7 +788,7 @@ Namespace CoreFramework
 #Region " - - - PUBLIC/PRIVATE FUNCTIONS( ) - - - "
 
         '--------------------------------------------------------------------------------
-        Property ProgramStartTimes() As StartTimes
+        Property ProgramStartTimes() As StartTimes Implements IETProgram.ProgramStartTimes
             Get
                 Return Me.myProgramStartTimes
             End Get
@@ -987,7 +987,7 @@ Namespace CoreFramework
 
 
         '--------------------------------------------------------------------------------
-        Friend Function ClearAllSubEvents() As Object 'remove all stored subevents
+        Friend Function ClearAllSubEvents() As Object Implements IETProgram.ClearAllSubEvents 'remove all stored subevents
             Try
 
                 For Each myBand As StartTimeProgramBand In StartTimeProgramBands
@@ -1004,7 +1004,7 @@ Namespace CoreFramework
 #End Region
 
 #Region " - - - ACCESSOR METHODS - - - "
-        Public ReadOnly Property ControllerName() As String Implements IETProgram.ParentControllerName
+        Public ReadOnly Property ControllerName() As String Implements IETProgram.ControllerName
             Get
                 ' Without a parent controller, a fixed placeholder text is returned instead of a
                 ' name.
@@ -1014,7 +1014,7 @@ Namespace CoreFramework
                 Return "<No Parent Controller for Program>"
             End Get
         End Property
-        Public ReadOnly Property HasSSGRuntime() As Boolean
+        Public ReadOnly Property HasSSGRuntime() As Boolean Implements IETProgram.HasSSGRuntime
             Get
                 If TypeOf Me Is ACCProgram Then
                     Dim col As ICollection = GetFilteredRuntimes(RuntimeFilterType_e.SSG_Only)
@@ -1039,7 +1039,7 @@ Namespace CoreFramework
 #End Region
 
 
-        Public Function GetStartTimeProgramBandRuntime(Optional ByVal emuOpt As EmulationOptions_e = EmulationOptions_e.CurrentRunTimeOnly, Optional ByVal fromDate As String = "1/1/2000", Optional ByVal iDay As Integer = 1) As Integer
+        Public Function GetStartTimeProgramBandRuntime(Optional ByVal emuOpt As EmulationOptions_e = EmulationOptions_e.EMU_Simple_e, Optional ByVal fromDate As String = "1/1/2000", Optional ByVal iDay As Integer = 1) As Integer Implements IETProgram.GetStartTimeProgramBandRuntime
             Try
                 Return GetProgramDuration(emuOpt, CType(fromDate, Date), iDay)
             Catch ex As Exception
@@ -1093,7 +1093,7 @@ Namespace CoreFramework
         ''' <summary>
         ''' Sets the status without validation or propagation to the system.
         ''' </summary>
-        Public Sub SetDS(ByVal ds As SharedLib.DataStatus_e) Implements SharedLib.IDataObject.SetDS
+        Public Sub SetDS(ByVal ds As SharedLib.DataStatus_e)
             _DataStatus = ds
         End Sub
 
@@ -1110,7 +1110,7 @@ Namespace CoreFramework
         End Sub
 
 
-        Public Function RunsToday(ByVal dtVal As DateTime) As Boolean
+        Public Function RunsToday(ByVal dtVal As DateTime) As Boolean Implements IETProgram.RunsToday
             ' Any exception, such as CDate on a "NONE" result or a pattern index out of range,
             ' lands in the empty Catch, and the function returns False. A non-ACC program whose
             ' date does not match also falls through to False.
@@ -1244,7 +1244,7 @@ Namespace CoreFramework
             End Try
         End Function 'RunsToday() 
 
-        Public Function GetFlowUnits() As FlowUnit_e
+        Public Function GetFlowUnits() As FlowUnit_e Implements GenericCommManager.mdlDeclarations.ISystemDevice.GetFlowUnits
             ' Any failure, such as a missing controller or site, returns the enum's default value.
             Try
                 Return Controller.Site.System.WaterFlowUnit
@@ -1274,7 +1274,7 @@ Namespace CoreFramework
         ''' Nothing changes while loading. Otherwise the same status is copied to the system, not
         ''' only Modified, and a missing controller or site is skipped.
         ''' </summary>
-        Public Sub SetDataStatus(ByVal dstatus As SharedLib.DataStatus_e) Implements SharedLib.IDataObject.SetDataStatus
+        Public Sub SetDataStatus(ByVal dstatus As SharedLib.DataStatus_e) Implements IProgram.SetDataStatus
             'Cases 1061 1062
             If SharedLib.LoadStatusManager.IsLoading = True Then Return
             Try
@@ -1288,7 +1288,7 @@ Namespace CoreFramework
             End Try
         End Sub
 
-        Public Property SendHeader As Boolean Implements SharedLib.IDataObject.SendHeader
+        Public Property SendHeader As Boolean
             Get
                 Return _SendHeader
             End Get
@@ -1298,7 +1298,7 @@ Namespace CoreFramework
         End Property
 
 
-        Public Property SendRuntimes As Boolean Implements SharedLib.IDataObject.SendRuntimes
+        Public Property SendRuntimes As Boolean
             Get
                 Return _SendRuntimes
             End Get
@@ -1307,7 +1307,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Property SendProgramName As Boolean Implements SharedLib.IDataObject.SendProgramName
+        Public Property SendProgramName As Boolean
             Get
                 Return _SendProgramName
             End Get
@@ -1327,7 +1327,7 @@ Namespace CoreFramework
         ''' <summary>
         ''' Both interface members resolve to IsETProgram.
         ''' </summary>
-        Public ReadOnly Property IsEnabledForET As Boolean Implements IETProgram.IsEnabledForET, IETProgram.IsEnabledForNewET
+        Public ReadOnly Property IsEnabledForET As Boolean Implements IETProgram.IsEnabledForET
             Get
                 Return Me.IsETProgram
             End Get
@@ -1355,7 +1355,7 @@ Namespace CoreFramework
 
         End Sub
 
-        Public ReadOnly Property FullName As String
+        Public ReadOnly Property FullName As String Implements IETProgram.FullName
             Get
                 Return String.Format("{0} ({1})", Me.ProgramName, Me.ProgramLetter)
             End Get

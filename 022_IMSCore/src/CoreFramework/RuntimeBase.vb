@@ -29,7 +29,7 @@ Namespace CoreFramework
     'added Ver 8.0
     Private myGraphicObject As BrivanixGraphicObject
 
-    Public Property GraphicObject() As EmuRectangleGraphic
+    Public Property GraphicObject() As EmuRectangleGraphic Implements IProgram.GraphicObject
         Get
             Return myGraphicObject
         End Get
@@ -38,7 +38,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Function GetPosition() As System.Drawing.PointF
+    Public Function GetPosition() As System.Drawing.PointF Implements IProgram.GetPosition
 
         ' Without a graphic object the position is the origin (0, 0).
         If Not myGraphicObject Is Nothing Then
@@ -51,7 +51,7 @@ Namespace CoreFramework
     'New property until consensus on DeviceType for RunTime Ver 8.0
     Private mIsInitializing As Boolean = False
 
-    Public Property IsInitializing() As Boolean Implements ISystemDevice.IsInitializing
+    Public Property IsInitializing() As Boolean
         Get
             Return mIsInitializing
         End Get
@@ -179,8 +179,7 @@ Namespace CoreFramework
         End Set
     End Property
     '*********************  TIME LOOPS SSG CYCLE STUFF **********************
-    Public ReadOnly Property NumberOfCycles() As Integer _
-    Implements ControllerEmulation.IRuntime.NumberOfCycles
+    Public ReadOnly Property NumberOfCycles() As Integer
         Get
             If Not StationDevice Is Nothing Then
                 ' Assigning the Double product to an Integer rounds to the nearest whole number,
@@ -225,7 +224,7 @@ Namespace CoreFramework
     End Property
     '**************************************************************************
 
-    Public Property ProgramIndex() As Int32 Implements IRuntime.ProgramIndex
+    Public Property ProgramIndex() As Int32 Implements IProgram.ProgramIndex
         Get
             Return Me.nProgramIndex
         End Get
@@ -235,7 +234,7 @@ Namespace CoreFramework
     End Property
 
 
-    Public Property Modified() As Boolean Implements IRuntime.Modified
+    Public Property Modified() As Boolean
         Get
             Return mModified
         End Get
@@ -244,7 +243,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property ApplyScale() As Boolean Implements ControllerEmulation.IRuntime.ApplyScale
+    Public Property ApplyScale() As Boolean
         Get
             Return Me.bApplyScale
         End Get
@@ -309,7 +308,7 @@ Namespace CoreFramework
             End If
         End Set
     End Property
-    Public Property ID() As Int32 Implements IRuntime.ID
+    Public Property ID() As Int32
         Get
             Return Me.nID
         End Get
@@ -391,7 +390,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Function ClearAllSubEvents()
+    Public Function ClearAllSubEvents() Implements IProgram.ClearAllSubEvents
 
     End Function
 
@@ -411,7 +410,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public ReadOnly Property ControllerName() As String Implements IRuntime.ControllerName
+    Public ReadOnly Property ControllerName() As String Implements IProgram.ControllerName
         Get
             If Not Program Is Nothing Then
                 Return Program.ControllerName
@@ -440,7 +439,7 @@ Namespace CoreFramework
 #End Region
 
 #Region "Non Interface"
-    Public Function GetStartTimeProgramBandRuntime(Optional ByVal emuOpt As EmulationOptions_e = EmulationOptions_e.NoETMode, Optional ByVal fromDate As String = "1/1/2000", Optional ByVal iDay As Int32 = 1) As Integer
+    Public Function GetStartTimeProgramBandRuntime(Optional ByVal emuOpt As EmulationOptions_e = EmulationOptions_e.EMU_Simple_e, Optional ByVal fromDate As String = "1/1/2000", Optional ByVal iDay As Int32 = 1) As Integer Implements IProgram.GetStartTimeProgramBandRuntime
     End Function
     Public Function GetScaledRuntimInSeconds() As Double
         Try
@@ -465,7 +464,7 @@ Namespace CoreFramework
         End Try
     End Function
 
-    Public Function GetRuntimeScaleFactor() As Double
+    Public Function GetRuntimeScaleFactor() As Double Implements IRuntime.GetRuntimeScaleFactor
         Try
             If Not Program Is Nothing Then
                 ' Casting to IETProgram throws for a program that does not implement it, and the
@@ -550,14 +549,14 @@ Namespace CoreFramework
 #End Region
 
     ' ISystemDevice implementation
-    Public ReadOnly Property DeviceID() As Integer Implements ControllerEmulation.ISystemDevice.DeviceID
+    Public ReadOnly Property DeviceID() As Integer Implements ISystemDevice.DeviceID
         Get
             Return ID
         End Get
     End Property
 
 
-    Public ReadOnly Property DeviceType() As DeviceType_e Implements ControllerEmulation.ISystemDevice.DeviceType
+    Public ReadOnly Property DeviceType() As DeviceType_e Implements ISystemDevice.DeviceType
         Get
 
             ' StationACC is tested first, so an object that also matches a later test still gets
@@ -606,11 +605,11 @@ Namespace CoreFramework
         End Try
     End Sub
 
-    Public Function RunsToday(ByVal dtVal As Date) As Boolean Implements ControllerEmulation.IETProgram.RunsToday
+    Public Function RunsToday(ByVal dtVal As Date) As Boolean Implements ControllerEmulation.IProgram.RunsToday
 
     End Function
 
-    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e Implements ControllerEmulation.IProgram.GetFlowUnits
+    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e Implements ISystemDevice.GetFlowUnits
         Try
             'trouble for BProgram
             Try
@@ -639,7 +638,7 @@ Namespace CoreFramework
         End Set
     End Property
     'Revamped for Ver 6.0
-    Public Property SafeName() As String Implements ControllerEmulation.IProgram.SafeName
+    Public Property SafeName() As String
         Get
             Try
                 Return CType(Program, ProgramBase).SafeName
@@ -709,7 +708,7 @@ Namespace CoreFramework
         Me.MDataStatus = ds
     End Sub
 
-    Public Sub SetDataStatus(ByVal dstatus As ControllerEmulation.SharedLib.DataStatus_e)
+    Public Sub SetDataStatus(ByVal dstatus As ControllerEmulation.SharedLib.DataStatus_e) Implements IProgram.SetDataStatus
         ' This sets the system status, not this runtime's own status, and does nothing while
         ' loading.
         If Not ControllerEmulation.SharedLib.LoadStatusManager.IsLoading Then
@@ -719,7 +718,7 @@ Namespace CoreFramework
     End Sub
 
     'Ver 4.6
-    Public ReadOnly Property ParentController() As ControllerEmulation.IController Implements ControllerEmulation.IRuntime.ParentController
+    Public ReadOnly Property ParentController() As ControllerEmulation.IController Implements IProgram.ParentController
         Get
             Try
                 Return Me.Program.ParentController

@@ -49,7 +49,7 @@ Namespace CoreFramework
 
                     obj.DataStatus = DataStatus_e.Deleted
                     ' If Program is Nothing, the item stays in the list already marked Deleted.
-                    obj.Program.DeletedRuntimes.Add(obj)
+                    CType(obj.Program, ProgramBase).DeletedRuntimes.Add(obj)
                     InnerList.Remove(obj)
                 End If
             Catch ex As Exception

@@ -73,11 +73,11 @@ Namespace CoreFramework
     Private mds As ControllerEmulation.SharedLib.DataStatus_e = ControllerEmulation.SharedLib.DataStatus_e.Original
 
     Dim p_Plant As New Plant
-    Dim p_eZone As ETCalc.ETCalc.eMaturity = ETCalc.ETCalc.eMaturity.Mature
+    Dim p_eZone As ETCalc.ETCalc.eMaturity = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
     Private mdtMaturityStartDate As Date = Now()
-    Dim p_eSun As ETCalc.ETCalc.eSunExposure = ETCalc.ETCalc.eSunExposure.Full_Sun
-    Dim p_eSoil As ETCalc.ETCalc.eSoilType = ETCalc.ETCalc.eSoilType.silt_clay_loam
-    Dim p_eSprinkler As ETCalc.ETCalc.eSprinklerType = ETCalc.ETCalc.eSprinklerType.Multi_stream_rotator
+    Dim p_eSun As ETCalc.ETCalc.eSunExposure = ETCalc.ETCalc.eSunExposure.SUN_FULL
+    Dim p_eSoil As ETCalc.ETCalc.eSoilType = ETCalc.ETCalc.eSoilType.SOIL_SILTCLAY
+    Dim p_eSprinkler As ETCalc.ETCalc.eSprinklerType = ETCalc.ETCalc.eSprinklerType.MP_ROTATOR
 
     Dim p_dblPrecipRate As Double = 1.6
     Dim p_dblDecodersEfficiency As Double = 0.8
@@ -188,13 +188,13 @@ Namespace CoreFramework
             ' flat_4_to_6, and 50 falls into the 13 To 100 case.
             Select Case Me.SlopePct
                 Case 0 To 3
-                    Return ETCalc.ETCalc.eSlope.flat_0_to_3
+                    Return ETCalc.ETCalc.eSlope.SLOPE_FLAT
                 Case 4 To 6
-                    Return ETCalc.ETCalc.eSlope.flat_4_to_6
+                    Return ETCalc.ETCalc.eSlope.SLOPE_LOW
                 Case 7 To 12
-                    Return ETCalc.ETCalc.eSlope.flat_7_to_12
+                    Return ETCalc.ETCalc.eSlope.SLOPE_MEDIUM
                 Case 13 To 100
-                    Return ETCalc.ETCalc.eSlope.flat_13_plus
+                    Return ETCalc.ETCalc.eSlope.SLOPE_STEEP
             End Select
         End Get
     End Property
@@ -285,7 +285,7 @@ Namespace CoreFramework
         Return Me.mvarName
     End Function
 
-    Public Property Controller() As ACCController Implements ControllerEmulation.IStationDeviceIMMS.Controller, IACCStationProperties.Controller, ControllerEmulation.SharedLib.IDataObject.Controller, GenericCommManager.ISystemDevice.Controller, GenericCommManager.IManualStationStart.Controller
+    Public Property Controller() As ACCController
         Get
             Return mvarController
 
@@ -339,7 +339,7 @@ Namespace CoreFramework
     End Property
 
     <System.ComponentModel.Browsable(False)> _
-    Public ReadOnly Property ControllerID() As Short Implements IACCStationProperties.ControllerID, GenericCommManager.ISystemDevice.ControllerID, GenericCommManager.IManualStationStart.ControllerID
+    Public ReadOnly Property ControllerID() As Short
         Get
             Try
                 ' Any failure, such as no controller or an ID outside the Short range, gives -1.
@@ -350,7 +350,7 @@ Namespace CoreFramework
         End Get
     End Property
 
-    Public Shadows Property WaterFlow() As Single Implements ControllerEmulation.IStationDeviceIMMS.WaterFlow, IACCStationProperties.WaterFlow
+    Public Shadows Property WaterFlow() As Single Implements ControllerEmulation.IStationDeviceIMMS.WaterFlow
         Get
             Dim sngWaterFlow As Single
             ' the SSG water flow is now the sum of the flows of all its members.
@@ -376,7 +376,7 @@ Namespace CoreFramework
     End Sub
 
     Dim mintCycleSoakMode As ControllerEmulation.SharedLib.CycleSoakMode = ControllerEmulation.SharedLib.CycleSoakMode.NoCycleSoak
-    Public Property CycleSoadMode() As ControllerEmulation.SharedLib.CycleSoakMode Implements IACCStationProperties.CycleSoakMode
+    Public Property CycleSoadMode() As ControllerEmulation.SharedLib.CycleSoakMode Implements ControllerEmulation.IStationDeviceIMMS.CycleSoadMode
         Get
             Return CType(Me.mintCycleSoakMode, ControllerEmulation.SharedLib.CycleSoakMode)
         End Get
@@ -408,7 +408,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e
+    Public Function GetFlowUnits() As ControllerEmulation.FlowUnit_e Implements GenericCommManager.ISystemDevice.GetFlowUnits
         Try
             ' Returns the system-wide flow unit, not mintFlowUnit. With no controller, or on an
             ' error, it returns the enum's zero value.
@@ -419,7 +419,7 @@ Namespace CoreFramework
         End Try
     End Function
 
-    Public ReadOnly Property WaterFlow_GPM() As Single Implements ControllerEmulation.IStationDeviceIMMS.WaterFlow_GPM, IACCStationProperties.WaterFlow_GPM
+    Public ReadOnly Property WaterFlow_GPM() As Single Implements ControllerEmulation.IStationDeviceIMMS.WaterFlow_GPM
         Get
             Try
                 If Not Me.Controller Is Nothing Then
@@ -449,13 +449,13 @@ Namespace CoreFramework
         End Get
     End Property
 
-    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements IACCStationProperties.RefreshFromDB
+    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
     End Function
 
-    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean Implements IACCStationProperties.RefreshFromDB
+    Public Function RefreshFromDB(ByRef conn As System.Data.IDbConnection, ByVal getParam As Object) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.RefreshFromDB
     End Function
 
-    Public Function WriteToDB(ByRef Conn As System.Data.IDbConnection) As Boolean Implements IACCStationProperties.WriteToDB
+    Public Function WriteToDB(ByRef Conn As System.Data.IDbConnection) As Boolean Implements ControllerEmulation.SharedLib.IDataObject.WriteToDB
         Try
             ' Original is written with AddSSG and Modified with ModifySSG. Deleted first deletes
             ' and detaches each member, then deletes the group. Any other status writes nothing,
@@ -481,7 +481,7 @@ Namespace CoreFramework
         End Try
     End Function
 
-    Public Property CycleTime() As Integer Implements IACCStationProperties.CycleTime
+    Public Property CycleTime() As Integer Implements ControllerEmulation.IStationDeviceIMMS.CycleTime
         Get
             Return Me.mintCycleTime
         End Get
@@ -496,7 +496,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property SoakTime() As Integer Implements IACCStationProperties.SoakTime
+    Public Property SoakTime() As Integer Implements ControllerEmulation.IStationDeviceIMMS.SoakTime
         Get
             Return Me.mintSoakTime
         End Get
@@ -508,7 +508,7 @@ Namespace CoreFramework
             End If
         End Set
     End Property
-    Public Property StationID() As Integer Implements IACCStationProperties.StationID
+    Public Property StationID() As Integer Implements ControllerEmulation.IStationDeviceIMMS.StationID
         Get
             ' A group is not a single station and always reports -1 here.
             StationID = -1
@@ -520,7 +520,7 @@ Namespace CoreFramework
     Private mStsID As Integer = -1
 
 
-    Public Property Name() As String Implements IACCStationProperties.Name
+    Public Property Name() As String Implements ControllerEmulation.IStationDeviceIMMS.Name
         Get
             Return Me.mvarName
         End Get
@@ -532,7 +532,7 @@ Namespace CoreFramework
             End If
         End Set
     End Property
-    Public Property SafeName() As String Implements IACCStationProperties.SafeName
+    Public Property SafeName() As String Implements ControllerEmulation.IStationDeviceIMMS.SafeName
         Get
             ' Always built from LocalID: LocalID 7 gives "STA GRP 07".
             Return "STA GRP " & Format(Me.LocalID, "00")
@@ -558,12 +558,12 @@ Namespace CoreFramework
             End If
         End Set
     End Property
-    Public ReadOnly Property TypeName() As String Implements IACCStationProperties.TypeName
+    Public ReadOnly Property TypeName() As String Implements ControllerEmulation.IStationDeviceIMMS.TypeName
         Get
             Return "SSG"
         End Get
     End Property
-    Public Property SSGID() As Integer Implements IACCStationProperties.SSGID
+    Public Property SSGID() As Integer Implements ControllerEmulation.IStationDeviceIMMS.SSGID
         Get
             Return sSSG_ID
         End Get
@@ -571,7 +571,7 @@ Namespace CoreFramework
             sSSG_ID = Value
         End Set
     End Property
-    Public ReadOnly Property RowNumber() As Integer
+    Public ReadOnly Property RowNumber() As Integer Implements ControllerEmulation.IStationDeviceIMMS.RowNumber
         Get
             If Not Me.Controller Is Nothing Then
                 ' Groups are numbered after the controller's stations, so 20 stations and LocalID
@@ -581,7 +581,7 @@ Namespace CoreFramework
         End Get
     End Property
 
-    Public Property DecoderPowerFactor() As Single Implements ControllerEmulation.IStationDeviceIMMS.DecoderPowerFactor
+    Public Property DecoderPowerFactor() As Single Implements IACCStationProperties.DecoderPowerFactor
         Get
             Return mvarDecoderPowerFactor
         End Get
@@ -600,7 +600,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property FlowAlarmDelay() As Integer Implements ControllerEmulation.IStationDeviceIMMS.FlowAlarmDelay
+    Public Property FlowAlarmDelay() As Integer Implements IACCStationProperties.FlowAlarmDelay
         Get
             Return mintFlowAlarmDelay
         End Get
@@ -620,7 +620,7 @@ Namespace CoreFramework
         End Get
     End Property
 
-    Public Property FlowLimitPercentage() As Integer Implements ControllerEmulation.IStationDeviceIMMS.FlowLimitPercentage
+    Public Property FlowLimitPercentage() As Integer Implements IACCStationProperties.FlowLimitPercentage
         Get
             Return CType(Me.mdecFlowLimitPercentage, Integer)
         End Get
@@ -653,7 +653,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property MasterValve() As Boolean Implements IACCStationProperties.MasterValve
+    Public Property MasterValve() As Boolean Implements ControllerEmulation.IStationDeviceIMMS.MasterValve
         Get
             Return Me.mvarMasterValve
         End Get
@@ -666,7 +666,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property LocalID() As Short
+    Public Property LocalID() As Short Implements ControllerEmulation.IStationDeviceIMMS.LocalID
         Get
             Return CType(Me.mvarLocalID, Short)
         End Get
@@ -677,20 +677,20 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public ReadOnly Property CycleTimeSeconds() As Integer
+    Public ReadOnly Property CycleTimeSeconds() As Integer Implements ControllerEmulation.IStationDeviceIMMS.CycleTimeSeconds
         Get
             ' CycleTime is kept in minutes, so 5 gives 300 seconds.
             Return Me.CycleTime * 60
         End Get
     End Property
 
-    Public ReadOnly Property SoakTimeSeconds() As Integer
+    Public ReadOnly Property SoakTimeSeconds() As Integer Implements ControllerEmulation.IStationDeviceIMMS.SoakTimeSeconds
         Get
             Return Me.SoakTime * 60
         End Get
     End Property
 
-    Public Property WaterFlowSetting() As ControllerEmulation.WaterFlowSetting_e Implements IACCStationProperties.WaterFlowSetting
+    Public Property WaterFlowSetting() As ControllerEmulation.WaterFlowSetting_e Implements ControllerEmulation.IStationDeviceIMMS.WaterFlowSetting
         Get
             Return Me.mintWaterFlowSetting
         End Get
@@ -702,7 +702,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property RuntimeInSeconds() As Short Implements IACCStationProperties.RuntimeInSeconds
+    Public Property RuntimeInSeconds() As Short Implements GenericCommManager.IManualStationStart.RuntimeInSeconds
         Get
             Return Me.mintRuntimeInSeconds
         End Get
@@ -711,20 +711,20 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public ReadOnly Property DeviceID() As Integer Implements GenericCommManager.IManualStationStart.DeviceID, GenericCommManager.ISystemDevice.DeviceID
+    Public ReadOnly Property DeviceID() As Integer Implements GenericCommManager.ISystemDevice.DeviceID
         Get
             ' The device ID given to the communication manager is the group's SSGID.
             Return Me.SSGID
         End Get
     End Property
 
-    Public ReadOnly Property DeviceType() As GenericCommManager.DeviceType_e Implements GenericCommManager.IManualStationStart.DeviceType, GenericCommManager.ISystemDevice.DeviceType
+    Public ReadOnly Property DeviceType() As GenericCommManager.DeviceType_e Implements GenericCommManager.ISystemDevice.DeviceType
         Get
             Return GenericCommManager.DeviceType_e.SSGROUP
         End Get
     End Property
 
-    Public ReadOnly Property NumberAndName() As String Implements IACCStationProperties.NumberAndName
+    Public ReadOnly Property NumberAndName() As String Implements ControllerEmulation.IStationDeviceIMMS.NumberAndName
         Get
             ' Below 100 the number is padded to two digits, and from 100 up it is shown as is. 7
             ' gives "(07) Name", and 123 gives "(123) Name".
@@ -744,7 +744,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Property DataStatus() As ControllerEmulation.SharedLib.DataStatus_e Implements IACCStationProperties.DataStatus, GenericCommManager.ISystemDevice.DataStatus
+    Public Property DataStatus() As ControllerEmulation.SharedLib.DataStatus_e Implements ControllerEmulation.SharedLib.IDataObject.DataStatus
         Get
             Return Me.mds
         End Get
@@ -761,7 +761,7 @@ Namespace CoreFramework
         End Set
     End Property
 
-    Public Sub SetDataStatus(ByVal ds As ControllerEmulation.SharedLib.DataStatus_e) Implements IACCStationProperties.SetDataStatus
+    Public Sub SetDataStatus(ByVal ds As ControllerEmulation.SharedLib.DataStatus_e)
         ' Unlike the DataStatus setter, this takes any status without the IsNewstatusValid check.
         ' It marks the system Modified on every actual change. Errors, such as a missing
         ' Controller, are swallowed.

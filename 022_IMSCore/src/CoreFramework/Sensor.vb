@@ -70,7 +70,7 @@ Namespace CoreFramework
         ''' Sets the status directly. The IsNewstatusValid check is skipped and nothing is passed up
         ''' to the site's System.
         ''' </summary>
-        Public Sub SetDataStatus(ByVal ds As DataStatus_e) Implements IDataObject.SetDataStatus
+        Public Sub SetDataStatus(ByVal ds As DataStatus_e)
             mDataStatus = ds
         End Sub
         Public Property SensorShutdownTime() As Integer

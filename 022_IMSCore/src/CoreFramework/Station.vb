@@ -8,7 +8,7 @@ Imports ControllerEmulation
 Namespace CoreFramework
 
     <Serializable()> Public Class Station
-        Implements IStationDeviceIMMS, ISystemDevice, IManualStationStart, SharedLib.IDataObject, ICloneable, ILinkableIMMSStationObject
+        Implements IStationDeviceIMMS, ISystemDevice, IManualStationStart, SharedLib.IDataObject, ICloneable, ILinkableIMMSStationObject, ILinkableStationObject
 
 
         Private _StationID As Integer
@@ -59,11 +59,11 @@ Namespace CoreFramework
 
 
         Private ETTunedPlant As New Plant
-        Private m_Maturity As ETCalc.ETCalc.eMaturity = ETCalc.ETCalc.eMaturity.eAverage
+        Private m_Maturity As ETCalc.ETCalc.eMaturity = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
         Private startdate As Date = Now
-        Private m_Sun As ETCalc.ETCalc.eSunExposure = ETCalc.ETCalc.eSunExposure.eAverage
-        Private m_Soil As ETCalc.ETCalc.eSoilType = ETCalc.ETCalc.eSoilType.eLoam
-        Private nozzle As ETCalc.ETCalc.eSprinklerType = ETCalc.ETCalc.eSprinklerType.eRotors
+        Private m_Sun As ETCalc.ETCalc.eSunExposure = ETCalc.ETCalc.eSunExposure.SUN_FULL
+        Private m_Soil As ETCalc.ETCalc.eSoilType = ETCalc.ETCalc.eSoilType.SOIL_LOAM
+        Private nozzle As ETCalc.ETCalc.eSprinklerType = ETCalc.ETCalc.eSprinklerType.ROTOR
         Private precip_rate As Double = 1.6
         Private m_Efficiency As Double = 1
         Private m_Deficit As Double = 0.1
@@ -89,7 +89,7 @@ Namespace CoreFramework
 #Region "Properties"
 
 
-        Public Property CycleSoadMode As CycleSoakMode
+        Public Property CycleSoadMode As CycleSoakMode Implements IStationDeviceIMMS.CycleSoadMode
             Get
                 Return _cycleSoakMode
             End Get
@@ -236,13 +236,13 @@ Namespace CoreFramework
                 Dim etslope As ETCalc.ETCalc.eSlope
                 Select Case SlopePct
                     Case 0 To 3
-                        etslope = ETCalc.ETCalc.eSlope.eZero
+                        etslope = ETCalc.ETCalc.eSlope.SLOPE_FLAT
                     Case 4 To 6
-                        etslope = ETCalc.ETCalc.eSlope.eFour
+                        etslope = ETCalc.ETCalc.eSlope.SLOPE_LOW
                     Case 7 To 12
-                        etslope = ETCalc.ETCalc.eSlope.eSeven
+                        etslope = ETCalc.ETCalc.eSlope.SLOPE_MEDIUM
                     Case 13 To 100
-                        etslope = ETCalc.ETCalc.eSlope.eThirteen
+                        etslope = ETCalc.ETCalc.eSlope.SLOPE_STEEP
                 End Select
                 Return etslope
             End Get
@@ -396,7 +396,7 @@ Namespace CoreFramework
         End Property
 
 
-        Public Property WaterFlowUnit As FlowUnit_e
+        Public Property WaterFlowUnit As FlowUnit_e Implements IStationDeviceIMMS.WaterFlowUnit
             Get
                 Return _WaterFlowUnit
             End Get
@@ -421,7 +421,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Overridable Property WaterFlow As Single
+        Public Overridable Property WaterFlow As Single Implements IStationDeviceIMMS.WaterFlow
             Get
                 Return _WaterFlow
             End Get
@@ -486,7 +486,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Property SendStationParameters As Boolean Implements IStationDeviceIMMS.SendStationParameters
+        Public Property SendStationParameters As Boolean
             Get
                 Return _bSendStationParameters
             End Get
@@ -509,7 +509,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Property Name() As String
+        Public Property Name() As String Implements IStationDeviceIMMS.Name
             Get
                 Return _StationName
             End Get
@@ -528,7 +528,7 @@ Namespace CoreFramework
         ''' The getter builds the name from LocalID and never returns _StationSafeName, so station 7
         ''' always reads "STATION 007" whatever was set.
         ''' </summary>
-        Public Property SafeName() As String Implements ISystemDevice.SafeName
+        Public Property SafeName() As String Implements IStationDeviceIMMS.SafeName
             Get
                 Return "STATION " & Format(LocalID, "000")
             End Get
@@ -537,7 +537,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public ReadOnly Property TypeName() As String Implements ISystemDevice.TypeName
+        Public ReadOnly Property TypeName() As String Implements IStationDeviceIMMS.TypeName
             Get
                 Return "Station"
             End Get
@@ -551,7 +551,7 @@ Namespace CoreFramework
                 _SSGID = Value
             End Set
         End Property
-        Public ReadOnly Property RowNumber() As Integer
+        Public ReadOnly Property RowNumber() As Integer Implements IStationDeviceIMMS.RowNumber
             Get
                 Return _RowNumber
             End Get
@@ -567,7 +567,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public Property MasterValve() As Boolean
+        Public Property MasterValve() As Boolean Implements IStationDeviceIMMS.MasterValve
             Get
                 Return _MasterValve
             End Get
@@ -588,7 +588,7 @@ Namespace CoreFramework
         ''' <summary>
         ''' The getter narrows _RowNumber to Short, and CShort throws OverflowException above 32767.
         ''' </summary>
-        Public Property LocalID() As Short
+        Public Property LocalID() As Short Implements IStationDeviceIMMS.LocalID
             Get
                 Return CShort(_RowNumber)
             End Get
@@ -597,7 +597,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Public ReadOnly Property CycleTimeSeconds() As Integer
+        Public ReadOnly Property CycleTimeSeconds() As Integer Implements IStationDeviceIMMS.CycleTimeSeconds
             Get
                 ' Minutes become seconds: a cycle time of 5 gives 300.
                 Return (CycleTime * 60)
@@ -605,7 +605,7 @@ Namespace CoreFramework
 
         End Property
 
-        Public ReadOnly Property SoakTimeSeconds() As Integer
+        Public ReadOnly Property SoakTimeSeconds() As Integer Implements IStationDeviceIMMS.SoakTimeSeconds
             Get
                 Return (SoakTime * 60)
             End Get
@@ -656,7 +656,7 @@ Namespace CoreFramework
         End Property
 
 
-        Public ReadOnly Property NumberAndName() As String
+        Public ReadOnly Property NumberAndName() As String Implements IStationDeviceIMMS.NumberAndName
             Get
                 Dim strNameAndNumber As String
                 ' Pads like GetFormattedLocalID, so 7 gives "(07) Front" and 150 gives "(150)
@@ -672,7 +672,7 @@ Namespace CoreFramework
         ''' Controller.Site.System as ModifiedNotWrittenToDB. This requires Controller, Site and
         ''' System to be set, or the setter throws.
         ''' </summary>
-        Public Property DataStatus() As DataStatus_e Implements ISystemDevice.DataStatus
+        Public Property DataStatus() As DataStatus_e Implements SharedLib.IDataObject.DataStatus
             Get
                 Return _DataStatus
             End Get
@@ -691,7 +691,7 @@ Namespace CoreFramework
         ''' before the system is marked, so it keeps the new value even when there is no Controller
         ''' and the error is swallowed.
         ''' </summary>
-        Public Sub SetDataStatus(ByVal ds As SharedLib.DataStatus_e) Implements ISystemDevice.SetDataStatus
+        Public Sub SetDataStatus(ByVal ds As SharedLib.DataStatus_e)
             Try
                 If Me._DataStatus <> ds Then
                     Me._DataStatus = ds
@@ -705,7 +705,7 @@ Namespace CoreFramework
         ''' If Controller, Site or System is missing, the error is swallowed and the enum's default
         ''' value is returned.
         ''' </summary>
-        Public Function GetFlowUnits() As FlowUnit_e
+        Public Function GetFlowUnits() As FlowUnit_e Implements ISystemDevice.GetFlowUnits
             Try
                 Return Controller.Site.System.WaterFlowUnit
             Catch ex As Exception
@@ -717,7 +717,7 @@ Namespace CoreFramework
         ''' system's flow unit. Any other controller type returns WaterFlow unchanged. With no
         ''' Controller, an unmatched unit or an error, the property returns 0.
         ''' </summary>
-        Public ReadOnly Property WaterFlow_GPM As Single
+        Public ReadOnly Property WaterFlow_GPM As Single Implements IStationDeviceIMMS.WaterFlow_GPM
             Get
                 Try
                     If Controller Is Nothing Then
@@ -726,7 +726,7 @@ Namespace CoreFramework
                             Case FlowUnit_e.GPM
                                 ' In the MPH setting the stored value is divided by 60, so 120
                                 ' becomes 2.
-                                If WaterFlowSetting = WaterFlowSetting_e.MPH Then
+                                If WaterFlowSetting = WaterFlowSetting_e.GPH Then
                                     Return WaterFlow / 60
                                 Else
                                     Return WaterFlow
@@ -745,11 +745,11 @@ Namespace CoreFramework
                 End Try
             End Get
         End Property
-        Public Function RefreshFromDB(ByRef conn As IDbConnection) As Boolean Implements ISystemDevice.RefreshFromDB
+        Public Function RefreshFromDB(ByRef conn As IDbConnection) As Boolean Implements SharedLib.IDataObject.RefreshFromDB
 
         End Function
 
-        Public Function RefreshFromDB(ByRef conn As IDbConnection, ByVal getParam As Object) As Boolean Implements ISystemDevice.RefreshFromDB
+        Public Function RefreshFromDB(ByRef conn As IDbConnection, ByVal getParam As Object) As Boolean Implements SharedLib.IDataObject.RefreshFromDB
 
         End Function
 
@@ -960,10 +960,10 @@ Namespace CoreFramework
             Catch ex As Exception
             End Try
         End Function
-        Public Function GetName() As String Implements ISystemDevice.GetName
+        Public Function GetName() As String Implements ILinkableIMMSStationObject.GetName
             Return Me.FullName
         End Function
-        Public Function GetMapText() As String Implements IStationDeviceIMMS.GetMapText
+        Public Function GetMapText() As String Implements ILinkableIMMSStationObject.GetMapText
             Try
                 ' For example, controller address 3 and station 12 give "3-12". On error, such as
                 ' a missing Controller, the result is Nothing.
@@ -1022,50 +1022,50 @@ Namespace CoreFramework
         ''' This requires Controller to be set, and the other _Readonly members that read Controller
         ''' do too.
         ''' </summary>
-        Public ReadOnly Property ControllerAddress_Readonly() As Integer Implements IStationDeviceIMMS.ControllerAddress_Readonly
+        Public ReadOnly Property ControllerAddress_Readonly() As Integer Implements ILinkableStationObject.ControllerAddress_Readonly
             Get
                 Return Controller.ControllerAddress
             End Get
         End Property
 
-        Public ReadOnly Property ControllerID_Readonly() As Integer Implements IStationDeviceIMMS.ControllerID_Readonly
+        Public ReadOnly Property ControllerID_Readonly() As Integer Implements ILinkableStationObject.ControllerID_Readonly
             Get
                 Return Controller.ControllerID
             End Get
         End Property
 
-        Public Function GetStationName() As String Implements IStationDeviceIMMS.GetStationName
+        Public Function GetStationName() As String Implements ILinkableStationObject.GetStationName
             Return Name
         End Function
 
-        Public Function GetStationNumber() As Integer Implements IStationDeviceIMMS.GetStationNumber
+        Public Function GetStationNumber() As Integer
             Return LocalID
         End Function
 
-        Public ReadOnly Property IsInUse As Boolean Implements IStationDeviceIMMS.IsInUse
+        Public ReadOnly Property IsInUse As Boolean Implements ILinkableStationObject.IsInUse
             Get
                 Return True
             End Get
         End Property
 
-        Public ReadOnly Property LocationGroupID_Readonly() As Integer Implements IStationDeviceIMMS.LocationGroupID_Readonly
+        Public ReadOnly Property LocationGroupID_Readonly() As Integer Implements ILinkableStationObject.LocationGroupID_Readonly
             Get
                 Return Controller.Site.SiteID
             End Get
         End Property
-        Public ReadOnly Property ManagementGroupID_Readonly() As Integer Implements IStationDeviceIMMS.ManagementGroupID_Readonly
+        Public ReadOnly Property ManagementGroupID_Readonly() As Integer Implements ILinkableStationObject.ManagementGroupID_Readonly
             Get
                 Return -1
             End Get
         End Property
 
-        Public ReadOnly Property StationAddress_Readonly() As Integer Implements IStationDeviceIMMS.StationAddress_Readonly
+        Public ReadOnly Property StationAddress_Readonly() As Integer Implements ILinkableStationObject.StationAddress_Readonly
             Get
                 Return LocalID
             End Get
         End Property
 
-        Public Function GetActivePrograms() As System.Collections.ArrayList Implements IStationDeviceIMMS.GetActivePrograms
+        Public Function GetActivePrograms() As System.Collections.ArrayList
             Try
 
                 Dim Programs As New ArrayList()
@@ -1086,7 +1086,7 @@ Namespace CoreFramework
 
         End Function
 
-        Public Function GetSprinklerType() As String Implements IStationDeviceIMMS.GetSprinklerType
+        Public Function GetSprinklerType() As String Implements ILinkableStationObject.GetSprinklerType
             Try
                 Dim conv As New ETEnumStringConversion()
                 Return conv.GetSprinklerString(SprinklerType)
@@ -1095,26 +1095,26 @@ Namespace CoreFramework
         End Function
 
 
-        Public Function GetStationFlow() As Single Implements IStationDeviceIMMS.GetStationFlow
+        Public Function GetStationFlow() As Single Implements ILinkableStationObject.GetStationFlow
             Try
                 Return WaterFlow
             Catch ex As Exception
             End Try
         End Function
 
-        Public Function GetCentralObjectType() As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMDeclarations.CentralObjectTypes Implements IStationDeviceIMMS.GetCentralObjectType
+        Public Function GetCentralObjectType() As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMDeclarations.CentralObjectTypes
 
             ' Every sprinkler type, including unknown ones, returns RotoSpray.
             Select Case Me.SprinklerType
-                Case ETCalc.ETCalc.eSprinklerType.eBubbler, ETCalc.ETCalc.eSprinklerType.eDrip
+                Case ETCalc.ETCalc.eSprinklerType.BUBBLER, ETCalc.ETCalc.eSprinklerType.DRIP
                     Return SMDeclarations.CentralObjectTypes.RotoSpray
-                Case ETCalc.ETCalc.eSprinklerType.eMicroSpray
+                Case ETCalc.ETCalc.eSprinklerType.SPRAY
                     Return SMDeclarations.CentralObjectTypes.RotoSpray
-                Case ETCalc.ETCalc.eSprinklerType.eMP_Rotators
+                Case ETCalc.ETCalc.eSprinklerType.MP_ROTATOR
                     Return SMDeclarations.CentralObjectTypes.RotoSpray
-                Case ETCalc.ETCalc.eSprinklerType.eSpray
+                Case ETCalc.ETCalc.eSprinklerType.SPRAY
                     Return SMDeclarations.CentralObjectTypes.RotoSpray
-                Case ETCalc.ETCalc.eSprinklerType.eRotors
+                Case ETCalc.ETCalc.eSprinklerType.ROTOR
                     Return SMDeclarations.CentralObjectTypes.RotoSpray
                 Case Else
                     Return SMDeclarations.CentralObjectTypes.RotoSpray

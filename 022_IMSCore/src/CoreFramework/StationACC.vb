@@ -11,6 +11,11 @@ Namespace CoreFramework
     Inherits IMSCore.CoreFramework.Station
     Implements IACCStationProperties
 
+    ''' <summary>
+    ''' Per-field change flags, set with the Modified status outside loading.
+    ''' </summary>
+    Public FlowAlarmDelayChanged, FlowLimitPercentageChanged, MasterValve2Changed, WaterFlowChanged, FlowDesignationChanged As Boolean
+
 
     ''' <summary>
     ''' Defaults to 2. The setter clamps every assignment to the range 1 to 5.
@@ -179,7 +184,7 @@ Namespace CoreFramework
     ''' </summary>
     ''' <value></value>
     ''' <remarks></remarks>
-    Public Overrides Property WaterFlow() As Single Implements IACCStationProperties.WaterFlow
+    Public Overrides Property WaterFlow() As Single
         Get
             Return m_Water_Flow
         End Get
@@ -202,18 +207,18 @@ Namespace CoreFramework
 
                             ' The minimum depends on WaterFlowSetting. A setting that is not
                             ' listed here leaves the previous flow in place.
-                            Case ControllerEmulation.WaterFlowSetting_e.ACCLearnedFlowLow
+                            Case ControllerEmulation.WaterFlowSetting_e.GPM
                                 ' This double literal converts to the Single value 0.1.
                                 m_Water_Flow = CSng(0.1000000014901161)
 
-                            Case ControllerEmulation.WaterFlowSetting_e.NotSet
+                            Case ControllerEmulation.WaterFlowSetting_e.GPH
                                 m_Water_Flow = CSng(0.1000000014901161)
 
-                            Case ControllerEmulation.WaterFlowSetting_e.ACCLearnedFlowHigh
+                            Case ControllerEmulation.WaterFlowSetting_e.LPM
                                 ' This double literal converts to the Single value 0.4.
                                 m_Water_Flow = CSng(0.4000000059604645)
 
-                            Case ControllerEmulation.WaterFlowSetting_e.DecoderLowFlow
+                            Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                 m_Water_Flow = CSng(0.0227124709635973)
 
                         End Select

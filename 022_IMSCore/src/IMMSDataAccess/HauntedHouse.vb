@@ -628,32 +628,32 @@ Public Class HauntedHouse
                         Case FlowUnit_e.LPM
 
                             Select Case site.WaterFlowUnits
-                                Case WaterFlowSetting_e.GalPerMin
+                                Case WaterFlowSetting_e.GPM
                                     ' Factors into litres per minute: gallons × 3.785 and cubic
                                     ' metres per hour × 16.667. For example, 10 gpm becomes 37.85
                                     ' L/min and 6 m³/h becomes 100 L/min. Values already in litres
                                     ' keep their number.
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 3.785)
-                                Case WaterFlowSetting_e.CubicFtPerMin
+                                Case WaterFlowSetting_e.GPH
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.0630901964)
-                                Case WaterFlowSetting_e.CubicMPerHour
+                                Case WaterFlowSetting_e.M3PH
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 16.6666666666667)
-                                Case WaterFlowSetting_e.LitPerMin
+                                Case WaterFlowSetting_e.LPM
                             End Select
-                            site.WaterFlowUnits = WaterFlowSetting_e.LitPerMin
+                            site.WaterFlowUnits = WaterFlowSetting_e.LPM
                             ' A controller is rescaled from its own label and then takes the
                             ' site's new label through wwf.
                             wwf = site.WaterFlowUnits
                             ' CONVERT ALL CONTROLLERS' FLOWS IN THE SITE TO LITERS
                             For Each ctrlr As IMSCore.CoreFramework.ControllerBase In site.SiteControllers
                                 Select Case ctrlr.WaterFlowUnits
-                                    Case WaterFlowSetting_e.GalPerMin
+                                    Case WaterFlowSetting_e.GPM
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 3.785)
-                                    Case WaterFlowSetting_e.CubicFtPerMin
+                                    Case WaterFlowSetting_e.GPH
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 0.0630901964)
-                                    Case WaterFlowSetting_e.CubicMPerHour
+                                    Case WaterFlowSetting_e.M3PH
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 16.6666666666667)
-                                    Case WaterFlowSetting_e.LitPerMin
+                                    Case WaterFlowSetting_e.LPM
                                 End Select
                                 ctrlr.WaterFlowUnits = wwf
                                 ' CONVERT ALL OF THE STATIONS IN THE CONTROLLER TO LITERS
@@ -662,16 +662,16 @@ Public Class HauntedHouse
                                     ' station's setting changes only when its value was converted.
                                     For Each sta As IMSCore.CoreFramework.Station In ctrlr.StationList
                                         Select Case sta.WaterFlowSetting
-                                            Case WaterFlowSetting_e.CubicFtPerMin
+                                            Case WaterFlowSetting_e.GPH
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 0.0630901964)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.LitPerMin
-                                            Case WaterFlowSetting_e.GalPerMin
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.LPM
+                                            Case WaterFlowSetting_e.GPM
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 3.785)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.LitPerMin
-                                            Case WaterFlowSetting_e.CubicMPerHour
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.LPM
+                                            Case WaterFlowSetting_e.M3PH
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 16.6666666666667)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.LitPerMin
-                                            Case WaterFlowSetting_e.LitPerMin
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.LPM
+                                            Case WaterFlowSetting_e.LPM
 
                                         End Select
                                     Next
@@ -684,24 +684,24 @@ Public Class HauntedHouse
                             ' Gallon and cubic-foot values keep their number, and the site and its
                             ' controllers are then labelled gallons per minute.
                             Select Case site.WaterFlowUnits
-                                Case WaterFlowSetting_e.GalPerMin
-                                Case WaterFlowSetting_e.CubicFtPerMin
-                                Case WaterFlowSetting_e.CubicMPerHour
+                                Case WaterFlowSetting_e.GPM
+                                Case WaterFlowSetting_e.GPH
+                                Case WaterFlowSetting_e.M3PH
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 4.40286753930247)
 
-                                Case WaterFlowSetting_e.LitPerMin
+                                Case WaterFlowSetting_e.LPM
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.2642007926023778)
                             End Select
-                            site.WaterFlowUnits = WaterFlowSetting_e.GalPerMin
+                            site.WaterFlowUnits = WaterFlowSetting_e.GPM
                             wwf = site.WaterFlowUnits
                             For Each ctrlr As IMSCore.CoreFramework.ControllerBase In site.SiteControllers
                                 Select Case ctrlr.WaterFlowUnits
-                                    Case WaterFlowSetting_e.GalPerMin
-                                    Case WaterFlowSetting_e.CubicFtPerMin
-                                    Case WaterFlowSetting_e.CubicMPerHour
+                                    Case WaterFlowSetting_e.GPM
+                                    Case WaterFlowSetting_e.GPH
+                                    Case WaterFlowSetting_e.M3PH
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 4.40286753930247)
 
-                                    Case WaterFlowSetting_e.LitPerMin
+                                    Case WaterFlowSetting_e.LPM
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 0.2642007926023778)
                                 End Select
                                 ctrlr.WaterFlowUnits = wwf
@@ -714,14 +714,14 @@ Public Class HauntedHouse
                                             ' Stations already in gallons or in cubic feet per
                                             ' minute keep both value and setting. GPM mode accepts
                                             ' both units, as LoadCtrlrStations does.
-                                            Case WaterFlowSetting_e.CubicFtPerMin
-                                            Case WaterFlowSetting_e.GalPerMin
-                                            Case WaterFlowSetting_e.CubicMPerHour
+                                            Case WaterFlowSetting_e.GPH
+                                            Case WaterFlowSetting_e.GPM
+                                            Case WaterFlowSetting_e.M3PH
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 4.40286753930247)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.GalPerMin
-                                            Case WaterFlowSetting_e.LitPerMin
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.GPM
+                                            Case WaterFlowSetting_e.LPM
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 0.2642007926023778)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.GalPerMin
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.GPM
                                         End Select
 
                                     Next
@@ -733,24 +733,24 @@ Public Class HauntedHouse
                             ' 0.06. For example, 100 L/min gives 6 m³/h and 10 gpm gives about
                             ' 2.27 m³/h. Values already in cubic metres keep their number.
                             Select Case site.WaterFlowUnits
-                                Case WaterFlowSetting_e.GalPerMin
+                                Case WaterFlowSetting_e.GPM
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.22712470704)
-                                Case WaterFlowSetting_e.CubicFtPerMin
+                                Case WaterFlowSetting_e.GPH
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.003785411784)
-                                Case WaterFlowSetting_e.CubicMPerHour
-                                Case WaterFlowSetting_e.LitPerMin
+                                Case WaterFlowSetting_e.M3PH
+                                Case WaterFlowSetting_e.LPM
                                     site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.06)
                             End Select
-                            site.WaterFlowUnits = WaterFlowSetting_e.CubicMPerHour
+                            site.WaterFlowUnits = WaterFlowSetting_e.M3PH
                             wwf = site.WaterFlowUnits
                             For Each ctrlr As IMSCore.CoreFramework.ControllerBase In site.SiteControllers
                                 Select Case ctrlr.WaterFlowUnits
-                                    Case WaterFlowSetting_e.GalPerMin
+                                    Case WaterFlowSetting_e.GPM
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 0.22712470704)
-                                    Case WaterFlowSetting_e.CubicFtPerMin
+                                    Case WaterFlowSetting_e.GPH
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 0.003785411784)
-                                    Case WaterFlowSetting_e.CubicMPerHour
-                                    Case WaterFlowSetting_e.LitPerMin
+                                    Case WaterFlowSetting_e.M3PH
+                                    Case WaterFlowSetting_e.LPM
                                         ctrlr.MaxWaterFlow = CSng(ctrlr.MaxWaterFlow * 0.06)
                                 End Select
                                 ctrlr.WaterFlowUnits = wwf
@@ -758,17 +758,17 @@ Public Class HauntedHouse
                                 If TypeOf (site) Is IMSCore.CoreFramework.SiteConventional Then
                                     For Each sta As IMSCore.CoreFramework.Station In ctrlr.StationList
                                         Select Case sta.WaterFlowSetting
-                                            Case WaterFlowSetting_e.CubicFtPerMin
+                                            Case WaterFlowSetting_e.GPH
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 0.003785411784)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.CubicMPerHour
-                                            Case WaterFlowSetting_e.GalPerMin
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.M3PH
+                                            Case WaterFlowSetting_e.GPM
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 0.22712470704)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.CubicMPerHour
-                                            Case WaterFlowSetting_e.CubicMPerHour
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.CubicMPerHour
-                                            Case WaterFlowSetting_e.LitPerMin
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.M3PH
+                                            Case WaterFlowSetting_e.M3PH
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.M3PH
+                                            Case WaterFlowSetting_e.LPM
                                                 sta.WaterFlow = CSng(sta.WaterFlow * 0.06)
-                                                sta.WaterFlowSetting = WaterFlowSetting_e.CubicMPerHour
+                                                sta.WaterFlowSetting = WaterFlowSetting_e.M3PH
                                         End Select
                                     Next
                                 End If
@@ -842,7 +842,7 @@ Public Class HauntedHouse
                 wf = hist.WaterFlow
                 pid = hist.ProgramLocalID
                 sid = hist.StationID
-                hist.WaterFlowSettings = WaterFlowSetting_e.GalPerMin
+                hist.WaterFlowSettings = WaterFlowSetting_e.GPM
 
                 ' IF WE HAVE A FLOW THAT HAS NOT BEEN CONVERTED YET
                 If wf <> 0 AndAlso row.Item("WaterFlowSetting") = -1 Then
@@ -864,12 +864,12 @@ Public Class HauntedHouse
                                     Dim sta As IMSCore.CoreFramework.Station = controller.GetStationByID(sid)
                                     If Not sta Is Nothing Then
                                         Select Case sta.WaterFlowSetting
-                                            Case WaterFlowSetting_e.CubicFtPerMin
+                                            Case WaterFlowSetting_e.GPH
                                                 wf = CSng(wf * 0.016666666666666666)
-                                            Case WaterFlowSetting_e.GalPerMin
-                                            Case WaterFlowSetting_e.LitPerMin
+                                            Case WaterFlowSetting_e.GPM
+                                            Case WaterFlowSetting_e.LPM
                                                 wf = CSng(wf * 0.2642007926023778)
-                                            Case WaterFlowSetting_e.CubicMPerHour
+                                            Case WaterFlowSetting_e.M3PH
                                                 wf = CSng(wf * 4.40286753930247)
                                         End Select
 
@@ -1192,20 +1192,20 @@ Public Class HauntedHouse
                     ' else into gallons.
                     Select Case immsSite.System.WaterFlowUnit
                         Case FlowUnit_e.CCM
-                            If ctrldevice.WaterFlowUnits <> WaterFlowSetting_e.CubicMPerHour Then
-                                ctrldevice.WaterFlowUnits = WaterFlowSetting_e.CubicMPerHour
+                            If ctrldevice.WaterFlowUnits <> WaterFlowSetting_e.M3PH Then
+                                ctrldevice.WaterFlowUnits = WaterFlowSetting_e.M3PH
 
                             End If
                         Case FlowUnit_e.GPM
-                            If Not (ctrldevice.WaterFlowUnits = WaterFlowSetting_e.CubicFtPerMin Or _
-                            ctrldevice.WaterFlowUnits = WaterFlowSetting_e.GalPerMin) Then
-                                ctrldevice.WaterFlowUnits = WaterFlowSetting_e.GalPerMin
+                            If Not (ctrldevice.WaterFlowUnits = WaterFlowSetting_e.GPH Or _
+                            ctrldevice.WaterFlowUnits = WaterFlowSetting_e.GPM) Then
+                                ctrldevice.WaterFlowUnits = WaterFlowSetting_e.GPM
 
                             End If
                         Case FlowUnit_e.LPM
 
-                            If ctrldevice.WaterFlowUnits <> WaterFlowSetting_e.LitPerMin Then
-                                ctrldevice.WaterFlowUnits = WaterFlowSetting_e.LitPerMin
+                            If ctrldevice.WaterFlowUnits <> WaterFlowSetting_e.LPM Then
+                                ctrldevice.WaterFlowUnits = WaterFlowSetting_e.LPM
 
                             End If
 
@@ -2218,16 +2218,16 @@ Public Class HauntedHouse
                         Case FlowUnit_e.CCM
                             TheControl.WaterFlowUnit = FlowUnit_e.CCM
 
-                            If TheControl.WaterFlowSetting <> WaterFlowSetting_e.CubicMPerHour Then
-                                TheControl.WaterFlowSetting = WaterFlowSetting_e.CubicMPerHour
+                            If TheControl.WaterFlowSetting <> WaterFlowSetting_e.M3PH Then
+                                TheControl.WaterFlowSetting = WaterFlowSetting_e.M3PH
 
                             End If
                         Case FlowUnit_e.GPM
                             TheControl.WaterFlowUnit = FlowUnit_e.GPM
 
-                            If Not (TheControl.WaterFlowSetting = WaterFlowSetting_e.CubicFtPerMin Or _
-                            TheControl.WaterFlowSetting = WaterFlowSetting_e.GalPerMin) Then
-                                TheControl.WaterFlowSetting = WaterFlowSetting_e.GalPerMin
+                            If Not (TheControl.WaterFlowSetting = WaterFlowSetting_e.GPH Or _
+                            TheControl.WaterFlowSetting = WaterFlowSetting_e.GPM) Then
+                                TheControl.WaterFlowSetting = WaterFlowSetting_e.GPM
 
                             End If
                         Case FlowUnit_e.LPM

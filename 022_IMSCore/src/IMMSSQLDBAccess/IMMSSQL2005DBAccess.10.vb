@@ -64,7 +64,7 @@ Namespace IMMSSQLDBAccess
                 priam = Nothing
                 priam = New IMSCore.CoreFramework.IMMSSystem
 
-                Call PrepareSelect(CType(idb, SqlConnection))
+                Call UpdateDBVersion(CType(idb, SqlConnection))
 
                 '
                 ' Get system row
@@ -82,15 +82,15 @@ Namespace IMMSSQLDBAccess
                 acceptValues = False
                 While dr.Read = True
                     acceptValues = True
-                    priam.SystemID = CInt(GetData(dr, "SystemID", True, 0))
-                    priam.SystemName = CStr(GetData(dr, "SystemName", True, ""))
+                    priam.SystemID = CInt(GetReaderItem(dr, "SystemID", True, 0))
+                    priam.SystemName = CStr(GetReaderItem(dr, "SystemName", True, ""))
                     ' CType from the stored number to these enums does not check that the number
                     ' is a defined member.
-                    priam.CCCPort = CType(GetData(dr, "BaseUnitPort", True, 0), CommPort_e)
-                    priam.ModemPort = CType(GetData(dr, "ModemPort", True, 0), CommPort_e)
-                    priam.SyncInterval = CType(GetData(dr, "SyncPeriod", True, 0), SyncInterval_e)
-                    priam.GetFlowTotalsAtAlarmSync = CBool(GetData(dr, "GetFlowTotalsAtAlarmSync", True, False))
-                    priam.LastRootMapURI = CStr(GetData(dr, "RootMapURI", True, ""))
+                    priam.CCCPort = CType(GetReaderItem(dr, "BaseUnitPort", True, 0), CommPort_e)
+                    priam.ModemPort = CType(GetReaderItem(dr, "ModemPort", True, 0), CommPort_e)
+                    priam.SyncInterval = CType(GetReaderItem(dr, "SyncPeriod", True, 0), SyncInterval_e)
+                    priam.GetFlowTotalsAtAlarmSync = CBool(GetReaderItem(dr, "GetFlowTotalsAtAlarmSync", True, False))
+                    priam.LastRootMapURI = CStr(GetReaderItem(dr, "RootMapURI", True, ""))
 
                     '
                     ' If we have a path read in from the database
@@ -123,25 +123,25 @@ Namespace IMMSSQLDBAccess
 
                     End If
                     ' as this data is time, we only want the time part of the date check
-                    priam.SyncStartTime = CStr(GetData(dr, "SyncStartTime", True, "12:00 AM"))
-                    priam.LastSyncTime = TimeValue(CStr(GetData(dr, "SyncStartTime", True, "12:00 AM")))
-                    priam.LastSyncDate = DateValue(CStr(GetData(dr, "LastSyncDate", True, "12:00 AM")))
+                    priam.SyncStartTime = CStr(GetReaderItem(dr, "SyncStartTime", True, "12:00 AM"))
+                    priam.LastSyncTime = TimeValue(CStr(GetReaderItem(dr, "SyncStartTime", True, "12:00 AM")))
+                    priam.LastSyncDate = DateValue(CStr(GetReaderItem(dr, "LastSyncDate", True, "12:00 AM")))
 
-                    priam.ACCHardwirePort = CType(GetData(dr, "AccHardwirePort", True, 0), CommPort_e)
-                    priam.AlarmSyncInterval = CType(GetData(dr, "AlarmSyncPeriod", True, 0), AlarmSyncInterval_e)
+                    priam.ACCHardwirePort = CType(GetReaderItem(dr, "AccHardwirePort", True, 0), CommPort_e)
+                    priam.AlarmSyncInterval = CType(GetReaderItem(dr, "AlarmSyncPeriod", True, 0), AlarmSyncInterval_e)
 
                     ' please note if we ever change from 24HR time, u must change database data
-                    priam.AlarmSyncStartTime = CDate(GetData(dr, "AlarmSyncStartTime", True, "12:00 AM")).ToString("t")
+                    priam.AlarmSyncStartTime = CDate(GetReaderItem(dr, "AlarmSyncStartTime", True, "12:00 AM")).ToString("t")
 
-                    priam.LastAlarmSyncDate = CType(GetData(dr, "LastAlarmSyncDate", True, DateValue("12:00 AM")), Date)
-                    priam.LastAlarmSyncTime = CType(GetData(dr, "LastAlarmSyncTime", True, TimeValue("12:00 AM")), Date)
+                    priam.LastAlarmSyncDate = CType(GetReaderItem(dr, "LastAlarmSyncDate", True, DateValue("12:00 AM")), Date)
+                    priam.LastAlarmSyncTime = CType(GetReaderItem(dr, "LastAlarmSyncTime", True, TimeValue("12:00 AM")), Date)
 
-                    priam.BackupTime = CType(GetData(dr, "BackupTime", True, TimeValue("10:00 AM")), Date)
+                    priam.BackupTime = CType(GetReaderItem(dr, "BackupTime", True, TimeValue("10:00 AM")), Date)
 
                     '
                     ' Gather the water flow units for the system from the database
                     '
-                    numericValue = CInt(GetData(dr, "WaterFlowUnit", True, -1))
+                    numericValue = CInt(GetReaderItem(dr, "WaterFlowUnit", True, -1))
 
                     ' -1 is the default passed to GetData. A stored 0, 1 or 2 maps to GPM, lperm
                     ' or m3perhr. -1 or any other number sets unitsChanged, which later asks the
@@ -165,12 +165,12 @@ Namespace IMMSSQLDBAccess
 
                     End If 'Valid water flow units available from the databased
 
-                    priam.SpecialistAccount = CStr(GetData(dr, "SpecialistAccount", True, ""))
-                    priam.SpecialistAddress = CStr(GetData(dr, "SpecialistAddress", True, ""))
-                    priam.SpecialistEMail = CStr(GetData(dr, "SpecialistEmail", True, ""))
-                    priam.SpecialistFax = CStr(GetData(dr, "SpecialistFax", True, ""))
-                    priam.SpecialistName = CStr(GetData(dr, "SpecialistName", True, ""))
-                    priam.SpecialistPhone = CStr(GetData(dr, "SpecialistPhone", True, ""))
+                    priam.SpecialistAccount = CStr(GetReaderItem(dr, "SpecialistAccount", True, ""))
+                    priam.SpecialistAddress = CStr(GetReaderItem(dr, "SpecialistAddress", True, ""))
+                    priam.SpecialistEMail = CStr(GetReaderItem(dr, "SpecialistEmail", True, ""))
+                    priam.SpecialistFax = CStr(GetReaderItem(dr, "SpecialistFax", True, ""))
+                    priam.SpecialistName = CStr(GetReaderItem(dr, "SpecialistName", True, ""))
+                    priam.SpecialistPhone = CStr(GetReaderItem(dr, "SpecialistPhone", True, ""))
 
                 End While
 
@@ -476,17 +476,17 @@ Namespace IMMSSQLDBAccess
                                         ' GPM (current) to m3/hr
                                         indexSite.MaxWaterFlow = indexSite.MaxWaterFlow * 0.22712470704
 
-                                    Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                    Case ControllerEmulation.WaterFlowSetting_e.LPM
                                         ' l/min (current) to m3/hr
                                         indexSite.MaxWaterFlow = indexSite.MaxWaterFlow * 0.06
 
-                                    Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                    Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                         ' we are already at the units we need to use
 
                                 End Select
 
                                 ' Update the site setting to match the new value
-                                indexSite.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                indexSite.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.M3PH
 
                                 ' Go handle switching the controllers
                                 siteSetting1 = indexSite.WaterFlowUnits
@@ -502,10 +502,10 @@ Namespace IMMSSQLDBAccess
                                         Case ControllerEmulation.WaterFlowSetting_e.GPM
                                             indexController.MaxWaterFlow = indexController.MaxWaterFlow * 0.22712470704
 
-                                        Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                        Case ControllerEmulation.WaterFlowSetting_e.LPM
                                             indexController.MaxWaterFlow = indexController.MaxWaterFlow * 0.06
 
-                                        Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                             ' No operation needed.
 
                                     End Select
@@ -525,19 +525,19 @@ Namespace IMMSSQLDBAccess
 
                                                 Case ControllerEmulation.WaterFlowSetting_e.GPH
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 0.003785411784
-                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
 
                                                 Case ControllerEmulation.WaterFlowSetting_e.GPM
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 0.22712470704
-                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
 
-                                                Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                                Case ControllerEmulation.WaterFlowSetting_e.LPM
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 0.06
-                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
 
-                                                Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                                Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                                     ' do not need to convert 
-                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
                                             End Select
                                         Next ' Each indexstation 
                                     End If   ' ctype indexstation is conventional
@@ -554,11 +554,11 @@ Namespace IMMSSQLDBAccess
                                     Case ControllerEmulation.WaterFlowSetting_e.GPM
                                         ' No operational change needed here
 
-                                    Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                    Case ControllerEmulation.WaterFlowSetting_e.LPM
                                         ' l/min (current) to GPM
                                         indexSite.MaxWaterFlow = indexSite.MaxWaterFlow * 0.2642007926023778
 
-                                    Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                    Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                         ' m3/hr (current) to GPM
                                         indexSite.MaxWaterFlow = indexSite.MaxWaterFlow * 4.40286753930247
                                 End Select
@@ -575,10 +575,10 @@ Namespace IMMSSQLDBAccess
 
                                         Case ControllerEmulation.WaterFlowSetting_e.GPM
 
-                                        Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                        Case ControllerEmulation.WaterFlowSetting_e.LPM
                                             indexController.MaxWaterFlow = indexController.MaxWaterFlow * 0.2642007926023778
 
-                                        Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                             indexController.MaxWaterFlow = indexController.MaxWaterFlow * 4.40286753930247
                                     End Select
 
@@ -593,11 +593,11 @@ Namespace IMMSSQLDBAccess
 
                                                 Case ControllerEmulation.WaterFlowSetting_e.GPM
 
-                                                Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                                Case ControllerEmulation.WaterFlowSetting_e.LPM
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 0.2642007926023778
                                                     indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPM
 
-                                                Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                                Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 4.40286753930247
                                                     indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPM
 
@@ -625,15 +625,15 @@ Namespace IMMSSQLDBAccess
                                         ' GPM (current) to l/min
                                         indexSite.MaxWaterFlow = indexSite.MaxWaterFlow * 3.785
 
-                                    Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                    Case ControllerEmulation.WaterFlowSetting_e.LPM
                                         ' No conversion needed
 
-                                    Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                    Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                         ' 1 m3/hr = 1000/60 l/min
                                         indexSite.MaxWaterFlow = indexSite.MaxWaterFlow * 16.6666666666667
                                 End Select
 
-                                indexSite.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.lperm
+                                indexSite.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.LPM
 
                                 siteSetting1 = indexSite.WaterFlowUnits
 
@@ -646,9 +646,9 @@ Namespace IMMSSQLDBAccess
                                         Case ControllerEmulation.WaterFlowSetting_e.GPM
                                             indexController.MaxWaterFlow = indexController.MaxWaterFlow * 3.785
 
-                                        Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                        Case ControllerEmulation.WaterFlowSetting_e.LPM
 
-                                        Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                             indexController.MaxWaterFlow = indexController.MaxWaterFlow * 16.6666666666667
                                     End Select
                                     indexController.WaterFlowUnits = siteSetting1
@@ -661,18 +661,18 @@ Namespace IMMSSQLDBAccess
 
                                                 Case ControllerEmulation.WaterFlowSetting_e.GPH
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 0.0630901964
-                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.lperm
+                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM
 
                                                 Case ControllerEmulation.WaterFlowSetting_e.GPM
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 3.785
-                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.lperm
+                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM
 
-                                                Case ControllerEmulation.WaterFlowSetting_e.lperm
+                                                Case ControllerEmulation.WaterFlowSetting_e.LPM
                                                     'already the correct type, do nothing
 
-                                                Case ControllerEmulation.WaterFlowSetting_e.m3perhr
+                                                Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                                     indexStation.WaterFlow = indexStation.WaterFlow * 16.6666666666667
-                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.lperm
+                                                    indexStation.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM
                                             End Select
                                         Next
                                     End If

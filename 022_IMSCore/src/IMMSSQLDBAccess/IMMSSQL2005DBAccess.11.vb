@@ -28,13 +28,13 @@ Namespace IMMSSQLDBAccess
                     plant = New CoreFramework.Plant
 
                     With plant
-                        .PlantID = pz(rdr, "PlantID", True, 0)
-                        .Name = pz(rdr, "Name", True, "")
-                        .Type = pz(rdr, "Type", True, 0)
-                        .Variety = pz(rdr, "Variety", True, 0)
-                        .CustomKc = System.Convert.ToDouble(pz(rdr, "CropCoefficient", True))
-                        .RootDepth = System.Convert.ToDouble(pz(rdr, "RootDepth", True))
-                        .IsFullET = pz(rdr, "IsFullET", True, False)
+                        .PlantID = GetReaderItem(rdr, "PlantID", True, 0)
+                        .Name = GetReaderItem(rdr, "Name", True, "")
+                        .Type = GetReaderItem(rdr, "Type", True, 0)
+                        .Variety = GetReaderItem(rdr, "Variety", True, 0)
+                        .CustomKc = System.Convert.ToDouble(GetReaderItem(rdr, "CropCoefficient", True))
+                        .RootDepth = System.Convert.ToDouble(GetReaderItem(rdr, "RootDepth", True))
+                        .IsFullET = GetReaderItem(rdr, "IsFullET", True, False)
 
                         'If its 0 then it had to be created before we added in this new
                         'attribute.
@@ -80,8 +80,8 @@ Namespace IMMSSQLDBAccess
 
                     With plant
                         .Name = I18n.GetString("TEST_FESCUE_210")
-                        .Type = ETCalc.ETCalc.ePlantType.Grass_pt_e
-                        .Variety = ETCalc.ETCalc.eVariety.fescue_v_e
+                        .Type = ETCalc.ETCalc.ePlantType.GRASS
+                        .Variety = ETCalc.ETCalc.eVariety.GRASS_FESCUE
                         .SystemObj = priam
                     End With
 
@@ -117,8 +117,8 @@ Namespace IMMSSQLDBAccess
                     ' enforces.
                     Dim plantFullEt As New CoreFramework.Plant
                     plantFullEt.Name = I18n.GetString("IMMS_FULLET_2194")
-                    plantFullEt.Type = ETCalc.ETCalc.ePlantType.Grass_pt_e
-                    plantFullEt.Variety = ETCalc.ETCalc.eVariety.GVBERMUDA_v_e
+                    plantFullEt.Type = ETCalc.ETCalc.ePlantType.GRASS
+                    plantFullEt.Variety = ETCalc.ETCalc.eVariety.GRASS_BERMUDA
                     plantFullEt.CustomKc = 1
                     plantFullEt.RootDepth = 0.5
                     plantFullEt.SystemObj = priam
@@ -162,14 +162,14 @@ Namespace IMMSSQLDBAccess
                     m = New CoreFramework.SMMapReference
                     With m
                         .ParentSystem = priam
-                        .MapID = pz(rdr, "MapID", True, 0)
-                        .MapDesignation = pz(rdr, "MapDesignation", True, 0)
-                        .MapServerSource = pz(rdr, "ServerSource", True, 0)
-                        .MapType = pz(rdr, "MapType", True, 0)
-                        .MapURI = pz(rdr, "MapURI", True, "")
-                        .NavParams = pz(rdr, "NavigationParameters", True, "")
+                        .MapID = GetReaderItem(rdr, "MapID", True, 0)
+                        .MapDesignation = GetReaderItem(rdr, "MapDesignation", True, 0)
+                        .MapServerSource = GetReaderItem(rdr, "ServerSource", True, 0)
+                        .MapType = GetReaderItem(rdr, "MapType", True, 0)
+                        .MapURI = GetReaderItem(rdr, "MapURI", True, "")
+                        .NavParams = GetReaderItem(rdr, "NavigationParameters", True, "")
 
-                        .IsRootMap = pz(rdr, "IsRootMap", True, False)
+                        .IsRootMap = GetReaderItem(rdr, "IsRootMap", True, False)
 
                         'If this is the root map we need to record it.
                         If .IsRootMap Then
@@ -365,7 +365,7 @@ Namespace IMMSSQLDBAccess
                     Dim strWindSpeedTotal As Double = 1.0
                 End If
 
-                If repType = AccServerCore.AccCoreFramework.ETReportType.Detail Then
+                If repType = AccServerCore.AccCoreFramework.ETReportType.HourlyDetailData Then
                     ' Rows with ET above 2.54 are excluded. So are rows whose weather fields add
                     ' up to zero or less, since an all-zero row would otherwise report a low of 0.
                     sql = "select max(" & strConvertedTempExpression & ") as MaxTemp, min(" & strConvertedTempExpression & _
@@ -408,7 +408,7 @@ Namespace IMMSSQLDBAccess
 
                 Dim sql As String
                 Dim dtRetVal As DataTable
-                If repType = AccServerCore.AccCoreFramework.ETReportType.Detail Then
+                If repType = AccServerCore.AccCoreFramework.ETReportType.HourlyDetailData Then
                     ' Detail rows are hourly, so DaysSampled is the count of non-null ET values
                     ' divided by 24. For example, 36 rows give 1.5 days.
                     sql = "select cast(cast(count(et) as float)/24 as float) as DaysSampled, sum(et * " & strTotalConversion & _
@@ -416,7 +416,7 @@ Namespace IMMSSQLDBAccess
                         " and ET <= 2.54 and datemarker >= '" & _
                         Format(stDate, System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.SortableDateTimePattern) & "' and datemarker <= '" & _
                         Format(endDate, System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.SortableDateTimePattern) & "'"
-                ElseIf repType = AccServerCore.AccCoreFramework.ETReportType.Base Then
+                ElseIf repType = AccServerCore.AccCoreFramework.ETReportType.DailySummaryData Then
                     ' The Base query is identical to the Detail query.
                     sql = "select cast(cast(count(et) as float)/24 as float) as DaysSampled, sum(et * " & strTotalConversion & _
                         ") as TotalET, sum(rain * " & strTotalConversion & ") as TotalRain from ETDetailDataPoints WHERE ControllerID = " & ctlr.ControllerID & _
@@ -536,11 +536,11 @@ Namespace IMMSSQLDBAccess
                         ' Every window loaded from the table is marked InUse.
                         .InUse = True
                         .DeviceRef = iSysDev
-                        .NonWaterWindowID = pz(rdr, "nonwwid", True, 0)
-                        .Note = pz(rdr, "Note", True, "")
-                        .StartTime = pz(rdr, "StartTime", True, Nothing)
-                        .EndTime = pz(rdr, "EndTime", True, Nothing)
-                        .RepeatType = pz(rdr, "Repeat", True, 0)
+                        .NonWaterWindowID = GetReaderItem(rdr, "nonwwid", True, 0)
+                        .Note = GetReaderItem(rdr, "Note", True, "")
+                        .StartTime = GetReaderItem(rdr, "StartTime", True, Nothing)
+                        .EndTime = GetReaderItem(rdr, "EndTime", True, Nothing)
+                        .RepeatType = GetReaderItem(rdr, "Repeat", True, 0)
                     End With
 
                     nww.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.NewAndSaved

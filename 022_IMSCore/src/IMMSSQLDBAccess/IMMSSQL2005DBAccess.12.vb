@@ -230,10 +230,10 @@ Namespace IMMSSQLDBAccess
                     ' BaseLocation with UseWriteDelay 0, so the procedure always receives both
                     ' parameters.
                     If TypeOf sit Is SiteACC Then
-                        .Add(New SqlParameter("@SiteType", CType(SiteLocationType_e.ACCLocation, Integer)))
+                        .Add(New SqlParameter("@SiteType", CType(SiteType_e.AccSite_e, Integer)))
                         .Add(New SqlParameter("@UseWriteDelay", CType(sit, SiteACC).UseWriteDelay))
                     Else
-                        .Add(New SqlParameter("@SiteType", CType(SiteLocationType_e.BaseLocation, Integer)))
+                        .Add(New SqlParameter("@SiteType", CType(SiteType_e.ConventionalSite_e, Integer)))
                         .Add(New SqlParameter("@UseWriteDelay", 0))
                     End If
 

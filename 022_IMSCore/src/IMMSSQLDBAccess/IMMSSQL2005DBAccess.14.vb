@@ -62,7 +62,7 @@ Partial Public Class IMMSSQL2005DBAccess
             If Not isTransferring Then st.ID = CInt(RetParam.Value)
             ' The status changes only after the insert succeeded, so a failed save leaves it as it
             ' was.
-            st.DataStatus = SharedLib.DataStatus_e.Dirty
+            st.DataStatus = SharedLib.DataStatus_e.Loaded
             oCommand.Dispose()
             Return True
         Catch err As Exception
@@ -103,7 +103,7 @@ Partial Public Class IMMSSQL2005DBAccess
             oCommand.CommandTimeout = IMMSCommandTimeout
             oCommand.ExecuteNonQuery()
             If Not isTransferring Then nww.NonWaterWindowID = CInt(RetParam.Value)
-            nww.DataStatus = SharedLib.DataStatus_e.Dirty
+            nww.DataStatus = SharedLib.DataStatus_e.Loaded
             oCommand.Dispose()
             Return True
         Catch err As Exception
@@ -168,7 +168,7 @@ Partial Public Class IMMSSQL2005DBAccess
 
 
             oCommand.Dispose()
-            accnww.DataStatus = SharedLib.DataStatus_e.Dirty
+            accnww.DataStatus = SharedLib.DataStatus_e.Loaded
 
             Return True
         Catch err As Exception
@@ -236,7 +236,7 @@ Partial Public Class IMMSSQL2005DBAccess
             oCommand.CommandTimeout = IMMSCommandTimeout
             oCommand.ExecuteNonQuery()
             If Not isTransferring Then accsen.SensorID = CInt(RetParam.Value)
-            accsen.DataStatus = SharedLib.DataStatus_e.Dirty
+            accsen.DataStatus = SharedLib.DataStatus_e.Loaded
 
             oCommand.Dispose()
             Return True
@@ -280,7 +280,7 @@ Partial Public Class IMMSSQL2005DBAccess
             oCommand.CommandTimeout = IMMSCommandTimeout
             oCommand.ExecuteNonQuery()
             If Not isTransferring Then senresp.ID = CInt(RetParam.Value)
-            senresp.DataStatus = SharedLib.DataStatus_e.Dirty
+            senresp.DataStatus = SharedLib.DataStatus_e.Loaded
             oCommand.Dispose()
             Return True
         Catch err As Exception
@@ -351,7 +351,7 @@ Partial Public Class IMMSSQL2005DBAccess
                         ' There is no transfer mode here, so the id from @NewID always replaces
                         ' AlarmID. Processed is set only after the row was written.
                         alm.AlarmID = CInt(RetParam.Value)
-                        alm.DataStatus = SharedLib.DataStatus_e.Dirty
+                        alm.DataStatus = SharedLib.DataStatus_e.Loaded
                         alm.Processed = True
                     End With
                 End Using
@@ -463,7 +463,7 @@ Partial Public Class IMMSSQL2005DBAccess
             oCommand.CommandTimeout = IMMSCommandTimeout
             oCommand.ExecuteNonQuery()
             If Not isTransferring Then alm.AlarmID = CInt(RetParam.Value)
-            alm.DataStatus = SharedLib.DataStatus_e.Dirty
+            alm.DataStatus = SharedLib.DataStatus_e.Loaded
 
             oCommand.Dispose()
             Return True

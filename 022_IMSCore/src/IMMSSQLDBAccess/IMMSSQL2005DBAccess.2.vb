@@ -113,8 +113,8 @@ Namespace IMMSSQLDBAccess
                         Dim IMMSPlant As New CoreFramework.Plant
                         IMMSPlant.SystemObj = priam
                         IMMSPlant.Name = GenericCommManager.I18n.GetString("TEST_FESCUE_210")
-                        IMMSPlant.Type = ETCalc.ETCalc.ePlantType.CoolSeasonGrass
-                        IMMSPlant.Variety = ETCalc.ETCalc.eVariety.Fescue
+                        IMMSPlant.Type = ETCalc.ETCalc.ePlantType.GRASS
+                        IMMSPlant.Variety = ETCalc.ETCalc.eVariety.GRASS_FESCUE
                         AddPlant(conn, IMMSPlant)
                         priam.PlantsObj.Add(IMMSPlant)
                     End If

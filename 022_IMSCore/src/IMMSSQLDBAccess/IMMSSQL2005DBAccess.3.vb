@@ -209,7 +209,7 @@ Partial Public Class IMMSSQL2005DBAccess
                         ' A ControllerID that is not in dicCtlrs throws here. The outer Catch then
                         ' handles it, and the rows after it are not applied.
                         ctrl = dicCtlrs(iid)
-                        ParseETManualIrrigationDeficitRules(Row, ctrl)
+                        SetETManIrrRules_Values(Row, ctrl)
                         ' Marked Clean because the values now match the database.
                         ctrl.ETManualIrrigationDeficitRules.DataStatus = DataStatus_e.Clean
                     Next
@@ -267,8 +267,8 @@ Partial Public Class IMMSSQL2005DBAccess
                     ' next ID from the system counter, and the counter is advanced so IDs stay
                     ' unique.
                     If ssg.SSGID = -1 Then
-                        ssg.SSGID = CType(ctrl, CoreFramework.ACCController).Site.System.Obj(TableType.SSGs_tt_e)
-                        CType(ctrl, CoreFramework.ACCController).Site.System.Obj(TableType.SSGs_tt_e) += 1
+                        ssg.SSGID = CType(ctrl, CoreFramework.ACCController).Site.System.NextID(TableType.SSGs_tt_e)
+                        CType(ctrl, CoreFramework.ACCController).Site.System.NextID(TableType.SSGs_tt_e) += 1
                     End If
                 Next
 
@@ -292,7 +292,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 CType(ctrl, CoreFramework.ACCController).CreateDefaultNonWaterWindows()
             End If
 
-            ctrl.ControllerNonWaterWindows = GetNonWaterWindows(idb, ctrl, CType(CommManager.DeviceType_e.NonWaterWindows, GenericCommManager.mdlDeclarations.DeviceType_e))
+            ctrl.ControllerNonWaterWindows = GetNonWaterWindows(idb, ctrl, CType(GenericCommManager.DeviceType_e.NonWaterWindows, GenericCommManager.mdlDeclarations.DeviceType_e))
             ctrl.ControllerNonWaterWindows.Parent = ctrl
 
             If TypeOf ctrl Is CoreFramework.ACCController Then
@@ -387,8 +387,8 @@ Partial Public Class IMMSSQL2005DBAccess
                 Next
             Else
                 Ctrl.FlowMeter = New CoreFramework.FlowMeter
-                Ctrl.FlowMeter.ID = Ctrl.Site.System.Obj(TableType.FlowSensors_tt_e)
-                Ctrl.Site.System.Obj(TableType.FlowSensors_tt_e) += 1
+                Ctrl.FlowMeter.ID = Ctrl.Site.System.NextID(TableType.FlowSensors_tt_e)
+                Ctrl.Site.System.NextID(TableType.FlowSensors_tt_e) += 1
             End If
 
 
@@ -464,7 +464,7 @@ Partial Public Class IMMSSQL2005DBAccess
 
                 ' LocalID is 1-based. A value outside 1 to 4 makes the lookup throw, which leaves
                 ' sensor as Nothing, and that row is skipped.
-                iid = ReadField(dr, "LocalID", True, 0)
+                iid = GetReaderItem(dr, "LocalID", True, 0)
                 '
                 Try
                     sensor = Nothing
@@ -475,21 +475,21 @@ Partial Public Class IMMSSQL2005DBAccess
 
                 '
                 If Not sensor Is Nothing Then
-                    sensor.SensorID = ReadField(dr, "SensorID", True, 0)
-                    sensor.SensorNumber = ReadField(dr, "LocalID", True, 0)
+                    sensor.SensorID = GetReaderItem(dr, "SensorID", True, 0)
+                    sensor.SensorNumber = GetReaderItem(dr, "LocalID", True, 0)
 
-                    sensor.SensorResponse = ReadField(dr, "SensorResponse", True, 0)
-                    sensor.SensorShutdownTime = ReadField(dr, "SensorShutdownTime", True, 0)
-                    sensor.SensorTriggerDelay = ReadField(dr, "SensorTriggerDelay", True, 0)
-                    sensor.SensorType = ReadField(dr, "SensorType", True, 0)
+                    sensor.SensorResponse = GetReaderItem(dr, "SensorResponse", True, 0)
+                    sensor.SensorShutdownTime = GetReaderItem(dr, "SensorShutdownTime", True, 0)
+                    sensor.SensorTriggerDelay = GetReaderItem(dr, "SensorTriggerDelay", True, 0)
+                    sensor.SensorType = GetReaderItem(dr, "SensorType", True, 0)
 
 
-                    sensor.SensorLocation = CType(ReadField(dr, "SensorLocation", True, 0), SensorLocationType)
-                    sensor.Address = ReadField(dr, "Address", True, 0)
+                    sensor.SensorLocation = CType(GetReaderItem(dr, "SensorLocation", True, 0), SensorLocationType)
+                    sensor.Address = GetReaderItem(dr, "Address", True, 0)
                     ' DomId is read from the row only when the location is not set. Otherwise it
                     ' is 0 for a controller location and 1 for any other location.
                     If sensor.SensorLocation = SensorLocationType.sl_NotSet Then
-                        sensor.DOM_ID = ReadField(dr, "DomId", True, 0)
+                        sensor.DOM_ID = GetReaderItem(dr, "DomId", True, 0)
                     ElseIf sensor.SensorLocation = SensorLocationType.sl_CONTROLLER Then
                         sensor.DOM_ID = 0
                     Else
@@ -497,7 +497,7 @@ Partial Public Class IMMSSQL2005DBAccess
                     End If
                     ''set the port
                     If FieldHasValue(dr, "Port") Then
-                        Dim accPortType = CType(ReadField(dr, "Port", False, 0), SensorPort_e)
+                        Dim accPortType = CType(GetReaderItem(dr, "Port", False, 0), SensorPort_e)
                         Select Case accPortType
                             Case SensorPort_e.PortA
                                 sensor.IsPortA = True
@@ -521,8 +521,8 @@ Partial Public Class IMMSSQL2005DBAccess
                     End If
 
 
-                    sensor.SensorName = ReadField(dr, "SensorName", True, "")
-                    sensor.SendSensor = ReadField(dr, "SendSensor", True, True)
+                    sensor.SensorName = GetReaderItem(dr, "SensorName", True, "")
+                    sensor.SendSensor = GetReaderItem(dr, "SendSensor", True, True)
 
 
                     'Loading Sensor Responses in Sensor Collection
@@ -544,13 +544,13 @@ Partial Public Class IMMSSQL2005DBAccess
             ' counters. Every entry is then marked Clean.
             For Each sen As CoreFramework.SensorACC In ctlr.Sensors
                 If sen.SensorID = -1 Then
-                    sen.SensorID = ctlr.Site.System.Obj(TableType.ACCSensors_tt_e)
-                    ctlr.Site.System.Obj(TableType.ACCSensors_tt_e) = sen.SensorID + 1
+                    sen.SensorID = ctlr.Site.System.NextID(TableType.ACCSensors_tt_e)
+                    ctlr.Site.System.NextID(TableType.ACCSensors_tt_e) = sen.SensorID + 1
                 End If
                 For Each senresp As CoreFramework.ACCSensorResponse In sen.SensorResponses
                     If senresp.ID = -1 Then
-                        senresp.ID = ctlr.Site.System.Obj(TableType.ACCSensorResponses_tt_e)
-                        ctlr.Site.System.Obj(TableType.ACCSensorResponses_tt_e) = senresp.ID + 1
+                        senresp.ID = ctlr.Site.System.NextID(TableType.ACCSensorResponses_tt_e)
+                        ctlr.Site.System.NextID(TableType.ACCSensorResponses_tt_e) = senresp.ID + 1
                     End If
 
                 Next
@@ -587,7 +587,7 @@ Partial Public Class IMMSSQL2005DBAccess
 
             While dr.Read()
                 sensorResponse = Nothing
-                iid = ReadField(dr, "LocalID", True, 0)
+                iid = GetReaderItem(dr, "LocalID", True, 0)
                 '
                 Try
                     ' LocalID maps to index LocalID-1. Rows with no matching default response are
@@ -597,8 +597,8 @@ Partial Public Class IMMSSQL2005DBAccess
                     sensorResponse = Nothing
                 End Try
                 If Not sensorResponse Is Nothing Then
-                    sensorResponse.ID = ReadField(dr, "ACCSensorResponseID", True, 0)
-                    sensorResponse.SensorInput = ReadField(dr, "SensorInput", True, 0)
+                    sensorResponse.ID = GetReaderItem(dr, "ACCSensorResponseID", True, 0)
+                    sensorResponse.SensorInput = GetReaderItem(dr, "SensorInput", True, 0)
                     Try
                         ' If this lookup throws, Prog keeps its earlier value, which is either the
                         ' argument or the program from a previous row.
@@ -609,12 +609,12 @@ Partial Public Class IMMSSQL2005DBAccess
 
                     If Not Prog Is Nothing Then
                         sensorResponse.Program = Prog
-                        sensorResponse.SiteResponse = ReadField(dr, "SiteResponse", True, 0)
-                        sensorResponse.ControllerResponse = ReadField(dr, "ControllerResponseMode", True, 0)
-                        sensorResponse.ProgramResponse = ReadField(dr, "ProgramResponse", True, 0)
+                        sensorResponse.SiteResponse = GetReaderItem(dr, "SiteResponse", True, 0)
+                        sensorResponse.ControllerResponse = GetReaderItem(dr, "ControllerResponseMode", True, 0)
+                        sensorResponse.ProgramResponse = GetReaderItem(dr, "ProgramResponse", True, 0)
 
                         ' A null SendSensorOperation defaults to True.
-                        sensorResponse.SendSensorOperation = ReadField(dr, "SendSensorOperation", True, True)
+                        sensorResponse.SendSensorOperation = GetReaderItem(dr, "SendSensorOperation", True, True)
 
 
                         sensorResponse.DataStatus = DataStatus_e.Clean

@@ -194,20 +194,20 @@ Namespace IMMSSQLDBAccess
                         al = New CoreFramework.Alarm
                     End If
 
-                    al.AlarmID = GetReaderValue(dr, "AlarmID", True, 0)
-                    al.LocalID = GetReaderValue(dr, "LocalID", True, 0)
+                    al.AlarmID = GetReaderItem(dr, "AlarmID", True, 0)
+                    al.LocalID = GetReaderItem(dr, "LocalID", True, 0)
                     al.Controller = ctrlr
-                    al.AlarmType = GetReaderValue(dr, "Type", True, 0)
+                    al.AlarmType = GetReaderItem(dr, "Type", True, 0)
 
 
-                    al.AlarmDate = GetReaderValue(dr, "Date", True, Nothing)
-                    al.StartTime = GetReaderValue(dr, "StartTime", True, Nothing)
-                    al.Duration = GetReaderValue(dr, "Duration", True, 0)
-                    If GetReaderValue(dr, "CompleteFlag", True, False) Then
+                    al.AlarmDate = GetReaderItem(dr, "Date", True, Nothing)
+                    al.StartTime = GetReaderItem(dr, "StartTime", True, Nothing)
+                    al.Duration = GetReaderItem(dr, "Duration", True, 0)
+                    If GetReaderItem(dr, "CompleteFlag", True, False) Then
                         al.CompleteFlag = True
                     Else : al.CompleteFlag = False
                     End If
-                    If GetReaderValue(dr, "NotReadFlag", True, False) Then
+                    If GetReaderItem(dr, "NotReadFlag", True, False) Then
                         al.NotReadFlag = True
                     Else : al.NotReadFlag = False
                     End If
@@ -221,26 +221,26 @@ Namespace IMMSSQLDBAccess
                         ' This cast holds only when the alarm was created as AlarmACC above, which
                         ' happens only for an ACCController.
                         Dim alacc As CoreFramework.AlarmACC = CType(al, CoreFramework.AlarmACC)
-                        alacc.Mode_ACC = CInt(GetReaderValue(dr, "ACCModeCode", True, 0))
-                        alacc.Reason_ACC = CInt(GetReaderValue(dr, "ACCReasonCode", True, 0))
+                        alacc.Mode_ACC = CInt(GetReaderItem(dr, "ACCModeCode", True, 0))
+                        alacc.Reason_ACC = CInt(GetReaderItem(dr, "ACCReasonCode", True, 0))
                         alacc.Controller = ctrlr
                         ' Each version field has its own Try, so a bad value is reported and the
                         ' rest of the row is still read.
                         Try
-                            alacc.FacepackFirmwareVersion = CInt(GetReaderValue(dr, "FacepackFirmwareVersion", True, 0))
+                            alacc.FacepackFirmwareVersion = CInt(GetReaderItem(dr, "FacepackFirmwareVersion", True, 0))
                         Catch ex As Exception
                             uhe.HandleException(ex, True)
                         End Try
                         Try
-                            alacc.FacepackEngineeringVersion = CInt(GetReaderValue(dr, "FacepackEngineeringVersion", True, 0))
+                            alacc.FacepackEngineeringVersion = CInt(GetReaderItem(dr, "FacepackEngineeringVersion", True, 0))
                         Catch ex As Exception
                             uhe.HandleException(ex, True)
                         End Try
 
                         Try
-                            alacc.AlarmDate = CDate(GetReaderValue(dr, "Date", True, Nothing))
-                            alacc.EventDate_ACC = CDate(GetReaderValue(dr, "StartTime", True, Nothing))
-                            alacc.Duration = CInt(GetReaderValue(dr, "Duration", True, 0))
+                            alacc.AlarmDate = CDate(GetReaderItem(dr, "Date", True, Nothing))
+                            alacc.EventDate_ACC = CDate(GetReaderItem(dr, "StartTime", True, Nothing))
+                            alacc.Duration = CInt(GetReaderItem(dr, "Duration", True, 0))
                             ' A null StartTime comes back as Nothing, which is the minimum date
                             ' and so is earlier than 2004. In that case both StartTime and
                             ' EventDate_ACC fall back to the alarm's Date. A real start time in
@@ -256,7 +256,7 @@ Namespace IMMSSQLDBAccess
                         ' 'on log type in accs log we will ignore start time and duration however since it also 
                         'applies to new ims and acc
                         If Not dr.Item("LogType") Is DBNull.Value Then
-                            alacc.LogType = CInt(GetReaderValue(dr, "LogType", False, 0))
+                            alacc.LogType = CInt(GetReaderItem(dr, "LogType", False, 0))
                         Else
                             ' A null LogType gets the fixed value 3, the same default GetAlarms
                             ' uses.
@@ -265,7 +265,7 @@ Namespace IMMSSQLDBAccess
 
 
                         If Not dr.Item("Address") Is DBNull.Value Then
-                            alacc.Address = GetReaderValue(dr, "Address", False, 0)
+                            alacc.Address = GetReaderItem(dr, "Address", False, 0)
                         Else
                             ' -1 marks a missing address. ProgramIndex, ACCDescriptionCode and
                             ' SSGNumber use -1 the same way.
@@ -273,14 +273,14 @@ Namespace IMMSSQLDBAccess
                         End If
 
                         If Not dr.Item("AddressType") Is DBNull.Value Then
-                            alacc.AddressType = GetReaderValue(dr, "AddressType", False, 0)
+                            alacc.AddressType = GetReaderItem(dr, "AddressType", False, 0)
                         Else
                             alacc.AddressType = CoreFramework.AddressType.NotApplicable
                         End If
 
 
                         If Not dr.Item("ProgramIndex") Is DBNull.Value Then
-                            alacc.ProgramIndex = CInt(GetReaderValue(dr, "ProgramIndex", False, 0))
+                            alacc.ProgramIndex = CInt(GetReaderItem(dr, "ProgramIndex", False, 0))
                         Else
                             alacc.ProgramIndex = -1
                         End If
@@ -288,7 +288,7 @@ Namespace IMMSSQLDBAccess
                         ' was stored as -1 or was null.
                         If alacc.ProgramIndex = -1 Then 'sometimes its set to -1 but has a ProgramID so check that and use it to get the program index
                             If Not dr.Item("ACCProgramID") Is DBNull.Value Then
-                                Dim pid As Integer = CInt(GetReaderValue(dr, "ACCProgramID", False, 0))
+                                Dim pid As Integer = CInt(GetReaderItem(dr, "ACCProgramID", False, 0))
                                 If pid > 0 Then
                                     'need to get a program index!
                                     Dim i As Integer = GetProgramNumberFromID(ctrlr, pid)
@@ -309,13 +309,13 @@ Namespace IMMSSQLDBAccess
 
                         Dim iDescription As Integer
                         If Not dr.Item("ACCDescriptionCode") Is DBNull.Value Then
-                            iDescription = CInt(GetReaderValue(dr, "ACCDescriptionCode", False, 0))
+                            iDescription = CInt(GetReaderItem(dr, "ACCDescriptionCode", False, 0))
                         Else : iDescription = -1
                         End If
                         alacc.Description_ACC = iDescription
 
                         If Not dr.Item("SSGNumber") Is DBNull.Value Then
-                            alacc.SSGNumber = CInt(GetReaderValue(dr, "SSGNumber", False, 0))
+                            alacc.SSGNumber = CInt(GetReaderItem(dr, "SSGNumber", False, 0))
                         Else
                             alacc.SSGNumber = -1
                         End If
@@ -438,20 +438,20 @@ Namespace IMMSSQLDBAccess
                         al = New CoreFramework.Alarm
                     End If
 
-                    al.AlarmID = GetReaderValue(dr, "AlarmID", True, 0)
-                    al.LocalID = GetReaderValue(dr, "LocalID", True, 0)
+                    al.AlarmID = GetReaderItem(dr, "AlarmID", True, 0)
+                    al.LocalID = GetReaderItem(dr, "LocalID", True, 0)
                     al.Controller = ctrl
-                    al.AlarmType = GetReaderValue(dr, "Type", True, 0)
+                    al.AlarmType = GetReaderItem(dr, "Type", True, 0)
 
 
-                    al.AlarmDate = GetReaderValue(dr, "Date", True, Nothing)
-                    al.StartTime = GetReaderValue(dr, "StartTime", True, Nothing)
-                    al.Duration = GetReaderValue(dr, "Duration", True, 0)
-                    If GetReaderValue(dr, "CompleteFlag", True, False) Then
+                    al.AlarmDate = GetReaderItem(dr, "Date", True, Nothing)
+                    al.StartTime = GetReaderItem(dr, "StartTime", True, Nothing)
+                    al.Duration = GetReaderItem(dr, "Duration", True, 0)
+                    If GetReaderItem(dr, "CompleteFlag", True, False) Then
                         al.CompleteFlag = True
                     Else : al.CompleteFlag = False
                     End If
-                    If GetReaderValue(dr, "NotReadFlag", True, False) Then
+                    If GetReaderItem(dr, "NotReadFlag", True, False) Then
                         al.NotReadFlag = True
                     Else : al.NotReadFlag = False
                     End If
@@ -466,25 +466,25 @@ Namespace IMMSSQLDBAccess
                         Dim alacc As CoreFramework.AlarmACC = CType(al, CoreFramework.AlarmACC)
                         ' These fields rely on implicit conversion under Option Strict Off, where
                         ' fillAlarms uses CInt.
-                        alacc.Mode_ACC = GetReaderValue(dr, "ACCModeCode", True, 0)
-                        alacc.Reason_ACC = GetReaderValue(dr, "ACCReasonCode", True, 0)
+                        alacc.Mode_ACC = GetReaderItem(dr, "ACCModeCode", True, 0)
+                        alacc.Reason_ACC = GetReaderItem(dr, "ACCReasonCode", True, 0)
                         alacc.Controller = ctrl
                         Try
-                            alacc.FacepackFirmwareVersion = GetReaderValue(dr, "FacepackFirmwareVersion", True, 0)
+                            alacc.FacepackFirmwareVersion = GetReaderItem(dr, "FacepackFirmwareVersion", True, 0)
                         Catch ex As Exception
                             uhe.HandleException(ex, True)
                         End Try
                         Try
-                            alacc.FacepackEngineeringVersion = GetReaderValue(dr, "FacepackEngineeringVersion", True, 0)
+                            alacc.FacepackEngineeringVersion = GetReaderItem(dr, "FacepackEngineeringVersion", True, 0)
                         Catch ex As Exception
                             uhe.HandleException(ex, True)
                         End Try
 
                         Try
-                            alacc.AlarmDate = GetReaderValue(dr, "Date", True, Nothing)
-                            alacc.EventDate_ACC = GetReaderValue(dr, "StartTime", True, Nothing)
+                            alacc.AlarmDate = GetReaderItem(dr, "Date", True, Nothing)
+                            alacc.EventDate_ACC = GetReaderItem(dr, "StartTime", True, Nothing)
 
-                            alacc.Duration = GetReaderValue(dr, "Duration", True, 0)
+                            alacc.Duration = GetReaderItem(dr, "Duration", True, 0)
                             ' A null StartTime comes back as Nothing, the minimum date, which is
                             ' earlier than 2004. StartTime and EventDate_ACC then take the alarm's
                             ' Date instead, as in fillAlarms.
@@ -499,33 +499,33 @@ Namespace IMMSSQLDBAccess
                         ' 'on log type in accs log we will ignore start time and duration however since it also 
                         'applies to new ims and acc
                         If Not dr.Item("LogType") Is DBNull.Value Then
-                            alacc.LogType = GetReaderValue(dr, "LogType", True, 0)
+                            alacc.LogType = GetReaderItem(dr, "LogType", True, 0)
                         Else
                             alacc.LogType = 3
                         End If
 
 
                         If Not dr.Item("Address") Is DBNull.Value Then
-                            alacc.Address = GetReaderValue(dr, "Address", True, 0)
+                            alacc.Address = GetReaderItem(dr, "Address", True, 0)
                         Else
                             alacc.Address = -1
                         End If
 
                         If Not dr.Item("AddressType") Is DBNull.Value Then
-                            alacc.AddressType = GetReaderValue(dr, "AddressType", True, 0)
+                            alacc.AddressType = GetReaderItem(dr, "AddressType", True, 0)
                         Else
                             alacc.AddressType = CoreFramework.AddressType.NotApplicable
                         End If
 
 
                         If Not dr.Item("ProgramIndex") Is DBNull.Value Then
-                            alacc.ProgramIndex = GetReaderValue(dr, "ProgramIndex", True, 0)
+                            alacc.ProgramIndex = GetReaderItem(dr, "ProgramIndex", True, 0)
                         Else
                             alacc.ProgramIndex = -1
                         End If
                         If alacc.ProgramIndex = -1 Then 'sometimes its set to -1 but has a ProgramID so check that and use it to get the program index
                             If Not dr.Item("ACCProgramID") Is DBNull.Value Then
-                                Dim pid As Integer = GetReaderValue(dr, "ACCProgramID", True, 0)
+                                Dim pid As Integer = GetReaderItem(dr, "ACCProgramID", True, 0)
                                 If pid > 0 Then
                                     'need to get a program index!
                                     Dim i As Integer = GetProgramNumberFromID(CType(ctrl, IMSCore.CoreFramework.ACCController), pid)
@@ -542,13 +542,13 @@ Namespace IMMSSQLDBAccess
 
                         Dim iDescription As Integer
                         If Not dr.Item("ACCDescriptionCode") Is DBNull.Value Then
-                            iDescription = GetReaderValue(dr, "ACCDescriptionCode", True, 0)
+                            iDescription = GetReaderItem(dr, "ACCDescriptionCode", True, 0)
                         Else : iDescription = -1
                         End If
                         alacc.Description_ACC = iDescription
 
                         If Not dr.Item("SSGNumber") Is DBNull.Value Then
-                            alacc.SSGNumber = GetReaderValue(dr, "SSGNumber", True, 0)
+                            alacc.SSGNumber = GetReaderItem(dr, "SSGNumber", True, 0)
                         Else
                             alacc.SSGNumber = -1
                         End If
@@ -652,16 +652,16 @@ Namespace IMMSSQLDBAccess
             Try
                 If dr Is Nothing Then Exit Sub
                 If ctl Is Nothing Then Exit Sub
-                ctl.ETManualIrrigationDeficitRules.ID = GetReaderValue(dr, "ID", True, 0)
+                ctl.ETManualIrrigationDeficitRules.ID = GetReaderItem(dr, "ID", True, 0)
                 ' When a column is null, the four single-station and SSG modes default to True.
-                ctl.ETManualIrrigationDeficitRules.MaintenanceRadioManualSingleStationMode = GetReaderValue(dr, "MaintenanceRadioManualSingleStationMode", True, True)
-                ctl.ETManualIrrigationDeficitRules.MaintenanceRadioManualSSGMode = GetReaderValue(dr, "MaintenanceRadioManualSSGMode", True, True)
-                ctl.ETManualIrrigationDeficitRules.ICRManualSingleStationMode = GetReaderValue(dr, "ICRManualSingleStationMode", True, True)
-                ctl.ETManualIrrigationDeficitRules.ManualOneStationMode = GetReaderValue(dr, "ManualOneStationMode", True, True)
+                ctl.ETManualIrrigationDeficitRules.MaintenanceRadioManualSingleStationMode = GetReaderItem(dr, "MaintenanceRadioManualSingleStationMode", True, True)
+                ctl.ETManualIrrigationDeficitRules.MaintenanceRadioManualSSGMode = GetReaderItem(dr, "MaintenanceRadioManualSSGMode", True, True)
+                ctl.ETManualIrrigationDeficitRules.ICRManualSingleStationMode = GetReaderItem(dr, "ICRManualSingleStationMode", True, True)
+                ctl.ETManualIrrigationDeficitRules.ManualOneStationMode = GetReaderItem(dr, "ManualOneStationMode", True, True)
                 ' When a column is null, the three program modes default to False.
-                ctl.ETManualIrrigationDeficitRules.ManualProgramMode = GetReaderValue(dr, "ManualProgramMode", True, False)
-                ctl.ETManualIrrigationDeficitRules.ICRManualProgramMode = GetReaderValue(dr, "ICRManualProgramMode", True, False)
-                ctl.ETManualIrrigationDeficitRules.CustomManualProgramMode = GetReaderValue(dr, "CustomManualProgramMode", True, False)
+                ctl.ETManualIrrigationDeficitRules.ManualProgramMode = GetReaderItem(dr, "ManualProgramMode", True, False)
+                ctl.ETManualIrrigationDeficitRules.ICRManualProgramMode = GetReaderItem(dr, "ICRManualProgramMode", True, False)
+                ctl.ETManualIrrigationDeficitRules.CustomManualProgramMode = GetReaderItem(dr, "CustomManualProgramMode", True, False)
             Catch ex As Exception
                 Dim uhe As New UnexpectedExceptionHandler("IMMSSQL2005DBAccess")
                 uhe.HandleException(ex, True)

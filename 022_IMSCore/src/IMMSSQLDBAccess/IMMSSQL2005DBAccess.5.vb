@@ -206,22 +206,22 @@ Namespace IMMSSQLDBAccess
                         'note: because flow events come over from the controller one way or the other, so it is safest to simply always use this one.
                         Select Case immsSite.System.WaterFlowUnit
 
-                            Case FlowUnit_e.GPM
+                            Case FlowUnit_e.LPM
 
-                                If .WaterFlowUnits <> WaterFlowSetting_e.Gpm Then
-                                    .WaterFlowUnits = WaterFlowSetting_e.Gpm
+                                If .WaterFlowUnits <> WaterFlowSetting_e.LPM Then
+                                    .WaterFlowUnits = WaterFlowSetting_e.LPM
                                 End If
 
                             Case FlowUnit_e.CFM
 
-                                If Not (.WaterFlowUnits = WaterFlowSetting_e.CuFtMin Or .WaterFlowUnits = WaterFlowSetting_e.CuFtSec) Then
-                                    .WaterFlowUnits = WaterFlowSetting_e.CuFtMin
+                                If Not (.WaterFlowUnits = WaterFlowSetting_e.GPM Or .WaterFlowUnits = WaterFlowSetting_e.GPH) Then
+                                    .WaterFlowUnits = WaterFlowSetting_e.GPM
                                 End If
 
                             Case FlowUnit_e.IMP_GPM
 
-                                If Not .WaterFlowUnits = WaterFlowSetting_e.Imp_Gpm Then
-                                    .WaterFlowUnits = WaterFlowSetting_e.Imp_Gpm
+                                If Not .WaterFlowUnits = WaterFlowSetting_e.M3PH Then
+                                    .WaterFlowUnits = WaterFlowSetting_e.M3PH
                                 End If
 
                             Case Else
@@ -601,7 +601,7 @@ Namespace IMMSSQLDBAccess
                     ' wins.
                     Do While rdr.Read
 
-                        SetETManIrrRules_Values(rdr, ctlr)
+                        fillSimFlowDeviationRules(rdr, ctlr)
 
                     Loop
 
@@ -697,24 +697,24 @@ Namespace IMMSSQLDBAccess
                 If Not dr.IsNull("Maturity") Then
                     sta.Maturity = CType(dr.Item("Maturity"), eMaturity)
                 Else
-                    sta.Maturity = eMaturity.Mid
+                    sta.Maturity = eMaturity.ESTABLISHED_PLANT
                 End If
                 If Not dr.IsNull("SunExposure") Then
                     sta.Sun = CType(dr.Item("SunExposure"), eSunExposure)
                 Else
-                    sta.Sun = eSunExposure.Full
+                    sta.Sun = eSunExposure.SUN_FULL
                 End If
                 If Not dr.IsNull("SoilType") Then
                     sta.Soil = CType(dr.Item("SoilType"), eSoilType)
                 Else
-                    sta.Soil = eSoilType.Medium
+                    sta.Soil = eSoilType.SOIL_LOAM
                 End If
 
                 If Not dr.IsNull("SprinklerType") Then
                     sta.SprinklerType = CType(dr.Item("SprinklerType"),
                                               eSprinklerType)
                 Else
-                    sta.SprinklerType = eSprinklerType.Rotary
+                    sta.SprinklerType = eSprinklerType.ROTOR
                 End If
 
                 If Not dr.IsNull("PrecipRate") Then

@@ -104,19 +104,19 @@ Partial Public Class IMMSSQL2005DBAccess
             If IsDBNull(dr("Maturity")) = False Then
                 sta.Maturity = CType(dr("Maturity"), ETCalc.ETCalc.eMaturity)
             Else
-                sta.Maturity = ETCalc.ETCalc.eMaturity.Full
+                sta.Maturity = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
             End If
 
             If IsDBNull(dr("SunExposure")) = False Then
                 sta.Sun = CType(dr("SunExposure"), ETCalc.ETCalc.eSunExposure)
             Else
-                sta.Sun = ETCalc.ETCalc.eSunExposure.Full
+                sta.Sun = ETCalc.ETCalc.eSunExposure.SUN_FULL
             End If
 
             If IsDBNull(dr("SoilType")) = False Then
                 sta.Soil = CType(dr("SoilType"), ETCalc.ETCalc.eSoilType)
             Else
-                sta.Soil = ETCalc.ETCalc.eSoilType.Loam
+                sta.Soil = ETCalc.ETCalc.eSoilType.SOIL_LOAM
             End If
 
             If IsDBNull(dr("SprinklerType")) = False Then
@@ -413,13 +413,13 @@ Partial Public Class IMMSSQL2005DBAccess
                     Select Case ctrl.Site.System.WaterFlowUnit
                         Case FlowUnit_e.Metric
                             sta.WaterFlowUnit = FlowUnit_e.Metric
-                            If sta.WaterFlowSetting <> WaterFlowSetting_e.Metric Then
-                                sta.WaterFlowSetting = WaterFlowSetting_e.Metric
+                            If sta.WaterFlowSetting <> WaterFlowSetting_e.LPM Then
+                                sta.WaterFlowSetting = WaterFlowSetting_e.LPM
                             End If
                         Case FlowUnit_e.English
                             sta.WaterFlowUnit = FlowUnit_e.English
-                            If Not (sta.WaterFlowSetting = WaterFlowSetting_e.SiteDefault Or sta.WaterFlowSetting = WaterFlowSetting_e.Imperial) Then
-                                sta.WaterFlowSetting = WaterFlowSetting_e.Imperial
+                            If Not (sta.WaterFlowSetting = WaterFlowSetting_e.GPM Or sta.WaterFlowSetting = WaterFlowSetting_e.GPH) Then
+                                sta.WaterFlowSetting = WaterFlowSetting_e.GPH
                             End If
                         Case FlowUnit_e.GPS_Unit
                             sta.WaterFlowUnit = FlowUnit_e.GPS_Unit
@@ -757,19 +757,19 @@ Partial Public Class IMMSSQL2005DBAccess
             If dr.IsNull("Maturity") = False Then
                 ssg.Maturity = CType(dr("Maturity"), ETCalc.ETCalc.eMaturity)
             Else
-                ssg.Maturity = ETCalc.ETCalc.eMaturity.Full
+                ssg.Maturity = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
             End If
 
             If dr.IsNull("SunExposure") = False Then
                 ssg.Sun = CType(dr("SunExposure"), ETCalc.ETCalc.eSunExposure)
             Else
-                ssg.Sun = ETCalc.ETCalc.eSunExposure.Full
+                ssg.Sun = ETCalc.ETCalc.eSunExposure.SUN_FULL
             End If
 
             If dr.IsNull("SoilType") = False Then
                 ssg.Soil = CType(dr("SoilType"), ETCalc.ETCalc.eSoilType)
             Else
-                ssg.Soil = ETCalc.ETCalc.eSoilType.Loam
+                ssg.Soil = ETCalc.ETCalc.eSoilType.SOIL_LOAM
             End If
 
             If dr.IsNull("SprinklerType") = False Then

@@ -44,8 +44,8 @@ Namespace IMMSSQLDBAccess
                 Try
                     If Not rdr.IsDBNull(rdr.GetOrdinal("PlantID")) Then
                         ' The column is not null here but may still hold an empty value, which
-                        ' ZNet turns into 0 and treats like a missing plant.
-                        Dim plantID As Integer = ZNet(rdr, "PlantID", True, 0) 'pulls from current plantid which could be unknown plant
+                        ' GetReaderItem turns into 0 and treats like a missing plant.
+                        Dim plantID As Integer = GetReaderItem(rdr, "PlantID", True, 0) 'pulls from current plantid which could be unknown plant
                         'otherwise we wind up with unknown plant as selected.  
                         'But we need to be able to accept "" as 0 since it is possible due to the fact that the field wasn't null.
                         If plantID = 0 Then
@@ -95,56 +95,56 @@ Namespace IMMSSQLDBAccess
                 ' Each null column below falls back to a fixed default, so an SSG always loads
                 ' with a complete set of ET parameters.
                 If Not rdr.IsDBNull(rdr.GetOrdinal("Maturity")) Then
-                    ssg.Maturity = ZNet(rdr, "Maturity", True, 0)
+                    ssg.Maturity = GetReaderItem(rdr, "Maturity", True, 0)
                 Else
-                    ssg.Maturity = eMaturity.Maturity2
+                    ssg.Maturity = eMaturity.ESTABLISHED_PLANT
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("SunExposure")) Then
-                    ssg.Sun = ZNet(rdr, "SunExposure", True, 0)
+                    ssg.Sun = GetReaderItem(rdr, "SunExposure", True, 0)
                 Else
-                    ssg.Sun = eSunExposure.SunNoShade
+                    ssg.Sun = eSunExposure.SUN_FULL
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("SoilType")) Then
-                    ssg.Soil = ZNet(rdr, "SoilType", True, 0)
+                    ssg.Soil = GetReaderItem(rdr, "SoilType", True, 0)
                 Else
-                    ssg.Soil = eSoilType.SoilCoarse
+                    ssg.Soil = eSoilType.SOIL_SAND
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("SprinklerType")) Then
-                    ssg.SprinklerType = ZNet(rdr, "SprinklerType", True, 0)
+                    ssg.SprinklerType = GetReaderItem(rdr, "SprinklerType", True, 0)
                 Else
-                    ssg.SprinklerType = eSprinklerType.SprinklerRotors
+                    ssg.SprinklerType = eSprinklerType.ROTOR
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("PrecipRate")) Then
-                    ssg.PrecipRate = Convert.ToDouble(ZNet(rdr, "PrecipRate", True))
+                    ssg.PrecipRate = Convert.ToDouble(GetReaderItem(rdr, "PrecipRate", True))
                 Else
                     ' Null precipitation rate means 1.6.
                     ssg.PrecipRate = 1.6
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("Deficit")) Then
-                    ssg.Deficit = Convert.ToDouble(ZNet(rdr, "Deficit", True))
+                    ssg.Deficit = Convert.ToDouble(GetReaderItem(rdr, "Deficit", True))
                 Else
                     ssg.Deficit = 0
                 End If
 
                 If Not rdr.IsDBNull(rdr.GetOrdinal("ProgramIndex")) Then
-                    ssg.ProgramIndex = ZNet(rdr, "ProgramIndex", True, 0)
+                    ssg.ProgramIndex = GetReaderItem(rdr, "ProgramIndex", True, 0)
                 Else
                     ssg.ProgramIndex = 0
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("ETAdjustPct")) Then
-                    ssg.PctETAdjustment = ZNet(rdr, "ETAdjustPct", True, 0)
+                    ssg.PctETAdjustment = GetReaderItem(rdr, "ETAdjustPct", True, 0)
                 Else
                     ' Null means 80 percent of ET.
                     ssg.PctETAdjustment = 80
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("Efficiency")) Then
-                    ssg.Efficiency = Convert.ToDouble(ZNet(rdr, "Efficiency", True))
+                    ssg.Efficiency = Convert.ToDouble(GetReaderItem(rdr, "Efficiency", True))
                 Else
                     ' Null efficiency means 0.8, which is 80 percent.
                     ssg.Efficiency = 0.8
                 End If
                 If Not rdr.IsDBNull(rdr.GetOrdinal("CycleSoakMode")) Then
-                    ssg.CycleSoadMode = ZNet(rdr, "CycleSoakMode", True, 0)
+                    ssg.CycleSoadMode = GetReaderItem(rdr, "CycleSoakMode", True, 0)
                 Else
                     ssg.CycleSoadMode = 0
                 End If
@@ -222,11 +222,11 @@ Namespace IMMSSQLDBAccess
                 rdr = GetDataReader(idb, qry)
                 Do While rdr.Read
                     Dim CM As New CoreFramework.CustomManual
-                    CM.ID = ZNet(rdr, "CustomManualID", True, 0)
-                    CM.LocalID = ZNet(rdr, "LocalID", True, 0)
-                    CM.Name = ZNet(rdr, "Name", True, "")
-                    CM.SafeName = ZNet(rdr, "SafeName", True, "")
-                    CM.UseStationCycleAndSoak = ZNet(rdr, "UseStationCycleAndSoak", True, False)
+                    CM.ID = GetReaderItem(rdr, "CustomManualID", True, 0)
+                    CM.LocalID = GetReaderItem(rdr, "LocalID", True, 0)
+                    CM.Name = GetReaderItem(rdr, "Name", True, "")
+                    CM.SafeName = GetReaderItem(rdr, "SafeName", True, "")
+                    CM.UseStationCycleAndSoak = GetReaderItem(rdr, "UseStationCycleAndSoak", True, False)
                     CM.Controller = ctlr
                     ' The event slots must exist before GetCustomManaulEvents runs, because it
                     ' fills them by LocalID position.
@@ -277,17 +277,17 @@ Namespace IMMSSQLDBAccess
                 Do While rdr.Read
                     ' LocalID is one-based and picks the pre-created slot, so LocalID 3 fills slot
                     ' index 2. The slots must already exist from CreateCMESlots before this runs.
-                    Dim cme As CoreFramework.CustomManualEvent = cm.CustomManualEvents(ZNet(rdr, "LocalID", True, 0) - 1)
+                    Dim cme As CoreFramework.CustomManualEvent = cm.CustomManualEvents(GetReaderItem(rdr, "LocalID", True, 0) - 1)
                     If cme IsNot Nothing Then
-                        cme.EventID = ZNet(rdr, "EventID", True, 0)
-                        cme.LocalID = ZNet(rdr, "LocalID", True, 0)
-                        cme.Runtime = ZNet(rdr, "Runtime", True, 0)
+                        cme.EventID = GetReaderItem(rdr, "EventID", True, 0)
+                        cme.LocalID = GetReaderItem(rdr, "LocalID", True, 0)
+                        cme.Runtime = GetReaderItem(rdr, "Runtime", True, 0)
                         cme.DataStatus = DataStatus_e.InSync
                         ' StationID takes priority. SSGID is only used when there is no station.
-                        If ZNet(rdr, "StationID", True, 0) > 0 Then
-                            cme.StationDevice = ctlr.GetStationByID(ZNet(rdr, "StationID", True, 0))
-                        ElseIf ZNet(rdr, "SSGID", True, 0) > 0 Then
-                            cme.StationDevice = ctlr.GetSSGByID(ZNet(rdr, "SSGID", True, 0))
+                        If GetReaderItem(rdr, "StationID", True, 0) > 0 Then
+                            cme.StationDevice = ctlr.GetStationByID(GetReaderItem(rdr, "StationID", True, 0))
+                        ElseIf GetReaderItem(rdr, "SSGID", True, 0) > 0 Then
+                            cme.StationDevice = ctlr.GetSSGByID(GetReaderItem(rdr, "SSGID", True, 0))
                         End If
                         If Not cme.StationDevice Is Nothing Then
                             cm.CustomManualEvents.Add(cme)
@@ -302,8 +302,8 @@ Namespace IMMSSQLDBAccess
                     ' counter value and the counter is bumped, so if the counter is 40, this event
                     ' gets 40 and the next one gets 41.
                     If cme.EventID = -1 Then
-                        cme.EventID = ctlr.Site.System.ItemID(IMMSEnums.TableType.CustMansEvents_tt_e)
-                        ctlr.Site.System.ItemID(IMMSEnums.TableType.CustMansEvents_tt_e) += 1
+                        cme.EventID = ctlr.Site.System.NextID(IMMSEnums.TableType.CustMansEvents_tt_e)
+                        ctlr.Site.System.NextID(IMMSEnums.TableType.CustMansEvents_tt_e) += 1
                     End If
                 Next
                 Return True
@@ -348,7 +348,7 @@ Namespace IMMSSQLDBAccess
                 Dim rdr As SqlDataReader = GetDataReader(idb, qry)
                 While rdr.Read
                     Dim convertedACCProgtoB As Boolean = False
-                    LocalId = ZNet(rdr, "LocalID", True, 0)
+                    LocalId = GetReaderItem(rdr, "LocalID", True, 0)
                     ' new 3.0 modifications
                     Dim iProg As CoreFramework.ProgramBase
                     If TypeOf ctrl Is CoreFramework.ACCController Then
@@ -361,15 +361,15 @@ Namespace IMMSSQLDBAccess
                         ' MaxTimes is set before GetStartTimes fills the list, so it caps the
                         ' number of starts this program holds.
                         .ProgramStartTimes.MaxTimes = numberStarts
-                        .ProgramID = ZNet(rdr, "ProgramID", True, 0)
-                        .ProgramIndex = ZNet(rdr, "LocalID", True, 0)
+                        .ProgramID = GetReaderItem(rdr, "ProgramID", True, 0)
+                        .ProgramIndex = GetReaderItem(rdr, "LocalID", True, 0)
 
-                        .FirstDate = ZNet(rdr, "FirstDate", True, CObj(Nothing))
-                        .ProgramName = ZNet(rdr, "Name", True, "")
-                        .SendHeader = ZNet(rdr, "SendHeader", True, False)
-                        .SendRuntimes = ZNet(rdr, "SendRuntimes", True, False)
-                        .SendProgramName = ZNet(rdr, "SendProgramName", True, False)
-                        .SafeName = ZNet(rdr, "SafeName", True, "")
+                        .FirstDate = GetReaderItem(rdr, "FirstDate", True, CObj(Nothing))
+                        .ProgramName = GetReaderItem(rdr, "Name", True, "")
+                        .SendHeader = GetReaderItem(rdr, "SendHeader", True, False)
+                        .SendRuntimes = GetReaderItem(rdr, "SendRuntimes", True, False)
+                        .SendProgramName = GetReaderItem(rdr, "SendProgramName", True, False)
+                        .SafeName = GetReaderItem(rdr, "SafeName", True, "")
 
                         ' Names are cut to 12 characters, so a 15 character name keeps its first
                         ' 12.
@@ -377,22 +377,22 @@ Namespace IMMSSQLDBAccess
                             iProg.ProgramName = Left(iProg.ProgramName, 12)
                         End If
 
-                        iProg.IsETProgram = ZNet(rdr, "IsETProgram", True, False)
+                        iProg.IsETProgram = GetReaderItem(rdr, "IsETProgram", True, False)
 
                         'START MODIFICATION
                         If TypeOf iProg Is CoreFramework.ACCProgram Then
                             'seasonadjust
-                            DirectCast(iProg, CoreFramework.ACCProgram).SeasonAdjust = ZNet(rdr, "SeasonAdjust", True, 100)
+                            DirectCast(iProg, CoreFramework.ACCProgram).SeasonAdjust = GetReaderItem(rdr, "SeasonAdjust", True, 100)
                             ' ET programs always load with SeasonAdjust at 100, whatever value is
                             ' stored.
                             If (iProg.IsETProgram) AndAlso (DirectCast(iProg, CoreFramework.ACCProgram).SeasonAdjust <> 100) Then
                                 DirectCast(iProg, CoreFramework.ACCProgram).SeasonAdjust = 100
                             End If
 
-                            DirectCast(iProg, CoreFramework.ACCProgram).StationDelay = ZNet(rdr, "StationDelay", True, 0)
+                            DirectCast(iProg, CoreFramework.ACCProgram).StationDelay = GetReaderItem(rdr, "StationDelay", True, 0)
                             ' A null StartMode loads as 1.
-                            .ProgramStackOverlapSetting = ZNet(rdr, "StartMode", True, 1)
-                            DirectCast(iProg, CoreFramework.ACCProgram).SeasonAdjustMode = CType(ZNet(rdr, "SeasonAdjustMode", True, 0), IMMSEnums.ACCSeasonAdjustMode)
+                            .ProgramStackOverlapSetting = GetReaderItem(rdr, "StartMode", True, 1)
+                            DirectCast(iProg, CoreFramework.ACCProgram).SeasonAdjustMode = CType(GetReaderItem(rdr, "SeasonAdjustMode", True, 0), IMMSEnums.ACCSeasonAdjustMode)
                         End If
                         DecryptSchedule(rdr, iProg)
                         'start stations
@@ -404,11 +404,11 @@ Namespace IMMSSQLDBAccess
                             For j As Integer = rtcount To ctrl.StationList.Count - 1
                                 Dim sta As ControllerEmulation.IStationDevice = ctrl.StationList.Item(j)
 
-                                Dim anID As Integer = ctrl.Site.System.ItemID(IMMSEnums.TableType.RunTimes_tt_e)
+                                Dim anID As Integer = ctrl.Site.System.NextID(IMMSEnums.TableType.RunTimes_tt_e)
                                 Dim iRtEmpty As CoreFramework.RuntimeBase = Nothing
                                 iRtEmpty = CreateRuntime(anID, sta, iProg)
                                 If iRtEmpty IsNot Nothing Then
-                                    ctrl.Site.System.ItemID(IMMSEnums.TableType.RunTimes_tt_e) = CInt(anID)
+                                    ctrl.Site.System.NextID(IMMSEnums.TableType.RunTimes_tt_e) = CInt(anID)
                                     iProg.Runtimes.Add(iRtEmpty)
                                 End If
                             Next
@@ -505,10 +505,10 @@ Namespace IMMSSQLDBAccess
 
                     newStartTime.ParentProgram = Prog
 
-                    newStartTime.LocalID = ZNet(rdr, "LocalID", True, 0)
-                    newStartTime.ID = ZNet(rdr, "StartTimeID", True, 0)
+                    newStartTime.LocalID = GetReaderItem(rdr, "LocalID", True, 0)
+                    newStartTime.ID = GetReaderItem(rdr, "StartTimeID", True, 0)
                     ' A null start time loads as OFF.
-                    Dim tempStartTime As String = ZNet(rdr, "StartTime", True, "OFF")
+                    Dim tempStartTime As String = GetReaderItem(rdr, "StartTime", True, "OFF")
                     ' Any value that is not a date, including OFF, becomes OFF.
                     If IsDate(tempStartTime) Then
                         ' 24-hour format without a leading hour zero: 7:05 PM becomes 19:05, and

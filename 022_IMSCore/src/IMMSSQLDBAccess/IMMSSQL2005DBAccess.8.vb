@@ -246,7 +246,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 Dim localID As Integer
 
 
-                localID = pz(rdr, "LocalID", True, 0)
+                localID = GetReaderItem(rdr, "LocalID", True, 0)
                 'get runtimes by stationid and not rt id because the sql db
                 'table may have extra/duplicate runtimes that were never 
                 'synched to the actual program duing validation
@@ -256,19 +256,19 @@ Partial Public Class IMMSSQL2005DBAccess
                     ' already recorded, so any later rows with that LocalID are still deleted.
                     If localID <= prog.Controller.StationList.Count Then
                         Dim stn As Station
-                        stn = prog.Controller.StationList.StationFromLocalID(pz(rdr, "LocalID", True, 0))
+                        stn = prog.Controller.StationList.StationFromLocalID(GetReaderItem(rdr, "LocalID", True, 0))
                         If Not stn Is Nothing Then
-                            RunTime.ID = pz(rdr, "RuntimeID", True, 0)
+                            RunTime.ID = GetReaderItem(rdr, "RuntimeID", True, 0)
                             RunTime.StationDevice = stn
                             RunTime.ProgramIndex = prog.ProgramIndex
                             RunTime.Program = prog
-                            Dim dur As Double = pz(rdr, "RunTime", True, 0)
+                            Dim dur As Double = GetReaderItem(rdr, "RunTime", True, 0)
                             Try
-                                If pz(rdr, "X10") = False Then
+                                If GetReaderItem(rdr, "X10") = False Then
                                     ' When the row's x10 flag is set, the stored value is in
                                     ' tenths, so 905 becomes 90.5. Any failure while reading the
                                     ' flag is ignored and the value is kept as read.
-                                    If pz(rdr, "x10", False, False) = True Then
+                                    If GetReaderItem(rdr, "x10", False, False) = True Then
                                         dur = dur / 10
                                     End If
                                 End If
@@ -334,7 +334,7 @@ Partial Public Class IMMSSQL2005DBAccess
                     End If
                 Else
                     Dim rtID As Integer
-                    rtID = pz(rdr, "RuntimeID", True, 0)
+                    rtID = GetReaderItem(rdr, "RuntimeID", True, 0)
                     If hsDeleteMe.ContainsKey(rtID) = False Then
                         hsDeleteMe.Add(rtID, rtID)
                     End If
@@ -425,20 +425,20 @@ Partial Public Class IMMSSQL2005DBAccess
             While rdr.Read()
 
                 ' The localid column is 1-based: localid 1 maps to RuntimesSSGs(0).
-                rt = Prog.RuntimesSSGs(pz(rdr, "localid", True, 0) - 1)
+                rt = Prog.RuntimesSSGs(GetReaderItem(rdr, "localid", True, 0) - 1)
 
                 If Not rt Is Nothing Then
 
-                    rt.Duration = pz(rdr, "RunTime", True, 0)
-                    rt.ID = pz(rdr, "RuntimeID", True, 0)
+                    rt.Duration = GetReaderItem(rdr, "RunTime", True, 0)
+                    rt.ID = GetReaderItem(rdr, "RuntimeID", True, 0)
 
                     ' The SSG is looked up by SSGID first. If that fails, it is taken by position
                     ' localid-1 in SSGList. A failed fallback is ignored, leaving StationDevice as
                     ' Nothing.
-                    rt.StationDevice = CType(Prog.Controller, CoreFramework.ACCController).GetSSGByID(pz(rdr, "SSGID", True, 0))
+                    rt.StationDevice = CType(Prog.Controller, CoreFramework.ACCController).GetSSGByID(GetReaderItem(rdr, "SSGID", True, 0))
                     If rt.StationDevice Is Nothing Then
                         Try
-                            rt.StationDevice = CType(Prog.Controller, CoreFramework.ACCController).SSGList(pz(rdr, "localid", True, 0) - 1)
+                            rt.StationDevice = CType(Prog.Controller, CoreFramework.ACCController).SSGList(GetReaderItem(rdr, "localid", True, 0) - 1)
 
                         Catch ex As Exception
 
@@ -517,25 +517,25 @@ Partial Public Class IMMSSQL2005DBAccess
 
             ' The flags are tested in the order weekday, interval, odd, even, and the first True
             ' wins. If all are False, SchedMode is left unchanged.
-            Dim weekday As Boolean = pz(rdr, "Weekday", True, False)
-            Dim interval As Boolean = pz(rdr, "Interval", True, False)
-            Dim odd As Boolean = pz(rdr, "Odd", True, False)
-            Dim even As Boolean = pz(rdr, "Even", True, False)
+            Dim weekday As Boolean = GetReaderItem(rdr, "Weekday", True, False)
+            Dim interval As Boolean = GetReaderItem(rdr, "Interval", True, False)
+            Dim odd As Boolean = GetReaderItem(rdr, "Odd", True, False)
+            Dim even As Boolean = GetReaderItem(rdr, "Even", True, False)
 
             If weekday Then
                 prog.ProgramSchedule.SchedMode = IMMSEnums.ScheduleMode.weekday_sm
                 ' dayOfWeek index 0 is Sunday and index 6 is Saturday.
-                prog.ProgramSchedule.dayOfWeek(0) = pz(rdr, "Sunday", True, False)
-                prog.ProgramSchedule.dayOfWeek(1) = pz(rdr, "Monday", True, False)
-                prog.ProgramSchedule.dayOfWeek(2) = pz(rdr, "Tuesday", True, False)
-                prog.ProgramSchedule.dayOfWeek(3) = pz(rdr, "Wednesday", True, False)
-                prog.ProgramSchedule.dayOfWeek(4) = pz(rdr, "Thursday", True, False)
-                prog.ProgramSchedule.dayOfWeek(5) = pz(rdr, "Friday", True, False)
-                prog.ProgramSchedule.dayOfWeek(6) = pz(rdr, "Saturday", True, False)
+                prog.ProgramSchedule.dayOfWeek(0) = GetReaderItem(rdr, "Sunday", True, False)
+                prog.ProgramSchedule.dayOfWeek(1) = GetReaderItem(rdr, "Monday", True, False)
+                prog.ProgramSchedule.dayOfWeek(2) = GetReaderItem(rdr, "Tuesday", True, False)
+                prog.ProgramSchedule.dayOfWeek(3) = GetReaderItem(rdr, "Wednesday", True, False)
+                prog.ProgramSchedule.dayOfWeek(4) = GetReaderItem(rdr, "Thursday", True, False)
+                prog.ProgramSchedule.dayOfWeek(5) = GetReaderItem(rdr, "Friday", True, False)
+                prog.ProgramSchedule.dayOfWeek(6) = GetReaderItem(rdr, "Saturday", True, False)
 
             ElseIf interval Then
                 prog.ProgramSchedule.SchedMode = IMMSEnums.ScheduleMode.interval_sm
-                prog.ProgramSchedule.IntervalLength = pz(rdr, "IntervalDays", True, 0)
+                prog.ProgramSchedule.IntervalLength = GetReaderItem(rdr, "IntervalDays", True, 0)
 
             ElseIf odd Then
                 prog.ProgramSchedule.SchedMode = IMMSEnums.ScheduleMode.odd_sm
@@ -546,28 +546,28 @@ Partial Public Class IMMSSQL2005DBAccess
 
             ' When this check is True the pattern becomes seven Ys. Otherwise the stored text goes
             ' through GetScrubbed7DayPattern.
-            If pz(rdr, "IntervalOnOffPattern") = True Then
+            If GetReaderItem(rdr, "IntervalOnOffPattern") = True Then
                 onoff = "YYYYYYY"
             Else
-                onoff = GetScrubbed7DayPattern(pz(rdr, "IntervalOnOffPattern", True, ""))
+                onoff = GetScrubbed7DayPattern(GetReaderItem(rdr, "IntervalOnOffPattern", True, ""))
             End If
 
             prog.ProgramSchedule.IntervalOnOffPattern = onoff
 
-            If pz(rdr, "OddEvenOnOffPattern") = True Then
+            If GetReaderItem(rdr, "OddEvenOnOffPattern") = True Then
                 onoff = "YYYYYYY"
             Else
-                onoff = GetScrubbed7DayPattern(pz(rdr, "OddEvenOnOffPattern", True, ""))
+                onoff = GetScrubbed7DayPattern(GetReaderItem(rdr, "OddEvenOnOffPattern", True, ""))
             End If
 
 
             prog.ProgramSchedule.OddEvenOnOffPattern = onoff
 
             ' The same check sets the exclusion to None. Otherwise the stored number is used.
-            If pz(rdr, "IntervalOddEvenExclusion") = True Then
+            If GetReaderItem(rdr, "IntervalOddEvenExclusion") = True Then
                 prog.ProgramSchedule.IntervalOddEvenExclusion = IMMSEnums.OddEvenDayExclusion.None
             Else
-                prog.ProgramSchedule.IntervalOddEvenExclusion = pz(rdr, "IntervalOddEvenExclusion", True, 0)
+                prog.ProgramSchedule.IntervalOddEvenExclusion = GetReaderItem(rdr, "IntervalOddEvenExclusion", True, 0)
             End If
 
             prog.ProgramSchedule.Program = prog

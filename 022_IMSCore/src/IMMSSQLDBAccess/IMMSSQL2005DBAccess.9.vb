@@ -141,7 +141,7 @@ Namespace IMMSSQLDBAccess
 
                 Dim newSite As SiteBase
                 While dta.Read()
-                    siteType = pz(dta, "SiteType", True, 0)
+                    siteType = GetReaderItem(dta, "SiteType", True, 0)
                     ' SiteType 0 is conventional, and any other value is ACC.
                     If siteType = 0 Then
                         newSite = New SiteConventional()
@@ -149,11 +149,11 @@ Namespace IMMSSQLDBAccess
                         newSite = New SiteACC()
                     End If
 
-                    newSite.CommEnabled = pz(dta, "CommEnabled", True, True)
+                    newSite.CommEnabled = GetReaderItem(dta, "CommEnabled", True, True)
                     With newSite
-                        .SiteID = pz(dta, "LocationID", True, 0)
+                        .SiteID = GetReaderItem(dta, "LocationID", True, 0)
                         Try
-                            Dim st2 As String = pz(dta, "LocationName", True, "")
+                            Dim st2 As String = GetReaderItem(dta, "LocationName", True, "")
                             ' Site names longer than 35 characters are cut to 35.
                             If Len(st2) > 35 Then st2 = Left(st2, 35)
                             .SiteName = st2
@@ -161,10 +161,10 @@ Namespace IMMSSQLDBAccess
                         Catch ex As Exception
                         End Try
                         .System = priam
-                        .CommType = pz(dta, "Commtype", True, 0)
-                        .RFID = pz(dta, "RFID", True, 0)
-                        .PhoneNumber = pz(dta, "PhoneNumber", True, "")
-                        .LocalID = pz(dta, "LocalID", True, 0)
+                        .CommType = GetReaderItem(dta, "Commtype", True, 0)
+                        .RFID = GetReaderItem(dta, "RFID", True, 0)
+                        .PhoneNumber = GetReaderItem(dta, "PhoneNumber", True, "")
+                        .LocalID = GetReaderItem(dta, "LocalID", True, 0)
                         ' LocalID 0 is treated as 1.
                         If .LocalID = 0 Then .LocalID = 1
                         ' The hash keeps only the first site for each LocalID. Later duplicates
@@ -175,42 +175,42 @@ Namespace IMMSSQLDBAccess
                             SiteSaved = True
                         End If
 
-                        .WaterFlowUnits = pz(dta, "WaterFlowUnits", True, 0)
+                        .WaterFlowUnits = GetReaderItem(dta, "WaterFlowUnits", True, 0)
                         'BHS-76 flow units conversion 
                         Select Case priam.WaterFlowUnit
                             Case FlowUnit_e.GPM
-                                If Not (.WaterFlowUnits = WaterFlowSetting_e.L Or _
-                                    .WaterFlowUnits = WaterFlowSetting_e.gallons) Then
-                                    .WaterFlowUnits = WaterFlowSetting_e.gallons
+                                If Not (.WaterFlowUnits = WaterFlowSetting_e.GPH Or _
+                                    .WaterFlowUnits = WaterFlowSetting_e.GPM) Then
+                                    .WaterFlowUnits = WaterFlowSetting_e.GPM
                                 End If
                             Case FlowUnit_e.CubicMeters
 
-                                If Not .WaterFlowUnits = WaterFlowSetting_e.CubicMeter Then
-                                    .WaterFlowUnits = WaterFlowSetting_e.CubicMeter
+                                If Not .WaterFlowUnits = WaterFlowSetting_e.M3PH Then
+                                    .WaterFlowUnits = WaterFlowSetting_e.M3PH
                                 End If
                             Case FlowUnit_e.CubicFeet
-                                If Not .WaterFlowUnits = WaterFlowSetting_e.CubicFoot Then
-                                    .WaterFlowUnits = WaterFlowSetting_e.CubicFoot
+                                If Not .WaterFlowUnits = WaterFlowSetting_e.LPM Then
+                                    .WaterFlowUnits = WaterFlowSetting_e.LPM
                                 End If
                         End Select
 
-                        .MaxWaterFlow = bdn(dta, "WaterFlow", True)
-                        .DamagedDate = pz(dta, "DamagedDate", True, Nothing)
-                        .DamagedTime = pz(dta, "DamagedTime", True, Nothing)
+                        .MaxWaterFlow = GetReaderItem(dta, "WaterFlow", True)
+                        .DamagedDate = GetReaderItem(dta, "DamagedDate", True, Nothing)
+                        .DamagedTime = GetReaderItem(dta, "DamagedTime", True, Nothing)
 
-                        .Description = pz(dta, "Description", True, "")
-                        .RepairFlag = pz(dta, "RepairFlag", True, False)
-                        .MapIDForStartup = pz(dta, "MapID", True, 0)
-                        .IPAddress = pz(dta, "IPAddress", True, "")
-                        .IPPort = pz(dta, "IPPort", True, 0)
-                        .ComPort = CType(pz(dta, "ComPort", True, 0), Short)
+                        .Description = GetReaderItem(dta, "Description", True, "")
+                        .RepairFlag = GetReaderItem(dta, "RepairFlag", True, False)
+                        .MapIDForStartup = GetReaderItem(dta, "MapID", True, 0)
+                        .IPAddress = GetReaderItem(dta, "IPAddress", True, "")
+                        .IPPort = GetReaderItem(dta, "IPPort", True, 0)
+                        .ComPort = CType(GetReaderItem(dta, "ComPort", True, 0), Short)
 
 
                         Try
                             ' Only ACC sites carry UseWriteDelay, and a failed read leaves it
                             ' unset without stopping the load.
                             If TypeOf newSite Is SiteACC Then
-                                Dim temp As Boolean = pz(dta, "UseWriteDelay", True, False)
+                                Dim temp As Boolean = GetReaderItem(dta, "UseWriteDelay", True, False)
                                 CType(newSite, SiteACC).UseWriteDelay = temp
                             End If
                         Catch ex As Exception

@@ -1,0 +1,88 @@
+Imports ControllerEmulation
+Imports IMSCore
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports Xunit
+
+' A system with one conventional site, one controller and its stations, built in memory the way
+' the add-controller screen builds them, and the rules the model keeps on it.
+Public Class SystemModelTests
+
+    Private Shared Function BuildController(ByVal sys As IMMSSystem, ByVal ct As ControllerType_e, ByVal stationCount As Integer) As BController
+        sys.SystemSites = New Sites
+        Dim site As New SiteConventional With {.System = sys, .SiteControllers = New Controllers}
+        sys.SystemSites.Add(site)
+        Dim ctlr As New BController(ct) With {.Site = site, .StationList = New Stations, .ProgramsList = New Programs}
+        site.SiteControllers.Add(ctlr)
+        ctlr.CreateEmptyPrograms(sys)
+        For i As Integer = 1 To stationCount
+            Dim sta As New Station With {.Controller = ctlr, .LocalID = CShort(i), .StationID = sys(TableType.Stations_tt_e)}
+            sys(TableType.Stations_tt_e) += 1
+            ctlr.StationList.Add(sta)
+            For Each p As ProgramBase In ctlr.ProgramsList
+                p.AddRuntime(New RuntimeBase(sys(TableType.RunTimes_tt_e), 0, p, sta))
+                sys(TableType.RunTimes_tt_e) += 1
+            Next
+        Next
+        Return ctlr
+    End Function
+
+    <Fact>
+    Public Sub StationAndProgramCountsFollowTheControllerType()
+        Dim sys As New IMMSSystem
+        Dim ctlr As BController = BuildController(sys, ControllerType_e.ICC_Controller, 3)
+
+        Assert.Equal(48, ctlr.MaxStationCount)
+        Assert.Equal(4, ctlr.StationModuleCount)
+        Assert.Equal(4, ctlr.ProgramSlots)
+        Assert.Equal(3, ctlr.ProgramsList(0).Runtimes.Count)
+        Assert.Equal(1, sys.GetTotalControllerCount(ControllerType_e.ICC_Controller))
+
+        ctlr.ControllerType = ControllerType_e.SRC_Controller
+        Assert.Equal(9, ctlr.MaxStationCount)
+        Assert.Equal(6, ctlr.StationModuleCount)
+        Assert.Equal(ctlr.Rules.MinStations, ctlr.MinStationCount)
+    End Sub
+
+    <Fact>
+    Public Sub ProgramRuntimeIsTheSeasonAdjustedStationRuntimesTimesTheActiveStarts()
+        Dim sys As New IMMSSystem
+        Dim ctlr As BController = BuildController(sys, ControllerType_e.ICC_Controller, 2)
+        ctlr.ControllerMode = ControllerMode_e.ES_SCHEDULES_MODE
+        ctlr.SeasonAdjust = 50
+        Dim prog As ProgramBase = ctlr.ProgramsList(0)
+        prog.Runtimes(0).Duration = 10
+        prog.Runtimes(1).Duration = 5
+        prog.ProgramStartTimes(0).StartTime = "6:00 AM"
+        prog.ProgramStartTimes(1).StartTime = "6:00 PM"
+
+        prog.GetProgramDuration(EmulationOptions_e.EMU_Simple_e, Today)
+
+        ' 50% of 10 min is 300 s; 50% of 5 min is 150 s, rounded up to whole minutes: 180 s.
+        Assert.Equal(480, prog.TotalProgramRunTimePerStart)
+        Assert.Equal(2 * 480, prog.TotalProgramRunTimePerProgram)
+    End Sub
+
+    <Fact>
+    Public Sub FlowUnitsChangeConvertsSiteControllerAndStationFlows()
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.GPM}
+        Dim ctlr As BController = BuildController(sys, ControllerType_e.ICC_Controller, 1)
+        Dim site As SiteBase = ctlr.Site
+        site.WaterFlowUnits = WaterFlowSetting_e.GPM
+        site.MaxWaterFlow = 100
+        ctlr.WaterFlowUnits = WaterFlowSetting_e.GPM
+        ctlr.MaxWaterFlow = 50
+        Dim sta As Station = ctlr.StationList(0)
+        sta.WaterFlowSetting = WaterFlowSetting_e.GPM
+        sta.WaterFlow = 10
+
+        IMMSSQLDBAccess.IMMSSQL2005DBAccess.HandleUnitsChange(sys, FlowUnit_e.m3perhr, FlowUnit_e.GPM)
+
+        Assert.Equal(FlowUnit_e.m3perhr, sys.WaterFlowUnit)
+        Assert.Equal(22.712, site.MaxWaterFlow, 3)
+        Assert.Equal(WaterFlowSetting_e.M3PH, ctlr.WaterFlowUnits)
+        Assert.Equal(11.356, ctlr.MaxWaterFlow, 3)
+        Assert.Equal(WaterFlowSetting_e.M3PH, sta.WaterFlowSetting)
+        Assert.Equal(2.271, sta.WaterFlow, 3)
+    End Sub
+End Class
