@@ -248,9 +248,14 @@ Public Module mdlShared
             ' GetQueueStatus returns the kinds now in the queue in the high word and those added
             ' since the last check in the low word. Any nonzero result counts as pending once the
             ' Integer is converted to Boolean.
-            If GetQueueStatus(m_lQueueUsed) Then
+            Try
+                If GetQueueStatus(m_lQueueUsed) Then
+                    Application.DoEvents()
+                End If
+            Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+                ' No user32 here (Mono): pump the queue on every pass.
                 Application.DoEvents()
-            End If
+            End Try
         End Sub
 
         Public Sub New()

@@ -736,7 +736,7 @@ Public Module mdlDeclarations
             LockOnModem = lockOnMod
             ConnectionType = connType
             IpAddress = ipAdd
-            IpPort = ipPort
+            Me.IpPort = ipPort
         End Sub
 
         ''' <summary>

@@ -868,6 +868,9 @@ Partial Public Class ACCComManager
 
                         UpdateGUI(strSyncCmdFinished, currentResult)
 
+                    Case Else
+                        If ExecuteCommJob(tmpCommand, currentResult) Then UpdateGUI(strSyncCmdFinished, currentResult)
+
                 End Select
 
             End If

@@ -90,9 +90,9 @@ Partial Public Class ACCComManager
 
                     ' Any other flow unit leaves UseMetric at the structure default of False.
                     Select Case acc.WaterFlowUnits
-                        Case WaterFlowSetting_e.FTSEC, WaterFlowSetting_e.FTMIN
+                        Case WaterFlowSetting_e.GPM, WaterFlowSetting_e.GPH
                             globalParams.UseMetric = False    'Flow units are imperial
-                        Case WaterFlowSetting_e.MTSEC, WaterFlowSetting_e.MTMIN
+                        Case WaterFlowSetting_e.LPM, WaterFlowSetting_e.M3PH
                             globalParams.UseMetric = True     'Flow units are metric
                     End Select
 
@@ -524,10 +524,10 @@ Partial Public Class ACCComManager
             Dim pmv As AccServerCore.AccCoreFramework.structPMVOperation
             pmv.PMV1Location = CType(o.PMV1LocationType, AccServerCore.AccCoreFramework.enumPMVLocation)
             pmv.PMV1Address = CType(0, Short) : 'not needed here as its not on a decoder
-            pmv.PMV1State = CType(o.PMV1SettingType, AccServerCore.AccCoreFramework.enumPMVOperationMode)
+            pmv.PMV1State = CType(o.PMV1SettingType, AccServerCore.AccCoreFramework.enumPMVState)
             pmv.PMV2Location = CType(o.PMV2LocationType, AccServerCore.AccCoreFramework.enumPMVLocation)
             pmv.PMV2Address = CType(0, Short) : 'not needed here as its not on a decoder
-            pmv.PMV2State = CType(o.PMV2SettingType, AccServerCore.AccCoreFramework.enumPMVOperationMode)
+            pmv.PMV2State = CType(o.PMV2SettingType, AccServerCore.AccCoreFramework.enumPMVState)
 
             ' This call takes the controller address as a Short, so the address must fit in that
             ' range.

@@ -453,8 +453,8 @@ Partial Public Class ACCComManager
                     ' was sized for every event.
                     If cpEvent IsNot Nothing Then
                         'be sure the HW program delay flag reflects the DTD delay flag
-                        hwProgram.EventData(i).IsDelay = cpEvent.EventType = CustomManualEvent.EnumCustomManualEventType.Delay
-                        hwProgram.EventData(i).IsSSG = cpEvent.EventType = CustomManualEvent.EnumCustomManualEventType.SSG
+                        hwProgram.EventData(i).IsDelay = cpEvent.EventType = CustomManualEvent.EnumCustomManualEventType.cmetDelay
+                        hwProgram.EventData(i).IsSSG = cpEvent.EventType = CustomManualEvent.EnumCustomManualEventType.cmetSSG
                         hwProgram.EventData(i).RunTime = cpEvent.Runtime
 
                         ' Station numbers are sent zero-based, e.g. LocalID 5 becomes 4; an

@@ -129,10 +129,10 @@ Partial Public Class ACCComManager
             Dim ConWaterFlowUnits As WaterFlowSetting_e
 
             If Not _EventModeGlobals.UseMetric Then
-                ConWaterFlowUnits = WaterFlowSetting_e.US
+                ConWaterFlowUnits = WaterFlowSetting_e.GPM
                 TempController.WaterFlowUnits = ConWaterFlowUnits
             Else
-                ConWaterFlowUnits = WaterFlowSetting_e.Metric
+                ConWaterFlowUnits = WaterFlowSetting_e.LPM
                 TempController.WaterFlowUnits = ConWaterFlowUnits
             End If
 

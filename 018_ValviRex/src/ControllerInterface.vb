@@ -440,7 +440,7 @@ CalcSum:
 
     '****************************************
     'Controller Type...
-    Public IFtype As IMSCore.OBREVIOEnums.ControllerType_e
+    Public IFtype As IMSCore.IMMSEnums.ControllerType_e
 
 #End Region
 

@@ -100,7 +100,7 @@ Public Class LegacyCommManager
     Public Event PostCommFailureItem(ByVal obj As Object, ByVal commFailure As CommFailureItem) Implements ICommServer.PostCommFailureItem
     Public Event PostCommCancelled(ByVal obj As Object) Implements ICommServer.PostCommCancelled
     Public Event EnableReportButton(ByVal obj As Object) Implements IConventionalCommServer.EnableReportButton
-    Public Event PostReportForPrinting(ByVal obj As Object, ByVal report As CommTransmissionReport) Implements ICommServer.PostReportForPrinting
+    Public Event PostReportForPrinting(ByVal obj As Object, ByVal dataObj As Object, ByVal colMaps As ColInfoCollection) Implements ICommServer.PostReportForPrinting
     Public Event PostDetailedProgressInfo(ByVal obj As Object, ByVal msg As String) Implements IConventionalCommServer.PostDetailedProgressInfo
     Public Event ConfigureCommServer(ByVal caller As Object, ByVal activityType As CommServerActivityType_e) Implements IConventionalCommServer.ConfigureCommServer
 #End Region
@@ -399,10 +399,10 @@ Public Class LegacyCommManager
                         Select Case ActiveController.ControllerType
                             Case IMMSEnums.ControllerType_e.PROC
                                 RomGen.PROC_ROMMap(cmdController, _
-                                    RomGen.EnumControllerCommand.eSetRainOffDays, iRainDays)
+                                    RomGen.EnumControllerCommand.eSetRainOff, iRainDays)
                             Case IMMSEnums.ControllerType_e.ICC
                                 RomGen.ICC_ROMMap(cmdController, _
-                                    RomGen.EnumControllerCommand.eSetRainOffDays, iRainDays)
+                                    RomGen.EnumControllerCommand.eSetRainOff, iRainDays)
                         End Select
 
                         ' Only types above SRC in ControllerType_e receive the command. An SRC
@@ -531,10 +531,10 @@ Public Class LegacyCommManager
                         Select Case ctlr.ControllerType
                             Case IMMSEnums.ControllerType_e.PROC
                                 RomGen.PROC_ROMMap(cmdController, _
-                                    RomGen.EnumControllerCommand.eSetSeasonAdjust, iSeasAdjPct, ctlr.ValveDelay)
+                                    RomGen.EnumControllerCommand.eSetControllerParameters, iSeasAdjPct, ctlr.ValveDelay)
                             Case IMMSEnums.ControllerType_e.ICC
                                 RomGen.ICC_ROMMap(cmdController, _
-                                    RomGen.EnumControllerCommand.eSetSeasonAdjust, iSeasAdjPct, ctlr.ValveDelay)
+                                    RomGen.EnumControllerCommand.eSetControllerParameters, iSeasAdjPct, ctlr.ValveDelay)
                         End Select
 
                         If ctlr.ControllerType > IMMSEnums.ControllerType_e.SRC Then
@@ -688,9 +688,9 @@ Public Class LegacyCommManager
 
             Select Case ActiveController.ControllerType
                 Case IMMSEnums.ControllerType_e.PROC
-                    RomGen.PROC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetRainOffDays, iRainDays)
+                    RomGen.PROC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetRainOff, iRainDays)
                 Case IMMSEnums.ControllerType_e.ICC
-                    RomGen.ICC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetRainOffDays, iRainDays)
+                    RomGen.ICC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetRainOff, iRainDays)
             End Select
 
             iCommand = RomGen.GetConfigNumber(ActiveController.ControllerType, 0)
@@ -738,7 +738,7 @@ Public Class LegacyCommManager
             iStationID = CType(ActiveCommand.CmdData, Station).LocalID
             ActiveSite = ActiveController.Site
 
-            rsm = RomGen.EnumSRRInstructions.StartStation
+            rsm = RomGen.EnumSRRInstructions.eManualStationOn
             RomGen.SRRCommand(cmdController, rsm, iStationID, iDuration)
 
             ' ControllerType + 8 is passed as EnumConfigNumbers. SyncSRRRunProgram and
@@ -796,10 +796,10 @@ Public Class LegacyCommManager
             Select Case ActiveController.ControllerType
                 Case IMMSEnums.ControllerType_e.PROC
                     RomGen.PROC_ROMMap(cmdController, _
-                    RomGen.EnumControllerCommand.eSetSeasonAdjust, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
+                    RomGen.EnumControllerCommand.eSetControllerParameters, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
                 Case IMMSEnums.ControllerType_e.ICC
                     RomGen.ICC_ROMMap(cmdController, _
-                    RomGen.EnumControllerCommand.eSetSeasonAdjust, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
+                    RomGen.EnumControllerCommand.eSetControllerParameters, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
             End Select
 
             iCommand = RomGen.GetConfigNumber(ActiveController.ControllerType, 0)
@@ -847,7 +847,7 @@ Public Class LegacyCommManager
 
             AddControllerToBuffer(ActiveController, True)
 
-            rsm = RomGen.EnumSRRInstructions.StartProgram
+            rsm = RomGen.EnumSRRInstructions.eManualAllStationsStart
             RomGen.SRRCommand(cmdController, rsm, iProgramNumber)
 
             iProgramNumber = RomGen.GetConfigNumber(CType(ActiveController.ControllerType + 8, mdlDeclarations.EnumConfigNumbers), 0)
@@ -1049,7 +1049,7 @@ Public Class LegacyCommManager
 
 #Region "Synchronization Driver"
 
-    Public Sub StartSystemCommunications(Optional ByVal autoHideForm As Boolean = False) Implements IConventionalCommServer.StartSystemCommunications
+    Public Sub StartSystemCommunications(Optional ByVal autoHideForm As Boolean = False)
         Try
             StartCommunications()
             ResetCommBuffer()
@@ -1064,7 +1064,7 @@ Public Class LegacyCommManager
     ''' means no site. A NullReferenceException is swallowed; other exceptions are reported.
     ''' ControllerID is always -1 here.
     ''' </summary>
-    Public Sub SyncHubMessage(ByVal sNewMessage As String, ByVal cmt As CommMSGType_e, ByVal oSite As Object) Implements ICommServer.SyncHubMessage
+    Public Sub SyncHubMessage(ByVal sNewMessage As String, ByVal cmt As CommMSGType_e, ByVal oSite As Object)
         Try
             Dim iIndent As Integer
             Dim cmi As New CommListenerItem
@@ -1125,7 +1125,7 @@ Public Class LegacyCommManager
     ''' oSite and oCtlr are late bound. A failure reading the controller name is swallowed, and -1
     ''' marks a missing site or controller.
     ''' </summary>
-    Public Sub SyncControllerMessage(ByVal sNewMessage As String, ByVal cmt As CommMSGType_e, ByVal oSite As Object, ByVal oCtlr As Object, Optional ByVal blnBold As Boolean = False) Implements ICommServer.SyncControllerMessage
+    Public Sub SyncControllerMessage(ByVal sNewMessage As String, ByVal cmt As CommMSGType_e, ByVal oSite As Object, ByVal oCtlr As Object, Optional ByVal blnBold As Boolean = False)
         Dim sCtlrName As String = Nothing
 
         Try
@@ -1182,7 +1182,7 @@ Public Class LegacyCommManager
     ''' </summary>
     Public Function IsModemPresent(ByVal siteObj As SiteBase) As Boolean
         Try
-            Dim ps As PortSettings = IMMSTools.GetPortSettings(siteObj)
+            Dim ps As PortSettings = IMMSTools.GetACCSitePortSettings(siteObj)
             If ps.PortNumber > 0 Then
                 Return True
             Else
@@ -1330,7 +1330,7 @@ Public Class LegacyCommManager
                             _hubPtr.HubStatus = mdlDeclarations.EnumHubStatus.eNothingHappened
 
                             'Check the COM port...make sure it's set before trying to init the hub
-                            If site.CommType = IMMSEnums.CommType_e.RS232 Then
+                            If site.CommType = IMMSEnums.CommType_e.Hardwire Then
                                 If Me.System.CCCPort < 1 Then
                                     cmdName1 = String.Format(I18n.GetString("SYNC_CHECKCO_1180"), Me.System.CCCPort)
                                     OnCommErrorRaised(CommActionType_e.CommFailure, Me.System, site, Nothing, Nothing, cmdName1)
@@ -1339,7 +1339,7 @@ Public Class LegacyCommManager
                                     comFailed = True
                                 End If
                             Else
-                                ps = IMMSTools.GetPortSettings(site)
+                                ps = IMMSTools.GetACCSitePortSettings(site)
                                 If ps.PortNumber = 0 Then
                                     blnTemp1_Renamed = False
                                     comFailed = True
@@ -1409,7 +1409,7 @@ Public Class LegacyCommManager
                                     ' A modem hub also records its last modem response as a second
                                     ' failure, so one unreachable modem site raises FailedCount by
                                     ' two.
-                                    If _hubPtr.ComType = mdlDeclarations.CommType_e.eModemComm Then
+                                    If _hubPtr.ComType = IMMSEnums.CommType_e.Modem Then
                                         WriteToCommReportItemsColl("(" & IMMSTools.LocalIDFormat(site.LocalID) & ")" & " " & site.SiteName, "Site Interface", _hubPtr.LastModemResponse, CStr(GenericCommManager.mdlDeclarations.COMM_FAILURE), CommResultType_e.Unknown)
                                         cmdName1 = _hubPtr.LastModemResponse
                                         OnCommErrorRaised(CommActionType_e.CommFailure, Me.System, site, Nothing, Nothing, cmdName1)
@@ -1887,7 +1887,7 @@ CancelLoop1:
 
     End Function
 
-    Public Sub HideSyncDialogBox(Optional ByVal blnCommProgForm As Boolean = False) Implements IConventionalCommServer.HideSyncDialogBox
+    Public Sub HideSyncDialogBox(Optional ByVal blnCommProgForm As Boolean = False)
         On Error Resume Next
         On Error GoTo 0
     End Sub
@@ -1897,7 +1897,7 @@ CancelLoop1:
 #Region "GUI Navigation and Display Interaction with Comm Server engine"
 
     Public Sub WriteToCommReportItemsColl(ByVal sDevice As String, ByVal devType As String, _
-                                          ByVal msg As String, ByVal statusVal As String, ByVal rsltType As CommResultType_e) Implements IConventionalCommServer.WriteToCommReportItemsColl
+                                          ByVal msg As String, ByVal statusVal As String, ByVal rsltType As CommResultType_e)
 
         Dim cri As New CommReportItem(sDevice, devType, msg, statusVal, rsltType)
         CommReportItems.Add(cri)
@@ -2061,11 +2061,11 @@ CancelLoop1:
         End Try
     End Sub
 
-    Public Sub ResetCommBuffer() Implements IConventionalCommServer.ResetCommBuffer
+    Public Sub ResetCommBuffer()
 
     End Sub
 
-    Public Sub DisplaySyncAnimation() Implements IConventionalCommServer.DisplaySyncAnimation
+    Public Sub DisplaySyncAnimation()
         Try
 
         Catch ex As Exception
@@ -2074,7 +2074,7 @@ CancelLoop1:
 
     End Sub
 
-    Public Sub HideSyncAnimation() Implements IConventionalCommServer.HideSyncAnimation
+    Public Sub HideSyncAnimation()
         Try
 
         Catch ex As Exception
@@ -2083,7 +2083,7 @@ CancelLoop1:
 
     End Sub
 
-    Public Sub SetSynchronizeFlag() Implements IConventionalCommServer.SetSynchronizeFlag
+    Public Sub SetSynchronizeFlag()
         _synchronized = True
     End Sub
 #End Region
@@ -2300,7 +2300,7 @@ CancelLoop1:
     ''' SendHubCmds after the program, not with the data buffer. ActiveController must be set first.
     ''' iSensorType is cast to EnumSensorType without a range check.
     ''' </summary>
-    Public Sub AddCommandsToControllerBuffer(ByVal iSensorID As Integer, ByVal iCommand As Integer, ByVal iSensorType As Integer, ByVal iTrigDelay As Integer, ByVal iActiveDelay As Integer) Implements IConventionalCommServer.AddCommandsToControllerBuffer
+    Public Sub AddCommandsToControllerBuffer(ByVal iSensorID As Integer, ByVal iCommand As Integer, ByVal iSensorType As Integer, ByVal iTrigDelay As Integer, ByVal iActiveDelay As Integer)
         Try
             Dim iCtlr As Integer = ActiveController.LocalID
             Dim tempHub As clsHub = CType(ActiveController.Site.HubInterface, clsHub)
@@ -2383,13 +2383,13 @@ CancelLoop1:
             With newHub
                 .RFidentity = 44134
                 .ComType = osite.CommType
-                ps = IMMSTools.GetPortSettings(osite)
+                ps = IMMSTools.GetACCSitePortSettings(osite)
                 .ComPortNumber = ps.PortNumber
 
                 ' For a modem, the site's own port number only has to be non-zero; the port
                 ' actually used is the system ModemPort. The early returns leave the new hub on
                 ' the site, with HubEnablement recording the reason, and the site stays marked.
-                If .ComType = mdlDeclarations.CommType_e.eModemComm Then
+                If .ComType = IMMSEnums.CommType_e.Modem Then
                     If CInt(.ComPortNumber) = 0 Then
                         .HubEnablement = mdlDeclarations.HubEnablement_e.InvalidComPort
                         retVal2 = ComPortResponse.CommPortInvalid
@@ -2535,7 +2535,7 @@ CancelLoop1:
         Try
             ConfigureCommandBuffer()
             ActiveController = ctlr
-            RomGen.SRRCommand(_commandBuffer, RomGen.EnumSRRInstructions.StopAllStations, 1)
+            RomGen.SRRCommand(_commandBuffer, RomGen.EnumSRRInstructions.eManualAllStationsEnd, 1)
             nomRES = RomGen.GetConfigNumber(CType(ctlr.ControllerType + 8, mdlDeclarations.EnumConfigNumbers), 0)
             InsertItemInArray(_commandBuffer, 0, nomRES)
             AddControllerToBuffer(ctlr, True)
@@ -2637,13 +2637,13 @@ CancelLoop1:
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
-                    RomGen.SRC_ROMMap(tempArray, RomGen.EnumControllerCommand.eSetDate, dateTimeData, IMMSTools.GetTimeFormat())
+                    RomGen.SRC_ROMMap(tempArray, RomGen.EnumControllerCommand.eSetDateTime, dateTimeData, IMMSTools.GetTimeFormat())
 
                 Case IMMSEnums.ControllerType_e.PROC
-                    RomGen.PROC_ROMMap(tempArray, RomGen.EnumControllerCommand.eSetDate, dateTimeData, IMMSTools.GetTimeFormat())
+                    RomGen.PROC_ROMMap(tempArray, RomGen.EnumControllerCommand.eSetDateTime, dateTimeData, IMMSTools.GetTimeFormat())
 
                 Case IMMSEnums.ControllerType_e.ICC
-                    RomGen.ICC_ROMMap(tempArray, RomGen.EnumControllerCommand.eSetDate, dateTimeData, IMMSTools.GetTimeFormat())
+                    RomGen.ICC_ROMMap(tempArray, RomGen.EnumControllerCommand.eSetDateTime, dateTimeData, IMMSTools.GetTimeFormat())
 
             End Select
 
@@ -2674,13 +2674,13 @@ CancelLoop1:
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
-                    RomGen.SRC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetDate, dt, IMMSTools.GetTimeFormat())
+                    RomGen.SRC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetDateTime, dt, IMMSTools.GetTimeFormat())
 
                 Case IMMSEnums.ControllerType_e.PROC
-                    RomGen.PROC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetDate, dt, IMMSTools.GetTimeFormat())
+                    RomGen.PROC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetDateTime, dt, IMMSTools.GetTimeFormat())
 
                 Case IMMSEnums.ControllerType_e.ICC
-                    RomGen.ICC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetDate, dt, IMMSTools.GetTimeFormat())
+                    RomGen.ICC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetDateTime, dt, IMMSTools.GetTimeFormat())
 
             End Select
 
@@ -2696,10 +2696,10 @@ CancelLoop1:
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.PROC
-                    RomGen.PROC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetSeasonAdjust, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
+                    RomGen.PROC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetControllerParameters, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
 
                 Case IMMSEnums.ControllerType_e.ICC
-                    RomGen.ICC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetSeasonAdjust, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
+                    RomGen.ICC_ROMMap(cmdController, RomGen.EnumControllerCommand.eSetControllerParameters, ActiveController.SeasonAdjust, ActiveController.ValveDelay)
 
             End Select
 
@@ -2769,7 +2769,7 @@ CancelLoop1:
 
                 Case IMMSEnums.ControllerType_e.SRC
                     ' ProgramIndex is 1-based in the model and sent 0-based.
-                    RomGen.SRC_ROMMap(programData, RomGen.EnumControllerCommand.eSetProgram, ActiveProgram.ProgramIndex - 1, iWaterDays)
+                    RomGen.SRC_ROMMap(programData, RomGen.EnumControllerCommand.eProgramWaterday, ActiveProgram.ProgramIndex - 1, iWaterDays)
 
                 Case IMMSEnums.ControllerType_e.PROC
                     ' For PROC, OddDays and EvenDays replace the computed mask with the fixed
@@ -2786,7 +2786,7 @@ CancelLoop1:
                             intervalLength = 1
                             iWaterDays = 511
                     End Select
-                    RomGen.PROC_ROMMap(programData, RomGen.EnumControllerCommand.eSetProgram, ActiveProgram.ProgramIndex - 1, iWaterDays, intervalLength, remainingDay)
+                    RomGen.PROC_ROMMap(programData, RomGen.EnumControllerCommand.eProgramWaterday, ActiveProgram.ProgramIndex - 1, iWaterDays, intervalLength, remainingDay)
 
                 Case IMMSEnums.ControllerType_e.ICC
                     ' For ICC, an Interval schedule replaces the mask with 512. The last argument
@@ -2795,7 +2795,7 @@ CancelLoop1:
                         Case IMMSEnums.ScheduleMode.Interval
                             iWaterDays = 512
                     End Select
-                    RomGen.ICC_ROMMap(programData, RomGen.EnumControllerCommand.eSetProgram, ActiveProgram.ProgramIndex - 1, iWaterDays, _
+                    RomGen.ICC_ROMMap(programData, RomGen.EnumControllerCommand.eProgramWaterday, ActiveProgram.ProgramIndex - 1, iWaterDays, _
                         ActiveProgram.ProgramSchedule.IntervalLength, ActiveProgram.ProgramSchedule.RemainingDay, _
                         -CShort(ActiveProgram.ProgramSchedule.SchedMode = IMMSEnums.ScheduleMode.Interval))
             End Select
@@ -2823,15 +2823,15 @@ CancelLoop1:
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
-                    RomGen.SRC_ROMMap(runtimeData, RomGen.EnumControllerCommand.eSetRuntime, ActiveProgram.ProgramIndex - 1, _
+                    RomGen.SRC_ROMMap(runtimeData, RomGen.EnumControllerCommand.eProgramRuntime, ActiveProgram.ProgramIndex - 1, _
                         ActiveRunTime.StationDevice.LocalID, ActiveRunTime.Duration)
 
                 Case IMMSEnums.ControllerType_e.PROC
-                    RomGen.PROC_ROMMap(runtimeData, RomGen.EnumControllerCommand.eSetRuntime, ActiveProgram.ProgramIndex - 1, _
+                    RomGen.PROC_ROMMap(runtimeData, RomGen.EnumControllerCommand.eProgramRuntime, ActiveProgram.ProgramIndex - 1, _
                         ActiveRunTime.StationDevice.LocalID, ActiveRunTime.Duration, ActiveController.SeasonAdjust)
 
                 Case IMMSEnums.ControllerType_e.ICC
-                    RomGen.ICC_ROMMap(runtimeData, RomGen.EnumControllerCommand.eSetRuntime, ActiveProgram.ProgramIndex - 1, _
+                    RomGen.ICC_ROMMap(runtimeData, RomGen.EnumControllerCommand.eProgramRuntime, ActiveProgram.ProgramIndex - 1, _
                         ActiveRunTime.StationDevice.LocalID, ActiveRunTime.Duration, ActiveController.SeasonAdjust)
             End Select
 
@@ -2853,15 +2853,15 @@ CancelLoop1:
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
-                    RomGen.SRC_ROMMap(startTimeData, RomGen.EnumControllerCommand.eSetStartTime, ActiveProgram.ProgramIndex - 1, _
+                    RomGen.SRC_ROMMap(startTimeData, RomGen.EnumControllerCommand.eProgramStartTime, ActiveProgram.ProgramIndex - 1, _
                         ActiveStartTime.LocalID, ActiveStartTime.StartTime)
 
                 Case IMMSEnums.ControllerType_e.PROC
-                    RomGen.PROC_ROMMap(startTimeData, RomGen.EnumControllerCommand.eSetStartTime, ActiveProgram.ProgramIndex - 1, _
+                    RomGen.PROC_ROMMap(startTimeData, RomGen.EnumControllerCommand.eProgramStartTime, ActiveProgram.ProgramIndex - 1, _
                         ActiveStartTime.LocalID, ActiveStartTime.StartTime)
 
                 Case IMMSEnums.ControllerType_e.ICC
-                    RomGen.ICC_ROMMap(startTimeData, RomGen.EnumControllerCommand.eSetStartTime, ActiveProgram.ProgramIndex - 1, _
+                    RomGen.ICC_ROMMap(startTimeData, RomGen.EnumControllerCommand.eProgramStartTime, ActiveProgram.ProgramIndex - 1, _
                         ActiveStartTime.LocalID, ActiveStartTime.StartTime)
             End Select
 
@@ -2890,10 +2890,10 @@ CancelLoop1:
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.PROC
-                    RomGen.PROC_ROMMap(stationData, RomGen.EnumControllerCommand.eSetStation, masterValveMap)
+                    RomGen.PROC_ROMMap(stationData, RomGen.EnumControllerCommand.eSetStationParameters, masterValveMap)
 
                 Case IMMSEnums.ControllerType_e.ICC
-                    RomGen.ICC_ROMMap(stationData, RomGen.EnumControllerCommand.eSetStation, ActiveStation.LocalID, _
+                    RomGen.ICC_ROMMap(stationData, RomGen.EnumControllerCommand.eSetStationParameters, ActiveStation.LocalID, _
                         ActiveStation.MasterValve, ActiveStation.CycleTime, ActiveController.ValveDelay, ActiveStation.SoakTime)
             End Select
 
@@ -2994,7 +2994,7 @@ CancelLoop1:
     ''' <summary>
     ''' The first matching type wins. Any other object is ignored.
     ''' </summary>
-    Public Sub SetSelectedObject(ByVal sysDevice As Object)
+    Public Sub SetSelectedObject(ByVal sysDevice As Object) Implements ICommServer.SetSelectedObject
         Try
             If TypeOf sysDevice Is BController Then
                 ActiveController = CType(sysDevice, BController)
@@ -3183,11 +3183,11 @@ CancelLoop1:
     Private Sub SignalStatus(ByVal receiveStatus As Boolean, ByVal xmitStatus As Boolean) Handles _hubPtr.ACCLEDchange
         Dim ledStat As LEDCommStatus_e
         Try
-            ' Receive takes precedence: both True shows RcvCom_e, both False shows NoCom_e.
+            ' Receive takes precedence: both True shows Receiving, both False shows Idle.
             If receiveStatus = False And xmitStatus = False Then
-                ledStat = NoCom_e
+                ledStat = Idle
             Else
-                ledStat = CType(IIf(receiveStatus, RcvCom_e, XmitCom_e), LEDCommStatus_e)
+                ledStat = CType(IIf(receiveStatus, Receiving, Transmitting), LEDCommStatus_e)
             End If
             RaiseEvent LEDStatusCh(Me, ledStat)
         Catch ex As Exception
@@ -3245,7 +3245,7 @@ CancelLoop1:
     End Sub
 #End Region
 
-    Public Sub SetSystemRef(ByVal obj As ControllerEmulation.ISystem)
+    Public Sub SetSystemRef(ByVal obj As ControllerEmulation.ISystem) Implements IConventionalCommServer.SetSystemRef
         Try
             ' An object that is not an IMMSSystem throws. The error is handled and System is left
             ' unchanged.

@@ -27,3 +27,10 @@ Public Enum SiCiCommContext
     SendProgramBuffer
     SendSensorBuffer
 End Enum
+
+''' <summary>
+''' The byte the hub is expected to answer with.
+''' </summary>
+Public Enum SIResponse As Byte
+    ACK = &H6
+End Enum

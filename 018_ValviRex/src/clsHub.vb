@@ -70,7 +70,7 @@ Partial Public Class clsHub
     Public PhoneNum As String
     Private m_BaudRate As Integer = 9600
     Private m_synchronizingObject As Object
-    Private m_commType As CommType_e
+    Private m_commType As IMSCore.IMMSEnums.CommType_e
     Private CarrierDetect As Boolean
     Private m_carrierDetectChange As Boolean
     Private m_hailTick As Boolean
@@ -308,11 +308,11 @@ Partial Public Class clsHub
         End Set
     End Property
 
-    Public Property ComType() As CommType_e
+    Public Property ComType() As IMSCore.IMMSEnums.CommType_e
         Get
             Return m_commType
         End Get
-        Set(ByVal Value As CommType_e)
+        Set(ByVal Value As IMSCore.IMMSEnums.CommType_e)
             m_commType = Value
         End Set
     End Property
@@ -493,7 +493,7 @@ Partial Public Class clsHub
                 ' This code will deal only with the phone line.
                 ' We could possible disconnect the connect byte for one of the SI's.
 
-                If ComType = CommType_e.eModemComm Then
+                If ComType = IMSCore.IMMSEnums.CommType_e.Modem Then
                     If Not ModemOK() Then Return False   'Deal with modem.
                 End If
 
@@ -720,7 +720,7 @@ Partial Public Class clsHub
 
                 crcAck = SendBuff(IFnumber, j)
 
-                If ComType = CommType_e.eModemComm Then
+                If ComType = IMSCore.IMMSEnums.CommType_e.Modem Then
                     If Not ModemOK() Then
                         'data has not been sent - Package again and re-try
                         Return False        'Modem issue cannot be retried, must exit
@@ -964,7 +964,7 @@ Partial Public Class clsHub
 
                 Else   'Carrier detect is not True, increment retry
                     'The section below is not reached if the alarm retrieval works OK
-                    If ComType = CommType_e.eModemComm Then
+                    If ComType = IMSCore.IMMSEnums.CommType_e.Modem Then
                         delay_ms(4000)
                     Else
                         delay_ms(2000)
@@ -1093,7 +1093,7 @@ Partial Public Class clsHub
 
             ' Hanging up is attempted only for a modem link on an open port. A hardwired link is
             ' just closed.
-            If oCommport.IsOpen AndAlso m_commType = CommType_e.eModemComm Then OnHook()
+            If oCommport.IsOpen AndAlso m_commType = IMSCore.IMMSEnums.CommType_e.Modem Then OnHook()
 
         Catch ex As Exception
             m_eventArgs.HandleException(ex, True)
@@ -1667,7 +1667,7 @@ Partial Public Class clsHub
                 End Try
                 .BaudRate = bRate
                 ' Hardwired links run without flow control; modem links use RTS/CTS.
-                If ComType = CommType_e.eHardwireComm Then
+                If ComType = IMSCore.IMMSEnums.CommType_e.Hardwire Then
                     .Handshake = IO.Ports.Handshake.None
                 Else
                     .Handshake = IO.Ports.Handshake.RequestToSend
@@ -1726,7 +1726,7 @@ Partial Public Class clsHub
                 .DataBits = 8
                 .Parity = IO.Ports.Parity.None
                 .StopBits = IO.Ports.StopBits.One
-                If ComType = CommType_e.eHardwireComm Then
+                If ComType = IMSCore.IMMSEnums.CommType_e.Hardwire Then
                     .BaudRate = 1200
                     .Handshake = IO.Ports.Handshake.None
                     .DtrEnable = True
@@ -1804,7 +1804,7 @@ Partial Public Class clsHub
             Dim oDoEvents As GenericCommManager.mdlShared.clsDoEvents
             Dim v As Integer
 
-            If m_commType = CommType_e.eModemComm Then
+            If m_commType = IMSCore.IMMSEnums.CommType_e.Modem Then
                 If Not ModemOK() Then
                     Return False
                 End If

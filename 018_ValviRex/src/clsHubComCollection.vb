@@ -81,12 +81,12 @@ Partial Public Class clsHub
                     'Change in carrier detect
                     If CarrierDetect Then
                         'change the connection flag for communication lost
-                        If ComType = CommType_e.eModemComm Then
+                        If ComType = IMSCore.IMMSEnums.CommType_e.Modem Then
                             CarrierDetect = False
                         End If
 
                         Try
-                            If ComType = CommType_e.eModemComm Then
+                            If ComType = IMSCore.IMMSEnums.CommType_e.Modem Then
                                 returnStr = "<Carrier Detect Change signal changed state while communicating> @ " & Now
                                 RaiseEvent MessagePost(Me, returnStr)
                             End If

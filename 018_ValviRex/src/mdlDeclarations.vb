@@ -141,7 +141,7 @@ Public Module mdlDeclarations
 #Region "Interfaces defined at the app level to which modules subscribe"
     Public Interface ITimerOwner
         Property Tmr() As System.Windows.Forms.Timer
-        Property OwningForm() As System.Windows.Forms.Form
+        Function GetDataSource(ByVal rpt As CommTransmissionReport) As System.Collections.IList
     End Interface
 
 #End Region
@@ -218,13 +218,6 @@ Public Module mdlDeclarations
         AutoAction
     End Enum
 
-#End Region
-
-#Region "enum for comm types (phone ,hard wire) "
-    Public Enum CommType_e
-        eHardwireComm
-        eModemComm
-    End Enum
 #End Region
 
 #Region "comm port test Constants"

@@ -360,7 +360,7 @@ Public Module mdlShared
             _hubTester.WriteToLog("Performing CCC Hardwire Test")
 
             _hubTester.ComPortNumber = iPort
-            _hubTester.ComType = CommType_e.eHardwireComm
+            _hubTester.ComType = IMMSEnums.CommType_e.Hardwire
             iResp = _hubTester.ConnectLoopTest
             ' The port is closed here before case 1 reopens it with TryToOpen.
             _hubTester.DoPortCloseAsync()

@@ -67,10 +67,12 @@ Public Class Catalog
             c = New SqliteConnection("Data Source=" & e.DataFile)
             c.Open()
             Using cmd As New SqliteCommand("PRAGMA synchronous = OFF; CREATE TABLE IF NOT EXISTS __procs(name TEXT PRIMARY KEY COLLATE NOCASE, body TEXT);" &
-                    "CREATE TEMP VIEW sys_tables AS SELECT name, rowid * 10 + 1 AS object_id FROM main.sqlite_master WHERE type = 'table' AND name NOT LIKE '\_\_%' ESCAPE '\' AND name NOT LIKE 'sqlite%';" &
-                    "CREATE TEMP VIEW sys_objects AS SELECT name, rowid * 10 + CASE type WHEN 'table' THEN 1 ELSE 2 END AS object_id, rowid * 10 + CASE type WHEN 'table' THEN 1 ELSE 2 END AS id, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype FROM main.sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE '\_\_%' ESCAPE '\' AND name NOT LIKE 'sqlite%' " &
+                    "CREATE TEMP VIEW sys_tables AS SELECT name COLLATE NOCASE AS name, rowid * 10 + 1 AS object_id FROM main.sqlite_master WHERE type = 'table' AND name NOT LIKE '\_\_%' ESCAPE '\' AND name NOT LIKE 'sqlite%';" &
+                    "CREATE TEMP VIEW sys_objects AS SELECT name COLLATE NOCASE AS name, rowid * 10 + CASE type WHEN 'table' THEN 1 ELSE 2 END AS object_id, rowid * 10 + CASE type WHEN 'table' THEN 1 ELSE 2 END AS id, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype FROM main.sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE '\_\_%' ESCAPE '\' AND name NOT LIKE 'sqlite%' " &
                     "UNION ALL SELECT name, rowid * 10 + 3, rowid * 10 + 3, 'P', 'P' FROM main.__procs;" &
                     "CREATE TEMP VIEW sys_dm_db_partition_stats AS SELECT m.rowid * 10 + 1 AS object_id, COUNT(d.name) AS used_page_count FROM main.sqlite_master m LEFT JOIN dbstat('main') d ON d.name = m.name WHERE m.type = 'table' AND m.name NOT LIKE '\_\_%' ESCAPE '\' AND m.name NOT LIKE 'sqlite%' GROUP BY m.name;" &
+                    "CREATE TEMP VIEW sys_partitions AS SELECT object_id, object_id AS partition_id FROM sys_tables;" &
+                    "CREATE TEMP VIEW sys_allocation_units AS SELECT object_id AS container_id, used_page_count AS used_pages FROM sys_dm_db_partition_stats;" &
                     "CREATE TEMP TABLE sys_databases(name TEXT COLLATE NOCASE, database_id INTEGER, recovery_model INTEGER, recovery_model_desc TEXT, state INTEGER, state_desc TEXT, physical_name TEXT);", c)
                 cmd.ExecuteNonQuery()
             End Using

@@ -99,6 +99,7 @@ Public Class Engine
                     RunBlock(Tokenize(part), vars, items, rc)
                 Next
             Catch ex As SqlError
+                Console.Error.WriteLine("stand-in: error " & ex.Number & " " & ex.Message & " in batch: " & Left(sql, 300))
                 items.Add(ex)
             End Try
         End SyncLock
@@ -131,6 +132,7 @@ Public Class Engine
                     Next
                 End If
             Catch ex As SqlError
+                Console.Error.WriteLine("stand-in: error " & ex.Number & " " & ex.Message & " in call: " & proc)
                 items.Add(ex)
             End Try
         End SyncLock
@@ -243,7 +245,7 @@ Public Class Engine
                     Dim cont As Boolean = False
                     If u = "SELECT" AndAlso (first = "INSERT" AndAlso Not seenValues OrElse prev = "UNION" OrElse prev = "ALL" OrElse prev = "EXCEPT" OrElse prev = "INTERSECT" OrElse prev = "(") Then cont = True
                     If u = "SET" AndAlso (first = "UPDATE" AndAlso Not seenSet OrElse first = "ALTER") Then cont = True : seenSet = True
-                    If (u = "DELETE" OrElse u = "UPDATE") AndAlso prev = "ON" Then cont = True
+                    If (u = "DELETE" OrElse u = "UPDATE") AndAlso prev = "ON" AndAlso (first = "CREATE" OrElse first = "ALTER") Then cont = True
                     If u = "EXEC" AndAlso first = "INSERT" Then cont = True
                     If (u = "ALTER" OrElse u = "DROP") AndAlso first = "ALTER" Then cont = True
                     If Not cont Then Return i
@@ -1002,7 +1004,9 @@ Public Class Engine
         If m.Success Then Return New SqlError(208, "Invalid object name '" & m.Groups(1).Value & "'.")
         m = Regex.Match(ex.Message, "no such column: (\S+)")
         If m.Success Then Return New SqlError(207, "Invalid column name '" & m.Groups(1).Value & "'.")
-        m = Regex.Match(ex.Message, "table (\S+) already exists")
+        m = Regex.Match(ex.Message, "duplicate column name: (\S+)")
+        If m.Success Then Return New SqlError(2705, "Column names in each table must be unique. Column name '" & m.Groups(1).Value & "' is specified more than once.")
+        m = Regex.Match(ex.Message, "(?:table|view) (\S+) already exists")
         If m.Success Then Return New SqlError(2714, "There is already an object named '" & m.Groups(1).Value.Trim(""""c) & "' in the database.")
         If ex.Message.Contains("UNIQUE constraint") Then Return New SqlError(2627, "Violation of PRIMARY KEY constraint. Cannot insert duplicate key. " & ex.Message)
         Return New SqlError(102, ex.Message.Replace("SQLite error" & vbLf, ""))

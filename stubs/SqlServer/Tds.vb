@@ -82,6 +82,8 @@ Public Class TdsSession
 
     Public Sub New(ByVal client As TcpClient, ByVal cat As Catalog)
         _client = client
+        ' replies go out at once (with Nagle's delay every MARS reply waits for the client's delayed ACK)
+        _client.NoDelay = True
         _stream = client.GetStream()
         _engine = New Engine(cat)
     End Sub

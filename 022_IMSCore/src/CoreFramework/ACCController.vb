@@ -39,7 +39,7 @@ Namespace CoreFramework
         Private _contactInfo() As String
         Private _pmvObjects As PMVObjects
         Private _retTime As DateTime
-        <NonSerialized()> Private _lastComStatusSnapshot As ComStatusSnapShotForController
+        <NonSerialized()> Private _lastComStatusSnapshot As New ComStatusSnapShotForController
         Dim _strTrueStationsize As String
         Dim _blnMarkedFlowSummary As Boolean
         <NonSerialized()> Dim _achiveFlowPts As ControllerEmulation.SharedLib.ACCFlowDataPointsByDate
