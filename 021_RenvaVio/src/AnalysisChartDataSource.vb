@@ -111,7 +111,7 @@ Public Class AnalysisChartDataSource
                         strFlowText = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                     Case flowUnit.GALLONS
                         strFlowUnit = I18n.GetString("EMUD_GALLONS_140") 'Gallons
-                        If stm.WaterFlowSetting = WaterFlowSetting_e.PRESSURE_COMP Then
+                        If stm.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                             fltConversionFactor = 1 / 60.0F
                             strFlowText = "gpm"
                             fltValue = subEvent.Duration * subEvent.ParentRuntTime.StationDevice.WaterFlow * fltConversionFactor
@@ -135,7 +135,7 @@ Public Class AnalysisChartDataSource
                         strFlowText = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                     Case flowUnit.GALLONS
                         strFlowUnit = I18n.GetString("EMUD_GALLONS_140") 'Gallons
-                        If stm.WaterFlowSetting = WaterFlowSetting_e.PRESSURE_COMP Then
+                        If stm.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                             fltConversionFactor = 1.0F
                             strFlowText = "gpm"
                             fltValue = subEvent.Duration * subEvent.ParentRuntTime.StationDevice.WaterFlow * fltConversionFactor
@@ -303,7 +303,7 @@ Public Class AnalysisChartDataSource
                                 strConvString = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                             Case FlowUnit_e.GALLONS
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("EMUD_GALLONS_140") 'Gallons
-                                If stnHist.WaterFlowSetting = WaterFlowSetting_e.PRESSURE_COMP Then
+                                If stnHist.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                                     sngConvFactor = 1 / 60
                                     strConvString = "gpm"
                                     dblFlow = histData.Duration * histData.WaterFlow * sngConvFactor
@@ -328,7 +328,7 @@ Public Class AnalysisChartDataSource
                                 strConvString = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                             Case FlowUnit_e.GALLONS
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("EMUD_GALLONS_140") 'Gallons
-                                If stnHist.WaterFlowSetting = WaterFlowSetting_e.PRESSURE_COMP Then
+                                If stnHist.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                                     sngConvFactor = 1
                                     strConvString = "gpm"
                                     dblFlow = histData.Duration * histData.WaterFlow * sngConvFactor

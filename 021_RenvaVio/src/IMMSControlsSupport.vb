@@ -11,7 +11,7 @@ Imports Infragistics.Win
 Imports IMSCore.CoreFramework
 Imports UMD.HCIL.Piccolo.Util
 Imports DraraRen
-Public Module IMMSControlsSupport
+Partial Public Module IMMSControlsSupport
     Public Declare Function GetSystemDefaultLCID Lib "kernel32" () As Long
     Public Declare Function GetLocaleInfo Lib "kernel32" Alias "GetLocaleInfoA" _
      (ByVal Locale As Long, ByVal LCType As Long, ByVal lpLCData As String, _
@@ -104,7 +104,7 @@ Public Module IMMSControlsSupport
             ElseIf TypeOf (ctl) Is System.Windows.Forms.Splitter Then
                 ctl.BackColor = Color.LightSteelBlue
             ElseIf TypeOf (ctl) Is System.Windows.Forms.Button Then
-                ctl.BackColor = PUtil.Brighter(DraraRen.GlobalUtility.COLORS_IMMSUICOLOR_LIGHT)
+                ctl.BackColor = ControlPaint.Light(DraraRen.GlobalUtility.COLORS_IMMSUICOLOR_LIGHT)
             ElseIf TypeOf (ctl) Is ctlCustomManual Then
                 ctl.BackColor = Color.Transparent
             ElseIf TypeOf (ctl) Is Windows.Forms.TreeView Then
@@ -846,7 +846,7 @@ Public Module IMMSControlsSupport
 
             End Get
         End Property
-        <ComponentModel.Browsable(False)> _
+        <System.ComponentModel.Browsable(False)> _
         Public Property Column() As String
             Get
                 Return _colName

@@ -10,7 +10,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
     'Is a flow report being print?
     Dim fm As Boolean
-    Dim fq As UnexpectedExceptionHandler
+    Dim fq As New UnexpectedExceptionHandler("ctlACCFlowSummaryReport")
 
     ''' <summary>
     ''' Must be set to True before GetACCFlowSummaryReportDataSource is called, or that method

@@ -10,10 +10,10 @@ Partial Public Class ctlACCFlowSummaryReport
     Private hd As GenericCommManager.mdlDeclarations.ACCReportSourceType
     Private hj As Boolean
     Private ib As String
-    Private ic As List(Of IMSCore.CoreFramework.ControllerBase)
+    Private ic As New List(Of IMSCore.CoreFramework.ControllerBase)
     Private ii As IMSCore.CoreFramework.ControllerBase
 
-    Private Sub CtlCommReportMonthView1_PostActiveDay(ByVal xDa As Date) Handles CtlCommReportMonthView1.PostActiveDay
+    Private Sub CtlCommReportMonthView1_PostActiveDay(ByVal sender As Object, ByVal xDa As Date) Handles CtlCommReportMonthView1.PostActiveDay
         Try
             Dim currentController As IMSCore.CoreFramework.ACCController
             Dim currentProgram As IMSCore.CoreFramework.ProgramBase
@@ -429,7 +429,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
     Private Sub ApplyCultureInfo()
         Try
-            With GenericCommManager.I18n
+            With New GenericCommManager.I18n
                 btnExport.Text = .GetString("CTLL_EXPORT_268")
                 btnHideAll.Text = .GetString("CTLA_HIDEALL_1207")
                 btnViewAll.Text = .GetString("CTLA_VIEWALL_1208")

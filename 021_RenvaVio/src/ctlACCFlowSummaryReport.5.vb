@@ -16,8 +16,8 @@ Imports Infragistics.Win.UltraWinChart
 Partial Public Class ctlACCFlowSummaryReport
     Inherits System.Windows.Forms.UserControl
 
-    Private flg_CheckUncheckChildNodes As Boolean
-    Private mobjException As UnexpectedExceptionHandler
+    Private flg_CheckUncheckChildNodes As Boolean = True
+    Private mobjException As New UnexpectedExceptionHandler("ctlACCFlowSummaryReport")
 
     ''' <summary>
     ''' Flag to indicate that we issued a flow totals request command.
@@ -34,7 +34,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
             chNode = New CommanderTreenode(CommanderNode)
             MainNode.Nodes.Add(chNode)
-            chNode.IMMSItem = CType(CommanderNode, IIMMSCommander)
+            chNode.IMMSItem = CType(CommanderNode, ControllerEmulation.SharedLib.IIMMSCommander)
 
             For Each objController In CommanderNode.SiteControllers
                 ' Controllers whose ControllerType evaluates to False are left out of the tree.
@@ -60,7 +60,7 @@ Partial Public Class ctlACCFlowSummaryReport
             intIdx = CType(objController.Site.SiteControllers, System.Collections.Generic.List(Of IMSCore.CoreFramework.ControllerBase)).IndexOf(objController)
             chNode.Text = objController.FullName
             MainNode.Nodes.Add(chNode)
-            chNode.IMMSItem = CType(objController, IIMMSCommander)
+            chNode.IMMSItem = CType(objController, ControllerEmulation.SharedLib.IIMMSCommander)
             ' Expands the ancestors so every added controller is visible without manual expansion.
             chNode.EnsureVisible()
         Catch ex As Exception

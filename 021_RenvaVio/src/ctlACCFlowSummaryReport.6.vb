@@ -19,7 +19,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
 
     Private _blnDataSourcesGenerated As Boolean
-    Private _unexpEx_Handler As L337Toolkit.UnexpectedExceptionHandler
+    Private _unexpEx_Handler As New L337Toolkit.UnexpectedExceptionHandler("ctlACCFlowSummaryReport")
     Private _matchingDataExists As Boolean
     Private _blnReportGenerationEnabled As Boolean
     Private _dtACCFlowDetail As DataTable
@@ -48,10 +48,10 @@ Partial Public Class ctlACCFlowSummaryReport
             'first clear out any data associated with the grid and graph
             gridACCFlowTotals.DataSource = Nothing
 
-            ' Label hashes are dropped before reset so labels from the previous report do not
+            ' Label hashes are emptied before reset so labels from the previous report do not
             ' carry over.
-            ultraChartDetailFlow.LabelHash = Nothing
-            ultraChartFlowTotals.LabelHash = Nothing
+            ultraChartDetailFlow.LabelHash.Clear()
+            ultraChartFlowTotals.LabelHash.Clear()
 
             ultraChartFlowTotals.ResetData()
             ultraChartDetailFlow.ResetData()
@@ -152,7 +152,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
                 Dim lstControllers As List(Of ControllerBase)
 
-                lstControllers = GetSelectedControllers()
+                lstControllers = GetMarkedController()
 
                 Dim arlIDs As New List(Of Integer)
                 For Each ctrl As ControllerBase In lstControllers
@@ -767,7 +767,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
 
     '********************************************************************************************
-    Private Sub _comMGR_CommFinished(ByVal sender As Object) Handles _comMGR.CommFinished, btnToday.Click
+    Private Sub _comMGR_CommFinished(ByVal sender As Object) Handles _comMGR.CommFinished
 
         Try
 

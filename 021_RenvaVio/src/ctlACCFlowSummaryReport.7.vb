@@ -28,7 +28,7 @@ Partial Public Class ctlACCFlowSummaryReport
     ''' Every handler in this control reports through this field, so it must be assigned before any
     ''' of them runs.
     ''' </summary>
-    Private m_UnexpectedErrorHandler As L337Toolkit.UnexpectedExceptionHandler
+    Private m_UnexpectedErrorHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlACCFlowSummaryReport")
 
 #Region "Events"
 
@@ -69,7 +69,7 @@ Partial Public Class ctlACCFlowSummaryReport
     ''' The controller IDs in this list make the WHERE clause of the flow query and the names in the
     ''' summary row. Row order comes from the query's ORDER BY, not from this list.
     ''' </summary>
-    Private m_ReportSingleController As List(Of ControllerBase)
+    Private m_ReportSingleController As New List(Of ControllerBase)
 
     Private m_reportMode As ACCReportSourceType
 #End Region
@@ -244,7 +244,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
                 Dim Band As IBand = Section1.AddBand()
 
-                ConstructPDFFriendlyDataTable(Band, ACCFlowDetailReportDataSource)
+                HandleCreateSections(Band, ACCFlowDetailReportDataSource)
             End If
 
             ' Publish the report to disk      

@@ -20,14 +20,14 @@ Partial Public Class ctlACCFlowSummaryReport
     ''' Every handler in this control passes its exceptions to this handler so none escape into
     ''' Windows Forms.
     ''' </summary>
-    Private oApp As L337Toolkit.UnexpectedExceptionHandler
+    Private oApp As New L337Toolkit.UnexpectedExceptionHandler("ctlACCFlowSummaryReport")
     Private _isInitialized As Boolean
     Private _selectedDate As Date
     Private _reportSourceType As ACCReportSourceType
     Private _reportViewType As ACCReportViewType
     Private _controlKey As String
 
-    Private _controllers As List(Of ControllerBase)
+    Private _controllers As New List(Of ControllerBase)
 
     ''' <summary>
     ''' Set while SetTreeSelectionMode changes the tree, so AfterSelect does not react to those

@@ -154,15 +154,15 @@ Partial Public Class ctlACCFlowSummaryReport
             Me.chkCardView.Enabled = True
 
             ' Controls only holds direct children, so controls nested deeper inside these panels
-            ' are not passed to exx.
+            ' are not passed to ApplyControlTheme.
             For Each ctl As Control In Me.pnlLeft.Controls
-                IMMSControlsSupport.exx(ctl)
+                IMMSControlsSupport.ApplyControlTheme(ctl)
             Next
             For Each ctl As Control In Me.pnlOptions.Controls
-                IMMSControlsSupport.exx(ctl)
+                IMMSControlsSupport.ApplyControlTheme(ctl)
             Next
             For Each ctl As Control In Me.pnlRetrieveFlow.Controls
-                IMMSControlsSupport.exx(ctl)
+                IMMSControlsSupport.ApplyControlTheme(ctl)
             Next
             ' Element alignment sizes each panel's gradient to that panel's own bounds.
             Me.pnlOptions.Appearance.BackGradientAlignment = Infragistics.Win.GradientAlignment.Element

@@ -708,7 +708,7 @@ Public Class ctlControllerGlobals
                 ca.Action = CommActionType_e.ResetSyncFlag
                 ' Unlike the status request, the reset command carries the controller's port
                 ' settings.
-                ca.PortSettings = IMSCore.IMMSTools.GetPortSettings(Me.Controller)
+                ca.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Me.Controller)
                 Me.Controller.Site.System.ComMGR.ActiveCommand = ca
                 Me.Controller.Site.System.ComMGR.ExecuteCommCommand()
 

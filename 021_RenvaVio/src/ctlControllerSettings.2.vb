@@ -26,7 +26,6 @@ Partial Public Class ctlControllerSettings
 
 #Region "Properties"
 
-    Private Property _controller As ControllerBase
 
     Public Property CmdTreeNode() As CommanderTreenode
         Get
@@ -102,13 +101,13 @@ Partial Public Class ctlControllerSettings
             waterFlowSettings = [Enum].GetValues(GetType(ControllerEmulation.WaterFlowSetting_e))
 
             For Each waterFlowUnit In waterFlowSettings
-                If waterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPM1000 Then
+                If waterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPH Then
                     waterFlowText = GenericCommManager.I18n.GetString("CTLC_GPH_2147")
                 ElseIf waterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPM Then
                     waterFlowText = GenericCommManager.I18n.GetString("FRMD_GPM_333")
-                ElseIf waterFlowUnit = ControllerEmulation.WaterFlowSetting_e.LPM1000 Then
+                ElseIf waterFlowUnit = ControllerEmulation.WaterFlowSetting_e.LPM Then
                     waterFlowText = GenericCommManager.I18n.GetString("MDLD_LPM_382")
-                ElseIf waterFlowUnit = ControllerEmulation.WaterFlowSetting_e.M3PH1000 Then
+                ElseIf waterFlowUnit = ControllerEmulation.WaterFlowSetting_e.M3PH Then
                     waterFlowText = GenericCommManager.I18n.GetString("CTLC_M3PH_2148")
                 End If
 
@@ -203,7 +202,7 @@ Partial Public Class ctlControllerSettings
             For Each cWaterFlowUnit In waterFlowSettings
                 Select Case _controller.Site.System.WaterFlowUnit
                     Case FlowUnit_e.IrrigationUnit
-                        If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPM Or cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPM1000 Then
+                        If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPM Or cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPH Then
                             waterFlowText = String.Empty
 
                             If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPM Then
@@ -219,7 +218,7 @@ Partial Public Class ctlControllerSettings
                         cboGPM.Enabled = True
 
                     Case FlowUnit_e.MetricUnit
-                        If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.LPM1000 Then
+                        If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.LPM Then
                             cboGPM.Items.Add(GenericCommManager.I18n.GetString("MDLD_LPM_382"))
                         End If
 
@@ -227,7 +226,7 @@ Partial Public Class ctlControllerSettings
                         cboGPM.Enabled = False
 
                     Case FlowUnit_e.MetricCubed
-                        If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.M3PH1000 Then
+                        If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.M3PH Then
                             cboGPM.Items.Add(GenericCommManager.I18n.GetString("CTLC_M3PH_2148"))
                         End If
 
@@ -600,59 +599,59 @@ Partial Public Class ctlControllerSettings
             ' Minimum..Maximum, which is why every value is clamped before assignment.
             If _controller.GetFlowUnits() = FlowUnit_e.IrrigationUnit Then
                 'ADM-746
-                If _controller.RainShreshold > Convert.ToDouble(udMaxRain.Maximum) Then
-                    _controller.RainShreshold = Convert.ToDouble(udMaxRain.Maximum)
-                ElseIf _controller.RainShreshold < Convert.ToDouble(udMaxRain.Minimum) Then
-                    _controller.RainShreshold = Convert.ToDouble(udMaxRain.Minimum)
+                If _controller.Rainthreshold > Convert.ToDouble(udMaxRain.Maximum) Then
+                    _controller.Rainthreshold = Convert.ToDouble(udMaxRain.Maximum)
+                ElseIf _controller.Rainthreshold < Convert.ToDouble(udMaxRain.Minimum) Then
+                    _controller.Rainthreshold = Convert.ToDouble(udMaxRain.Minimum)
                 End If
-                udMaxRain.Value = CDec(_controller.RainShreshold)
+                udMaxRain.Value = CDec(_controller.Rainthreshold)
                 'ADM-746
-                If _controller.WindShreshhold > Convert.ToDouble(udMaxWind.Maximum) Then
-                    _controller.WindShreshhold = Convert.ToDouble(udMaxWind.Maximum)
-                ElseIf _controller.WindShreshhold < Convert.ToDouble(udMaxWind.Minimum) Then
-                    _controller.WindShreshhold = Convert.ToDouble(udMaxWind.Minimum)
+                If _controller.Windthreshold > Convert.ToDouble(udMaxWind.Maximum) Then
+                    _controller.Windthreshold = Convert.ToDouble(udMaxWind.Maximum)
+                ElseIf _controller.Windthreshold < Convert.ToDouble(udMaxWind.Minimum) Then
+                    _controller.Windthreshold = Convert.ToDouble(udMaxWind.Minimum)
                 End If
-                udMaxWind.Value = CDec(_controller.WindShreshhold)
+                udMaxWind.Value = CDec(_controller.Windthreshold)
                 'ADM-856 ENABLE WINF FLAG
                 'ADM-746
-                If _controller.TempShreshold > Convert.ToDouble(udMaxTemp.Maximum) Then
-                    _controller.TempShreshold = Convert.ToDouble(udMaxTemp.Maximum)
-                ElseIf _controller.TempShreshold < Convert.ToDouble(udMaxTemp.Minimum) Then
-                    _controller.TempShreshold = Convert.ToDouble(udMaxTemp.Minimum)
+                If _controller.Tempthreshold > Convert.ToDouble(udMaxTemp.Maximum) Then
+                    _controller.Tempthreshold = Convert.ToDouble(udMaxTemp.Maximum)
+                ElseIf _controller.Tempthreshold < Convert.ToDouble(udMaxTemp.Minimum) Then
+                    _controller.Tempthreshold = Convert.ToDouble(udMaxTemp.Minimum)
                 End If
-                udMaxTemp.Value = CDec(_controller.TempShreshold)
+                udMaxTemp.Value = CDec(_controller.Tempthreshold)
 
                 pnlETEnglishThresholds.Visible = True
                 pnlETMetricThresholds.Visible = False
 
             Else
-                Dim dblRain As Double = ControllerBase.InchesToMillimeters(_controller.RainShreshold)
+                Dim dblRain As Double = ControllerBase.InchesToMillimeters(_controller.Rainthreshold)
                 If dblRain > Convert.ToDouble(udMaxRainMetric.Maximum) Then
                     dblRain = Convert.ToDouble(udMaxRainMetric.Maximum)
-                    _controller.RainShreshold = dblRain
+                    _controller.Rainthreshold = dblRain
                 ElseIf dblRain < Convert.ToDouble(udMaxRainMetric.Minimum) Then
                     dblRain = Convert.ToDouble(udMaxRainMetric.Minimum)
-                    _controller.RainShreshold = dblRain
+                    _controller.Rainthreshold = dblRain
                 End If
                 udMaxRainMetric.Value = CDec(dblRain)
 
-                Dim dblWind As Double = ControllerBase.MphToKph(_controller.WindShreshhold)
+                Dim dblWind As Double = ControllerBase.MphToKph(_controller.Windthreshold)
                 If dblWind > Convert.ToDouble(udMaxWindMetric.Maximum) Then
                     dblWind = Convert.ToDouble(udMaxWindMetric.Maximum)
-                    _controller.WindShreshhold = dblWind
+                    _controller.Windthreshold = dblWind
                 ElseIf dblWind < Convert.ToDouble(udMaxWindMetric.Minimum) Then
                     dblWind = Convert.ToDouble(udMaxWindMetric.Minimum)
-                    _controller.WindShreshhold = dblWind
+                    _controller.Windthreshold = dblWind
                 End If
                 udMaxWindMetric.Value = CDec(dblWind)
 
-                Dim dblTemp As Double = ControllerBase.FahrenheitToCelsium(_controller.TempShreshold)
+                Dim dblTemp As Double = ControllerBase.FahrenheitToCelsium(_controller.Tempthreshold)
                 If dblTemp > Convert.ToDouble(udMaxTempMetric.Maximum) Then
                     dblTemp = Convert.ToDouble(udMaxTempMetric.Maximum)
-                    _controller.TempShreshold = dblTemp
+                    _controller.Tempthreshold = dblTemp
                 ElseIf dblTemp < Convert.ToDouble(udMaxTempMetric.Minimum) Then
                     dblTemp = Convert.ToDouble(udMaxTempMetric.Minimum)
-                    _controller.TempShreshold = dblTemp
+                    _controller.Tempthreshold = dblTemp
                 End If
                 udMaxTempMetric.Value = CDec(dblTemp)
 

@@ -45,7 +45,7 @@ Partial Public Class ctlControllerSettings
             currentCommand.DevType = DeviceType_e.Controller
             currentCommand.Action = CommActionType_e.CommCheck
 
-            currentCommand.PortSettings = IMMSTools.GetPortSettings(Controller)
+            currentCommand.PortSettings = IMMSTools.GetACCSitePortSettings(Controller)
 
             ' ExecuteCommCommand takes no arguments and runs whatever ActiveCommand holds, so the
             ' command must be assigned first.
@@ -190,7 +190,7 @@ Partial Public Class ctlControllerSettings
                     stnrt.SafeName = "STATION " & Format(programStationCounter, "000")
                 End If
 
-                stnrt.WaterFlowUnits = flowMeasureType
+                stnrt.WaterFlowSetting = flowMeasureType
                 systemRef.NextID(TableType.Station) += 1
                 ' CShort throws OverflowException once the counter passes 32767.
                 stnrt.LocalID = CShort(programStationCounter)

@@ -153,7 +153,7 @@ Partial Public Class ctlControllerSettings
         Try
             If _populating Then Exit Sub
             If _controller Is Nothing Then Exit Sub
-            _controller.RainShreshold = Convert.ToDouble(udMaxRain.Value)
+            _controller.Rainthreshold = Convert.ToDouble(udMaxRain.Value)
             'does not need to have a screen refresh
         Catch ex As Exception
             _handler.HandleException(ex, True)
@@ -166,7 +166,7 @@ Partial Public Class ctlControllerSettings
             If _controller Is Nothing Then Exit Sub
             ' Metric input is converted before storing, so RainShreshold always holds the unit the
             ' imperial control writes.
-            _controller.RainShreshold = ControllerBase.MillimetersToInches(Convert.ToDouble(udMaxRainMetric.Value))
+            _controller.Rainthreshold = ControllerBase.MillimetersToInches(Convert.ToDouble(udMaxRainMetric.Value))
             'doesn't need screen refresh
         Catch ex As Exception
             _handler.HandleException(ex, True)
@@ -179,7 +179,7 @@ Partial Public Class ctlControllerSettings
         Try
             If _populating Then Exit Sub
             If _controller Is Nothing Then Exit Sub
-            _controller.TempShreshold = Convert.ToDouble(udMaxTemp.Value)
+            _controller.Tempthreshold = Convert.ToDouble(udMaxTemp.Value)
             'not needed
         Catch ex As Exception
             _handler.HandleException(ex, True)
@@ -191,7 +191,7 @@ Partial Public Class ctlControllerSettings
             If _populating Then Exit Sub
             If _controller Is Nothing Then Exit Sub
             ' Stored in the imperial unit whichever control was edited.
-            _controller.TempShreshold = ControllerBase.CelsiumToFahrenheit(Convert.ToDouble(udMaxTempMetric.Value))
+            _controller.Tempthreshold = ControllerBase.CelsiumToFahrenheit(Convert.ToDouble(udMaxTempMetric.Value))
             'not needed.
         Catch ex As Exception
             _handler.HandleException(ex, True)
@@ -202,7 +202,7 @@ Partial Public Class ctlControllerSettings
         Try
             If _populating Then Exit Sub
             If _controller Is Nothing Then Exit Sub
-            _controller.WindShreshhold = Convert.ToDouble(udMaxWind.Value)
+            _controller.Windthreshold = Convert.ToDouble(udMaxWind.Value)
             'not needed
         Catch ex As Exception
             _handler.HandleException(ex, True)
@@ -214,7 +214,7 @@ Partial Public Class ctlControllerSettings
             If _populating Then Exit Sub
             If _controller Is Nothing Then Exit Sub
             ' Stored in the imperial unit whichever control was edited.
-            _controller.WindShreshhold = ControllerBase.KphToMph(Convert.ToDouble(udMaxWindMetric.Value))
+            _controller.Windthreshold = ControllerBase.KphToMph(Convert.ToDouble(udMaxWindMetric.Value))
             'not needed
         Catch ex As Exception
             _handler.HandleException(ex, True)
@@ -406,13 +406,13 @@ Partial Public Class ctlControllerSettings
     Private Function WaterFlowSettingFromString(ByVal unitText As String) As WaterFlowSetting_e
         Select Case unitText
             Case I18n.GetString("CTLC_GPH_2147")
-                Return WaterFlowSetting_e.GallonsPerHour
+                Return WaterFlowSetting_e.GPH
             Case I18n.GetString("FRMD_GPM_333")
-                Return WaterFlowSetting_e.GallonsPerMiniute
+                Return WaterFlowSetting_e.GPM
             Case I18n.GetString("MDLD_LPM_382")
-                Return WaterFlowSetting_e.LitersPerMinute
+                Return WaterFlowSetting_e.LPM
             Case I18n.GetString("CTLC_M3PH_2148")
-                Return WaterFlowSetting_e.MetersCubedPerHour
+                Return WaterFlowSetting_e.M3PH
         End Select
     End Function
 

@@ -37,7 +37,7 @@ Public Class ctlCustomManual
 
             Dim ctl As Control
             For Each ctl In Controls
-                IMMSControlsSupport.exx(ctl)
+                IMMSControlsSupport.ApplyControlTheme(ctl)
             Next ctl
         Catch ex As Exception
 

@@ -27,8 +27,8 @@ Public Class ctlETReporting
     ''' Longest span, in days, allowed between start and end for an hourly report.
     ''' </summary>
     Private Const MaxHourlyDays As Integer = 31
-    Private _sensorValue As AccCoreFramework.enumETSensorValues = AccCoreFramework.enumETSensorValues.ETAccum
-    Private _reportType As AccCoreFramework.ETReportType = AccCoreFramework.ETReportType.HourlyDetail
+    Private _sensorValue As AccCoreFramework.enumETSensorValues = AccCoreFramework.enumETSensorValues.ETAccumulation
+    Private _reportType As AccCoreFramework.ETReportType = AccCoreFramework.ETReportType.HourlyDetailData
     Private _reportStart As Date
     Private _reportEnd As Date
     ''' <summary>
@@ -107,19 +107,19 @@ Public Class ctlETReporting
             If DateTimePicker2.Value.Date < _reportStart Then DateTimePicker2.Value = _reportStart                'Only allow valid date pairs
             _reportEnd = DateTimePicker2.Value
             Select Case _reportType
-                Case AccCoreFramework.ETReportType.HourlyDetail
+                Case AccCoreFramework.ETReportType.HourlyDetailData
                     ' The grid asks for all columns. The chart builds its own column list with
                     ' unit conversions.
                     dt = ACCController.GetETDetailData(_controller, _reportStart, _reportEnd, "*")
-                    _totalsTable = ACCController.GetETAndRainTotalsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.HourlyDetail)
-                    _tempTable = ACCController.GetTempHighsAndLowsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.HourlyDetail)
-                Case AccCoreFramework.ETReportType.ETSummary                                                       'See if Summary Report selected
+                    _totalsTable = ACCController.GetETAndRainTotalsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.HourlyDetailData)
+                    _tempTable = ACCController.GetTempHighsAndLowsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.HourlyDetailData)
+                Case AccCoreFramework.ETReportType.DailySummaryData                                                       'See if Summary Report selected
                     dt = ACCController.GetETDetailData(_controller, _reportStart, _reportEnd, "ETSummary")
-                    _totalsTable = ACCController.GetETAndRainTotalsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.HourlyDetail)
-                Case AccCoreFramework.ETReportType.RetrievalEventReport
+                    _totalsTable = ACCController.GetETAndRainTotalsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.HourlyDetailData)
+                Case AccCoreFramework.ETReportType.RetrievalTimes
                     dt = ACCController.GetETRetrievalEvents(_controller, _reportStart, _reportEnd, "*")
-                    _totalsTable = ACCController.GetETAndRainTotalsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.RetrievalEventReport)
-                    _tempTable = ACCController.GetTempHighsAndLowsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.RetrievalEventReport)
+                    _totalsTable = ACCController.GetETAndRainTotalsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.RetrievalTimes)
+                    _tempTable = ACCController.GetTempHighsAndLowsForPeriod(_controller, _reportStart, _reportEnd, AccCoreFramework.ETReportType.RetrievalTimes)
             End Select
             ' Assigning the source raises grdData_InitializeLayout, which picks captions by
             ' _reportType. The report type must therefore already be current when this runs.
@@ -161,9 +161,9 @@ Public Class ctlETReporting
             Dim etMultiplier As String = String.Format(cp, "{0:0.000}", etConversionFactor)
             Dim windMultiplier As String = String.Format(cp, "{0:0.000}", windSpeedConversionFactor)
             Select Case _reportType
-                Case AccCoreFramework.ETReportType.HourlyDetail                         'See if hourly detail report selected
+                Case AccCoreFramework.ETReportType.HourlyDetailData                         'See if hourly detail report selected
                     Select Case _sensorValue
-                        Case AccCoreFramework.enumETSensorValues.ETAccum                'ET Values selected
+                        Case AccCoreFramework.enumETSensorValues.ETAccumulation                'ET Values selected
                             selectedData = "(ET * " & etMultiplier & ") as [ET]"
                         Case AccCoreFramework.enumETSensorValues.AirTemp                'Temperature values selected
                             If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.AreaInches Then
@@ -175,21 +175,21 @@ Public Class ctlETReporting
                             End If
                         Case AccCoreFramework.enumETSensorValues.Humidity
                             selectedData = "Humidity"
-                        Case AccCoreFramework.enumETSensorValues.RainAccum
+                        Case AccCoreFramework.enumETSensorValues.Rain
                             selectedData = "(Rain * " & etMultiplier & ") as [Rain Accum]"
                         Case AccCoreFramework.enumETSensorValues.Solar
                             selectedData = "Solar"
-                        Case AccCoreFramework.enumETSensorValues.WindSpeed
+                        Case AccCoreFramework.enumETSensorValues.Wind
                             ' The alias embeds windUnitRate, so the kph and mph strings must
                             ' produce exactly the column names "Wind (kph)" and "Wind (mph)" that
                             ' the wind axis range below reads back with Compute.
                             selectedData = "(Wind * " & windSpeedConversionFactor & ") as [Wind " & windUnitRate & "]"
                     End Select
                     dt = ACCController.GetETDetailData(_controller, _reportStart, _reportEnd, selectedData)
-                Case AccCoreFramework.ETReportType.ETSummary                                                           'See if Summary Report selected
+                Case AccCoreFramework.ETReportType.DailySummaryData                                                           'See if Summary Report selected
                     selectedData = "ETSummary"
                     dt = ACCController.GetETDetailData(_controller, _reportStart, _reportEnd, selectedData)
-                Case AccCoreFramework.ETReportType.RetrievalEventReport
+                Case AccCoreFramework.ETReportType.RetrievalTimes
                     selectedData = "(ETAccumulation * " & etMultiplier & ") as [ET]"
                     dt = ACCController.GetETRetrievalEvents(_controller, _reportStart, _reportEnd, selectedData)
             End Select
@@ -200,7 +200,7 @@ Public Class ctlETReporting
                     ' The first column is kept out of the plotted series for hourly data. The x
                     ' labels come from the labels array instead.
                     UltraChart1.Data.SwapRowsAndColumns = True
-                    If _reportType = AccCoreFramework.ETReportType.HourlyDetail Then
+                    If _reportType = AccCoreFramework.ETReportType.HourlyDetailData Then
                         UltraChart1.Data.IncludeColumn(0, False)
                     End If
                     ' One label per data row, filled in row order so that labels(i) matches row i.
@@ -214,7 +214,7 @@ Public Class ctlETReporting
                     ' rows every 3rd row keeps its label, up to 336 every 6th, and beyond that
                     ' every 12th. For example, 200 rows give labellim 6.
                     If dt.Rows.Count > 48 Then
-                        If _reportType = AccCoreFramework.ETReportType.HourlyDetail Then
+                        If _reportType = AccCoreFramework.ETReportType.HourlyDetailData Then
                             includeLabel = True
                             If dt.Rows.Count > 336 Then
                                 labellim = 12
@@ -224,7 +224,7 @@ Public Class ctlETReporting
                         End If
                     End If
                     For Each dataRow As DataRow In dt.Rows
-                        If _reportType = AccCoreFramework.ETReportType.HourlyDetail Then
+                        If _reportType = AccCoreFramework.ETReportType.HourlyDetailData Then
                             ' Rows with HourMarker 0 are labelled with their date and are never
                             ' blanked by the thinning below.
                             If dataRow.Item("HourMarker") = 0 Then          'Show dates for each 24 hour data point
@@ -276,7 +276,7 @@ Public Class ctlETReporting
                                 End If
                             End If
                         Else
-                            If _reportType = AccCoreFramework.ETReportType.ETSummary Then
+                            If _reportType = AccCoreFramework.ETReportType.DailySummaryData Then
                                 dateString = Format(dataRow.Item("DetailDate"), "Short Date")
                             Else
                                 dateString = Format(CDate(dataRow.Item("RetrievalTime")), "Short Date")
@@ -292,15 +292,15 @@ Public Class ctlETReporting
                     Else
                         UltraChart1.ChartType = Infragistics.UltraChart.Shared.Styles.ChartType.LineChart
                     End If
-                    If _reportType = AccCoreFramework.ETReportType.HourlyDetail Or _reportType = AccCoreFramework.ETReportType.ETSummary Then
+                    If _reportType = AccCoreFramework.ETReportType.HourlyDetailData Or _reportType = AccCoreFramework.ETReportType.DailySummaryData Then
                         UltraChart1.Axis.X.Labels.Orientation = Infragistics.UltraChart.Shared.Styles.TextOrientation.Horizontal
                     Else
                         UltraChart1.Axis.X.Labels.Orientation = Infragistics.UltraChart.Shared.Styles.TextOrientation.VerticalLeftFacing
                     End If
                     Select Case _reportType
-                        Case AccCoreFramework.ETReportType.HourlyDetail
+                        Case AccCoreFramework.ETReportType.HourlyDetailData
                             Select Case _sensorValue
-                                Case AccCoreFramework.enumETSensorValues.ETAccum
+                                Case AccCoreFramework.enumETSensorValues.ETAccumulation
                                     Dim maxValue As Double = dt.Compute("MAX([ET])", "")       'Making sure we change the orientation based upon the actual data
                                     UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom
                                     UltraChart1.Axis.Y.RangeMin = 0
@@ -324,13 +324,13 @@ Public Class ctlETReporting
                                     UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom
                                     UltraChart1.Axis.Y.RangeMin = 0
                                     UltraChart1.Axis.Y.RangeMax = 100
-                                Case AccCoreFramework.enumETSensorValues.RainAccum
+                                Case AccCoreFramework.enumETSensorValues.Rain
                                     UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Automatic
                                 Case AccCoreFramework.enumETSensorValues.Solar
                                     UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom
                                     UltraChart1.Axis.Y.RangeMin = 0
                                     UltraChart1.Axis.Y.RangeMax = 1200
-                                Case AccCoreFramework.enumETSensorValues.WindSpeed
+                                Case AccCoreFramework.enumETSensorValues.Wind
                                     Dim maxWind As Integer            'Compute maximum value for wind
                                     ' A factor other than 1 means the query used the kph alias.
                                     ' This column name must stay in step with the alias built for
@@ -348,7 +348,7 @@ Public Class ctlETReporting
                                     UltraChart1.Axis.Y.RangeMax = ((maxWind \ 10) + 1) * 10
                             End Select
 
-                        Case AccCoreFramework.ETReportType.RetrievalEventReport
+                        Case AccCoreFramework.ETReportType.RetrievalTimes
                             Dim maxValue As Double = dt.Compute("MAX([ET])", "")       'Making sure we change the orientation based upon the actual data
                             UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom
                             UltraChart1.Axis.Y.RangeMin = 0
@@ -362,7 +362,7 @@ Public Class ctlETReporting
                             Else
                                 UltraChart1.Axis.Y.RangeMax = maxValue + (0.5 * maxValue)
                             End If
-                        Case AccCoreFramework.ETReportType.ETSummary
+                        Case AccCoreFramework.ETReportType.DailySummaryData
                             UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom
                             ' This is the same tolerance as ConversionTolerance. The summary axis
                             ' is fixed at half an inch, converted to millimetres when the ET
@@ -510,14 +510,14 @@ Public Class ctlETReporting
             ' The chart and grid are not rebuilt here.
             _reportType = GetReportType(selectedReportName)
             'Set the default values for time and elements
-            If _reportType = AccCoreFramework.ETReportType.HourlyDetail Then
+            If _reportType = AccCoreFramework.ETReportType.HourlyDetailData Then
                 cboValueFilter.Enabled = True
             Else
                 ' Setting SelectedIndex in code does not raise SelectionChangeCommitted, so
                 ' _sensorValue is set by hand on the next line. Summary and retrieval reports
                 ' always chart ET, so the filter is disabled for them.
                 cboValueFilter.SelectedIndex = 0                'Set to ET
-                _sensorValue = AccCoreFramework.enumETSensorValues.ETAccum
+                _sensorValue = AccCoreFramework.enumETSensorValues.ETAccumulation
                 cboValueFilter.Enabled = False
             End If
         Catch ex As Exception
@@ -550,7 +550,7 @@ Public Class ctlETReporting
                     metric = True
                 End If
                 Select Case _reportType
-                    Case AccCoreFramework.ETReportType.HourlyDetail
+                    Case AccCoreFramework.ETReportType.HourlyDetailData
                         If grdData.DisplayLayout.Bands(0).Columns.Exists("DetailDate") Then
                             grdData.DisplayLayout.Bands(0).Columns("DetailDate").Header.Caption = I18n.GetString("CTLA_DATE_1266")
                             ' Position changes are wrapped on their own so a failure there does
@@ -617,7 +617,7 @@ Public Class ctlETReporting
                             Try : grdData.DisplayLayout.Bands(0).Columns("Rain Accum").Header.VisiblePosition = 4 : Catch ex As Exception : End Try
                             grdData.DisplayLayout.Bands(0).Columns("Rain Accum").Format = "N2"
                         End If
-                    Case AccCoreFramework.ETReportType.ETSummary
+                    Case AccCoreFramework.ETReportType.DailySummaryData
                         If grdData.DisplayLayout.Bands(0).Columns.Exists("DetailDate") Then
                             grdData.DisplayLayout.Bands(0).Columns("DetailDate").Header.Caption = I18n.GetString("CTLA_DATE_1266")
                             Try : grdData.DisplayLayout.Bands(0).Columns("DetailDate").Header.VisiblePosition = 1 : Catch ex As Exception : End Try
@@ -641,7 +641,7 @@ Public Class ctlETReporting
                             grdData.DisplayLayout.Bands(0).Columns("Rain").Format = "N4"
                         End If
 
-                    Case AccCoreFramework.ETReportType.RetrievalEventReport
+                    Case AccCoreFramework.ETReportType.RetrievalTimes
                         If grdData.DisplayLayout.Bands(0).Columns.Exists("RetrievalTime") Then
                             grdData.DisplayLayout.Bands(0).Columns("RetrievalTime").Header.Caption = I18n.GetString("CTLE_RETRIEV_1450")
                             Try
@@ -750,7 +750,7 @@ Public Class ctlETReporting
 
     'Event update date range if user changes date range and is using hourly detail
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged
-        If _reportType = AccCoreFramework.ETReportType.HourlyDetail Then
+        If _reportType = AccCoreFramework.ETReportType.HourlyDetailData Then
             'Set end date as necessary
             If DateTimePicker1.Value > DateTimePicker2.Value Then
                 DateTimePicker2.Value = DateTimePicker1.Value
@@ -762,7 +762,7 @@ Public Class ctlETReporting
     'Event to validate data ranges and update the date range controls if hourly report selected
     Private Sub ValidateDateRange()
         Try
-            If _reportType = AccCoreFramework.ETReportType.HourlyDetail Then             'Make sure end date is within range of start date of user selected report type
+            If _reportType = AccCoreFramework.ETReportType.HourlyDetailData Then             'Make sure end date is within range of start date of user selected report type
                 ' Only hourly reports are capped. For example, a 35-day span is cut back to 31
                 ' days after the start.
                 If (DateTimePicker2.Value - DateTimePicker1.Value).Days > 31 Then
@@ -871,11 +871,11 @@ Public Class ctlETReporting
     Private Function GetReportTypeName(ByVal reportType As AccCoreFramework.ETReportType) As String
         ' A report type with no case returns Nothing.
         Select Case reportType
-            Case AccCoreFramework.ETReportType.HourlyDetail
+            Case AccCoreFramework.ETReportType.HourlyDetailData
                 Return I18n.GetString("CTLE_HOURLYD_2224")
-            Case AccCoreFramework.ETReportType.ETSummary
+            Case AccCoreFramework.ETReportType.DailySummaryData
                 Return I18n.GetString("CTLE_DAILYSU_2225")
-            Case AccCoreFramework.ETReportType.RetrievalEventReport
+            Case AccCoreFramework.ETReportType.RetrievalTimes
                 Return I18n.GetString("CTLE_RETRIEV_2226")
         End Select
     End Function
@@ -886,18 +886,18 @@ Public Class ctlETReporting
         ' of the cases returns the enum's default value.
         Select Case reportName
             Case I18n.GetString("CTLE_HOURLYD_2224")
-                Return AccCoreFramework.ETReportType.HourlyDetail
+                Return AccCoreFramework.ETReportType.HourlyDetailData
             Case I18n.GetString("CTLE_DAILYSU_2225")
-                Return AccCoreFramework.ETReportType.ETSummary
+                Return AccCoreFramework.ETReportType.DailySummaryData
             Case I18n.GetString("CTLE_RETRIEV_2226")
-                Return AccCoreFramework.ETReportType.RetrievalEventReport
+                Return AccCoreFramework.ETReportType.RetrievalTimes
         End Select
     End Function
 
     'Method to return strings used to identify sensor values or data types
     Private Function GetSensorValueName(ByVal sensorValue As AccCoreFramework.enumETSensorValues) As String
         Select Case sensorValue
-            Case AccCoreFramework.enumETSensorValues.ETAccum
+            Case AccCoreFramework.enumETSensorValues.ETAccumulation
                 Return I18n.GetString("CTLE_ETACCUM_2227")
             Case AccCoreFramework.enumETSensorValues.Solar
                 Return I18n.GetString("CTLE_SOLAR_2228")
@@ -905,9 +905,9 @@ Public Class ctlETReporting
                 Return I18n.GetString("CTLE_AIRTEMP_2229")
             Case AccCoreFramework.enumETSensorValues.Humidity
                 Return I18n.GetString("CTLE_HUMIDIT_2223")
-            Case AccCoreFramework.enumETSensorValues.WindSpeed
+            Case AccCoreFramework.enumETSensorValues.Wind
                 Return I18n.GetString("CTLE_WIND_2230")
-            Case AccCoreFramework.enumETSensorValues.RainAccum
+            Case AccCoreFramework.enumETSensorValues.Rain
                 Return I18n.GetString("CTLE_RAIN_2231")
         End Select
     End Function
@@ -918,7 +918,7 @@ Public Class ctlETReporting
         ' here must match GetSensorValueName.
         Select Case sensorName
             Case I18n.GetString("CTLE_ETACCUM_2227")
-                Return AccCoreFramework.enumETSensorValues.ETAccum
+                Return AccCoreFramework.enumETSensorValues.ETAccumulation
             Case I18n.GetString("CTLE_SOLAR_2228")
                 Return AccCoreFramework.enumETSensorValues.Solar
             Case I18n.GetString("CTLE_AIRTEMP_2229")
@@ -926,9 +926,9 @@ Public Class ctlETReporting
             Case I18n.GetString("CTLE_HUMIDIT_2223")
                 Return AccCoreFramework.enumETSensorValues.Humidity
             Case I18n.GetString("CTLE_WIND_2230")
-                Return AccCoreFramework.enumETSensorValues.WindSpeed
+                Return AccCoreFramework.enumETSensorValues.Wind
             Case I18n.GetString("CTLE_RAIN_2231")
-                Return AccCoreFramework.enumETSensorValues.RainAccum
+                Return AccCoreFramework.enumETSensorValues.Rain
         End Select
     End Function
 

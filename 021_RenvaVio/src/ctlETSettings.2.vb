@@ -11,10 +11,10 @@ Partial Public Class ctlETSettings
     Inherits System.Windows.Forms.UserControl
 
 #Region "Member Variables"
-    Private amt As L337Toolkit.UnexpectedExceptionHandler
+    Private amt As New L337Toolkit.UnexpectedExceptionHandler("ctlETSettings")
 
-    Private amv As CoreFramework.ETSettingsItems
-    Private amw As CoreFramework.ETEnumStringConversion
+    Private amv As New CoreFramework.ETSettingsItems
+    Private amw As New CoreFramework.ETEnumStringConversion
     Private anm As Boolean
     Private ann As Boolean
 
@@ -24,7 +24,7 @@ Partial Public Class ctlETSettings
     Private aob As Integer
     Private aod As Boolean
 
-    Private aoi As Hashtable
+    Private aoi As New Hashtable
 
 #End Region
 
@@ -174,7 +174,7 @@ Partial Public Class ctlETSettings
     '''     06-Feb-2006 Modified to remove the use of year comparision methods
     ''' </history>
     ''' --------------------------------------------------------------------------------
-    Private Sub aol() Handles _cboCSMode.SelectionChangeCommitted
+    Private Sub aol()
         Try
 
             Dim CycleSoakdrpDwnVal As String
@@ -525,19 +525,19 @@ Partial Public Class ctlETSettings
             curEtCalc.PlantType = station.Plant.Type
 
             'manage feature crash. Plant variety is not a part of IMMS application.
-            If station.Plant.Type = ETCalc.ETCalc.ePlantType.Annual Then
-                curEtCalc.Variety = ETCalc.ETCalc.eVariety.Other
+            If station.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.GRASS_CUSTOM
             Else
-                curEtCalc.Variety = ETCalc.ETCalc.eVariety.ColdSeasonTurf
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
             End If
 
             curEtCalc.Slope = station.Slope
             curEtCalc.SunExposure = station.Sun
             curEtCalc.CustomKc = station.Plant.CustomKc
             curEtCalc.SoilType = station.Soil
-            ' The sprinkler type passed to the calculation is always MultiStream_Rotor, whatever
+            ' The sprinkler type passed to the calculation is always MP_ROTATOR, whatever
             ' the station's own setting.
-            curEtCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.MultiStream_Rotor
+            curEtCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.MP_ROTATOR
             curEtCalc.Maturity = station.Maturity
             curEtCalc.CustomPrecipRate = station.PrecipRate
             curEtCalc.CustomRootDepth = CSng(station.Plant.RootDepth)
@@ -564,17 +564,17 @@ Partial Public Class ctlETSettings
             curEtCalc.PlantType = ssg.Plant.Type
 
             'manage feature crash. Plant variety is not a part of IMMS application.
-            If ssg.Plant.Type = ETCalc.ETCalc.ePlantType.Annual Then
-                curEtCalc.Variety = ETCalc.ETCalc.eVariety.Other
+            If ssg.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.GRASS_CUSTOM
             Else
-                curEtCalc.Variety = ETCalc.ETCalc.eVariety.ColdSeasonTurf
+                curEtCalc.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
             End If
 
             curEtCalc.Slope = ssg.Slope
             curEtCalc.SunExposure = ssg.Sun
             curEtCalc.CustomKc = ssg.Plant.CustomKc
             curEtCalc.SoilType = ssg.Soil
-            curEtCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.MultiStream_Rotor
+            curEtCalc.SprinklerType = ETCalc.ETCalc.eSprinklerType.MP_ROTATOR
             curEtCalc.Maturity = ssg.Maturity
             curEtCalc.CustomPrecipRate = ssg.PrecipRate
             curEtCalc.CustomRootDepth = CSng(ssg.Plant.RootDepth)

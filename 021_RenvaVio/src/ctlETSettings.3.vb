@@ -12,7 +12,6 @@ Partial Public Class ctlETSettings
 #Region "PRIVATE OBJECTS FOR GRIDS"
     Private anr As MouseButtons
     Private ans As Control
-    Private aoj As ETSettingsColumnVisibility
 #End Region
 
     ''' <summary>
@@ -42,11 +41,7 @@ Partial Public Class ctlETSettings
         End Try
     End Sub
 
-    ''' <summary>
-    ''' This also runs on the controller's RefreshGui event, with the same single-selected-cell
-    ''' check.
-    ''' </summary>
-    Private Sub grdETSettings_DoubleClick(ByVal d As Object, ByVal e As System.EventArgs) Handles grdETSettings.DoubleClick, _controller.RefreshGui
+    Private Sub grdETSettings_DoubleClick(ByVal d As Object, ByVal e As System.EventArgs) Handles grdETSettings.DoubleClick
         Try
             anr = MouseButtons.Left
             'Catch cases of invalid selection
@@ -192,7 +187,7 @@ Partial Public Class ctlETSettings
             grdETSettings.DisplayLayout.Bands(0).Columns("Efficiency").MinWidth = 50
             grdETSettings.DisplayLayout.Bands(0).Columns("Efficiency").Header.Caption = I18n.GetString("CTLE_EFFICIE_2097")
             'Column visibility
-            For Each col As ETColumn In aoj
+            For Each col As ETColumn In _columnVisibility
                 ' Columns named in the visibility settings but absent from the bound data are
                 ' skipped, so a setting for a missing column does not throw.
                 If grdETSettings.DataSource IsNot Nothing AndAlso grdETSettings.DisplayLayout.Bands(0).Columns.Exists(col.Column) Then grdETSettings.DisplayLayout.Bands(0).Columns(col.Column).Hidden = (Not col.Visible)

@@ -10,7 +10,7 @@ Imports Infragistics.Win
 Partial Public Class ctlETSettings
     Inherits UserControl
 
-    Private mExceptionHandler As UnexpectedExceptionHandler
+    Private mExceptionHandler As New UnexpectedExceptionHandler("ctlETSettings")
     Private mDisposing As Boolean
     ''' <summary>
     ''' Index of the row being edited. Rows below mNumStations are stations, and the rest are
@@ -27,12 +27,12 @@ Partial Public Class ctlETSettings
     ''' <summary>
     ''' Column widths by column key. Only visible columns are recorded.
     ''' </summary>
-    Private mColumnWidthTable As Hashtable
+    Private mColumnWidthTable As New Hashtable
 
     ''' <summary>
     ''' Processes the before enter edit mode event for the grid to handle displaying our custom drop-downs.
     ''' </summary>
-    Private Sub _grid_BeforeEnterEditMode(sender As Object, e As CancelEventArgs) Handles grdETSettings.BeforeEnterEditMode, _nudDeficit.KeyPress
+    Private Sub _grid_BeforeEnterEditMode(sender As Object, e As CancelEventArgs) Handles grdETSettings.BeforeEnterEditMode
         Dim oCellInfo As UIElement
         Dim sColumnKey As String
 
@@ -51,7 +51,7 @@ Partial Public Class ctlETSettings
 
             ' The cell's UI element gives the on-screen rectangle, so each editor can be laid
             ' exactly inside the cell borders.
-            oCellInfo = CType(grdETSettings.ActiveCell, GridItemBase).GetUIElement
+            oCellInfo = grdETSettings.ActiveCell.GetUIElement
             sColumnKey = grdETSettings.ActiveCell.Column.Key
             mActiveCellRow = grdETSettings.ActiveCell.Row.Index
 
@@ -218,13 +218,8 @@ Partial Public Class ctlETSettings
     ''' them the next time they display the program data.
     ''' </summary>
     Private Sub _grid_AfterColPosChanged(sender As Object, _
-                                         e As AfterColPosChangedEventArgs) Handles grdETSettings.AfterColPosChanged, _
-                                                                                        grdETSettings.AfterRowUpdate, _
-                                                                                        grdETSettings.AfterColRegionScroll, _
-                                                                                        grdETSettings.CellDataError, _
-                                                                                        grdETSettings.InitializeRow, _
-                                                                                        CtlETandRainValues1.ConfigureColumns
-        ' This handler is shared by several grid events, but it only acts on a column resize.
+                                         e As AfterColPosChangedEventArgs) Handles grdETSettings.AfterColPosChanged
+        ' Only a column resize is acted on.
         Dim i As Integer
         Dim col As UltraGridColumn
 

@@ -17,8 +17,8 @@ Partial Public Class ctlETSettings
 
 #Region " Field Members "
 
-    Private _log As UnexpectedExceptionHandler
-    Private _enumStringConversion As ETEnumStringConversion
+    Private _log As New UnexpectedExceptionHandler("ctlETSettings")
+    Private _enumStringConversion As New ETEnumStringConversion
 
 
     ' Track the editing row and column 

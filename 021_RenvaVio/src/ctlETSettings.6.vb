@@ -584,7 +584,7 @@ Partial Public Class ctlETSettings
         Case "Bubbler"
           sprinklerType = ETCalc.ETCalc.eSprinklerType.Bubbler
         Case "MP Rotator"
-          sprinklerType = ETCalc.ETCalc.eSprinklerType.MPRotator
+          sprinklerType = ETCalc.ETCalc.eSprinklerType.MP_ROTATOR
         Case "Custom"
           sprinklerType = ETCalc.ETCalc.eSprinklerType.Custom
         Case "Drip"
@@ -607,21 +607,21 @@ Partial Public Class ctlETSettings
     Dim soilText As String = Nothing
     Try
       Select Case soilType
-        Case ETCalc.ETCalc.eSoilType.Sand
+        Case ETCalc.ETCalc.eSoilType.SOIL_SAND
           soilText = "Sand"
-        Case ETCalc.ETCalc.eSoilType.LoamSand
+        Case ETCalc.ETCalc.eSoilType.SOIL_LOAMSAND
           soilText = "Loam Sand"
-        Case ETCalc.ETCalc.eSoilType.SandLoam
+        Case ETCalc.ETCalc.eSoilType.SOIL_SANDLOAM
           soilText = "Sand Loam"
-        Case ETCalc.ETCalc.eSoilType.Loam
+        Case ETCalc.ETCalc.eSoilType.SOIL_LOAM
           soilText = "Loam"
-        Case ETCalc.ETCalc.eSoilType.ClayLoam
+        Case ETCalc.ETCalc.eSoilType.SOIL_CLAYLOAM
           soilText = "Clay Loam"
-        Case ETCalc.ETCalc.eSoilType.Silt
+        Case ETCalc.ETCalc.eSoilType.SOIL_SILT
           soilText = "Silt"
-        Case ETCalc.ETCalc.eSoilType.SiltClay
+        Case ETCalc.ETCalc.eSoilType.SOIL_SILTCLAY
           soilText = "Silt Clay"
-        Case ETCalc.ETCalc.eSoilType.Clay
+        Case ETCalc.ETCalc.eSoilType.SOIL_CLAY
           soilText = "Clay"
       End Select
     Catch exp As Exception
@@ -639,21 +639,21 @@ Partial Public Class ctlETSettings
     Try
       Select Case soilText
         Case "Sand"
-          soilType = ETCalc.ETCalc.eSoilType.Sand
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_SAND
         Case "Loam Sand"
-          soilType = ETCalc.ETCalc.eSoilType.LoamSand
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_LOAMSAND
         Case "Sand Loam"
-          soilType = ETCalc.ETCalc.eSoilType.SandLoam
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_SANDLOAM
         Case "Loam"
-          soilType = ETCalc.ETCalc.eSoilType.Loam
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_LOAM
         Case "Clay Loam"
-          soilType = ETCalc.ETCalc.eSoilType.ClayLoam
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_CLAYLOAM
         Case "Silt"
-          soilType = ETCalc.ETCalc.eSoilType.Silt
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_SILT
         Case "Silt Clay"
-          soilType = ETCalc.ETCalc.eSoilType.SiltClay
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_SILTCLAY
         Case "Clay"
-          soilType = ETCalc.ETCalc.eSoilType.Clay
+          soilType = ETCalc.ETCalc.eSoilType.SOIL_CLAY
       End Select
       Return soilType
     Catch exp As Exception
@@ -669,13 +669,13 @@ Partial Public Class ctlETSettings
     Dim sunText As String = Nothing
     Try
       Select Case sunExposure
-        Case ETCalc.ETCalc.eSunExposure.FullShade
+        Case ETCalc.ETCalc.eSunExposure.SHADE_FULL
           sunText = GenericCommManager.I18n.GetString("TEST_FULLSHA_187")
-        Case ETCalc.ETCalc.eSunExposure.PartShade
+        Case ETCalc.ETCalc.eSunExposure.SHADE_PART
           sunText = GenericCommManager.I18n.GetString("IMMS_PARTSHA_2068")
-        Case ETCalc.ETCalc.eSunExposure.FullSun
+        Case ETCalc.ETCalc.eSunExposure.SUN_FULL
           sunText = GenericCommManager.I18n.GetString("TEST_FULLSUN_184")
-        Case ETCalc.ETCalc.eSunExposure.PartSun
+        Case ETCalc.ETCalc.eSunExposure.SUN_PART
           sunText = GenericCommManager.I18n.GetString("IMMS_PARTSUN_2069")
       End Select
     Catch exp As Exception
@@ -693,13 +693,13 @@ Partial Public Class ctlETSettings
     Try
       Select Case sunText
         Case GenericCommManager.I18n.GetString("TEST_FULLSHA_187")
-          sunExposure = ETCalc.ETCalc.eSunExposure.FullShade
+          sunExposure = ETCalc.ETCalc.eSunExposure.SHADE_FULL
         Case GenericCommManager.I18n.GetString("IMMS_PARTSHA_2068")
-          sunExposure = ETCalc.ETCalc.eSunExposure.PartShade
+          sunExposure = ETCalc.ETCalc.eSunExposure.SHADE_PART
         Case GenericCommManager.I18n.GetString("TEST_FULLSUN_184")
-          sunExposure = ETCalc.ETCalc.eSunExposure.FullSun
+          sunExposure = ETCalc.ETCalc.eSunExposure.SUN_FULL
         Case GenericCommManager.I18n.GetString("IMMS_PARTSUN_2069")
-          sunExposure = ETCalc.ETCalc.eSunExposure.PartSun
+          sunExposure = ETCalc.ETCalc.eSunExposure.SUN_PART
       End Select
       Return sunExposure
     Catch exp As Exception
@@ -711,10 +711,10 @@ Partial Public Class ctlETSettings
     Dim maturityText As String = Nothing
     Try
       Select Case maturity
-        Case ETCalc.ETCalc.eMaturity.Established
+        Case ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
           maturityText = "Established"
         ' New is bracketed because it is a Visual Basic keyword.
-        Case ETCalc.ETCalc.eMaturity.[New]
+        Case ETCalc.ETCalc.eMaturity.NEW_PLANT
           maturityText = "New"
       End Select
     Catch exp As Exception
@@ -732,9 +732,9 @@ Partial Public Class ctlETSettings
     Try
       Select Case maturityText
         Case "Established"
-          maturity = ETCalc.ETCalc.eMaturity.Established
+          maturity = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT
         Case "New"
-          maturity = ETCalc.ETCalc.eMaturity.[New]
+          maturity = ETCalc.ETCalc.eMaturity.NEW_PLANT
       End Select
       Return maturity
     Catch exp As Exception

@@ -12,7 +12,7 @@ Partial Public Class ctlETSettings
 
 #Region "Declarations"
 
-    Private _exceptionHandler As L337Toolkit.UnexpectedExceptionHandler
+    Private _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlETSettings")
 
     'Eto calculation object
 
@@ -492,7 +492,7 @@ Partial Public Class ctlETSettings
 
     End Sub
 
-    Private Sub grdETSettings_MouseDown(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdETSettings.InitializeLayout, grdETSettings.MouseDown
+    Private Sub grdETSettings_MouseDown(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdETSettings.MouseDown
 
         Try
             ' Any open in-cell editor is hidden on mouse down so it does not stay over a cell that
@@ -567,7 +567,7 @@ Partial Public Class ctlETSettings
 
 #Region "Properties"
 
-    Private Sub Muf_ControllerGridRowSelected() Handles grdETSettings.DoubleClick, _controller.RefreshGui
+    Private Sub Muf_ControllerGridRowSelected() Handles _controller.RefreshGui
 
         Try
             If Controller Is Nothing Then
@@ -661,7 +661,7 @@ Partial Public Class ctlETSettings
 
     End Sub
 
-    Private Sub ETSettings_ColumnPositionsChanged(ByVal d As Object, ByVal e As IMMSControlsSupport.ETSettingsColumnVisibility) Handles grdETSettings.AfterColPosChanged, grdETSettings.AfterRowUpdate, grdETSettings.AfterColRegionScroll, grdETSettings.CellDataError, grdETSettings.InitializeRow, CtlETandRainValues1.ConfigureColumns
+    Private Sub ETSettings_ColumnPositionsChanged(ByVal d As Object, ByVal e As IMMSControlsSupport.ETSettingsColumnVisibility) Handles CtlETandRainValues1.ConfigureColumns
         Try
 
 

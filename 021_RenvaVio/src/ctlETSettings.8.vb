@@ -33,12 +33,12 @@ Partial Public Class ctlETSettings
 
                 ETSetting.PlantType = Station.Plant.Type
 
-                ' Only Cool_Season maps to the Cotton variety. Every other plant type is set to
-                ' Custom.
-                If Station.Plant.Type = ETCalc.ETCalc.ePlantType.Cool_Season Then
-                    ETSetting.Variety = ETCalc.ETCalc.eVariety.Cotton
+                ' Only GRASS maps to the GRASS_CUSTOM variety. Every other plant type is set to
+                ' PLANT_CUSTOM.
+                If Station.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                    ETSetting.Variety = ETCalc.ETCalc.eVariety.GRASS_CUSTOM
                 Else
-                    ETSetting.Variety = ETCalc.ETCalc.eVariety.Custom
+                    ETSetting.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                 End If
 
                 ETSetting.Slope = Station.Slope
@@ -145,10 +145,10 @@ Partial Public Class ctlETSettings
 
                 ETSetting.PlantType = stationGroup.Plant.Type
 
-                If stationGroup.Plant.Type = ETCalc.ETCalc.ePlantType.Cool_Season Then
-                    ETSetting.Variety = ETCalc.ETCalc.eVariety.Cotton
+                If stationGroup.Plant.Type = ETCalc.ETCalc.ePlantType.GRASS Then
+                    ETSetting.Variety = ETCalc.ETCalc.eVariety.GRASS_CUSTOM
                 Else
-                    ETSetting.Variety = ETCalc.ETCalc.eVariety.Custom
+                    ETSetting.Variety = ETCalc.ETCalc.eVariety.PLANT_CUSTOM
                 End If
 
                 ETSetting.Slope = stationGroup.Slope

@@ -32,7 +32,7 @@ Partial Public Class ctlETSettings
 #Region " Class Scoped Variables "
 
     'Used to handle any unexpected exceptions
-    Private _UnexpectedExceptionHandler As UnexpectedExceptionHandler
+    Private _UnexpectedExceptionHandler As New UnexpectedExceptionHandler("ctlETSettings")
 
 #Region " Grid Declarations "
 
@@ -92,7 +92,7 @@ Partial Public Class ctlETSettings
     Private _previousCellText As String
     Private _previousCellValue As Decimal
     Private _plantTable As Hashtable
-    Private _columnVisibility As ETSettingsColumnVisibility
+    Private _columnVisibility As New ETSettingsColumnVisibility
 #End Region
 #End Region
 

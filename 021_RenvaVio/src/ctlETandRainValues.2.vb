@@ -16,7 +16,7 @@ Partial Public Class ctlETandRainValues
 #Region "Variables"
 
     Private WithEvents _priam As IMMSSystem
-    Private _exceptionhdlr As UnexpectedExceptionHandler
+    Private _exceptionhdlr As New UnexpectedExceptionHandler("ctlETandRainValues")
 
 #End Region
 

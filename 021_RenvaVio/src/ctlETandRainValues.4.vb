@@ -23,7 +23,7 @@ Partial Public Class ctlETandRainValues
 #Region "Member Variables"
 #Region "Control Variables"
     Private applyingValues As Boolean
-    Private uEH As L337Toolkit.UnexpectedExceptionHandler
+    Private uEH As New L337Toolkit.UnexpectedExceptionHandler("ctlETandRainValues")
     Private EmulationVals As frmETManIrrRules
 #End Region
 

@@ -49,7 +49,7 @@ Partial Public Class ctlETandRainValues
     ''' Boolean fields start as False, so any check of this flag sees False until the code sets it.
     ''' </summary>
     Private _formLoaded As Boolean
-    Private _exceptionHandler As L337Toolkit.UnexpectedExceptionHandler
+    Private _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlETandRainValues")
     Private _frmETSources As frmETSources
     Private _frmETManIrrRules As frmETManIrrRules
 

@@ -85,7 +85,7 @@ Public Class ctlExplorerBarMapGroup
                 ' selection is a Symbol. Otherwise it stays disabled.
                 If Me.lastselgrpop IsNot Nothing Then
                     If TypeOf Me.lastselgrpop Is SMBlockReference Then
-                        If CType(Me.lastselgrpop, SMBlockReference).BlockDef.Type = eBlockDefType.Symbol Then
+                        If CType(Me.lastselgrpop, SMBlockReference).BlockDef.Type = eBlockDefType.eSimpleType Then
                             Me.pnlChangeSymbol.Enabled = True
                         Else
                             Me.pnlChangeSymbol.Enabled = False
@@ -784,7 +784,7 @@ Public Class ctlExplorerBarMapGroup
                     End With
                     ' Only Symbol blocks may have their image changed. Any block reference, symbol
                     ' or not, may still donate its size as the default.
-                    If CType(sobj, SMBlockReference).BlockDef.Type = eBlockDefType.Symbol Then
+                    If CType(sobj, SMBlockReference).BlockDef.Type = eBlockDefType.eSimpleType Then
                         Me.PictureBox1.Enabled = True
                         Me.pnlChangeSymbol.Enabled = True
                         Me.btnMakeDefaultSize.Enabled = True

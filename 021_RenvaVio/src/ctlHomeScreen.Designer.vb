@@ -179,7 +179,7 @@ Partial Class ctlHomeScreen
         '
         Me.EmuDisplay1.BackColor = System.Drawing.Color.LightSteelBlue
         Me.EmuDisplay1.ColumnZeroBackColor = System.Drawing.Color.DarkGray
-        Me.EmuDisplay1.ControlStatus = ControllerEmulation.EmuDisplay.GraphStatus.Play
+        Me.EmuDisplay1.ControlStatus = ControllerEmulation.EmuDisplay.GraphStatus.Idle
         resources.ApplyResources(Me.EmuDisplay1, "EmuDisplay1")
         EmuGraphicObjectsDB1.Transform = CType(resources.GetObject("EmuGraphicObjectsDB1.Transform"), System.Drawing.PointF)
         EmuGraphicObjectsDB1.ZoomDecimal = 1.0!

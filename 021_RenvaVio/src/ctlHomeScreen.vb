@@ -517,7 +517,7 @@ Public Class ctlHomeScreen
 
     Public Sub ListGeneric(ByVal obj As CoreFramework.CommanderTreenode)
         Dim tumbleweed As ISystemDevice
-        Dim bIC As CoreFramework.IIMMSCommander
+        Dim bIC As ControllerEmulation.SharedLib.IIMMSCommander
 
         Try
             If InvokeRequired Then
@@ -586,7 +586,7 @@ Public Class ctlHomeScreen
             Dim lvw As ListViewItem
             Dim cti As Integer
             For Each r In immsSys.SystemSites
-                Dim newButton As CoreFramework.IIMMSCommander = r 'Cast to interface
+                Dim newButton As ControllerEmulation.SharedLib.IIMMSCommander = r 'Cast to interface
                 mCommandSelected = New CoreFramework.CommanderTreenode(newButton)
                 r = CType(newButton, CoreFramework.SiteBase)
 
@@ -811,7 +811,7 @@ Public Class ctlHomeScreen
                 Dim lvw As ListViewItem
                 Dim cti As Integer
                 For Each r In b.SystemSites
-                    Dim newButton As CoreFramework.IIMMSCommander = r 'Cast to interface
+                    Dim newButton As ControllerEmulation.SharedLib.IIMMSCommander = r 'Cast to interface
                     ' Each pass replaces mCommandSelected. Once the loop ends, CommandSelected
                     ' wraps the last site listed rather than a. SelectListView and
                     ' RefreshAfterClearAlarms read that node.
@@ -1008,7 +1008,7 @@ Public Class ctlHomeScreen
                 Dim ctc As Integer = 0
                 If Not r.ControllerType = IMSCore.IMMSEnums.ControllerType_e.None Then
 
-                    Dim newButton As CoreFramework.IIMMSCommander = r 'Cast to interface
+                    Dim newButton As ControllerEmulation.SharedLib.IIMMSCommander = r 'Cast to interface
                     mCommandSelected = New CoreFramework.CommanderTreenode(newButton)
                     r = CType(newButton, CoreFramework.ControllerBase)
 
@@ -1320,12 +1320,12 @@ Public Class ctlHomeScreen
                         mTypeSel = IMSCore.IMMSEnums.IMMSCommandType_e.ControllerType
                         ' The shared node is reused and only its IMMSItem is swapped before the
                         ' event, so handlers receive the same instance each time.
-                        mCommandSelected.IMMSItem = CType(lstItems.Items(i).Tag, CoreFramework.IIMMSCommander)
+                        mCommandSelected.IMMSItem = CType(lstItems.Items(i).Tag, ControllerEmulation.SharedLib.IIMMSCommander)
                         RaiseEvent DoubleclickDisplay(mTypeSel, mCommandSelected)
                         Exit For
                     ElseIf TypeOf lstItems.Items(i).Tag Is IMSCore.CoreFramework.SiteBase Then
                         mTypeSel = IMSCore.IMMSEnums.IMMSCommandType_e.SiteType
-                        mCommandSelected.IMMSItem = CType(lstItems.Items(i).Tag, CoreFramework.IIMMSCommander)
+                        mCommandSelected.IMMSItem = CType(lstItems.Items(i).Tag, ControllerEmulation.SharedLib.IIMMSCommander)
                         RaiseEvent DoubleclickDisplay(mTypeSel, mCommandSelected)
                         Exit For
 

@@ -2,7 +2,7 @@ Option Compare Text
 Imports System.ComponentModel
 Imports Infragistics.Win.UltraWinGrid
 Imports IMSCore
-Imports IMSCore.OBREVIOEnums
+Imports IMSCore.IMMSEnums
 Imports IMSCore.CoreFramework
 Imports GenericCommManager
 Public Class ctlHomeScreenGrid
@@ -27,12 +27,12 @@ Public Class ctlHomeScreenGrid
 #Region "Events"
 
     ' event popup a menu for selected device
-    Public Event GeneratePopMenu(ByVal newSelect As OBREVIOEnums.OBREVIOCommandType_e _
+    Public Event GeneratePopMenu(ByVal newSelect As IMMSEnums.IMMSCommandType_e _
                                    , ByVal cmd As CoreFramework.CommanderTreenode _
                                    , ByVal pt As Point _
-                                   , ByVal mt As OBREVIOEnums.MenuType_e)
+                                   , ByVal mt As IMMSEnums.MenuType_e)
 
-    Public Event DoubleclickDisplay(ByVal type As OBREVIOEnums.OBREVIOCommandType_e, ByVal comd As CommanderTreenode)
+    Public Event DoubleclickDisplay(ByVal type As IMMSEnums.IMMSCommandType_e, ByVal comd As CommanderTreenode)
 
     Public Event EnterRetrievalMode(ByVal sender As Object)
 
@@ -41,13 +41,13 @@ Public Class ctlHomeScreenGrid
 
 #Region "Variables"
 
-    Private WithEvents _systemObject As OBREVIOSystem
+    Private WithEvents _systemObject As IMMSSystem
 
     Private _siteObject As SiteBase
 
     Private _commanderObject As CommanderTreenode
 
-    Private _selectedType As OBREVIOEnums.OBREVIOCommandType_e
+    Private _selectedType As IMMSEnums.IMMSCommandType_e
 
 
     Private _systemDevice As GenericCommManager.mdlDeclarations.ISystemDevice
@@ -84,7 +84,7 @@ Public Class ctlHomeScreenGrid
                         _siteObject = value
 
                     End If
-                    If TypeOf value Is OBREVIOSystem Then
+                    If TypeOf value Is IMMSSystem Then
                     ElseIf TypeOf value Is SiteBase Then
 
 
@@ -108,11 +108,11 @@ Public Class ctlHomeScreenGrid
 
         Try
             If systemDevice IsNot Nothing Then
-                If TypeOf systemDevice Is OBREVIOSystem Then
+                If TypeOf systemDevice Is IMMSSystem Then
 
                     ' Each element is converted to SiteBase. A non-site element throws, and the
                     ' handler below catches it.
-                    For Each item As SiteBase In DirectCast(systemDevice, OBREVIOSystem).SystemSites
+                    For Each item As SiteBase In DirectCast(systemDevice, IMMSSystem).SystemSites
                         Dim itemToDisplay As New HomeScreenDisplayedItem
 
                         itemToDisplay.Name = item.FullName

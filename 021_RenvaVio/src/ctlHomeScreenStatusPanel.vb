@@ -135,11 +135,11 @@ Public Class ctlHomeScreenStatusPanel
     ''' </summary>
     Private Delegate Sub UpdateCurStatusCallback(ByVal obj As ISystemDevice)
     '===================================================================================================================================
-    Public Property SelectedObject() As IMSCore.CoreFramework.ISystemDevice
+    Public Property SelectedObject() As GenericCommManager.mdlDeclarations.ISystemDevice
         Get
             Return m_SelectedObject
         End Get
-        Set(ByVal Value As IMSCore.CoreFramework.ISystemDevice)
+        Set(ByVal Value As GenericCommManager.mdlDeclarations.ISystemDevice)
             ' The value is stored before the refresh because UpdateStatus reads it back through
             ' SelectedObject.
             Me.m_SelectedObject = Value
@@ -304,7 +304,7 @@ Public Class ctlHomeScreenStatusPanel
                 If (TypeOf d Is IMSCore.CoreFramework.SiteACC) Then
                     PortSett = IMSCore.IMMSTools.GetACCSitePortSettings(d)
                 Else
-                    PortSett = IMSCore.IMMSTools.GetPortSettings(d)
+                    PortSett = IMSCore.IMMSTools.GetACCSitePortSettings(d)
                 End If
 
                 ' Without port settings the properties row stays blank.
@@ -338,7 +338,7 @@ Public Class ctlHomeScreenStatusPanel
                 If (TypeOf d Is IMSCore.CoreFramework.ACCController) Then
                     PortSett = IMSCore.IMMSTools.GetACCSitePortSettings(d)
                 Else
-                    PortSett = IMSCore.IMMSTools.GetPortSettings(d)
+                    PortSett = IMSCore.IMMSTools.GetACCSitePortSettings(d)
                 End If
 
                 If (PortSett Is Nothing) Then
@@ -377,7 +377,7 @@ Public Class ctlHomeScreenStatusPanel
                     tbarBtnViewLastActivity.Enabled = False
                     ' Alarm polling is offered for the whole system only when it has at least one
                     ' controller of site type ACSITE.
-                    If Me.SystemObject.GetTotalControllerCount(CommSiteType_e.ACSITE) > 0 Then
+                    If Me.SystemObject.GetTotalControllerCount(IMSCore.IMMSEnums.ControllerType_e.ACC_Controller) > 0 Then
                         Me.tbarBtnGetAlarmsStatus.Enabled = True
                     Else
                         Me.tbarBtnGetAlarmsStatus.Enabled = False
@@ -425,7 +425,7 @@ Public Class ctlHomeScreenStatusPanel
 
                         Me.lblLastFlow.Text = I18n.GetString("CTLH_LASTFLO_1527") & " " & I18n.GetString("CTLC_NA_2149")
                     ElseIf (TypeOf Me.SelectedObject Is IMSCore.CoreFramework.SiteConventional) Then
-                        ps = IMSCore.IMMSTools.GetPortSettings(Me.SelectedObject)
+                        ps = IMSCore.IMMSTools.GetACCSitePortSettings(Me.SelectedObject)
                         Me.tbarBtnGetAlarmsStatus.Enabled = False
 
                         ' Only a conventional site resets the retrieve label. For an ACC site the
@@ -512,7 +512,7 @@ Public Class ctlHomeScreenStatusPanel
                             Me.lblLastComm.Text = I18n.GetString("CTLH_LASTCOM_1524") & " " & CType(Me.SelectedObject, IMSCore.CoreFramework.BController).LastCommTime
                         End If
                         Dim ps As PortSettings
-                        ps = IMSCore.IMMSTools.GetPortSettings(CType(Me.SelectedObject, IMSCore.CoreFramework.BController).Site)
+                        ps = IMSCore.IMMSTools.GetACCSitePortSettings(CType(Me.SelectedObject, IMSCore.CoreFramework.BController).Site)
                         Me.tbarBtnGetAlarmsStatus.Enabled = False
                     End If
                 End If
@@ -746,7 +746,7 @@ Public Class ctlHomeScreenStatusPanel
                 If (Not Me._priam Is Nothing) Then
                     ' Port settings are attached only after an action has been chosen, just before
                     ' the command is queued and run.
-                    .PortSettings = IMSCore.IMMSTools.GetPortSettings(Me.SelectedObject)
+                    .PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Me.SelectedObject)
                     Me._priam.ComMGR.ActiveCommand = tmpAction
                     Me._priam.ComMGR.ExecuteCommCommand()
                 End If

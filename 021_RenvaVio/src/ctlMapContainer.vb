@@ -863,7 +863,7 @@ Public Class ctlMapContainer
 
                         End If
 
-                        retCommand.PortSettings = IMSCore.IMMSTools.GetPortSettings(Me._systemLinkable)
+                        retCommand.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Me._systemLinkable)
 
                         RaiseEvent DoControllerMapComm(Me, retCommand)
 
@@ -924,7 +924,7 @@ Public Class ctlMapContainer
                             ' PortSettings come from onePrimitive.ClientObjectRef. For
                             ' RunStation on a station, that is the station, not the controller
                             ' now held in ObjectRef.
-                            retCommand.PortSettings = IMSCore.IMMSTools.GetPortSettings(onePrimitive.ClientObjectRef)
+                            retCommand.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(onePrimitive.ClientObjectRef)
 
                             RaiseEvent DoControllerMapComm(Me, retCommand)
 
@@ -1045,7 +1045,7 @@ Public Class ctlMapContainer
                                                 (IMSCore.IMMSEnums.IMMSCommandType_e.Site, cmd, cmdTxt)
 
                         retCommand.ObjectRef = Me._systemLinkable
-                        retCommand.PortSettings = IMSCore.IMMSTools.GetPortSettings(Me._systemLinkable)
+                        retCommand.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Me._systemLinkable)
                         RaiseEvent DoSiteMapComm(Me, retCommand)
                     End If
                 End If
@@ -1067,7 +1067,7 @@ Public Class ctlMapContainer
 
                                 retCommand.ObjectRef = onePrimitive.ClientObjectRef
 
-                                retCommand.PortSettings = IMSCore.IMMSTools.GetPortSettings(onePrimitive.ClientObjectRef)
+                                retCommand.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(onePrimitive.ClientObjectRef)
 
                                 RaiseEvent DoSiteMapComm(Me, retCommand)
 

@@ -36,9 +36,9 @@ Partial Public Class ctlMaps
 
     Public Event MapDeletedEvent(ByVal sender)
 
-    Public Event RootMapSetEvent(ByVal sender, ByVal mr As SMMapReference)
+    Public Event RootMapSetEvent(ByVal sender As Object, ByVal mr As SMMapReference)
 
-    Public Event MapSaveAsEvent(ByVal sender, ByVal mrToSaveAs As SMMapReference)
+    Public Event MapSaveAsEvent(ByVal sender As Object, ByVal mrToSaveAs As SMMapReference)
 
 #End Region
 

@@ -4,7 +4,7 @@ Imports System.ComponentModel
 
 Partial Public Class ctlOverviewCalendar
     Inherits System.Windows.Forms.UserControl
-    Private LogFile As L337Toolkit.UnexpectedExceptionHandler
+    Private LogFile As New L337Toolkit.UnexpectedExceptionHandler("ctlOverviewCalendar")
 
     'Required by the Windows Form Designer
 

@@ -8,16 +8,13 @@ Imports DraraRen
 Partial Public Class ctlOverviewCalendar
     Inherits UserControl
 
-    Private bpg As L337Toolkit.UnexpectedExceptionHandler
-    Private bpj As ListviewSortProvider
+    Private bpg As New L337Toolkit.UnexpectedExceptionHandler("ctlOverviewCalendar")
+    Private bpj As ListViewItemComparer
     Private bpk As Short
     Private bpl As SortOrder
     Private bpm As Boolean
-    Private bpq As Hashtable
-    Private bpr As IMMSSystem
+    Private bpq As New Hashtable
     Private bpu As CommanderTreenode
-    Private bqa As Date
-    Private bqb As Date
     Private bqd As frmOverviewReport
 
     ''' <summary>
@@ -33,11 +30,11 @@ Partial Public Class ctlOverviewCalendar
             'Add root (system) node
             tvwOverview.Nodes.Clear()
             ' With no system loaded, the tree stays cleared and empty.
-            If bpr Is Nothing Then Exit Sub
-            rootNode = New CommanderTreenode(bpr)
+            If m_IMMSSystem Is Nothing Then Exit Sub
+            rootNode = New CommanderTreenode(m_IMMSSystem)
             tvwOverview.Nodes.Add(rootNode)
-            rootNode.IMMSItem = bpr
-            For Each site In bpr.SystemSites
+            rootNode.IMMSItem = m_IMMSSystem
+            For Each site In m_IMMSSystem.SystemSites
                 siteNode = New CommanderTreenode(site)
                 rootNode.Nodes.Add(siteNode)
                 siteNode.IMMSItem = site
@@ -220,7 +217,7 @@ NextSCNode:
                 End Try
                 ' The dialog gets the system object before it opens and is shown only after all
                 ' rows are written.
-                bqd.SystemObj = bpr
+                bqd.SystemObj = m_IMMSSystem
                 bqd.ShowDialog()
             End If
         Catch Exc As Exception
@@ -247,27 +244,28 @@ NextSCNode:
             If IsReport Then
                 ' Sorting and the sorter are turned off before the list is cleared and refilled,
                 ' so items are not re-sorted on each add. The sorter is set again at the end.
-                lvwReport.Sorting = SortOrder.None
+                lvwReport.Sorting = System.Windows.Forms.SortOrder.None
                 lvwReport.ListViewItemSorter = Nothing
                 lvwReport.Items.Clear()
                 Dim cd As Date
                 Dim iDay As Integer
                 Dim idx As Integer
                 Dim controllerCollection As Collections.ICollection
-                controllerCollection = Me.GetControllersToUseInReportAtSite()
+                controllerCollection = Me.AddControllersUpToCollection()
                 Dim SingledayView As ctlSingleDayView
                 Dim cont As ControllerBase
 
-                ' iDay counts whole days from bqa to bqb, and the loop takes idx 1 to iDay, so bqb
-                ' itself is excluded. For a range of day 1 to day 4, iDay is 3 and days 1, 2 and 3
-                ' are checked. If bqb is not after bqa, no day is checked.
-                iDay = DateDiff(DateInterval.Day, bqa, bqb)
+                ' iDay counts whole days from calendarStartDate to calendarEndDate, and the loop takes
+                ' idx 1 to iDay, so calendarEndDate itself is excluded. For a range of day 1 to day 4,
+                ' iDay is 3 and days 1, 2 and 3 are checked. If calendarEndDate is not after
+                ' calendarStartDate, no day is checked.
+                iDay = DateDiff(DateInterval.Day, calendarStartDate, calendarEndDate)
 
                 Using sqlCon As New SqlClient.SqlConnection(mdlApplicationFeatures.ApplicationFeaturesManager.CurrentConnectionString)
                     'loop through days to check for irrigation events
                     If Filters.WaterFilter Then
                         For idx = 1 To iDay
-                            cd = bqa.AddDays(idx - 1)
+                            cd = calendarStartDate.AddDays(idx - 1)
                             ' bpq is keyed by date without time. Days with no entry are skipped.
                             If bpq.ContainsKey(cd.Date) Then
                                 SingledayView = CType(bpq.Item(DateValue(cd)), ctlSingleDayView)
@@ -280,7 +278,7 @@ NextSCNode:
                                     If controllerCollection.Count > 0 Then
                                         Dim q As Int32
                                         For q = 0 To controllerCollection.Count - 1
-                                            ' The cast requires GetControllersToUseInReportAtSite
+                                            ' The cast requires AddControllersUpToCollection
                                             ' to return an ArrayList.
                                             cont = CType(controllerCollection, ArrayList).Item(q)
                                             Dim historydt As System.Data.DataTable
@@ -350,7 +348,7 @@ NextSCNode:
                                                 ProgString = wtrProg.ProgramName
                                                 ' A program with no name is shown by the letter for
                                                 ' its index.
-                                                If Len(ProgString) = 0 Then ProgString = GetProgramLetter(wtrProg.ProgramIndex)
+                                                If Len(ProgString) = 0 Then ProgString = wtrProg.ProgramLetter
                                                 'get estimated flow
                                                 Dim strFlowUnit As String
                                                 Dim unitScalar As Double
@@ -375,7 +373,7 @@ NextSCNode:
                                                                 strUnit = I18n.GetString("CTLA_MHR_1270")
                                                             Case ControllerEmulation.FlowUnit_e.GALLONS
                                                                 strFlowUnit = I18n.GetString("EMUD_GALLONS_140")
-                                                                If dev.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.Gallon Then
+                                                                If dev.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPH Then
                                                                     ' Multiplying seconds by 1/60 gives the same value
                                                                     ' as the minutes formula used in the other cases.
                                                                     unitScalar = 1 / 60
@@ -405,7 +403,7 @@ NextSCNode:
                                                             Case ControllerEmulation.FlowUnit_e.GALLONS
                                                                 strFlowUnit = I18n.GetString("EMUD_GALLONS_140")
 
-                                                                If dev.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.Gallon Then
+                                                                If dev.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPH Then
                                                                     unitScalar = 1.0
                                                                     strUnit = "gpm"
                                                                     dblStationEMUWaterVolume = rt.Duration * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar
@@ -456,9 +454,9 @@ NextSCNode:
                             If TypeOf obj Is ControllerBase Then
                                 cont = CType(obj, ControllerBase)
                                 If TypeOf cont Is BController Then
-                                    LoadAlarms(sqlCon, CType(cont, BController), bqa, bqb)
+                                    bts(sqlCon, CType(cont, BController), calendarStartDate, calendarEndDate)
                                 Else
-                                    LoadAlarms(sqlCon, CType(cont, ACCController), bqa, bqb)
+                                    bts(sqlCon, CType(cont, ACCController), calendarStartDate, calendarEndDate)
                                 End If
                             End If
                         Next
@@ -469,24 +467,24 @@ NextSCNode:
                             If TypeOf obj Is ControllerBase Then
                                 cont = CType(obj, ControllerBase)
                                 If TypeOf cont Is BController Then
-                                    LoadNonWaterWindows(CType(cont, BController))
+                                    bts(CType(cont, BController))
                                 Else
-                                    LoadNonWaterWindows(CType(cont, ACCController))
+                                    __nd4735e3a265e16eee03f5971(CType(cont, ACCController))
                                 End If
                             End If
                         Next
                     End If
                     'loop through days to check for notes
                     If Filters.NotesFilter AndAlso controllerCollection.Count > 0 Then
-                        If bpr.NotesList.Count > 0 Then
+                        If m_IMMSSystem.NotesList.Count > 0 Then
                             Dim curNote As Note
-                            For Each curNote In bpr.NotesList
+                            For Each curNote In m_IMMSSystem.NotesList
                                 ' AndAlso binds tighter than OrElse, so a note is listed when it
-                                ' falls inside the range, or when it is earlier than bqa and
+                                ' falls inside the range, or when it is earlier than calendarStartDate and
                                 ' recurs. A recurring note still shows its original date in the
-                                ' Start date column, and notes after bqb are never listed.
-                                If curNote.NoteDate >= bqa AndAlso curNote.NoteDate <= bqb OrElse
-                                        curNote.NoteDate < bqa AndAlso curNote.Recurrence <> EnumNoteRecurrence.None Then
+                                ' Start date column, and notes after calendarEndDate are never listed.
+                                If curNote.NoteDate >= calendarStartDate AndAlso curNote.NoteDate <= calendarEndDate OrElse
+                                        curNote.NoteDate < calendarStartDate AndAlso curNote.Recurrence <> EnumNoteRecurrence.None Then
                                     Dim newnitem As New ListViewItem
                                     newnitem.Text = I18n.GetString("CTLO_SPECIAL_1563")  'Site column = "Special"
                                     newnitem.SubItems.Add("----")  'Controller column = "----"
@@ -521,7 +519,7 @@ NextSCNode:
 
             ' The sorter is created on first use. It takes its settings from bpk, bpl and bpm only
             ' when there are rows, and is then reattached and applied.
-            If bpj Is Nothing Then bpj = New ListviewSortProvider
+            If bpj Is Nothing Then bpj = New ListViewItemComparer
             If lvwReport.Items.Count > 0 Then
                 If Not bpj Is Nothing Then
                     bpj.ColumnNumber = bpk

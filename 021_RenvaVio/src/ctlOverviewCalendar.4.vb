@@ -20,8 +20,6 @@ Partial Public Class ctlOverviewCalendar
 #Region " Class Variables "
 
     'Overview screen Calendar Control 
-    Private bpn As Date
-    Private bpp() As ctlSingleDayView
     Private bps As Boolean
 
 
@@ -49,7 +47,7 @@ Partial Public Class ctlOverviewCalendar
                             Dim eventDate As Date = accAlarm.EventDate_ACC
                             If DateValue(alarm.AlarmDate) >= startDate AndAlso DateValue(alarm.AlarmDate) <= endDate Then
 
-                                bts(controller, CType(alarm, AlarmACC))
+                                LoadAlarms(controller, CType(alarm, AlarmACC))
 
                             End If
 
@@ -72,10 +70,10 @@ Partial Public Class ctlOverviewCalendar
             Dim controllerIndex As Integer
             Dim siteIndex As Integer
             For Each window In controller.ControllerNonWaterWindows
-                ' A window is listed only if it lies wholly inside bqa..bqb, with both ends
+                ' A window is listed only if it lies wholly inside calendarStartDate..calendarEndDate, with both ends
                 ' inclusive and compared by date only.
-                If window.StartTime.Date >= bqa Then
-                    If window.EndTime.Date <= bqb Then
+                If window.StartTime.Date >= calendarStartDate Then
+                    If window.EndTime.Date <= calendarEndDate Then
                         Dim item As ListViewItem = New ListViewItem
                         'Site
                         siteIndex = controller.Site.System.SystemSites.IndexOf(controller.Site)
@@ -139,7 +137,7 @@ Partial Public Class ctlOverviewCalendar
                     If window.InUse = True Then
                         ' ACC windows are tested on their single ReferenceDate, inclusive at both
                         ' ends. Only one window per program is checked, and only if it is in use.
-                        If window.ReferenceDate >= bqa AndAlso window.ReferenceDate <= bqb Then
+                        If window.ReferenceDate >= calendarStartDate AndAlso window.ReferenceDate <= calendarEndDate Then
                             Dim item As ListViewItem = New ListViewItem
                             'Site
                             siteIndex = controller.Site.System.SystemSites.IndexOf(controller.Site)
@@ -153,7 +151,7 @@ Partial Public Class ctlOverviewCalendar
                                 controllerIndex = controller.Site.SiteControllers.IndexOf(controller)
 
                                 'Controller
-                                item.SubItems.Add(CType(controller, BController).FullName)
+                                item.SubItems.Add(controller.FullName)
                                 item.SubItems.Add("----")
                                 item.SubItems.Add(Format(window.ReferenceDate, "Short Date"))
                                 item.SubItems.Add(Format(window.StartTime, "Long time"))
@@ -364,9 +362,9 @@ Partial Public Class ctlOverviewCalendar
     Private Sub btnBack_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBack.Click
 
         Try
-            ' The month must move before the next call and the redraw, so both see the new bpn.
+            ' The month must move before the next call and the redraw, so both see the new m_dtSelectedDate.
             DateChange(-1)
-            bts(bpn, True, False)
+            UpdateDate(m_dtSelectedDate, True, False)
             GenerateAndDisplay()
         Catch ex As Exception
             bpg.HandleException(ex, True)
@@ -378,9 +376,9 @@ Partial Public Class ctlOverviewCalendar
 
         Try
 
-            ' The month must move before the next call and the redraw, so both see the new bpn.
+            ' The month must move before the next call and the redraw, so both see the new m_dtSelectedDate.
             DateChange(1)
-            bts(bpn, True, True)
+            UpdateDate(m_dtSelectedDate, True, True)
             GenerateAndDisplay()
 
         Catch ex As Exception
@@ -397,23 +395,23 @@ Partial Public Class ctlOverviewCalendar
 
             ' AddMonths clamps the day, so stepping from the 31st into a 30-day month lands on the
             ' 30th.
-            bpn = bpn.AddMonths(amount)
-            lblItsTheMonth.Text = MonthName(bpn.Month) + " " + bpn.Year.ToString
+            m_dtSelectedDate = m_dtSelectedDate.AddMonths(amount)
+            lblItsTheMonth.Text = MonthName(m_dtSelectedDate.Month) + " " + m_dtSelectedDate.Year.ToString
             ' Moves back to the 1st of the month, then back to the Sunday on or before it
             ' (DayOfWeek is 0 for Sunday). If the 1st is a Wednesday (3), the grid starts 3 days
             ' earlier.
-            Dim firstDate As Date = bpn.AddDays((-1 * (bpn.Day - 1)))
+            Dim firstDate As Date = m_dtSelectedDate.AddDays((-1 * (m_dtSelectedDate.Day - 1)))
             firstDate = firstDate.AddDays(-1 * firstDate.DayOfWeek)
             ' These values are set on the type rather than on one view, so they must be set before
             ' UpdateForMonth and before any DisplayDate is read below.
             ctlSingleDayView.ZeroDate = firstDate
-            ctlSingleDayView.ControlDate = bpn
+            ctlSingleDayView.ControlDate = m_dtSelectedDate
             day1.UpdateForMonth()
 
             'OK WE NEED TO ASSIGN A DATE TO EACH IND
             bpq.Clear()
             Dim key As String
-            For Each dayView As ctlSingleDayView In bpp
+            For Each dayView As ctlSingleDayView In m_DayViews
                 key = CStr(DateValue(dayView.DisplayDate.Date))
                 If Not bpq.ContainsKey(key) Then bpq.Add(DateValue(dayView.DisplayDate.Date), dayView)
             Next

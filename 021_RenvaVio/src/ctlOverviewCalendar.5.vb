@@ -22,9 +22,8 @@ Partial Public Class ctlOverviewCalendar
     Inherits System.Windows.Forms.UserControl
 
 #Region "Declarations"
-    Private excepMGR As L337Toolkit.UnexpectedExceptionHandler
+    Private excepMGR As New L337Toolkit.UnexpectedExceptionHandler("ctlOverviewCalendar")
 
-    Private overviewFilters As IMSCore.OverviewFilters
 
     Private lvwrptSortOrder As System.Windows.Forms.SortOrder
 
@@ -34,7 +33,6 @@ Partial Public Class ctlOverviewCalendar
     ''' <summary>
     ''' Day views, keyed by date with no time part.
     ''' </summary>
-    Private ht_sdvControls As Hashtable
     Private analysisDelegate As IMMSDelegates.AnalysisOverviewEmulatorDelegate
 
     Private lvwrptColumnHeader_Sorting As ColumnHeader
@@ -53,7 +51,7 @@ Partial Public Class ctlOverviewCalendar
             Dim ctlIthSdv As ctlSingleDayView
 
             'First clear everything...
-            For Each entry In Me.ht_sdvControls
+            For Each entry In Me.bpq
                 ' Records are appended with AddRecord, so every day view has to be cleared first.
                 ' Otherwise a second update would show each window and note twice.
                 ctlIthSdv = CType(entry.Value, ctlSingleDayView)
@@ -78,8 +76,8 @@ Partial Public Class ctlOverviewCalendar
 
                         ' Keys are date-only values. Days in the range without a day view are
                         ' skipped.
-                        If Me.ht_sdvControls.ContainsKey(currentDate.Date) Then
-                            ctlIthSdv = CType(Me.ht_sdvControls.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
+                        If Me.bpq.ContainsKey(currentDate.Date) Then
+                            ctlIthSdv = CType(Me.bpq.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
 
                             'Parametres for SP
                             Dim start_date As DateTime = currentDate
@@ -143,7 +141,7 @@ Partial Public Class ctlOverviewCalendar
                                     ' level.
                                     If TypeOf ithController Is BController Then
                                         For Each nonWaterWin As NonWaterWindow In ithController.ControllerNonWaterWindows
-                                            If nonWaterWin.RepeatType = NonWaterWindow.RepeatType_rt.NoRepeat Then
+                                            If nonWaterWin.RepeatType = NonWaterWindow.RepeatType_rt.Once Then
                                                 If DateValue(CStr(nonWaterWin.StartTime)) = currentDate.Date Then
                                                     ctlIthSdv.AddRecord(nonWaterWin)
                                                 End If
@@ -159,7 +157,7 @@ Partial Public Class ctlOverviewCalendar
 
                                         For Each nonWaterWin As NonWaterWindow In ithController.ControllerNonWaterWindows
 
-                                            If nonWaterWin.RepeatType = NonWaterWindow.RepeatType_rt.NoRepeat Then
+                                            If nonWaterWin.RepeatType = NonWaterWindow.RepeatType_rt.Once Then
                                                 If DateValue(CStr(nonWaterWin.StartTime)) = currentDate.Date Then
                                                     ctlIthSdv.AddRecord(nonWaterWin)
                                                 End If
@@ -217,8 +215,8 @@ Partial Public Class ctlOverviewCalendar
             'tree once more
             For i As Integer = 1 To maxNumberOfDaysDisplayd
                 currentDate = Me.calendarStartDate.AddDays(i - 1)
-                If Me.ht_sdvControls.ContainsKey(currentDate.Date) Then
-                    ctlIthSdv = CType(Me.ht_sdvControls.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
+                If Me.bpq.ContainsKey(currentDate.Date) Then
+                    ctlIthSdv = CType(Me.bpq.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
                     PassThroughSystem(Me.AnalysisMGR.SystemObject, CDate(currentDate), ctlIthSdv)
                 End If
             Next
@@ -245,7 +243,7 @@ Partial Public Class ctlOverviewCalendar
                 ' shown.
                 If u = sb.SiteControllers.Count Then
                     For Each n As NonWaterWindow In sb.SiteNonWaterWindows
-                        If (n.RepeatType = NonWaterWindow.RepeatType_rt.NoRepeat) Then
+                        If (n.RepeatType = NonWaterWindow.RepeatType_rt.Once) Then
                             If DateValue(CStr(n.StartTime)) = r.Date Then
                                 s.AddRecord(n)
                             End If
@@ -259,9 +257,9 @@ Partial Public Class ctlOverviewCalendar
             Next
             ' System-wide windows are shown only when the included count equals the system's total
             ' controller count. Partial selections never show them.
-            If Me.AnalysisMGR.InludedControllers.Count = q.GetTotalControllerCount(NonWaterWindow.WindowOwnerType.System) Then
+            If Me.AnalysisMGR.InludedControllers.Count = q.GetTotalControllerCount(IMSCore.IMMSEnums.ControllerType_e.No_Controller) Then
                 For Each n As NonWaterWindow In q.NonWaterWindows
-                    If (n.RepeatType = NonWaterWindow.RepeatType_rt.NoRepeat) Then
+                    If (n.RepeatType = NonWaterWindow.RepeatType_rt.Once) Then
                         If DateValue(CStr(n.StartTime)) = r.Date Then
                             s.AddRecord(n)
                         End If
@@ -282,19 +280,19 @@ Partial Public Class ctlOverviewCalendar
             'Whether the window should be shown on that particualr day or not.
             Dim s As DateTime
             s = q.StartTime.Date
-            ' NoRepeat falls through and returns False; callers test NoRepeat against the start
+            ' Once falls through and returns False; callers test Once against the start
             ' date themselves. Daily and weekly windows match any date with no lower bound,
             ' including dates before the start.
             Select Case q.RepeatType
-                Case NonWaterWindow.RepeatType_rt.NoRepeat
+                Case NonWaterWindow.RepeatType_rt.Once
                     'In this case, we simply use the start date exact match (excluding time of day)
-                Case NonWaterWindow.RepeatType_rt.DailyRepeat
+                Case NonWaterWindow.RepeatType_rt.Daily
                     Return True
-                Case NonWaterWindow.RepeatType_rt.WeeklyRepeat
+                Case NonWaterWindow.RepeatType_rt.Weekly
                     If s.DayOfWeek = r.DayOfWeek Then
                         Return True
                     End If
-                Case NonWaterWindow.RepeatType_rt.MonthlyRepeat
+                Case NonWaterWindow.RepeatType_rt.Monthly
                     'by day
                     'Description: repeats on the same day of the month.
                     'if the original date is the 12th, then this pattern will repeat on the 12th.
@@ -305,12 +303,12 @@ Partial Public Class ctlOverviewCalendar
                     ' A monthly window matches when the day of month is equal and neither the
                     ' month nor the year is earlier than the start's. A start on the 31st
                     ' therefore never matches a month with fewer days.
-                    If Month(r) >= Month(s) And Year(r) >= Year(s) AndAlso Day(r) = Day(s) Then
+                    If Month(r) >= Month(s) And Year(r) >= Year(s) AndAlso Microsoft.VisualBasic.Day(r) = Microsoft.VisualBasic.Day(s) Then
                         Return True
                     End If
-                Case NonWaterWindow.RepeatType_rt.YearlyRepeat
+                Case NonWaterWindow.RepeatType_rt.Anually
                     'This indicates points which will repeat every year on the same day.
-                    If Year(r) >= Year(s) AndAlso (Month(r) = Month(s) And Day(r) = Day(s)) Then
+                    If Year(r) >= Year(s) AndAlso (Month(r) = Month(s) And Microsoft.VisualBasic.Day(r) = Microsoft.VisualBasic.Day(s)) Then
                         Return True
                     End If
             End Select
@@ -577,10 +575,10 @@ Partial Public Class ctlOverviewCalendar
             For Each ithNode In Me.tvwOverview.Nodes
                 ithNode.Checked = True
             Next
-            overviewFilters.WaterFilter = True
-            overviewFilters.AlarmFilter = True
-            overviewFilters.NotesFilter = True
-            overviewFilters.NonWaterWindowFilter = True
+            m_OverviewFilters.WaterFilter = True
+            m_OverviewFilters.AlarmFilter = True
+            m_OverviewFilters.NotesFilter = True
+            m_OverviewFilters.NonWaterWindowFilter = True
         Catch ex As Exception
             Me.excepMGR.HandleException(ex, True)
         End Try
@@ -609,7 +607,7 @@ Partial Public Class ctlOverviewCalendar
             If lvwrptColumnHeader_Sorting Is Nothing Then
                 'Current there is no sorting
                 'And we are pressing a sort by column.
-                lvwrptSortOrder = SortOrder.None
+                lvwrptSortOrder = System.Windows.Forms.SortOrder.None
             Else
                 'UI note -- once the header text is > or <, then that column is being currently sorted (in one of two ways--> ASC or DESC
                 'When you select ANOTHER column, the old column header just reverts back to no sorting, no matter what the status is.
@@ -620,11 +618,11 @@ Partial Public Class ctlOverviewCalendar
 
                     'Then flip the sort order.
                     lvwrptSortOrder = If(lvwrptColumnHeader_Sorting.Text.StartsWith("> "), _
-                                            SortOrder.Ascending, _
-                                            SortOrder.None)
+                                            System.Windows.Forms.SortOrder.Ascending, _
+                                            System.Windows.Forms.SortOrder.None)
                 Else
                     'The column we clicked WAS different from the column we clicked before.
-                    lvwrptSortOrder = SortOrder.None
+                    lvwrptSortOrder = System.Windows.Forms.SortOrder.None
                 End If
                 'Regardless, we must strip off the sort indicator of the old column.
                 lvwrptColumnHeader_Sorting.Text = lvwrptColumnHeader_Sorting.Text.Substring(2)
@@ -633,7 +631,7 @@ Partial Public Class ctlOverviewCalendar
             lvwrptColumnHeader_Sorting = ch
 
             'Add the relevatn indicator to the selected Columnheader
-            If lvwrptSortOrder = SortOrder.None Then
+            If lvwrptSortOrder = System.Windows.Forms.SortOrder.None Then
                 'sorting ASC
                 lvwrptColumnHeader_Sorting.Text = "> " & lvwrptColumnHeader_Sorting.Text
             Else
@@ -653,7 +651,7 @@ Partial Public Class ctlOverviewCalendar
                 lvwrptSortingOnDate = False
             End If
 
-            Dim oscCompare As New LVWColumnSorter
+            Dim oscCompare As New ListViewItemComparer
             oscCompare.ColumnNumber = e.Column
             oscCompare.SortOrder = lvwrptSortOrder
             oscCompare.ObjectIsDate = lvwrptSortingOnDate

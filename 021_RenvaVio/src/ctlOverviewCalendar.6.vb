@@ -9,7 +9,7 @@ Imports ControllerEmulation
 Partial Public Class ctlOverviewCalendar
        Inherits System.Windows.Forms.UserControl
 
-       Private _exHandler As L337Toolkit.UnexpectedExceptionHandler
+       Private _exHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlOverviewCalendar")
        ''' <summary>
        ''' When True, toolbar clicks still update Filters and the single day view, but
        ''' FiltersChanged is not raised and the overview and report are not redrawn.
@@ -20,8 +20,8 @@ Partial Public Class ctlOverviewCalendar
            Try
 
 
-               ' Any exception thrown by a Print handler is caught here and passed to _exHandler.
-               RaiseEvent Print(Me)
+               ' Any exception thrown by a PrintRaised handler is caught here and passed to _exHandler.
+               RaiseEvent PrintRaised(Me)
 
            Catch ex As Exception
                _exHandler.HandleException(ex, True)

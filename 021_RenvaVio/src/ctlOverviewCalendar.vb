@@ -21,7 +21,7 @@ Partial Public Class ctlOverviewCalendar
     Private m_OverviewFilters As OverviewFilters = New OverviewFilters
 
     '-- Sorting Internals
-    Private m_ColumnSorter As ListViewColumnSorter = New ListViewColumnSorter
+    Private m_ColumnSorter As ListViewItemComparer = New ListViewItemComparer
     Private iSortCol As Short = 3
     Private eSortOrder As SortOrder = SortOrder.Ascending
     Private bAdded As Boolean = True    '-- Switch to False for the Operation Mode column
@@ -184,6 +184,7 @@ Partial Public Class ctlOverviewCalendar
             ' This replaces any manager set through AnalysisMGR and reloads the overview at once,
             ' so assigning the system triggers a data load.
             m_AnalysisMgr = New AnalysisManager(m_IMMSSystem, Nothing)
+            BuildTree()
             UpdateOverview()
         End Set
     End Property
@@ -296,9 +297,9 @@ Partial Public Class ctlOverviewCalendar
                 ctrl.ClearDataSources()
                 ' OrderCalendar runs only from New, so each tile gets these handlers once. Running
                 ' it again would attach them twice and fire each handler twice.
-                AddHandler ctrl.NoteDeleted, AddressOf DeleteNoteHandler
-                AddHandler ctrl.NoteAdded, AddressOf AddNote
-                AddHandler ctrl.NoteEdited, AddressOf EditNote
+                AddHandler ctrl.NoteDeleted, AddressOf CalendarItemAddEdit_NoteDeleted
+                AddHandler ctrl.NoteAdded, AddressOf CalendarItemAddEdit_NoteAdded
+                AddHandler ctrl.NoteEdited, AddressOf CalendarItemAddEdit_NoteEdited
                 '-- Okay, no one else seems ot want to set these, and we need
                 '-- an AnalysisMgr, so...
                 ctlSingleDayView.AnalysisMGR = m_AnalysisMgr

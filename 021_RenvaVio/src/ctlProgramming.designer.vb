@@ -13,9 +13,9 @@ Partial Class ctlProgramming
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents ctlGroupBox As DraraRen.UltraGroupBoxCustom
-    Friend WithEvents panTop As DraraRen.ctlFlickerFreePanel
-    Friend WithEvents panLeft As DraraRen.ctlFlickerFreePanel
+    Friend WithEvents ctlGroupBox As RenvaVio.UltraGroupBoxCustom
+    Friend WithEvents panTop As RenvaVio.ctlFlickerFreePanel
+    Friend WithEvents panLeft As RenvaVio.ctlFlickerFreePanel
     Friend WithEvents lblNextWaterDate As System.Windows.Forms.Label
     Friend WithEvents lblSchedule As System.Windows.Forms.Label
     Friend WithEvents CtlProgramSummary1 As RenvaVio.ctlProgramSummary
@@ -24,7 +24,7 @@ Partial Class ctlProgramming
     Friend WithEvents lblStartTime As System.Windows.Forms.Label
     Friend WithEvents lblActualStart As System.Windows.Forms.Label
     Friend WithEvents lblEndTime As System.Windows.Forms.Label
-    Friend WithEvents scrStartTimeScroll As IMMSControlsSupport.ctlCustomScroller
+    Friend WithEvents scrStartTimeScroll As RenvaVio.ctlCustomScroller
     Friend WithEvents lblProgramName As System.Windows.Forms.Label
     Friend WithEvents lblProgramLetter As System.Windows.Forms.Label
     Public WithEvents ctlSlot1 As RenvaVio.ctlProgramSlot
@@ -36,16 +36,16 @@ Partial Class ctlProgramming
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ctlProgramming))
-        Me.ctlGroupBox = New DraraRen.UltraGroupBoxCustom()
-        Me.panTop = New DraraRen.ctlFlickerFreePanel()
+        Me.ctlGroupBox = New RenvaVio.UltraGroupBoxCustom()
+        Me.panTop = New RenvaVio.ctlFlickerFreePanel()
         Me.ctlSlot6 = New RenvaVio.ctlProgramSlot()
         Me.ctlSlot5 = New RenvaVio.ctlProgramSlot()
         Me.ctlSlot4 = New RenvaVio.ctlProgramSlot()
         Me.ctlSlot3 = New RenvaVio.ctlProgramSlot()
         Me.ctlSlot2 = New RenvaVio.ctlProgramSlot()
         Me.ctlSlot1 = New RenvaVio.ctlProgramSlot()
-        Me.scrStartTimeScroll = New IMMSControlsSupport.ctlCustomScroller()
-        Me.panLeft = New DraraRen.ctlFlickerFreePanel()
+        Me.scrStartTimeScroll = New RenvaVio.ctlCustomScroller()
+        Me.panLeft = New RenvaVio.ctlFlickerFreePanel()
         Me.lblStationDelay = New System.Windows.Forms.Label()
         Me.lblBlank = New System.Windows.Forms.Label()
         Me.lblStackOverlapMode = New System.Windows.Forms.Label()

@@ -21,8 +21,8 @@ Public Class ctlProgramming
     ''' old controller stops refreshing this view.
     ''' </summary>
     Private WithEvents _ctrl As ControllerBase
-    Private WithEvents ctlTimeEntry As New BellaNia.ctlMMHHSS
-    Private WithEvents ctlCycleSoak As New BellaNia.ctlCycleSoakEditor
+    Private WithEvents ctlTimeEntry As New RenvaVio.ctlMMHHSS
+    Private WithEvents ctlCycleSoak As New RenvaVio.ctlCycleSoakEditor
     ''' <summary>
     ''' Default matches the designer slot width of 91.
     ''' </summary>

@@ -32,7 +32,7 @@ Public Class ctlSensorSettings
 
             Dim ctlTemp As Control
             For Each ctlTemp In Me.Controls
-                Call exx(ctlTemp)
+                Call ApplyControlTheme(ctlTemp)
             Next
         Catch excep As Exception
             ucExceptionHandler.HandleException(excep, True)

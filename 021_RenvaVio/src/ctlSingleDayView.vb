@@ -811,7 +811,7 @@ Public Class ctlSingleDayView
                             nt.NoteMessage = GenericCommManager.I18n.GetString("CTLS_NOTE_1664")
                             nt.NoteDate = Now
                             nt.Recurrence = IMSCore.IMMSEnums.EnumNoteRecurrence.Once
-                            nt.DataStatus = CType(IMSCore.IMMSEnums.EnumDataStatus.DataStatus_New, ControllerEmulation.SharedLib.DataStatus_e)
+                            nt.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.New
                         Else
                             'Build new diaolg
                             dlgNotesDisplayList = New frmDisplayList(Me.AnalysisMGR, Me.DisplayDate)

@@ -159,7 +159,7 @@ Public Class ctlSiteGlobals
 
                 Dim result As PortSettings
                 ' get the current port settings for this site to display on the controls
-                result = IMMSTools.GetPortSettings(_site)
+                result = IMMSTools.GetACCSitePortSettings(_site)
                 Me.txtSiteName.Text = _site.FullName
 
                 ' populate object properties to display on controls
@@ -390,8 +390,8 @@ Public Class ctlSiteGlobals
                 ' get serial number
                 Cmd.DevRef = Me.SiteReference
                 Cmd.DevType = DeviceType_e.NimString
-                Cmd.Action = CommActionType_e.CommCheck
-                Cmd.PortSettings = IMMSTools.GetPortSettings(Me.SiteReference)
+                Cmd.Action = CommActionType_e.SiteCommCheck
+                Cmd.PortSettings = IMMSTools.GetACCSitePortSettings(Me.SiteReference)
 
                 ' ActiveCommand must be set before ExecuteCommCommand. HandleCommFinished later
                 ' reads ActiveCommand.Action to decide whether the disconnect button needs
@@ -466,7 +466,7 @@ Public Class ctlSiteGlobals
                 Cmd.DevRef = Me.SiteReference
                 Cmd.DevType = DeviceType_e.NimString
                 Cmd.Action = CommActionType_e.ModemConnect
-                Cmd.PortSettings = IMMSTools.GetPortSettings(Me.SiteReference)
+                Cmd.PortSettings = IMMSTools.GetACCSitePortSettings(Me.SiteReference)
 
                 Me.SiteReference.System.ComMGR.ActiveCommand = Cmd
                 Me.SiteReference.System.ComMGR.ExecuteCommCommand()
@@ -495,7 +495,7 @@ Public Class ctlSiteGlobals
                 If Not _systemReference.ComMGR.ActiveCommand Is Nothing Then
                     If _systemReference.ComMGR.ACCCommServer Is Nothing Then Exit Sub
                     If _site Is Nothing Then Exit Sub
-                    Dim modemstr As String = IMMSTools.GetPortSettings(_site).ModemString
+                    Dim modemstr As String = IMMSTools.GetACCSitePortSettings(_site).ModemString
                     'check to see if the command was change state
                     If _systemReference.ComMGR.ActiveCommand.Action = CommActionType_e.ModemConnect Then
                         If _systemReference.ComMGR.ACCCommServer.IsModemConnected(modemstr) Then
@@ -548,7 +548,7 @@ Public Class ctlSiteGlobals
                 Cmd.DevRef = Me.SiteReference
                 Cmd.DevType = DeviceType_e.NimString
                 Cmd.Action = CommActionType_e.ModemHangup
-                Cmd.PortSettings = IMMSTools.GetPortSettings(Me.SiteReference)
+                Cmd.PortSettings = IMMSTools.GetACCSitePortSettings(Me.SiteReference)
 
                 Me.SiteReference.System.ComMGR.ActiveCommand = Cmd
                 Me.SiteReference.System.ComMGR.ExecuteCommCommand()
@@ -614,7 +614,7 @@ Public Class ctlSiteGlobals
         Try
             If _site Is Nothing Then Exit Sub
             Dim sPort As PortSettings
-            sPort = IMMSTools.GetPortSettings(_site)
+            sPort = IMMSTools.GetACCSitePortSettings(_site)
 
             Select Case _site.CommType
                 Case CommType_e.Hardwire

@@ -262,7 +262,7 @@ Partial Public Class ctlSiteInformation
             Next
 
             For Each v In oParents
-                IMMSControlsSupport.ResetBackColorRecursive(v)
+                IMMSControlsSupport.ApplyControlTheme(v)
             Next
 
         Catch ex As Exception

@@ -35,7 +35,7 @@ Partial Public Class ctlStationSettings
     Private din As ControllerEmulation.FlowUnit_e
     Private dip As Boolean
     Private dix As Integer
-    Private diy As UnexpectedExceptionHandler
+    Private diy As New UnexpectedExceptionHandler("ctlStationSettings")
     Private djg As SSGViewMode
 
 #End Region
@@ -70,7 +70,7 @@ Partial Public Class ctlStationSettings
                 dll.DevRef = Controller
                 dll.DevType = mdlDeclarations.DeviceType_e.Accessory
                 dll.Action = mdlDeclarations.CommActionType_e.LoadSSG
-                dll.PortSettings = GetPortSettings(Controller)
+                dll.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Controller)
                 ' The command must be placed on the shared manager before ExecuteCommCommand runs
                 ' it.
                 Controller.Site.System.ComMGR.ActiveCommand = dll
@@ -158,11 +158,11 @@ Partial Public Class ctlStationSettings
                 If TypeOf Value Is CoreFramework.ACCController Then
                     If djg = SSGViewMode.HideSSGs Then
                         'Controller setting all SSGs are hidden on screen
-                        fcy()
+                        HideSSGs_Local()
 
                     Else
                         'Controller setting all SSGs are displayed on screen
-                        dlw()
+                        ShowSSGs_Local()
                     End If
                 Else
                     'Single Station only mode, hide SSGViewMode
@@ -274,7 +274,7 @@ Partial Public Class ctlStationSettings
                 ' numeric enum value.
                 enms = CType(System.Enum.GetValues(GetType(IMMSEnums.ACCFlowDesignation_e)), IMMSEnums.ACCFlowDesignation_e())
                 For Each enm In enms
-                    str = __n5feceb66ffc86f38d952786c(enm)
+                    str = CvtFlowDesignationEnumToName(enm)
                     _flowDesignation.Items.Add(str)
                     _cboDesigMulticellsEdit.Items.Add(str)
 
@@ -364,35 +364,35 @@ Partial Public Class ctlStationSettings
             ' 3.785 = 24791.75, shown as 24791.8. A setting with no case leaves both unit lists
             ' empty and keeps the editor's previous range.
             Select Case _Controller.WaterFlowUnits
-                Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                Case ControllerEmulation.WaterFlowSetting_e.M3PH
 
-                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
-                    Dim str As String = __n5feceb66ffc86f38d952786c(sensor)
+                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.M3PH
+                    Dim str As String = CvtFlowUnitEnumToName(sensor)
                     _flowUnit.Items.Add(str)
                     _cboUnitMulticellEdit.Items.Add(str)
                     _flowEditor.Minimum = 0.022712470704D
                     _flowEditor.Maximum = 1487.666831112D
 
                 ' Both metric settings offer L/min then L/s, so index 0 is always L/min.
-                Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN, ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                Case ControllerEmulation.WaterFlowSetting_e.GPM, ControllerEmulation.WaterFlowSetting_e.GPH
 
-                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
-                    Dim str As String = __n5feceb66ffc86f38d952786c(sensor)
+                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.GPM
+                    Dim str As String = CvtFlowUnitEnumToName(sensor)
                     _flowUnit.Items.Add(str)
                     _cboUnitMulticellEdit.Items.Add(str)
 
-                    sensor = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
-                    Dim str1 As String = __n5feceb66ffc86f38d952786c(sensor)
+                    sensor = ControllerEmulation.WaterFlowSetting_e.GPH
+                    Dim str1 As String = CvtFlowUnitEnumToName(sensor)
                     _flowUnit.Items.Add(str1)
                     _cboUnitMulticellEdit.Items.Add(str1)
                     _flowEditor.Minimum = 0.1D
                     _flowEditor.Maximum = 393000
 
 
-                Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                Case ControllerEmulation.WaterFlowSetting_e.LPM
 
-                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
-                    Dim str As String = __n5feceb66ffc86f38d952786c(sensor)
+                    Dim sensor As ControllerEmulation.WaterFlowSetting_e = ControllerEmulation.WaterFlowSetting_e.LPM
+                    Dim str As String = CvtFlowUnitEnumToName(sensor)
 
                     _flowUnit.Items.Add(str)
                     _cboUnitMulticellEdit.Items.Add(str)
@@ -448,17 +448,17 @@ Partial Public Class ctlStationSettings
                 ' rest of Populate is skipped through the handler.
                 [dim] = CType(grdSSGs.Rows(0).Tag, CoreFramework.SSG)
                 If [dim] IsNot Nothing Then
-                    __nd4735e3a265e16eee03f5971([dim])
+                    grdSSGs_AfterSelectChange([dim])
                 Else
                     lvwSSGMembers.Items.Clear()
                 End If
                 pnlFlow.Visible = True
 
-                ' A receives 1 when the flow column is locked, otherwise 0.
+                ' ResetFlowColumnViews receives 1 when the flow column is locked, otherwise 0.
                 If dil Then
-                    A(CType(1, Short))
+                    ResetFlowColumnViews(1)
                 Else
-                    A(CType(0, Short))
+                    ResetFlowColumnViews(0)
                 End If
 
 
@@ -555,16 +555,16 @@ Partial Public Class ctlStationSettings
             Dim result As Single
             If sta Is Nothing = False Then
                 ' B controllers show the stored value unconverted, rounded to one place, or two
-                ' places for IMPERIAL_GPM.
+                ' places for M3PH.
                 If TypeOf sta.Controller Is CoreFramework.BController Then
                     Select Case sta.WaterFlowSetting
-                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                        Case ControllerEmulation.WaterFlowSetting_e.GPH
                             result = CSng(Math.Round(sta.WaterFlow, 1))
-                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                        Case ControllerEmulation.WaterFlowSetting_e.GPM
                             result = CSng(Math.Round(sta.WaterFlow, 1))
-                        Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                        Case ControllerEmulation.WaterFlowSetting_e.LPM
                             result = CSng(Math.Round(sta.WaterFlow, 1))
-                        Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                             result = CSng(Math.Round(sta.WaterFlow, 2))
 
                     End Select
@@ -574,16 +574,16 @@ Partial Public Class ctlStationSettings
 
                     ' Non-B stations are shown converted from the stored value. L/s is ×60 (2 →
                     ' 120.0), L/min is unchanged, gallons are ×3.785 (2 → 7.6 after rounding to
-                    ' one place), and IMPERIAL_GPM is ×0.22712470704 to two places (100 → 22.71).
+                    ' one place), and M3PH is ×0.22712470704 to two places (100 → 22.71).
                     ' A setting with no case returns 0.
                     Select Case sta.WaterFlowSetting
-                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                        Case ControllerEmulation.WaterFlowSetting_e.GPH
                             result = CSng(Math.Round(sta.WaterFlow * 60.0, 1))
-                        Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                        Case ControllerEmulation.WaterFlowSetting_e.GPM
                             result = CSng(Math.Round(sta.WaterFlow, 1))
-                        Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                        Case ControllerEmulation.WaterFlowSetting_e.LPM
                             result = CSng(Math.Round(sta.WaterFlow * 3.785, 1))
-                        Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                             result = CSng(Math.Round(sta.WaterFlow * 0.22712470704, 2))
 
                     End Select
@@ -593,13 +593,13 @@ Partial Public Class ctlStationSettings
                 ' Reached only when sta is Nothing. Reading its setting then throws, the handler
                 ' reports it, and the function returns 0.
                 Select Case sta.WaterFlowSetting
-                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                    Case ControllerEmulation.WaterFlowSetting_e.GPH
                         result = CSng(Math.Round(sta.WaterFlow * 60.0, 1))
-                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                    Case ControllerEmulation.WaterFlowSetting_e.GPM
                         result = CSng(Math.Round(sta.WaterFlow, 1))
-                    Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                    Case ControllerEmulation.WaterFlowSetting_e.LPM
                         result = CSng(Math.Round(sta.WaterFlow * 3.785, 1))
-                    Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                    Case ControllerEmulation.WaterFlowSetting_e.M3PH
                         result = CSng(Math.Round(sta.WaterFlow * 0.22712470704, 2))
                 End Select
 
@@ -622,61 +622,61 @@ Partial Public Class ctlStationSettings
             If Not Sta Is Nothing Then
 
                 ' First the station unit is forced from the controller setting. Both metric
-                ' settings map to LiterPer_Min, GALLONS_PER_SEC maps to Gallons_per_Min and
-                ' IMPERIAL_GPM maps to M3.
+                ' settings map to GPM, LPM maps to LPM and
+                ' M3PH maps to M3.
                 Select Case _Controller.WaterFlowUnits
-                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
-                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min Then
+                    Case ControllerEmulation.WaterFlowSetting_e.GPH
+                        If Not Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM Then
 
-                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min
+                            Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM
                         End If
 
-                    Case ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
-                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min Then
+                    Case ControllerEmulation.WaterFlowSetting_e.GPM
+                        If Not Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM Then
 
-                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.LiterPer_Min
+                            Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM
                         End If
-                    Case ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
-                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.Gallons_per_Min Then
+                    Case ControllerEmulation.WaterFlowSetting_e.LPM
+                        If Not Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.LPM Then
 
-                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.Gallons_per_Min
+                            Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.LPM
                         End If
 
-                    Case ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
-                        If Not Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.M3 Then
+                    Case ControllerEmulation.WaterFlowSetting_e.M3PH
+                        If Not Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.M3 Then
 
-                            Sta.WaterFlowUnits = ControllerEmulation.FlowUnit_e.M3
+                            Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.M3
                         End If
 
                 End Select
-                ' Then the station setting is derived back from that unit. LiterPer_Min keeps
-                ' METRIC_L_PER_SEC if the station already had it; otherwise it becomes
-                ' METRIC_L_PER_MIN.
-                Select Case Sta.WaterFlowUnits
-                    Case ControllerEmulation.FlowUnit_e.Gallons_per_Min
-                        If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC Then
+                ' Then the station setting is derived back from that unit. GPM keeps
+                ' GPH if the station already had it; otherwise it becomes
+                ' GPM.
+                Select Case Sta.WaterFlowUnit
+                    Case ControllerEmulation.FlowUnit_e.LPM
+                        If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM Then
 
-                            Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GALLONS_PER_SEC
+                            Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM
                         End If
 
-                    Case ControllerEmulation.FlowUnit_e.LiterPer_Min
-                        If Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC Then
-                            If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC Then
+                    Case ControllerEmulation.FlowUnit_e.GPM
+                        If Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPH Then
+                            If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPH Then
 
-                                Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_SEC
+                                Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPH
                             End If
                         Else
 
-                            If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN Then
+                            If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPM Then
 
-                                Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.METRIC_L_PER_MIN
+                                Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPM
                             End If
                         End If
 
                     Case ControllerEmulation.FlowUnit_e.M3
-                        If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM Then
+                        If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH Then
 
-                            Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.IMPERIAL_GPM
+                            Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
                         End If
 
                 End Select
@@ -718,7 +718,7 @@ Partial Public Class ctlStationSettings
                 ' to match the controller, and the unit label and converted flow are read from the
                 ' result.
                 __n5feceb66ffc86f38d952786c(Sta)
-                rec.FlowUnits = __n5feceb66ffc86f38d952786c(Sta.WaterFlowSetting)
+                rec.FlowUnits = CvtFlowUnitEnumToName(Sta.WaterFlowSetting)
 
 
                 rec.Flow = CStr(UpdateUnitChangeFlowValue(Sta))
@@ -745,7 +745,7 @@ Partial Public Class ctlStationSettings
                     ' For IrriVision and CentralWeb, each station must be a StationACC or the cast
                     ' throws.
                     rec.MasterValve2 = CType(Sta, CoreFramework.StationACC).MasterValve2
-                    rec.FlowDesignation = __n5feceb66ffc86f38d952786c(CType(Sta, CoreFramework.StationACC).FlowDesignation)
+                    rec.FlowDesignation = CvtFlowDesignationEnumToName(CType(Sta, CoreFramework.StationACC).FlowDesignation)
                     rec.FlowLimit = CStr(CType(Sta, CoreFramework.StationACC).FlowLimitPercentage)
 
                     Dim tts As TimeSpan = System.TimeSpan.FromSeconds(CType(Sta, CoreFramework.StationACC).FlowAlarmDelay)
@@ -780,7 +780,7 @@ Partial Public Class ctlStationSettings
                 End If
                 ssv += 1
             Next StationListGridRow
-            dky()
+            UpdateFlowRelatedColumns()
             If dip = True Then
                 ' Position is restored only when the first visible row is not below the active
                 ' row. Exit Sub still runs the Finally, so dip is set either way.

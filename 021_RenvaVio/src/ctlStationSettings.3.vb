@@ -14,7 +14,7 @@ Partial Public Class ctlStationSettings
 #Region "Interface Declarations"
 
    Private m_SelectedSSG As SSG
-   Private m_UnexpectedExHandler As L337Toolkit.UnexpectedExceptionHandler
+   Private m_UnexpectedExHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlStationSettings")
 #End Region
 #Region "Public Events"
 #End Region
@@ -44,7 +44,7 @@ Partial Public Class ctlStationSettings
          m_UnexpectedExHandler.HandleException(ex, True)
       End Try
    End Sub
-   Private Function m_lvwSSGMembers_ItemDrag(ByVal e As IStationDevice, ByVal l As Integer) As Boolean Handles gridStations.AfterCellUpdate, grdSSGs.BeforeExitEditMode, grdSSGs.AfterSelectChange, grdSSGs.AfterRowRegionScroll
+   Private Function m_lvwSSGMembers_ItemDrag(ByVal e As IStationDevice, ByVal l As Integer) As Boolean
       Try
          ' Only ACC controllers have groups. There an SSG entry at index l returns False; every
          ' other case returns True.
@@ -61,7 +61,7 @@ Partial Public Class ctlStationSettings
       End Try
    End Function
 
-   Private Sub gridStations_BeforeCellDeactivate(ByVal e As Object, ByVal l As CancelEventArgs) Handles _limit.KeyPress, gridStations.BeforeCellDeactivate
+   Private Sub gridStations_BeforeCellDeactivate(ByVal e As Object, ByVal l As CancelEventArgs) Handles gridStations.BeforeCellDeactivate
       Try
          ' Cell data is pushed out before the cell loses focus, so an edit is not lost when the
          ' user moves away.

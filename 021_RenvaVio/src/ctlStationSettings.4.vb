@@ -28,7 +28,7 @@ Partial Public Class ctlStationSettings
     Private _key2 As String
 
     Private MouseButton As MouseButtons
-    Private UnhandledExceptionHandler As L337Toolkit.UnexpectedExceptionHandler
+    Private UnhandledExceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlStationSettings")
 
 #Region " My Private Variables "
 
@@ -195,7 +195,7 @@ Partial Public Class ctlStationSettings
     ''' This handler also receives key presses from lvwSSGMembers, but it always moves within
     ''' gridStations.
     ''' </summary>
-    Private Sub gridStations_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gridStations.KeyDown, lvwSSGMembers.KeyDown
+    Private Sub gridStations_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gridStations.KeyDown
         Dim key As String = Nothing
         Try
             If Not gridStations.ActiveCell Is Nothing Then
@@ -404,16 +404,16 @@ Partial Public Class ctlStationSettings
                                     ' afterwards.
                                     If Not bInitFlowAccLevel2 Then
                                         Select Case _Controller.WaterFlowUnits
-                                            Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                            Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                                 _nudMultipleCellsEditor.Minimum = 0
                                                 ' Maximum must be set before Value. A cell value
                                                 ' outside the range makes the Value assignment
                                                 ' throw, and the editor then stays hidden.
                                                 _nudMultipleCellsEditor.Maximum = 1487.666831112D
-                                            Case ControllerEmulation.WaterFlowSetting_e.GallonsPerMinute, ControllerEmulation.WaterFlowSetting_e.LitersPerMinute
+                                            Case ControllerEmulation.WaterFlowSetting_e.GPM, ControllerEmulation.WaterFlowSetting_e.GPH
                                                 _nudMultipleCellsEditor.Minimum = 0
                                                 _nudMultipleCellsEditor.Maximum = 393000
-                                            Case ControllerEmulation.WaterFlowSetting_e.LitersPerSecond
+                                            Case ControllerEmulation.WaterFlowSetting_e.LPM
                                                 _nudMultipleCellsEditor.Minimum = 0
                                                 _nudMultipleCellsEditor.Increment = 0.4D
                                                 _nudMultipleCellsEditor.Maximum = 24791.8D
@@ -431,13 +431,13 @@ Partial Public Class ctlStationSettings
                                 Else
 
                                     Select Case _Controller.WaterFlowUnits
-                                        Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                             _nudMultipleCellsEditor.Minimum = 0
                                             _nudMultipleCellsEditor.Maximum = 1487.666831112D
-                                        Case ControllerEmulation.WaterFlowSetting_e.GallonsPerMinute, ControllerEmulation.WaterFlowSetting_e.LitersPerMinute
+                                        Case ControllerEmulation.WaterFlowSetting_e.GPM, ControllerEmulation.WaterFlowSetting_e.GPH
                                             _nudMultipleCellsEditor.Minimum = 0
                                             _nudMultipleCellsEditor.Maximum = 393000
-                                        Case ControllerEmulation.WaterFlowSetting_e.LitersPerSecond
+                                        Case ControllerEmulation.WaterFlowSetting_e.LPM
                                             _nudMultipleCellsEditor.Minimum = 0
                                             _nudMultipleCellsEditor.Increment = 0.4D
                                             _nudMultipleCellsEditor.Maximum = 24791.8D

@@ -461,13 +461,13 @@ Partial Public Class ctlStationSettings
             ' WaterFlowSetting_e.
             Select Case name
                 Case I18n.GetString("FRMD_GPM_333")
-                    retVal = WaterFlowSetting_e.GallonsPerMinute
+                    retVal = WaterFlowSetting_e.GPM
                 Case I18n.GetString("CTLC_GPH_2147")
-                    retVal = WaterFlowSetting_e.GallonsPerHour
+                    retVal = WaterFlowSetting_e.GPH
                 Case I18n.GetString("MDLD_LPM_382")
-                    retVal = WaterFlowSetting_e.LitresPerMinute
+                    retVal = WaterFlowSetting_e.LPM
                 Case I18n.GetString("CTLC_M3PH_2148")
-                    retVal = WaterFlowSetting_e.CubicMeterPerHour
+                    retVal = WaterFlowSetting_e.M3PH
             End Select
             Return retVal
         Catch ex As Exception
@@ -479,13 +479,13 @@ Partial Public Class ctlStationSettings
             Dim retVal As String
             ' An enum value outside the four listed returns Nothing.
             Select Case val
-                Case WaterFlowSetting_e.GallonsPerMinute
+                Case WaterFlowSetting_e.GPM
                     retVal = I18n.GetString("FRMD_GPM_333")
-                Case WaterFlowSetting_e.GallonsPerHour
+                Case WaterFlowSetting_e.GPH
                     retVal = I18n.GetString("CTLC_GPH_2147")
-                Case WaterFlowSetting_e.LitresPerMinute
+                Case WaterFlowSetting_e.LPM
                     retVal = I18n.GetString("MDLD_LPM_382")
-                Case WaterFlowSetting_e.CubicMeterPerHour
+                Case WaterFlowSetting_e.M3PH
                     retVal = I18n.GetString("CTLC_M3PH_2148")
             End Select
             Return retVal
@@ -518,10 +518,9 @@ Partial Public Class ctlStationSettings
     End Function
 
     ''' <summary>
-    ''' CellChange is routed here too, so ValueChanged is raised on each cell change, not only
-    ''' on row commit. Each call also hides all multi-cell editors.
+    ''' Each call also hides all multi-cell editors.
     ''' </summary>
-    Private Sub AfterRowUpdate(ByVal sender As Object, ByVal arg As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles gridStations.AfterRowUpdate, gridStations.CellChange
+    Private Sub AfterRowUpdate(ByVal sender As Object, ByVal arg As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles gridStations.AfterRowUpdate
 
         Try
             RaiseEvent ValueChanged(Me)
@@ -539,7 +538,7 @@ Partial Public Class ctlStationSettings
     ''' Master valve writes go to _activeDevice as captured in PreSetup. This assumes the
     ''' updated cell belongs to the row that last entered edit mode.
     ''' </summary>
-    Private Sub AfterCellUpdate(ByVal sender As Object, ByVal arg As Infragistics.Win.UltraWinGrid.CellEventArgs) Handles gridStations.AfterCellUpdate, grdSSGs.BeforeExitEditMode, grdSSGs.AfterSelectChange, grdSSGs.AfterRowRegionScroll
+    Private Sub AfterCellUpdate(ByVal sender As Object, ByVal arg As Infragistics.Win.UltraWinGrid.CellEventArgs) Handles gridStations.AfterCellUpdate
         Try
             Select Case arg.Cell.Column.Key
                 Case "Name"

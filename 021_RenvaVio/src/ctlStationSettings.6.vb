@@ -41,7 +41,7 @@ Partial Public Class ctlStationSettings
     '
     ' Handles unexpected exceptions.
     '
-    Private exceptionHandler As UnexpectedExceptionHandler
+    Private exceptionHandler As New UnexpectedExceptionHandler("ctlStationSettings")
 #End Region
 
 #Region "Properties "

@@ -49,7 +49,7 @@ Partial Public Class ctlStationSettings
     Private _ssgInitialDeviceId As Integer
 
     ' Unexpected error handler
-    Private _errorHandler As L337Toolkit.UnexpectedExceptionHandler
+    Private _errorHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlStationSettings")
 
     Private _mode As SSGViewMode
 

@@ -31,7 +31,7 @@ Partial Public Class ctlStationSettings
     Private Spot As CoreFramework.SSG
     Private SSGNumber As Integer
     Private LastMouse As System.Windows.Forms.MouseButtons
-    Private _uue As L337Toolkit.UnexpectedExceptionHandler
+    Private _uue As New L337Toolkit.UnexpectedExceptionHandler("ctlStationSettings")
 
 #End Region
 

@@ -156,7 +156,7 @@ Partial Public Class ctlStationSettings
     ''' Besides running once from the constructor, this also runs on every mouse-up and key-down in
     ''' grdSSGs, so the shared styling is applied again after each of those events.
     ''' </summary>
-    Private Sub ApplyControlStyles() Handles grdSSGs.MouseUp, grdSSGs.KeyDown
+    Private Sub ApplyControlStyles()
         Dim ctl As Control
         Try
             ' Only the direct children of this control are visited by this loop.
@@ -164,7 +164,7 @@ Partial Public Class ctlStationSettings
                 ' The two grids are skipped here because the constructor styles them separately
                 ' through StyleUltraGrid.
                 If Not (ctl Is gridStations Or ctl Is grdSSGs) Then
-                    IMMSControlsSupport.StyleControl(ctl)
+                    IMMSControlsSupport.ApplyControlTheme(ctl)
                 End If
             Next
         Catch ex As Exception

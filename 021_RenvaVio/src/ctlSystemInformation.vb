@@ -99,13 +99,13 @@ Partial Public Class ctlSystemInformation
             Next
 
             'Account, Address, Central Name, Email and Name are restricted to 255 characters, Fax and Phone to 50
-            If Len(_sys.SpecialistAccount) > 255 Then _sys.SpecialistAccount = Left(_sys.SpecialistAccount, 255)
-            If Len(_sys.SpecialistAddress) > 255 Then _sys.SpecialistAddress = Left(_sys.SpecialistAddress, 255)
-            If Len(_sys.SystemName) > 255 Then _sys.SystemName = Left(_sys.SystemName, 255)
-            If Len(_sys.SpecialistEMail) > 255 Then _sys.SpecialistEMail = Left(_sys.SpecialistEMail, 255)
-            If Len(_sys.SpecialistFax) > 50 Then _sys.SpecialistFax = Left(_sys.SpecialistFax, 50)
-            If Len(_sys.SpecialistName) > 255 Then _sys.SpecialistName = Left(_sys.SpecialistName, 255)
-            If Len(_sys.SpecialistPhone) > 50 Then _sys.SpecialistPhone = Left(_sys.SpecialistPhone, 50)
+            If Len(_sys.SpecialistAccount) > 255 Then _sys.SpecialistAccount = Microsoft.VisualBasic.Left(_sys.SpecialistAccount, 255)
+            If Len(_sys.SpecialistAddress) > 255 Then _sys.SpecialistAddress = Microsoft.VisualBasic.Left(_sys.SpecialistAddress, 255)
+            If Len(_sys.SystemName) > 255 Then _sys.SystemName = Microsoft.VisualBasic.Left(_sys.SystemName, 255)
+            If Len(_sys.SpecialistEMail) > 255 Then _sys.SpecialistEMail = Microsoft.VisualBasic.Left(_sys.SpecialistEMail, 255)
+            If Len(_sys.SpecialistFax) > 50 Then _sys.SpecialistFax = Microsoft.VisualBasic.Left(_sys.SpecialistFax, 50)
+            If Len(_sys.SpecialistName) > 255 Then _sys.SpecialistName = Microsoft.VisualBasic.Left(_sys.SpecialistName, 255)
+            If Len(_sys.SpecialistPhone) > 50 Then _sys.SpecialistPhone = Microsoft.VisualBasic.Left(_sys.SpecialistPhone, 50)
 
             ' MaxLength only limits what the user types; it does not apply when Text is set in
             ' code. That is why the stored values are cut above, before they are assigned. Keep
@@ -462,7 +462,7 @@ Partial Public Class ctlSystemInformation
             btnModemTest.Enabled = False
 
             Dim f As Form = FindForm()
-            Dim tmp As ValviRex.mdlDeclarations.ComPortResponse = ValviRex.mdlDeclarations.ComPortResponse.Pass
+            Dim tmp As ValviRex.mdlDeclarations.ComPortResponse = ValviRex.mdlDeclarations.ComPortResponse.CommTestError
             ' The test runs synchronously on the UI thread; both test buttons stay disabled until
             ' it returns.
             ValviRex.mdlShared.CCCLoopTest(SystemData, f, tmp, SystemData.CCCPort)
@@ -533,12 +533,12 @@ Partial Public Class ctlSystemInformation
             If cboSyncInterval.SelectedItem IsNot Nothing Then
                 Dim sw As SyncIntervalWrapper = DirectCast(cboSyncInterval.SelectedItem, SyncIntervalWrapper)
                 SystemData.SyncInterval = sw.Value
-                ' Only OFF disables the start time; every other interval, DAILY included, needs
+                ' Only None disables the start time; every other interval, DAILY included, needs
                 ' it.
                 Select Case sw.Value
                     Case SyncInterval_e.DAILY
                         timeSyncStartTime.Enabled = True
-                    Case SyncInterval_e.OFF
+                    Case SyncInterval_e.None
                         timeSyncStartTime.Enabled = False
                     Case Else
                         timeSyncStartTime.Enabled = True
@@ -554,9 +554,9 @@ Partial Public Class ctlSystemInformation
             If cboAlarmStatusInterval.SelectedItem IsNot Nothing Then
                 Dim sw As AlarmSyncIntervalWrapper = DirectCast(cboAlarmStatusInterval.SelectedItem, AlarmSyncIntervalWrapper)
                 SystemData.AlarmSyncInterval = sw.Value
-                ' Only OFF disables the retrieval time.
+                ' Only UseAutoSync disables the retrieval time.
                 Select Case sw.Value
-                    Case AlarmSyncInterval_e.OFF
+                    Case AlarmSyncInterval_e.UseAutoSync
                         ctltatusAlarmRetrievalTime.Enabled = False
                     Case AlarmSyncInterval_e.DAILY
                         ctltatusAlarmRetrievalTime.Enabled = True
@@ -1140,7 +1140,7 @@ Partial Public Class ctlSystemInformation
                 Case ModemResponses.Ok
                     SET_MODEM_DTR(desiredDTR)
                     Me.cboDTROption.Text = desiredDTR
-                Case ModemResponses.Invalid
+                Case ModemResponses.ERR
                     If String.Compare(desiredDTR, "&D3", True) = 0 Then
                         SET_MODEM_DTR("&D2")
                         Me.cboDTROption.Text = "&D2"

@@ -39,7 +39,7 @@ Public Class ctlcustomManualRules
             End Try
 
             For Each ctl As Control In Me.Controls
-                IMMSControlsSupport.FormatControl(ctl)
+                IMMSControlsSupport.ApplyControlTheme(ctl)
             Next
         Catch thisException As Exception
             cptHandler.HandleException(thisException, True)

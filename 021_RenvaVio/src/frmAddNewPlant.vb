@@ -56,8 +56,8 @@ Public Class frmAddNewPlant
         Try
             m_oPlant = New CustomPlant()
             m_oPlant.IsNewPlant = True
-            m_oPlant.Type = ePlantType.PresidioPlant
-            m_oPlant.Variety = eVariety.Presidio
+            m_oPlant.Type = ePlantType.GRASS
+            m_oPlant.Variety = eVariety.GRASS_FESCUE
             m_oPlant.CustomKc = udKc.Value
             m_oPlant.RootDepth = udRootDepth.Value
             If Not m_oIMMSSystem Is Nothing Then m_oPlant.SystemObj = m_oIMMSSystem
@@ -109,7 +109,7 @@ Public Class frmAddNewPlant
                 strTempString = ETEnumStringConversion.GetPlantTypeString(ptStep)
                 cboType.Items.Add(strTempString)
             Next
-            LoadSupportedVarietyFromPlantType(ePlantType.PresidioPlant)
+            LoadSupportedVarietyFromPlantType(ePlantType.GRASS)
             cboVariety.SelectedIndex = 8
         Catch ex As Exception
             m_unexpectedExceptionHandler.HandleException(ex, True)
@@ -149,7 +149,7 @@ Public Class frmAddNewPlant
             ' zero-length array rather than failing.
             ReDim Preserve resultVtPresidio(idx - 1)
             ReDim Preserve resultVtFenlazo(jdx - 1)
-            If Planttype = ePlantType.PresidioPlant Then
+            If Planttype = ePlantType.GRASS Then
                 cboVariety.Items.Clear()
                 cboVariety.Items.AddRange(resultVtPresidio)
             Else
@@ -362,7 +362,7 @@ Public Class frmAddNewPlant
             cboVariety.Text = ""
             LoadSupportedVarietyFromPlantType(ETEnumStringConversion.GetSelectedPlantType(cboType.SelectedItem.ToString))
             m_oPlant.Type = ETEnumStringConversion.GetSelectedPlantType(cboType.SelectedItem.ToString)
-            If m_oPlant.Type = ePlantType.PresidioPlant Then
+            If m_oPlant.Type = ePlantType.GRASS Then
                 ' Setting the index raises cboVariety_SelectedValueChanged, which writes the
                 ' variety and the reference Kc and root depth. The lists must have at least nine
                 ' and three entries, or the assignment throws into the handler below.

@@ -417,7 +417,7 @@ Public Class frmDisplayList
                     Dim strRepeatType As String
                     ' A repeat type outside these five leaves the repeat column empty.
                     Select Case nonWW.RepeatType
-                        Case CoreFramework.NonWaterWindow.RepeatType_rt.ANNUALLY
+                        Case CoreFramework.NonWaterWindow.RepeatType_rt.Anually
                             strRepeatType = I18n.GetString("FRMD_ANUALLY_1800")
                         Case CoreFramework.NonWaterWindow.RepeatType_rt.DAILY
                             strRepeatType = I18n.GetString("FRMD_DAILY_1801")
@@ -812,7 +812,7 @@ Public Class frmDisplayList
             Dim stationeventsList As New EMUSubEvents
 
             'possible sort options
-            Me.lvwInformation.Sorting = SortOrder.None
+            Me.lvwInformation.Sorting = System.Windows.Forms.SortOrder.None
 
             Dim itemList As ControllerEmulation.IrrigationPrintItems
             Dim itemToDataSource As ControllerEmulation.IrrigationPrintItem
@@ -915,7 +915,7 @@ Public Class frmDisplayList
                                 Case FlowUnit_e.Gallons
                                     defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
 
-                                    If theValue.WaterFlowSetting = WaterFlowSetting_e.IntelliFlow Then
+                                    If theValue.WaterFlowSetting = WaterFlowSetting_e.GPH Then
 
                                         ' Here the seconds are multiplied directly and the 1/60
                                         ' factor does the minute conversion. For example, 1800
@@ -953,7 +953,7 @@ Public Class frmDisplayList
                                     FlowString = I18n.GetString("CTLA_MHR_1270")
                                 Case FlowUnit_e.Gallons
                                     defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
-                                    If theValue.WaterFlowSetting = WaterFlowSetting_e.IntelliFlow Then
+                                    If theValue.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                                         ConvFactor = 1
                                         FlowString = "gpm"
 
@@ -1063,7 +1063,7 @@ Public Class frmDisplayList
         Dim theStation As CoreFramework.Station
         Dim theSSG As CoreFramework.SSG
         Try
-            Me.lvwInformation.Sorting = SortOrder.None
+            Me.lvwInformation.Sorting = System.Windows.Forms.SortOrder.None
 
             If Me.DataSource Is Nothing Then
                 Return New ArrayList
@@ -1211,7 +1211,7 @@ Public Class frmDisplayList
                                         FlowString = I18n.GetString("CTLA_MHR_1270")
                                     Case FlowUnit_e.Gallons
                                         defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
-                                        If theStationActivity.WaterFlowSetting = WaterFlowSetting_e.IntelliFlow Then
+                                        If theStationActivity.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                                             ConvFactor = 1.0 / 60
 
                                             FlowString = "gpm"
@@ -1240,7 +1240,7 @@ Public Class frmDisplayList
                                         FlowString = I18n.GetString("CTLA_MHR_1270")
                                     Case FlowUnit_e.Gallons
                                         defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
-                                        If theStationActivity.WaterFlowSetting = WaterFlowSetting_e.IntelliFlow Then
+                                        If theStationActivity.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                                             ConvFactor = 1.0
 
                                             FlowString = "gpm"
@@ -1433,7 +1433,7 @@ Public Class frmDisplayList
             End If
 
 
-            Dim compareObject As New AlphabetLvwSorter()
+            Dim compareObject As New ListViewItemComparer()
             compareObject.ColumnNumber = e.Column
             compareObject.SortOrder = order
             compareObject.ObjectIsDate = blnIsDate

@@ -168,8 +168,8 @@ Public Class frmEditPlantTypes
             ' mNewPlant.Name. The literal 0 goes through a temporary. The result is ignored
             ' because the name is never empty here.
             CheckDuplicatePlantName(mNewPlant.Name, 0)
-            mNewPlant.Type = ePlantType.Field
-            mNewPlant.Variety = eVariety.Cotton
+            mNewPlant.Type = ePlantType.GRASS
+            mNewPlant.Variety = eVariety.GRASS_CUSTOM
             mNewPlant.CustomKc = 0.7
             mNewPlant.RootDepth = 0.5
             mPlants.Add(mNewPlant)
@@ -643,7 +643,7 @@ Public Class frmEditPlantTypes
                     Dim aText As String
                     If Me._SelectedPlant Is Nothing Then Exit Sub
                     Select Case Me._SelectedPlant.Type
-                        Case ePlantType.Field
+                        Case ePlantType.GRASS
                             'no trees in menu 
                             For Each aVariety As eVariety In [Enum].GetValues(GetType(eVariety))
                                 ' Varieties below 100 are the field varieties. This boundary must
@@ -739,20 +739,20 @@ Public Class frmEditPlantTypes
                     'set the selected 's variety
                     Me._SelectedPlant.Type = mEnumConversion.GetSelectedPlantType(e.Cell.Text)
                     ' Keeps Variety inside the range of the new Type. A field plant with a variety
-                    ' of 100 or more becomes Corn, and any other type with a variety from 0 to 99
-                    ' becomes OrchardII.
+                    ' of 100 or more becomes GRASS_CUSTOM, and any other type with a variety from 0 to 99
+                    ' becomes PLANT_CUSTOM.
                     Select Case Me._SelectedPlant.Type
-                        Case ePlantType.Field
+                        Case ePlantType.GRASS
                             Select Case Me._SelectedPlant.Variety
                                 Case 0 To 99
                                     'already a field variety
                                 Case Else
-                                    Me._SelectedPlant.Variety = eVariety.Corn
+                                    Me._SelectedPlant.Variety = eVariety.GRASS_CUSTOM
                             End Select
                         Case Else
                             Select Case Me._SelectedPlant.Variety
                                 Case 0 To 99
-                                    Me._SelectedPlant.Variety = eVariety.OrchardII
+                                    Me._SelectedPlant.Variety = eVariety.PLANT_CUSTOM
                             End Select
 
                     End Select

@@ -140,7 +140,7 @@ Public Class frmImportRetrievedControllers
                 newCtrlSSG.MasterValve = oldCtrlSSG.MasterValve
                 newCtrlSSG.MasterValve2 = oldCtrlSSG.MasterValve2
                 newCtrlSSG.Controller = controller
-                newCtrlSSG.WaterFlowUnits = oldCtrlSSG.WaterFlowUnits
+                newCtrlSSG.WaterFlowUnit = oldCtrlSSG.WaterFlowUnit
                 newCtrlSSG.WaterFlow = oldCtrlSSG.WaterFlow
                 newCtrlSSG.WaterFlowSetting = oldCtrlSSG.WaterFlowSetting
                 newCtrlSSG.CycleTime = oldCtrlSSG.CycleTime
@@ -206,7 +206,7 @@ Public Class frmImportRetrievedControllers
                         newCtrlStation.Controller = controller
                         newCtrlStation.Name = oldCtrlStation.Name
                         newCtrlStation.WaterFlowSetting = oldCtrlStation.WaterFlowSetting
-                        newCtrlStation.WaterFlowUnits = oldCtrlStation.WaterFlowUnits
+                        newCtrlStation.WaterFlowUnit = oldCtrlStation.WaterFlowUnit
                         newCtrlStation.WaterFlow = oldCtrlStation.WaterFlow
                         newCtrlStation.MasterValve = oldCtrlStation.MasterValve
                         newCtrlStation.CycleTime = oldCtrlStation.CycleTime
@@ -250,7 +250,7 @@ Public Class frmImportRetrievedControllers
                         newCtrlStation.Controller = controller
                         newCtrlStation.Name = controllerData_stationACC.Name
                         newCtrlStation.WaterFlowSetting = controllerData_stationACC.WaterFlowSetting
-                        newCtrlStation.WaterFlowUnits = controllerData_stationACC.WaterFlowUnits
+                        newCtrlStation.WaterFlowUnit = controllerData_stationACC.WaterFlowUnit
                         newCtrlStation.WaterFlow = controllerData_stationACC.WaterFlow
                         newCtrlStation.MasterValve = controllerData_stationACC.MasterValve
                         newCtrlStation.CycleTime = controllerData_stationACC.CycleTime
@@ -279,7 +279,7 @@ Public Class frmImportRetrievedControllers
                         newctrlStation.Controller = controller
                         newctrlStation.Name = controllerData_stationAcc.Name
                         newctrlStation.WaterFlowSetting = controllerData_stationAcc.WaterFlowSetting
-                        newctrlStation.WaterFlowUnits = controllerData_stationAcc.WaterFlowUnits
+                        newctrlStation.WaterFlowUnit = controllerData_stationAcc.WaterFlowUnit
                         newctrlStation.WaterFlow = controllerData_stationAcc.WaterFlow
                         newctrlStation.MasterValve = controllerData_stationAcc.MasterValve
                         newctrlStation.CycleTime = controllerData_stationAcc.CycleTime
@@ -307,7 +307,7 @@ Public Class frmImportRetrievedControllers
                         newCtrlStation.Controller = controller
                         newCtrlStation.Name = controllerData_stationACC.Name
                         newCtrlStation.WaterFlowSetting = controllerData_stationACC.WaterFlowSetting
-                        newCtrlStation.WaterFlowUnits = controllerData_stationACC.WaterFlowUnits
+                        newCtrlStation.WaterFlowUnit = controllerData_stationACC.WaterFlowUnit
                         newCtrlStation.WaterFlow = controllerData_stationACC.WaterFlow
                         newCtrlStation.MasterValve = controllerData_stationACC.MasterValve
                         newCtrlStation.CycleTime = controllerData_stationACC.CycleTime
@@ -361,7 +361,7 @@ Public Class frmImportRetrievedControllers
                             .StationDevice = CType(controller.StationList.Item(controllerData_Prog1.Runtimes(cnt).StationDevice.LocalID - 1), Station)
                             .Program = program1
                             .Duration = controllerData_Prog1.Runtimes(cnt).Duration
-                            .ProgramNumber = controllerData_Prog1.ProgramIndex
+                            .ProgramIndex = controllerData_Prog1.ProgramIndex
                             .SetDS(DataStatus_e.Loaded)
                         End With
                     Next
@@ -371,7 +371,7 @@ Public Class frmImportRetrievedControllers
                             .StationDevice = CType(controller.SSGList.Item(controllerData_Prog1.RuntimesSSGs(cnt).StationDevice.LocalID - 1), SSG)
                             .Program = program1
                             .Duration = controllerData_Prog1.RuntimesSSGs(cnt).Duration
-                            .ProgramNumber = controllerData_Prog1.ProgramIndex
+                            .ProgramIndex = controllerData_Prog1.ProgramIndex
                             .SetDS(DataStatus_e.Loaded)
                         End With
                     Next
@@ -387,7 +387,7 @@ Public Class frmImportRetrievedControllers
                         rt1.StationDevice = CType(controller.StationList.Item(controllerData_Prog1.Runtimes(cnt).StationDevice.LocalID - 1), Station)
                         rt1.Program = program1
                         rt1.Duration = controllerData_Prog1.Runtimes(cnt).Duration
-                        rt1.ProgramNumber = controllerData_Prog1.ProgramIndex
+                        rt1.ProgramIndex = controllerData_Prog1.ProgramIndex
                         rt1.SetDS(DataStatus_e.Loaded)
                     Next
 
@@ -396,7 +396,7 @@ Public Class frmImportRetrievedControllers
                             .StationDevice = CType(controller.SSGList.Item(controllerData_Prog1.RuntimesSSGs(cnt).StationDevice.LocalID - 1), SSG)
                             .Program = program1
                             .Duration = controllerData_Prog1.RuntimesSSGs(cnt).Duration
-                            .ProgramNumber = controllerData_Prog1.ProgramIndex
+                            .ProgramIndex = controllerData_Prog1.ProgramIndex
                             .SetDS(DataStatus_e.Loaded)
                         End With
                     Next
@@ -412,7 +412,7 @@ Public Class frmImportRetrievedControllers
                         rt2.StationDevice = CType(controller.StationList.Item(controllerData_Prog1.Runtimes(i).StationDevice.LocalID - 1), Station)
                         rt2.Program = program1
                         rt2.Duration = controllerData_Prog1.Runtimes(i).Duration
-                        rt2.ProgramNumber = controllerData_Prog1.ProgramIndex
+                        rt2.ProgramIndex = controllerData_Prog1.ProgramIndex
                         ' New runtime IDs come from the site's RuntimeSta counter, and the
                         ' runtimes are marked Inserted.
                         controller.Site.System.NextID(TableType.RuntimeSta) += 1
@@ -429,7 +429,7 @@ Public Class frmImportRetrievedControllers
                             .StationDevice = CType(controller.StationList.Item(controllerData_Prog1.Runtimes(cnt).StationDevice.LocalID - 1), Station)
                             .Program = program1
                             .Duration = controllerData_Prog1.Runtimes(cnt).Duration
-                            .ProgramNumber = controllerData_Prog1.ProgramIndex
+                            .ProgramIndex = controllerData_Prog1.ProgramIndex
                             .SetDS(DataStatus_e.Loaded)
                         End With
                     Next
@@ -439,7 +439,7 @@ Public Class frmImportRetrievedControllers
                             .StationDevice = CType(controller.SSGList.Item(controllerData_Prog1.RuntimesSSGs(cnt).StationDevice.LocalID - 1), SSG)
                             .Program = program1
                             .Duration = controllerData_Prog1.RuntimesSSGs(cnt).Duration
-                            .ProgramNumber = controllerData_Prog1.ProgramIndex
+                            .ProgramIndex = controllerData_Prog1.ProgramIndex
                             .SetDS(DataStatus_e.Loaded)
                         End With
                     Next
@@ -515,9 +515,9 @@ Public Class frmImportRetrievedControllers
             If controllerData Is Nothing Then Exit Sub
             If Not controller.ETSource Is Nothing Then
                 If controller.IsETSource Then
-                    controller.RainShreshold = CDbl(controllerData.RAW_ETUsage.RainThreshold)
-                    controller.TempShreshold = CDbl(controllerData.RAW_ETUsage.TempThreshold)
-                    controller.WindShreshhold = CDbl(controllerData.RAW_ETUsage.WindThreshold)
+                    controller.Rainthreshold = CDbl(controllerData.RAW_ETUsage.RainThreshold)
+                    controller.Tempthreshold = CDbl(controllerData.RAW_ETUsage.TempThreshold)
+                    controller.Windthreshold = CDbl(controllerData.RAW_ETUsage.WindThreshold)
                 End If
                 ControllerBase.UpdateControllerProgramsForET(controller)
             End If

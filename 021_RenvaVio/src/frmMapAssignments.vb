@@ -10,7 +10,7 @@ Public Class frmMapAssignments
 
     Private WithEvents _systemReference As IMMSSystem
 
-    Public Property SystemReference() As IMMSSystem Implements IMapTranslation.SystemReference
+    Public Property SystemReference() As IMMSSystem
         Get
             Return _systemReference
         End Get

@@ -54,14 +54,14 @@ Public Class frmWaterWindowProperties
     End Sub
 
     ''' <summary>
-    ''' This is Shadows rather than Overrides, so a call through a Form reference reaches the base
-    ''' ShowDialog and skips loading the controller and window into the form.
+    ''' An overload of the base ShowDialog: the plain ShowDialog() skips loading the controller into
+    ''' the form.
     ''' </summary>
-    Public Shadows Sub ShowDialog(ByRef ctrl As ControllerBase)
+    Public Overloads Function ShowDialog(ByRef ctrl As ControllerBase) As DialogResult
         m_ctlr = ctrl
         FillFrmFromObject()
-        MyBase.ShowDialog()
-    End Sub
+        Return MyBase.ShowDialog()
+    End Function
 
     Public Property Controller() As ControllerBase
         Get

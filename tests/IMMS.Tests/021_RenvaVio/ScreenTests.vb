@@ -1,0 +1,137 @@
+Imports ControllerEmulation
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports Xunit
+
+' The screens of RenvaVio on a system built in memory: what they show is computed from its
+' controllers. No database is reached (the connection string is left unset, so each read fails
+' at once and the screen shows what the objects hold).
+Public Class ScreenTests
+
+    Private Shared Function BuildAccSystem(ByVal unit As FlowUnit_e, ByVal controllerCount As Integer) As IMMSSystem
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = unit, .SystemName = "Sys", .SystemSites = New Sites}
+        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .SiteName = "North"}
+        sys.SystemSites.Add(site)
+        For i As Integer = 1 To controllerCount
+            Dim ctlr As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations, _
+                .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = i, .ControllerName = "C" & i}
+            site.SiteControllers.Add(ctlr)
+        Next
+        Return sys
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+        Return CType(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub FlowSummaryTotalsAreTheMarkedControllersInTheSystemUnit()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Liters, 2)
+        Dim c1 As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        Dim c2 As ACCController = CType(sys.SystemSites(0).SiteControllers(1), ACCController)
+        c1.FlowTotalsOtherDay = New Single() {100, 200, 300, 400, 500, 600, 700, 800}
+        c2.FlowTotalsOtherDay = New Single() {10, 20, 30, 40, 50, 60, 70, 80}
+
+        Using report As New RenvaVio.ctlACCFlowSummaryReport
+            report.SystemObject = sys
+            Dim tree As TreeView = Find(Of TreeView)(report, "tvwSystem")
+            Dim update As Button = Find(Of Button)(report, "btnUpdate")
+            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(report, "gridACCFlowTotals")
+
+            ' Checking the system checks every controller below it.
+            update.PerformClick()
+            Dim rows As RenvaVio.ACCFlowSummaryItems = CType(grid.DataSource, RenvaVio.ACCFlowSummaryItems)
+            Assert.Equal(110 * 3.785, rows(0).Today, 2)
+            Assert.Equal(880 * 3.785, rows(0).LastYear, 2)
+
+            ' An unchecked controller drops out of the totals.
+            tree.Nodes(0).Nodes(0).Nodes(1).Checked = False
+            update.PerformClick()
+            rows = CType(grid.DataSource, RenvaVio.ACCFlowSummaryItems)
+            Assert.Equal(100 * 3.785, rows(0).Today, 2)
+            Assert.False(c2.MarkedForFlowSummary)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ETValuesShowTheControllersETInTheSystemUnitAndItsSource()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Liters, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ctlr.ETandRainRetrievalPoint = New SharedLib.ACCETandRainRetrievalPoint With {.LastETAccumulation = 0.5}
+        ctlr.ETRate24Hour = 0.2
+
+        Using screen As New RenvaVio.ctlETandRainValues
+            screen.Controller = ctlr
+            screen.Populate()
+            ' Inches are shown as millimetres; the translation table is not loaded, so unit texts
+            ' show as their keys.
+            Assert.Equal("12.7 CTLE_MM_1410", Find(Of Label)(screen, "lblLastETAccumulationValue").Text)
+            Assert.Equal(5.08D, Find(Of NumericUpDown)(screen, "ud24ManualETRate").Value)
+            ' A controller without an ET source says so, and takes no values of its own.
+            Assert.Equal("CTLE_THISCON_1425", Find(Of Label)(screen, "lblAssignmentMessage").Text)
+            Assert.False(Find(Of Control)(screen, "pnlValues").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ETSettingsShowEachStationsPrecipAndDeficitInTheSystemUnit()
+        For Each unit As FlowUnit_e In New FlowUnit_e() {FlowUnit_e.English, FlowUnit_e.Liters}
+            Dim sys As IMMSSystem = BuildAccSystem(unit, 1)
+            Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
+            sys.PlantsObj = New Plants
+            sys.PlantsObj.Add(plant)
+            Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+            Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.25, .Efficiency = 0.7, .PctETAdjustment = 100}
+            ctlr.StationList.Add(sta)
+
+            Using screen As New RenvaVio.ctlETSettings
+                screen.Controller = ctlr
+                screen.Populate()
+                Dim row As ETSettingsItem = CType(screen.grdETSettings.DataSource, ETSettingsItems)(0)
+                If unit = FlowUnit_e.English Then
+                    Assert.Equal("1.5", row.Precip)
+                    Assert.Equal("0.25", row.Deficit)
+                Else
+                    ' Metric systems show inches as millimetres.
+                    Assert.Equal("38.1", row.Precip)
+                    Assert.Equal("6.35", row.Deficit)
+                End If
+                Assert.Equal("Turf", row.PlantType)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OverviewReportListsNonWaterWindowsOnlyWhenTheirFilterIsOn()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.English, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ' Built as a load from the database builds it, so no change is flagged.
+        SharedLib.LoadStatusManager.IsLoading = True
+        Try
+            Dim prog As New IMSCore.CoreFramework.ACCProgram(ctlr, 1)
+            prog.NonWaterWindowACC = New NonWaterWindowACC With {.Program = prog, .InUse = True, .ReferenceDate = Today, _
+                .StartTime = Today.AddHours(6), .EndTime = Today.AddHours(8), .Note = "mowing"}
+            ctlr.ProgramsList.Add(prog)
+        Finally
+            SharedLib.LoadStatusManager.IsLoading = False
+        End Try
+
+        Using overview As New RenvaVio.ctlOverviewCalendar
+            overview.IsReport = True
+            overview.System_IMMS = sys
+            Find(Of TreeView)(overview, "tvwOverview").Nodes(0).Nodes(0).Nodes(0).Checked = True
+            Find(Of DateTimePicker)(overview, "dtpEnddate").Value = Today.AddDays(3)
+            Find(Of DateTimePicker)(overview, "dtpStartDate").Value = Today.AddDays(-3)
+            Dim report As ListView = Find(Of ListView)(overview, "lvwReport")
+
+            overview.Filters = New IMSCore.OverviewFilters With {.WaterFilter = False, .AlarmFilter = False, .NotesFilter = False, .NonWaterWindowFilter = True}
+            overview.DisplayReport()
+            Assert.Equal(1, report.Items.Count)
+
+            overview.Filters.NonWaterWindowFilter = False
+            overview.DisplayReport()
+            Assert.Equal(0, report.Items.Count)
+        End Using
+    End Sub
+
+End Class
