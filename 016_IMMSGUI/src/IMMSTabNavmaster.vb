@@ -217,11 +217,11 @@ Public Class IMMSTabNavmaster
                                 site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.22712470704)
                             Case ControllerEmulation.WaterFlowSetting_e.LPM
                                 site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.06)
-                            Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                            Case ControllerEmulation.WaterFlowSetting_e.M3PH
                         End Select
                         ' The site unit is rewritten after scaling, and its controllers then take
                         ' this same unit.
-                        site.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                        site.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.M3PH
                         siteUnits = site.WaterFlowUnits
                         For Each ctrl As IMSCore.CoreFramework.ControllerBase In site.SiteControllers
                             ' Each controller is scaled from its own stored unit, which may differ
@@ -233,7 +233,7 @@ Public Class IMMSTabNavmaster
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 0.22712470704)
                                 Case ControllerEmulation.WaterFlowSetting_e.LPM
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 0.06)
-                                Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                Case ControllerEmulation.WaterFlowSetting_e.M3PH
                             End Select
                             ctrl.WaterFlowUnits = siteUnits
                             ' Station flows are converted only under conventional sites. Other
@@ -243,15 +243,15 @@ Public Class IMMSTabNavmaster
                                     Select Case stn.WaterFlowSetting
                                         Case ControllerEmulation.WaterFlowSetting_e.GPH
                                             stn.WaterFlow = CSng(stn.WaterFlow * 0.003785411784)
-                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
                                         Case ControllerEmulation.WaterFlowSetting_e.GPM
                                             stn.WaterFlow = CSng(stn.WaterFlow * 0.22712470704)
-                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
                                         Case ControllerEmulation.WaterFlowSetting_e.LPM
                                             stn.WaterFlow = CSng(stn.WaterFlow * 0.06)
-                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
-                                        Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
-                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
+                                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
+                                            stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH
                                     End Select
                                 Next
                             End If
@@ -264,7 +264,7 @@ Public Class IMMSTabNavmaster
                                 ' 0.2642007926 is 1/3.785, the inverse of the LPM factor.
                                 ' 4.40286753930247 is 1/0.22712470704, e.g. 10 m³/h ≈ 44.03 GPM.
                                 site.MaxWaterFlow = CSng(site.MaxWaterFlow * 0.2642007926023778)
-                            Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                            Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                 site.MaxWaterFlow = CSng(site.MaxWaterFlow * 4.40286753930247)
                         End Select
                         site.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.GPM
@@ -275,7 +275,7 @@ Public Class IMMSTabNavmaster
                                 Case ControllerEmulation.WaterFlowSetting_e.GPM
                                 Case ControllerEmulation.WaterFlowSetting_e.LPM
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 0.2642007926023778)
-                                Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 4.40286753930247)
                             End Select
                             ctrl.WaterFlowUnits = siteUnits
@@ -287,7 +287,7 @@ Public Class IMMSTabNavmaster
                                         Case ControllerEmulation.WaterFlowSetting_e.LPM
                                             stn.WaterFlow = CSng(stn.WaterFlow * 0.2642007926023778)
                                             stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPM
-                                        Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                             stn.WaterFlow = CSng(stn.WaterFlow * 4.40286753930247)
                                             stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPM
                                     End Select
@@ -304,7 +304,7 @@ Public Class IMMSTabNavmaster
                             Case ControllerEmulation.WaterFlowSetting_e.GPM
                                 site.MaxWaterFlow = CSng(site.MaxWaterFlow * 3.785)
                             Case ControllerEmulation.WaterFlowSetting_e.LPM
-                            Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                            Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                 site.MaxWaterFlow = CSng(site.MaxWaterFlow * 16.6666666666667)
                         End Select
                         site.WaterFlowUnits = ControllerEmulation.WaterFlowSetting_e.LPM
@@ -316,7 +316,7 @@ Public Class IMMSTabNavmaster
                                 Case ControllerEmulation.WaterFlowSetting_e.GPM
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 3.785)
                                 Case ControllerEmulation.WaterFlowSetting_e.LPM
-                                Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 16.6666666666667)
                             End Select
                             ctrl.WaterFlowUnits = siteUnits
@@ -330,7 +330,7 @@ Public Class IMMSTabNavmaster
                                             stn.WaterFlow = CSng(stn.WaterFlow * 3.785)
                                             stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM
                                         Case ControllerEmulation.WaterFlowSetting_e.LPM
-                                        Case ControllerEmulation.WaterFlowSetting_e.CubicMetersPerHour
+                                        Case ControllerEmulation.WaterFlowSetting_e.M3PH
                                             stn.WaterFlow = CSng(stn.WaterFlow * 16.6666666666667)
                                             stn.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.LPM
                                     End Select

@@ -42,6 +42,18 @@ Public Class frmLoginMonsta
 #End Region
 
 #Region "Methods"
+    ''' <summary>
+    ''' Shows the login dialog for an administrator or a program user; validateOldPassword says
+    ''' whether the old password must be given.
+    ''' </summary>
+    Public Overloads Function ShowDialog(ByVal isAdministrator As Boolean, ByVal validateOldPassword As Boolean) As DialogResult
+        me_UserType = If(isAdministrator, EnumUserType.clsImmsAdministrator, EnumUserType.clsImmsUser)
+        mb_validateOldPassword = validateOldPassword
+        mss_DefaultSize = Me.Size
+        LoadPasswordHintCheckbox()
+        Return Me.ShowDialog()
+    End Function
+
     Private Function LoadPasswordHintCheckbox() As Boolean
         Try
             Dim hlpr As New LoginHelperElf(Me.LoginManager)

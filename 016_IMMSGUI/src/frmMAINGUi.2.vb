@@ -193,7 +193,7 @@ Partial Public Class frmMainGUI
             Me.mnuConfiguration.Visible = False
 
             _ctlUltraReportPrinter = New ctlUltraReportPrinter
-            _controllerEmulatorHandler = New IMSCore.IMMSDelegates.ControllerEmulatorDelegate(AddressOf EmulatorCommand)
+            _controllerEmulatorHandler = New IMSCore.IMMSDelegates.ControllerEmulatorDelegate(AddressOf RunControllerEmulation)
 
 
             tlbMain.Visible = False

@@ -134,11 +134,11 @@ Partial Public Class frmMainGUI
 
                     ' A ReportType other than these three publishes no file, but the open step
                     ' below still runs on ReportPath.
-                    If reportOptions.ReportType = ControllerReportType.PDF Then
+                    If reportOptions.ReportType = ControllerReportType.PDFReport Then
                         _report.Publish(reportOptions.ReportPath, Rpt.FileFormat.PDF)
-                    ElseIf reportOptions.ReportType = ControllerReportType.XPSFixed Then
+                    ElseIf reportOptions.ReportType = ControllerReportType.PlainText Then
                         _report.Publish(reportOptions.ReportPath, CType(2, Rpt.FileFormat))
-                    ElseIf reportOptions.ReportType = ControllerReportType.XPS Then
+                    ElseIf reportOptions.ReportType = ControllerReportType.XPSReport Then
                         _report.Publish(reportOptions.ReportPath, Rpt.FileFormat.XPS)
                     End If
 
@@ -374,24 +374,24 @@ Partial Public Class frmMainGUI
                     End If
 
                 Case IMMSMenuCommand_e.ViewPrograms
-                    DoMainToolBarComm(GUIMainToolBar_gui.programbutton)
+                    DoSelectMenuCommand(GUIMainToolBar_gui.programbutton)
                     handled = True
 
                 Case IMMSMenuCommand_e.ViewOverview
-                    DoMainToolBarComm(GUIMainToolBar_gui.overviewbutton)
+                    DoSelectMenuCommand(GUIMainToolBar_gui.overviewbutton)
                     ovwOverview.SelectAndCheckRelatedNode(ltvLeftTree.IMMSSelected)
                     handled = True
 
                 Case IMMSMenuCommand_e.ViewAlarms
                     ' The filters are set to alarms only and applied before switching to the
                     ' report view, so that view opens already filtered.
-                    DoMainToolBarComm(GUIMainToolBar_gui.overviewbutton)
+                    DoSelectMenuCommand(GUIMainToolBar_gui.overviewbutton)
                     _overviewFilters.AlarmFilter = True
                     _overviewFilters.WaterFilter = False
                     _overviewFilters.NonWaterWindowFilter = False
                     _overviewFilters.NotesFilter = False
                     ovwOverview.Filters = _overviewFilters
-                    DoMainToolBarComm(GUIMainToolBar_gui.reportbutton)
+                    DoSelectMenuCommand(GUIMainToolBar_gui.reportbutton)
                     ovwOverview.SelectAndCheckRelatedNode(ltvLeftTree.IMMSSelected)
                     handled = True
 
@@ -436,18 +436,18 @@ Partial Public Class frmMainGUI
                     Select Case node.IMMSItem.IMMSType
                         Case IMMSCommandType_e.System
                             _commandType = IMMSCommandType_e.System
-                            DoMainToolBarComm(GUIMainToolBar_gui.programbutton)
+                            DoSelectMenuCommand(GUIMainToolBar_gui.programbutton)
                             tabSystemProgramming.Tabs(1).Selected = True
                         Case IMMSCommandType_e.Site
                             _commandType = IMMSCommandType_e.Site
-                            DoMainToolBarComm(GUIMainToolBar_gui.programbutton)
+                            DoSelectMenuCommand(GUIMainToolBar_gui.programbutton)
                             tabSiteProgramming.Tabs(1).Selected = True
                         Case IMMSCommandType_e.Controller
                             _commandType = IMMSCommandType_e.Controller
                             ' In home mode the toolbar command is run directly; otherwise it goes
                             ' through the toolbar click path.
                             If ltvLeftTree.HomeMode Then
-                                DoMainToolBarComm(GUIMainToolBar_gui.programbutton)
+                                DoSelectMenuCommand(GUIMainToolBar_gui.programbutton)
                             Else
                                 HandleToolBarClick(GUIMainToolBar_gui.programbutton)
                             End If
@@ -458,13 +458,13 @@ Partial Public Class frmMainGUI
                 Case IMMSMenuCommand_e.Add
                     ' The node is passed to the toolbar command first, then the click is handled,
                     ' then the toolbar is customized for the chosen button.
-                    DoMainToolBarComm(GUIMainToolBar_gui.addbutton, node)
+                    processControllerAddorDelete(GUIMainToolBar_gui.addbutton, node)
                     HandleToolBarClick(GUIMainToolBar_gui.addbutton)
                     _toolbarmgr.CustomizeMainToolbar(GUIMainToolBar_gui.addbutton)
                     handled = True
 
                 Case IMMSMenuCommand_e.Delete
-                    DoMainToolBarComm(GUIMainToolBar_gui.deletebutton, node)
+                    processControllerAddorDelete(GUIMainToolBar_gui.deletebutton, node)
                     HandleToolBarClick(GUIMainToolBar_gui.deletebutton)
                     _toolbarmgr.CustomizeMainToolbar(GUIMainToolBar_gui.deletebutton)
                     handled = True
@@ -494,10 +494,10 @@ Partial Public Class frmMainGUI
             If command.Command = IMMSMenuCommand_e.FlowDetail Then
                 ' The flow summary view is shown before it is initialized for the node's
                 ' controller.
-                ShowFlowSummaryReport()
+                DisplayFlowSummaryReport()
                 ctlACCFlowSummaryReport1.InitializeForFlowDetail(CType(node.IMMSItem, ACCController))
             Else
-                CommandHandlers.ExecuteCommand(command, _Priam, node, New CommandHandlers.CommandCallback(AddressOf OnCommandCompleted), True, ControllerType_e.None, "", 0)
+                CommandHandlers.ExecuteCommand(command, _Priam, node, New CommandHandlers.CommandCallback(AddressOf HandleMenuToolbarCommand_), True, ControllerType_e.None, "", 0)
             End If
         End If
 

@@ -52,7 +52,7 @@ Partial Public Class frmMainGUI
                 Case "Controller Scheduling"
                     If (CtlProgramming1.Controller Is Nothing) Then
                     Else
-                        CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.NewControlObject)
+                        CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.All)
                         mdlApplicationFeatures.ApplicationFeaturesManager.ApplicationSubScreen = ApplicationSubScreen_e.normal
                     End If
 
@@ -108,7 +108,7 @@ Partial Public Class frmMainGUI
                 Me.Invoke(New ClosePanelCallback(AddressOf PopulateAllPanels))
                 Exit Sub
             End If
-            CtlProgramming1.Populate()
+            CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.All)
             ctlSelectedObjectContainer1.Populate()
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
@@ -123,10 +123,10 @@ Partial Public Class frmMainGUI
         End Try
     End Sub
 
-    Private Sub _bckMng_PerformBackup(ByVal sender As Object) Handles _bckMng.PerformBackup
+    Private Sub _bckMng_PerformBackup(ByVal sender As Object)
 
         Try
-            CtlProgramming1.Populate()
+            CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.All)
 
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
@@ -308,7 +308,7 @@ Partial Public Class frmMainGUI
                                     _settings.ControllerAddress = MinimumControllerAddress
                                     _settings.ActiveDatabasePath = mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName & ".mdf"
                                     _Priam.DatabasePath = mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName & ".mdf"
-                                    If updateDBOnLoad(mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName) Then
+                                    If OpenSQLDB(mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName) Then
                                         IMSCore.CoreFramework.DatabaseFunctions.SaveSettingsXML(_settings, _Priam)
                                     End If
                                 End If
@@ -355,7 +355,7 @@ Partial Public Class frmMainGUI
                                     _settings.ControllerAddress = MinimumControllerAddress
                                     _settings.ActiveDatabasePath = mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName & ".mdf"
                                     _Priam.DatabasePath = mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName & ".mdf"
-                                    If updateDBOnLoad(mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName) Then
+                                    If OpenSQLDB(mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName) Then
                                         IMSCore.CoreFramework.DatabaseFunctions.SaveSettingsXML(_settings, _Priam)
                                     End If
                                 End If
@@ -391,7 +391,7 @@ Partial Public Class frmMainGUI
                         ' An existing settings object is kept and only its fields below are
                         ' overwritten.
                         If _settings Is Nothing Then
-                            _settings = New ImmsSettings(mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName, strDBPath, 1, sCultureName)
+                            _settings = New ImmsSettings With {.ActiveDatabaseName = mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName, .ActiveDatabasePath = strDBPath, .ControllerAddress = 1, .Culture = sCultureName}
                         End If
                         _settings.ActiveDatabaseName = mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName
                         _settings.ControllerAddress = MinimumControllerAddress
@@ -399,7 +399,7 @@ Partial Public Class frmMainGUI
                         _settings.Culture = sCultureName
                         ' The database path is assigned and the settings are saved only if the
                         ' database update succeeds.
-                        If updateDBOnLoad(mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName) Then
+                        If OpenSQLDB(mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName) Then
                             _Priam.DatabasePath = strDBPath
 
                             IMSCore.CoreFramework.DatabaseFunctions.SaveSettingsXML(_settings, _Priam)
@@ -481,7 +481,7 @@ Partial Public Class frmMainGUI
                 Exit Sub
             End If
             ltvLeftTree.GetAndSelectSystemNode()
-            ProcessToolBarButton(IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
+            DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
         End Try

@@ -35,7 +35,7 @@ Partial Public Class frmMainGUI
     ''' <param name="sender">Object that invokes event</param>
     ''' <param name="e">Event arguments</param>
     ''' <remarks></remarks>
-    Private Sub RestoreWindowLayout(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RestoreWindowLayout(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Try
                 If File.Exists(ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Settings.xml") = False Then
@@ -139,9 +139,9 @@ Partial Public Class frmMainGUI
             Select Case dbc.DoesSQLDBExist(ApplicationFeaturesManager.DefaultDataBaseName, SqlServerName)
                 ' With no server reachable, no connection string is initialized, yet the
                 ' function still returns True.
-                Case SQLMOTools.SMODeclarations.DBExistsEnum.NO_DB_SERVER
+                Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
                     'Do Nothing
-                Case SQLMOTools.SMODeclarations.DBExistsEnum.NO_DB_DATABASE_ITEM
+                Case SQLMOTools.SMODeclarations.DBExistsEnum.DoesNotExist
                     'The first part of the function checks if the IMMS database exists. Because it doesn't exist we want to see if 
                     'the mdf/ldf exist before we create a new one
                     'Check to see if the physical files exist
@@ -163,7 +163,7 @@ Partial Public Class frmMainGUI
                             imf = Nothing
                         End Using
                     End If
-                Case SQLMOTools.SMODeclarations.DBExistsEnum.YES_DB_DATABASE_ITEM
+                Case SQLMOTools.SMODeclarations.DBExistsEnum.Exists
                     ' Integrated Security uses the current Windows account. Pooling lets later
                     ' connections to this database reuse physical connections.
                     strConString = "Data Source=" & SqlServerName & "; Integrated Security=SSPI; Pooling='true'; Initial Catalog=" & ApplicationFeaturesManager.DefaultDataBaseName
@@ -302,7 +302,7 @@ Partial Public Class frmMainGUI
     'Cross threading issues must be handled for any thread which is not the GUI thread
     'This entire function insures that we update the GUI on the correct thread
     'Namely the GUI thread is the one that has to call functions that update the GUI
-    Private Sub ShowSegmentMessage(ByVal strFeature As String) Handles _frmRestore.WorkCompleted
+    Private Sub ShowSegmentMessage(ByVal strFeature As String)
         Try
             ' Invoke blocks this worker until the UI thread has run the call, so messages
             ' reach the form in order.

@@ -22,19 +22,19 @@ Partial Public Class frmMainGUI
             ' This creates the shared folder tree, including Data\Bak, before anything is
             ' written there.
             If (System.IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) &
-                                           "\Contoso Controls\IMMS")) = False Then
+                                           "\Fenlazo Industries\IMMS")) = False Then
                 System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) &
-                                                   "\Contoso Controls\IMMS")
+                                                   "\Fenlazo Industries\IMMS")
             End If
             If (System.IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) &
-                                          "\Contoso Controls\IMMS\Data")) = False Then
+                                          "\Fenlazo Industries\IMMS\Data")) = False Then
                 System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) &
-                                                  "\Contoso Controls\IMMS\Data")
+                                                  "\Fenlazo Industries\IMMS\Data")
             End If
             If (System.IO.Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) &
-                                          "\Contoso Controls\IMMS\Data\Bak")) = False Then
+                                          "\Fenlazo Industries\IMMS\Data\Bak")) = False Then
                 System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) &
-                                                  "\Contoso Controls\IMMS\Data\Bak")
+                                                  "\Fenlazo Industries\IMMS\Data\Bak")
             End If
             ' Everything below runs only while Settings.xml is absent from the shared folder.
             If (System.IO.File.Exists(ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Settings.xml")) = False Then
@@ -48,12 +48,12 @@ Partial Public Class frmMainGUI
                     Dim myOSDescription As OperatingSystem = Environment.OSVersion
                     Dim appDirectory As String
                     If (WindowsSecurity.IsVistaOrLater()) Then
-                        LogText("VistaOrHigher = True", writer)
+                        WriteLogLine("VistaOrHigher = True", writer)
                         If (CheckSecurityAccess() = False) Then
-                            LogText("IsAdmin = false", writer)
+                            WriteLogLine("IsAdmin = false", writer)
 
                         Else
-                            LogText("IsAdmin = true ", writer)
+                            WriteLogLine("IsAdmin = true ", writer)
 
                         End If
                         ' Under UAC file virtualization, writes to Program Files by a
@@ -67,19 +67,19 @@ Partial Public Class frmMainGUI
                         End If
                         ' Logging failures are ignored so they cannot stop the migration.
                         Try
-                            LogText("OSVersion --> " & myOSDescription.VersionString, writer)
-                            LogText("App Directory --> " & appDirectory & " - exists = " & Directory.Exists(appDirectory), writer)
+                            WriteLogLine("OSVersion --> " & myOSDescription.VersionString, writer)
+                            WriteLogLine("App Directory --> " & appDirectory & " - exists = " & Directory.Exists(appDirectory), writer)
 
 
                         Catch ex As Exception
                         End Try
                     Else
-                        LogText("IsVistaOrHigher = false ", writer)
+                        WriteLogLine("IsVistaOrHigher = false ", writer)
                         appDirectory = Application.StartupPath
                     End If
                     If (System.IO.File.Exists(appDirectory & "\Settings.xml") = True) Then
                         Try
-                            LogText("Settings.xml file found -> " & appDirectory & "\Settings.xml", writer)
+                            WriteLogLine("Settings.xml file found -> " & appDirectory & "\Settings.xml", writer)
                         Catch ex As Exception
                         End Try
                         Dim xmlSerialized As XmlSerializer = New XmlSerializer(GetType(ImmsSettings))
@@ -95,7 +95,7 @@ Partial Public Class frmMainGUI
                         ' example, ActiveDatabaseName "IMSData" gives <shared
                         ' folder>\Data\IMSData.mdf.
                         settings.ActiveDatabasePath = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & settings.ActiveDatabaseName & ".mdf"
-                        LogSettings(settings)
+                        WriteLogLine("Settings -> " & settings.ActiveDatabasePath, writer)
                         Try
                             ' The old file is removed once it has been read. A failed delete
                             ' is reported and the migration goes on.
@@ -106,7 +106,7 @@ Partial Public Class frmMainGUI
                         End Try
                     Else
                         Try
-                            LogText("Settings.xml does not exists -> " & appDirectory & "\Settings.xml", writer)
+                            WriteLogLine("Settings.xml does not exists -> " & appDirectory & "\Settings.xml", writer)
                         Catch ex As Exception
                             Dim ueh As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("frmGUI")
                             ueh.HandleException(ex, True)
@@ -118,10 +118,10 @@ Partial Public Class frmMainGUI
                         ' copied, because existing targets are skipped.
                         Dim logsCollection As ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(appDirectory, FileIO.SearchOption.SearchAllSubDirectories, "*.log")
                         ShowSegmentMessage("<Logs>")
-                        SetProgressStep(10)
+                        UpdateProgress(10)
                         If logsCollection.Count > 0 Then
                             Try
-                                LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving all log files", writer)
+                                WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving all log files", writer)
                             Catch ex As Exception
                             End Try
                             For Each logFile As String In logsCollection
@@ -129,7 +129,7 @@ Partial Public Class frmMainGUI
                                 Try
                                     If File.Exists(targetFilePath) = False Then
                                         Try
-                                            LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Copying file -> " & targetFilePath, writer)
+                                            WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Copying file -> " & targetFilePath, writer)
                                         Catch ex As Exception
                                         End Try
                                         File.Copy(logFile, targetFilePath, True)
@@ -152,7 +152,7 @@ Partial Public Class frmMainGUI
                         Try
                             If File.Exists(targetFilePath) = False Then
                                 Try
-                                    LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Copying file -> " & targetFilePath, writer)
+                                    WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Copying file -> " & targetFilePath, writer)
                                 Catch ex As Exception
                                 End Try
                                 File.Copy((appDirectory & "\MapIni.xml"), targetFilePath, True)
@@ -163,7 +163,7 @@ Partial Public Class frmMainGUI
                         End Try
                     Else
                         Try
-                            LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - MapIni.xml file doesn't exists -> " & appDirectory & "\MapIni.xml", writer)
+                            WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - MapIni.xml file doesn't exists -> " & appDirectory & "\MapIni.xml", writer)
                         Catch ex As Exception
                         End Try
                     End If
@@ -173,8 +173,8 @@ Partial Public Class frmMainGUI
                         Try
                             Try
                                 ShowSegmentMessage("<Reports>")
-                                SetProgressStep(20)
-                                LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'Reports' folder", writer)
+                                UpdateProgress(20)
+                                WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'Reports' folder", writer)
                             Catch ex As Exception
                             End Try
                             ' Reports are copied and also stay in the old folder, while
@@ -187,7 +187,7 @@ Partial Public Class frmMainGUI
                         End Try
                     Else
                         Try
-                            LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - 'Reports' folder doesn't exists -> " & appDirectory & "\Reports", writer)
+                            WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - 'Reports' folder doesn't exists -> " & appDirectory & "\Reports", writer)
                         Catch ex As Exception
                         End Try
                     End If
@@ -195,8 +195,8 @@ Partial Public Class frmMainGUI
                         Try
                             Try
                                 ShowSegmentMessage("<SupportRequests>")
-                                SetProgressStep(30)
-                                LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'SupportRequests' folder", writer)
+                                UpdateProgress(30)
+                                WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'SupportRequests' folder", writer)
                             Catch ex As Exception
                             End Try
                             My.Computer.FileSystem.MoveDirectory(appDirectory & "\SupportRequests", ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\SupportRequests")
@@ -206,7 +206,7 @@ Partial Public Class frmMainGUI
                         End Try
                     Else
                         Try
-                            LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - 'SupportRequests' folder doesn't exists -> " & appDirectory & "\SupportRequests", writer)
+                            WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - 'SupportRequests' folder doesn't exists -> " & appDirectory & "\SupportRequests", writer)
                         Catch ex As Exception
                         End Try
                     End If
@@ -215,7 +215,7 @@ Partial Public Class frmMainGUI
                     ' settings gave one.
                     If Len(currentServer) = 0 Then currentServer = "(local)\IMMS"
                     Try
-                        LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Changing the path back to --> " & Application.StartupPath, writer)
+                        WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Changing the path back to --> " & Application.StartupPath, writer)
                     Catch ex As Exception
                     End Try
                     ' From here on, maps, backups and database files are taken from the
@@ -230,7 +230,7 @@ Partial Public Class frmMainGUI
                         Dim sourceServerParts() As String
                         ShowSegmentMessage("<Listing SQL Servers>")
                         Try
-                            LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Listing SQL Servers", writer)
+                            WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Listing SQL Servers", writer)
                         Catch ex As Exception
                         End Try
 
@@ -278,13 +278,13 @@ Partial Public Class frmMainGUI
                                 currentServer = sourceServers.Item(0)
                                 ShowSegmentMessage("<SQL Server set to '" & currentServer & "'>")
                                 Try
-                                    LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - SQL Server set to '" & currentServer & "'", writer)
+                                    WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - SQL Server set to '" & currentServer & "'", writer)
                                 Catch ex As Exception
                                 End Try
                             Else
                                 ShowSegmentMessage("<SQL Server found '" & currentServer & "'>")
                                 Try
-                                    LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & "SQL Server found '" & currentServer & "'", writer)
+                                    WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & "SQL Server found '" & currentServer & "'", writer)
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -296,11 +296,11 @@ Partial Public Class frmMainGUI
                     End Try
                     If smoFramework.DatabaseExists("master") Then
                         Try
-                            LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Detaching active database '" & currentDB & "'", writer)
+                            WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Detaching active database '" & currentDB & "'", writer)
                         Catch ex As Exception
                         End Try
                         ShowSegmentMessage("<Detaching Databases>")
-                        SetProgressStep(50)
+                        UpdateProgress(50)
                         ' Detaching makes SQL Server release its .mdf and .ldf files, and the
                         ' file moves further down need that to happen first. A detach failure
                         ' here or in the loop below is not caught locally. It ends the whole
@@ -317,7 +317,7 @@ Partial Public Class frmMainGUI
                                     String.Compare(thisDb, "msdb", True) <> 0 And _
                                     String.Compare(thisDb, "tempdb", True) <> 0 Then
                                     Try
-                                        LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Detaching database '" & thisDb & "'", writer)
+                                        WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Detaching database '" & thisDb & "'", writer)
                                     Catch ex As Exception
                                     End Try
                                     IMMSSQL2005DBAccess.DetachDB(thisDb, currentServer)
@@ -335,8 +335,8 @@ Partial Public Class frmMainGUI
                             If Directory.Exists(appDirectory & "\Data\Maps") Then
                                 Try
                                     ShowSegmentMessage("<Maps>")
-                                    SetProgressStep(60)
-                                    LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'Maps' folder", writer)
+                                    UpdateProgress(60)
+                                    WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'Maps' folder", writer)
                                 Catch ex As Exception
 
                                 End Try
@@ -351,8 +351,8 @@ Partial Public Class frmMainGUI
                             If Directory.Exists(appDirectory & "\Data\Bak") Then
                                 Try
                                     ShowSegmentMessage("<Bak>")
-                                    SetProgressStep(70)
-                                    LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'Bak' folder", writer)
+                                    UpdateProgress(70)
+                                    WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving 'Bak' folder", writer)
                                 Catch ex As Exception
 
                                 End Try
@@ -370,8 +370,8 @@ Partial Public Class frmMainGUI
                             Dim dbFilesCollection As ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(appDirectory & "\Data", FileIO.SearchOption.SearchAllSubDirectories, "*.mdf")
                             Try
                                 ShowSegmentMessage("<Database files (mdf, ldf, mdb)>")
-                                SetProgressStep(90)
-                                LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving data files (mdf, ldf, mdb) ", writer)
+                                UpdateProgress(90)
+                                WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Moving data files (mdf, ldf, mdb) ", writer)
                             Catch ex As Exception
 
                             End Try
@@ -422,8 +422,8 @@ Partial Public Class frmMainGUI
                             End If
                             ShowSegmentMessage("<Attaching database>")
 
-                            SetProgressStep(100)
-                            LogText(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Attaching database --> " & currentDB, writer)
+                            UpdateProgress(100)
+                            WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Attaching database --> " & currentDB, writer)
                             ' Only the active database is attached again. The other databases
                             ' detached above stay detached.
                             IMMSSQL2005DBAccess.AttachDB(currentDB, currentServer)

@@ -338,7 +338,7 @@ Partial Public Class frmMainGUI
         If ApplicationFeaturesManager.RetrieveMode Then
           CtlRetrievedControllerInfo1.UpdateAll()
         Else
-          CtlProgramming1.Populate(PopulateOptions_e.RuntimesGrid)
+          CtlProgramming1.Populate(PopulateOptions_e.RuntimeGridOnly)
         End If
 
         scrHome.RefreshGannt(controller)
@@ -367,8 +367,8 @@ Partial Public Class frmMainGUI
         ' SummaryReport is cleared before the overview and report buttons run, and they must run
         ' in this order.
         ovwOverview.SummaryReport = False
-        DoToolBarButtons(GUIMainToolBar_gui.overviewbutton)
-        DoToolBarButtons(GUIMainToolBar_gui.reportbutton)
+        DoSelectMenuCommand(GUIMainToolBar_gui.overviewbutton)
+        DoSelectMenuCommand(GUIMainToolBar_gui.reportbutton)
 
         UpdateToolsMenu(mnuOverview)
       Catch ex As Exception
@@ -615,7 +615,7 @@ Cancel:
         UpdateStatusBar(myStatus)
         ' Invoke runs the print action synchronously. The Finally block then resets the cursor and
         ' status, even on failure.
-        Invoke(New PrintButtonDelegate(AddressOf DoToolBarButtons), GUIMainToolBar_gui.printbutton)
+        Invoke(New PrintButtonDelegate(AddressOf DoSelectMenuCommand), GUIMainToolBar_gui.printbutton)
 
       Catch ex As Exception
         _exceptionHandler.HandleException(ex, True)

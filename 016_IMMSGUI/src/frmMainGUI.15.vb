@@ -53,7 +53,7 @@ Partial Public Class frmMainGUI
             ' A summary report is produced only from the print command. Clearing this here
             ' keeps the overview in its normal view.
             Me.ovwOverview.SummaryReport = False
-            mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.overviewbutton)
+            DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.overviewbutton)
 
             UpdateToolsMenu(mnuOverview)
         Catch ex As Exception
@@ -63,7 +63,7 @@ Partial Public Class frmMainGUI
 
     Private Sub OnHomeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHome.Click
         Try
-            mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
+            DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
 
             UpdateToolsMenu(mnuHome)
         Catch ex As Exception
@@ -75,10 +75,10 @@ Partial Public Class frmMainGUI
     ''' This also runs when site data changes, so saving site info returns to the previous
     ''' screen.
     ''' </summary>
-    Private Sub OnBackClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBack.Click, sitSiteInfo.SiteDataChanged
+    Private Sub OnBackClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBack.Click
         Try
 
-            mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.backbutton)
+            DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.backbutton)
 
             UpdateToolsMenu(mnuBack)
         Catch ex As Exception
@@ -90,26 +90,26 @@ Partial Public Class frmMainGUI
     ''' This also runs when controller settings change, so the view returns to the hardware tab
     ''' for the selected node.
     ''' </summary>
-    Private Sub OnTreeProgrammingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHardware.Click, setControllerSettings.ControllerSettingsDataChanged
+    Private Sub OnTreeProgrammingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHardware.Click
         Try
             Dim treeNode As DataTypes.CommanderTreenode = Me.ltvLeftTree.IMMSSelected()
 
             Select Case treeNode.IMMSItem.IMMSType
                 Case IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SYSTEM
                     _commandType = IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SYSTEM
-                    Me.mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
+                    Me.DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
                     ' Tab indices are zero-based. System and site open their second tab, while
                     ' the controller tab set opens its third.
                     tabSystemProgramming.Tabs(1).Selected = True
 
                 Case IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SITE
                     _commandType = IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SITE
-                    Me.mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
+                    Me.DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
                     tabSiteProgramming.Tabs(1).Selected = True
 
                 Case IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_CONTROLLER
                     _commandType = IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_CONTROLLER
-                    Me.mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
+                    Me.DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
                     tabControllerProgramming.Tabs(2).Selected = True
                 ' Other node types change no screen, but the Tools menu is still rebuilt
                 ' below.
@@ -144,15 +144,15 @@ Partial Public Class frmMainGUI
             Select Case treeNode.IMMSItem.IMMSType
                 Case IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SYSTEM
                     _commandType = IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SYSTEM
-                    Me.mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
+                    Me.DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
 
                 Case IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SITE
                     _commandType = IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_SITE
-                    Me.mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
+                    Me.DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
 
                 Case IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_CONTROLLER
                     _commandType = IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_CONTROLLER
-                    Me.mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
+                    Me.DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
 
                 Case Else
 
@@ -168,7 +168,7 @@ Partial Public Class frmMainGUI
 
     Private Sub OnAnalysisClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAnalysis.Click
         Try
-            mnu_Click(IMMSGUIEnumerations.GUIMainToolBar_gui.analysisbutton)
+            DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.analysisbutton)
 
 
             UpdateToolsMenu(mnuAnalysis)
@@ -284,7 +284,7 @@ Partial Public Class frmMainGUI
             ' Privileges are checked after the dialog closes and before SetupApplication, so
             ' the rebuilt screens reflect the user who is now logged in.
             _loginManager.VerifyUserPriveleges(_loginManager.UserType, True)
-            Me.SetupApplication()
+            Me.InitializeApplication()
 
 
         Catch ex As Exception
@@ -372,7 +372,7 @@ Partial Public Class frmMainGUI
             ' line replaces the node's item with the site, so swapping the order would send
             ' STOP at the wrong level.
             Dim cmd As New DataTypes.IMMSCommand(IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_CONTROLLER, IMMSEnums.IMMSMenuCommand_e.STOP, "")
-            CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf frmMainGUI_Alert, False, IMMSEnums.ControllerType_e.Unknown_e, "", 0)
+            CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf HandleMenuToolbarCommand_, False, IMMSEnums.ControllerType_e.Unknown_e, "", 0)
 
             ' NEW_CONTROLLER is a site-level command, so the selected node must hold the
             ' controller's site before the node is read again below.
@@ -383,7 +383,7 @@ Partial Public Class frmMainGUI
             cmd = New DataTypes.IMMSCommand(IMMSEnums.IMMSCommandType_e.IMMS_SITE, IMMSEnums.IMMSMenuCommand_e.NEW_CONTROLLER, "")
             ' Tag carries the controller's LocalID to the NEW_CONTROLLER handler.
             cmd.Tag = controllerControllerType
-            CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf frmMainGUI_Alert, False, controllerType, controller.ToString(), controllerAddress)
+            CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf HandleMenuToolbarCommand_, False, controllerType, controller.ToString(), controllerAddress)
 
 
             ' This must follow ExecuteCommand, since that call is what produces the item to
@@ -496,7 +496,7 @@ Partial Public Class frmMainGUI
         End Try
     End Sub
 
-    Private Sub RunProgram(ByVal controller As DataTypes.ControllerBase, ByVal programIndex As Integer) Handles CtlProgramming1.RunProgram
+    Private Sub RunProgram(ByVal controller As DataTypes.ControllerBase, ByVal programIndex As Integer)
         Try
             Dim currentTreeViewNode As DataTypes.CommanderTreenode = Me.ltvLeftTree.IMMSSelected()
             If currentTreeViewNode Is Nothing Then Exit Sub
@@ -512,7 +512,7 @@ Partial Public Class frmMainGUI
         End Try
     End Sub
 
-    Private Sub ShowRunProgramMenu(ByVal program As ProgramBase, ByVal pnt As Point) Handles CtlProgramming1.PostStatus
+    Private Sub ShowRunProgramMenu(ByVal program As ProgramBase, ByVal pnt As Point) Handles CtlProgramming1.RunProgram
         Try
             If program Is Nothing Then Return
 
@@ -683,7 +683,7 @@ Partial Public Class frmMainGUI
                 Me.pnlNormalMode.Visible = True
 
             End If
-            Me.mnu_Click(mainToolBarCommand)
+            Me.DoSelectMenuCommand(mainToolBarCommand)
             Me.SelectSystemNode2()
             ' The home screen always opens on tab index 1, the second tab.
             Me.scrHome.SetActiveTab(1)

@@ -50,8 +50,8 @@ Partial Public Class frmMainGUI
             Dim tmpShowThinCommWindow As Boolean = True
 
             Try
-                scrHome.ThinCommStatusControl.EnabledForEvents = True
-                scrHome.ThinCommStatusControl.ComMGR = _Priam.ComMGR
+                CType(scrHome.ThinCommStatusControl, GenericCommManager.ctlListener).EnabledForEvents = True
+                CType(scrHome.ThinCommStatusControl, GenericCommManager.ctlListener).ComMGR = _Priam.ComMGR
             Catch ex As Exception
                 _exceptionHandler.HandleException(ex, True)
             End Try
@@ -357,7 +357,7 @@ Partial Public Class frmMainGUI
 
     End Sub
 
-    Private Sub SelectedObjectChanged(ByVal sender As Object, ByVal Selection As GenericCommManager.mdlDeclarations.ISystemDevice) Handles ltvLeftTree.SelectedTypeChanged, ovwOverview.StatusChanged
+    Private Sub SelectedObjectChanged(ByVal sender As Object, ByVal Selection As GenericCommManager.mdlDeclarations.ISystemDevice)
         Try
             If Selection Is Nothing Then Exit Sub
 
@@ -412,7 +412,7 @@ Partial Public Class frmMainGUI
             If GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.IsSQLConnection() Then
                 PromptSaveAsDatabase()
             Else
-                SaveAsLocalDatabase(True)
+                SaveAsAccessDatabase(True)
             End If
 
         Catch ex As Exception
@@ -563,7 +563,7 @@ Partial Public Class frmMainGUI
 
     End Sub
 
-    Private Sub DisplaySelectedDevice(ByVal sender As Object, ByVal selectedObject As GenericCommManager.mdlDeclarations.ISystemDevice) Handles scrHome.SelectionChanged
+    Private Sub DisplaySelectedDevice(ByVal sender As Object, ByVal selectedObject As GenericCommManager.mdlDeclarations.ISystemDevice) Handles scrHome.SelectionChanged, CtlRetrievedControllerInfo1.SelectionChanged
         Try
 
             ' An empty selection clears the controller and disables and resets the alarm panel.
@@ -636,7 +636,7 @@ Partial Public Class frmMainGUI
 
     End Sub
 
-    Private Sub UpdateStatusHandler(ByVal status As mdlDeclarations.GuiStatus) Handles _Priam.PostGUIStatus, CtlProgramming1.PostStatus, ovwOverview.FiltersChanged, CtlStationSettings1.ValueChanged
+    Private Sub UpdateStatusHandler(ByVal status As mdlDeclarations.GuiStatus) Handles CtlProgramming1.PostStatus
         Try
             UpdateStatusBar(status)
 

@@ -89,12 +89,12 @@ Partial Public Class frmMainGUI
         End Try
     End Sub
 
-    Private Sub RefreshLeftTreeViews(ByVal sender As Object) Handles ctlSelectedObjectContainer1.ControllerModeChanged
+    Private Sub RefreshLeftTreeViews(ByVal sender As Object) Handles ctlSelectedObjectContainer1.ControllerModeChanged, ctlProgramHeader1.ControllerModeChanged
         Try
             ' In home mode only the Gantt chart is rebuilt. Otherwise the programming view is
             ' repopulated with its calendar selectors.
             If ltvLeftTree.HomeMode = False Then
-                Me.CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.IncludeCalendarSelectors)
+                Me.CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.All)
             Else
                 scrHome.SetupGannt()
             End If
@@ -106,7 +106,7 @@ Partial Public Class frmMainGUI
     Private Sub RefreshLeftTreeViewsLogged(ByVal sender As Object) Handles ctlSelectedObjectContainer1.GlobalSeasonAdjustChanged
         Try
             If ltvLeftTree.HomeMode = False Then
-                CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.IncludeCalendarSelectors)
+                CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.All)
             Else
                 scrHome.SetupGannt()
             End If
@@ -115,7 +115,7 @@ Partial Public Class frmMainGUI
         End Try
     End Sub
 
-    Private Sub SetGridViewHeight(ByVal sender As Object, ByVal GridViewHeight As Single) Handles ctlMapContainer1.RefreshMapProps
+    Private Sub SetGridViewHeight(ByVal sender As Object, ByVal GridViewHeight As Single) Handles ctlSelectedObjectContainer1.GroupBoxChanged
 
         Try
             ' The splitter sits at the container height minus the grid height, so the lower panel
@@ -130,7 +130,7 @@ Partial Public Class frmMainGUI
 
     Private Sub ExportSelectedController(ByVal sender As Object) Handles ctlSelectedObjectContainer1.SmartStackValueChanged
         Try
-            Me.ExportController(_selectedController)
+            Me.RunControllerEmulation(_selectedController)
 
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
@@ -141,7 +141,7 @@ Partial Public Class frmMainGUI
     Private Sub RefreshLeftTreeViewOnEvent(ByVal sender As Object) Handles ctlSelectedObjectContainer1.StationDelayValueChanged
         Try
             If ltvLeftTree.HomeMode = False Then
-                CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.IncludeCalendarSelectors)
+                CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.All)
 
             Else
                 scrHome.SetupGannt()
@@ -156,7 +156,7 @@ Partial Public Class frmMainGUI
     ''' current system, for example after SavedAs. If SelectNode leaves no node selected,
     ''' EnsureVisible throws, and the exception goes to the handler.
     ''' </summary>
-    Private Sub SelectTreeNodeForController(ByVal sender As Object, ByRef newTreeNode As ControllerBase) Handles _Priam.SavedAs, ctlMapContainer1.SelectionChanged, _Priam.SelectionChanged, ctlMapContainer1.DoControllerMapComm
+    Private Sub SelectTreeNodeForController(ByVal sender As Object, ByRef newTreeNode As ControllerBase) Handles ctlSelectedObjectContainer1.RefreshTreeView
         Try
             ltvLeftTree.System_IMMS = _Priam
             ltvLeftTree.SelectNode(newTreeNode)
@@ -187,14 +187,14 @@ Partial Public Class frmMainGUI
             _settings.ActiveDatabaseName = dbName
             _settings.ActiveDatabasePath = _Priam.DatabasePath
             Me.UpdateStatusBar(GuiStatus.Recovering)
-            Me.UpdateDatabaseName(dbName)
+            Me.SetWindowTitle(dbName)
 
             Me.RefreshAfterOpen()
             ' Settings are written only after the active name and path above have been updated, so
             ' the saved file points at the restored database.
             DatabaseFunctions.SaveSettingsXML(_settings, _Priam)
             Me.RefreshSystemOnUiThread()
-            Me.RefreshSystemView(_Priam)
+            Me.RefreshStatusView()
 
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
@@ -247,6 +247,8 @@ Partial Public Class frmMainGUI
 
     Private Sub OnNothingEvent(ByVal sender As Object, ByVal e As EventArgs) Handles _StartUpTmr.Tick
         Try
+            ' The start-up timer ticks once.
+            _StartUpTmr.Stop()
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
         End Try
@@ -277,7 +279,7 @@ Partial Public Class frmMainGUI
     ''' After that is completed the load form event is left so that other things may occur
     ''' The trick is getting all the code in the right order.
     ''' </remarks>
-    Private Sub ProcessStartupArguments(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ProcessStartupArguments(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         Dim arg As String
         Dim _Cmds As CommAction
         Try
@@ -287,6 +289,8 @@ Partial Public Class frmMainGUI
             ' 250 is within the 2000 ms limit, so this is a plain Sleep with no message pumping.
             Me.PauseWithEvents(250)
             Me.RunStartupSequence()
+            ' The start-up timer then selects the system node once the database is loaded.
+            _StartUpTmr.Start()
 
             If My.Application.CommandLineArgs.Count > 0 Then
                 For Each arg In My.Application.CommandLineArgs
@@ -335,7 +339,7 @@ Partial Public Class frmMainGUI
                     _loginManager.Initialize()
                     Dim loginHelper As New LoginHelperElf(_loginManager)
                     loginHelper.LoadLoginStore(_loginManager)
-                    Me.ApplyLoginSettings()
+                    Me.SetAccessRights()
 
                     Try
                     Catch
@@ -389,9 +393,9 @@ Partial Public Class frmMainGUI
                 ' Every status except Initial shows the wait cursor. Each operation must end with
                 ' GuiStatus.Initial, as the Finally blocks do, or the cursor stays busy.
                 If status <> GuiStatus.Initial Then
-                    Me.SetFormCursor(Cursors.WaitCursor)
+                    Me.mSetCursor(Cursors.WaitCursor)
                 Else
-                    Me.SetFormCursor(Cursors.Default)
+                    Me.mSetCursor(Cursors.Default)
                 End If
 
                 Try
@@ -489,7 +493,7 @@ Partial Public Class frmMainGUI
         End Try
     End Sub
 
-    Private Sub OnPerformTask(ByVal sender As Object, ByRef newTreeNode As CustomSynchMGRItem) Handles _cSMGR.PerformTask
+    Private Sub OnPerformTask(ByVal sender As Object, ByRef newTreeNode As CustomSynchMGRItem) Handles CustomSyncManager.PerformTask
         Try
 
         Catch ex As Exception
@@ -526,7 +530,7 @@ Partial Public Class frmMainGUI
     ''' <summary>
     ''' Communication status and general GUI status both drive the same status bar.
     ''' </summary>
-    Private Sub OnCommStatusChange(ByVal sender As Object, ByVal e As GuiStatus) Handles _Priam.CommStatusChange, _Priam.PostGUIStatus
+    Private Sub OnCommStatusChange(ByVal sender As Object, ByVal e As GuiStatus) Handles _Priam.PostGUIStatus
 
         Try
             Me.UpdateStatusBar(e)

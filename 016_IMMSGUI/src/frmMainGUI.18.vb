@@ -45,22 +45,22 @@ Partial Public Class frmMainGUI
         Try
 
             Select Case ApplicationFeaturesManager.Language
-                Case ITranslation.translationLanguage.English
+                Case ITranslation.translationLanguage.english
                     _settings.Language = "English"
                     _settings.Culture = "en-US"
-                Case ITranslation.translationLanguage.Spanish
+                Case ITranslation.translationLanguage.spanish
                     _settings.Language = "Spanish"
                     _settings.Culture = "es-MX"
-                Case ITranslation.translationLanguage.Choniese
+                Case ITranslation.translationLanguage.chinese
                     _settings.Language = "Chinese"
                     _settings.Culture = "zh-CN"
-                Case ITranslation.translationLanguage.Italian
+                Case ITranslation.translationLanguage.italian
                     _settings.Language = "Italian"
                     _settings.Culture = "it-IT"
-                Case ITranslation.translationLanguage.German
+                Case ITranslation.translationLanguage.german
                     _settings.Language = "German"
                     _settings.Culture = "de-DE"
-                Case ITranslation.translationLanguage.French
+                Case ITranslation.translationLanguage.french
                     _settings.Language = "French"
                     _settings.Culture = "fr-FR"
             End Select
@@ -81,7 +81,7 @@ Partial Public Class frmMainGUI
             UpdateStatusBar(GuiStatus.Printing)
             ' Invoke runs the print handling on the UI thread and waits for it. The cursor and
             ' status bar are therefore reset only after printing has been processed.
-            Me.Invoke(New PrintButtonDelegate(AddressOf ProcessToolBarButton), GUIMainToolBar_gui.printbutton)
+            Me.Invoke(New PrintButtonDelegate(AddressOf DoSelectMenuCommand), GUIMainToolBar_gui.printbutton)
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
         Finally
@@ -294,7 +294,7 @@ Partial Public Class frmMainGUI
 
     Private Sub RunDeferredTask(ByVal This As Object) Handles anaAnalysis.SwitchToFlowReportingScreen
         Try
-            t()
+            DisplayFlowSummaryReport()
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)
         End Try
@@ -354,10 +354,10 @@ Partial Public Class frmMainGUI
                         button = GUIMainToolBar_gui.reportbutton
                     End If
                 End If
-                ProcessToolBarButton(button)
+                DoSelectMenuCommand(button)
                 Return
             End If
-            ProcessToolBarButton(button)
+            DoSelectMenuCommand(button)
             ' After the overview command the Month state button is shown as checked. The first
             ' toolbar must contain a tool keyed "Month" or this throws.
             If button = GUIMainToolBar_gui.overviewbutton Then

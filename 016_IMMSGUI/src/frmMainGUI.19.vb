@@ -47,7 +47,7 @@ Partial Public Class frmMainGUI
     ''' </summary>
     Private Sub ProcessController(ByVal sender As Object) Handles ActiveController.EmulatorRan
         Try
-            DisplayLoadingGIFThreadSafe(Me.ActiveController)
+            HandleEmulationCompletion(Me.ActiveController)
         Catch ex As Exception
 
         End Try

@@ -94,7 +94,7 @@ Partial Public Class frmMainGUI
             ' DirectCast to Integer() works only while GuiStatus keeps Integer as its
             ' underlying type.
             Dim statuses() As Integer = DirectCast(System.Enum.GetValues(GetType(GuiStatus)), Integer())
-            For Each i As Integer In statuses
+            For Each i As Integer In statuses.Distinct()
                 Dim status As GuiStatus = CType(i, GuiStatus)
 
                 Select Case status

@@ -248,7 +248,7 @@ Partial Class frmMainGUI
         End Try
 
     End Sub
-    Private Sub PerformPostArchivalBackup(ByVal eventSender As System.Boolean, ByVal eventArgs As System.Boolean) Handles _bckMng.PerformBackup
+    Private Sub PerformPostArchivalBackup(ByVal eventSender As System.Boolean, ByVal eventArgs As System.Boolean)
         Try
 
             Dim dateformat As String = "yyyy-MM-dd"
@@ -407,7 +407,7 @@ Partial Class frmMainGUI
                     ' Only the three listed states lead to a restore. Any other result ends the
                     ' method without changes.
                     Select Case dbCreator.DoesSQLDBExist(databaseName, SqlServerName)
-                        Case SQLMOTools.SMODeclarations.DBExistsEnum.NotExistSQL
+                        Case SQLMOTools.SMODeclarations.DBExistsEnum.DoesNotExist
                             ' If NotExistSQL then the MDF/LDF is not there, so the database is created before the restore
                             Dim dataFolder As String = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data"
                             Me.Cursor = Cursors.WaitCursor
@@ -423,7 +423,7 @@ Partial Class frmMainGUI
                                 End If
                             End If
 
-                        Case SQLMOTools.SMODeclarations.DBExistsEnum.ExistAttachSQL
+                        Case SQLMOTools.SMODeclarations.DBExistsEnum.DataFileExist
                             ' This scenario exists in the case a user deletes the db from file system or moves the db.
                             ' Attach the db first
                             If IMSCore.IMMSSQLDBAccess.IMMSSQL2005DBAccess.AttachDB(databaseName, _settings.SQLServerName) Then
@@ -441,7 +441,7 @@ Partial Class frmMainGUI
                                 End If
                             End If
 
-                        Case SQLMOTools.SMODeclarations.DBExistsEnum.ExistSQL
+                        Case SQLMOTools.SMODeclarations.DBExistsEnum.Exists
                             'If we reach the case here then the SQL database is good in the file system
                             'and we simply have to restore it
                             UpdateStatusBar(GuiStatus.RestoringDatabase)
@@ -543,7 +543,7 @@ Partial Class frmMainGUI
                         End If
                         ' Only after a successful write do the settings, database path and window
                         ' title switch to the new file.
-                        If WriteAccessDatabase(_secondaryDataAccess, newFileName) Then
+                        If SaveSystem(_secondaryDataAccess, newFileName) Then
                             Dim fileInfo As New System.IO.FileInfo(newFileName)
                             _settings.ActiveDatabaseName = fileInfo.Name
                             _settings.ActiveDatabasePath = newFileName
@@ -561,7 +561,7 @@ Partial Class frmMainGUI
                     End Try
                 End If
             Else
-                If WriteAccessDatabase(_secondaryDataAccess, _Priam.DatabasePath) Then
+                If SaveSystem(_secondaryDataAccess, _Priam.DatabasePath) Then
                     SaveAsAccessDatabase = True
                 Else
                     SaveAsAccessDatabase = False

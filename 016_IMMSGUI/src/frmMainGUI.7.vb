@@ -43,11 +43,11 @@ Partial Public Class frmMainGUI
     Private Sub SaveActiveDatabase(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSave.Click
         Try
             ' Case-insensitive compare, so ".MDF" also takes the SQL save; any other extension,
-            ' including an empty path, falls to SaveSystem(False).
+            ' including an empty path, falls to SaveAsAccessDatabase(False).
             If String.Compare(System.IO.Path.GetExtension(_settings.ActiveDatabasePath), ".mdf", True) = 0 Then
                 SaveSQLDB(_settings, _Priam)
             Else
-                SaveSystem(False)
+                SaveAsAccessDatabase(False)
             End If
 
         Catch ex As Exception
@@ -80,7 +80,7 @@ Partial Public Class frmMainGUI
                 End If
 
             Else
-                ConfirmAndSaveAccessDatabase()
+                SaveAsAccessDatabase()
             End If
 
             ' Runs whether the user answered Yes or No; an exception from the save skips it.
@@ -149,7 +149,7 @@ Partial Public Class frmMainGUI
                         SetWindowTitle(String.Format(I18n.GetString("FRMG_0DATABA_918"), version))
 
                         ' Clearing both paths also sends the next Save click down the
-                        ' SaveSystem(False) branch, since the extension is no longer .mdf.
+                        ' SaveAsAccessDatabase(False) branch, since the extension is no longer .mdf.
                         _settings.ActiveDatabasePath = ""
                         _Priam.DatabasePath = ""
                         Return DBOpenType.OpenedNone
@@ -240,7 +240,7 @@ Partial Public Class frmMainGUI
 
     Private Sub SelectDatabaseFile()
         ' Disposed in Finally, including on Cancel.
-        Dim oDlg As New frmSelectFile
+        Dim oDlg As New RenvaVio.frmSelectFile
 
         Try
             oDlg.DirectoryPath = ApplicationFeaturesManager.CommonApplicationDataFolderPath + "\Data\"

@@ -114,7 +114,7 @@ Partial Public Class frmMainGUI
     ''' Closes the main window both from the Exit menu and when the controller emulator raises
     ''' EmulatorRan.
     ''' </summary>
-    Private Sub OnExitClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click, _ctlr.EmulatorRan
+    Private Sub OnExitClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         Try
             Me.Close()
 
@@ -352,7 +352,7 @@ Partial Public Class frmMainGUI
                 Me._toolbarmgr.CustomizeMainToolbar(a_Command)
 
 
-                Call ChangeDisplay()
+                Call RefreshMainView()
                 If a_Command = GUIMainToolBar_gui.programbutton Then
                     Call UpdateToolsMenu(mnuProgramming)
                 ElseIf a_Command = GUIMainToolBar_gui.overviewbutton Then
@@ -458,10 +458,10 @@ Partial Public Class frmMainGUI
                     ElseIf (l_dlgAddDevice.result = System.Windows.Forms.DialogResult.Yes) Then
                         l_frmAdd = New frmAdd(IMMSAddType.siteAdd, l_objClickedNode)
                         l_objAddSubMenuCommand = New IMMSCommand(IMMSCommandType_e.STSystem, IMMSMenuCommand_e.Add_Site, "")
-                        Call CommandHandlers.ExecuteCommand(l_objAddSubMenuCommand, _Priam, l_objClickedNode, AddressOf CompletedCallBack, True, Nothing, "", 0)
+                        Call CommandHandlers.ExecuteCommand(l_objAddSubMenuCommand, _Priam, l_objClickedNode, AddressOf HandleMenuToolbarCommand_, True, Nothing, "", 0)
                     End If
                     If Not l_dlgAddDevice.Cancelled Then
-                        Call CommandHandlers.ExecuteCommand(l_objAddSubMenuCommand, _Priam, l_objClickedNode, AddressOf CompletedCallBack, True, Nothing, "", 0)
+                        Call CommandHandlers.ExecuteCommand(l_objAddSubMenuCommand, _Priam, l_objClickedNode, AddressOf HandleMenuToolbarCommand_, True, Nothing, "", 0)
                         ' After a station add the method exits here. Site and controller adds fall
                         ' through so the tree selects the newly built item.
                         If l_objAddSubMenuCommand.Command = IMMSMenuCommand_e.Add_Station Then
@@ -487,7 +487,7 @@ Partial Public Class frmMainGUI
                             ' A site is deleted directly, without the station-or-controller
                             ' dialog.
                             l_newImmsCommand = New IMMSCommand(IMMSCommandType_e.Site, IMMSMenuCommand_e.Delete_site, "")
-                            Call CommandHandlers.ExecuteCommand(l_newImmsCommand, _Priam, l_objClickedNode, AddressOf CompletedCallBack, True, Nothing, "", 0)
+                            Call CommandHandlers.ExecuteCommand(l_newImmsCommand, _Priam, l_objClickedNode, AddressOf HandleMenuToolbarCommand_, True, Nothing, "", 0)
                         Case IMMSCommandType_e.Controller
                             l_dlgDeleteDevice = New frmDeleteDevice(l_newImmsCommand)
                             l_dlgDeleteDevice.StartPosition = FormStartPosition.CenterScreen
@@ -519,7 +519,7 @@ Partial Public Class frmMainGUI
                                 l_newImmsCommand = New IMMSCommand(IMMSCommandType_e.Controller, IMMSMenuCommand_e.Delete_Station, "")
                             End If
                             If Not l_dlgDeleteDevice.Cancelled Then
-                                Call CommandHandlers.ExecuteCommand(l_newImmsCommand, _Priam, l_objClickedNode, AddressOf CompletedCallBack, True, Nothing, "", 0)
+                                Call CommandHandlers.ExecuteCommand(l_newImmsCommand, _Priam, l_objClickedNode, AddressOf HandleMenuToolbarCommand_, True, Nothing, "", 0)
                                 ' Deleting stations keeps the controller, so the tree selection is
                                 ' not moved.
                                 If (l_newImmsCommand.Command = IMMSMenuCommand_e.Delete_Station) Then

@@ -47,8 +47,7 @@ Partial Public Class frmMainGUI
     ''' <param name="contr"></param>
     ''' <remarks></remarks>
     Private Sub HandleToolBarClick _
-        (ByVal contr As IMMSGUIEnumerations.GUIMainToolBar_gui) _
-            Handles _toolbarmgr.FilterChanged
+        (ByVal contr As IMMSGUIEnumerations.GUIMainToolBar_gui)
 
         Try
             ' Toolbar events may arrive from another thread. The call is re-sent to the UI thread,
@@ -88,7 +87,7 @@ Partial Public Class frmMainGUI
                     If String.Compare(GetExtension(_settings.ActiveDatabasePath), ".mdf", True) = 0 Then
                         DatabaseFunctions.SaveSQLDB(_settings, _Priam)
                     Else
-                        frmMainGUI_PostLastCommReport(False)
+                        SaveAsAccessDatabase(False)
                     End If
 
                     If blnGVComWasVisible Then
@@ -161,7 +160,7 @@ Partial Public Class frmMainGUI
                     _navMaster.NavTo(IMMSGUIEnumerations.NavMode_gui.Login, IMMSEnums.IMMSCommandType_e.mUnknown, _Priam, _loginManager)
                     ' Runs after NavTo so that the login screen is already shown when the login
                     ' state is checked.
-                    CheckLogin()
+                    SetAccessRights()
 
             End Select
 
@@ -540,10 +539,10 @@ Partial Public Class frmMainGUI
 
             Select Case _commandType
                 Case IMMSEnums.IMMSCommandType_e.mUnknown
-                    DisplayObjectSettings_(False)
+                    SetCommPanelsEnabled(False)
                 Case IMMSEnums.IMMSCommandType_e.msys
                     SetEmulationPanelEnabled(False)
-                    DisplayObjectSettings_(False)
+                    SetCommPanelsEnabled(False)
                     SplitContainer1.Panel2Collapsed = False
                     ' Make sure the data is attached to the screen for that object
                     sysSystemInfo.SystemData = _Priam
@@ -574,7 +573,7 @@ Partial Public Class frmMainGUI
 
                         Me.pnlSiteSensors.Visible = False
                         pnlSiteSettings.Dock = DockStyle.Fill
-                        DisplayObjectSettings_(True)
+                        SetCommPanelsEnabled(True)
 
                     Else
                         pnlSiteSensors.Visible = True
@@ -597,7 +596,7 @@ Partial Public Class frmMainGUI
                             senSiteSensor3.SensorData = _coring.Sensors.Item(2)
                         End If
 
-                        DisplayObjectSettings_(False)
+                        SetCommPanelsEnabled(False)
 
                     End If
 
@@ -681,7 +680,7 @@ Partial Public Class frmMainGUI
                     UpdateControllerPanels(_coring2)
 
 
-                    DisplayObjectSettings_(True)
+                    SetCommPanelsEnabled(True)
 
             End Select
 
@@ -730,7 +729,7 @@ Partial Public Class frmMainGUI
     ''' </summary>
     ''' <param name="cmnd">The identifier of the command to execute.</param>
     ''' <remarks></remarks>
-    Private Sub HandleMenuToolbarCommand_(ByVal cmnd As CoreFramework.IMMSCommand) Handles ctlSelectedObjectContainer1.RefreshTreeView
+    Private Sub HandleMenuToolbarCommand_(ByVal cmnd As CoreFramework.IMMSCommand)
 
         Try
             ' Commands not listed here are ignored.

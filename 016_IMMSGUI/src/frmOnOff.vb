@@ -94,7 +94,7 @@ Partial Public Class frmOnOff
             If Not SystemObject Is Nothing Then
                 ' When no system is supplied, the panel keeps its designer state, which is
                 ' enabled.
-                If SystemObject.GetTotalControllerCount(IMSConst.IMMSControllerITypes.ACCControllerType) > 0 Then
+                If SystemObject.GetTotalControllerCount(IMSCore.IMMSEnums.ControllerType_e.ACC_Controller) > 0 Then
                     pnlACC.Enabled = True
                 Else
                     pnlACC.Enabled = False

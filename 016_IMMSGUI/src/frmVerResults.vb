@@ -382,7 +382,7 @@ Public Class frmVerResults
                                 sevent.EventStatus_se = SimEventStatus.PENDING
                                 sevent.LocalID_se = event_se.LocalID
                                 sevent.ProgramLocalID_se = event_se.ProgramID
-                                sevent.SiteID_se = event_se.ParentStartTime.ParentProgram.ParentController.GetParentSite.siteid
+                                sevent.SiteID_se = CType(event_se.ParentStartTime.ParentProgram.ParentController.GetParentSite, IMSCore.CoreFramework.SiteBase).SiteID
                                 sevent.StartTime_se = event_se.StartTimeEmulated
                                 sevent.StationID_se = event_se.StationID
                                 sevent.WaterFlowFactor_se = event_se.WaterFlow
@@ -464,13 +464,13 @@ Public Class frmVerResults
         ' adds no Verifier counts.
         If TypeOf vEntity Is ControllerBase Then
             levelName = I18n.GetString("CTLL_CONTROL_272")
-            level = ViolationLevel_e.CONTROL
+            level = ViolationLevel_e.ControllerLevel
         ElseIf TypeOf vEntity Is SiteBase Then
             levelName = I18n.GetString("CTLL_SITE_271")
-            level = ViolationLevel_e.SITE
+            level = ViolationLevel_e.SiteLevel
         ElseIf TypeOf vEntity Is IMMSSystem Then
             levelName = I18n.GetString("FRMV_SYSTEM_1078")
-            level = ViolationLevel_e.SYSTEM
+            level = ViolationLevel_e.SystemLevel
         End If
         Try
             If Not vEntity.Ver_FlowViolation Then
@@ -490,7 +490,7 @@ Public Class frmVerResults
                 ' A flow violation is recorded only when it closes. One still open at the end of
                 ' the interval adds no entry.
                 vEntity.Ver_FlowViolationEnd = CurrentSimulationDate
-                Dim returnobj As Object = vEntity.AddViolation(vEntity.ToString, Id, level, ViolationType_e.FLOW_VIOLATION, vEntity.Ver_FlowViolationStart, vEntity.Ver_FlowViolationEnd)
+                Dim returnobj As Object = vEntity.AddViolation(vEntity.ToString, Id, level, ViolationType_e.FlowViolation, vEntity.Ver_FlowViolationStart, vEntity.Ver_FlowViolationEnd)
                 ' ObjectRef ties the violation back to its device.
                 CType(returnobj, VerificationViolation).ObjectRef = CType(vEntity, ISystemDevice)
                 Me._VerificviosnViolations.Add(returnobj)
@@ -661,7 +661,7 @@ Public Class frmVerResults
                                     ' its start.
                                     If rtu.Ver_WindowViolationEnd >= rtu.Ver_WindowViolationStart Then
                                         Dim returnobj As Object
-                                        returnobj = rtu.AddViolation(rtu.ToString, rtu.ControllerID, ViolationLevel_e.CONTROL, ViolationType_e.NON_WATER_WINDOW, rtu.Ver_WindowViolationStart, rtu.Ver_WindowViolationEnd)
+                                        returnobj = rtu.AddViolation(rtu.ToString, rtu.ControllerID, ViolationLevel_e.ControllerLevel, ViolationType_e.NonWaterWindowViolation, rtu.Ver_WindowViolationStart, rtu.Ver_WindowViolationEnd)
                                         CType(returnobj, VerificationViolation).ObjectRef = rtu
                                         Me._VerificviosnViolations.Add(returnobj)
                                         If Not Verifier Is Nothing Then
@@ -720,8 +720,8 @@ Public Class frmVerResults
 
                                                     intermediateViolation.ViolationStart = startdatenew
                                                     intermediateViolation.ViolationEnd = EndDateNew
-                                                    intermediateViolation.ViolationLevel = ViolationLevel_e.PROGRAM_CTL
-                                                    intermediateViolation.ViolationType = ViolationType_e.NON_WATER_WINDOW
+                                                    intermediateViolation.ViolationLevel = ViolationLevel_e.ProgramLevel
+                                                    intermediateViolation.ViolationType = ViolationType_e.NonWaterWindowViolation
                                                     Me._VerificviosnViolations.Add(intermediateViolation)
                                                 Next
                                                 If Not Verifier Is Nothing Then

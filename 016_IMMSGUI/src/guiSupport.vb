@@ -144,9 +144,9 @@ Public Module modGUISupport
             Get
                 If m_vio Is Nothing Then Return ""
                 Select Case m_vio.ViolationType
-                    Case IMSCore.CoreFramework.ViolationType_e.DpsViolation
+                    Case IMSCore.CoreFramework.ViolationType_e.FlowViolation
                         Return GenericCommManager.I18n.GetString("FRMD_FLOW_332")
-                    Case IMSCore.CoreFramework.ViolationType_e.NonWateringViolation
+                    Case IMSCore.CoreFramework.ViolationType_e.NonWaterWindowViolation
                         Return GenericCommManager.I18n.GetString("FRMV_NONWATE_1065")
                 End Select
             End Get
@@ -159,13 +159,13 @@ Public Module modGUISupport
             Get
                 If m_vio Is Nothing Then Return ""
                 Select Case m_vio.ViolationLevel
-                    Case IMSCore.CoreFramework.ViolationLevel_e.System
+                    Case IMSCore.CoreFramework.ViolationLevel_e.SystemLevel
                         Return GenericCommManager.I18n.GetString("FRMV_SYSTEM_1078")
-                    Case IMSCore.CoreFramework.ViolationLevel_e.Site
+                    Case IMSCore.CoreFramework.ViolationLevel_e.SiteLevel
                         Return GenericCommManager.I18n.GetString("CTLL_SITE_271")
-                    Case IMSCore.CoreFramework.ViolationLevel_e.Controller
+                    Case IMSCore.CoreFramework.ViolationLevel_e.ControllerLevel
                         Return GenericCommManager.I18n.GetString("CTLL_CONTROL_272")
-                    Case IMSCore.CoreFramework.ViolationLevel_e.Program
+                    Case IMSCore.CoreFramework.ViolationLevel_e.ProgramLevel
                         Return GenericCommManager.I18n.GetString("CTLA_PROGRAM_1213")
                 End Select
             End Get
@@ -217,6 +217,13 @@ Public Class IMMSGUIEnumerations
         Report
         Month
         Login
+        ' Other spellings the main form uses for the same screens
+        Home = HomeScreen_e
+        Program = SystemProgramming_e
+        Overview = Overview_e
+        Analysis = Analysis_e
+        Reports = Report
+        MonthForcast = Month
     End Enum
 
 

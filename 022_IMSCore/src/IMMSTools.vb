@@ -150,7 +150,7 @@ Public Module IMMSTools
     ''' when none is set). A hardwire site without a port of its own uses the system's ACC
     ''' hardwire port, a modem site the system's modem port.
     ''' </summary>
-    Private Function GetPortSettings(ByVal obj As Object) As GenericCommManager.mdlDeclarations.PortSettings
+    Public Function GetPortSettings(ByVal obj As Object) As GenericCommManager.mdlDeclarations.PortSettings
         Dim site As SiteBase
         If TypeOf obj Is ControllerBase Then
             site = CType(obj, ControllerBase).Site

@@ -1832,7 +1832,7 @@ Namespace CoreFramework
 
             End Set
         End Property
-        Private m_colContactInfos As Sensors
+        Private m_colContactInfos As New Sensors
 
 #End Region
 
@@ -1979,7 +1979,7 @@ Namespace CoreFramework
                 mp_objStationList = Value
             End Set
         End Property
-        Private mp_objStationList As Stations
+        Private mp_objStationList As New Stations
 
 #End Region
 
@@ -3140,7 +3140,7 @@ Namespace CoreFramework
                 mp_objPrograms = Value
             End Set
         End Property
-        Private mp_objPrograms As Programs
+        Private mp_objPrograms As New Programs
 
 
         Public Property LastCommTime() As String

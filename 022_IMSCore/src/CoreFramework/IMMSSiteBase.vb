@@ -56,7 +56,7 @@ Public MustInherit Class SiteBase
     ''' </summary>
     ''' <remarks></remarks>
     Private m_CType As IMMSEnums.CommType_e
-    Private m_SiteControllers As Controllers
+    Private m_SiteControllers As New Controllers
     Private m_DeletedControllers As Controllers
     Private m_SiteNonWaterWindows As NonWaterWindows
     Private m_DeletedNonWaterWindows As NonWaterWindows

@@ -254,7 +254,7 @@ Module SiteControllerBuilder
                 ssgItem.LocalID = ssgCount
                 ssgItem.SSGID = immsSystem.NextID(TableType.eSSG)
                 ssgItem.Name = "SSG " + Format(ssgCount, "00")
-                ssgItem.WaterFlowUnits = waterFlowSetting
+                ssgItem.WaterFlowSetting = waterFlowSetting
                 AddSsgRuntimes(immsSystem, controller, ssgItem)
                 immsSystem.NextID(TableType.eSSG) += 1
 
@@ -314,7 +314,7 @@ Module SiteControllerBuilder
                                 Format$(lNewIdx, "000")
                             sta.SafeName = "STATION " + Format$(lNewIdx, "000")
                         End If
-                        sta.WaterFlowUnits = waterFlowSetting
+                        sta.WaterFlowSetting = waterFlowSetting
                         immsSystem.NextID(TableType.eStation) += 1
                         sta.LocalID = lNewIdx
                         sta.IsInitializing = False
@@ -621,11 +621,11 @@ Module SiteControllerBuilder
             ' units as they were.
             Select Case immsSystem.WaterFlowUnit
                 Case FlowUnit_e.CFS
-                    c.WaterFlowUnits = WaterFlowSetting_e.CubicFeet
+                    c.WaterFlowUnits = WaterFlowSetting_e.LPM
                 Case FlowUnit_e.M3
-                    c.WaterFlowUnits = WaterFlowSetting_e.Metric
+                    c.WaterFlowUnits = WaterFlowSetting_e.M3PH
                 Case FlowUnit_e.GPM
-                    c.WaterFlowUnits = WaterFlowSetting_e.Gallons
+                    c.WaterFlowUnits = WaterFlowSetting_e.GPM
             End Select
 
             site.SiteControllers.Sort()
@@ -690,11 +690,11 @@ Module SiteControllerBuilder
 
             Select Case immsSystem.WaterFlowUnit
                 Case FlowUnit_e.CFS
-                    NewSite.WaterFlowUnits = WaterFlowSetting_e.CubicFeet
+                    NewSite.WaterFlowUnits = WaterFlowSetting_e.LPM
                 Case FlowUnit_e.M3
-                    NewSite.WaterFlowUnits = WaterFlowSetting_e.Metric
+                    NewSite.WaterFlowUnits = WaterFlowSetting_e.M3PH
                 Case FlowUnit_e.GPM
-                    NewSite.WaterFlowUnits = WaterFlowSetting_e.Gallons
+                    NewSite.WaterFlowUnits = WaterFlowSetting_e.GPM
             End Select
 
             immsSystem.SystemSites.Add(NewSite)
@@ -764,8 +764,8 @@ Module SiteControllerBuilder
 
             Controller.ControllerName = NewName + lCount
             Controller.MaxWaterFlow = 0
-            ' The default is cubic feet regardless of the system's flow unit.
-            Controller.WaterFlowUnits = WaterFlowSetting_e.CubicFeet
+            ' The default is cubic feet (LPM, as FlowUnit_e.CFS) regardless of the system's flow unit.
+            Controller.WaterFlowUnits = WaterFlowSetting_e.LPM
             Controller.SeasonAdjust = 100
             Controller.ValveDelay = 0
             Controller.RainOffDays = 0

@@ -59,8 +59,8 @@ Friend Module StartupModule
 
         Try
 
-            If File.Exists(My.Application.Info.DirectoryPath + "\SQLServer.config") Then
-                Using sr As New StreamReader(My.Application.Info.DirectoryPath + "\SQLServer.config")
+            If File.Exists(Global.IMMSGUI.My.Application.Info.DirectoryPath + "\SQLServer.config") Then
+                Using sr As New StreamReader(Global.IMMSGUI.My.Application.Info.DirectoryPath + "\SQLServer.config")
                     Do Until sr.EndOfStream Or l >= kl
                         x = sr.ReadLine
                         If InStr(x, "SQLServer=", CompareMethod.Text) > 0 Then
@@ -223,6 +223,11 @@ Friend Module StartupModule
         End Try
 
     End Function
+
+    ''' <summary>The program's entry point: RunApplication does the start.</summary>
+    <STAThread()> Public Sub Main()
+        RunApplication()
+    End Sub
 
     <STAThread()> Public Sub RunApplication()
         Dim u As New UnexpectedExceptionHandler("Main")

@@ -1,0 +1,125 @@
+Imports ControllerEmulation
+Imports GenericCommManager.mdlApplicationFeatures
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports Infragistics.Win
+Imports Infragistics.Win.UltraWinToolbars
+Imports Xunit
+
+' The main form's parts, behind the licence check: its toolbar manager, its smart menu and the
+' builder that the Add dialog's data goes to. A system is built in memory; no database is reached.
+Public Class GuiTests
+
+    Private Shared Function NewSystem() As IMMSSystem
+        Return New IMMSSystem With {.SystemName = "Sys", .SystemSites = New Sites, .WaterFlowUnit = FlowUnit_e.Gallons}
+    End Function
+
+    ' The main toolbar as the designer builds it: the keys ToolbarMGR tags, Report, Month and the
+    ' four filters as state buttons, docked on a form so that its buttons can be clicked.
+    Private Shared Function NewToolbarManager(ByVal host As Form) As UltraToolbarsManager
+        Dim mgr As New UltraToolbarsManager
+        Dim bar As New UltraToolbar("UltraToolbarMain")
+        For Each key As String In "Home Back Print SyncAll Save Program Overview Analysis Login Settings Help Add Delete Verify Export".Split(" "c)
+            bar.Tools.Add(New ButtonTool(key))
+        Next
+        For Each key As String In "Report Month Water Alarms Notes NonWW".Split(" "c)
+            bar.Tools.Add(New StateButtonTool(key))
+        Next
+        mgr.Toolbars.AddRange(New UltraToolbar() {bar})
+        host.Controls.Add(New UltraToolbarsDockArea With {.ToolbarsManager = mgr, .DockedPosition = DockedPosition.Top})
+        Return mgr
+    End Function
+
+    <Fact>
+    Public Sub MainFormOpensWithItsToolbarMenusTreeAndHomeScreenAndItsToolsReachTheirHandler()
+        Using main As New IMMSGUI.frmMainGUI
+            Assert.Equal(5, main.Menu.MenuItems.Count)
+            Assert.NotNull(main.ltvLeftTree)
+            Assert.NotNull(main.scrHome)
+            Dim top As UltraToolbarsDockArea = main.Controls.OfType(Of UltraToolbarsDockArea)().Single(Function(a) a.DockedPosition = DockedPosition.Top)
+            Dim analysis As ToolStripItem = top.Controls.OfType(Of ToolStrip)().SelectMany(Function(t) t.Items.Cast(Of ToolStripItem)()).Single(Function(it) CType(it.Tag, ToolBase).Key = "Analysis")
+            ApplicationFeaturesManager.ApplicationScreen = GenericCommManager.mdlDeclarations.ApplicationScreen_e.Home
+            analysis.PerformClick()
+            Assert.Equal(GenericCommManager.mdlDeclarations.ApplicationScreen_e.Analysis, ApplicationFeaturesManager.ApplicationScreen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ToolbarShowsSettingsOnlyToTheAdministratorAndItsFilterKeysReachTheOverview()
+        Using host As New Form
+            Dim legacyBar As New ToolBar
+            For i As Integer = 0 To 12
+                legacyBar.Buttons.Add(New ToolBarButton)
+            Next
+            Dim mgr As UltraToolbarsManager = NewToolbarManager(host)
+            Dim toolbar As New IMMSGUI.ToolbarMGR(legacyBar, mgr, New IMSCore.OverviewFilters)
+            toolbar.ScreenManager = New IMMSGUI.ScreenMGR
+            Dim settings As ToolBase = mgr.Toolbars(0).Tools("Settings")
+            Dim add As ToolBase = mgr.Toolbars(0).Tools("Add")
+            Try
+                ApplicationFeaturesManager.UserType = EnumUserType.ProgramUser
+                toolbar.RefreshToolBar()
+                Assert.Equal(DefaultableBoolean.False, settings.InstanceProps.Visible)
+
+                ApplicationFeaturesManager.UserType = EnumUserType.Administrator
+                toolbar.RefreshToolBar()
+                Assert.Equal(DefaultableBoolean.True, settings.InstanceProps.Visible)
+                ' Add and Delete wait for a screen other than home.
+                Assert.Equal(DefaultableBoolean.False, add.InstanceProps.Visible)
+                toolbar.ScreenManager.Add(IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton)
+                toolbar.RefreshToolBar()
+                Assert.Equal(DefaultableBoolean.True, add.InstanceProps.Visible)
+            Finally
+                ApplicationFeaturesManager.UserType = EnumUserType.eNormalUser
+            End Try
+
+            ' A click on the Water key turns the water filter on and hands the filters on.
+            Dim published As IMSCore.OverviewFilters = Nothing
+            AddHandler toolbar.FilterChanged, Sub(s, f) published = f
+            Dim water As ToolStripItem = host.Controls.OfType(Of UltraToolbarsDockArea)().Single().Controls.OfType(Of ToolStrip)().Single().Items.Cast(Of ToolStripItem)().Single(Function(it) CType(it.Tag, ToolBase).Key = "Water")
+            water.PerformClick()
+            Assert.NotNull(published)
+            Assert.True(published.WaterFilter)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SmartMenuPublishesTheCommandOfTheClickedItemAndHidesAddSiteOnTheHomeScreen()
+        Dim sys As IMMSSystem = NewSystem()
+        Dim menu As New IMMSGUI.IMMSSmartMenu(SystemFonts.DefaultFont)
+        menu.HomeMode = True
+        menu.CommanderNode = New CommanderTreenode(sys) With {.IMMSItem = sys}
+        Dim items = menu.Menu.MenuItems.OfType(Of ExtendedMenuItem)().Where(Function(m) m.Command IsNot Nothing)
+        Assert.DoesNotContain(items, Function(m) m.Command.Command = IMMSMenuCommand_e.AddSite)
+
+        menu.HomeMode = False
+        menu.CommanderNode = New CommanderTreenode(sys) With {.IMMSItem = sys}
+        Dim addSite As ExtendedMenuItem = menu.Menu.MenuItems.OfType(Of ExtendedMenuItem)().Single(Function(m) m.Command IsNot Nothing AndAlso m.Command.Command = IMMSMenuCommand_e.AddSite)
+        Dim published As IMMSCommand = Nothing
+        AddHandler menu.PublishMenuCommand, Sub(c) published = c
+        addSite.PerformClick()
+        Assert.Same(addSite.Command, published)
+    End Sub
+
+    <Fact>
+    Public Sub BuilderAddsASiteAControllerAndItsStationsAsTheAddDialogAsks()
+        Dim sys As IMMSSystem = NewSystem()
+        App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.ConventionalSite_e)
+        Assert.Equal(1, sys.SystemSites.Count)
+        Dim site As SiteBase = sys.SystemSites(0)
+        Assert.Same(site, App.Irrigation.SiteControllerBuilder.NewItem)
+
+        Dim data As New IMMSAddData(IMMSAddType.AddController_e)
+        data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 8, "", 1)
+        Dim ctlr As ControllerBase = App.Irrigation.SiteControllerBuilder.CreateController(sys, site, ControllerType_e.ICC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.Standard, data, 1)
+        Assert.NotNull(ctlr)
+        Assert.Contains(ctlr, site.SiteControllers.Cast(Of ControllerBase)())
+        Dim before As Integer = ctlr.StationList.Count
+
+        App.Irrigation.SiteControllerBuilder.AddStations(ctlr, 4, sys, ctlr.WaterFlowUnits)
+        Assert.Equal(before + 4, ctlr.StationList.Count)
+        ' Each new station is numbered on from the controller's last one.
+        Assert.Equal(before + 4, ctlr.StationList.Cast(Of Station)().Select(Function(s) s.LocalID).Max())
+    End Sub
+
+End Class
