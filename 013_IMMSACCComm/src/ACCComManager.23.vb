@@ -634,9 +634,9 @@ Partial Public Class ACCComManager
     Private Function IsValidSiteForUpload(ByVal ct As IMSCore.CoreFramework.ControllerBase) As Boolean
         Try
 
-            ' Only ELM and HMC are refused; any other type passes, and a null controller
+            ' Only a controller of no type is refused; any other type passes, and a null controller
             ' throws and returns False.
-            If ct.ControllerType = IMMSEnums.ControllerType_e.ELM Or ct.ControllerType = IMMSEnums.ControllerType_e.HMC Then
+            If ct.ControllerType = IMMSEnums.ControllerType_e.None Then
                 Return False
             Else
                 Return True

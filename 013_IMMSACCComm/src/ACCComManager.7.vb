@@ -55,7 +55,7 @@ Partial Public Class ACCComManager
 
             Dim TempPortSettings As PortSettings = GetACCSitePortSettings(Controller)
 
-            Dim NewCType As IMMSEnums.ControllerType_e = IMMSEnums.ControllerType_e.ACCSingleStation
+            Dim NewCType As IMMSEnums.ControllerType_e = IMMSEnums.ControllerType_e.ACC
 
             ' A True result from this overload means the transfer could not start.
             If CheckControllerAddress(ComAction.Action, ComAction, Controller) Then
@@ -99,9 +99,9 @@ Partial Public Class ACCComManager
             End If
 
             If Con7RT Then
-                NewCType = IMMSEnums.ControllerType_e.ACC16
+                NewCType = IMMSEnums.ControllerType_e.ACCDecoder
             Else
-                NewCType = IMMSEnums.ControllerType_e.ACCSingleStation
+                NewCType = IMMSEnums.ControllerType_e.ACC
             End If
 
 

@@ -116,7 +116,7 @@ Public Class frmDeleteStations
                             'Duet stations have to be handled differently
                             'If we have reached 100 stations on a duet
                             'we also have the option of going to 200.
-                        Case IMMSEnums.ControllerType_e.PCC
+                        Case IMMSEnums.ControllerType_e.ACCDecoder
                             Dim stationCount As Integer = Me.Controller.StationList.Count
                             ' Only totals of exactly 200 and 100 offer choices. Any other total,
                             ' including 99, leaves the list empty.

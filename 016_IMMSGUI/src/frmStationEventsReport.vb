@@ -102,9 +102,9 @@ Public Class frmStationEventsReport
 
                 Select Case _Controller.ControllerType
                     ' Both MCC models share the StationEvents table and one report layout.
-                    Case IMSCore.IMMSEnums.ControllerType_e.ControllerType_MCC4000, IMSCore.IMMSEnums.ControllerType_e.ControllerType_MCC4004
+                    Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.ACCDecoder
                         strSQL = "Select * from StationEvents "
-                    Case IMSCore.IMMSEnums.ControllerType_e.ControllerType_PC
+                    Case IMSCore.IMMSEnums.ControllerType_e.PROC
                         strSQL = "Select * from vw_ProcStations "
                     Case IMSCore.IMMSEnums.ControllerType_e.ControllerType_ICC
                         strSQL = "Select * from vw_ICCStations "
@@ -117,7 +117,7 @@ Public Class frmStationEventsReport
                 Dim da As New SqlDataAdapter(strSQL, cn)
 
                 Select Case _Controller.ControllerType
-                    Case IMSCore.IMMSEnums.ControllerType_e.ControllerType_MCC4000, IMSCore.IMMSEnums.ControllerType_e.ControllerType_MCC4004
+                    Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.ACCDecoder
                         ''''''''''''''''''''''''''''''''''''''''''''''''''''
                         '''' Report for MCC 4000
                         ''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -141,7 +141,7 @@ Public Class frmStationEventsReport
 
                         StationEventsViewer.ReportSource = _crStationEvents
 
-                    Case IMSCore.IMMSEnums.ControllerType_e.ControllerType_PC
+                    Case IMSCore.IMMSEnums.ControllerType_e.PROC
 
                         ''''''''''''''''''''''''''''''''''''''''''''''''''''
                         '''' Report for Process Controller

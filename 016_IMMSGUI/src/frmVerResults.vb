@@ -216,7 +216,7 @@ Public Class frmVerResults
             For Each siteController In sitePointer.SiteControllers
                 ' NON_IMMS controllers are left out of the tree, so they cannot be selected for
                 ' verification.
-                If siteController.ControllerType <> ControllerType_e.NON_IMMS_Controller Then
+                If siteController.ControllerType <> ControllerType_e.None Then
                     Me._ctlRoot = New CommanderTreenode(CType(siteController, IIMMSCommander))
                     ProcessSiteSegment(siteController, ctrlsislot)
                 End If
@@ -636,10 +636,10 @@ Public Class frmVerResults
         Try
             For Each aSite As SiteBase In AnalysisMgrObject.SystemSites
                 For Each rtu As ControllerBase In aSite.SiteControllers
-                    If Not rtu.ControllerType = ControllerType_e.NON_IMMS_Controller Then
+                    If Not rtu.ControllerType = ControllerType_e.None Then
                         ' Controllers of these two types skip the window check and use the
                         ' program-based check in the Else branch.
-                        If Not rtu.ControllerType = ControllerType_e.nbe_100 And Not rtu.ControllerType = ControllerType_e.nbe_500 Then
+                        If Not rtu.ControllerType = ControllerType_e.None Then
 
                             AdjustVerificationFlags(rtu, rtu.ControllerID, CurrentSimulationDate, Verifier, rtu)
                             ' The Long from nonWaterWindowViolationExists converts to Boolean. -1

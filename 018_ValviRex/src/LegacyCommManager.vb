@@ -340,7 +340,7 @@ Public Class LegacyCommManager
                 If osite.SiteControllers.Count > 0 Then
                     For i = 0 To osite.SiteControllers.Count - 1
                         ctlr = CType(osite.SiteControllers(i), BController)
-                        If ctlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                        If ctlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                             ctlr.MarkedForTransmission = True
                         End If
                     Next
@@ -392,7 +392,7 @@ Public Class LegacyCommManager
             If ActiveSite.SiteControllers.Count > 0 Then
                 For j = 0 To ActiveSite.SiteControllers.Count - 1
                     SubCtlr = ActiveSite.SiteControllers(j)
-                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                         ' ActiveController is left on the last controller processed.
                         ActiveController = CType(SubCtlr, BController)
                         ActiveController.RainOffDays = CShort(iRainDays)
@@ -443,7 +443,7 @@ Public Class LegacyCommManager
                 For i = 0 To osite.SiteControllers.Count - 1
 
                     SubCtlr = CType(osite.SiteControllers(i), BController)
-                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                         ' The buffer is reset for each controller, so each one gets only its own
                         ' On data.
                         ConfigureCommandBuffer()  'set the internal command buffer size and boundary
@@ -486,7 +486,7 @@ Public Class LegacyCommManager
             If osite.SiteControllers.Count > 0 Then
                 For i = 0 To osite.SiteControllers.Count - 1
                     SubCtlr = CType(osite.SiteControllers(i), BController)
-                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                         SubCtlr.MarkedForTransmission = True
                     End If
                 Next
@@ -527,7 +527,7 @@ Public Class LegacyCommManager
                 For j = 0 To ActiveSite.SiteControllers.Count - 1
                     ctlr = CType(ActiveSite.SiteControllers(j), BController)
                     ConfigureCommandBuffer() 'set the internal command buffer size and boundary
-                    If ctlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                    If ctlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                         Select Case ctlr.ControllerType
                             Case IMMSEnums.ControllerType_e.PROC
                                 RomGen.PROC_ROMMap(cmdController, _
@@ -574,7 +574,7 @@ Public Class LegacyCommManager
             If ositeObj.SiteControllers.Count > 0 Then
                 For i = 0 To ositeObj.SiteControllers.Count - 1
                     SubCtlr = CType(ositeObj.SiteControllers(i), BController)
-                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                    If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                         SubCtlr.MarkedForTransmission = True
                     End If
                 Next
@@ -922,7 +922,7 @@ Public Class LegacyCommManager
                         If objSiteSync.SiteControllers.Count > 0 Then
                             For j = 0 To objSiteSync.SiteControllers.Count - 1
                                 SubCtlr = CType(objSiteSync.SiteControllers(j), BController)
-                                If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                                If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                                     SubCtlr.MarkedForTransmission = True
                                 End If
                             Next
@@ -953,7 +953,7 @@ Public Class LegacyCommManager
                         If objSiteSync.SiteControllers.Count > 0 Then
                             For j = 0 To objSiteSync.SiteControllers.Count - 1
                                 SubCtlr = CType(objSiteSync.SiteControllers(j), BController)
-                                If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                                If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                                     SubCtlr.MarkedForTransmission = True
                                 End If
                             Next
@@ -1007,7 +1007,7 @@ Public Class LegacyCommManager
                         If objSiteSync.SiteControllers.Count > 0 Then
                             For j = 0 To objSiteSync.SiteControllers.Count - 1
                                 SubCtlr = CType(objSiteSync.SiteControllers(j), BController)
-                                If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                                If SubCtlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                                     SubCtlr.MarkedForTransmission = True
                                 End If
                             Next
@@ -2457,15 +2457,15 @@ CancelLoop1:
                 Case IMMSEnums.ControllerType_e.PROC
                     iCtlrType = 3
 
-                Case IMMSEnums.ControllerType_e.HUB
+                Case IMMSEnums.ControllerType_e.Other
                     iCtlrType = 4
 
-                Case IMMSEnums.ControllerType_e.MOISTURE_S
+                Case IMMSEnums.ControllerType_e.SRRCommander
                     iCtlrType = 5
             End Select
 
             With objHub
-                ' bSRRFlag registers code 5 whatever the real type, the same code as MOISTURE_S.
+                ' bSRRFlag registers code 5 whatever the real type, the same code as SRRCommander.
                 ' Manual run, stop stations, repair and sensor reset all pass True.
                 If bSRRFlag Then
                     .AssignIF(ctlr.LocalID, 5)
@@ -2493,7 +2493,7 @@ CancelLoop1:
             If a.SiteControllers.Count > 0 Then
                 For i = 0 To a.SiteControllers.Count - 1
                     ctlr = a.SiteControllers.Item(i)
-                    If ctlr.ControllerType <> IMMSEnums.ControllerType_e.SECONDARYCONTROLLER Then
+                    If ctlr.ControllerType <> IMMSEnums.ControllerType_e.None Then
                         CType(ctlr, BController).MarkedForTransmission = True
                     End If
                 Next i
@@ -2633,7 +2633,7 @@ CancelLoop1:
         Try
             dateTimeData = Now
             Select Case objCtlr.ControllerType
-                Case IMMSEnums.ControllerType_e.SYSTEMTYPE
+                Case IMMSEnums.ControllerType_e.None
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
@@ -2670,7 +2670,7 @@ CancelLoop1:
             ActiveController = ctlr
             dt = Now
             Select Case ActiveController.ControllerType
-                Case IMMSEnums.ControllerType_e.SYSTEMTYPE
+                Case IMMSEnums.ControllerType_e.None
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
@@ -2689,7 +2689,7 @@ CancelLoop1:
             Next
 
             Select Case ActiveController.ControllerType
-                Case IMMSEnums.ControllerType_e.SYSTEMTYPE
+                Case IMMSEnums.ControllerType_e.None
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
@@ -2763,8 +2763,8 @@ CancelLoop1:
             End If
 
             Select Case ActiveController.ControllerType
-                ' SYSTEMTYPE appends nothing.
-                Case IMMSEnums.ControllerType_e.SYSTEMTYPE
+                ' None appends nothing.
+                Case IMMSEnums.ControllerType_e.None
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
@@ -2819,7 +2819,7 @@ CancelLoop1:
         Dim runtimeData() As Integer
         Try
             Select Case ActiveController.ControllerType
-                Case IMMSEnums.ControllerType_e.SYSTEMTYPE
+                Case IMMSEnums.ControllerType_e.None
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
@@ -2849,7 +2849,7 @@ CancelLoop1:
         Dim startTimeData() As Integer
         Try
             Select Case ActiveController.ControllerType
-                Case IMMSEnums.ControllerType_e.SYSTEMTYPE
+                Case IMMSEnums.ControllerType_e.None
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC
@@ -2876,14 +2876,14 @@ CancelLoop1:
 
     ''' <summary>
     ''' PROC takes only the bitmap passed in. ICC sends one record per ActiveStation, with its cycle
-    ''' and soak times and the controller's valve delay. SRC and SYSTEMTYPE append nothing.
+    ''' and soak times and the controller's valve delay. SRC and None append nothing.
     ''' </summary>
     Private Sub ConvertStationParameters(ByRef iBuffer() As Integer, Optional ByVal masterValveMap As Integer = 0)
         Dim i As Integer
         Dim stationData() As Integer
         Try
             Select Case ActiveController.ControllerType
-                Case IMMSEnums.ControllerType_e.SYSTEMTYPE
+                Case IMMSEnums.ControllerType_e.None
                     Exit Sub
 
                 Case IMMSEnums.ControllerType_e.SRC

@@ -516,7 +516,7 @@ Partial Public Class clsHub
 
     ''' <summary>
     ''' Replaces any earlier entry for IFnumber and seeds its buffer with three bytes: IF number,
-    ''' device 0, and command 12 for CCH_8I or CCH_16I controllers or 9 for every other type.
+    ''' device 0, and command 12 for None controllers or 9 for every other type.
     ''' IFnumber must be 0 to 100, the MyIF bound.
     ''' </summary>
     Public Sub AssignIF(ByVal IFnumber As Integer, ByVal IF_type As Integer)
@@ -531,8 +531,7 @@ Partial Public Class clsHub
                 .LoadHub(RFid)
                 .IF_Num = IFnumber
                 .IFtype = IF_type
-                If .IFtype = IMSCore.IMMSEnums.ControllerType_e.CCH_8I Or _
-                    .IFtype = IMSCore.IMMSEnums.ControllerType_e.CCH_16I Then
+                If .IFtype = IMSCore.IMMSEnums.ControllerType_e.None Then
                     CMD = 12
                 Else
                     CMD = 9

@@ -4,7 +4,7 @@ Imports L337Toolkit
 
 ''' <summary>
 ''' Time entry box that keeps its value as seconds and formats it per controller type: h:mm for
-''' SSC3000, ECC and ICC, h:mm:ss for ACC and MC3000, and mm:ss for their alarm delays.
+''' SRC, PROC and ICC, h:mm:ss for ACC and ACCDecoder, and mm:ss for their alarm delays.
 ''' </summary>
 Public Class ctlBasicHMS
     ''' <summary>
@@ -32,7 +32,7 @@ Public Class ctlBasicHMS
     Private mExceptionHandler As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("ctlMMHHSS")
 
     ''' <summary>
-    ''' Switches ACC and MC3000 to mm:ss with a 3599 s ceiling.
+    ''' Switches ACC and ACCDecoder to mm:ss with a 3599 s ceiling.
     ''' </summary>
     Private mbAlarmDelay As Boolean = False
 
@@ -244,14 +244,14 @@ Public Class ctlBasicHMS
 
         Try
             Select Case mControllerType
-                Case IMSCore.IMMSEnums.ControllerType_e.SSC3000, IMSCore.IMMSEnums.ControllerType_e.ECC, IMSCore.IMMSEnums.ControllerType_e.ICC
+                Case IMSCore.IMMSEnums.ControllerType_e.SRC, IMSCore.IMMSEnums.ControllerType_e.PROC, IMSCore.IMMSEnums.ControllerType_e.ICC
                     ' h:mm
                     newTSpan = System.TimeSpan.FromSeconds(iTime)
 
                     mTime = newTSpan
                     CvtIntToTime = Format(newTSpan.Hours, "0") + ":" + Format(newTSpan.Minutes, "00")
 
-                Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.MC3000
+                Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.ACCDecoder
                     ' mm:ss for alarm delays, otherwise h:mm:ss
                     newTSpan = System.TimeSpan.FromSeconds(iTime)
 
@@ -335,7 +335,7 @@ Public Class ctlBasicHMS
                 txtTime.Text = Me.CvtIntToTime(tInt)
             Else
                 Select Case mControllerType
-                    Case IMSCore.IMMSEnums.ControllerType_e.SSC3000
+                    Case IMSCore.IMMSEnums.ControllerType_e.SRC
                         If bUp Then
                             If tInt < (mController.Rules.MaxRuntime * 60) Then
                                 tInt += 60    'Increment by 60 seconds = One minute.
@@ -350,7 +350,7 @@ Public Class ctlBasicHMS
                             End If
                         End If
 
-                    Case IMSCore.IMMSEnums.ControllerType_e.ECC
+                    Case IMSCore.IMMSEnums.ControllerType_e.PROC
                         If bUp Then
                             If tInt < (mController.Rules.MaxRuntime * 60) Then
                                 tInt += 60    'Increment by 60 seconds = One minute.
@@ -390,7 +390,7 @@ Public Class ctlBasicHMS
                     ' Alarm delays wrap between 0 and 3599. Stepping down from under a minute goes
                     ' to 0 rather than below. Stepping up past the limit, e.g. 3560 to 3620, is
                     ' pulled back by the ChangeTime call that follows.
-                    Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.MC3000
+                    Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.ACCDecoder
                         If bUp Then
                             If Me.AlarmDelay Then
                                 If tInt < 3599 Then
@@ -449,7 +449,7 @@ Public Class ctlBasicHMS
 
         Try
             Select Case mControllerType
-                Case IMSCore.IMMSEnums.ControllerType_e.SSC3000
+                Case IMSCore.IMMSEnums.ControllerType_e.SRC
 
                     If checkValue > mController.Rules.MaxRuntime Then
                         newValue = mController.Rules.MaxRuntime * 60
@@ -458,7 +458,7 @@ Public Class ctlBasicHMS
                     End If
 
 
-                Case IMSCore.IMMSEnums.ControllerType_e.ECC
+                Case IMSCore.IMMSEnums.ControllerType_e.PROC
                     If checkValue > mController.Rules.MaxRuntime Then
                         newValue = mController.Rules.MaxRuntime * 60
                     Else
@@ -466,7 +466,7 @@ Public Class ctlBasicHMS
                     End If
 
 
-                Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.MC3000
+                Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.ACCDecoder
                     If Me.AlarmDelay Then
                         If value >= 3600 Then
                             newValue = 3599

@@ -195,22 +195,22 @@ Public Class ctlControllerGlobals
                     Me.udSeasonAdjust.Maximum = 300
                     Me.udSeasonAdjust.Increment = 1
                 ElseIf TypeOf Me.Controller Is BController Then
-                    If Me.Controller.ControllerType = IMMSEnums.ControllerType_e.BOB_1200 Then
+                    If Me.Controller.ControllerType = IMMSEnums.ControllerType_e.ICC Then
                         Me.udSeasonAdjust.DecimalPlaces = 0
                         Me.udSeasonAdjust.Minimum = 10
                         Me.udSeasonAdjust.Maximum = 150
                         Me.udSeasonAdjust.Increment = 10
-                    ElseIf Me.Controller.ControllerType = IMMSEnums.ControllerType_e.UObspm Then
+                    ElseIf Me.Controller.ControllerType = IMMSEnums.ControllerType_e.PROC Then
                         Me.udSeasonAdjust.DecimalPlaces = 0
                         Me.udSeasonAdjust.Minimum = 10
                         Me.udSeasonAdjust.Maximum = 150
                         Me.udSeasonAdjust.Increment = 10
-                    ElseIf Me.Controller.ControllerType = IMMSEnums.ControllerType_e.Basemini Then
+                    ElseIf Me.Controller.ControllerType = IMMSEnums.ControllerType_e.SRC Then
                         Me.udSeasonAdjust.DecimalPlaces = 0
                         Me.udSeasonAdjust.Minimum = 10
                         Me.udSeasonAdjust.Maximum = 150
                         Me.udSeasonAdjust.Increment = 10
-                        ' Basemini is fixed at 100. Its season adjust is disabled in
+                        ' SRC is fixed at 100. Its season adjust is disabled in
                         ' PopulateStationSize, and the ValueChanged handler ignores it.
                         Me.udSeasonAdjust.Value = 100
                     Else
@@ -311,13 +311,13 @@ Public Class ctlControllerGlobals
                 ' BController types not listed here keep whatever Enabled state the previous
                 ' controller left on these two inputs.
                 Select Case Me.Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.BOB_1200
+                    Case IMMSEnums.ControllerType_e.ICC
                         udSeasonAdjust.Enabled = True
                         CtlStationDelayInput2.Enabled = True
-                    Case IMMSEnums.ControllerType_e.UObspm
+                    Case IMMSEnums.ControllerType_e.PROC
                         udSeasonAdjust.Enabled = True
                         CtlStationDelayInput2.Enabled = True
-                    Case IMMSEnums.ControllerType_e.Basemini
+                    Case IMMSEnums.ControllerType_e.SRC
                         udSeasonAdjust.Enabled = False
                         CtlStationDelayInput2.Enabled = False
                 End Select
@@ -572,10 +572,10 @@ Public Class ctlControllerGlobals
                     'In the event the user enters a value that is NOT a multiple of 10 for a BController
                     'then round it to the nearest multiple of 10, per the engineering reqs.
                     If TypeOf (Me.Controller) Is BController Then
-                        ' Exits before anything is written, so a Basemini never gets a
+                        ' Exits before anything is written, so an SRC never gets a
                         ' SeasonAdjust, emulator run or event from this panel.
-                        If Me.Controller.ControllerType = IMMSEnums.ControllerType_e.Basemini Then
-                            'No Season adjust on Basemini
+                        If Me.Controller.ControllerType = IMMSEnums.ControllerType_e.SRC Then
+                            'No Season adjust on SRC
                             Exit Sub
                         End If
                         ' Rounds to the nearest multiple of 10, with 5 rounding up. For example,

@@ -242,24 +242,25 @@ Partial Public Class ctlControllerSettings
 
             'Moved ControllerType combo setup to it's own routine so
             'as not to execute the twice (to fix duplicate entries)
-            controllerTypes = [Enum].GetValues(GetType(IMSCore.IMMSEnums.ControllerType_e))
+            ' The enum's aliases repeat a value, so each type is listed once.
+            controllerTypes = [Enum].GetValues(GetType(IMSCore.IMMSEnums.ControllerType_e)).Cast(Of IMSCore.IMMSEnums.ControllerType_e)().Distinct().ToArray()
             cboType.Items.Clear()
 
             For Each cControllerType In controllerTypes
                 If Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.None _
-                   And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCPump _
-                   And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.Ibex_Interface Then
+                   And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.Other _
+                   And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.SRRCommander Then
 
-                    ' ACC controllers are offered only ESPME3 and ACCDecoder. All other
+                    ' ACC controllers are offered only ACC and ACCDecoder. All other
                     ' controllers get every remaining type except those two and the types excluded
                     ' above.
                     If TypeOf _controller Is ACCController Then
-                        If cControllerType = IMSCore.IMMSEnums.ControllerType_e.ESPME3 Or cControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
+                        If cControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC Or cControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
                             Dim newType As New IMSCore.CoreFramework.ControllerTypeWrapper(cControllerType)
                             cboType.Items.Add(newType)
                         End If
                     Else
-                        If Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.ESPME3 And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.Ibex_Interface Then
+                        If Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC And Not cControllerType = IMSCore.IMMSEnums.ControllerType_e.SRRCommander Then
                             Dim newType As New IMSCore.CoreFramework.ControllerTypeWrapper(cControllerType)
                             cboType.Items.Add(newType)
                         End If
@@ -523,10 +524,10 @@ Partial Public Class ctlControllerSettings
                 CtlPMVSettings1.Enabled = True
             End If
 
-            ' The ET checkbox is shown only for ACCDecoder and ESPME3. Its checked state is still
+            ' The ET checkbox is shown only for ACCDecoder and ACC. Its checked state is still
             ' set for every type.
             Select Case _controller.ControllerType
-                Case IMSCore.IMMSEnums.ControllerType_e.ACCDecoder, IMSCore.IMMSEnums.ControllerType_e.ESPME3
+                Case IMSCore.IMMSEnums.ControllerType_e.ACCDecoder, IMSCore.IMMSEnums.ControllerType_e.ACC
                     Me.chkETInstalled.Visible = True
                 Case Else
                     Me.chkETInstalled.Visible = False

@@ -349,7 +349,7 @@ Partial Public Class ctlControllerSettings
                     If Controller.ControllerType <> newControllerType Then
 
                         If MessageBox.Show(newStr, I18n.GetString("CTLC_MODIFYI_1342"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                            ' The ICC, PCI and CI types are not converted in place. The host gets
+                            ' The ICC, PROC and SRC types are not converted in place. The host gets
                             ' the controller and the target type through this event.
                             RaiseEvent ModifyController(Controller, ControllerType_e.ICC)
                         Else
@@ -358,12 +358,12 @@ Partial Public Class ctlControllerSettings
 
                     End If
                 ElseIf cboType.SelectedItem.ToString = I18n.GetString("CTLC_PROC_1345") Then
-                    newControllerType = ControllerType_e.PCI
+                    newControllerType = ControllerType_e.PROC
                     If Controller.ControllerType <> newControllerType Then
 
 
                         If MessageBox.Show(newStr, I18n.GetString("CTLC_MODIFYI_1342"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                            RaiseEvent ModifyController(Controller, ControllerType_e.PCI)
+                            RaiseEvent ModifyController(Controller, ControllerType_e.PROC)
                         Else
                             cboType.Text = oldControllerType
                         End If
@@ -371,12 +371,12 @@ Partial Public Class ctlControllerSettings
 
                     End If
                 ElseIf cboType.SelectedItem.ToString = I18n.GetString("CTLC_SRC_1346") Then
-                    newControllerType = ControllerType_e.CI
+                    newControllerType = ControllerType_e.SRC
                     If Controller.ControllerType <> newControllerType Then
 
 
                         If MessageBox.Show(newStr, I18n.GetString("CTLC_MODIFYI_1342"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                            RaiseEvent ModifyController(Controller, ControllerType_e.CI)
+                            RaiseEvent ModifyController(Controller, ControllerType_e.SRC)
                         Else
                             cboType.Text = oldControllerType
                         End If

@@ -68,20 +68,20 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
         Get
             If (Not m_Controller Is Nothing) Then
                 Select Case m_Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.ePLC4K, IMMSEnums.ControllerType_e.ePLCE
+                    Case IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                         Select Case (ControlType)
                             Case EditorType.Cycle : Return intPLC_MAXCYCLEMINUTES
                             Case EditorType.Soak : Return intPLC_MAXSOAKMINUTES
                         End Select
-                    Case IMMSEnums.ControllerType_e.eEurotherm
+                    Case IMMSEnums.ControllerType_e.Other
                         Select Case (ControlType)
                             Case EditorType.Cycle : Return intEUROTHERM_MAXCYCLEMINUTES
                             Case EditorType.Soak : Return intEUROTHERM_MAXSOAKMINUTES
                         End Select
-                    Case IMMSEnums.ControllerType_e.eIPac
+                    Case IMMSEnums.ControllerType_e.None
                         Return 0
 
-                    Case IMMSEnums.ControllerType_e.eAcromag
+                    Case IMMSEnums.ControllerType_e.None
                         Return 0
                 End Select
             End If
@@ -248,7 +248,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
 
                 ' Only the PLC4K reads a seconds field. A missing one becomes ":00". Other
                 ' controllers use hours and minutes only, so "1:30:45" gives 90.
-                If m_Controller.ControllerType = IMMSEnums.ControllerType_e.ePLC4K Then
+                If m_Controller.ControllerType = IMMSEnums.ControllerType_e.ACC Then
                     If arrstr.Length = 2 Then    'no seconds
                         strTime = arrstr(0) & ":" & arrstr(1) & ":00"
                         arrstr = strTime.Split(":")
@@ -310,14 +310,13 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
                 Dim tsTime As TimeSpan = TimeSpan.FromMinutes(iMinutes)
                 ' Only called from txtTimeAppend once m_Controller is known to be set.
                 Select Case m_Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.eEurotherm, IMMSEnums.ControllerType_e.eAcromag, _
-                        IMMSEnums.ControllerType_e.eIPac
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
                         If ControlType = EditorType.Cycle Then
                             m_StationDevice.CycleTime = tsTime.TotalMinutes
                         Else
                             m_StationDevice.SoakTime = tsTime.TotalMinutes
                         End If
-                    Case IMMSEnums.ControllerType_e.ePLC4K, IMMSEnums.ControllerType_e.ePLCE
+                    Case IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                         If ControlType = EditorType.Cycle Then
                             m_StationDevice.CycleTime = tsTime.TotalMinutes
                         Else
@@ -336,14 +335,13 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
 
             If Not (m_StationDevice Is Nothing) Then
                 Select Case m_Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.eEurotherm, IMMSEnums.ControllerType_e.eAcromag, _
-                        IMMSEnums.ControllerType_e.eIPac
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
                         If ControlType = EditorType.Cycle Then
                             m_StationDevice.CycleTime = a_tsTime.TotalMinutes
                         Else
                             m_StationDevice.SoakTime = a_tsTime.TotalMinutes
                         End If
-                    Case IMMSEnums.ControllerType_e.ePLC4K, IMMSEnums.ControllerType_e.ePLCE
+                    Case IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                         If ControlType = EditorType.Cycle Then
                             m_StationDevice.CycleTime = a_tsTime.TotalMinutes
                         Else
@@ -381,21 +379,20 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
         Try
             'Test for controller emulation
             Select Case m_Controller.ControllerType
-                Case IMMSEnums.ControllerType_e.eAcromag, _
-                IMMSEnums.ControllerType_e.eEurotherm, _
-                IMMSEnums.ControllerType_e.eIPac
+                Case IMMSEnums.ControllerType_e.None, _
+                IMMSEnums.ControllerType_e.Other
                     tsTime = TimeSpan.FromMinutes(iTime)
                     Me.m_Time = tsTime
                     'Return the Integer Value
                     CvtIntToTime = Format(tsTime.Hours, "0") & ":" & Format(tsTime.Minutes, "00")
 
-                Case IMMSEnums.ControllerType_e.ePLC4K, IMMSEnums.ControllerType_e.ePLCE
+                Case IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                     tsTime = TimeSpan.FromMinutes(iTime)
                     Me.m_Time = tsTime
                     'Return the Integer Value
                     CvtIntToTime = Format(tsTime.Hours, "0") & ":" & Format(tsTime.Minutes, "00")
 
-                Case IMMSEnums.ControllerType_e.eIMMSIIIe
+                Case IMMSEnums.ControllerType_e.None
 
                 Case Else
             End Select
@@ -472,15 +469,15 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
 
             If bScrollUp Then  '++
                 Select Case m_Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.ePLC4K, IMMSEnums.ControllerType_e.ePLCE
+                    Case IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                         If iMinutes < Me.MaximumMinutes Then
                             iMinutes = iMinutes + 1     'increment banking
                         Else
                             iMinutes = 0
                         End If
-                    Case IMMSEnums.ControllerType_e.eIMMSIIIe
+                    Case IMMSEnums.ControllerType_e.None
 
-                    Case IMMSEnums.ControllerType_e.eEurotherm, IMMSEnums.ControllerType_e.eAcromag, IMMSEnums.ControllerType_e.eIPac
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
                         If iMinutes < Me.MaximumMinutes Then
                             iMinutes = iMinutes + 1     'increment banking
                         Else
@@ -489,13 +486,13 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
                 End Select
             Else      '--
                 Select Case m_Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.ePLC4K, IMMSEnums.ControllerType_e.ePLCE
+                    Case IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                         If iMinutes > 0 Then
                             iMinutes = iMinutes - 1     'borrow for bank
                         Else
                             iMinutes = Me.MaximumMinutes
                         End If
-                    Case IMMSEnums.ControllerType_e.eEurotherm, IMMSEnums.ControllerType_e.eAcromag, IMMSEnums.ControllerType_e.eIPac
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
                         If iMinutes > 0 Then
                             iMinutes = iMinutes - 1     'borrow for bank
                         Else

@@ -61,10 +61,10 @@ Public Class ctlETAdjust
             For Each stn As Station In iProgram.Controller.StationList
                 If stn.ProgramIndex = iProgram.ProgramIndex Then stationCount += 1
             Next
-            ' SSGs are counted only for ETermSsg and MKSsg controllers, which are cast to
+            ' SSGs are counted only for ACC and ACCDecoder controllers, which are cast to
             ' ACCController; other types keep ssgCount at 0.
             Select Case iProgram.Controller.ControllerType
-                Case ControllerType_e.ETermSsg, ControllerType_e.MKSsg
+                Case ControllerType_e.ACC, ControllerType_e.ACCDecoder
                     For Each ssgItem As SSG In CType(iProgram.Controller, ACCController).SSGList
                         If ssgItem.ProgramIndex = iProgram.ProgramIndex Then ssgCount += 1
                     Next
@@ -94,7 +94,7 @@ Public Class ctlETAdjust
                 If stn.ProgramIndex = iProgram.ProgramIndex Then stn.ProgramIndex = 0
             Next
             Select Case iProgram.Controller.ControllerType
-                Case ControllerType_e.ETermSsg, ControllerType_e.MKSsg
+                Case ControllerType_e.ACC, ControllerType_e.ACCDecoder
                     For Each ssgItem As SSG In CType(iProgram.Controller, ACCController).SSGList
                         If ssgItem.ProgramIndex = iProgram.ProgramIndex Then ssgItem.ProgramIndex = 0
                     Next

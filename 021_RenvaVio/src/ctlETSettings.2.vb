@@ -336,14 +336,14 @@ Partial Public Class ctlETSettings
 
                 ' When StationDevices outnumbers StationList (virtual mode), indices past the last
                 ' station map to SSGList(ind - aob). Example: 10 stations and 14 devices gives ind
-                ' 10..13, which reads SSGs 0..3. Only Maxicom4 and Maxicom6 controllers add rows
+                ' 10..13, which reads SSGs 0..3. Only ACC and ACCDecoder controllers add rows
                 ' for those indices.
                 For ind As Integer = 0 To aoa - 1
 
                     If ind > _controller.StationList.Count - 1 Then
                         'get ssg object from its link list
                         Select Case _controller.ControllerType 'PAO.0
-                            Case IMSCore.IMMSEnums.ControllerType_e.Maxicom4, IMSCore.IMMSEnums.ControllerType_e.Maxicom6
+                            Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.ACCDecoder
                                 Dim ssg As IMSCore.CoreFramework.SSG = CType(_controller, CoreFramework.ACCController).SSGList(ind - aob)
                                 aok(ssg, amv)
                         End Select

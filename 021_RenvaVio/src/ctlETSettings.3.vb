@@ -193,7 +193,7 @@ Partial Public Class ctlETSettings
                 If grdETSettings.DataSource IsNot Nothing AndAlso grdETSettings.DisplayLayout.Bands(0).Columns.Exists(col.Column) Then grdETSettings.DisplayLayout.Bands(0).Columns(col.Column).Hidden = (Not col.Visible)
             Next
             'Hide the cycle and soak columns for these controller types
-            If _controller.ControllerType = ControllerType_e.Gin4_Type_3050_GPS_Type Or _controller.ControllerType = ControllerType_e.Gin4_Type_3050_GPS_Type_2875 Then
+            If _controller.ControllerType = ControllerType_e.None Then
                 grdETSettings.DisplayLayout.Bands(0).Columns("Cycle").Hidden = True
                 grdETSettings.DisplayLayout.Bands(0).Columns("Soak").Hidden = True
                 grdETSettings.DisplayLayout.Bands(0).Columns("CycleSoakMode").Hidden = True

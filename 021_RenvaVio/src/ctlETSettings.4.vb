@@ -63,9 +63,9 @@ Partial Public Class ctlETSettings
 
             ' Check for Cycle and Soak disabled.
             If mActiveCellRow > mNumStations - 1 Then
-                ' For group rows, only Accent and QuickStick controllers are checked for disabled
+                ' For group rows, only ACC and ACCDecoder controllers are checked for disabled
                 ' cycle and soak. Other controller types fall through to the editors.
-                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.Accent OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.QuickStick Then
+                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
                     ' Group rows come after the station rows, so SSGList is indexed by row minus
                     ' mNumStations. For example, with 8 stations, row 10 maps to SSGList(2). Empty
                     ' groups skip the cycle and soak check.

@@ -104,7 +104,7 @@ Partial Public Class ctlETSettings
                             For Each cell In grdETSettings.Selected.Cells
                                 rowIndex = cell.Row.Index
                                 ' The cell is updated before the model. For an SSG row on a
-                                ' controller that is neither ACC2 nor ACCSSIU, or for a group
+                                ' controller that is neither ACC nor ACCDecoder, or for a group
                                 ' with no members, the grid shows a value the model does not
                                 ' hold.
                                 cell.Value = selectedValue
@@ -115,8 +115,8 @@ Partial Public Class ctlETSettings
                                     ' Only these two controller types are cast to
                                     ' ACCController. SSG rows on any other type are skipped in
                                     ' the model.
-                                    If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                    If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                         'If ACCSSIU2 then update SSG profile values for all selected
                                         If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then _
@@ -142,8 +142,8 @@ Partial Public Class ctlETSettings
                                 If rowIndex > _devicelistRowOffset - 1 Then
 
 
-                                    If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                    If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                         'If ACCSSIU2 then update SSG profile values for all selected
                                         If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then _
@@ -167,8 +167,8 @@ Partial Public Class ctlETSettings
                                 If rowIndex > _devicelistRowOffset - 1 Then
 
 
-                                    If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                    If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                         'If ACCSSIU2 then update SSG profile values for all selected
                                         If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then _
@@ -197,8 +197,8 @@ Partial Public Class ctlETSettings
                                 If rowIndex > _devicelistRowOffset - 1 Then
 
 
-                                    If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                    If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                         'If ACCSSIU2 then update SSG profile values for all selected
                                         If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
@@ -240,8 +240,8 @@ Partial Public Class ctlETSettings
                                 If rowIndex > _devicelistRowOffset - 1 Then
 
 
-                                    If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                    If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                         'If ACCSSIU2 then update SSG profile values for all selected
                                         If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then _
@@ -268,8 +268,8 @@ Partial Public Class ctlETSettings
 
                                 If rowIndex > _devicelistRowOffset - 1 Then
 
-                                    If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                    If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                         'If ACCSSIU2 then update SSG profile values for all selected
                                         If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
@@ -306,8 +306,8 @@ Partial Public Class ctlETSettings
 
                                 If rowIndex > _devicelistRowOffset - 1 Then
 
-                                    If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                    If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                         'If ACCSSIU2 then update SSG profile values for all selected
                                         If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
@@ -424,8 +424,8 @@ Partial Public Class ctlETSettings
                     For x = 0 To _selectedRows.GetUpperBound(0)
                         rowIndex = _selectedRows(x)
                         If rowIndex > _devicelistRowOffset - 1 Then
-                            If _controller.ControllerType = ControllerType_e.ACC2 _
-                               OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                            If _controller.ControllerType = ControllerType_e.ACC _
+                               OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                 ' Groups with no members are skipped, and their rows keep
                                 ' their old values after UpdateGrid.
@@ -453,8 +453,8 @@ Partial Public Class ctlETSettings
                         'Update the cycle soak for the selected rows 
                         rowIndex = _selectedRows(x)
                         If rowIndex > _devicelistRowOffset - 1 Then
-                            If _controller.ControllerType = ControllerType_e.ACC2 _
-                                  OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                            If _controller.ControllerType = ControllerType_e.ACC _
+                                  OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                 If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
 
@@ -474,8 +474,8 @@ Partial Public Class ctlETSettings
                     For x = 0 To _selectedRows.GetUpperBound(0)
                         rowIndex = _selectedRows(x)
                         If rowIndex > _devicelistRowOffset - 1 Then
-                            If _controller.ControllerType = ControllerType_e.ACC2 _
-                                OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                            If _controller.ControllerType = ControllerType_e.ACC _
+                                OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                 If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
                                     CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).SoakTime = Convert.ToInt32(_newValue)
@@ -507,8 +507,8 @@ Partial Public Class ctlETSettings
                         End If
 
                         If rowIndex > _devicelistRowOffset - 1 Then
-                            If _controller.ControllerType = ControllerType_e.ACC2 _
-                                OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                            If _controller.ControllerType = ControllerType_e.ACC _
+                                OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                 If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
                                     CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).Deficit = deficitValue
                                 End If
@@ -526,8 +526,8 @@ Partial Public Class ctlETSettings
                     For x = 0 To _selectedRows.GetUpperBound(0)
                         rowIndex = _selectedRows(x)
                         If rowIndex > _devicelistRowOffset - 1 Then
-                            If _controller.ControllerType = ControllerType_e.ACC2 _
-                                    OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                            If _controller.ControllerType = ControllerType_e.ACC _
+                                    OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                 If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
                                     CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).SlopePct = Convert.ToInt32(_newValue)
 
@@ -558,8 +558,8 @@ Partial Public Class ctlETSettings
                         End If
 
                         If rowIndex > _devicelistRowOffset - 1 Then
-                            If _controller.ControllerType = ControllerType_e.ACC2 _
-                                OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                            If _controller.ControllerType = ControllerType_e.ACC _
+                                OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                 If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
                                     CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).PrecipRate = time
                                 End If
@@ -577,8 +577,8 @@ Partial Public Class ctlETSettings
                         rowIndex = _selectedRows(x)
                         If rowIndex > _devicelistRowOffset - 1 Then
 
-                            If _controller.ControllerType = ControllerType_e.ACC2 _
-                                OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                            If _controller.ControllerType = ControllerType_e.ACC _
+                                OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                 If (CType(_controller, ACCController)).SSGList(rowIndex - _devicelistRowOffset).Count > 0 Then
                                     CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).Efficiency = Convert.ToDouble(_newValue)
@@ -665,8 +665,8 @@ Partial Public Class ctlETSettings
 
 
                             If selectedIndex > _devicelistRowOffset - 1 Then
-                                If _controller.ControllerType = ControllerType_e.ACC2 _
-                                    OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                If _controller.ControllerType = ControllerType_e.ACC _
+                                    OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                     If (CType(_controller, ACCController)).SSGList(selectedIndex - _devicelistRowOffset).Count > 0 Then
                                         CType(_controller, ACCController).SSGList(selectedIndex - _devicelistRowOffset).Deficit = deficitValue
 
@@ -696,8 +696,8 @@ Partial Public Class ctlETSettings
                             End If
 
                             If selectedIndex > _devicelistRowOffset - 1 Then
-                                If _controller.ControllerType = ControllerType_e.ACC2 _
-                                     OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                If _controller.ControllerType = ControllerType_e.ACC _
+                                     OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                     If (CType(_controller, ACCController)).SSGList(selectedIndex - _devicelistRowOffset).Count > 0 Then
 
                                         CType(_controller, ACCController).SSGList(selectedIndex - _devicelistRowOffset).PrecipRate = time
@@ -721,8 +721,8 @@ Partial Public Class ctlETSettings
 
                             If selectedIndex > _devicelistRowOffset - 1 Then
 
-                                If _controller.ControllerType = ControllerType_e.ACC2 _
-                                   OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                If _controller.ControllerType = ControllerType_e.ACC _
+                                   OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                     'pct
                                     If (CType(_controller, ACCController)).SSGList(selectedIndex - _devicelistRowOffset).Count > 0 Then
                                         ' Convert.ToInt32 rounds half to even: 2.5 becomes 2
@@ -746,8 +746,8 @@ Partial Public Class ctlETSettings
                             cell.Value = newValue
 
                             If selectedIndex > _devicelistRowOffset - 1 Then
-                                If _controller.ControllerType = ControllerType_e.ACC2 _
-                                    OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                If _controller.ControllerType = ControllerType_e.ACC _
+                                    OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                     If (CType(_controller, ACCController)).SSGList(selectedIndex - _devicelistRowOffset).Count > 0 Then _
                                         CType(_controller, ACCController).SSGList(selectedIndex - _devicelistRowOffset).Efficiency = Convert.ToDouble(newValue)
                                 End If
@@ -766,8 +766,8 @@ Partial Public Class ctlETSettings
                             cell.Value = newValue
 
                             If selectedIndex > _devicelistRowOffset - 1 Then
-                                If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                     If (CType(_controller, ACCController)).SSGList(selectedIndex - _devicelistRowOffset).Count > 0 Then
                                         CType(_controller, ACCController).SSGList(selectedIndex - _devicelistRowOffset).SlopePct = Convert.ToInt32(newValue)
 
@@ -789,8 +789,8 @@ Partial Public Class ctlETSettings
                             cell.Value = _cycleSoakEditor.CvtIntToTime(Convert.ToInt32(newValue))
 
                             If selectedIndex > _devicelistRowOffset - 1 Then
-                                If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                                     If (CType(_controller, ACCController)).SSGList(selectedIndex - _devicelistRowOffset).Count > 0 Then _
                                             CType(_controller, ACCController).SSGList(selectedIndex - _devicelistRowOffset).CycleTime = Convert.ToInt32(newValue)
 
@@ -811,8 +811,8 @@ Partial Public Class ctlETSettings
                             cell.Value = _cycleSoakEditor.CvtIntToTime(Convert.ToInt32(newValue))
 
                             If selectedIndex > _devicelistRowOffset - 1 Then
-                                If _controller.ControllerType = ControllerType_e.ACC2 _
-                                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                                If _controller.ControllerType = ControllerType_e.ACC _
+                                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
                                     If (CType(_controller, ACCController)).SSGList(selectedIndex - _devicelistRowOffset).Count > 0 Then _
                                         CType(_controller, ACCController).SSGList(selectedIndex - _devicelistRowOffset).SoakTime = Convert.ToInt32(newValue)
@@ -851,8 +851,8 @@ Partial Public Class ctlETSettings
             If _controller Is Nothing Then Return
 
             If _editingRow > _devicelistRowOffset - 1 Then
-                If _controller.ControllerType = ControllerType_e.ACC2 _
-                        OrElse _controller.ControllerType = ControllerType_e.ACCSSIU Then
+                If _controller.ControllerType = ControllerType_e.ACC _
+                        OrElse _controller.ControllerType = ControllerType_e.ACCDecoder Then
                     If (CType(_controller, ACCController)).SSGList(_editingRow - _devicelistRowOffset).Count > 0 Then
                         'if the left bt (first button in mt) is clicked , set for single ass, uncommited 
                         If _mouseButton = MouseButtons.Left Then

@@ -124,7 +124,7 @@ Partial Public Class ctlETSettings
       'To Set a particular value for multiple SSGs for "MainSite"
       If mSelectedCellRow > Me._numStations - 1 Then
         If _controller.ControllerType = ControllerType_e.ACC OrElse _
-           _controller.ControllerType = ControllerType_e.ACCII Then
+           _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
@@ -203,7 +203,7 @@ Partial Public Class ctlETSettings
       'To Set a particular value for multiple SSGs for "MainSite"
       If mSelectedCellRow > Me._numStations - 1 Then
         If _controller.ControllerType = ControllerType_e.ACC OrElse _
-           _controller.ControllerType = ControllerType_e.ACCII Then
+           _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
@@ -269,7 +269,7 @@ Partial Public Class ctlETSettings
       'To Set a particular value for multiple SSGs for "MainSite"
       If mSelectedCellRow > Me._numStations - 1 Then
         If _controller.ControllerType = ControllerType_e.ACC OrElse _
-           _controller.ControllerType = ControllerType_e.ACCII Then
+           _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
@@ -328,7 +328,7 @@ Partial Public Class ctlETSettings
       'To Set a particular value for multiple SSGs for "MainSite"
       If mSelectedCellRow > Me._numStations - 1 Then
         If _controller.ControllerType = ControllerType_e.ACC OrElse _
-           _controller.ControllerType = ControllerType_e.ACCII Then
+           _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
@@ -415,7 +415,7 @@ Partial Public Class ctlETSettings
       'To Set a particular value for multiple SSGs for "MainSite"
       If mSelectedCellRow > Me._numStations - 1 Then
         If _controller.ControllerType = ControllerType_e.ACC OrElse _
-           _controller.ControllerType = ControllerType_e.ACCII Then
+           _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
@@ -465,7 +465,7 @@ Partial Public Class ctlETSettings
       'To Set a particular value for multiple SSGs for "MainSite"
       If mSelectedCellRow > Me._numStations - 1 Then
         If _controller.ControllerType = ControllerType_e.ACC OrElse _
-           _controller.ControllerType = ControllerType_e.ACCII Then
+           _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
@@ -528,7 +528,7 @@ Partial Public Class ctlETSettings
       'To Set a particular value for multiple SSGs for "MainSite"
       If mSelectedCellRow > Me._numStations - 1 Then
         If _controller.ControllerType = ControllerType_e.ACC OrElse _
-           _controller.ControllerType = ControllerType_e.ACCII Then
+           _controller.ControllerType = ControllerType_e.ACCDecoder Then
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then

@@ -347,10 +347,10 @@ Partial Public Class ctlETSettings
                 ' row is the group at SSGList index anp - aob. Otherwise anp is a StationList
                 ' index. With aob = 12 and anp = 14, the group at SSGList index 2 is edited.
                 If anp > (aob - 1) Then
-                    ' Group rows are only edited for ICI and SIM controllers, and only when the
+                    ' Group rows are only edited for ACC and ACCDecoder controllers, and only when the
                     ' group has at least one member. Any other case drops the choice without a
                     ' message.
-                    If ((_controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ICI) OrElse (_controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.SIM)) Then
+                    If ((_controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC) OrElse (_controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder)) Then
                         If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
                             ' anr decides the action. Left commits the choice to the model. Right
                             ' passes the selected text to RightClickOnControl and changes no
@@ -476,7 +476,7 @@ Partial Public Class ctlETSettings
                 Return
             End If
             If anp > (aob - 1) Then
-                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ICI OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.SIM Then
+                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
                     If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
                         If Me.anr = MouseButtons.Left Then
                             CType(_controller, ACCController).SSGList.Item(anp - aob).Soil = Me.amw.GetSelectedSoilType(Me._soilType.SelectedItem.ToString)
@@ -513,7 +513,7 @@ Partial Public Class ctlETSettings
                 Return
             End If
             If anp > (aob - 1) Then
-                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ICI OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.SIM Then
+                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
                     If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
                         If Me.anr = MouseButtons.Left Then
 
@@ -570,7 +570,7 @@ Partial Public Class ctlETSettings
                 Return
             End If
             If anp > (aob - 1) Then
-                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ICI OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.SIM Then
+                If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
                     If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
                         If Me.anr = MouseButtons.Left Then
                             CType(_controller, ACCController).SSGList.Item(anp - aob).Maturity = Me.amw.GetSelectedMaturityType(Me._maturityType.SelectedItem.ToString)

@@ -1027,18 +1027,18 @@ Public Class ctlHomeScreen
                         ' Controllers with a negative number are not listed at all.
                         lvw.Text = "(" & Format(locid, "000") & ") " & r.ControllerName
                         lvw.Tag = r
-                        ' Enum names use underscores for spaces, so ACC_Ranging shows as "ACC
-                        ' Ranging".
+                        ' Enum names use underscores for spaces, so SRC_Controller shows as "SRC
+                        ' Controller".
                         lvw.SubItems.Add([Enum].GetName(GetType(IMSCore.IMMSEnums.ControllerType_e), r.ControllerType).Replace("_", " "))
                         ' Controller types not named here keep the item's default ImageIndex.
                         Select Case r.ControllerType
-                            Case IMSCore.IMMSEnums.ControllerType_e.ACC_Ranging
+                            Case IMSCore.IMMSEnums.ControllerType_e.ACC
                                 lvw.ImageIndex = 2
-                            Case IMSCore.IMMSEnums.ControllerType_e.TempComp_Cycle
+                            Case IMSCore.IMMSEnums.ControllerType_e.None
                                 lvw.ImageIndex = 3
-                            Case IMSCore.IMMSEnums.ControllerType_e.ETPlus
+                            Case IMSCore.IMMSEnums.ControllerType_e.None
                                 lvw.ImageIndex = 4
-                            Case IMSCore.IMMSEnums.ControllerType_e.FreezeProtect, IMSCore.IMMSEnums.ControllerType_e.WLCPoly
+                            Case IMSCore.IMMSEnums.ControllerType_e.None
                                 lvw.ImageIndex = 5
                         End Select
 

@@ -481,16 +481,16 @@ SkipSites:
             If x >= 0 Then ct.Text = "(" & Format(x, "000") & ") " & ctrlr.ControllerName
             ' A controller type not listed here keeps the node's default image index.
             Select Case ctrlr.ControllerType
-                Case ControllerType_e.SMARTNet_Site
+                Case ControllerType_e.ACC
                     ct.ImageIndex = ICON_ACC
                     ct.SelectedImageIndex = ICON_ACC
-                Case ControllerType_e.local_ctrlr
+                Case ControllerType_e.None
                     ct.ImageIndex = ICON_LOCAL
                     ct.SelectedImageIndex = ICON_LOCAL
-                Case ControllerType_e.MPT1327
+                Case ControllerType_e.None
                     ct.ImageIndex = ICON_CLOSEDGROUP
                     ct.SelectedImageIndex = ICON_CLOSEDGROUP
-                Case ControllerType_e.Omni_site, ControllerType_e.Intelligent_comparator_site
+                Case ControllerType_e.None
                     ct.ImageIndex = ICON_SYSTEM
                     ct.SelectedImageIndex = ICON_SYSTEM
             End Select

@@ -247,7 +247,7 @@ Public Class ctlMMHHSS
 
     ''' <summary>
     ''' Parses the typed text into seconds and clamps it. Text with no colon is minutes ("90" gives
-    ''' 5400). An IMC/IML alarm delay is m:ss ("2:05" gives 125). Other IMC/IML text is h:mm:ss, and
+    ''' 5400). An Other alarm delay is m:ss ("2:05" gives 125). Its other text is h:mm:ss, and
     ''' the rest is h:mm ("1:30" gives 5400). Returns 0 for empty text or no controller.
     ''' </summary>
     Public Function CvtTimeToInt(ByVal strTime As String) As Integer
@@ -294,8 +294,7 @@ Public Class ctlMMHHSS
                     strTimes(1) = 0
                 End If
 
-                If Not ((m_Controller.ControllerType = ControllerType_e.IMC) Or _
-                    (m_Controller.ControllerType = ControllerType_e.IML)) Then
+                If Not (m_Controller.ControllerType = ControllerType_e.Other) Then
                     If (strTimes(0).Length > 0) Then
 
                         ' Val returns Double, so this sum can exceed Int32.MaxValue and be
@@ -322,7 +321,7 @@ Public Class ctlMMHHSS
                             End If
                         End If
                     Else
-                        ' Two-part IMC/IML text is hours and minutes, padded with ":00" seconds.
+                        ' Two-part Other text is hours and minutes, padded with ":00" seconds.
                         If (strTimes.Length = 2) Then
                             strTime = strTimes(0) & ":" & strTimes(1) & ":00"
                             strTimes = strTime.Split(":"c)
@@ -351,8 +350,8 @@ Public Class ctlMMHHSS
     End Function
 
     ''' <summary>
-    ''' Formats seconds for the model and, as a side effect, sets userTimeValue. ACC, IPC and ML32
-    ''' show h:mm and drop seconds; 5430 gives "1:30". IMC/IML show h:mm:ss ("1:30:30"), or total
+    ''' Formats seconds for the model and, as a side effect, sets userTimeValue. ACC, ICC and ACCDecoder
+    ''' show h:mm and drop seconds; 5430 gives "1:30". Other shows h:mm:ss ("1:30:30"), or total
     ''' minutes and seconds for an alarm delay (125 gives "2:05"). Unknown returns Nothing.
     ''' </summary>
     Public Function CvtIntToTime(ByVal iTime As Integer) As String
@@ -364,11 +363,11 @@ Public Class ctlMMHHSS
 
         Try
             Select Case m_Controller.ControllerType
-                Case ControllerType_e.ACC, ControllerType_e.IPC, ControllerType_e.ML32
+                Case ControllerType_e.ACC, ControllerType_e.ICC, ControllerType_e.ACCDecoder
                     t = TimeSpan.FromSeconds(iTime)
                     userTimeValue = t
                     CvtIntToTime = Format(t.Hours, "0") & ":" & Format(t.Minutes, "00")
-                Case ControllerType_e.IMC, ControllerType_e.IML
+                Case ControllerType_e.Other
                     t = TimeSpan.FromSeconds(iTime)
                     userTimeValue = t
                     If (AlarmDelay) Then
@@ -501,7 +500,7 @@ Public Class ctlMMHHSS
                         Else
                             lVal = 0
                         End If
-                    Case ControllerType_e.IPC
+                    Case ControllerType_e.ICC
                         If (m_ProgIndex = 3) Then
                             If (lVal < 12 * 3600) Then
                                 lVal += interval '60
@@ -516,8 +515,8 @@ Public Class ctlMMHHSS
                             End If
 
                         End If
-                    Case ControllerType_e.ML32
-                        ' ML32 wraps only at exactly the limit. Below 120 minutes it steps by 1
+                    Case ControllerType_e.ACCDecoder
+                        ' ACCDecoder wraps only at exactly the limit. Below 120 minutes it steps by 1
                         ' minute, and above that by 10 minutes, matching the rounding in
                         ' FixTimeBasedOnStepAndRuntimeLimit.
                         If (lVal = m_Controller.Rules.MaxRuntime * interval) Then
@@ -528,7 +527,7 @@ Public Class ctlMMHHSS
                             lVal += 10 * interval
 
                         End If
-                    Case ControllerType_e.IMC, ControllerType_e.IML
+                    Case ControllerType_e.Other
                         If (AlarmDelay) Then
                             If (lVal < 5999) Then
                                 lVal += interval
@@ -554,7 +553,7 @@ Public Class ctlMMHHSS
                             lVal = m_Controller.Rules.MaxRuntime * 60
                         End If
 
-                    Case ControllerType_e.IPC
+                    Case ControllerType_e.ICC
                         If (Me.ProgIndex = 3) Then
                             If (lVal > 0) Then
                                 lVal -= interval
@@ -568,7 +567,7 @@ Public Class ctlMMHHSS
                                 lVal = m_Controller.Rules.MaxRuntime * 60
                             End If
                         End If
-                    Case ControllerType_e.ML32
+                    Case ControllerType_e.ACCDecoder
                         If (lVal = 0) Then
                             lVal = m_Controller.Rules.MaxRuntime * interval
 
@@ -579,7 +578,7 @@ Public Class ctlMMHHSS
                             lVal -= 10 * interval
 
                         End If
-                    Case ControllerType_e.IMC, ControllerType_e.IML
+                    Case ControllerType_e.Other
                         If (AlarmDelay) Then
                             If (lVal > 0) Then
                                 ' A value under one minute goes to 0 instead of negative, so 30 s
@@ -655,9 +654,9 @@ Public Class ctlMMHHSS
                         lVal = timeInSeconds
 
                     End If
-                Case ControllerType_e.IPC
+                Case ControllerType_e.ICC
                     If (ProgIndex = 3) Then
-                        ' IPC program index 3 allows six times MaxRuntime, so the cap is
+                        ' ICC program index 3 allows six times MaxRuntime, so the cap is
                         ' MaxRuntime * 360 seconds.
                         If (mins > (m_Controller.Rules.MaxRuntime * 6) * runtimeScalingFactor) Then
                             lVal = m_Controller.Rules.MaxRuntime * 360 * runtimeScalingFactor
@@ -672,17 +671,17 @@ Public Class ctlMMHHSS
                         End If
 
                     End If
-                Case ControllerType_e.ML32
+                Case ControllerType_e.ACCDecoder
                     If (mins >= (m_Controller.Rules.MaxRuntime * runtimeScalingFactor)) Then
                         lVal = m_Controller.Rules.MaxRuntime * 60 * runtimeScalingFactor
                     ElseIf (mins < 120) Then
                         lVal = timeInSeconds
                     Else
-                        ' ML32 times of 120 minutes or more are rounded down to whole 10-minute
+                        ' ACCDecoder times of 120 minutes or more are rounded down to whole 10-minute
                         ' steps, so 7799 s becomes 7200 s.
                         lVal = (timeInSeconds \ 600) * 600
                     End If
-                Case ControllerType_e.IMC, ControllerType_e.IML
+                Case ControllerType_e.Other
                     If (AlarmDelay) Then
                         ' The alarm delay cap of 5999 s (99:59 as m:ss) ignores the scale factor.
                         If (timeInSeconds >= 6000) Then

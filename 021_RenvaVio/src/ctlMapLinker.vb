@@ -201,15 +201,15 @@ Public Class ctlMapLinker
             Dim LinkImage As Image = CType(Me.imlLeftTree.Images(8).Clone, Image)
             Dim cImage As Image
             Select Case c.ControllerType
-                Case IMMSEnums.ControllerType_e.I8
+                Case IMMSEnums.ControllerType_e.ICC
                     cImage = CType(Me.imlLeftTree.Images(2).Clone, Image)
-                Case IMMSEnums.ControllerType_e.I2
+                Case IMMSEnums.ControllerType_e.None
                     cImage = CType(Me.imlLeftTree.Images(3).Clone, Image)
-                Case IMMSEnums.ControllerType_e.X20
+                Case IMMSEnums.ControllerType_e.None
                     cImage = CType(Me.imlLeftTree.Images(4).Clone, Image)
-                Case IMMSEnums.ControllerType_e.ACCR1DI
+                Case IMMSEnums.ControllerType_e.ACC
                     cImage = CType(Me.imlLeftTree.Images(5).Clone, Image)
-                Case IMMSEnums.ControllerType_e.ACCPD12X12
+                Case IMMSEnums.ControllerType_e.ACCDecoder
                     cImage = CType(Me.imlLeftTree.Images(5).Clone, Image)
                 Case Else
                     cImage = CType(Me.imlLeftTree.Images(5).Clone, Image)

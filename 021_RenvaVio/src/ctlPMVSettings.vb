@@ -113,7 +113,7 @@ Partial Public Class ctlPMVSettings
             With mACCController
 
                 ' An IMMS controller offers only OutsideBox and ControlSensor as locations.
-                If mACCController.ControllerType = ControllerType_e.IMMS Then
+                If mACCController.ControllerType = ControllerType_e.ACC Then
                     For Each curLocation In SensorLocationTypes
                         If curLocation = ControllerEmulation.SharedLib.SensorLocationType.OutsideBox Then
                             ' OutsideBox gets its text here because SensorLocationLabel returns
@@ -158,7 +158,7 @@ Partial Public Class ctlPMVSettings
                     cboPMV1Loc.Enabled = True
                     cboPMV2Loc.Enabled = True
 
-                ElseIf mACCController.ControllerType = ControllerType_e.TEC_Series_4 Then
+                ElseIf mACCController.ControllerType = ControllerType_e.ACCDecoder Then
 
                     ' Load the locations into the comboboxes.
                     For Each curLocation In SensorLocationTypes
@@ -171,7 +171,7 @@ Partial Public Class ctlPMVSettings
                     cboPMV1Loc.SelectedIndex = cboPMV1Loc.FindString(SensorLocationLabel(.PMV1LocationType))
                     cboPMV2Loc.SelectedIndex = cboPMV2Loc.FindString(SensorLocationLabel(.PMV2LocationType))
 
-                    ' On TEC_Series_4 the locations are shown read-only.
+                    ' On ACCDecoder the locations are shown read-only.
                     cboPMV1Loc.Enabled = False
                     cboPMV2Loc.Enabled = False
                 End If

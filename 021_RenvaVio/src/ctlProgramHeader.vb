@@ -118,19 +118,19 @@ Public Class ctlProgramHeader
                     Me.udSeasonAdjust.Maximum = 300
                     Me.udSeasonAdjust.Increment = 1
                 ElseIf TypeOf Controller Is BController Then
-                    ' Switch_8, RainBird and CompatibleSeries take 10..150 in steps of 10. ACC and
+                    ' ICC, PROC and SRC take 10..150 in steps of 10. ACC and
                     ' all other B types take 0..300 in steps of 1.
-                    If Controller.ControllerType = ControllerType_e.Switch_8 Then
+                    If Controller.ControllerType = ControllerType_e.ICC Then
                         Me.udSeasonAdjust.DecimalPlaces = 0
                         Me.udSeasonAdjust.Minimum = 10
                         Me.udSeasonAdjust.Maximum = 150
                         Me.udSeasonAdjust.Increment = 10
-                    ElseIf Controller.ControllerType = ControllerType_e.RainBird Then
+                    ElseIf Controller.ControllerType = ControllerType_e.PROC Then
                         Me.udSeasonAdjust.DecimalPlaces = 0
                         Me.udSeasonAdjust.Minimum = 10
                         Me.udSeasonAdjust.Maximum = 150
                         Me.udSeasonAdjust.Increment = 10
-                    ElseIf Controller.ControllerType = ControllerType_e.CompatibleSeries Then
+                    ElseIf Controller.ControllerType = ControllerType_e.SRC Then
                         Me.udSeasonAdjust.DecimalPlaces = 0
                         Me.udSeasonAdjust.Minimum = 10
                         Me.udSeasonAdjust.Maximum = 150
@@ -385,10 +385,10 @@ Public Class ctlProgramHeader
                 Dim value As Integer = Convert.ToInt32(Me.udSeasonAdjust.Value)
                 If Not Controller Is Nothing Then
                     If TypeOf Controller Is BController Then
-                        If Controller.ControllerType = ControllerType_e.CompatibleSeries Then Exit Sub
+                        If Controller.ControllerType = ControllerType_e.SRC Then Exit Sub
 
                         ' Integer division truncates to a multiple of 10, e.g. 147 \ 10 * 10 =
-                        ' 140. CompatibleSeries returns above without writing, and
+                        ' 140. SRC returns above without writing, and
                         ' EnableHeadingControls disables the box for that type.
                         value = CInt(value \ 10) * 10
                     End If
@@ -584,13 +584,13 @@ Public Class ctlProgramHeader
             If Controller Is Nothing Then Exit Sub
             If TypeOf Controller Is BController Then
                 Select Case Controller.ControllerType
-                    Case ControllerType_e.Switch_8
+                    Case ControllerType_e.ICC
                         Me.udSeasonAdjust.Enabled = True
                         Me.ctlStationDelayInput1.Enabled = True
-                    Case ControllerType_e.RainBird
+                    Case ControllerType_e.PROC
                         Me.udSeasonAdjust.Enabled = True
                         Me.ctlStationDelayInput1.Enabled = True
-                    Case ControllerType_e.CompatibleSeries
+                    Case ControllerType_e.SRC
                         Me.udSeasonAdjust.Enabled = False
                         Me.ctlStationDelayInput1.Enabled = False
                 End Select

@@ -327,7 +327,7 @@ Public Class ctlRuntimes
     ''' <summary>
     ''' Opens in-place editing for a single selected cell, seeding the editor with the typed digit
     ''' as minutes. It is refused for ET program columns when ET is enabled, and for LightGray cells
-    ''' on ICCB. It sets LastUsedMouseButton to Left so ctlCycleSoak_Change writes to one device. It
+    ''' on ICC. It sets LastUsedMouseButton to Left so ctlCycleSoak_Change writes to one device. It
     ''' also raises ActionIndicator, which refuses paste until the next copy or cut.
     ''' </summary>
     Private Sub SelectAllRowCellsAndShowMultiCellEditSpinner(ByVal KeyChar As String, ByVal ColumnKey As String)
@@ -348,7 +348,7 @@ Public Class ctlRuntimes
 
                     End If
 
-                    If Controller.ControllerType = IMMSEnums.ControllerType_e.ICCB Then
+                    If Controller.ControllerType = IMMSEnums.ControllerType_e.ICC Then
 
                         If grdStationEvents.Selected.Cells(0).Appearance.BackColor = Color.LightGray Then Exit Sub
 
@@ -632,7 +632,7 @@ Public Class ctlRuntimes
 
     Private Function CycleSoakDisabledAndETEnabled() As Boolean
         Try
-            If Controller.ControllerType = IMMSEnums.ControllerType_e.ICCB AndAlso grdStationEvents.ActiveCell.Appearance.BackColor = Color.LightGray Then
+            If Controller.ControllerType = IMMSEnums.ControllerType_e.ICC AndAlso grdStationEvents.ActiveCell.Appearance.BackColor = Color.LightGray Then
 
                 Return True
 
@@ -1506,10 +1506,10 @@ Public Class ctlRuntimes
 
                         ElseIf TypeOf Controller Is BController Then
 
-                            If Controller.ControllerType = IMMSEnums.ControllerType_e.ICCB Then
+                            If Controller.ControllerType = IMMSEnums.ControllerType_e.ICC Then
                                 Select Case ProgramIndexChanging
 
-                                    ' ICCB rule: A to C are written only while D is zero for that
+                                    ' ICC rule: A to C are written only while D is zero for that
                                     ' row. Rows that have a D time are skipped.
                                     Case "Program_A", "Program_B", "Program_C"
                                         If Controller.ProgramsList.Item(3).Runtimes(CurrentRunTime).Duration <> 0.0 Then
@@ -1863,8 +1863,8 @@ Public Class ctlRuntimes
     End Function
 
     ''' <summary>
-    ''' Builds a zeroed display item for one station or SSG. SRCB and PRCB items have Program_A to
-    ''' Program_C, and ICCB adds Program_D, Cycle and Soak; other BController types return Nothing.
+    ''' Builds a zeroed display item for one station or SSG. SRC and PROC items have Program_A to
+    ''' Program_C, and ICC adds Program_D, Cycle and Soak; other BController types return Nothing.
     ''' Controllers that are not BController get the six-program ACC item. Cycle and soak are
     ''' minutes shown as h:mm, so 75 gives 1:15 and 5 gives 0:05.
     ''' </summary>
@@ -1875,7 +1875,7 @@ Public Class ctlRuntimes
             If TypeOf ctlr Is BController Then
 
                 Select Case ctlr.ControllerType()
-                    Case IMMSEnums.ControllerType_e.SRCB
+                    Case IMMSEnums.ControllerType_e.SRC
                         Dim pgitsrc As New SRCRuntimeEventTime
                         pgitsrc.StationID = selectedstation.StationID
                         pgitsrc.Station_Name = selectedstation.NumberAndName
@@ -1885,7 +1885,7 @@ Public Class ctlRuntimes
                         pgitsrc.Program_C = TimeSpan.Parse("0").ToString
                         Return pgitsrc
 
-                    Case IMMSEnums.ControllerType_e.PRCB
+                    Case IMMSEnums.ControllerType_e.PROC
                         Dim pgitpro As New ProCRuntimeEventItem
                         pgitpro.StationID = selectedstation.StationID
                         pgitpro.Station_Name = selectedstation.NumberAndName
@@ -1895,7 +1895,7 @@ Public Class ctlRuntimes
                         pgitpro.Program_C = TimeSpan.Parse("0").ToString
                         Return pgitpro
 
-                    Case IMMSEnums.ControllerType_e.ICCB
+                    Case IMMSEnums.ControllerType_e.ICC
                         Dim pgiticc As New ICCRuntimeEventItem
                         pgiticc.StationID = selectedstation.StationID
                         pgiticc.Station_Name = selectedstation.NumberAndName
@@ -2051,7 +2051,7 @@ Public Class ctlRuntimes
                 dt.Columns.Add(dc)
 
                 If TypeOf Controller Is BController Then
-                    If Controller.ControllerType() = IMMSEnums.ControllerType_e.ICCB Then
+                    If Controller.ControllerType() = IMMSEnums.ControllerType_e.ICC Then
                         dc = New DataColumn("Program_D", GetType(System.String))
                         dc.Caption = I18n.GetString("IMMS_PROGRAM_1982")
                         dt.Columns.Add(dc)
@@ -2064,7 +2064,7 @@ Public Class ctlRuntimes
                         dc.Caption = I18n.GetString("CTLE_SOAK_2091")
                         dt.Columns.Add(dc)
                     End If
-                ElseIf Controller.ControllerType() = IMMSEnums.ControllerType_e.ACC2 OrElse Controller.ControllerType() = IMMSEnums.ControllerType_e.ACCSSG Then
+                ElseIf Controller.ControllerType() = IMMSEnums.ControllerType_e.ACC OrElse Controller.ControllerType() = IMMSEnums.ControllerType_e.ACCDecoder Then
                     dc = New DataColumn("Program_D", GetType(System.String))
                     dc.Caption = I18n.GetString("IMMS_PROGRAM_1982")
                     dt.Columns.Add(dc)
@@ -2128,7 +2128,7 @@ Public Class ctlRuntimes
                     dr("Station_Name") = ritd.Station_Name
 
                     ' Program cells start at zero in the controller's format: h:mm:ss for ACC
-                    ' items and h:mm for ICCB items. The loop below overwrites them with the
+                    ' items and h:mm for ICC items. The loop below overwrites them with the
                     ' runtimes.
                     If (TypeOf ritd Is ACCRuntimeEventItem) Then
                         dr("Program_A") = "0:00:00"
@@ -2353,7 +2353,7 @@ Public Class ctlRuntimes
         Dim pg As ProgramBase
 
         Try
-            If Controller IsNot Nothing AndAlso TypeOf Controller Is BController AndAlso Controller.ControllerType = IMMSEnums.ControllerType_e.ICCB Then
+            If Controller IsNot Nothing AndAlso TypeOf Controller Is BController AndAlso Controller.ControllerType = IMMSEnums.ControllerType_e.ICC Then
                 bICCController = True
             End If
 
@@ -2489,7 +2489,7 @@ Public Class ctlRuntimes
                 End If
             Next
 
-            ' On ICCB a row uses either A to C or D. A time in D grays A to C, and a time in any
+            ' On ICC a row uses either A to C or D. A time in D grays A to C, and a time in any
             ' of A to C grays D; green ET cells keep their colour.
             ' UpdateDataForEditOperationNOnProgramGrid applies the same rule to the model.
             If bOtherProgramSet AndAlso bICCController Then
@@ -2885,7 +2885,7 @@ Public Class ctlRuntimes
     End Sub
 
     ''' <summary>
-    ''' Each change is shown at once, restyled (bold, ICCB A-C/D graying) and run through the
+    ''' Each change is shown at once, restyled (bold, ICC A-C/D graying) and run through the
     ''' emulator.
     ''' </summary>
     Private Sub ctlTimeEntry_Change(ByVal newValue As String) Handles ctlTimeEntry.Change

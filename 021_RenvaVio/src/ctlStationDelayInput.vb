@@ -272,15 +272,15 @@ Public Class ctlStationDelayInput
             ' rounding falls back to a zero string. This overload does not touch the scroll bar
             ' range.
             Select Case oControllerBase.ControllerType
-                Case ControllerType_e.MALF_e, ControllerType_e.EMFLEX_e
+                Case ControllerType_e.Other
                     Minimum = 0
                     Maximum = 21600
                     Increment = 1
-                Case ControllerType_e.CENTRACON_e
+                Case ControllerType_e.None
                     Minimum = 0
                     Maximum = 36000
                     Increment = 5
-                Case ControllerType_e.BITRONICS_e
+                Case ControllerType_e.None
                     Minimum = 0
                     Maximum = 240 * 60
                     Increment = 1
@@ -751,12 +751,12 @@ Public Class ctlStationDelayInput
             Select Case Me.Controller.ControllerType
 
                 ' Set time span format based on controller type
-                Case ControllerType_e.MALF_e, ControllerType_e.EMFLEX_e
+                Case ControllerType_e.Other
                     TimeSpanFormat = TimeSpanFormat_e.HHMMSS_e
                     RaiseEvent TimeSpanFormatChanged(TimeSpanFormat_e.HHMMSS_e)
 
                     Return 1
-                Case ControllerType_e.CENTRACON_e
+                Case ControllerType_e.None
                     ' The <, > and = tests cover every value, so this branch always returns. Below
                     ' 600 seconds it shows minutes:seconds and steps by Increment seconds. Above
                     ' 600 it shows hours:minutes and steps by Increment minutes. With Increment 5
@@ -785,7 +785,7 @@ Public Class ctlStationDelayInput
                         End If
                     End If
 
-                Case ControllerType_e.BITRONICS_e
+                Case ControllerType_e.None
                     ' Bitronics switches at SECONDS_IN_MINUTE the way Centracon switches at 600,
                     ' and the three tests again cover every value.
                     If iDelay < SECONDS_IN_MINUTE Then

@@ -723,15 +723,14 @@ Partial Public Class ctlStationSettings
 
                 rec.Flow = CStr(UpdateUnitChangeFlowValue(Sta))
 
-                ' Master valve is filled only for these types. ACC1Conversion gets it but gets no
-                ' cycle or soak times below.
+                ' Master valve is filled only for these types.
                 Select Case _Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.ACC1Conversion, IMMSEnums.ControllerType_e.IrriVision, IMMSEnums.ControllerType_e.CentralWeb
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                         rec.MasterValve = Sta.MasterValve
                 End Select
 
                 Select Case _Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.IrriVision, IMMSEnums.ControllerType_e.CentralWeb
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.ACC, IMMSEnums.ControllerType_e.ACCDecoder
                         ' Minutes are shown as H:MM, so 95 becomes "1:35".
                         ts = TimeSpan.FromMinutes(Sta.CycleTime)
                         rec.Cycle = String.Format("{0:0}:{1:0#}", ts.Hours, ts.Minutes)
@@ -741,8 +740,8 @@ Partial Public Class ctlStationSettings
 
 
                 'Display of the FlowDesignation (Non ACC1 Accessories)
-                If _Controller.ControllerType = IMMSEnums.ControllerType_e.IrriVision OrElse _Controller.ControllerType = IMMSEnums.ControllerType_e.CentralWeb Then
-                    ' For IrriVision and CentralWeb, each station must be a StationACC or the cast
+                If _Controller.ControllerType = IMMSEnums.ControllerType_e.ACC OrElse _Controller.ControllerType = IMMSEnums.ControllerType_e.ACCDecoder Then
+                    ' For ACC and ACCDecoder, each station must be a StationACC or the cast
                     ' throws.
                     rec.MasterValve2 = CType(Sta, CoreFramework.StationACC).MasterValve2
                     rec.FlowDesignation = CvtFlowDesignationEnumToName(CType(Sta, CoreFramework.StationACC).FlowDesignation)

@@ -89,9 +89,9 @@ Partial Public Class ctlStationSettings
             gridStations.DisplayLayout.Bands(0).Columns(n).CellAppearance.TextHAlign = Infragistics.Win.HAlign.Center
          Next
 
-         ' ACC2 and ACCELLUS show the full set: both master valves, cycle and soak, and the flow
+         ' ACC and ACCDecoder show the full set: both master valves, cycle and soak, and the flow
          ' designation, limit and alarm delay columns.
-         If _Controller.ControllerType = ControllerType_e.ACC2 OrElse _Controller.ControllerType = ControllerType_e.ACCELLUS Then
+         If _Controller.ControllerType = ControllerType_e.ACC OrElse _Controller.ControllerType = ControllerType_e.ACCDecoder Then
             ' A missing column key throws and the handler ends the layout, leaving the remaining
             ' columns unset.
             gridStations.DisplayLayout.Bands(0).Columns("FormattedID").Header.VisiblePosition = 1
@@ -144,9 +144,9 @@ Partial Public Class ctlStationSettings
             gridStations.DisplayLayout.Bands(0).Columns("MasterValve").Header.Caption = I18n.GetString("CTLS_MV1_2071")
 
             ' Other models never show the second master valve. The first one is hidden only for
-            ' ACC1.
+            ' ACC, which takes the branch above.
             gridStations.DisplayLayout.Bands(0).Columns("MasterValve2").Hidden = True
-            If Controller.ControllerType <> ControllerType_e.ACC1 Then
+            If Controller.ControllerType <> ControllerType_e.ACC Then
                gridStations.DisplayLayout.Bands(0).Columns("MasterValve").Hidden = False
             Else
                gridStations.DisplayLayout.Bands(0).Columns("MasterValve").Hidden = True
@@ -155,8 +155,8 @@ Partial Public Class ctlStationSettings
             gridStations.DisplayLayout.Bands(0).Columns("Cycle").Header.Caption = I18n.GetString("CTLS_CYCLEHR_1704")
             gridStations.DisplayLayout.Bands(0).Columns("Soak").Header.VisiblePosition = 5
             gridStations.DisplayLayout.Bands(0).Columns("Soak").Header.Caption = I18n.GetString("CTLS_SOAKHRM_1705")
-            ' ACC1 and ACC3 have no cycle or soak columns.
-            If _Controller.ControllerType = ControllerType_e.ACC1 OrElse _Controller.ControllerType = ControllerType_e.ACC3 Then
+            ' ACC has no cycle or soak columns.
+            If _Controller.ControllerType = ControllerType_e.ACC Then
                gridStations.DisplayLayout.Bands(0).Columns("Cycle").Hidden = True
                gridStations.DisplayLayout.Bands(0).Columns("Soak").Hidden = True
             End If
@@ -165,8 +165,8 @@ Partial Public Class ctlStationSettings
             gridStations.DisplayLayout.Bands(0).Columns("Flow").Header.Caption = I18n.GetString("FRMD_FLOW_332")
             gridStations.DisplayLayout.Bands(0).Columns("FlowUnits").Header.VisiblePosition = 7
             gridStations.DisplayLayout.Bands(0).Columns("FlowUnits").Header.Caption = I18n.GetString("CTLS_FLOWUNI_1707")
-            ' The flow designation, limit and alarm delay columns are shown only for ACC2 and
-            ' ACCELLUS.
+            ' The flow designation, limit and alarm delay columns are shown only for ACC and
+            ' ACCDecoder.
             gridStations.DisplayLayout.Bands(0).Columns("FlowDesignation").Hidden = True
             gridStations.DisplayLayout.Bands(0).Columns("FlowLimit").Hidden = True
             gridStations.DisplayLayout.Bands(0).Columns("AlarmDelay").Hidden = True

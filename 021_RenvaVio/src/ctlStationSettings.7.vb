@@ -268,7 +268,7 @@ Partial Public Class ctlStationSettings
                 UpdateUnitInColumnHeader()
                 ' Or evaluates both comparisons. Only these two controller types get their flow
                 ' values rechecked after a unit change.
-                If Me._Controller.ControllerType = IMMSEnums.ControllerType_e.FenlazoPro_C Or Me._Controller.ControllerType = IMMSEnums.ControllerType_e.ICMSL Then
+                If Me._Controller.ControllerType = IMMSEnums.ControllerType_e.PROC Or Me._Controller.ControllerType = IMMSEnums.ControllerType_e.ICC Then
                     ' 1 is passed after a multi-cell change, 0 otherwise.
                     If _multipleCellsChanged = True Then
                         setCheckTheCorrectFlowValueBasedOnUnit(1)

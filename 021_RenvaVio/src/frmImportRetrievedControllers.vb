@@ -330,12 +330,12 @@ Public Class frmImportRetrievedControllers
                         controller.StationList.Remove(controllerStationData)
                     Next
                 End If
-                ' The type follows the final station count: more than 42 gives Commander42Station,
-                ' and 42 or fewer gives Commander10Pro.
+                ' The type follows the final station count: more than 42 gives ACCDecoder,
+                ' and 42 or fewer gives ACC.
                 If controller.StationList.Count > 42 Then
-                    controller.ControllerType = ControllerType_e.Commander42Station
+                    controller.ControllerType = ControllerType_e.ACCDecoder
                 Else
-                    controller.ControllerType = ControllerType_e.Commander10Pro
+                    controller.ControllerType = ControllerType_e.ACC
                 End If
 
             End If

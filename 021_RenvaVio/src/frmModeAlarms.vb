@@ -101,7 +101,7 @@ Public Class frmModeAlarms
                         ' to 4 go left and 5 to 8 go right. With 10 properties, indices 0 to 5 go
                         ' left.
                         If i <= props.Length / 2 Then
-                            If Controller.ControllerType = ControllerType_e.Decoder Then
+                            If Controller.ControllerType = ControllerType_e.ACCDecoder Then
                                 ' Option Compare Text makes this match case-insensitive. Skipped
                                 ' items still advance i, so the split point counts hidden
                                 ' properties too.
@@ -137,7 +137,7 @@ Public Class frmModeAlarms
                         ' Exact complement of the left-list test, so each shown property lands in
                         ' one list only.
                         If i > props.Length / 2 Then
-                            If Controller.ControllerType = ControllerType_e.Decoder Then
+                            If Controller.ControllerType = ControllerType_e.ACCDecoder Then
                                 If lvItem.Text Like "*Decoder*" Then
                                 Else
                                     lvwRight.Items.Add(lvItem)

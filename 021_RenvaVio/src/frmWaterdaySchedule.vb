@@ -104,10 +104,10 @@ Public Class frmWaterdaySchedule
                 radInterval.Checked = True
             End If
 
-            ' Only a BProgram on a Bl400 loses the interval controls. Any other program type is
+            ' Only a BProgram on a None controller loses the interval controls. Any other program type is
             ' treated as mirrored.
             If TypeOf _programBase Is BProgram Then
-                If _programBase.Controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.Bl400 Then
+                If _programBase.Controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.None Then
                     radInterval.Visible = False
                     lblIntervalDays.Visible = False
                     lblDays.Visible = False
@@ -369,7 +369,7 @@ Public Class frmWaterdaySchedule
 
     ''' <summary>
     ''' This sets panel visibility from the mirrored flag, the controller type and the schedule
-    ''' mode. For ControllerMirrorBase, only Interval and Week change pnlDays and pnlInterval; any
+    ''' mode. For None, only Interval and Week change pnlDays and pnlInterval; any
     ''' other mode leaves them as they were.
     ''' </summary>
     Private Sub _updateControls(ByVal isMirrored As Boolean, ByVal iSchedMode As IMSCore.IMMSEnums.ScheduleMode)
@@ -405,7 +405,7 @@ Public Class frmWaterdaySchedule
 
                 End Select
             Else
-                If Program.Controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ControllerMirrorBase Then
+                If Program.Controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.None Then
                     radOdd.Visible = False
                     radEven.Visible = False
                     pnlRightBottom.Visible = True
@@ -425,8 +425,8 @@ Public Class frmWaterdaySchedule
                             pnlNonWaterDays.Visible = False
 
                     End Select
-                ElseIf Program.Controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.Bl4000 Then
-                    ' Bl4000 offers no exclusion settings in any mode.
+                ElseIf Program.Controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.None Then
+                    ' None offers no exclusion settings in any mode.
                     pnlRightBottom.Visible = False
                     pnlOddEvenExclusion.Visible = False
                     radOdd.Visible = True

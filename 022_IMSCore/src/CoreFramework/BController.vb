@@ -157,12 +157,12 @@ Public Class BController
                 Case IMMSEnums.ControllerType_e.ProC_Controller
                     stCt = 3
                     prgCt = 4
-                Case IMMSEnums.ControllerType_e.FC_Controller
+                Case IMMSEnums.ControllerType_e.Other
                     stCt = 6
                     prgCt = 10
-                Case IMMSEnums.ControllerType_e.WPC_Controller
+                Case IMMSEnums.ControllerType_e.None
 
-                Case IMMSEnums.ControllerType_e.IMMS5000_Controller
+                Case IMMSEnums.ControllerType_e.Other
                     stCt = 6
                     prgCt = 10
             End Select

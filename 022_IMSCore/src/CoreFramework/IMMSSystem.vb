@@ -510,7 +510,7 @@ Public Class IMMSSystem
                     Select Case iCtType
                         Case IMMSEnums.ControllerType_e.ACC_Controller
                             If TypeOf c Is ACCController AndAlso c.ControllerType <> IMMSEnums.ControllerType_e.No_Controller Then cCount += 1
-                        Case IMMSEnums.ControllerType_e.B
+                        Case IMMSEnums.ControllerType_e.Other
                             If TypeOf c Is BController AndAlso c.ControllerType <> IMMSEnums.ControllerType_e.No_Controller Then cCount += 1
                         Case Else
                             If c.ControllerType <> IMMSEnums.ControllerType_e.No_Controller Then cCount += 1

@@ -322,9 +322,9 @@ Partial Public Class IMMSSQL2005DBAccess
                                     If prog.Runtimes.Count < 48 Then prog.Runtimes.Add(RunTime)
                                 Case IMMSEnums.ControllerType_e.ACC_Controller
                                     If prog.Runtimes.Count < 15 Then prog.Runtimes.Add(RunTime)
-                                Case IMMSEnums.ControllerType_e.icc_BL_Controller
+                                Case IMMSEnums.ControllerType_e.ICC
                                     If prog.Runtimes.Count < 42 Then prog.Runtimes.Add(RunTime)
-                                Case IMMSEnums.ControllerType_e.IMT_Controller
+                                Case IMMSEnums.ControllerType_e.None
                                     If prog.Runtimes.Count < 99 Then prog.Runtimes.Add(RunTime)
                                 Case Else
                                     prog.Runtimes.Add(RunTime)

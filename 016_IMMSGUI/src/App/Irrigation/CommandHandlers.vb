@@ -144,7 +144,7 @@ Module CommandHandlers
             ' A missing or empty site returns Nothing, as does an error.
             If (site IsNot Nothing) AndAlso (site.SiteControllers.Count > 0) Then
                 For Each Controller As ControllerBase In site.SiteControllers
-                    If Controller.ControllerType = ControllerType_e.Cn3200 Then
+                    If Controller.ControllerType = ControllerType_e.None Then
                         Return Controller
                     End If
                 Next
@@ -164,7 +164,7 @@ Module CommandHandlers
         Try
             If (site IsNot Nothing) AndAlso (site.SiteControllers.Count > 0) Then
                 For Each Controller As ControllerBase In site.SiteControllers
-                    If Controller.ControllerType = ControllerType_e.Cn3200 Then
+                    If Controller.ControllerType = ControllerType_e.None Then
                         Return True
                     End If
                 Next
@@ -205,7 +205,7 @@ Module CommandHandlers
     ''' <param name="ctn">Treenode selected in the commander</param>
     ''' <param name="ims">System object</param>
     ''' <remarks></remarks>
-    Private Sub AddToSystem(ByVal AddMenuCmd As CoreFramework.IMMSCommand, ByVal ctn As CoreFramework.CommanderTreenode, ByVal ims As CoreFramework.IMMSSystem, ByVal TreeInvalidator As CommandCallback, Optional ByVal ShowDialogPrompt As Boolean = True, Optional ByVal CtlrTyp As ControllerType_e = ControllerType_e.Cn3200, Optional ByVal CtlrAdd As String = "", Optional ByVal CtlrAddNum As Integer = 0)
+    Private Sub AddToSystem(ByVal AddMenuCmd As CoreFramework.IMMSCommand, ByVal ctn As CoreFramework.CommanderTreenode, ByVal ims As CoreFramework.IMMSSystem, ByVal TreeInvalidator As CommandCallback, Optional ByVal ShowDialogPrompt As Boolean = True, Optional ByVal CtlrTyp As ControllerType_e = ControllerType_e.None, Optional ByVal CtlrAdd As String = "", Optional ByVal CtlrAddNum As Integer = 0)
 
         Dim addForm As IMMSGUI.frmAdd = Nothing
         Dim ControllerAddress As Integer = -1
@@ -338,7 +338,7 @@ Module CommandHandlers
                                     If AddMenuCmd.Tag = 1 Then
                                         For Each mlb As BController In parentSite.SiteControllers
                                             If mlb.LocalID = 1 Then
-                                                If mlb.ControllerType = ControllerType_e.Cn3200 Then
+                                                If mlb.ControllerType = ControllerType_e.None Then
                                                     firstCtlrLoop = mlb
                                                     ' SeasonAdjust is changed as soon as the LocalID 1
                                                     ' 3200 is found. This happens before the site
@@ -355,7 +355,7 @@ Module CommandHandlers
                                 Else
                                     For Each mlb As BController In parentSite.SiteControllers
                                         If mlb.LocalID = 1 Then
-                                            If mlb.ControllerType = ControllerType_e.Cn3200 Then
+                                            If mlb.ControllerType = ControllerType_e.None Then
                                                 firstCtlrLoop = mlb
                                                 firstCtlrLoop.SeasonAdjust = 100
                                                 foundFirst3200 = True
@@ -482,7 +482,7 @@ Module CommandHandlers
     ''' <param name="ims">IMMSSystem object</param>
     ''' <param name="ctn">CommanderTreenode node that is being used</param>
     ''' <remarks></remarks>
-    Public Sub ExecuteCommand(ByVal DeleteMenuCmd As CoreFramework.IMMSCommand, ByVal ims As CoreFramework.IMMSSystem, ByVal ctn As CoreFramework.CommanderTreenode, ByVal SystemDataChangeDel As CommandCallback, Optional ByVal showDialogPrompt As Boolean = True, Optional ByVal ctlrD As ControllerType_e = ControllerType_e.Cn3200, Optional ByVal name As String = "", Optional ByVal ctlrNum As Integer = 0)
+    Public Sub ExecuteCommand(ByVal DeleteMenuCmd As CoreFramework.IMMSCommand, ByVal ims As CoreFramework.IMMSSystem, ByVal ctn As CoreFramework.CommanderTreenode, ByVal SystemDataChangeDel As CommandCallback, Optional ByVal showDialogPrompt As Boolean = True, Optional ByVal ctlrD As ControllerType_e = ControllerType_e.None, Optional ByVal name As String = "", Optional ByVal ctlrNum As Integer = 0)
 
         ' Despite its name, DeleteMenuCmd carries every command routed here, including adds and
         ' communication commands.
@@ -575,7 +575,7 @@ Module CommandHandlers
                         ctlrForStas = CType(ctn.IMMSItem, ControllerBase)
 
                         ' Station deletion is ignored for 3200 controllers, with no message.
-                        If (ctlrForStas.ControllerType = ControllerType_e.Cn3200) Then Exit Sub
+                        If (ctlrForStas.ControllerType = ControllerType_e.None) Then Exit Sub
 
                         'code added to disable last station from being deleted
                         If (ctlrForStas.StationList IsNot Nothing) Then

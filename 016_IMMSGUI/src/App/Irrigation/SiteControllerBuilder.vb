@@ -702,10 +702,10 @@ Module SiteControllerBuilder
             ' The site counter advances by one for each added site.
             immsSystem.NextID(TableType.eSite) = immsSystem.NextID(TableType.eSite) + 1
 
-            ' A conventional site gets its default BaseController at once; an ACC site starts with
+            ' A conventional site gets its default None controller at once; an ACC site starts with
             ' no controllers.
             If Not (TypeOf (NewSite) Is SiteACC) Then
-                CreateDefaultController(NewSite.SiteControllers, immsSystem.NextID(TableType.eController), NewSite, ControllerType_e.BaseController)
+                CreateDefaultController(NewSite.SiteControllers, immsSystem.NextID(TableType.eController), NewSite, ControllerType_e.None)
             End If
 
             immsSystem.SystemSites.Sort()
@@ -817,9 +817,9 @@ Module SiteControllerBuilder
 
             controllerList.Sort()
 
-            ' A list holding just one BaseController yields 1 unless bConventional is set,
+            ' A list holding just one None controller yields 1 unless bConventional is set,
             ' whatever local ID that controller has.
-            If controllerList.Count = 1 AndAlso controllerList(0).ControllerType = ControllerType_e.BaseController AndAlso bConventional = False Then
+            If controllerList.Count = 1 AndAlso controllerList(0).ControllerType = ControllerType_e.None AndAlso bConventional = False Then
                 Return 1
             End If
 
