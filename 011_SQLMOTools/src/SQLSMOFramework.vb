@@ -417,13 +417,13 @@ Public Class SQLSMOFramework
                     ' this call.
                     ActiveServer = New Server(srvconn)
                     ActiveServer.Databases("master").ExecuteNonQuery(restTSQL)
-                    ' The files are looked up in the Data folder by the backup's original file
-                    ' names, not by dbName.
+                    ' The source is reattached from the files the backup lists, where it was
+                    ' detached from.
                     Dim file As StringCollection = New StringCollection()
                     'add the data file 
-                    file.Add(My.Application.Info.DirectoryPath & "\Data\" & Path.GetFileName(dbFile))
+                    file.Add(dbFile)
                     'add the log file 
-                    file.Add(My.Application.Info.DirectoryPath & "\Data\" & Path.GetFileName(logFile))
+                    file.Add(logFile)
                     'reattach the db to the server 
                     Me.AttachDB(System.IO.Path.GetFileNameWithoutExtension(dbFile), file)
 

@@ -99,7 +99,7 @@ Public Class Engine
                     RunBlock(Tokenize(part), vars, items, rc)
                 Next
             Catch ex As SqlError
-                Console.Error.WriteLine("stand-in: error " & ex.Number & " " & ex.Message & " in batch: " & Left(sql, 300))
+                Console.Error.WriteLine("stand-in: error " & ex.Number & " " & ex.Message.Replace(vbLf, " ") & " in batch: " & Left(sql, 200).Replace(vbLf, " "))
                 items.Add(ex)
             End Try
         End SyncLock
@@ -132,7 +132,7 @@ Public Class Engine
                     Next
                 End If
             Catch ex As SqlError
-                Console.Error.WriteLine("stand-in: error " & ex.Number & " " & ex.Message & " in call: " & proc)
+                Console.Error.WriteLine("stand-in: error " & ex.Number & " " & ex.Message.Replace(vbLf, " ") & " in call: " & proc)
                 items.Add(ex)
             End Try
         End SyncLock
@@ -798,6 +798,38 @@ Public Class Engine
             If t(i).Kind = TT.W AndAlso (t(i).Text.ToLowerInvariant() = "sysobjects" OrElse t(i).Text.ToLowerInvariant() = "sysdatabases") Then t(i) = New Tok(TT.W, If(t(i).Text.ToLowerInvariant() = "sysobjects", "sys_objects", "sys_databases"))
             i += 1
         End While
+        ' (subquery) alias PIVOT (agg(x) FOR col IN ([v1], ...)) -> the same grouped with one CASE per value
+        i = t.FindIndex(Function(x) x.Kind = TT.W AndAlso x.Is_("PIVOT"))
+        If i > 2 AndAlso t(i - 2).Text = ")" Then
+            Dim subOpen As Integer = i - 2, dep As Integer = 0
+            For subOpen = i - 2 To 0 Step -1
+                If t(subOpen).Text = ")" Then dep += 1
+                If t(subOpen).Text = "(" Then dep -= 1
+                If dep = 0 Then Exit For
+            Next
+            Dim pClose As Integer = Matching(t, i + 1)
+            Dim aggOpen As Integer = i + 3, aggClose As Integer = Matching(t, i + 3)
+            Dim x As String = String.Join(" ", t.GetRange(aggOpen + 1, aggClose - aggOpen - 1).ConvertAll(Function(k) k.ToString()).ToArray())
+            Dim col As Tok = t(aggClose + 2)
+            Dim inOpen As Integer = aggClose + 4
+            Dim values As List(Of List(Of Tok)) = SplitCommas(t.GetRange(inOpen + 1, Matching(t, inOpen) - inOpen - 1))
+            Dim subT As List(Of Tok) = t.GetRange(subOpen + 2, i - subOpen - 4)
+            Dim groups As New List(Of String)
+            For Each c As List(Of Tok) In SplitCommas(subT.GetRange(0, FromIndex(subT)))
+                Dim asAt As Integer = c.FindIndex(Function(k) k.Is_("AS"))
+                Dim nm As Tok = If(asAt >= 0, c(asAt + 1), c(c.Count - 1))
+                If String.Compare(nm.Text, col.Text, True) <> 0 AndAlso String.Compare(nm.Text, x, True) <> 0 AndAlso String.Compare(nm.ToString(), x, True) <> 0 Then groups.Add(nm.ToString())
+            Next
+            Dim sb2 As New StringBuilder("(SELECT " & String.Join(", ", groups.ToArray()))
+            For Each v As List(Of Tok) In values
+                sb2.Append(", ").Append(t(i + 2).Text).Append("(CASE WHEN ").Append(col.ToString()).Append(" = ").Append(New Tok(TT.S, v(0).Text).ToString())
+                sb2.Append(" THEN ").Append(x).Append(" END) AS ").Append(New Tok(TT.Q, v(0).Text).ToString())
+            Next
+            sb2.Append(" FROM ").Append(String.Join(" ", t.GetRange(subOpen, i - subOpen).ConvertAll(Function(k) k.ToString()).ToArray()))
+            sb2.Append(" GROUP BY ").Append(String.Join(", ", groups.ToArray())).Append(")")
+            t.RemoveRange(subOpen, pClose - subOpen + 1)
+            t.InsertRange(subOpen, Tokenize(sb2.ToString()))
+        End If
         ' table hints
         i = 0
         While i < t.Count
@@ -1026,7 +1058,7 @@ Public Class Engine
                         End Try
                         decl.Add(If(dt, "").Trim(""""c, "["c, "]"c).ToLowerInvariant())
                         Dim nm As String = rd.GetName(c)
-                        rs.Cols.Add(New ColInfo(If(Regex.IsMatch(nm, "^\w+\(.*\)$|^'|^[-\d.]+$|^\(|^CASE ", RegexOptions.IgnoreCase) OrElse nm.Contains(" "), "", nm), MapType(decl(c), rs.Cols.Count)))
+                        rs.Cols.Add(New ColInfo(If(Regex.IsMatch(nm, "^\w+\(.*\)$|^'|^-?[\d.]+$|^\(|^CASE |[-+*/=<>(|] ", RegexOptions.IgnoreCase), "", nm), MapType(decl(c), rs.Cols.Count)))
                     Next
                     While rd.Read()
                         Dim row(rd.FieldCount - 1) As Object

@@ -1874,7 +1874,7 @@ Namespace CoreFramework
         End Property
 
 
-        Private m_objAlarms As Alarms
+        Private m_objAlarms As New Alarms
         Public Property AlarmList() As Alarms
             Get
                 Return m_objAlarms
@@ -1895,7 +1895,7 @@ Namespace CoreFramework
                 m_objDeletedControllerNonWaterWindows = Value
             End Set
         End Property
-        Private m_objDeletedControllerNonWaterWindows As NonWaterWindows
+        Private m_objDeletedControllerNonWaterWindows As New NonWaterWindows
 
         Public Property ControllerNonWaterWindows() As NonWaterWindows
             Get
@@ -1905,7 +1905,7 @@ Namespace CoreFramework
                 m_NonWaterWindows = Value
             End Set
         End Property
-        Private m_NonWaterWindows As NonWaterWindows
+        Private m_NonWaterWindows As New NonWaterWindows
 
 #End Region
 
@@ -1959,7 +1959,7 @@ Namespace CoreFramework
                 mp_objDeletedPrograms = Value
             End Set
         End Property
-        Private mp_objDeletedPrograms As Programs
+        Private mp_objDeletedPrograms As New Programs
 
         Public Property DeletedStationList() As Stations
             Get
@@ -1969,7 +1969,7 @@ Namespace CoreFramework
                 mp_objDeletedStationList = Value
             End Set
         End Property
-        Private mp_objDeletedStationList As Stations
+        Private mp_objDeletedStationList As New Stations
 
         Public Property StationList() As Stations
             Get
@@ -3207,7 +3207,7 @@ Namespace CoreFramework
                 mp_objETManualIrrigationDeficitRules = Value
             End Set
         End Property
-        Private mp_objETManualIrrigationDeficitRules As ETManualIrrigationDeficitRules
+        Private mp_objETManualIrrigationDeficitRules As New ETManualIrrigationDeficitRules
 #End Region
 
 

@@ -132,7 +132,7 @@ Public Module DatabaseFunctions
                 masterConn.Close()
                 Dim existDB As SQLMOTools.SMODeclarations.DBExistsEnum = dbCreate.DoesSQLDBExist(dbName, serverName)
                 Select Case existDB
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DoesNotExist
                         Dim bkupName As String
                         Dim featureTools As New SQLMOTools.SQLSMOFramework(settingsObj.SQLServerName)
                         bkupName = "dbCopy.bak"
@@ -207,7 +207,7 @@ Public Module DatabaseFunctions
                 Dim dbCreate As New DBCreation(ApplicationFeaturesManager.ConvertConnString("Data Source =" & serverName & "; Integrated Security=SSPI; Pooling='true'; Initial Catalog=master"))
                 Dim existDB As SQLMOTools.SMODeclarations.DBExistsEnum = dbCreate.DoesSQLDBExist(dbName, serverName)
                 Select Case existDB
-                    Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
+                    Case SQLMOTools.SMODeclarations.DBExistsEnum.DoesNotExist
                         If dbCreate.CreateDB(dbFolder, dbName) Then
                             settingsObj.ActiveDatabasePath = dbCreate.NewMDFPath
                             settingsObj.ActiveDatabaseName = dbName

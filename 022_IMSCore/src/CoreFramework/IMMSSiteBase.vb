@@ -57,9 +57,9 @@ Public MustInherit Class SiteBase
     ''' <remarks></remarks>
     Private m_CType As IMMSEnums.CommType_e
     Private m_SiteControllers As New Controllers
-    Private m_DeletedControllers As Controllers
-    Private m_SiteNonWaterWindows As NonWaterWindows
-    Private m_DeletedNonWaterWindows As NonWaterWindows
+    Private m_DeletedControllers As New Controllers
+    Private m_SiteNonWaterWindows As New NonWaterWindows
+    Private m_DeletedNonWaterWindows As New NonWaterWindows
     Private m_MaxWaterFlow As Single
     Private m_PhoneNumber As String
     Private m_RepairFlag As Boolean

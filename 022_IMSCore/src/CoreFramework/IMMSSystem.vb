@@ -169,7 +169,7 @@ Public Class IMMSSystem
             End If
         End Set
     End Property
-    Private m_historicalEventsConverted As HistoricalEventsColl
+    Private m_historicalEventsConverted As New HistoricalEventsColl
     Public Property HistoricalEventsConverted() As HistoricalEventsColl
         Get
             Return m_historicalEventsConverted
@@ -655,7 +655,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Dim m_Notes As Notes
+    Dim m_Notes As New Notes
     Public Property NotesList() As Notes
         Get
             Return m_Notes
@@ -712,7 +712,7 @@ Public Class IMMSSystem
         End Set
     End Property
     'set by the pointer to the systemmaps
-    Dim m_objMaps As SMMapReferences
+    Dim m_objMaps As New SMMapReferences
     Public Property Maps() As SMMapReferences
         Get
             Return m_objMaps
@@ -947,7 +947,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Dim m_colDeletedSystemNonWaterWindows As NonWaterWindows
+    Dim m_colDeletedSystemNonWaterWindows As New NonWaterWindows
     Public Property DeletedSystemNonWaterWindows() As NonWaterWindows
         Get
             Return m_colDeletedSystemNonWaterWindows
@@ -957,7 +957,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Dim m_colNonWaterWindows As NonWaterWindows
+    Dim m_colNonWaterWindows As New NonWaterWindows
     Public Property NonWaterWindows() As NonWaterWindows
         Get
             Return m_colNonWaterWindows
@@ -1040,7 +1040,7 @@ Public Class IMMSSystem
             If SharedLib.LoadStatusManager.IsLoading = False Then DataStatus = SharedLib.DataStatus_e.Modified
         End Set
     End Property
-    Dim m_colDeletedSystemSites As Sites
+    Dim m_colDeletedSystemSites As New Sites
     Public Property DeletedSystemSites() As Sites
         Get
             Return m_colDeletedSystemSites
@@ -1049,7 +1049,7 @@ Public Class IMMSSystem
             m_colDeletedSystemSites = value
         End Set
     End Property
-    Dim m_colSystemSites As Sites
+    Dim m_colSystemSites As New Sites
     Public Property SystemSites() As Sites
         Get
             Return m_colSystemSites

@@ -28,11 +28,11 @@ Namespace CoreFramework
         Private myProgramName As String
         Private mySafeName As String
         Private myProgramColor As System.Drawing.Color
-        Private myProgramSchedule As Schedule
+        Private myProgramSchedule As New Schedule
         Private myFirstDate As DateTime
         Private myController As ControllerBase
-        Private myRuntimes As Runtimes
-        Private myDeletedRuntimes As Runtimes
+        Private myRuntimes As New Runtimes
+        Private myDeletedRuntimes As New Runtimes
         Private myDeletedStartTimes As StartTimes
         Private myTempRuntimes As Runtimes
         Private myModifiedFlag As Boolean

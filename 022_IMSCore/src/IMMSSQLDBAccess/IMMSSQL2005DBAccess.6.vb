@@ -20,7 +20,7 @@ Namespace IMMSSQLDBAccess
 Partial Public Class IMMSSQL2005DBAccess
 
 #Region " Private Members and Variables"
-    Private Shared _UnexpectedExHandler As UnexpectedExceptionHandler
+    Private Shared _UnexpectedExHandler As New UnexpectedExceptionHandler("IMMSSQL2005DBAccess")
 
 #End Region
 

@@ -1,0 +1,86 @@
+Imports ControllerEmulation
+Imports DraraRen.GlobalUtility
+Imports IMSCore
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports IMSCore.IMMSSQLDBAccess
+Imports Xunit
+
+' 022's database jobs through its own classes, against the SQL Server stand-in.
+<Collection("IMSCore database")>
+Public Class DbJobsTests
+
+    Private ReadOnly _j As DbJobs
+
+    Public Sub New(ByVal j As DbJobs)
+        _j = j
+    End Sub
+
+    <Fact>
+    Public Sub NewDatabaseIsCreatedWithItsSystemValuesAndListsInSysDatabases()
+        Assert.True(_j.Created)
+        Assert.Equal(1, CInt(_j.Scalar("master", "select count(*) from sys.databases where name = '" & _j.DbName & "'")))
+        Assert.Equal("1.00", CStr(_j.Scalar(_j.DbName, "select ItemValue from SystemValues where ItemKey = 'WaterCost'")))
+    End Sub
+
+    Private Function Load() As IMMSSystem
+        Dim sys As New IMMSSystem
+        ' as the main screen opens a database (frmMainGUI.OpenSQLDB)
+        SharedLib.LoadStatusManager.IsLoading = True
+        Try
+            Using cn = _j.Use(_j.DbName)
+                Assert.True(IMMSSQL2005DBAccess.GetSystem(cn, sys))
+            End Using
+        Finally
+            SharedLib.LoadStatusManager.IsLoading = False
+        End Try
+        Return sys
+    End Function
+
+    <Fact>
+    Public Sub SystemLoadsWithItsSiteControllerStationsAndProgramsAndASavedChangeLoadsBack()
+        ' the system row as a new database gets it (CreateSQLDB), the rest as the program's procedures write them
+        Dim blank As New IMMSSystem With {.SystemID = 1, .WaterFlowUnit = FlowUnit_e.GPM, .SystemName = "Park", .PlantsObj = New Plants, .SystemSites = New Sites,
+            .HistoricalEventsConverted = New HistoricalEventsColl, .NonWaterWindows = New NonWaterWindows, .NotesList = New Notes, .Maps = New SMMapReferences}
+        Using cn = _j.Use(_j.DbName)
+            IMMSSQL2005DBAccess.SaveDataToEmptySQLDB(cn, blank)
+        End Using
+        _j.Scalar(_j.DbName, "EXEC spInsert_Site @LocalID = 1, @SystemID = 1, @LocationName = 'North', @SiteType = 0" & vbCrLf &
+            "EXEC spInsert_Controller @LocalID = 1, @LocationID = 1, @ControllerName = 'Pump House', @Type = 2, @NumberOfStations = 2" & vbCrLf &
+            "EXEC spInsert_Station @LocalID = 1, @ControllerID = 1, @StationName = 'Bed 1'" & vbCrLf &
+            "EXEC spInsert_Station @LocalID = 2, @ControllerID = 1, @StationName = 'Bed 2'" & vbCrLf &
+            "EXEC spInsert_Program @LocalID = 1, @ControllerID = 1, @Name = 'A', @WeekDay = 1")
+
+        Dim sys As IMMSSystem = Load()
+        Assert.Equal("Park", sys.SystemName)
+        Dim c As ControllerBase = sys.SystemSites(0).SiteControllers(0)
+        Assert.Equal("North", c.Site.SiteName)
+        Assert.Equal("Pump House", c.ControllerName)
+        Assert.Equal({"Bed 1", "Bed 2"}, c.StationList.Cast(Of Station).Select(Function(s) s.Name).ToArray())
+        Assert.Equal(1, c.ProgramsList.Count)
+
+        CType(c.StationList(1), Station).Name = "Roses"
+        Dim settings As New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabasePath = _j.DataDir & "\" & _j.DbName & ".mdf"}
+        Assert.True(DatabaseFunctions.SaveSQLDB(settings, sys))
+        Assert.Equal("Roses", CType(Load().SystemSites(0).SiteControllers(0).StationList(1), Station).Name)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsCopiesTheOpenDatabaseUnderTheNewName()
+        Dim copy As String = "Copy" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim settings As New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabaseName = _j.DbName}
+        _j.Use(_j.DbName).Dispose()
+        Assert.True(DatabaseFunctions.CopySQLDB(copy, _j.DbName, settings, New IMMSSystem, True))
+        Assert.Equal(copy, settings.ActiveDatabaseName)
+        Const q As String = "select ItemValue from SystemValues where ItemKey = 'DBVERSION'"
+        Assert.Equal(CStr(_j.Scalar(_j.DbName, q)), CStr(_j.Scalar(copy, q)))
+        Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(copy)
+    End Sub
+
+    <Fact>
+    Public Sub QueryOnAMissingTableEndsInTheReadersErrorPath()
+        Using cn = _j.Use(_j.DbName)
+            Assert.Null(IMMSSQL2005DBAccess.GetDataReader(cn, "select * from NoSuchTable"))
+        End Using
+    End Sub
+End Class
