@@ -5,6 +5,8 @@ Imports System.Windows.Forms
 ''' a log that has grown too large.
 ''' </summary>
 Public Class UnexpectedExceptionHandler
+    ' Threads that log at the same time write the file one after the other.
+    Private Shared ReadOnly LogLock As New Object
     Private ModuleName As String = "[No module name set]"
     Private _IsSuperman As Boolean
     Private _exFileName As String
@@ -262,12 +264,14 @@ Public Class UnexpectedExceptionHandler
 
                 ' Opens in append mode, creating the file if it is missing. The message is written
                 ' before it is shown, so the log holds it even if the dialog is never closed.
-                Using logStream As New System.IO.StreamWriter(g_ExceptionLogFileName, True)
-                    Dim LogMsg As String = msg + "Stack: " + e.StackTrace + vbNewLine
-                    logStream.WriteLine(LogMsg)
-                    logStream.Flush()
-                    logStream.Close()
-                End Using
+                SyncLock LogLock
+                    Using logStream As New System.IO.StreamWriter(g_ExceptionLogFileName, True)
+                        Dim LogMsg As String = msg + "Stack: " + e.StackTrace + vbNewLine
+                        logStream.WriteLine(LogMsg)
+                        logStream.Flush()
+                        logStream.Close()
+                    End Using
+                End SyncLock
 
                 'Only show the message to the user if it is NOT being logged only.
                 If Not LogOnly Then
@@ -286,12 +290,14 @@ Public Class UnexpectedExceptionHandler
                     caption = "Unexpected Exception. Version " + .Major.ToString + "." + .Minor.ToString + "." + Format(.Revision, "0000")
                 End With
 
-                Using logStream As New System.IO.StreamWriter(g_ExceptionLogFileName, True)
-                    Dim LogMsg As String = msg + "Stack: " + e.StackTrace + vbNewLine
-                    logStream.WriteLine(LogMsg)
-                    logStream.Flush()
-                    logStream.Close()
-                End Using
+                SyncLock LogLock
+                    Using logStream As New System.IO.StreamWriter(g_ExceptionLogFileName, True)
+                        Dim LogMsg As String = msg + "Stack: " + e.StackTrace + vbNewLine
+                        logStream.WriteLine(LogMsg)
+                        logStream.Flush()
+                        logStream.Close()
+                    End Using
+                End SyncLock
 
                 'Only show the message to the user if it is NOT being logged only.
                 If Not LogOnly Then

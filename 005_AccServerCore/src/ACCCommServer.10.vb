@@ -223,6 +223,8 @@ Partial Public Class ACCCommServer
 
     'Used for complete exception handling
     Friend MyExceptionHandler As L337Toolkit.UnexpectedExceptionHandler
+    ' The listening thread logs replies while the sending thread logs requests: one writer at a time.
+    Private Shared ReadOnly LogLock As New Object
 
 
 #Region "Logging Methods"
@@ -262,6 +264,7 @@ Partial Public Class ACCCommServer
 
     End Sub
     Public Overrides Sub WriteToLog(ByVal parStr As String, Optional ByVal blnIsBlankLine As Boolean = False)
+        SyncLock LogLock
         Try
             ' The file is opened in append mode for each entry, so no handle stays open between
             ' writes and the rotation below can move the file.
@@ -282,6 +285,7 @@ Partial Public Class ACCCommServer
             ' This runs in Finally so rotation is still checked when the write itself failed.
             MaintainLogFileSize(_logAccServer)
         End Try
+        End SyncLock
     End Sub
     Private Sub MaintainLogFileSize(ByRef sFn As String)
         Dim fInfo As System.IO.FileInfo
