@@ -1,5 +1,17 @@
 Imports System.Windows.Forms
 
+''' <summary>Lays the buttons of a map toolbar in one row.</summary>
+Friend Module MapToolbarLayout
+    Friend Sub AddButtonRow(ByVal bar As Control, ByVal buttons As Button())
+        Dim x As Integer = 0
+        For Each b As Button In buttons
+            b.SetBounds(x, 2, 30, 28)
+            bar.Controls.Add(b)
+            x += 32
+        Next
+    End Sub
+End Module
+
 ''' <summary>
 ''' The zoom toolbar of the map: zoom in and out, zoom window and extents, pan, select, select
 ''' by filter, save and edit mode. Each button raises its event for the host.
@@ -27,12 +39,7 @@ Public Class ctlMapZoom
     Public WithEvents btnToggleEditMode As New Button With {.Text = "Ed"}
 
     Public Sub New()
-        Dim x As Integer = 0
-        For Each b As Button In New Button() {btnZoomIn, btnZoomOut, btnZoomWindow, btnZoomExtents, btnPan, btnSelect, btnSelectByFilter, btnSave, btnToggleEditMode}
-            b.SetBounds(x, 2, 30, 28)
-            Me.Controls.Add(b)
-            x += 32
-        Next
+        AddButtonRow(Me, New Button() {btnZoomIn, btnZoomOut, btnZoomWindow, btnZoomExtents, btnPan, btnSelect, btnSelectByFilter, btnSave, btnToggleEditMode})
     End Sub
 
     Private Sub btnZoomIn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnZoomIn.Click
@@ -95,12 +102,7 @@ Public Class ctlMapDynamicTbar
     Public WithEvents btnToggleBackground As New Button With {.Text = "T"}
 
     Public Sub New()
-        Dim x As Integer = 0
-        For Each b As Button In New Button() {btnEditLayers, btnEditLinks, btnMapOptions, btnSetBackground, btnScaleBackground, btnToggleBackground}
-            b.SetBounds(x, 2, 30, 28)
-            Me.Controls.Add(b)
-            x += 32
-        Next
+        AddButtonRow(Me, New Button() {btnEditLayers, btnEditLinks, btnMapOptions, btnSetBackground, btnScaleBackground, btnToggleBackground})
     End Sub
 
     Private Sub btnEditLayers_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEditLayers.Click

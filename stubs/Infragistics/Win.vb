@@ -1,6 +1,6 @@
 ' Stands in for Infragistics.Win, Infragistics.Shared and Infragistics.Win.Printing (Infragistics NetAdvantage
 ' WinForms, not to be had here): the shared appearance, element, draw-filter and value-list types IMMS uses,
-' kept as plain values or built on Windows Forms.
+' kept as plain values or built on Windows Forms, and the item lists the controls' collections rest on.
 Imports System.ComponentModel
 
 Namespace Infragistics.Win
@@ -327,12 +327,12 @@ Namespace Infragistics.Win
             Add(it)
             Return it
         End Function
-        Public Overloads Function Add(dataValue As Object) As ValueListItem
+        Public Overridable Overloads Function Add(dataValue As Object) As ValueListItem
             Dim it As New ValueListItem(dataValue)
             Add(it)
             Return it
         End Function
-        Public Sub AddRange(items As ValueListItem())
+        Public Overridable Sub AddRange(items As ValueListItem())
             For Each it As ValueListItem In items
                 Add(it)
             Next
@@ -402,4 +402,57 @@ Namespace Infragistics.Win
             Return New System.ComponentModel.PropertyDescriptorCollection(Nothing)
         End Function
     End Module
+
+    ''' <summary>The list under the controls' collections: items by position, counted, and enumerated over a copy
+    ''' so that a loop may change the collection.</summary>
+    Public MustInherit Class ItemList(Of T As Class)
+        Implements IEnumerable
+        Friend ReadOnly List As New List(Of T)
+        Default Public ReadOnly Property Item(index As Integer) As T
+            Get
+                Return List(index)
+            End Get
+        End Property
+        Public ReadOnly Property Count As Integer
+            Get
+                Return List.Count
+            End Get
+        End Property
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return List.ToList().GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>An item list whose items are found by key, with the match the collection gives; a key not there
+    ''' throws, or gives Nothing where the collection says so.</summary>
+    Public MustInherit Class KeyedItemList(Of T As Class)
+        Inherits ItemList(Of T)
+        Private ReadOnly _isKey As Func(Of T, String, Boolean)
+        Private ReadOnly _missingThrows As Boolean
+        ''' <summary>Keys matched without regard to case.</summary>
+        Friend Sub New(keyOf As Func(Of T, String), Optional missingThrows As Boolean = True)
+            Me.New(Function(x, key) String.Equals(keyOf(x), key, StringComparison.OrdinalIgnoreCase), missingThrows)
+        End Sub
+        Friend Sub New(isKey As Func(Of T, String, Boolean), missingThrows As Boolean)
+            _isKey = isKey
+            _missingThrows = missingThrows
+        End Sub
+        Default Public Overridable Overloads ReadOnly Property Item(key As String) As T
+            Get
+                Dim x As T = Find(key)
+                If x Is Nothing AndAlso _missingThrows Then Throw New KeyNotFoundException("Key not found: " & key)
+                Return x
+            End Get
+        End Property
+        Public Function Exists(key As String) As Boolean
+            Return List.Exists(Function(x) _isKey(x, key))
+        End Function
+        ''' <summary>The item under the key, or Nothing.</summary>
+        Friend Function Find(key As String) As T
+            Return List.Find(Function(x) _isKey(x, key))
+        End Function
+        Friend Function FindIndex(key As String) As Integer
+            Return List.FindIndex(Function(x) _isKey(x, key))
+        End Function
+    End Class
 End Namespace

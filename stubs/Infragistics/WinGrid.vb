@@ -375,32 +375,21 @@ Namespace Infragistics.Win.UltraWinGrid
 
     ''' <summary>Columns of a band, by key or position.</summary>
     Public Class ColumnsCollection
+        Inherits KeyedItemList(Of UltraGridColumn)
         Implements IEnumerable
-        Private ReadOnly _list As New List(Of UltraGridColumn)
         Friend Band As UltraGridBand
-        Default Public ReadOnly Property Item(key As String) As UltraGridColumn
+        Public Sub New()
+            MyBase.New(Function(c As UltraGridColumn) c.Key)
+        End Sub
+        Default Public Overrides ReadOnly Property Item(key As String) As UltraGridColumn
             Get
-                For Each c As UltraGridColumn In _list
-                    If String.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase) Then Return c
-                Next
-                Throw New ArgumentException("Key not found: " & key, "key")
+                Dim c As UltraGridColumn = Find(key)
+                If c Is Nothing Then Throw New ArgumentException("Key not found: " & key, "key")
+                Return c
             End Get
         End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraGridColumn
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-        Public Function Exists(key As String) As Boolean
-            Return _list.Exists(Function(c) String.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
         Public Function IndexOf(key As String) As Integer
-            Return _list.FindIndex(Function(c) String.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase))
+            Return FindIndex(key)
         End Function
         Public Function Add(key As String) As UltraGridColumn
             Return Add(key, key)
@@ -413,27 +402,27 @@ Namespace Infragistics.Win.UltraWinGrid
         End Function
         Friend Sub Add(c As UltraGridColumn)
             c.Band = Band
-            c.Header.VisiblePosition = If(c.Header.VisiblePosition = 0, _list.Count, c.Header.VisiblePosition)
-            _list.Add(c)
+            c.Header.VisiblePosition = If(c.Header.VisiblePosition = 0, List.Count, c.Header.VisiblePosition)
+            List.Add(c)
             Band?.Changed()
         End Sub
         Public Sub Remove(key As String)
-            _list.RemoveAll(Function(c) String.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase))
+            List.RemoveAll(Function(c) String.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase))
             Band?.Changed()
         End Sub
         Public Sub ClearUnbound()
-            _list.RemoveAll(Function(c) c.IsUnbound)
+            List.RemoveAll(Function(c) c.IsUnbound)
             Band?.Changed()
         End Sub
         Public Sub Clear()
-            _list.Clear()
+            List.Clear()
             Band?.Changed()
         End Sub
         Friend Sub RemoveBoundNotIn(keys As ICollection(Of String))
-            _list.RemoveAll(Function(c) Not c.IsUnbound AndAlso Not keys.Contains(c.Key))
+            List.RemoveAll(Function(c) Not c.IsUnbound AndAlso Not keys.Contains(c.Key))
         End Sub
-        Public Function GetEnumerator() As ColumnEnumerator
-            Return New ColumnEnumerator(_list)
+        Public Shadows Function GetEnumerator() As ColumnEnumerator
+            Return New ColumnEnumerator(List)
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
@@ -875,19 +864,8 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class RowsCollection
-        Implements IEnumerable
-        Friend ReadOnly List As New List(Of UltraGridRow)
+        Inherits ItemList(Of UltraGridRow)
         Friend Grid As UltraGrid
-        Default Public ReadOnly Property Item(index As Integer) As UltraGridRow
-            Get
-                Return List(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
         Public Function IndexOf(row As UltraGridRow) As Integer
             Return List.IndexOf(row)
         End Function
@@ -898,9 +876,6 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Sub Refresh(action As RefreshRow, fireInitializeRow As Boolean)
             Refresh(action)
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.ToList().GetEnumerator()
-        End Function
     End Class
 
     Public Class SelectedRowsCollection

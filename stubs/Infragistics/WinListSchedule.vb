@@ -68,27 +68,12 @@ Namespace Infragistics.Win.UltraWinListView
     End Class
 
     Public Class SubItemColumnsCollection
-        Implements IEnumerable
+        Inherits KeyedItemList(Of UltraListViewSubItemColumn)
         Private ReadOnly _owner As UltraListView
-        Friend ReadOnly List As New List(Of UltraListViewSubItemColumn)
         Friend Sub New(owner As UltraListView)
+            MyBase.New(Function(c As UltraListViewSubItemColumn, key As String) c.Key = key, False)
             _owner = owner
         End Sub
-        Default Public ReadOnly Property Item(key As String) As UltraListViewSubItemColumn
-            Get
-                Return List.Find(Function(c) c.Key = key)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraListViewSubItemColumn
-            Get
-                Return List(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
         Public Function Add(column As UltraListViewSubItemColumn) As UltraListViewSubItemColumn
             List.Add(column)
             _owner.AddColumn(column)
@@ -103,9 +88,6 @@ Namespace Infragistics.Win.UltraWinListView
             Next
             List.Clear()
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
     End Class
 
     Public Class UltraListViewSubItem
@@ -203,25 +185,14 @@ Namespace Infragistics.Win.UltraWinListView
     End Class
 
     Public Class UltraListViewItemsCollection
-        Implements IEnumerable
+        Inherits ItemList(Of UltraListViewItem)
         Private ReadOnly _owner As UltraListView
-        Private ReadOnly _list As New List(Of UltraListViewItem)
         Friend Sub New(owner As UltraListView)
             _owner = owner
         End Sub
-        Default Public ReadOnly Property Item(index As Integer) As UltraListViewItem
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
         Public Function Add(item As UltraListViewItem) As UltraListViewItem
             item.Owner = _owner
-            _list.Add(item)
+            List.Add(item)
             item.Sync()
             _owner.Lv.Items.Add(item.LvItem)
             Return item
@@ -230,19 +201,16 @@ Namespace Infragistics.Win.UltraWinListView
             Return Add(New UltraListViewItem(value) With {.Key = key})
         End Function
         Public Sub Remove(item As UltraListViewItem)
-            _list.Remove(item)
+            List.Remove(item)
             _owner.Lv.Items.Remove(item.LvItem)
         End Sub
         Public Sub RemoveAt(index As Integer)
-            Remove(_list(index))
+            Remove(List(index))
         End Sub
         Public Sub Clear()
-            _list.Clear()
+            List.Clear()
             _owner.Lv.Items.Clear()
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
     End Class
 
     Public Class UltraListViewDetailsSettings

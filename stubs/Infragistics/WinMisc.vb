@@ -221,27 +221,17 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
 
         Public Class ComboItems
-            Inherits System.Collections.ObjectModel.Collection(Of ValueListItem)
+            Inherits ValueListItemsCollection
             Private ReadOnly _owner As UltraComboEditor
             Friend Sub New(owner As UltraComboEditor)
                 _owner = owner
             End Sub
-            Public Overloads Function Add(dataValue As Object, displayText As String) As ValueListItem
-                Dim it As New ValueListItem(dataValue, displayText)
-                Add(it)
-                Return it
-            End Function
-            Public Overloads Function Add(dataValue As Object) As ValueListItem
+            Public Overrides Function Add(dataValue As Object) As ValueListItem
                 Dim it As ValueListItem = TryCast(dataValue, ValueListItem)
                 If it Is Nothing Then it = New ValueListItem(dataValue)
                 Add(it)
                 Return it
             End Function
-            Public Sub AddRange(items As ValueListItem())
-                For Each it As ValueListItem In items
-                    Add(it)
-                Next
-            End Sub
             Protected Overrides Sub InsertItem(index As Integer, item As ValueListItem)
                 MyBase.InsertItem(index, item)
                 DirectCast(_owner, ComboBox).Items.Insert(index, item)
@@ -372,22 +362,17 @@ Namespace Infragistics.Win.UltraWinEditors
             Next
         End Sub
         Public Class OptionItems
-            Inherits System.Collections.ObjectModel.Collection(Of ValueListItem)
+            Inherits ValueListItemsCollection
             Private ReadOnly _owner As UltraOptionSet
             Friend Sub New(owner As UltraOptionSet)
                 _owner = owner
             End Sub
-            Public Sub AddRange(items As ValueListItem())
+            Public Overrides Sub AddRange(items As ValueListItem())
                 For Each it As ValueListItem In items
                     MyBase.InsertItem(Count, it)
                 Next
                 _owner.Rebuild()
             End Sub
-            Public Overloads Function Add(dataValue As Object, displayText As String) As ValueListItem
-                Dim it As New ValueListItem(dataValue, displayText)
-                Add(it)
-                Return it
-            End Function
             Protected Overrides Sub InsertItem(index As Integer, item As ValueListItem)
                 MyBase.InsertItem(index, item)
                 _owner.Rebuild()
@@ -540,30 +525,15 @@ Namespace Infragistics.Win.UltraWinStatusBar
     End Class
 
     Public Class StatusPanelsCollection
-        Implements IEnumerable
+        Inherits KeyedItemList(Of UltraStatusPanel)
         Private ReadOnly _bar As UltraStatusBar
-        Private ReadOnly _list As New List(Of UltraStatusPanel)
         Friend Sub New(bar As UltraStatusBar)
+            MyBase.New(Function(p As UltraStatusPanel, key As String) p.Key = key, False)
             _bar = bar
         End Sub
-        Default Public ReadOnly Property Item(index As Integer) As UltraStatusPanel
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(key As String) As UltraStatusPanel
-            Get
-                Return _list.Find(Function(p) p.Key = key)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
         Public Function Add(panel As UltraStatusPanel) As UltraStatusPanel
             panel.Bar = _bar
-            _list.Add(panel)
+            List.Add(panel)
             _bar.Items.Add(panel.CreateItem())
             Return panel
         End Function
@@ -576,15 +546,9 @@ Namespace Infragistics.Win.UltraWinStatusBar
             Next
         End Sub
         Public Sub Clear()
-            _list.Clear()
+            List.Clear()
             _bar.Items.Clear()
         End Sub
-        Public Function Exists(key As String) As Boolean
-            Return _list.Exists(Function(p) p.Key = key)
-        End Function
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
     End Class
 
     Public Class PanelEventArgs

@@ -245,44 +245,26 @@ Namespace Infragistics.Win.UltraWinToolbars
     End Class
 
     Public Class ToolsCollection
-        Implements IEnumerable
-        Private ReadOnly _list As New List(Of ToolBase)
+        Inherits KeyedItemList(Of ToolBase)
         Friend Manager As UltraToolbarsManager
         Friend Toolbar As UltraToolbar
-        Default Public ReadOnly Property Item(key As String) As ToolBase
-            Get
-                Dim t As ToolBase = _list.Find(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
-                If t Is Nothing Then Throw New KeyNotFoundException("Key not found: " & key)
-                Return t
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As ToolBase
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-        Public Function Exists(key As String) As Boolean
-            Return _list.Exists(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
+        Public Sub New()
+            MyBase.New(Function(x As ToolBase) x.Key)
+        End Sub
         Public Sub Add(tool As ToolBase)
-            _list.Add(tool)
+            List.Add(tool)
             Attach(tool)
             Manager?.ToolsChanged()
         End Sub
         Public Sub AddRange(tools As ToolBase())
             For Each t As ToolBase In tools
-                _list.Add(t)
+                List.Add(t)
                 Attach(t)
             Next
             Manager?.ToolsChanged()
         End Sub
         Public Sub Remove(tool As ToolBase)
-            _list.Remove(tool)
+            List.Remove(tool)
             Manager?.ToolsChanged()
         End Sub
         Friend Sub Attach(t As ToolBase)
@@ -299,13 +281,10 @@ Namespace Infragistics.Win.UltraWinToolbars
             End If
         End Sub
         Friend Sub AttachAll()
-            For Each t As ToolBase In _list
+            For Each t As ToolBase In List
                 Attach(t)
             Next
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
     End Class
 
     Public Class ToolbarSettings
@@ -362,27 +341,14 @@ Namespace Infragistics.Win.UltraWinToolbars
     End Class
 
     Public Class ToolbarsCollection
-        Implements IEnumerable
-        Private ReadOnly _list As New List(Of UltraToolbar)
+        Inherits KeyedItemList(Of UltraToolbar)
         Friend Manager As UltraToolbarsManager
-        Default Public ReadOnly Property Item(key As String) As UltraToolbar
-            Get
-                Return _list.Find(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraToolbar
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(Function(x As UltraToolbar) x.Key, False)
+        End Sub
         Public Sub AddRange(toolbars As UltraToolbar())
             For Each tb As UltraToolbar In toolbars
-                _list.Add(tb)
+                List.Add(tb)
                 tb.SetManager(Manager)
             Next
             Manager.ToolsChanged()
@@ -391,9 +357,6 @@ Namespace Infragistics.Win.UltraWinToolbars
             Dim tb As New UltraToolbar(key)
             AddRange(New UltraToolbar() {tb})
             Return tb
-        End Function
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
         End Function
     End Class
 

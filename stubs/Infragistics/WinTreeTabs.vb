@@ -259,24 +259,10 @@ Namespace Infragistics.Win.UltraWinTree
     End Class
 
     Public Class SelectedNodesCollection
-        Implements IEnumerable
-        Private ReadOnly _list As New List(Of UltraTreeNode)
+        Inherits ItemList(Of UltraTreeNode)
         Friend Sub New(nodes As IEnumerable(Of UltraTreeNode))
-            _list.AddRange(nodes)
+            List.AddRange(nodes)
         End Sub
-        Default Public ReadOnly Property Item(index As Integer) As UltraTreeNode
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.GetEnumerator()
-        End Function
     End Class
 
     Public Class SelectEventArgs
@@ -503,39 +489,19 @@ Namespace Infragistics.Win.UltraWinTabControl
     End Class
 
     Public Class UltraTabsCollection
-        Implements IEnumerable
+        Inherits KeyedItemList(Of UltraTab)
         Private ReadOnly _owner As UltraTabControl
-        Private ReadOnly _list As New List(Of UltraTab)
         Friend Sub New(owner As UltraTabControl)
+            MyBase.New(Function(x As UltraTab) x.Key)
             _owner = owner
         End Sub
-        Default Public ReadOnly Property Item(index As Integer) As UltraTab
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(key As String) As UltraTab
-            Get
-                Dim t As UltraTab = _list.Find(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
-                If t Is Nothing Then Throw New KeyNotFoundException("Key not found: " & key)
-                Return t
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
         Public Function IndexOf(tab As UltraTab) As Integer
-            Return _list.IndexOf(tab)
-        End Function
-        Public Function Exists(key As String) As Boolean
-            Return _list.Exists(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
+            Return List.IndexOf(tab)
         End Function
         Public Sub AddRange(tabs As UltraTab())
             For Each t As UltraTab In tabs
                 t.Owner = _owner
-                _list.Add(t)
+                List.Add(t)
             Next
             _owner.SyncPages()
         End Sub
@@ -550,12 +516,9 @@ Namespace Infragistics.Win.UltraWinTabControl
             Return Add(key, key)
         End Function
         Public Sub Remove(tab As UltraTab)
-            _list.Remove(tab)
+            List.Remove(tab)
             _owner.SyncPages()
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
     End Class
 
     Public Class ActiveTabChangedEventArgs
@@ -851,44 +814,21 @@ Namespace Infragistics.Win.UltraWinExplorerBar
     End Class
 
     Public Class GroupsCollection
-        Implements IEnumerable
+        Inherits KeyedItemList(Of UltraExplorerBarGroup)
         Private ReadOnly _bar As UltraExplorerBar
-        Private ReadOnly _list As New List(Of UltraExplorerBarGroup)
         Friend Sub New(bar As UltraExplorerBar)
+            MyBase.New(Function(x As UltraExplorerBarGroup) x.Key)
             _bar = bar
         End Sub
-        Default Public ReadOnly Property Item(key As String) As UltraExplorerBarGroup
-            Get
-                Dim g As UltraExplorerBarGroup = _list.Find(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
-                If g Is Nothing Then Throw New KeyNotFoundException("Key not found: " & key)
-                Return g
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraExplorerBarGroup
-            Get
-                Return _list(index)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-        Public Function Exists(key As String) As Boolean
-            Return _list.Exists(Function(x) String.Equals(x.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
         Public Sub AddRange(groups As UltraExplorerBarGroup())
             For Each g As UltraExplorerBarGroup In groups
                 g.Bar = Me._bar
                 g.Settings.Bar = _bar
-                _list.Add(g)
+                List.Add(g)
                 _bar.Controls.Add(g.Header)
             Next
             _bar.PerformLayout()
         End Sub
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>The explorer bar: stacks its visible groups, each a header button over its container.</summary>

@@ -83,32 +83,19 @@ Namespace GraphicObjects
 
     ''' <summary>A named view of the map.</summary>
     Public Class SMView
-        Private m_name As String
+        Inherits SMNamedItem
         Private m_zoom As ZoomTransform
 
         Public Sub New(ByVal name As String, ByVal zoom As ZoomTransform)
-            m_name = name
+            MyBase.New(name)
             m_zoom = zoom
         End Sub
-
-        Public Property Name() As String
-            Get
-                Return m_name
-            End Get
-            Set(ByVal value As String)
-                m_name = value
-            End Set
-        End Property
 
         Public ReadOnly Property ZoomTransform() As ZoomTransform
             Get
                 Return m_zoom
             End Get
         End Property
-
-        Public Overrides Function ToString() As String
-            Return m_name
-        End Function
     End Class
 
     ''' <summary>A list of map objects by key, shown in the object tree under its title.</summary>

@@ -621,24 +621,11 @@ Namespace GraphicObjects
 
     ''' <summary>A category of block definitions.</summary>
     Public Class SMBlockCategory
-        Private m_name As String
+        Inherits SMNamedItem
 
         Public Sub New(ByVal name As String)
-            m_name = name
+            MyBase.New(name)
         End Sub
-
-        Public Property Name() As String
-            Get
-                Return m_name
-            End Get
-            Set(ByVal value As String)
-                m_name = value
-            End Set
-        End Property
-
-        Public Overrides Function ToString() As String
-            Return m_name
-        End Function
     End Class
 
     ''' <summary>

@@ -10,15 +10,12 @@ Namespace GraphicObjects
         SystemLayer = System
     End Enum
 
-    ''' <summary>A drawing layer: objects on a layer that is off are not drawn.</summary>
-    Public Class SMLayer
+    ''' <summary>A map item known by its name, which it shows as its text (layers, styles, views, block categories).</summary>
+    Public MustInherit Class SMNamedItem
         Private m_name As String
-        Private m_type As eLayerType
-        Private m_on As Boolean = True
 
-        Public Sub New(ByVal name As String, ByVal layerType As eLayerType)
+        Protected Sub New(ByVal name As String)
             m_name = name
-            m_type = layerType
         End Sub
 
         Public Property Name() As String
@@ -29,6 +26,22 @@ Namespace GraphicObjects
                 m_name = value
             End Set
         End Property
+
+        Public Overrides Function ToString() As String
+            Return m_name
+        End Function
+    End Class
+
+    ''' <summary>A drawing layer: objects on a layer that is off are not drawn.</summary>
+    Public Class SMLayer
+        Inherits SMNamedItem
+        Private m_type As eLayerType
+        Private m_on As Boolean = True
+
+        Public Sub New(ByVal name As String, ByVal layerType As eLayerType)
+            MyBase.New(name)
+            m_type = layerType
+        End Sub
 
         Public Property LayerType() As eLayerType
             Get
@@ -47,10 +60,6 @@ Namespace GraphicObjects
                 m_on = value
             End Set
         End Property
-
-        Public Overrides Function ToString() As String
-            Return m_name
-        End Function
     End Class
 
     ''' <summary>A layer for pipes.</summary>
@@ -90,7 +99,7 @@ Namespace GraphicObjects
 
     ''' <summary>How a map object is drawn: its layer, colours, line and text.</summary>
     Public Class SMGraphicStyle
-        Private m_name As String = ""
+        Inherits SMNamedItem
         Private m_layer As SMLayer
         Private m_lineColor As Color = Color.Black
         Private m_fillColor As Color = Color.White
@@ -101,20 +110,12 @@ Namespace GraphicObjects
         Private m_dashStyle As DashStyle = DashStyle.Solid
 
         Public Sub New()
+            MyBase.New("")
         End Sub
 
         Public Sub New(ByVal name As String)
-            m_name = name
+            MyBase.New(name)
         End Sub
-
-        Public Property Name() As String
-            Get
-                Return m_name
-            End Get
-            Set(ByVal value As String)
-                m_name = value
-            End Set
-        End Property
 
         Public Property Layer() As SMLayer
             Get
@@ -210,10 +211,6 @@ Namespace GraphicObjects
 
         Public Function Clone() As SMGraphicStyle
             Return CType(Me.MemberwiseClone(), SMGraphicStyle)
-        End Function
-
-        Public Overrides Function ToString() As String
-            Return m_name
         End Function
     End Class
 
