@@ -175,64 +175,9 @@ Public Enum FlowUnit_e As Integer
   Gallons
   Liters
   CubicMeters
-  ' The other parts name the three units (US gallons, litres, cubic metres) in their own words;
-  ' each of their spellings is the unit it stands for, so the stored 0, 1, 2 stay.
+  ' GPM and LPM: the short names many callers use.
   GPM = Gallons
-  English = Gallons
-  FLOW_US = Gallons
-  FL = Gallons
-  fuEnglish = Gallons
-  Standard = Gallons
-  Inches = Gallons
-  AreaInches = Gallons
-  FlowRate = Gallons
-  IrrigationUnit = Gallons
-  GallonPerMinute = Gallons
-  GallonsPerMin = Gallons
-  GPM_ = Gallons
-  GallonsPerHour = Gallons
-  KGpm = Gallons
-  gpm_Case = Gallons
-  None = Gallons
-  Imperial_Pipefull = Gallons
-  CuFt = Gallons
-  CFM = Gallons
-  InchDecimal_InchesAndDecimals = Gallons
   LPM = Liters
-  Metric = Liters
-  VL = Liters
-  MetricUnit = Liters
-  LitersPerMin = Liters
-  lperm = Liters
-  lpm_Case = Liters
-  LitersPerHour = Liters
-  LPS = Liters
-  FLOW_METRIC = Liters
-  CubicFeet = Liters
-  CFS = Liters
-  CuM = Liters
-  M3H = CubicMeters
-  M3 = CubicMeters
-  M3PH = CubicMeters
-  CMH = CubicMeters
-  CCM = CubicMeters
-  Metric3 = CubicMeters
-  MetricCubed = CubicMeters
-  CubicMetersPerHour = CubicMeters
-  M3PerHour = CubicMeters
-  m3perhr = CubicMeters
-  cu_Case = CubicMeters
-  cubicmeter = CubicMeters
-  MT = CubicMeters
-  M = CubicMeters
-  ACRE_INCH = CubicMeters
-  ACFt = CubicMeters
-  MegaLiters = CubicMeters
-  HCF = CubicMeters
-  IMP_GPM = CubicMeters
-  ImperialGallons = CubicMeters
-  Igpm = CubicMeters
-  GPS_Unit = CubicMeters
 End Enum
 
 ''' <summary>

@@ -360,10 +360,6 @@ Public Module SharedLib
     ''' A is 0 and B is 1. NotSet is 3, so 2 has no name.
     ''' </summary>
     NotSet = 3
-    PortA = A
-    PortB = B
-    Port_A = A
-    Prot_B = B
   End Enum
 
 
@@ -376,34 +372,6 @@ Public Module SharedLib
     ETRain
     ETTemp
     ETWind
-    ' The other parts' spellings of the same locations; the stored 0 to 5 stay.
-    Control = Controller
-    ControlSensor = Controller
-    CBC = Controller
-    onCard = Controller
-    RelayBank = Controller
-    [Default] = Controller
-    sl_CONTROLLER = Controller
-    SensorTermBoardBased = Controller
-    OFF_OR_NC = Controller
-    None = Controller
-    Unused = Controller
-    FLOW = ADM1
-    OutsideBox = ADM1
-    ondecoder = ADM1
-    OnSDI = ADM1
-    StationTail = ADM1
-    Site = ADM1
-    HI_FLOW = ADM1
-    sl_NotSet = ADM1
-    SensorNotSelectable = ADM2
-    Train = ETRain
-    ExTrain = ETRain
-    FLOW_MTR = ETRain
-    Temp = ETTemp
-    LO_FLOW = ETTemp
-    Wind = ETWind
-    MPTR = ETWind
   End Enum
 
   Public Interface IACCSensor
@@ -925,15 +893,6 @@ Public Module SharedLib
   Public Enum CycleSoakMode
     Auto
     Manual
-    ' The other parts' spellings of the same values.
-    Disabled = Auto
-    CYCLE_SOAK_MODE_DISABLED = Auto
-    IMMS_MODE = Auto
-    NoCycleSoak = Auto
-    Component = Auto
-    Off = Auto
-    Enabled = Manual
-    FENLAZO_MODE = Manual
   End Enum
 
 

@@ -97,7 +97,7 @@ Public Class frmAddNewLayer
                     Case eLayerValidationCode.Valid
                         ' This only marks the name as accepted; the OK click rebuilds the layer
                         ' for the chosen type.
-                        Dim lay As SMLayer = New SMLayer(Me.l_initLayerName, eLayerType.ltUser)
+                        Dim lay As SMLayer = New SMLayer(Me.l_initLayerName, eLayerType.User)
                         m_layer = lay
                         Me.btnOkay.Enabled = True
 
@@ -119,13 +119,13 @@ Public Class frmAddNewLayer
                 ' is raised as is.
                 If Me.optionCustom.Checked Then
                     ' User Defined Layer
-                    m_layer = New SMLayer(Me.l_initLayerName, eLayerType.ltUser)
+                    m_layer = New SMLayer(Me.l_initLayerName, eLayerType.User)
                 ElseIf Me.optPipeLayer.Checked Then
                     ' Pipe Layer
-                    m_layer = New SMPipeLayer(Me.l_initLayerName, eLayerType.ltUser)
+                    m_layer = New SMPipeLayer(Me.l_initLayerName, eLayerType.User)
                 ElseIf Me.optMGRPLayer.Checked Then
                     ' MGRP Layer
-                    m_layer = New SMMGRPLayer(Me.l_initLayerName, eLayerType.ltUser)
+                    m_layer = New SMMGRPLayer(Me.l_initLayerName, eLayerType.User)
                 End If
                 RaiseEvent NewLayer(Me, m_layer)
 			End If

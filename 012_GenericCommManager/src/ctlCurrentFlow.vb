@@ -51,11 +51,11 @@ Public Class ctlCurrentFlow
             ' A unit not listed keeps the multiplier at 1, so values show unscaled. Example: 100
             ' in litres per hour shows as 100 * 3.785 = 378.5.
             Select Case (_controller.GetSystemWaterFlowUnit())
-                Case FlowUnit_e.GallonsPerHour
+                Case FlowUnit_e.Gallons
                     Multiplier = 1.0F
-                Case FlowUnit_e.LitersPerHour
+                Case FlowUnit_e.Liters
                     Multiplier = 3.785F
-                Case FlowUnit_e.CubicMetersPerHour
+                Case FlowUnit_e.CubicMeters
                     Multiplier = 0.2271247F
             End Select
 

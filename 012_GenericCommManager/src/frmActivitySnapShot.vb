@@ -83,14 +83,14 @@ Public Class frmActivitySnapShot
                             flowType = CType(Me.LastStatusSnapshot.Parent, ISystemDevice).GetFlowUnits
 
                             Select Case flowType
-                                Case FlowUnit_e.English
+                                Case FlowUnit_e.Gallons
                                     Me.lblSysUnits.Text = UNITS_GPM
-                                Case FlowUnit_e.Metric
+                                Case FlowUnit_e.Liters
                                     ' Passed to GetFormattedValue so the period totals are scaled
                                     ' by the same factor as the flow rate, held here as a Single.
                                     smallMultiplier = 3.785F
                                     Me.lblSysUnits.Text = UNITS_LPM
-                                Case FlowUnit_e.Metric3
+                                Case FlowUnit_e.CubicMeters
                                     smallMultiplier = 0.0037854118F
                                     Me.lblSysUnits.Text = UNITS_M3PH
                             End Select
@@ -105,13 +105,13 @@ Public Class frmActivitySnapShot
                         ' is passed through unchanged below.
                         Dim currentFlow As Double = CType(controllerSnapshot.LastCheckedCurrentFlow, Double)
                         Select Case flowType
-                            Case FlowUnit_e.English
-                            Case FlowUnit_e.Metric
+                            Case FlowUnit_e.Gallons
+                            Case FlowUnit_e.Liters
                                 ' Converts US gallons to litres, so 10 GPM shows as 37.85. This
-                                ' factor and the one for Metric3 must stay in step with
+                                ' factor and the one for CubicMeters must stay in step with
                                 ' smallMultiplier above, or the rate and the totals will disagree.
                                 currentFlow *= 3.785
-                            Case FlowUnit_e.Metric3
+                            Case FlowUnit_e.CubicMeters
                                 currentFlow *= 0.003785411784
                         End Select
                         ' "N" uses the current culture's grouping and two decimals, for example

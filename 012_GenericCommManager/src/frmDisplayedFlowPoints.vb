@@ -177,13 +177,13 @@ Public Class frmDisplayedFlowPoints
                 ' × 60 / 1000 = 0.2271 per GPM). Any other unit value keeps the factor at 1.0 and
                 ' leaves the label text unchanged.
                 Select Case CType(_controller.site.system.waterflowunit, FlowUnit_e)
-                    Case FlowUnit_e.GallonPerMinute
+                    Case FlowUnit_e.Gallons
                         factor = 1.0F
                         Me.lblUnitsVal.Text = UNITS_GPM
-                    Case FlowUnit_e.LitersPerMin
+                    Case FlowUnit_e.Liters
                         factor = 3.785F
                         Me.lblUnitsVal.Text = UNITS_LPM
-                    Case FlowUnit_e.M3PerHour
+                    Case FlowUnit_e.CubicMeters
                         factor = 0.2271247F
                         Me.lblUnitsVal.Text = UNITS_M3PH
                 End Select
@@ -522,11 +522,11 @@ Public Class frmDisplayedFlowPoints
             ' Reads the unit from SystemObject, while the chart reads it through the controller's
             ' site.
             Select Case CType(SystemObject.waterflowunit, FlowUnit_e)
-                Case FlowUnit_e.GallonPerMinute
+                Case FlowUnit_e.Gallons
                     Me.lblUnitsVal.Text = UNITS_GPM
-                Case FlowUnit_e.M3PerHour
+                Case FlowUnit_e.CubicMeters
                     Me.lblUnitsVal.Text = UNITS_M3PH
-                Case FlowUnit_e.LitersPerMin
+                Case FlowUnit_e.Liters
                     Me.lblUnitsVal.Text = UNITS_LPM
             End Select
 

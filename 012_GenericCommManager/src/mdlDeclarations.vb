@@ -3417,7 +3417,6 @@ Public Module mdlDeclarations
     ''' </summary>
     Public Enum AlarmSyncInterval_e As Integer
         UseAutoSync = 0
-        OneMinute = 1
         _10_min = 10
         _20_min = 20
         _30_min = 30

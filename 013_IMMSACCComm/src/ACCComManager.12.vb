@@ -69,7 +69,7 @@ Partial Public Class ACCComManager
                     multiplier = 3.785
                     '!!NOTE: English Only for Comm Logging.
                     flowunit = UNITS_LPM
-                Case FlowUnit_e.CMH
+                Case FlowUnit_e.CubicMeters
                     ' 1 GPM is about 0.2271 m³/h, so a raw 100 logs as 22.71. If WaterFlowUnit
                     ' matches none of these cases, flowunit stays Nothing and the unit line logs
                     ' an empty unit.

@@ -232,7 +232,7 @@ Partial Public Class ACCComManager
             waterFlowConvFact = 1.0#
             ' The factor is used only for display text. ETVal, rainfall and the stored rate
             ' all stay in the unconverted units.
-            If ctlr.Site.System.WaterFlowUnit <> FlowUnit_e.Inches Then
+            If ctlr.Site.System.WaterFlowUnit <> FlowUnit_e.Gallons Then
                 waterFlowConvFact = ControllerBase.InchesToMillimeters(1.0#)
             End If
 

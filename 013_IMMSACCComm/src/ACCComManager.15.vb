@@ -185,7 +185,7 @@ Partial Public Class ACCComManager
             ' tmpMult only scales the figures shown in messages and debug output. et_accum,
             ' rain_accum and every stored field keep the controller's unscaled values.
             Dim tmpMult As Double
-            If t.Site.System.WaterFlowUnit = FlowUnit_e.InchDecimal_InchesAndDecimals Then
+            If t.Site.System.WaterFlowUnit = FlowUnit_e.Gallons Then
                 tmpMult = 1
             Else
                 tmpMult = ControllerBase.InchesToMillimeters(1.0)

@@ -569,7 +569,7 @@ Partial Public Class ACCComManager
             ' The address must fit in a byte, or CType throws.
             ctrlFlow.Address = CType(o.FlowMeter.Address, Byte)
             ' OnDecoder is True only for the OnSDI location.
-            ctrlFlow.OnDecoder = CBool(IIf(o.FlowMeter.SensorLocation = SharedLib.SensorLocationType.OnSDI, True, False))
+            ctrlFlow.OnDecoder = CBool(IIf(o.FlowMeter.SensorLocation = SharedLib.SensorLocationType.ADM1, True, False))
 
             If (ctrlFlow.Address = CType(0, Byte)) Then
                 'addres must have this port state when the address is 0
@@ -587,7 +587,7 @@ Partial Public Class ACCComManager
             ' defaults.
             ctrlFlow.Type = o.FlowMeter.FlowMeterType
             'To ensure K-Factor and Offset values are ok
-            If o.FlowMeter.FlowMeterType = FlowMeterType_e.PMFF Then
+            If o.FlowMeter.FlowMeterType = FlowMeterType_e.OTHER Then
                 ctrlFlow.KFactor = o.FlowMeter.KFactor
                 ctrlFlow.Offset = o.FlowMeter.Offset
             End If

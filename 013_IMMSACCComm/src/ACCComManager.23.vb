@@ -45,9 +45,9 @@ Partial Public Class ACCComManager
                         ' On ACC controllers a sensor left at SensorNotSelectable is switched
                         ' to SensorTermBoardBased before it is written, and the change stays
                         ' on the sensor object after the sync.
-                        If sn.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.SensorNotSelectable Then
+                        If sn.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.ADM2 Then
                             'this seems sketchy in corefra
-                            sn.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.SensorTermBoardBased
+                            sn.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.Controller
                         End If
                     End If
 

@@ -67,21 +67,21 @@ Partial Public Class ACCComManager
                         Select Case ConfigData.Sensor1_Location
 
                             Case enumSensorLocationType.enumSensorLocationType_Off
-                                CurrentSensor.SensorLocation = SensorLocationType.OFF_OR_NC
+                                CurrentSensor.SensorLocation = SensorLocationType.Controller
                                 CurrentSensor.PortNotSet = True
                                 CurrentSensor.Address = 0
 
                             ' Generic and HighFlow both map to HI_FLOW, so copying back through
                             ' FillSensorConfiguration yields HighFlow, not Generic.
                             Case enumSensorLocationType.enumSensorLocationType_Generic, enumSensorLocationType.enumSensorLocationType_HighFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.HI_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ADM1
 
                             Case enumSensorLocationType.enumSensorLocationType_FlowSensor
-                                CurrentSensor.SensorLocation = SensorLocationType.FLOW_MTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETRain
                             Case enumSensorLocationType.enumSensorLocationType_LowFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.LO_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ETTemp
                             Case enumSensorLocationType.enumSensorLocationType_Moisture
-                                CurrentSensor.SensorLocation = SensorLocationType.MPTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETWind
                         End Select
 
                     Case 2
@@ -103,21 +103,21 @@ Partial Public Class ACCComManager
                         Select Case ConfigData.Sensor2_Location
 
                             Case enumSensorLocationType.enumSensorLocationType_Off
-                                CurrentSensor.SensorLocation = SensorLocationType.OFF_OR_NC
+                                CurrentSensor.SensorLocation = SensorLocationType.Controller
                                 CurrentSensor.PortNotSet = True
                                 CurrentSensor.Address = 0
 
                             Case enumSensorLocationType.enumSensorLocationType_Generic, enumSensorLocationType.enumSensorLocationType_HighFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.HI_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ADM1
 
                             Case enumSensorLocationType.enumSensorLocationType_FlowSensor
-                                CurrentSensor.SensorLocation = SensorLocationType.FLOW_MTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETRain
 
                             Case enumSensorLocationType.enumSensorLocationType_LowFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.LO_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ETTemp
 
                             Case enumSensorLocationType.enumSensorLocationType_Moisture
-                                CurrentSensor.SensorLocation = SensorLocationType.MPTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETWind
                         End Select
                     Case 3
                         CurrentSensor.Address = ConfigData.Sensor3_Address
@@ -138,21 +138,21 @@ Partial Public Class ACCComManager
                         Select Case ConfigData.Sensor3_Location
 
                             Case enumSensorLocationType.enumSensorLocationType_Off
-                                CurrentSensor.SensorLocation = SensorLocationType.OFF_OR_NC
+                                CurrentSensor.SensorLocation = SensorLocationType.Controller
                                 CurrentSensor.PortNotSet = True
                                 CurrentSensor.Address = 0
 
                             Case enumSensorLocationType.enumSensorLocationType_Generic, enumSensorLocationType.enumSensorLocationType_HighFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.HI_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ADM1
 
                             Case enumSensorLocationType.enumSensorLocationType_FlowSensor
-                                CurrentSensor.SensorLocation = SensorLocationType.FLOW_MTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETRain
 
                             Case enumSensorLocationType.enumSensorLocationType_LowFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.LO_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ETTemp
 
                             Case enumSensorLocationType.enumSensorLocationType_Moisture
-                                CurrentSensor.SensorLocation = SensorLocationType.MPTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETWind
                         End Select
                     Case 4
                         CurrentSensor.Address = ConfigData.Sensor4_Address
@@ -175,21 +175,21 @@ Partial Public Class ACCComManager
                         Select Case ConfigData.Sensor4_Location
 
                             Case enumSensorLocationType.enumSensorLocationType_Off
-                                CurrentSensor.SensorLocation = SensorLocationType.OFF_OR_NC
+                                CurrentSensor.SensorLocation = SensorLocationType.Controller
                                 CurrentSensor.PortNotSet = True
                                 CurrentSensor.Address = 0
 
                             Case enumSensorLocationType.enumSensorLocationType_Generic, enumSensorLocationType.enumSensorLocationType_HighFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.HI_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ADM1
 
                             Case enumSensorLocationType.enumSensorLocationType_FlowSensor
-                                CurrentSensor.SensorLocation = SensorLocationType.FLOW_MTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETRain
 
                             Case enumSensorLocationType.enumSensorLocationType_LowFlow
-                                CurrentSensor.SensorLocation = SensorLocationType.LO_FLOW
+                                CurrentSensor.SensorLocation = SensorLocationType.ETTemp
 
                             Case enumSensorLocationType.enumSensorLocationType_Moisture
-                                CurrentSensor.SensorLocation = SensorLocationType.MPTR
+                                CurrentSensor.SensorLocation = SensorLocationType.ETWind
                         End Select
                 End Select
 
@@ -218,13 +218,13 @@ Partial Public Class ACCComManager
                     ConfigData.Sensor1_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
-                        Case SensorTypes_e.Rain
+                        Case SensorTypes_e.Rain_Clik
                             ConfigData.Sensor1_IsClick = True
-                        Case SensorTypes_e.MoisturePlus
+                        Case SensorTypes_e.MWS
                             ConfigData.Sensor1_IsClick = True
-                        Case SensorTypes_e.FlowSensor
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor1_IsClick = True
-                        Case SensorTypes_e.FlowLevel
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor1_IsClick = True
                         Case Else
                             ConfigData.Sensor1_IsClick = True
@@ -243,13 +243,13 @@ Partial Public Class ACCComManager
                     ConfigData.Sensor2_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
-                        Case SensorTypes_e.Rain
+                        Case SensorTypes_e.Rain_Clik
                             ConfigData.Sensor2_IsClick = True
-                        Case SensorTypes_e.MoisturePlus
+                        Case SensorTypes_e.MWS
                             ConfigData.Sensor2_IsClick = True
-                        Case SensorTypes_e.FlowSensor
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor2_IsClick = True
-                        Case SensorTypes_e.FlowLevel
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor2_IsClick = True
                         Case Else
                             ConfigData.Sensor2_IsClick = True
@@ -267,13 +267,13 @@ Partial Public Class ACCComManager
                     ConfigData.Sensor3_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
-                        Case SensorTypes_e.Rain
+                        Case SensorTypes_e.Rain_Clik
                             ConfigData.Sensor3_IsClick = True
-                        Case SensorTypes_e.MoisturePlus
+                        Case SensorTypes_e.MWS
                             ConfigData.Sensor3_IsClick = True
-                        Case SensorTypes_e.FlowSensor
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor3_IsClick = True
-                        Case SensorTypes_e.FlowLevel
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor3_IsClick = True
                         Case Else
                             ConfigData.Sensor3_IsClick = True
@@ -291,13 +291,13 @@ Partial Public Class ACCComManager
                     ConfigData.Sensor4_Location = CType(CurrentSensor.SensorLocation, enumSensorLocationType)
 
                     Select Case CurrentSensor.SensorType
-                        Case SensorTypes_e.Rain
+                        Case SensorTypes_e.Rain_Clik
                             ConfigData.Sensor4_IsClick = True
-                        Case SensorTypes_e.MoisturePlus
+                        Case SensorTypes_e.MWS
                             ConfigData.Sensor4_IsClick = True
-                        Case SensorTypes_e.FlowSensor
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor4_IsClick = True
-                        Case SensorTypes_e.FlowLevel
+                        Case SensorTypes_e.Flow_Clik
                             ConfigData.Sensor4_IsClick = True
                         Case Else
                             ConfigData.Sensor4_IsClick = True
@@ -414,7 +414,7 @@ Partial Public Class ACCComManager
                 Case FlowUnit_e.LPM
                     FlowFactor = 3.785F
                     FlowUnitName = GenericCommManager.I18n.GetString("MDLD_LPM_382")
-                Case FlowUnit_e.M3PH
+                Case FlowUnit_e.CubicMeters
                     FlowFactor = 0.2271247F
                     FlowUnitName = CStr(UNITS_M3PH)
             End Select

@@ -153,7 +153,7 @@ Partial Public Class ACCComManager
                     ' about 2.27 m3/h. A unit matching no case leaves the factor at 1.
                     conv = 3.785F
                     FlowUnitStr = I18n.GetString("MDLD_LPM_382")
-                Case ControllerEmulation.FlowUnit_e.M3PH
+                Case ControllerEmulation.FlowUnit_e.CubicMeters
                     conv = 0.2271247F
                     FlowUnitStr = UNITS_M3PH
 

@@ -290,15 +290,15 @@ Partial Public Class ACCComManager
                     ' replaces WaterFlow.
                     Dim learnedFlag As AccSvrCore.enumLearnedFlow = stationParams.Station(contIndex).UseLearnedFlow
                     If (learnedFlag = AccSvrCore.enumLearnedFlow.NewFlow) Then
-                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).FlowDesignation = ACCFlowDesignation_e.NewDesignation
+                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).FlowDesignation = ACCFlowDesignation_e.FlowNotLearned
                     ElseIf (learnedFlag = AccSvrCore.enumLearnedFlow.Delete) Then
-                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).FlowDesignation = ACCFlowDesignation_e.DeleteDesignation
+                        CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).FlowDesignation = ACCFlowDesignation_e.IgnoreFlowData
                     ElseIf (learnedFlag <> AccSvrCore.enumLearnedFlow.OnMaintenance) Then
                         If (learnedFlag = AccSvrCore.enumLearnedFlow.UseLearnedFlow) Then
                             ' The controller sends learned flow in tenths; for example 125 becomes
                             ' 12.5. The unit is the one chosen below.
                             CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).WaterFlow = CSng(stationParams.Station(contIndex).LearnedFlow / 10)
-                            CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).FlowDesignation = ACCFlowDesignation_e.OffMaintenance
+                            CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).FlowDesignation = ACCFlowDesignation_e.UseLearnedFlow
                         End If 'Learned Flow Designation
                     End If 'Learned Flow Designation
                     CType(irrigationController.StationList(contIndex), IMSCore.CoreFramework.StationACC).FlowLimitPercentage = stationParams.Station(contIndex).MaxOverflowPercentage
@@ -353,11 +353,11 @@ Partial Public Class ACCComManager
                             ' response unchanged.
                             Select Case sensorActions.SensorAction(programCount).Sensor1_Action
                                 Case AccSvrCore.enumSensorOperation.Leave
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Ignore
                                 Case AccSvrCore.enumSensorOperation.Skip
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Suspend
                                 Case AccSvrCore.enumSensorOperation.PauseProgram
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Pause
                             End Select
 
                         Case 2
@@ -365,32 +365,32 @@ Partial Public Class ACCComManager
 
                             Select Case sensorActions.SensorAction(programCount).Sensor2_Action
                                 Case AccSvrCore.enumSensorOperation.Leave
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Ignore
                                 Case AccSvrCore.enumSensorOperation.Skip
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Suspend
                                 Case AccSvrCore.enumSensorOperation.PauseProgram
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Pause
                             End Select
                         Case 3
 
                             Select Case sensorActions.SensorAction(programCount).Sensor3_Action
                                 Case AccSvrCore.enumSensorOperation.Leave
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Ignore
                                 Case AccSvrCore.enumSensorOperation.Skip
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Suspend
                                 Case AccSvrCore.enumSensorOperation.PauseProgram
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Pause
                             End Select
                         Case 4
 
 
                             Select Case sensorActions.SensorAction(programCount).Sensor4_Action
                                 Case AccSvrCore.enumSensorOperation.Leave
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eLeave
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Ignore
                                 Case AccSvrCore.enumSensorOperation.Skip
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.eSkipToNextStation
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Suspend
                                 Case AccSvrCore.enumSensorOperation.PauseProgram
-                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.ePause
+                                    sensor.SensorResponses(programCount).ProgramResponse = eACCSensorResponse.Pause
                             End Select
                     End Select 'Sensor Number
                 Next 'Sensor Controllers
@@ -421,9 +421,9 @@ Partial Public Class ACCComManager
                 End If
 
                 If (controllerFlow1Sensor.OnDecoder = True) Then
-                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.ondecoder
+                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.ADM1
                 Else
-                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.onCard
+                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.Controller
                 End If
             Else
                 'flow meter does not exist for this sensor so add one.
@@ -436,9 +436,9 @@ Partial Public Class ACCComManager
                 End If
                 irrigationController.FlowMeter.Address = controllerFlow1Sensor.Address
                 If (controllerFlow1Sensor.OnDecoder = True) Then
-                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.ondecoder
+                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.ADM1
                 Else
-                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.onCard
+                    irrigationController.FlowMeter.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.Controller
                 End If
                 ' A new meter takes the system's next flow-meter ID, and the counter is then
                 ' advanced so the next new meter gets a different ID.

@@ -206,7 +206,7 @@ Public Class IMMSTabNavmaster
             priam.WaterFlowUnit = unts
             For Each site As IMSCore.CoreFramework.SiteBase In priam.SystemSites
                 Select Case priam.WaterFlowUnit
-                    Case ControllerEmulation.FlowUnit_e.CubicMetersPerHour
+                    Case ControllerEmulation.FlowUnit_e.CubicMeters
                         Select Case site.WaterFlowUnits
                             Case ControllerEmulation.WaterFlowSetting_e.GPH
                                 ' 1 US gallon = 0.003785411784 m³. So GPH×0.003785411784 gives

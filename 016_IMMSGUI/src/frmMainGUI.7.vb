@@ -479,7 +479,7 @@ Partial Public Class frmMainGUI
                     ' gives this map ID 7 and leaves the counter at 8.
                     smr.MapID = _Priam.NextID(TableType.Maps)
                     _Priam.NextID(TableType.Maps) += 1
-                    smr.MapDesignation = MapDesignation.Interior
+                    smr.MapDesignation = MapDesignation.Global
                     smr.MapType = MapType.CImaging
                     smr.MapServerSource = MapServerSource.Hybrid
                     smr.MapURI = smpUri

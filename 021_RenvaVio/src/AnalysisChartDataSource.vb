@@ -104,7 +104,7 @@ Public Class AnalysisChartDataSource
             Dim fltValue As Single
             If TypeOf (prg) Is ACCProgram Then
                 Select Case flowUnit
-                    Case flowUnit.M
+                    Case flowUnit.CubicMeters
                         fltConversionFactor = 0.2271247
                         strFlowUnit = I18n.GetString("CTLA_CUBICME_1214") 'M
                         fltValue = subEvent.Duration / 3600.0 * subEvent.ParentRuntTime.StationDevice.WaterFlow * fltConversionFactor
@@ -128,7 +128,7 @@ Public Class AnalysisChartDataSource
                 End Select
             Else
                 Select Case flowUnit
-                    Case flowUnit.M
+                    Case flowUnit.CubicMeters
                         fltConversionFactor = 1.0F
                         strFlowUnit = I18n.GetString("CTLA_CUBICME_1214") 'M
                         fltValue = subEvent.Duration / 3600.0 * subEvent.ParentRuntTime.StationDevice.WaterFlow * fltConversionFactor
@@ -294,7 +294,7 @@ Public Class AnalysisChartDataSource
                 If Not stnHist Is Nothing Then
                     If TypeOf stnHist.Controller Is ACCController Then
                         Select Case fuFlowUnit
-                            Case FlowUnit_e.M
+                            Case FlowUnit_e.CubicMeters
                                 sngConvFactor = 0.22712470704
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("CTLA_CUBICME_1214") 'M3
                                 ' Volume = Duration / 60 * rate * factor. Example: 1800 s at 10
@@ -321,7 +321,7 @@ Public Class AnalysisChartDataSource
                         End Select
                     Else
                         Select Case fuFlowUnit
-                            Case FlowUnit_e.M
+                            Case FlowUnit_e.CubicMeters
                                 sngConvFactor = 1
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("CTLA_CUBICME_1214") 'M3
                                 dblFlow = histData.Duration / 60 * histData.WaterFlow * sngConvFactor
@@ -358,7 +358,7 @@ Public Class AnalysisChartDataSource
                         strConvString = "gpm"
                     Case FlowUnit_e.LITERS
                         strConvString = GenericCommManager.I18n.GetString("CTLA_LMIN_1271")
-                    Case FlowUnit_e.M
+                    Case FlowUnit_e.CubicMeters
                         strConvString = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                 End Select
                 dblFlow = histData.Duration / 60 * histData.WaterFlow * sngConvFactor
@@ -484,7 +484,7 @@ Public Class AnalysisChartDataSource
                             lValue = dailyFlow
                             strStartDate = I18n.GetString("FRMD_FLOW_332") 'Flow
                             Select Case fuFlowUnit
-                                Case FlowUnit_e.M
+                                Case FlowUnit_e.CubicMeters
                                     _strUnits = I18n.GetString("CTLA_M_1272")  'm
                                 Case FlowUnit_e.GALLONS
                                     _strUnits = I18n.GetString("EMUD_GALLONS_140") 'Gallons

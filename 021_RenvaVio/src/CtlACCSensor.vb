@@ -239,7 +239,7 @@ Public Class ctlACCSensor
                 ' as duplicates.
                 DirectCast(Me.Controller.PortAddressMGR, Generic.Dictionary(Of String, ControllerEmulation.SharedLib.IACCSensor)).Clear()
                 'NOTE: FlowMeterAddress/Port only applies to FlowSensors and not ACCSensors
-                If Me.Controller.FlowMeter.SensorLocation = SensorLocationType.FLOW Then
+                If Me.Controller.FlowMeter.SensorLocation = SensorLocationType.ADM1 Then
                     ' Address 0 means the flow meter is disabled, so the port is marked not set.
                     ' Any other address clears that mark before the meter is registered.
                     If Me.Controller.FlowMeter.Address = 0 Then
@@ -253,7 +253,7 @@ Public Class ctlACCSensor
                 If (Me.Controller.PortAddressMGR.Add(Me.Controller.FlowMeter)) Then
                 End If
                 For Each sensorItem As SensorACC In Me.Controller.Sensors
-                    If (sensorItem.SensorLocation = SensorLocationType.FLOW) Then
+                    If (sensorItem.SensorLocation = SensorLocationType.ADM1) Then
                         If Me.Controller.PortAddressMGR.Add(sensorItem) Then
                             If (sensorItem.IsPortA) Then
                                 If sensorItem.Address <> 0 AndAlso Not sensorItem.PortNotSet Then
@@ -274,7 +274,7 @@ Public Class ctlACCSensor
                         Dim sensor As Sensor = _ctrl.Sensors.Item(index)
                         ' Every item in Sensors is cast to SensorACC. Any other type ends the loop
                         ' through the exception handler.
-                        If (DirectCast(sensor, SensorACC).SensorLocation <> SensorLocationType.FLOW) Then 'make sure acc-sensor has no flow config
+                        If (DirectCast(sensor, SensorACC).SensorLocation <> SensorLocationType.ADM1) Then 'make sure acc-sensor has no flow config
                             If DirectCast(sensor, SensorACC).Address <> 0 Then
                                 DirectCast(sensor, SensorACC).Address = 0
                             End If
@@ -362,7 +362,7 @@ Public Class ctlACCSensor
             ' bis RC191, 192, 196
             useOther = False ' SW31-10-0012 Enhancement #5 -- ET no longer an available option
 
-            If fm.SensorLocation = SensorLocationType.Control Then
+            If fm.SensorLocation = SensorLocationType.Controller Then
                 Me.cboFSDecAddress.Enabled = False
                 Me.cboFSPort.Enabled = False
                 Me.lblFSDecoderAddress.BackColor = System.Drawing.Color.Gray
@@ -379,17 +379,17 @@ Public Class ctlACCSensor
 
             For Each sensorLoc As SensorLocationType In locationItems
 
-                If sensorLoc = SensorLocationType.Control Then
+                If sensorLoc = SensorLocationType.Controller Then
                     cboFSLocation.Items.Add(GenericCommManager.I18n.GetString("CTLL_CONTROL_272"))
-                ElseIf sensorLoc = SensorLocationType.FLOW Then
+                ElseIf sensorLoc = SensorLocationType.ADM1 Then
                     cboFSLocation.Items.Add(GenericCommManager.I18n.GetString("CTLA_ADM_2159"))
                     'Next 3 Else-Ifs tied to the useOther boolean that determines WHEN it is OK to list LINEAR_101
                 ElseIf useOther Then
-                    If sensorLoc = SensorLocationType.Train Then
+                    If sensorLoc = SensorLocationType.ETRain Then
                         strLoc = GenericCommManager.I18n.GetString("CTLA_ETRAIN_2160")
-                    ElseIf sensorLoc = SensorLocationType.Temp Then
+                    ElseIf sensorLoc = SensorLocationType.ETTemp Then
                         strLoc = GenericCommManager.I18n.GetString("CTLA_ETTEMP_2161")
-                    ElseIf sensorLoc = SensorLocationType.Wind Then
+                    ElseIf sensorLoc = SensorLocationType.ETWind Then
                         strLoc = GenericCommManager.I18n.GetString("CTLA_ETWIND_2162")
                         cboFSLocation.Items.Add(strLoc)
                     End If
@@ -400,7 +400,7 @@ Public Class ctlACCSensor
 
             ' FindString matches by case-insensitive prefix, so neither translated location label
             ' may begin with the other, or the wrong entry is selected.
-            If fm.SensorLocation = SensorLocationType.Control Then
+            If fm.SensorLocation = SensorLocationType.Controller Then
                 index1 = cboFSLocation.FindString(GenericCommManager.I18n.GetString("CTLL_CONTROL_272"))
                 cboFSLocation.SelectedIndex = index1
             Else
@@ -414,7 +414,7 @@ Public Class ctlACCSensor
             ' Port list rules. At the FLOW location with an address above 0, it lists "A", plus
             ' "not set" when PortNotSet is true. With address 0, it lists only "not set". At the
             ' control location, the list stays empty.
-            If _ctrl.FlowMeter.SensorLocation = SensorLocationType.FLOW Then
+            If _ctrl.FlowMeter.SensorLocation = SensorLocationType.ADM1 Then
                 If _ctrl.FlowMeter.Address > 0 Then 'FlowMeter.Address= 0 means FlowMeter disabled
                     'now, populate all the port
                     For Each portItem As SensorPort_e In portItems
@@ -492,16 +492,16 @@ Public Class ctlACCSensor
             ' the first call this block is skipped. The selection made here uses the enum name;
             ' SetFlowMeter reselects by translated text.
             If Me._ctrl Is Nothing = False AndAlso TypeOf _ctrl Is ACCController AndAlso cboFSLocation.Items.Count > 0 Then
-                If CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.FLOW Then
+                If CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.ADM1 Then
 
                     sensat = GenericCommManager.I18n.GetString("CTLA_ADM_2159")
-                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.Control Then
+                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.Controller Then
                     sensat = GenericCommManager.I18n.GetString("CTLL_CONTROL_272")
-                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.Train Then
+                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.ETRain Then
                     sensat = GenericCommManager.I18n.GetString("CTLA_ETRAIN_2160")
-                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.Temp Then
+                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.ETTemp Then
                     sensat = GenericCommManager.I18n.GetString("CTLA_ETTEMP_2161")
-                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.Wind Then
+                ElseIf CType(_ctrl, ACCController).FlowMeter.SensorLocation = SensorLocationType.ETWind Then
                     sensat = GenericCommManager.I18n.GetString("CTLA_ETWIND_2162")
                 End If
                 Me.cboFSLocation.SelectedIndex = Me.cboFSLocation.FindString(CType(_ctrl, ACCController).FlowMeter.SensorLocation.ToString)
@@ -1022,12 +1022,12 @@ Public Class ctlACCSensor
                 ' The comparison ignores case. Any entry other than the flow label sets the
                 ' control location.
                 If String.Compare(CStr(cboFSLocation.SelectedItem), GenericCommManager.I18n.GetString("CTLA_ADM_2159"), True) = 0 Then
-                    tmpCtlr.FlowMeter.SensorLocation = SensorLocationType.FLOW
+                    tmpCtlr.FlowMeter.SensorLocation = SensorLocationType.ADM1
                 Else
-                    tmpCtlr.FlowMeter.SensorLocation = SensorLocationType.Control
+                    tmpCtlr.FlowMeter.SensorLocation = SensorLocationType.Controller
                 End If
 
-                If tmpCtlr.FlowMeter.SensorLocation = SensorLocationType.Control Then
+                If tmpCtlr.FlowMeter.SensorLocation = SensorLocationType.Controller Then
                     Me.cboFSDecAddress.Enabled = False
                     Me.cboFSPort.Enabled = False
                     Me.lblFSDecoderAddress.BackColor = System.Drawing.Color.Gray
@@ -1044,7 +1044,7 @@ Public Class ctlACCSensor
                     SensorOnFlowMeterAddress.Add(Controller.FlowMeter.Address)
                     Dim sensor As SensorACC
                     For Each sensor In Controller.Sensors
-                        If sensor.SensorLocation <> SensorLocationType.Control AndAlso _
+                        If sensor.SensorLocation <> SensorLocationType.Controller AndAlso _
                                 SensorOnFlowMeterAddress.Contains(sensor.Address) = False Then
                             SensorOnFlowMeterAddress.Add(sensor.Address)
                         End If
@@ -1140,7 +1140,7 @@ Public Class ctlACCSensor
                                             Dim itemText As String = cbo.Items(e.Index).ToString()
                                             ' Address 0, or a meter at the control location, is
                                             ' shown as "----".
-                                            If itemText = "0" Or Controller.FlowMeter.SensorLocation = SensorLocationType.Control Then
+                                            If itemText = "0" Or Controller.FlowMeter.SensorLocation = SensorLocationType.Controller Then
                                                 itemText = "----"
                                             End If
                                             Dim selBrush As New SolidBrush(Color.FromArgb(200, Color.MediumBlue))
@@ -1164,7 +1164,7 @@ Public Class ctlACCSensor
                                             linePen = Nothing
                                         Else
                                             Dim itemText As String = cbo.Items(e.Index).ToString()
-                                            If itemText = "0" Or Controller.FlowMeter.SensorLocation = SensorLocationType.Control Then
+                                            If itemText = "0" Or Controller.FlowMeter.SensorLocation = SensorLocationType.Controller Then
                                                 itemText = "----"
                                             End If
                                             Dim textBrush As New SolidBrush(Color.Black)
@@ -1189,7 +1189,7 @@ Public Class ctlACCSensor
                                             ' The selected port also shows "---" when the port is
                                             ' not set. Unselected items check only the location
                                             ' and the address.
-                                            If Controller.FlowMeter.SensorLocation = SensorLocationType.Control Or Controller.FlowMeter.Address = 0 Or Controller.FlowMeter.PortNotSet Then
+                                            If Controller.FlowMeter.SensorLocation = SensorLocationType.Controller Or Controller.FlowMeter.Address = 0 Or Controller.FlowMeter.PortNotSet Then
                                                 portText = "---"
                                             End If
                                             Dim selBrush As New SolidBrush(Color.FromArgb(200, Color.MediumBlue))
@@ -1209,7 +1209,7 @@ Public Class ctlACCSensor
                                             linePen = Nothing
                                         Else
                                             Dim portText As String = cbo.Items(e.Index).ToString()
-                                            If Controller.FlowMeter.SensorLocation = SensorLocationType.Control Or Controller.FlowMeter.Address = 0 Then
+                                            If Controller.FlowMeter.SensorLocation = SensorLocationType.Controller Or Controller.FlowMeter.Address = 0 Then
                                                 portText = "---"
                                             End If
                                             Dim textBrush As New SolidBrush(Color.Black)

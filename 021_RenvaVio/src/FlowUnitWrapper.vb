@@ -31,7 +31,7 @@ Public Class FlowUnitWrapper
     End Function
 
     ''' <summary>
-    ''' Only GALLONS, LITERS and M are mapped. Any other value leaves Name as Nothing and Value at
+    ''' Only Gallons, Liters and CubicMeters are mapped. Any other value leaves Name as Nothing and Value at
     ''' its default.
     ''' </summary>
     Public Sub New(ByVal fu As FlowUnit_e)
@@ -42,9 +42,9 @@ Public Class FlowUnitWrapper
             Case FlowUnit_e.LITERS
                 Name = "Liters"
                 Value = FlowUnit_e.LITERS
-            Case FlowUnit_e.M
+            Case FlowUnit_e.CubicMeters
                 Name = "m"
-                Value = FlowUnit_e.M
+                Value = FlowUnit_e.CubicMeters
         End Select
     End Sub
 End Class

@@ -307,10 +307,10 @@ Partial Public Class ctlACCFlowSummaryReport
                 Case FlowUnit_e.Liters
                     ' Gallons are the base unit, so each total is multiplied by the size of one
                     ' gallon in the chosen unit: 1,000 gallons gives 3,785 liters or 3.785
-                    ' megaliters. A unit not listed here leaves factor at 0, so every value shows
+                    ' cubic metres. A unit not listed here leaves factor at 0, so every value shows
                     ' as zero.
                     factor = 3.785
-                Case FlowUnit_e.MegaLiters
+                Case FlowUnit_e.CubicMeters
                     factor = 0.003785
             End Select
 

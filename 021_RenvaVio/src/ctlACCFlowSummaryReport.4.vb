@@ -149,7 +149,7 @@ Partial Public Class ctlACCFlowSummaryReport
                         Case ControllerEmulation.FlowUnit_e.LPM
                             flowRate = 3.785
                             flowUnit = "Liters"
-                        Case ControllerEmulation.FlowUnit_e.M3
+                        Case ControllerEmulation.FlowUnit_e.CubicMeters
                             flowRate = 0.22712470704
                             flowUnit = "Cubic Meters"
                     End Select
@@ -559,7 +559,7 @@ Partial Public Class ctlACCFlowSummaryReport
                 Dim flowUnitText As String
 
                 Select Case _system.WaterFlowUnit
-                    Case ControllerEmulation.FlowUnit_e.M3
+                    Case ControllerEmulation.FlowUnit_e.CubicMeters
                         flowUnitText = "Cubic Meters"
                     Case ControllerEmulation.FlowUnit_e.GPM
                         flowUnitText = "GPM"

@@ -76,15 +76,15 @@ Partial Public Class ctlACCSensorSiteResponse
                 ' previous label again, or Nothing on the first pass.
                 If SensorType = SensorTypes_e.NONE Then
                     sensorInfo = I18n.GetString("CTLP_NONE_2072")
-                ElseIf SensorType = SensorTypes_e.RAINCLICK Then
+                ElseIf SensorType = SensorTypes_e.Rain_Clik Then
                     sensorInfo = I18n.GetString("CTLS_RAINCLI_1662")
-                ElseIf SensorType = SensorTypes_e.FREEZECLICK Then
+                ElseIf SensorType = SensorTypes_e.Freeze_Clik Then
                     sensorInfo = I18n.GetString("CTLS_FREEZEC_2153")
-                ElseIf SensorType = SensorTypes_e.WINDCLICK Then
+                ElseIf SensorType = SensorTypes_e.Wind_Clik Then
                     sensorInfo = I18n.GetString("CTLS_WINDCLI_2154")
                 ElseIf SensorType = SensorTypes_e.MWS Then
                     sensorInfo = I18n.GetString("MDLS_MWS_1157")
-                ElseIf SensorType = SensorTypes_e.FLOWCLICK Then
+                ElseIf SensorType = SensorTypes_e.Flow_Clik Then
                     sensorInfo = I18n.GetString("CTLS_FLOWCLI_2155")
                 End If
 
@@ -133,9 +133,9 @@ Partial Public Class ctlACCSensorSiteResponse
                         ' Items follow the port enum's value order. A port value without a branch
                         ' repeats the previous label.
                         For Each eachPort As SharedLib.SensorPort_e In allSensorPort
-                            If eachPort = SharedLib.SensorPort_e.PortA Then
+                            If eachPort = SharedLib.SensorPort_e.A Then
                                 locationi18n = I18n.GetString("FRMG_A_944")
-                            ElseIf eachPort = SharedLib.SensorPort_e.PortB Then
+                            ElseIf eachPort = SharedLib.SensorPort_e.B Then
                                 locationi18n = I18n.GetString("FRMG_B_945")
                             ElseIf eachPort = SharedLib.SensorPort_e.NotSet Then
                                 locationi18n = I18n.GetString("MDLD_NOTSET_380")
@@ -167,9 +167,9 @@ Partial Public Class ctlACCSensorSiteResponse
                             If sensorloc = SharedLib.SensorLocationType.ADM1 Then
                                 cboLocation.Items.Add(I18n.GetString("CTLA_ADM_2159"))
                             Else
-                                If sensorloc = SharedLib.SensorLocationType.CBC Then
+                                If sensorloc = SharedLib.SensorLocationType.Controller Then
                                     locationi18n = I18n.GetString("CTLL_CONTROL_272")
-                                ElseIf sensorloc = SharedLib.SensorLocationType.ExTrain Then
+                                ElseIf sensorloc = SharedLib.SensorLocationType.ETRain Then
                                     locationi18n = I18n.GetString("CTLA_ETRAIN_2160")
                                 ElseIf sensorloc = SharedLib.SensorLocationType.ETTemp Then
                                     locationi18n = I18n.GetString("CTLA_ETTEMP_2161")
@@ -188,7 +188,7 @@ Partial Public Class ctlACCSensorSiteResponse
                         If sensorloc <> SharedLib.SensorLocationType.ADM2 Then
                             If sensorloc = SharedLib.SensorLocationType.ADM1 Then
                                 cboLocation.Items.Add(I18n.GetString("CTLA_ADM_2159"))
-                            ElseIf sensorloc = SharedLib.SensorLocationType.CBC Then
+                            ElseIf sensorloc = SharedLib.SensorLocationType.Controller Then
                                 cboLocation.Items.Add(I18n.GetString("CTLL_CONTROL_272"))
                             End If
                         End If
@@ -230,9 +230,9 @@ Partial Public Class ctlACCSensorSiteResponse
                 If Sensor.Controller.IsETConnected Then
                     For Each sensorloc As SharedLib.SensorLocationType In sensorLocs
                         If sensorloc <> SharedLib.SensorLocationType.ADM1 AndAlso sensorloc <> SharedLib.SensorLocationType.ADM2 Then
-                            If sensorloc = SharedLib.SensorLocationType.CBC Then
+                            If sensorloc = SharedLib.SensorLocationType.Controller Then
                                 locationi18n = I18n.GetString("CTLL_CONTROL_272")
-                            ElseIf sensorloc = SharedLib.SensorLocationType.ExTrain Then
+                            ElseIf sensorloc = SharedLib.SensorLocationType.ETRain Then
                                 locationi18n = I18n.GetString("CTLA_ETRAIN_2160")
                             ElseIf sensorloc = SharedLib.SensorLocationType.ETTemp Then
                                 locationi18n = I18n.GetString("CTLA_ETTEMP_2161")
@@ -246,7 +246,7 @@ Partial Public Class ctlACCSensorSiteResponse
                     cboLocation.DropDownStyle = ComboBoxStyle.DropDownList
                 Else
                     For Each sensorloc As SharedLib.SensorLocationType In sensorLocs
-                        If sensorloc = SharedLib.SensorLocationType.CBC Then
+                        If sensorloc = SharedLib.SensorLocationType.Controller Then
                             cboLocation.Items.Add(I18n.GetString("CTLL_CONTROL_272"))
                         End If
                     Next
@@ -264,9 +264,9 @@ Partial Public Class ctlACCSensorSiteResponse
 
             If Sensor.SensorLocation <> SharedLib.SensorLocationType.ADM1 AndAlso Sensor.SensorLocation <> SharedLib.SensorLocationType.ADM2 Then
                 Dim locationStr As String
-                If Sensor.SensorLocation = SharedLib.SensorLocationType.CBC Then
+                If Sensor.SensorLocation = SharedLib.SensorLocationType.Controller Then
                     locationStr = I18n.GetString("CTLL_CONTROL_272")
-                ElseIf Sensor.SensorLocation = SharedLib.SensorLocationType.ExTrain Then
+                ElseIf Sensor.SensorLocation = SharedLib.SensorLocationType.ETRain Then
                     locationStr = I18n.GetString("CTLA_ETRAIN_2160")
                 ElseIf Sensor.SensorLocation = SharedLib.SensorLocationType.ETTemp Then
                     locationStr = I18n.GetString("CTLA_ETTEMP_2161")
@@ -283,15 +283,15 @@ Partial Public Class ctlACCSensorSiteResponse
 
             If Sensor.SensorType = SensorTypes_e.NONE Then
                 sensorTypeInfo = I18n.GetString("CTLP_NONE_2072")
-            ElseIf Sensor.SensorType = SensorTypes_e.RAINCLICK Then
+            ElseIf Sensor.SensorType = SensorTypes_e.Rain_Clik Then
                 sensorTypeInfo = I18n.GetString("CTLS_RAINCLI_1662")
-            ElseIf Sensor.SensorType = SensorTypes_e.FREEZECLICK Then
+            ElseIf Sensor.SensorType = SensorTypes_e.Freeze_Clik Then
                 sensorTypeInfo = I18n.GetString("CTLS_FREEZEC_2153")
-            ElseIf Sensor.SensorType = SensorTypes_e.WINDCLICK Then
+            ElseIf Sensor.SensorType = SensorTypes_e.Wind_Clik Then
                 sensorTypeInfo = I18n.GetString("CTLS_WINDCLI_2154")
             ElseIf Sensor.SensorType = SensorTypes_e.MWS Then
                 sensorTypeInfo = I18n.GetString("MDLS_MWS_1157")
-            ElseIf Sensor.SensorType = SensorTypes_e.FLOWCLICK Then
+            ElseIf Sensor.SensorType = SensorTypes_e.Flow_Clik Then
                 sensorTypeInfo = I18n.GetString("CTLS_FLOWCLI_2155")
             End If
 
@@ -326,20 +326,20 @@ Partial Public Class ctlACCSensorSiteResponse
                 ' text is matched back against the same translated labels that filled the list, so
                 ' each label must be unique.
                 If cboPort.SelectedItem = I18n.GetString("FRMG_A_944") Then
-                    sensorPort = SharedLib.SensorPort_e.PortA
+                    sensorPort = SharedLib.SensorPort_e.A
                 ElseIf cboPort.SelectedItem = I18n.GetString("FRMG_B_945") Then
-                    sensorPort = SharedLib.SensorPort_e.PortB
+                    sensorPort = SharedLib.SensorPort_e.B
                 Else
                     sensorPort = SharedLib.SensorPort_e.NotSet
                 End If
 
-                If sensorPort = SharedLib.SensorPort_e.PortA Then
+                If sensorPort = SharedLib.SensorPort_e.A Then
                     ' PortNotSet is cleared only when A or B is chosen. For the not-set choice,
                     ' IsPortA keeps its old value.
                     Sensor.IsPortA = True
                     portLetter = "A"
                     Sensor.PortNotSet = False
-                ElseIf sensorPort = SharedLib.SensorPort_e.PortB Then
+                ElseIf sensorPort = SharedLib.SensorPort_e.B Then
                     Sensor.IsPortA = False
                     portLetter = "B"
                     Sensor.PortNotSet = False
@@ -515,7 +515,7 @@ Partial Public Class ctlACCSensorSiteResponse
                         Case "None"
                             stringToDisplay = I18n.GetString("MDLD_NOTSET_380")
                         Case "Rain_Clik"
-                            If Sensor.SensorLocation = SharedLib.SensorLocationType.ExTrain Then
+                            If Sensor.SensorLocation = SharedLib.SensorLocationType.ETRain Then
                             End If
                         Case "Freeze_Clik"
                             If Sensor.SensorLocation = SharedLib.SensorLocationType.ETTemp Then
@@ -560,7 +560,7 @@ Partial Public Class ctlACCSensorSiteResponse
                         Case "None"
                             stringToDisplay = I18n.GetString("MDLD_NOTSET_380")
                         Case "Rain_Clik"
-                            If Sensor.SensorLocation = SharedLib.SensorLocationType.ExTrain Then
+                            If Sensor.SensorLocation = SharedLib.SensorLocationType.ETRain Then
                             End If
                         Case "Freeze_Clik"
                             If Sensor.SensorLocation = SharedLib.SensorLocationType.ETTemp Then
@@ -623,7 +623,7 @@ Partial Public Class ctlACCSensorSiteResponse
                                         stringToDisplay = cb.Items(e.Index).ToString
                                         ' Address 0, and every item of a controller-located
                                         ' sensor, display as "----".
-                                        If stringToDisplay = "0" Or Sensor.SensorLocation = SharedLib.SensorLocationType.CBC Then
+                                        If stringToDisplay = "0" Or Sensor.SensorLocation = SharedLib.SensorLocationType.Controller Then
                                             stringToDisplay = "----"
                                         End If
                                         Dim fontBrush As New SolidBrush(Color.FromArgb(200, Color.MediumBlue))
@@ -661,7 +661,7 @@ Partial Public Class ctlACCSensorSiteResponse
 
                                     Else
                                         stringToDisplay = cb.Items(e.Index).ToString
-                                        If stringToDisplay = "0" Or Sensor.SensorLocation = SharedLib.SensorLocationType.CBC Then
+                                        If stringToDisplay = "0" Or Sensor.SensorLocation = SharedLib.SensorLocationType.Controller Then
                                             stringToDisplay = "----"
                                         End If
                                         Dim fontBrush As New SolidBrush(Color.Black)
@@ -697,7 +697,7 @@ Partial Public Class ctlACCSensorSiteResponse
                                             End If
                                             ' A controller-located or unaddressed sensor shows
                                             ' "---" for every port item.
-                                            If Sensor.SensorLocation = SharedLib.SensorLocationType.CBC Or Sensor.Address = 0 Then
+                                            If Sensor.SensorLocation = SharedLib.SensorLocationType.Controller Or Sensor.Address = 0 Then
                                                 stringToDisplay = "---"
                                             End If
                                             Dim fontBrush As New SolidBrush(Color.FromArgb(200, Color.MediumBlue))
@@ -729,7 +729,7 @@ Partial Public Class ctlACCSensorSiteResponse
                                             If stringToDisplay = "NotSet" Then
                                                 stringToDisplay = "---"
                                             End If
-                                            If Sensor.SensorLocation = SharedLib.SensorLocationType.CBC Or Sensor.Address = 0 Then
+                                            If Sensor.SensorLocation = SharedLib.SensorLocationType.Controller Or Sensor.Address = 0 Then
                                                 stringToDisplay = "---"
                                             End If
                                             Dim fontBrush As New SolidBrush(Color.Black)
@@ -771,9 +771,9 @@ Partial Public Class ctlACCSensorSiteResponse
                     ' that member is renamed.
                     locationType = CType(System.Enum.Parse(GetType(SharedLib.SensorLocationType), "ADM1"), SharedLib.SensorLocationType)
                 ElseIf cboLocation.SelectedItem = I18n.GetString("CTLL_CONTROL_272") Then
-                    locationType = SharedLib.SensorLocationType.CBC
+                    locationType = SharedLib.SensorLocationType.Controller
                 ElseIf cboLocation.SelectedItem = I18n.GetString("CTLA_ETRAIN_2160") Then
-                    locationType = SharedLib.SensorLocationType.ExTrain
+                    locationType = SharedLib.SensorLocationType.ETRain
                 ElseIf cboLocation.SelectedItem = I18n.GetString("CTLA_ETTEMP_2161") Then
                     locationType = SharedLib.SensorLocationType.ETTemp
                 ElseIf cboLocation.SelectedItem = I18n.GetString("CTLA_ETWIND_2162") Then
@@ -811,17 +811,17 @@ Partial Public Class ctlACCSensorSiteResponse
                     If cboSensorType.SelectedItem = I18n.GetString("CTLP_NONE_2072") Then
                         m_sensor.SensorType = SensorTypes_e.NONE
                     ElseIf cboSensorType.SelectedItem = I18n.GetString("CTLS_RAINCLI_1662") Then
-                        m_sensor.SensorType = SensorTypes_e.RAINCLICK
+                        m_sensor.SensorType = SensorTypes_e.Rain_Clik
                     ElseIf cboSensorType.SelectedItem = I18n.GetString("CTLS_FREEZEC_2153") Then
-                        m_sensor.SensorType = SensorTypes_e.FREEZECLICK
+                        m_sensor.SensorType = SensorTypes_e.Freeze_Clik
                     ElseIf cboSensorType.SelectedItem = I18n.GetString("CTLS_WINDCLI_2154") Then
-                        m_sensor.SensorType = SensorTypes_e.WINDCLICK
+                        m_sensor.SensorType = SensorTypes_e.Wind_Clik
                     ElseIf cboSensorType.SelectedItem = I18n.GetString("MDLS_MWS_1157") Then
                         'MWS
                         m_sensor.SensorType = SensorTypes_e.MWS
                     ElseIf cboSensorType.SelectedItem = I18n.GetString("CTLS_FLOWCLI_2155") Then
                         'Flow Clik
-                        m_sensor.SensorType = SensorTypes_e.FLOWCLICK
+                        m_sensor.SensorType = SensorTypes_e.Flow_Clik
                     End If
                 End If
 

@@ -196,12 +196,12 @@ Partial Public Class ctlControllerSettings
             cboGPM.Enabled = True
             cboGPM.Items.Clear()
 
-            ' The site's flow unit decides which entries are offered. Irrigation units get GPM and
+            ' The site's flow unit decides which entries are offered. Gallons gets GPM and
             ' the thousands option, and the combo stays editable. Each metric unit gets its single
             ' entry, and the combo is locked as Simple and disabled.
             For Each cWaterFlowUnit In waterFlowSettings
                 Select Case _controller.Site.System.WaterFlowUnit
-                    Case FlowUnit_e.IrrigationUnit
+                    Case FlowUnit_e.Gallons
                         If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPM Or cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.GPH Then
                             waterFlowText = String.Empty
 
@@ -217,7 +217,7 @@ Partial Public Class ctlControllerSettings
                         cboGPM.DropDownStyle = ComboBoxStyle.DropDownList
                         cboGPM.Enabled = True
 
-                    Case FlowUnit_e.MetricUnit
+                    Case FlowUnit_e.Liters
                         If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.LPM Then
                             cboGPM.Items.Add(GenericCommManager.I18n.GetString("MDLD_LPM_382"))
                         End If
@@ -225,7 +225,7 @@ Partial Public Class ctlControllerSettings
                         cboGPM.DropDownStyle = ComboBoxStyle.Simple
                         cboGPM.Enabled = False
 
-                    Case FlowUnit_e.MetricCubed
+                    Case FlowUnit_e.CubicMeters
                         If cWaterFlowUnit = ControllerEmulation.WaterFlowSetting_e.M3PH Then
                             cboGPM.Items.Add(GenericCommManager.I18n.GetString("CTLC_M3PH_2148"))
                         End If
@@ -598,7 +598,7 @@ Partial Public Class ctlControllerSettings
             ' are clamped and written back to the controller, so showing this panel can change the
             ' stored thresholds. A NumericUpDown throws when Value is set outside
             ' Minimum..Maximum, which is why every value is clamped before assignment.
-            If _controller.GetFlowUnits() = FlowUnit_e.IrrigationUnit Then
+            If _controller.GetFlowUnits() = FlowUnit_e.Gallons Then
                 'ADM-746
                 If _controller.Rainthreshold > Convert.ToDouble(udMaxRain.Maximum) Then
                     _controller.Rainthreshold = Convert.ToDouble(udMaxRain.Maximum)

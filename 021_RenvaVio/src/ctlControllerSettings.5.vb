@@ -298,13 +298,13 @@ Partial Public Class ctlControllerSettings
                             cboAddresses.Text = CStr(curAddress)
 
                             'Reset all WiresTypes to MVControlWire
-                            CType(Controller, ACCController).PMV1LocationType = SensorLocationType.RelayBank
-                            CType(Controller, ACCController).PMV2LocationType = SensorLocationType.RelayBank
-                            CType(Controller, ACCController).FlowMeter.SensorLocation = SensorLocationType.RelayBank
+                            CType(Controller, ACCController).PMV1LocationType = SensorLocationType.Controller
+                            CType(Controller, ACCController).PMV2LocationType = SensorLocationType.Controller
+                            CType(Controller, ACCController).FlowMeter.SensorLocation = SensorLocationType.Controller
 
                             For Each sensor As SensorACC In CType(Controller, ACCController).Sensors
-                                If sensor.SensorLocation = SensorLocationType.StationTail Then
-                                    sensor.SensorLocation = SensorLocationType.RelayBank
+                                If sensor.SensorLocation = SensorLocationType.ADM1 Then
+                                    sensor.SensorLocation = SensorLocationType.Controller
                                 End If
                             Next
                             Controller.CallForRefreshGUI()
@@ -462,8 +462,8 @@ Partial Public Class ctlControllerSettings
                     For Each stn As Sensor In Controller.Sensors
                         ' Every sensor is cast to SensorACC, which throws for any sensor of
                         ' another type.
-                        If CType(stn, SensorACC).SensorLocation = SensorLocationType.StationTail Then
-                            CType(stn, SensorACC).SensorLocation = SensorLocationType.RelayBank
+                        If CType(stn, SensorACC).SensorLocation = SensorLocationType.ADM1 Then
+                            CType(stn, SensorACC).SensorLocation = SensorLocationType.Controller
                         End If
                     Next
 

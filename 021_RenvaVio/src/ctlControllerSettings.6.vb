@@ -140,7 +140,7 @@ Partial Public Class ctlControllerSettings
             ' Sensor locations return to Default on every toggle, whether the box was checked or
             ' unchecked.
             For Each Sensor As SensorACC In DirectCast(_controller, ACCController).Sensors
-                Sensor.SensorLocation = SensorLocationType.Default
+                Sensor.SensorLocation = SensorLocationType.Controller
             Next
             PopulateACCETSensor()
             _controller.CallForRefreshGUI()

@@ -147,9 +147,9 @@ Public Class ctlETReporting
             Dim etConversionFactor As Single = 1
             Dim windSpeedConversionFactor As Single = 1
             Dim windUnitRate As String = I18n.GetString("CTLE_MPH_1440")
-            ' Every flow unit other than AreaInches switches ET, rain and wind to the converted
+            ' Every flow unit other than Gallons switches ET, rain and wind to the converted
             ' units and the kph caption.
-            If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.AreaInches Then
+            If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                 etConversionFactor = ControllerBase.InchesToMillimeters(1)
                 windSpeedConversionFactor = ControllerBase.MphToKph(1)
                 windUnitRate = I18n.GetString("CTLE_KPH_1441")
@@ -166,7 +166,7 @@ Public Class ctlETReporting
                         Case AccCoreFramework.enumETSensorValues.ETAccumulation                'ET Values selected
                             selectedData = "(ET * " & etMultiplier & ") as [ET]"
                         Case AccCoreFramework.enumETSensorValues.AirTemp                'Temperature values selected
-                            If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.AreaInches Then
+                            If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                                 ' Converts Fahrenheit to Celsius. 17.7777 is 32 * 5 / 9, so 212
                                 ' gives 117.78 - 17.78 = 100.
                                 selectedData = "(((5 * Temp)/9)-17.7777) as Temp"
@@ -314,11 +314,11 @@ Public Class ctlETReporting
                                     End If
                                 Case AccCoreFramework.enumETSensorValues.AirTemp
                                     UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom
-                                    ' The range is -30 to 120 when the unit is AreaInches and
+                                    ' The range is -30 to 120 when the unit is Gallons and
                                     ' temperatures stay Fahrenheit. Otherwise it is -40 to 60 for
                                     ' Celsius.
-                                    UltraChart1.Axis.Y.RangeMin = IIf(_controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.AreaInches, -30, -40)
-                                    UltraChart1.Axis.Y.RangeMax = IIf(_controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.AreaInches, 120, 60)
+                                    UltraChart1.Axis.Y.RangeMin = IIf(_controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons, -30, -40)
+                                    UltraChart1.Axis.Y.RangeMax = IIf(_controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons, 120, 60)
                                     UltraChart1.Axis.Y.TickmarkInterval = 10
                                 Case AccCoreFramework.enumETSensorValues.Humidity
                                     UltraChart1.Axis.Y.RangeType = Infragistics.UltraChart.Shared.Styles.AxisRangeType.Custom
@@ -542,9 +542,9 @@ Public Class ctlETReporting
         Try
             If grdData.DataSource IsNot Nothing Then
                 Dim metric As Boolean
-                ' Here metric is True only for AreaInches. That case takes the first caption key
+                ' Here metric is True only for Gallons. That case takes the first caption key
                 ' of each pair below.
-                If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.AreaInches Then
+                If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                     metric = False
                 Else
                     metric = True

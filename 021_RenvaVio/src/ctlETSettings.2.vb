@@ -43,7 +43,7 @@ Partial Public Class ctlETSettings
                     ' Populate.
                     anq = _controller.Site.System.PlantsObj
 
-                    If value.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.English Then
+                    If value.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
                         _nudDeficit.Maximum = 5
                         _nudPrecip.Maximum = 5
                     Else
@@ -438,7 +438,7 @@ Partial Public Class ctlETSettings
             item.SprinklerType = amw.GetSprinklerString(ssg.SprinklerType)
 
             Dim mm As Double = 1
-            If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.English Then
+            If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                 mm = CoreFramework.ControllerBase.InchesToMillimeters(1)
             End If
             ' Rates are held in inches and scaled for metric sites. Example: 0.5 in becomes 12.7
@@ -498,7 +498,7 @@ Partial Public Class ctlETSettings
             item.Sun = amw.GetSunTypeString(station.Sun)
             item.SprinklerType = amw.GetSprinklerString(station.SprinklerType)
             Dim mm As Double = 1
-            If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.English Then
+            If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                 mm = CoreFramework.ControllerBase.InchesToMillimeters(1)
             End If
             item.Precip = CStr(Math.Round(station.PrecipRate * mm, 2))

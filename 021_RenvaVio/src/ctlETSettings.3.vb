@@ -172,10 +172,10 @@ Partial Public Class ctlETSettings
             grdETSettings.DisplayLayout.Bands(0).Columns("Precip").Header.VisiblePosition = 15
             grdETSettings.DisplayLayout.Bands(0).Columns("Precip").MinWidth = 50
             grdETSettings.DisplayLayout.Bands(0).Columns("Precip").Header.Caption = I18n.GetString("CTLE_PRECIP_2094")
-            ' Precip and Deficit captions depend on the site's flow unit. Inches gets one pair of
+            ' Precip and Deficit captions depend on the site's flow unit. Gallons gets one pair of
             ' captions and every other unit gets the other pair, so this replaces the Precip
             ' caption set just above. Deficit gets its only caption here.
-            If (Controller.Site.System.WaterFlowUnit = FlowUnit_e.Inches) Then
+            If (Controller.Site.System.WaterFlowUnit = FlowUnit_e.Gallons) Then
                 grdETSettings.DisplayLayout.Bands(0).Columns("Precip").Header.Caption = I18n.GetString("CTLE_PRECIPI_2095")
                 grdETSettings.DisplayLayout.Bands(0).Columns("Deficit").Header.Caption = I18n.GetString("CTLE_DEFICIT_1467")
             Else

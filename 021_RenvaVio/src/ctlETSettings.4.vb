@@ -70,7 +70,7 @@ Partial Public Class ctlETSettings
                     ' mNumStations. For example, with 8 stations, row 10 maps to SSGList(2). Empty
                     ' groups skip the cycle and soak check.
                     If DirectCast(_controller, CoreFramework.ACCController).SSGList(mActiveCellRow - mNumStations).Count > 0 Then
-                        If DirectCast(_controller, CoreFramework.ACCController).SSGList(mActiveCellRow - mNumStations).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Disabled Then
+                        If DirectCast(_controller, CoreFramework.ACCController).SSGList(mActiveCellRow - mNumStations).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto Then
                             ' The refusal applies only when an ET source is set. Without one,
                             ' cycle and soak stay editable even in Disabled mode.
                             If _controller.ETSource IsNot Nothing Then
@@ -86,7 +86,7 @@ Partial Public Class ctlETSettings
             Else
                 ' Station rows index StationList directly by grid row, so station rows must stay
                 ' first and in StationList order.
-                If _controller.StationList(mActiveCellRow).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Disabled Then
+                If _controller.StationList(mActiveCellRow).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto Then
                     If sColumnKey = "Cycle" OrElse sColumnKey = "Soak" Then
                         If _controller.ETSource IsNot Nothing Then
                             IMMSControlsSupport.ShowCycleSoakDisabledMessage()

@@ -496,7 +496,7 @@ Partial Public Class ctlETSettings
                         rowIndex = _selectedRows(x)
 
                         'Deficit
-                        If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.GPM_ Then
+                        If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.Gallons Then
                             ' Stored in inches. 25.4 mm becomes 1.00 and 10 mm becomes 0.39,
                             ' since the result is rounded to dprecision places.
                             deficitValue = Math.Round(ControllerBase.MillimetersToInches(Convert.ToDouble(_newValue)), dprecision)
@@ -548,7 +548,7 @@ Partial Public Class ctlETSettings
                         rowIndex = _selectedRows(x)
 
                         'Precip
-                        If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.GPM_ Then
+                        If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.Gallons Then
                             ' Despite its name, time holds a precipitation rate. It is
                             ' converted from millimetres to inches the same way as the
                             ' deficit.
@@ -655,7 +655,7 @@ Partial Public Class ctlETSettings
 
                             Dim deficitValue As Double
 
-                            If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.GPM_ Then
+                            If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.Gallons Then
                                 ' Rounded to two places, matching dprecision in
                                 ' UpdateMultiSelectCells.
                                 deficitValue = Math.Round(ControllerBase.MillimetersToInches(Convert.ToDouble(newValue)), 2)
@@ -689,7 +689,7 @@ Partial Public Class ctlETSettings
 
                             Dim time As Double
 
-                            If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.GPM_ Then
+                            If Controller.Site.System.WaterFlowUnit <> FlowUnit_e.Gallons Then
                                 time = Math.Round(ControllerBase.MillimetersToInches(Convert.ToDouble(newValue)), 2)
                             Else
                                 time = CDbl(newValue)

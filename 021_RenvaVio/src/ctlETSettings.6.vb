@@ -207,9 +207,9 @@ Partial Public Class ctlETSettings
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
-              ' In the metric case the editor value is stored unchanged. In every other case it is
-              ' stored as MillimetersToInches of the editor value.
-              If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Metric Then
+              ' On a Gallons site the editor value is in inches and stored unchanged. In every other
+              ' case it is stored as MillimetersToInches of the editor value.
+              If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
                 CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Deficit = Convert.ToDouble(_nudDeficit.Value)
               Else
                 CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Deficit = ControllerBase.MillimetersToInches(Convert.ToDouble(_nudDeficit.Value))
@@ -217,7 +217,7 @@ Partial Public Class ctlETSettings
 
             ElseIf mMouseButton = MouseButtons.Right Then
               ' The bulk path passes the raw editor value with no unit conversion. The single-row
-              ' path above converts for non-metric sites.
+              ' path above converts for metric sites.
               _trivalue = _nudDeficit.Value
               SetMassiveCellValue(_nudDeficit.Value)
             End If
@@ -226,7 +226,7 @@ Partial Public Class ctlETSettings
       Else
         'To Set a particular value for multiple stations
         If mMouseButton = MouseButtons.Left Then
-          If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Metric Then
+          If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
             _controller.StationList.Item(mSelectedCellRow).Deficit = Convert.ToDouble(_nudDeficit.Value)
           Else
             _controller.StationList.Item(mSelectedCellRow).Deficit = ControllerBase.MillimetersToInches(Convert.ToDouble(_nudDeficit.Value))
@@ -273,7 +273,7 @@ Partial Public Class ctlETSettings
 
           If CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).Count > 0 Then
             If mMouseButton = MouseButtons.Left Then
-              If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Metric Then
+              If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
                 CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).PrecipRate = Convert.ToDouble(_nudPrecip.Value)
               Else
                 CType(_controller, ACCController).SSGList(mSelectedCellRow - Me._numStations).PrecipRate = ControllerBase.MillimetersToInches(Convert.ToDouble(_nudPrecip.Value))
@@ -288,7 +288,7 @@ Partial Public Class ctlETSettings
       Else
         'To Set a particular value for multiple stations
         If mMouseButton = MouseButtons.Left Then
-          If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Metric Then
+          If Controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
             _controller.StationList.Item(mSelectedCellRow).PrecipRate = Convert.ToDouble(_nudPrecip.Value)
           Else
             _controller.StationList.Item(mSelectedCellRow).PrecipRate = ControllerBase.MillimetersToInches(Convert.ToDouble(_nudPrecip.Value))

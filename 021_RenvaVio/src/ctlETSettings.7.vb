@@ -106,7 +106,7 @@ Partial Public Class ctlETSettings
                                         ' below reports it.
                                         Dim acccont As ACCController = CType(_controller, ACCController)
 
-                                        If CType(acccont.SSGList.Item((cellWithCycleSoakClicked.Row.Index - _stationRowCount)), SSG).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.CYCLE_SOAK_MODE_DISABLED Then
+                                        If CType(acccont.SSGList.Item((cellWithCycleSoakClicked.Row.Index - _stationRowCount)), SSG).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto Then
 
                                             ' A disabled cycle/soak mode only blocks editing when
                                             ' an ET source is set. Otherwise the editor opens as
@@ -119,7 +119,7 @@ Partial Public Class ctlETSettings
                                                 Exit Sub
                                             End If
                                         End If
-                                    ElseIf _controller.StationList(cellWithCycleSoakClicked.Row.Index).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.CYCLE_SOAK_MODE_DISABLED Then
+                                    ElseIf _controller.StationList(cellWithCycleSoakClicked.Row.Index).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto Then
                                         If _controller.ETSource IsNot Nothing Then
                                             ShowCycleSoakDisabledMessage()
 

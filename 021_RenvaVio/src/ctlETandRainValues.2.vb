@@ -40,7 +40,7 @@ Partial Public Class ctlETandRainValues
                 ' site system.
                 _priam = _controller.Site.System
 
-                If (Value.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Inches) Then
+                If (Value.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons) Then
                 End If
 
                 lblComputedETRate.Text = String.Format(I18n.GetString("CTLE_ETCOAST_1408"), Value.ETRateUnitsDisplayText)
@@ -118,7 +118,7 @@ Partial Public Class ctlETandRainValues
                     ' system decides this, not that of _controller.
                     Dim mUnit As Double = 1
                     Dim units, unitsRate As String
-                    If (stationController.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Inches) Then
+                    If (stationController.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons) Then
                         mUnit = ControllerBase.InchesToMillimeters(1)
                         units = I18n.GetString("CTLE_MM_1410")
                         unitsRate = I18n.GetString("CTLE_MMDAY_1411")

@@ -95,7 +95,7 @@ Partial Public Class ctlETandRainValues
             Dim rateUnit As String
 
 
-            If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.english Then
+            If _controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
 
                 divisor = InchesToMillimeters(1)
                 unit = I18n.GetString("CTLE_MM_1410")
@@ -333,7 +333,7 @@ Partial Public Class ctlETandRainValues
                 End If
                 ' Metric entries go back to inches before storing, matching the divisor used by
                 ' Populate.
-                If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.english Then
+                If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
                     Me.Controller.ETRate24Hour = Convert.ToDouble(ud24ManualETRate.Value)
 
                 Else
@@ -521,7 +521,7 @@ Partial Public Class ctlETandRainValues
     Private Sub btnApplyExtraET_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnApplyExtraET.Click
         Try
             If _controller Is Nothing = False Then
-                If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.english Then
+                If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
 
                     ' Stored in inches like the daily rate.
                     _controller.ETExtra = Convert.ToDouble(udExtraETToApplyOnce.Value)
@@ -547,7 +547,7 @@ Partial Public Class ctlETandRainValues
     Private Sub btnApplyExtraRain_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnApplyExtraRain.Click
         Try
             If _controller Is Nothing = False Then
-                If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.english Then
+                If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
                     _controller.RainfallExtra = Convert.ToDouble(udExtraRainToApplyOnce.Value)
 
                 Else

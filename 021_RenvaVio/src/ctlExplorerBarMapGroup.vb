@@ -238,22 +238,22 @@ Public Class ctlExplorerBarMapGroup
 
                         ' System is the starting designation. It becomes Site when a site or a
                         ' controller is selected.
-                        m_existingMap.MapDesignation = MapDesignation.System
+                        m_existingMap.MapDesignation = MapDesignation.Global
                         m_existingMap.MapType = MapType.Static
                         m_existingMap.MapServerSource = MapServerSource.Local
                         m_existingMap.MapURI = filepath
                         If SelectedObject IsNot Nothing Then
                             If TypeOf SelectedObject Is SiteBase Then
-                                m_existingMap.MapDesignation = MapDesignation.Site
+                                m_existingMap.MapDesignation = MapDesignation.Submap
                             ElseIf TypeOf SelectedObject Is ControllerBase Then
-                                m_existingMap.MapDesignation = MapDesignation.Site
+                                m_existingMap.MapDesignation = MapDesignation.Submap
                             ElseIf TypeOf SelectedObject Is IMSCore.CoreFramework.IMMSSystem Then
                                 If mr IsNot Nothing Then
                                     For Each item In CType(CType(SelectedObject, IMSCore.CoreFramework.IMMSSystem).Maps, List(Of SMMapReference))
                                         item.IsRootMap = False
                                     Next
                                 End If
-                                m_existingMap.MapDesignation = MapDesignation.System
+                                m_existingMap.MapDesignation = MapDesignation.Global
                                 m_existingMap.IsRootMap = True
                             End If
                         End If
@@ -319,9 +319,9 @@ Public Class ctlExplorerBarMapGroup
             ' whatever the flow unit.
             Try
                 Select Case SystemReference.WaterFlowUnit
-                    Case ControllerEmulation.FlowUnit_e.FLOW_US
+                    Case ControllerEmulation.FlowUnit_e.Gallons
                         su = eMapDrawingUnits.Feet
-                    Case ControllerEmulation.FlowUnit_e.FLOW_METRIC
+                    Case ControllerEmulation.FlowUnit_e.Liters
                         su = eMapDrawingUnits.Feet
                     Case Else
                         su = eMapDrawingUnits.Feet
@@ -429,7 +429,7 @@ Public Class ctlExplorerBarMapGroup
     Private Sub CtlMapPropertiesVert1_NewMap(ByVal sender As Object) Handles CtlMapPropertiesVert1.Event_NewMap
         Try
             Dim newm As frmNewMap
-            Dim newmapdes As MapDesignation = MapDesignation.Site
+            Dim newmapdes As MapDesignation = MapDesignation.Submap
             newm = New frmNewMap
             newm.StartPosition = FormStartPosition.CenterParent
             newm.SystemReference = SystemReference
@@ -437,11 +437,11 @@ Public Class ctlExplorerBarMapGroup
                 If newm.NewMapParams.Initialized Then
                     If SystemReference IsNot Nothing AndAlso SystemReference.SelectedObject IsNot Nothing Then
                         If TypeOf SystemReference.SelectedObject Is IMSCore.CoreFramework.IMMSSystem Then
-                            newmapdes = MapDesignation.System
+                            newmapdes = MapDesignation.Global
                         ElseIf TypeOf SystemReference.SelectedObject Is IMSCore.CoreFramework.SiteBase Then
-                            newmapdes = MapDesignation.Site
+                            newmapdes = MapDesignation.Submap
                         ElseIf TypeOf SystemReference.SelectedObject Is IMSCore.CoreFramework.ControllerBase Then
-                            newmapdes = MapDesignation.Site
+                            newmapdes = MapDesignation.Submap
                         End If
                     End If
                     Dim npath As String = GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Maps\" & GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.ActiveDatabase & "\" & newm.NewMapParams.Name & ".smp"

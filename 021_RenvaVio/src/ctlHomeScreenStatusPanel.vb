@@ -315,7 +315,7 @@ Public Class ctlHomeScreenStatusPanel
 
                 If Not PortSett Is Nothing Then
                     If Len(PortSett.phoneNumber) = 0 Then PhoneNum = "<N/A>"
-                    If (CType(d, IMSCore.CoreFramework.SiteBase).CommType = IMSCore.IMMSEnums.CommType_e.HardWired) Then
+                    If (CType(d, IMSCore.CoreFramework.SiteBase).CommType = IMSCore.IMMSEnums.CommType_e.Hardwire) Then
                         commType = I18n.GetString("CTLH_HARDWIR_1518")
                     Else
                         commType = I18n.GetString("CTLH_MODEM_1519")
@@ -350,7 +350,7 @@ Public Class ctlHomeScreenStatusPanel
                     PhoneNum = "<N/A>"
                 End If
 
-                If (CType(d, IMSCore.CoreFramework.ControllerBase).Site.CommType = IMSCore.IMMSEnums.CommType_e.HardWired) Then
+                If (CType(d, IMSCore.CoreFramework.ControllerBase).Site.CommType = IMSCore.IMMSEnums.CommType_e.Hardwire) Then
                     commType = I18n.GetString("CTLH_HARDWIR_1518")
                 Else
                     commType = I18n.GetString("CTLH_MODEM_1519")
@@ -454,7 +454,7 @@ Public Class ctlHomeScreenStatusPanel
                                 Untz = UNITS_GPM
                             Case FlowUnit_e.LPM
                                 Untz = UNITS_LPM
-                            Case FlowUnit_e.M3PH
+                            Case FlowUnit_e.CubicMeters
                                 Untz = UNITS_M3PH
                         End Select
                     Catch exx As Exception

@@ -1285,7 +1285,7 @@ Public Class ctlMapContainer
     Private Sub NewSMP()
         Try
             Dim desg As Tools.MapDesignation
-            desg = Tools.MapDesignation.Site_Directory
+            desg = Tools.MapDesignation.Submap
             Dim newPath As String
             'new map form
 
@@ -1346,7 +1346,7 @@ Public Class ctlMapContainer
                         ' gives MapID 7 and leaves the counter at 8.
                         currRef.MapID = SystemReference.NextID(IMSCore.IMMSEnums.TableType.tblMap)
                         SystemReference.NextID(IMSCore.IMMSEnums.TableType.tblMap) += 1
-                        currRef.MapDesignation = Tools.MapDesignation.OtherSite
+                        currRef.MapDesignation = Tools.MapDesignation.Submap
                         currRef.MapType = Tools.MapType.File
                         currRef.MapServerSource = Tools.MapServerSource.None
                         currRef.MapURI = currPath
@@ -1409,13 +1409,13 @@ Public Class ctlMapContainer
             SystemReference.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Insert
 
             Try
-                ' Drawing units follow the system's flow unit: CuFt and CuM give Feet, while
-                ' ACFt and every other unit give Inches. If reading WaterFlowUnit throws,
+                ' Drawing units follow the system's flow unit: Gallons and Liters give Feet, while
+                ' CubicMeters and every other unit give Inches. If reading WaterFlowUnit throws,
                 ' eUNittype keeps its default value and creation goes on.
                 Select Case SystemReference.WaterFlowUnit
-                    Case ControllerEmulation.FlowUnit_e.CuFt, ControllerEmulation.FlowUnit_e.CuM
+                    Case ControllerEmulation.FlowUnit_e.Gallons, ControllerEmulation.FlowUnit_e.Liters
                         eUNittype = Tools.eMapDrawingUnits.Feet
-                    Case ControllerEmulation.FlowUnit_e.ACFt
+                    Case ControllerEmulation.FlowUnit_e.CubicMeters
                         eUNittype = Tools.eMapDrawingUnits.Inches
                     Case Else
                         eUNittype = Tools.eMapDrawingUnits.Inches
@@ -1481,9 +1481,9 @@ Public Class ctlMapContainer
         Try
             Try
                 Select Case SystemReference.WaterFlowUnit
-                    Case ControllerEmulation.FlowUnit_e.CuFt, ControllerEmulation.FlowUnit_e.CuM
+                    Case ControllerEmulation.FlowUnit_e.Gallons, ControllerEmulation.FlowUnit_e.Liters
                         eUNittype = Tools.eMapDrawingUnits.Feet
-                    Case ControllerEmulation.FlowUnit_e.ACFt
+                    Case ControllerEmulation.FlowUnit_e.CubicMeters
                         eUNittype = Tools.eMapDrawingUnits.Inches
                     Case Else
                         eUNittype = Tools.eMapDrawingUnits.Inches
@@ -1518,9 +1518,9 @@ Public Class ctlMapContainer
 
             Try
                 Select Case SystemReference.WaterFlowUnit
-                    Case ControllerEmulation.FlowUnit_e.CuFt, ControllerEmulation.FlowUnit_e.CuM
+                    Case ControllerEmulation.FlowUnit_e.Gallons, ControllerEmulation.FlowUnit_e.Liters
                         eUNittype = Tools.eMapDrawingUnits.Feet
-                    Case ControllerEmulation.FlowUnit_e.ACFt
+                    Case ControllerEmulation.FlowUnit_e.CubicMeters
                         eUNittype = Tools.eMapDrawingUnits.Inches
                     Case Else
                         eUNittype = Tools.eMapDrawingUnits.Inches

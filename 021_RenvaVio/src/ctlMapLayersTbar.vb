@@ -589,7 +589,7 @@ Public Class ctlMapLayersTbar
 
             ' System and zero layers become active here at once; a user layer is made active
             ' further down, and only when something is selected. Or evaluates both sides.
-            If newLayer.LayerType = eLayerType.SystemLayer Or _
+            If newLayer.LayerType = eLayerType.System Or _
                 newLayer.Equals(SMDB.SystemLayers(SYSTEM_LAYERNAME_ZERO)) Then
                 CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.Layer = CurrentSMapSurface.ActiveSite.Database.SetActiveLayer(newLayer.Name)
             End If

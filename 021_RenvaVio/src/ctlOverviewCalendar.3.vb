@@ -361,7 +361,7 @@ NextSCNode:
                                                     ' and WaterFlowSetting are resolved at run time.
                                                     If TypeOf dev.Controller Is ACCController Then
                                                         Select Case tempflowUnit
-                                                            Case ControllerEmulation.FlowUnit_e.cubicmeter
+                                                            Case ControllerEmulation.FlowUnit_e.CubicMeters
                                                                 unitScalar = 0.22712470704
                                                                 strFlowUnit = I18n.GetString("CTLA_CUBICME_1214")
                                                                 ' Duration is in seconds (see FromSeconds above), so
@@ -395,7 +395,7 @@ NextSCNode:
                                                         ' Controllers that are not ACC use the station flow
                                                         ' with a scalar of 1.
                                                         Select Case tempflowUnit
-                                                            Case ControllerEmulation.FlowUnit_e.cubicmeter
+                                                            Case ControllerEmulation.FlowUnit_e.CubicMeters
                                                                 unitScalar = 1.0
                                                                 strFlowUnit = I18n.GetString("CTLA_CUBICME_1214")
                                                                 dblStationEMUWaterVolume = (rt.Duration / 60.0) * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar

@@ -95,7 +95,7 @@ Partial Public Class ctlPMVSettings
             SensorLocationTypes = [Enum].GetValues(GetType(ControllerEmulation.SharedLib.SensorLocationType))
 
             ' Load the correct setting into the combo.
-            If mACCController.PMV1SettingType = ACCPMVSettingType_e.NotAllowed Then
+            If mACCController.PMV1SettingType = ACCPMVSettingType_e.Normally_On Then
                 ' The item is found by its translated text, so the wrapper's ToString must produce
                 ' these same strings. Any setting other than NotAllowed shows as the normal item.
                 ' If FindString finds no match it returns -1, which clears the selection.
@@ -104,7 +104,7 @@ Partial Public Class ctlPMVSettings
                 cboPMV1.SelectedIndex = cboPMV1.FindString(I18n.GetString("IMMS_NORMALL_2232"))
             End If
 
-            If mACCController.PMV2SettingType = ACCPMVSettingType_e.NotAllowed Then
+            If mACCController.PMV2SettingType = ACCPMVSettingType_e.Normally_On Then
                 cboPMV2.SelectedIndex = cboPMV2.FindString(I18n.GetString("CTLP_NORMALL_1576"))
             Else
                 cboPMV2.SelectedIndex = cboPMV2.FindString(I18n.GetString("IMMS_NORMALL_2232"))
@@ -115,13 +115,13 @@ Partial Public Class ctlPMVSettings
                 ' An IMMS controller offers only OutsideBox and ControlSensor as locations.
                 If mACCController.ControllerType = ControllerType_e.ACC Then
                     For Each curLocation In SensorLocationTypes
-                        If curLocation = ControllerEmulation.SharedLib.SensorLocationType.OutsideBox Then
+                        If curLocation = ControllerEmulation.SharedLib.SensorLocationType.ADM1 Then
                             ' OutsideBox gets its text here because SensorLocationLabel returns
                             ' String.Empty for that value.
                             cboPMV1Loc.Items.Add(I18n.GetString("CTLA_ADM_2159"))
                             cboPMV2Loc.Items.Add(I18n.GetString("CTLA_ADM_2159"))
 
-                        ElseIf curLocation = ControllerEmulation.SharedLib.SensorLocationType.ControlSensor Then
+                        ElseIf curLocation = ControllerEmulation.SharedLib.SensorLocationType.Controller Then
                             cboPMV1Loc.Items.Add(SensorLocationLabel(curLocation))
                             cboPMV2Loc.Items.Add(SensorLocationLabel(curLocation))
                         End If
@@ -133,25 +133,25 @@ Partial Public Class ctlPMVSettings
                     If .PMV1LocationType = SensorLocationType.ETrain Or .PMV1LocationType = SensorLocationType.ETTemp Or .PMV1LocationType = SensorLocationType.ETWind Then
                         ' This assigns to the controller itself during a refresh, not just to the
                         ' combo. An ET location that cannot be shown becomes ControlSensor.
-                        .PMV1LocationType = SensorLocationType.ControlSensor
+                        .PMV1LocationType = SensorLocationType.Controller
                     End If
                     If .PMV2LocationType = SensorLocationType.ETrain Or .PMV2LocationType = SensorLocationType.ETTemp Or .PMV2LocationType = SensorLocationType.ETWind Then
-                        .PMV2LocationType = SensorLocationType.ControlSensor
+                        .PMV2LocationType = SensorLocationType.Controller
                     End If
 
 
                     Select Case .PMV1LocationType
-                        Case SharedLib.SensorLocationType.OutsideBox
+                        Case SharedLib.SensorLocationType.ADM1
                             cboPMV1Loc.SelectedIndex = cboPMV1Loc.FindString(I18n.GetString("CTLA_ADM_2159"))
                         ' After the coercion above, only ControlSensor reaches this case for IMMS.
-                        Case SharedLib.SensorLocationType.ControlSensor, SharedLib.SensorLocationType.ETrain, SharedLib.SensorLocationType.ETTemp, SharedLib.SensorLocationType.ETWind
+                        Case SharedLib.SensorLocationType.Controller, SharedLib.SensorLocationType.ETrain, SharedLib.SensorLocationType.ETTemp, SharedLib.SensorLocationType.ETWind
                             cboPMV1Loc.SelectedIndex = cboPMV1Loc.FindString(SensorLocationLabel(.PMV1LocationType))
                     End Select
 
                     Select Case .PMV2LocationType
-                        Case SharedLib.SensorLocationType.OutsideBox
+                        Case SharedLib.SensorLocationType.ADM1
                             cboPMV2Loc.SelectedIndex = cboPMV2Loc.FindString(I18n.GetString("CTLA_ADM_2159"))
-                        Case SharedLib.SensorLocationType.ControlSensor, SharedLib.SensorLocationType.ETrain, SharedLib.SensorLocationType.ETTemp, SharedLib.SensorLocationType.ETWind
+                        Case SharedLib.SensorLocationType.Controller, SharedLib.SensorLocationType.ETrain, SharedLib.SensorLocationType.ETTemp, SharedLib.SensorLocationType.ETWind
                             cboPMV2Loc.SelectedIndex = cboPMV2Loc.FindString(SensorLocationLabel(.PMV2LocationType))
                     End Select
 
@@ -217,9 +217,9 @@ Partial Public Class ctlPMVSettings
             Then
                 ' if they selected the item called "Not Allowed"
                 If (I18n.GetString("CTLP_NORMALL_1576") = cboPMV1.SelectedItem) Then
-                    Me.mPMV1Setting = ACCPMVSettingType_e.NotAllowed
+                    Me.mPMV1Setting = ACCPMVSettingType_e.Normally_On
                 Else
-                    Me.mPMV1Setting = ACCPMVSettingType_e.Normal
+                    Me.mPMV1Setting = ACCPMVSettingType_e.Normally_Closed
                 End If
 
 
@@ -254,9 +254,9 @@ Partial Public Class ctlPMVSettings
             Then
                 ' if they selected the item called "Not Allowed"
                 If (I18n.GetString("CTLP_NORMALL_1576") = cboPMV2.SelectedItem) Then
-                    Me.mPMV2Setting = ACCPMVSettingType_e.NotAllowed
+                    Me.mPMV2Setting = ACCPMVSettingType_e.Normally_On
                 Else
-                    Me.mPMV2Setting = ACCPMVSettingType_e.Normal
+                    Me.mPMV2Setting = ACCPMVSettingType_e.Normally_Closed
                 End If
                 ' Save the setting.
                 Controller.PMV2SettingType = Me.mPMV2Setting
@@ -320,7 +320,7 @@ Partial Public Class ctlPMVSettings
         Dim retval As String = String.Empty
 
         Select Case t
-            Case SensorLocationType.ControlSensor
+            Case SensorLocationType.Controller
                 retval = I18n.GetString("CTLL_CONTROL_272")
             Case SensorLocationType.ETrain
                 retval = I18n.GetString("CTLA_ETRAIN_2160")
@@ -341,9 +341,9 @@ Partial Public Class ctlPMVSettings
     Private Function SensorLocationLabel(ByVal l As String) As SensorLocationType
         Select Case l
             Case I18n.GetString("CTLA_ADM_2159")
-                Return ControllerEmulation.SharedLib.SensorLocationType.OutsideBox
+                Return ControllerEmulation.SharedLib.SensorLocationType.ADM1
             Case I18n.GetString("CTLL_CONTROL_272")
-                Return ControllerEmulation.SharedLib.SensorLocationType.ControlSensor
+                Return ControllerEmulation.SharedLib.SensorLocationType.Controller
             Case I18n.GetString("CTLA_ETRAIN_2160")
                 Return ControllerEmulation.SharedLib.SensorLocationType.ETrain
             Case I18n.GetString("CTLA_ETTEMP_2161")

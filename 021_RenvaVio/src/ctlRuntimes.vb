@@ -920,7 +920,7 @@ Public Class ctlRuntimes
                                     ' Same rule as elsewhere: cycle and soak are editable in
                                     ' FENLAZO_MODE or without an ET source. Otherwise the disabled
                                     ' message is shown.
-                                    If (sd IsNot Nothing AndAlso sd.CycleSoadMode = SharedLib.CycleSoakMode.FENLAZO_MODE) Or _controller.ETSource Is Nothing Then
+                                    If (sd IsNot Nothing AndAlso sd.CycleSoadMode = SharedLib.CycleSoakMode.Manual) Or _controller.ETSource Is Nothing Then
                                         Me._ctlMultiCycleSoakEdit.Location = New Point(elem.RectInsideBorders.Left, elem.RectInsideBorders.Top)
                                         Me._ctlMultiCycleSoakEdit.Width = elem.RectInsideBorders.Width
                                         Me._ctlMultiCycleSoakEdit.Height = elem.RectInsideBorders.Height
@@ -936,7 +936,7 @@ Public Class ctlRuntimes
 
                                 Case "Soak"
                                     Dim sd As IStationDevice = CType(grdStationEvents.ActiveRow.Tag, IStationDevice)
-                                    If (sd IsNot Nothing AndAlso sd.CycleSoadMode = SharedLib.CycleSoakMode.FENLAZO_MODE) Or _controller.ETSource Is Nothing Then
+                                    If (sd IsNot Nothing AndAlso sd.CycleSoadMode = SharedLib.CycleSoakMode.Manual) Or _controller.ETSource Is Nothing Then
 
                                         Me._ctlMultiCycleSoakEdit.Location = New Point(elem.RectInsideBorders.Left, elem.RectInsideBorders.Top)
                                         Me._ctlMultiCycleSoakEdit.Width = elem.RectInsideBorders.Width
@@ -1584,7 +1584,7 @@ Public Class ctlRuntimes
                             ' Cycle and soak are writable only in FENLAZO_MODE or when the
                             ' controller has no ET source. Other rows keep their values without
                             ' any message.
-                            If Me.sdCurrentlyEditing.CycleSoadMode = SharedLib.CycleSoakMode.FENLAZO_MODE Or _controller.ETSource Is Nothing Then
+                            If Me.sdCurrentlyEditing.CycleSoadMode = SharedLib.CycleSoakMode.Manual Or _controller.ETSource Is Nothing Then
 
                                 If CurrentProgramIndexChanging = 6 Then
                                     'This is the cycle
@@ -1679,12 +1679,12 @@ Public Class ctlRuntimes
                             sdx = CType(ugc.Row.Tag, IStationDevice)
                             If sdx IsNot Nothing Then
                                 If TypeOf sdx Is Station Then
-                                    If CType(sdx, Station).CycleSoadMode = SharedLib.CycleSoakMode.FENLAZO_MODE Or _controller.ETSource Is Nothing Then
+                                    If CType(sdx, Station).CycleSoadMode = SharedLib.CycleSoakMode.Manual Or _controller.ETSource Is Nothing Then
                                         ugc.Value = _ctlMultiCycleSoakEdit.CvtIntToTime(CInt(newValue))
                                         i = sdx.LocalID - 1
                                         SetCellValue(sdx, i, columnKey, newValue)
                                     End If
-                                ElseIf TypeOf sdx Is SSG AndAlso (CType(sdx, SSG).CycleSoadMode = SharedLib.CycleSoakMode.FENLAZO_MODE Or _controller.ETSource Is Nothing) Then
+                                ElseIf TypeOf sdx Is SSG AndAlso (CType(sdx, SSG).CycleSoadMode = SharedLib.CycleSoakMode.Manual Or _controller.ETSource Is Nothing) Then
                                     ugc.Value = _ctlMultiCycleSoakEdit.CvtIntToTime(CInt(newValue))
                                     i = sdx.LocalID - 1
                                     SetCellValue(sdx, i, columnKey, newValue)
@@ -2794,7 +2794,7 @@ Public Class ctlRuntimes
                     Try
                         If TypeOf Me.sdCurrentlyEditing Is Station Then
 
-                            If CType(Me.sdCurrentlyEditing, Station).CycleSoadMode = SharedLib.CycleSoakMode.IMMS_MODE Then
+                            If CType(Me.sdCurrentlyEditing, Station).CycleSoadMode = SharedLib.CycleSoakMode.Auto Then
 
                                 If Not _controller.ETSource Is Nothing Then
                                     IMMSControlsSupport.ShowCycleSoakDisabledMessage()
@@ -2806,7 +2806,7 @@ Public Class ctlRuntimes
 
                         ElseIf TypeOf Me.sdCurrentlyEditing Is SSG Then
 
-                            If CType(Me.sdCurrentlyEditing, SSG).CycleSoadMode = SharedLib.CycleSoakMode.IMMS_MODE Then
+                            If CType(Me.sdCurrentlyEditing, SSG).CycleSoadMode = SharedLib.CycleSoakMode.Auto Then
                                 If Not _controller.ETSource Is Nothing Then
 
                                     IMMSControlsSupport.ShowCycleSoakDisabledMessage()
@@ -2946,7 +2946,7 @@ Public Class ctlRuntimes
             If Me.LastUsedMouseButton = MouseButtons.Left Then
 
                 If colKey = "Cycle" Then
-                    If Me.sdCurrentlyEditing.CycleSoadMode = SharedLib.CycleSoakMode.FENLAZO_MODE Or _controller.ETSource Is Nothing Then
+                    If Me.sdCurrentlyEditing.CycleSoadMode = SharedLib.CycleSoakMode.Manual Or _controller.ETSource Is Nothing Then
 
                         Me.sdCurrentlyEditing.CycleTime = MultipleCellTotalSecs
                         'Changes added for Cycle and soak time entry format ticket 15
@@ -2961,7 +2961,7 @@ Public Class ctlRuntimes
                     End If
 
                 ElseIf colKey = "Soak" Then
-                    If Me.sdCurrentlyEditing.CycleSoadMode = SharedLib.CycleSoakMode.FENLAZO_MODE Or _controller.ETSource Is Nothing Then
+                    If Me.sdCurrentlyEditing.CycleSoadMode = SharedLib.CycleSoakMode.Manual Or _controller.ETSource Is Nothing Then
 
                         Me.sdCurrentlyEditing.SoakTime = MultipleCellTotalSecs
                         'Changes added for Cycle and soak time entry format ticket 15

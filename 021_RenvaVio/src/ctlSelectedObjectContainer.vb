@@ -223,7 +223,7 @@ Public Class ctlSelectedObjectContainer
                         ' MapID.
                         SmpRef.MapID = SystemReference.NextID(TableType.SMMapReferences)
                         SystemReference.NextID(TableType.SMMapReferences) += 1
-                        SmpRef.MapDesignation = MapDesignation.Unknown
+                        SmpRef.MapDesignation = MapDesignation.None
                         SmpRef.MapType = MapType.Static
                         SmpRef.MapServerSource = MapServerSource.None
                         SmpRef.MapURI = sFile
@@ -231,9 +231,9 @@ Public Class ctlSelectedObjectContainer
                             If TypeOf SelectedObject Is SiteBase Then
                                 ' A map attached to a site or controller is designated Field. A
                                 ' system-level map stays Unknown and becomes the root.
-                                SmpRef.MapDesignation = MapDesignation.Field
+                                SmpRef.MapDesignation = MapDesignation.Submap
                             ElseIf TypeOf SelectedObject Is ControllerBase Then
-                                SmpRef.MapDesignation = MapDesignation.Field
+                                SmpRef.MapDesignation = MapDesignation.Submap
                             ElseIf TypeOf SelectedObject Is IMMSSystem Then
                                 If _rootmr IsNot Nothing Then
                                     For Each _mr As SMMapReference In CType(SelectedObject, IMMSSystem).Maps
@@ -241,7 +241,7 @@ Public Class ctlSelectedObjectContainer
                                     Next
                                 End If
 
-                                SmpRef.MapDesignation = MapDesignation.Unknown
+                                SmpRef.MapDesignation = MapDesignation.None
                                 SmpRef.IsRootMap = True
                             End If
                         End If
@@ -298,12 +298,12 @@ Public Class ctlSelectedObjectContainer
             SystemReference.Maps.Add(_mr)
             SystemReference.DataStatus = DataStatus_e.Modified
             Try
-                ' Gpm and KGpm map to US drawing units and every other flow unit maps to metric.
+                ' Gallons maps to US drawing units and every other flow unit maps to metric.
                 ' If reading the unit throws, drawingunit stays at its default value.
                 Select Case SystemReference.WaterFlowUnit
-                    Case FlowUnit_e.Gpm, FlowUnit_e.KGpm
+                    Case FlowUnit_e.Gallons
                         drawingunit = eMapDrawingUnits.USClassic
-                    Case FlowUnit_e.M3H
+                    Case FlowUnit_e.CubicMeters
                         drawingunit = eMapDrawingUnits.Metric
                     Case Else
                         drawingunit = eMapDrawingUnits.Metric

@@ -105,10 +105,10 @@ Partial Public Class ctlSiteInformation
 
                 Dim eOpt As ControllerEmulation.WaterFlowSetting_e
                 For Each eOpt In oSettings
-                    ' Only units for the system's flow unit are offered: FL gives GPM and GPH, VL
-                    ' gives LPM, MT gives M3PH. Any other unit leaves the list empty.
+                    ' Only units for the system's flow unit are offered: Gallons gives GPM and GPH,
+                    ' Liters gives LPM, CubicMeters gives M3PH. Any other unit leaves the list empty.
                     Select Case SiteData.System.WaterFlowUnit
-                        Case ControllerEmulation.FlowUnit_e.FL
+                        Case ControllerEmulation.FlowUnit_e.Gallons
                             If eOpt = ControllerEmulation.WaterFlowSetting_e.GPM Or eOpt = ControllerEmulation.WaterFlowSetting_e.GPH Then
                                 Dim name As String
                                 If eOpt = ControllerEmulation.WaterFlowSetting_e.GPM Then
@@ -120,13 +120,13 @@ Partial Public Class ctlSiteInformation
                             Else
                                 Continue For
                             End If
-                        Case ControllerEmulation.FlowUnit_e.VL
+                        Case ControllerEmulation.FlowUnit_e.Liters
                             If eOpt = ControllerEmulation.WaterFlowSetting_e.LPM Then
                                 Me.cboGPM.Items.Add(GenericCommManager.I18n.GetString("MDLD_LPM_382"))
                             Else
                                 Continue For
                             End If
-                        Case ControllerEmulation.FlowUnit_e.MT
+                        Case ControllerEmulation.FlowUnit_e.CubicMeters
                             If eOpt <> ControllerEmulation.WaterFlowSetting_e.M3PH Then
                                 Continue For
                             Else

@@ -621,9 +621,9 @@ Partial Public Class ctlStationSettings
 
             If Not Sta Is Nothing Then
 
-                ' First the station unit is forced from the controller setting. Both metric
+                ' First the station unit is forced from the controller setting. Both gallon
                 ' settings map to GPM, LPM maps to LPM and
-                ' M3PH maps to M3.
+                ' M3PH maps to CubicMeters.
                 Select Case _Controller.WaterFlowUnits
                     Case ControllerEmulation.WaterFlowSetting_e.GPH
                         If Not Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM Then
@@ -643,9 +643,9 @@ Partial Public Class ctlStationSettings
                         End If
 
                     Case ControllerEmulation.WaterFlowSetting_e.M3PH
-                        If Not Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.M3 Then
+                        If Not Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.CubicMeters Then
 
-                            Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.M3
+                            Sta.WaterFlowUnit = ControllerEmulation.FlowUnit_e.CubicMeters
                         End If
 
                 End Select
@@ -673,7 +673,7 @@ Partial Public Class ctlStationSettings
                             End If
                         End If
 
-                    Case ControllerEmulation.FlowUnit_e.M3
+                    Case ControllerEmulation.FlowUnit_e.CubicMeters
                         If Not Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH Then
 
                             Sta.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.M3PH

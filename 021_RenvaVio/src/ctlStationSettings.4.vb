@@ -353,12 +353,12 @@ Partial Public Class ctlStationSettings
                         Select Case key
                             Case "Cycle"
                                 If TypeOf sTag Is Station Then
-                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Disabled Then
+                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Auto Then
                                         Call IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                                         Exit Sub
                                     End If
                                 ElseIf TypeOf sTag Is SSG Then
-                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Disabled Then
+                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Auto Then
                                         Call IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                                         Exit Sub
                                     End If
@@ -376,12 +376,12 @@ Partial Public Class ctlStationSettings
 
                             Case "Soak"
                                 If TypeOf sTag Is Station Then
-                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Disabled Then
+                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Auto Then
                                         Call IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                                         Exit Sub
                                     End If
                                 ElseIf TypeOf sTag Is SSG Then
-                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Disabled Then
+                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Auto Then
                                         Call IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                                         Exit Sub
                                     End If
@@ -619,11 +619,11 @@ Partial Public Class ctlStationSettings
                                     ' Cycle and soak times are only written to devices whose
                                     ' cycle-soak mode is Enabled. Devices of any other type are
                                     ' passed over without a message.
-                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Enabled Then
+                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Manual Then
                                         sTag.CycleTime = iInitCycle
                                     End If
                                 ElseIf TypeOf sTag Is SSG Then
-                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Enabled Then
+                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Manual Then
                                         sTag.CycleTime = iInitCycle
                                     End If
                                 End If
@@ -637,12 +637,12 @@ Partial Public Class ctlStationSettings
                             sTag = Controller.StationDevices.Item(k)
                             If k <= ActualStationListCount - 1 Then
                                 If TypeOf sTag Is Station Then
-                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Enabled Then
+                                    If CType(sTag, Station).CycleSoadMode = CycleSoakMode.Manual Then
                                         ' Soak also takes its value from iInitCycle.
                                         sTag.SoakTime = iInitCycle
                                     End If
                                 ElseIf TypeOf sTag Is SSG Then
-                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Enabled Then
+                                    If CType(sTag, SSG).CycleSoadMode = CycleSoakMode.Manual Then
                                         sTag.SoakTime = iInitCycle
                                     End If
                                 End If

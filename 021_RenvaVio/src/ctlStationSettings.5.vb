@@ -65,7 +65,7 @@ Partial Public Class ctlStationSettings
                             ' so grid row order must match list order. Selected rows whose
                             ' cycle-soak mode is not Enabled are skipped and keep their old
                             ' value.
-                            If Controller.StationList(row).CycleSoadMode = CycleSoakMode.Enabled Then
+                            If Controller.StationList(row).CycleSoadMode = CycleSoakMode.Manual Then
                                 id.Value = _cycleSoakEditor.CvtIntToTime(timeValue)
                                 Me.Controller.StationList(row).CycleTime = timeValue
                             End If
@@ -74,7 +74,7 @@ Partial Public Class ctlStationSettings
                     Case "Soak"
                         For Each id As UltraGridCell In gridStations.Selected.Cells
                             row = id.Row.Index
-                            If Controller.StationList(row).CycleSoadMode = CycleSoakMode.Enabled Then
+                            If Controller.StationList(row).CycleSoadMode = CycleSoakMode.Manual Then
                                 id.Value = _cycleSoakEditor.CvtIntToTime(timeValue)
                                 Me.Controller.StationList(row).SoakTime = timeValue
                             End If
@@ -225,14 +225,14 @@ Partial Public Class ctlStationSettings
 
                 Case "CYCLE"
                     If TypeOf _activeDevice Is Station Then
-                        If CType(_activeDevice, Station).CycleSoadMode = CycleSoakMode.Disabled Then
+                        If CType(_activeDevice, Station).CycleSoadMode = CycleSoakMode.Auto Then
 
                             IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                             e.Cancel = True
                             Exit Sub
                         End If
                     ElseIf TypeOf _activeDevice Is SSG Then
-                        If CType(_activeDevice, SSG).CycleSoadMode = CycleSoakMode.Disabled Then
+                        If CType(_activeDevice, SSG).CycleSoadMode = CycleSoakMode.Auto Then
                             IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                             e.Cancel = True
                             Exit Sub
@@ -252,14 +252,14 @@ Partial Public Class ctlStationSettings
 
                 Case "SOAK"
                     If TypeOf _activeDevice Is Station Then
-                        If CType(_activeDevice, Station).CycleSoadMode = CycleSoakMode.Disabled Then
+                        If CType(_activeDevice, Station).CycleSoadMode = CycleSoakMode.Auto Then
 
                             IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                             e.Cancel = True
                             Exit Sub
                         End If
                     ElseIf TypeOf _activeDevice Is SSG Then
-                        If CType(_activeDevice, SSG).CycleSoadMode = CycleSoakMode.Disabled Then
+                        If CType(_activeDevice, SSG).CycleSoadMode = CycleSoakMode.Auto Then
 
                             IMMSControlsSupport.ShowCycleSoakDisabledMessage()
                             e.Cancel = True

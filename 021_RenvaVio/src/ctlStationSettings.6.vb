@@ -288,9 +288,9 @@ Partial Public Class ctlStationSettings
                             '
                             ' Note that the control edits the values in the selected display mode.
                             '
-                            If _Controller.Site.System.WaterFlowUnit = FlowUnit_e.LitersPerMin Then
+                            If _Controller.Site.System.WaterFlowUnit = FlowUnit_e.Gallons Then
                                 iStation.WaterFlow = Convert.ToSingle(_flowEditor.Value)
-                            ElseIf _Controller.Site.System.WaterFlowUnit = FlowUnit_e.GallonsPerMin Then
+                            ElseIf _Controller.Site.System.WaterFlowUnit = FlowUnit_e.Liters Then
                                 ' The editor holds the value in the site's display unit, and this
                                 ' factor converts it before storing. For example, 10 in the editor
                                 ' stores 10 × 0.2642007926023778 ≈ 2.642.
@@ -563,19 +563,19 @@ Partial Public Class ctlStationSettings
                         Select Case DirectCast(rowStation, StationACC).FlowDesignation
                             ' Learned and Calculated mark the FlowDesignation cell, while
                             ' UserEntered marks the Flow cell instead.
-                            Case ACCFlowDesignation_e.Learned
+                            Case ACCFlowDesignation_e.UseLearnedFlow
                                 row.Cells("FlowDesignation").Appearance.Image = ImageList1.Images(2)
                                 row.Cells("FlowDesignation").Appearance.FontData.Bold = DefaultableBoolean.True
                                 row.Cells("FlowDesignation").Appearance.ForeColor = Color.SteelBlue
-                            Case ACCFlowDesignation_e.Calculated
+                            Case ACCFlowDesignation_e.FlowNotMonitored
                                 row.Cells("FlowDesignation").Appearance.Image = ImageList1.Images(2)
                                 row.Cells("FlowDesignation").Appearance.FontData.Bold = DefaultableBoolean.True
                                 row.Cells("FlowDesignation").Appearance.ForeColor = Color.RosyBrown
-                            Case ACCFlowDesignation_e.UserEntered
+                            Case ACCFlowDesignation_e.IgnoreFlowData
                                 row.Cells("Flow").Appearance.Image = ImageList1.Images(2)
                                 row.Cells("Flow").Appearance.FontData.Bold = DefaultableBoolean.True
                                 row.Cells("Flow").Appearance.ForeColor = Color.DarkBlue
-                            Case ACCFlowDesignation_e.Unassigned
+                            Case ACCFlowDesignation_e.FlowNotLearned
                         End Select
 
                     End If
@@ -640,7 +640,7 @@ Partial Public Class ctlStationSettings
                         If Not rowStation Is Nothing AndAlso TypeOf rowStation Is StationACC Then
 
                             Select Case DirectCast(rowStation, StationACC).FlowDesignation
-                                Case ACCFlowDesignation_e.Learned
+                                Case ACCFlowDesignation_e.UseLearnedFlow
                                     ' blastIcon removes only the icons; the bold font and the
                                     ' colors still show the designation.
                                     If blastIcon Then
@@ -650,7 +650,7 @@ Partial Public Class ctlStationSettings
                                     End If
                                     gridRow.Cells("FlowDesignation").Appearance.FontData.Bold = DefaultableBoolean.True
                                     gridRow.Cells("FlowDesignation").Appearance.ForeColor = Color.SteelBlue
-                                Case ACCFlowDesignation_e.Calculated
+                                Case ACCFlowDesignation_e.FlowNotMonitored
                                     If blastIcon Then
                                         gridRow.Cells("FlowDesignation").Appearance.Image = Nothing
                                     Else
@@ -658,7 +658,7 @@ Partial Public Class ctlStationSettings
                                     End If
                                     gridRow.Cells("FlowDesignation").Appearance.FontData.Bold = DefaultableBoolean.True
                                     gridRow.Cells("FlowDesignation").Appearance.ForeColor = Color.RosyBrown
-                                Case ACCFlowDesignation_e.UserEntered
+                                Case ACCFlowDesignation_e.IgnoreFlowData
                                     If blastIcon Then
                                         gridRow.Cells("Flow").Appearance.Image = Nothing
                                     Else
@@ -666,7 +666,7 @@ Partial Public Class ctlStationSettings
                                     End If
                                     gridRow.Cells("Flow").Appearance.FontData.Bold = DefaultableBoolean.True
                                     gridRow.Cells("Flow").Appearance.ForeColor = Color.DarkBlue
-                                Case ACCFlowDesignation_e.Unassigned
+                                Case ACCFlowDesignation_e.FlowNotLearned
                             End Select
 
                         End If

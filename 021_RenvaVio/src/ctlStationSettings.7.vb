@@ -89,7 +89,7 @@ Partial Public Class ctlStationSettings
                     Exit Select
 
                 Case "CYCLE"
-                    If (_activeSSG.CycleSoadMode = CycleSoakMode.Disabled) Then
+                    If (_activeSSG.CycleSoadMode = CycleSoakMode.Auto) Then
                         ShowCycleSoakDisabledMessage()
                         e.Cancel = True
                         Exit Sub
@@ -112,7 +112,7 @@ Partial Public Class ctlStationSettings
                     Exit Sub
 
                 Case "SOAK"
-                    If (_activeSSG.CycleSoadMode = CycleSoakMode.Disabled) Then
+                    If (_activeSSG.CycleSoadMode = CycleSoakMode.Auto) Then
                         ShowCycleSoakDisabledMessage()
                         e.Cancel = True
                         Exit Sub
@@ -202,7 +202,7 @@ Partial Public Class ctlStationSettings
                     ' Disabled gets one caption and every other mode gets a second one, so several
                     ' modes can share a caption. Items store the enum value, not the text.
                     For Each mode As ControllerEmulation.SharedLib.CycleSoakMode In modes
-                        If (mode = CycleSoakMode.Disabled) Then
+                        If (mode = CycleSoakMode.Auto) Then
                             sMode = I18n.GetString("IMMS_AUTO_2063")
                         Else
                             sMode = I18n.GetString("CTLS_MANUAL_1661")
@@ -666,11 +666,11 @@ Partial Public Class ctlStationSettings
                         ' The disabled check runs before the assignment, so a device with
                         ' cycle/soak disabled keeps its old value. Here it exits without the
                         ' message the SSG grid shows.
-                        If (CType(_stationDevice, IMSCore.CoreFramework.Station).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Disabled) Then
+                        If (CType(_stationDevice, IMSCore.CoreFramework.Station).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto) Then
                             Exit Sub
                         End If
                     ElseIf (TypeOf _stationDevice Is IMSCore.CoreFramework.SSG) Then
-                        If (CType(_stationDevice, IMSCore.CoreFramework.SSG).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Disabled) Then
+                        If (CType(_stationDevice, IMSCore.CoreFramework.SSG).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto) Then
                             Exit Sub
                         End If
                     End If
@@ -685,11 +685,11 @@ Partial Public Class ctlStationSettings
 
                     ' Check to make sure that the cycle soak mode is not disabled
                     If (TypeOf (_stationDevice) Is IMSCore.CoreFramework.Station) Then
-                        If (CType(_stationDevice, IMSCore.CoreFramework.Station).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Disabled) Then
+                        If (CType(_stationDevice, IMSCore.CoreFramework.Station).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto) Then
                             Exit Sub
                         End If
                     ElseIf (TypeOf _stationDevice Is IMSCore.CoreFramework.SSG) Then
-                        If (CType(_stationDevice, IMSCore.CoreFramework.SSG).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Disabled) Then
+                        If (CType(_stationDevice, IMSCore.CoreFramework.SSG).CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto) Then
                             Exit Sub
                         End If
                     End If

@@ -903,7 +903,7 @@ Public Class frmDisplayList
                         Dim flowUnit As FlowUnit_e = CType(theValue.controller, CoreFramework.ControllerBase).Site.System.WaterFlowUnit
                         If TypeOf theValue.Controller Is IMSCore.CoreFramework.ACCController Then
                             Select Case flowUnit
-                                Case FlowUnit_e.ACRE_INCH
+                                Case FlowUnit_e.CubicMeters
                                     ConvFactor = 0.22712470704
                                     defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
                                     ' Duration / 60 turns seconds into minutes before multiplying
@@ -946,7 +946,7 @@ Public Class frmDisplayList
                             ' Controllers that are not ACC use a factor of 1 for every unit, so
                             ' the stored flow is not converted.
                             Select Case flowUnit
-                                Case FlowUnit_e.ACRE_INCH
+                                Case FlowUnit_e.CubicMeters
                                     ConvFactor = 1
                                     defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
                                     Flow = singlestationevent.Duration / 60 * singlestationevent.ParentRuntTime.StationDevice.WaterFlow * ConvFactor
@@ -1204,7 +1204,7 @@ Public Class frmDisplayList
                         If Not theStationActivity Is Nothing Then
                             If TypeOf theStationActivity.Controller Is CoreFramework.ACCController Then
                                 Select Case flowUnit
-                                    Case FlowUnit_e.ACRE_INCH
+                                    Case FlowUnit_e.CubicMeters
                                         ConvFactor = 0.22712470704
                                         defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
                                         Flow = histIrrEv.Duration / 60 * histIrrEv.WaterFlow * ConvFactor
@@ -1233,7 +1233,7 @@ Public Class frmDisplayList
 
 
                                 Select Case flowUnit
-                                    Case FlowUnit_e.ACRE_INCH
+                                    Case FlowUnit_e.CubicMeters
                                         ConvFactor = 1.0
                                         defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
                                         Flow = histIrrEv.Duration / 60 * histIrrEv.WaterFlow * ConvFactor
@@ -1276,7 +1276,7 @@ Public Class frmDisplayList
                                 FlowString = "gpm"
                             Case FlowUnit_e.Liters
                                 FlowString = I18n.GetString("CTLA_LMIN_1271")
-                            Case FlowUnit_e.ACRE_INCH
+                            Case FlowUnit_e.CubicMeters
                                 FlowString = I18n.GetString("CTLA_MHR_1270")
 
                         End Select

@@ -890,9 +890,9 @@ Public Class frmEditPlantTypes
             ' Same cap as the editor in BeforeEnterEditMode, 9.99 × 0.3048, as held in a Double.
             Me.grdPlants.DisplayLayout.Bands(0).Columns("RootDepthMeters").MaxValue = 3.0449520000000003
 
-            ' FlowRate systems show root depth in inches and all others in meters, and RootDepth
+            ' Gallons systems show root depth in inches and all others in meters, and RootDepth
             ' is hidden either way. SystemObj must be set here.
-            If Me.SystemObj.WaterFlowUnit = FlowUnit_e.FlowRate Then
+            If Me.SystemObj.WaterFlowUnit = FlowUnit_e.Gallons Then
                 Me.grdPlants.DisplayLayout.Bands(0).Columns("RootDepth").Hidden = True
                 Me.grdPlants.DisplayLayout.Bands(0).Columns("RootDepthInches").Hidden = False
                 Me.grdPlants.DisplayLayout.Bands(0).Columns("RootDepthMeters").Hidden = True

@@ -31,7 +31,7 @@ Public Class frmNewMap
             ' m_NewMapParams.MapDesignation is changed only in SelectionChangeCommitted. While the
             ' combo stays hidden, this default is what the caller receives, whatever item Load
             ' selects.
-            Me.m_NewMapParams.MapDesignation = MapDesignation.ChataignierMap 'By default this is the value just like controller version
+            Me.m_NewMapParams.MapDesignation = MapDesignation.Submap 'By default this is the value just like controller version
 
             ' These names must match properties of MapDesignationWrapper. Value is also read back
             ' in SelectionChangeCommitted.
@@ -118,7 +118,7 @@ Public Class frmNewMap
                         ' selected.
                         For Each vIt As Infragistics.Win.ValueListItem In Me.UltraComboEditorMapDesignation.Items
                             If TypeOf vIt.ListObject Is MapDesignationWrapper Then
-                                If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.System Then
+                                If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.Global Then
                                     Me.UltraComboEditorMapDesignation.SelectedItem = vIt
                                 End If
                             End If
@@ -128,7 +128,7 @@ Public Class frmNewMap
                             If TypeOf vIt.ListObject Is MapDesignationWrapper Then
                                 ' A selected site selects ChataignierMap, the same value as the
                                 ' constructor default.
-                                If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.ChataignierMap Then
+                                If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.Submap Then
                                     Me.UltraComboEditorMapDesignation.SelectedItem = vIt
                                 End If
                             End If
@@ -139,7 +139,7 @@ Public Class frmNewMap
                             If TypeOf vIt.ListObject Is MapDesignationWrapper Then
                                 ' A selected controller selects ChataignierMap, the same value as
                                 ' a site.
-                                If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.ChataignierMap Then
+                                If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.Submap Then
                                     Me.UltraComboEditorMapDesignation.SelectedItem = vIt
                                 End If
                             End If
@@ -149,7 +149,7 @@ Public Class frmNewMap
                     'Default to the System level
                     For Each vIt As Infragistics.Win.ValueListItem In Me.UltraComboEditorMapDesignation.Items
                         If TypeOf vIt.ListObject Is MapDesignationWrapper Then
-                            If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.System Then
+                            If CType(vIt.ListObject, MapDesignationWrapper).Value = MapDesignation.Global Then
                                 ' With no selected object, System is preselected.
                                 Me.UltraComboEditorMapDesignation.SelectedItem = vIt
                             End If

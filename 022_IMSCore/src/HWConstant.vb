@@ -437,14 +437,6 @@ Public Module IMMSEnums
         IgnoreFlowData = 65519
         FlowNotMonitored = 65520
         FlowNotLearned = 65535
-        ' Other spellings the other parts use for the same values
-        Calculated = FlowNotMonitored
-        DeleteDesignation = IgnoreFlowData
-        Learned = UseLearnedFlow
-        NewDesignation = FlowNotLearned
-        OffMaintenance = UseLearnedFlow
-        Unassigned = FlowNotLearned
-        UserEntered = IgnoreFlowData
     End Enum
 
 
@@ -459,9 +451,6 @@ Public Module IMMSEnums
     Public Enum ACCPMVSettingType_e
         Normally_Closed 'this relay is off- potentially shutting down or has never been turned on. Toggled to ON when a station turns on and vice versa
         Normally_On 'this relay is on - normally pressurizing or no need to shutdown the system unless emergency occurs. Toggled to OFF when a station turns on and vice versa
-        ' Other spellings the other parts use for the same values
-        [Normal] = Normally_Closed
-        NotAllowed = Normally_On
     End Enum
 
     Public Enum ACCRuntimeResolution_e
@@ -593,9 +582,6 @@ Public Module IMMSEnums
         Modem
         TCPIP
         GPRS    'enable ability to communicate with controller over GPRS network
-        ' Other spellings the other parts use for the same values
-        Direct = Hardwire
-        HardWired = Hardwire
     End Enum
 
     Public Enum IMMSAddType
@@ -671,18 +657,12 @@ Public Module IMMSEnums
         HFSFCT308
         HFSFCT400
         OTHER
-        ' Used by the other parts, each a value of its own
-        PMFF
     End Enum
 
     Public Enum eACCSensorResponse
         Ignore
         Suspend
         Pause
-        ' Other spellings the other parts use for the same values
-        eLeave = Ignore
-        ePause = Pause
-        eSkipToNextStation = Suspend
     End Enum
 
     Public Enum ControllerProperties_e
@@ -724,15 +704,6 @@ Public Module IMMSEnums
         Wind_Clik
         MWS
         Flow_Clik                   'flow clik sensor
-        ' Other spellings the other parts use for the same values
-        FLOWCLICK = Flow_Clik
-        FlowLevel = Flow_Clik
-        FlowSensor = Flow_Clik
-        FREEZECLICK = Freeze_Clik
-        MoisturePlus = MWS
-        [Rain] = Rain_Clik
-        RAINCLICK = Rain_Clik
-        WINDCLICK = Wind_Clik
     End Enum
 
     'odd & even day exclusion

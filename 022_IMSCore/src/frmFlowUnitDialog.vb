@@ -10,7 +10,7 @@ Public Class frmFlowUnitDialog
 
 #Region " Members "
 
-	Dim FlowUnits As FlowUnit_e = FlowUnit_e.None
+	Dim FlowUnits As FlowUnit_e = FlowUnit_e.Gallons
 
 	Private UnexpectedExHandler As New UnexpectedExceptionHandler("frmFlowUnitDialog")
 
@@ -28,9 +28,9 @@ Public Class frmFlowUnitDialog
         Try
             ' Enum values, shown by name, are what Init searches by.
             cboFlowUnits.Items.Clear()
-            cboFlowUnits.Items.Add(FlowUnit_e.None)
-            cboFlowUnits.Items.Add(FlowUnit_e.LPM)
-            cboFlowUnits.Items.Add(FlowUnit_e.Igpm)
+            cboFlowUnits.Items.Add(FlowUnit_e.Gallons)
+            cboFlowUnits.Items.Add(FlowUnit_e.Liters)
+            cboFlowUnits.Items.Add(FlowUnit_e.CubicMeters)
         Catch ex As Exception
             UnexpectedExHandler.HandleException(ex, True)
         End Try

@@ -888,7 +888,7 @@ Namespace CoreFramework
                     ' CDbl drops the leading zero that Format adds, so the first group is named
                     ' "<localized> 01" but has SafeName "SSG 1".
                     ssgItem.SafeName = "SSG " & CDbl(Format(intIndex + 1, "00"))
-                    ssgItem.WaterFlowUnit = FlowUnit_e.Imperial_Pipefull
+                    ssgItem.WaterFlowUnit = FlowUnit_e.Gallons
                     ssgItem.LocalID = intIndex + 1
                     ssgItem.FlowDesignation = IMMSEnums.ACCFlowDesignation_e.IgnoreFlowData
                     SSGList.Add(ssgItem)

@@ -76,19 +76,19 @@ Public Class StationSettingsColl
                                     currentStation.WaterFlowUnit = FlowUnit_e.Gallons
                                 End If
                             Case WaterFlowSetting_e.LPM
-                                If currentStation.WaterFlowUnit <> FlowUnit_e.CubicFeet Then
-                                    currentStation.WaterFlowUnit = FlowUnit_e.CubicFeet
+                                If currentStation.WaterFlowUnit <> FlowUnit_e.Liters Then
+                                    currentStation.WaterFlowUnit = FlowUnit_e.Liters
                                 End If
                             Case WaterFlowSetting_e.M3PH
-                                If currentStation.WaterFlowUnit <> FlowUnit_e.HCF Then
-                                    currentStation.WaterFlowUnit = FlowUnit_e.HCF
+                                If currentStation.WaterFlowUnit <> FlowUnit_e.CubicMeters Then
+                                    currentStation.WaterFlowUnit = FlowUnit_e.CubicMeters
                                 End If
                         End Select
                         ' Runs after the first Select so the station's flow setting is matched to
                         ' the unit just assigned. For Gallons, a Gpm_x60 or GPM setting is kept
                         ' and only CFM or CFM100 becomes GPM.
                         Select Case currentStation.WaterFlowUnit
-                            Case FlowUnit_e.HCF
+                            Case FlowUnit_e.CubicMeters
                                 If currentStation.WaterFlowSetting <> WaterFlowSetting_e.M3PH Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.M3PH
                                 End If
@@ -96,7 +96,7 @@ Public Class StationSettingsColl
                                 If currentStation.WaterFlowSetting = WaterFlowSetting_e.LPM Or currentStation.WaterFlowSetting = WaterFlowSetting_e.M3PH Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.GPM
                                 End If
-                            Case FlowUnit_e.CubicFeet
+                            Case FlowUnit_e.Liters
                                 If currentStation.WaterFlowSetting <> WaterFlowSetting_e.LPM Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.LPM
                                 End If
@@ -120,19 +120,19 @@ Public Class StationSettingsColl
                                     currentStation.WaterFlowUnit = FlowUnit_e.Gallons
                                 End If
                             Case WaterFlowSetting_e.LPM
-                                If currentStation.WaterFlowUnit <> FlowUnit_e.CubicFeet Then
-                                    currentStation.WaterFlowUnit = FlowUnit_e.CubicFeet
+                                If currentStation.WaterFlowUnit <> FlowUnit_e.Liters Then
+                                    currentStation.WaterFlowUnit = FlowUnit_e.Liters
                                 End If
                             Case WaterFlowSetting_e.M3PH
-                                If currentStation.WaterFlowUnit <> FlowUnit_e.HCF Then
-                                    currentStation.WaterFlowUnit = FlowUnit_e.HCF
+                                If currentStation.WaterFlowUnit <> FlowUnit_e.CubicMeters Then
+                                    currentStation.WaterFlowUnit = FlowUnit_e.CubicMeters
                                 End If
                         End Select
                         ' For Gallons, Gpm_x60 is kept and every other setting becomes GPM. This
                         ' is broader than the BController branch, which replaces only CFM and
                         ' CFM100.
                         Select Case currentStation.WaterFlowUnit
-                            Case FlowUnit_e.HCF
+                            Case FlowUnit_e.CubicMeters
                                 If currentStation.WaterFlowSetting <> WaterFlowSetting_e.M3PH Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.M3PH
                                 End If
@@ -144,7 +144,7 @@ Public Class StationSettingsColl
                                 ElseIf currentStation.WaterFlowSetting <> WaterFlowSetting_e.GPM Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.GPM
                                 End If
-                            Case FlowUnit_e.CubicFeet
+                            Case FlowUnit_e.Liters
                                 If currentStation.WaterFlowSetting <> WaterFlowSetting_e.LPM Then
                                     currentStation.WaterFlowSetting = WaterFlowSetting_e.LPM
                                 End If

@@ -288,7 +288,7 @@ Namespace CoreFramework
 
                 If Not ctlr.Site Is Nothing AndAlso _
                 ctlr.Site.System IsNot Nothing Then
-                    If ctlr.Site.System.WaterFlowUnit = FlowUnit_e.fuEnglish Then
+                    If ctlr.Site.System.WaterFlowUnit = FlowUnit_e.Gallons Then
                         Return 1 * valueIn
                     End If
                     Return valueIn * MillimetersToInches(1)

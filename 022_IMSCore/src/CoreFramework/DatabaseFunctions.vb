@@ -248,7 +248,7 @@ Public Module DatabaseFunctions
                                     priam.SpecialistFax = ""
                                     priam.SpecialistName = ""
                                     priam.SpecialistPhone = "'"
-                                    priam.AlarmSyncInterval = AlarmSyncInterval_e.OneMinute
+                                    priam.AlarmSyncInterval = AlarmSyncInterval_e.UseAutoSync
                                     priam.LastCommReport = Nothing
                                     priam.MixedCommCommReports = New CommTransmissionReports
                                     priam.LegacyCommReports = New CommTransmissionReports

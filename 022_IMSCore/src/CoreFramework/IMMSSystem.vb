@@ -1652,14 +1652,14 @@ Public Class IMMSSystem
             Try
                 Dim MultiplyBy As Double = 1
                 ' MaxWaterFlow is scaled by the factor for the current WaterFlowUnit. For
-                ' example, 100 with LPM returns 26.42, 100 with ImperialGallons returns 440.29, and
+                ' example, 100 with LPM returns 26.42, 100 with CubicMeters returns 440.29, and
                 ' GPM returns 100 unchanged.
                 Select Case WaterFlowUnit
                     Case ControllerEmulation.FlowUnit_e.GPM
                         'Nothing to do.
                     Case ControllerEmulation.FlowUnit_e.LPM
                         MultiplyBy = 0.2642007926023778
-                    Case ControllerEmulation.FlowUnit_e.ImperialGallons
+                    Case ControllerEmulation.FlowUnit_e.CubicMeters
                         MultiplyBy = 4.40286753930247
                 End Select
                 Return MaxWaterFlow() * MultiplyBy

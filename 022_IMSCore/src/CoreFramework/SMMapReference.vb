@@ -193,8 +193,8 @@ Public Class SMMapReference
     ''' removing.
     ''' </summary>
     Public Function IsRootMapCandidate() As Boolean
-        If Me.MapDesignation = SurveyorGraphics.Tools.MapDesignation.Unknown_e _
-        Or Me.MapDesignation = SurveyorGraphics.Tools.MapDesignation.Global_e Then
+        If Me.MapDesignation = SurveyorGraphics.Tools.MapDesignation.None _
+        Or Me.MapDesignation = SurveyorGraphics.Tools.MapDesignation.[Global] Then
             Return True
         Else
             Return False

@@ -375,7 +375,7 @@ Namespace CoreFramework
         MyBase.New()
     End Sub
 
-    Dim mintCycleSoakMode As ControllerEmulation.SharedLib.CycleSoakMode = ControllerEmulation.SharedLib.CycleSoakMode.NoCycleSoak
+    Dim mintCycleSoakMode As ControllerEmulation.SharedLib.CycleSoakMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto
     Public Property CycleSoadMode() As ControllerEmulation.SharedLib.CycleSoakMode Implements ControllerEmulation.IStationDeviceIMMS.CycleSoadMode
         Get
             Return CType(Me.mintCycleSoakMode, ControllerEmulation.SharedLib.CycleSoakMode)
@@ -437,7 +437,7 @@ Namespace CoreFramework
                             ' LPM to GPM uses 0.2642 US gallons per litre, so 10 LPM gives about
                             ' 2.64 GPM.
                             Return (Me.WaterFlow * 0.2642007926023778)
-                        Case ControllerEmulation.FlowUnit_e.M3H
+                        Case ControllerEmulation.FlowUnit_e.CubicMeters
                             ' One cubic metre per hour is 1000 litres over 60 minutes, about 16.67
                             ' LPM. Times 0.2642 that gives 4.4029 GPM, so 2 M3H gives about 8.81
                             ' GPM.

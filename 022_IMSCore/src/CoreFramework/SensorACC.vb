@@ -24,7 +24,7 @@ Namespace CoreFramework
         Private mblnIsPortA As Boolean = True
         Private mintDOM_ID As Integer
         Private mblnNotSetPortB As Boolean = False
-        Private mSensorLocationID As SensorLocationType = SensorLocationType.None
+        Private mSensorLocationID As SensorLocationType = SensorLocationType.Controller
         ''' <summary>
         ''' Starts True, so a new sensor counts as needing to be sent.
         ''' </summary>

@@ -73,7 +73,7 @@ Namespace CoreFramework
 
 
         Private _bSendStationParameters As Boolean = True
-        Private _cycleSoakMode As SharedLib.CycleSoakMode = CycleSoakMode.Enabled
+        Private _cycleSoakMode As SharedLib.CycleSoakMode = CycleSoakMode.Manual
 
 
 #Region "Map Stuff"
@@ -731,11 +731,11 @@ Namespace CoreFramework
                                 Else
                                     Return WaterFlow
                                 End If
-                            Case FlowUnit_e.LPS
+                            Case FlowUnit_e.Liters
                                 ' For example, 10 gives about 2.642 here, and 10 gives about 44.03
                                 ' in the M3H case below.
                                 Return WaterFlow * 0.2642007926023778
-                            Case FlowUnit_e.M3H
+                            Case FlowUnit_e.CubicMeters
                                 Return WaterFlow * 4.40286753930247
                         End Select
                     Else

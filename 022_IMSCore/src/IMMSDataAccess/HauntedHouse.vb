@@ -507,7 +507,7 @@ Public Class HauntedHouse
                             Case 1
                                 priam.WaterFlowUnit = FlowUnit_e.LPM
                             Case 2
-                                priam.WaterFlowUnit = FlowUnit_e.CCM
+                                priam.WaterFlowUnit = FlowUnit_e.CubicMeters
                             Case Else
                                 flowunitexception = True
                         End Select
@@ -727,7 +727,7 @@ Public Class HauntedHouse
                                     Next
                                 End If
                             Next
-                        Case FlowUnit_e.CCM
+                        Case FlowUnit_e.CubicMeters
 
                             ' Factors into cubic metres per hour: gallons × 0.22712 and litres ×
                             ' 0.06. For example, 100 L/min gives 6 m³/h and 10 gpm gives about
@@ -886,7 +886,7 @@ Public Class HauntedHouse
                                 ' WE WANT NOTHING TO CONVERT HERE
                             Case FlowUnit_e.LPM
                                 wf = CSng(wf * 0.2642007926023778)
-                            Case FlowUnit_e.CCM
+                            Case FlowUnit_e.CubicMeters
                                 wf = CSng(wf * 4.40286753930247)
                         End Select
                         hist.WaterFlow = wf
@@ -1191,7 +1191,7 @@ Public Class HauntedHouse
                     ' per minute. GPM accepts cubic feet or gallons per minute and turns anything
                     ' else into gallons.
                     Select Case immsSite.System.WaterFlowUnit
-                        Case FlowUnit_e.CCM
+                        Case FlowUnit_e.CubicMeters
                             If ctrldevice.WaterFlowUnits <> WaterFlowSetting_e.M3PH Then
                                 ctrldevice.WaterFlowUnits = WaterFlowSetting_e.M3PH
 
@@ -2215,8 +2215,8 @@ Public Class HauntedHouse
                     ' SYNC SOME OPTIONS WITH OUR SYSTEM SELECTION
                     Select Case Ctl.Site.System.WaterFlowUnit
 
-                        Case FlowUnit_e.CCM
-                            TheControl.WaterFlowUnit = FlowUnit_e.CCM
+                        Case FlowUnit_e.CubicMeters
+                            TheControl.WaterFlowUnit = FlowUnit_e.CubicMeters
 
                             If TheControl.WaterFlowSetting <> WaterFlowSetting_e.M3PH Then
                                 TheControl.WaterFlowSetting = WaterFlowSetting_e.M3PH
@@ -2502,7 +2502,7 @@ Public Class HauntedHouse
                                 Else
                                     snsr.DOM_ID = 0
                                 End If
-                            ElseIf snsr.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.Site Then
+                            ElseIf snsr.SensorLocation = ControllerEmulation.SharedLib.SensorLocationType.ADM1 Then
                                 snsr.DOM_ID = 0
                             Else
                                 snsr.DOM_ID = 1
@@ -2511,7 +2511,7 @@ Public Class HauntedHouse
                             ' A null port means port A.
                             If Not itemrow1.IsNull("Port") Then
                                 Dim port As SensorPort_e = CType(CInt(itemrow1("Port")), SensorPort_e)
-                                If port = SensorPort_e.PortA Then
+                                If port = SensorPort_e.A Then
                                     snsr.IsPortA = True
                                 Else
                                     snsr.IsPortA = False

@@ -1553,9 +1553,9 @@ Namespace IMMSDataAccess
                     ' Port holds the SensorPort_e value: Port_A when IsPortA is set, Prot_B
                     ' otherwise.
                     If sensorE.IsPortA Then
-                        sqlTempRow(11) = SensorPort_e.Port_A
+                        sqlTempRow(11) = SensorPort_e.A
                     Else
-                        sqlTempRow(11) = SensorPort_e.Prot_B
+                        sqlTempRow(11) = SensorPort_e.B
                     End If
 
                     interS = Join(sqlTempRow, ", ")
@@ -2213,15 +2213,15 @@ Namespace IMMSDataAccess
                         ' setting always becomes 3 and with lpm always 2. With gpm, 0 and 1 are
                         ' kept and anything else becomes 0. Any other unit leaves the setting as
                         ' it is.
-                        Case ControllerEmulation.FlowUnit_e.cu_Case
+                        Case ControllerEmulation.FlowUnit_e.CubicMeters
                             'when a cu/city unit is selected, set WF setting to "cu/." 
                             myStation.WaterFlowSetting = 3    'cu/.
-                        Case ControllerEmulation.FlowUnit_e.gpm_Case
+                        Case ControllerEmulation.FlowUnit_e.Gallons
                             'when gm/gpm is selected, set WF setting to valid enum value
                             If Not (myStation.WaterFlowSetting = 1 Or myStation.WaterFlowSetting = 0) Then
                                 myStation.WaterFlowSetting = 0    'gpm.
                             End If
-                        Case ControllerEmulation.FlowUnit_e.lpm_Case
+                        Case ControllerEmulation.FlowUnit_e.Liters
                             'when lm/lpm is selected, set WF setting to enum value
                             myStation.WaterFlowSetting = 2    'lpm.
                     End Select

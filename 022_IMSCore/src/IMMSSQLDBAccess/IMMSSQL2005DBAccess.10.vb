@@ -152,9 +152,9 @@ Namespace IMMSSQLDBAccess
                             Case 0
                                 priam.WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM
                             Case 1
-                                priam.WaterFlowUnit = ControllerEmulation.FlowUnit_e.lperm
+                                priam.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Liters
                             Case 2
-                                priam.WaterFlowUnit = ControllerEmulation.FlowUnit_e.m3perhr
+                                priam.WaterFlowUnit = ControllerEmulation.FlowUnit_e.CubicMeters
                             Case Else
                                 unitsChanged = True
                         End Select
@@ -460,7 +460,7 @@ Namespace IMMSSQLDBAccess
 
                         Select Case priam.WaterFlowUnit
 
-                            Case ControllerEmulation.FlowUnit_e.m3perhr
+                            Case ControllerEmulation.FlowUnit_e.CubicMeters
 
                                 Select Case indexSite.WaterFlowUnits
 
@@ -610,7 +610,7 @@ Namespace IMMSSQLDBAccess
 
                                 'end gallons switch...
 
-                            Case ControllerEmulation.FlowUnit_e.lperm
+                            Case ControllerEmulation.FlowUnit_e.Liters
 
                                 ' GPM uses 3.785 L per gallon, the same rounded figure behind the
                                 ' l/min to GPM factor, while GPH uses 3.785411784 / 60 =

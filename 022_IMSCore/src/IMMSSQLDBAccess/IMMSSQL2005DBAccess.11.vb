@@ -253,7 +253,7 @@ Namespace IMMSSQLDBAccess
                         .MapID = priam(IMMSEnums.TableType.Maps_tt_e)
                         priam(IMMSEnums.TableType.Maps_tt_e) += 1
 
-                        .MapDesignation = Tools.MapDesignation.[Default]
+                        .MapDesignation = Tools.MapDesignation.Global
                         .MapServerSource = Tools.MapServerSource.File
 
                         .MapType = Tools.MapType.Custom
@@ -293,7 +293,7 @@ Namespace IMMSSQLDBAccess
                         Next
 
                         For Each m In priam.Maps
-                            If m.MapDesignation = Tools.MapDesignation.Prime Then
+                            If m.MapDesignation = Tools.MapDesignation.Global Then
                                 m.IsRootMap = True
                                 m.SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.Modified)
                                 priam.SaveMapsAfterDBLoad = True
@@ -302,7 +302,7 @@ Namespace IMMSSQLDBAccess
                         Next
 
                         For Each m In priam.Maps
-                            If m.MapDesignation = Tools.MapDesignation.[Default] Then
+                            If m.MapDesignation = Tools.MapDesignation.Global Then
                                 m.IsRootMap = True
                                 m.SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.Modified)
                                 priam.SaveMapsAfterDBLoad = True
@@ -313,7 +313,7 @@ Namespace IMMSSQLDBAccess
                         Dim m As CoreFramework.SMMapReference
 
                         For Each m In priam.Maps
-                            If m.MapDesignation = Tools.MapDesignation.Prime Then
+                            If m.MapDesignation = Tools.MapDesignation.Global Then
                                 m.IsRootMap = True
                                 m.SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.Modified)
                                 priam.SaveMapsAfterDBLoad = True
@@ -322,7 +322,7 @@ Namespace IMMSSQLDBAccess
                         Next
 
                         For Each m In priam.Maps
-                            If m.MapDesignation = Tools.MapDesignation.[Default] Then
+                            If m.MapDesignation = Tools.MapDesignation.Global Then
                                 m.IsRootMap = True
                                 m.SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.Modified)
                                 priam.SaveMapsAfterDBLoad = True
@@ -354,7 +354,7 @@ Namespace IMMSSQLDBAccess
                 Dim strConvertedTempExpression As String
                 Dim sql As String
                 Dim dtRetVal As DataTable
-                If ctlr.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Standard Then
+                If ctlr.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                     strTempTotal = CoreFramework.ControllerBase.InchesToMillimeters(1)
                     ' Converts Fahrenheit to Celsius inside SQL. For example, 77 gives 385/9 −
                     ' 17.7777 = 25.0.
@@ -397,7 +397,7 @@ Namespace IMMSSQLDBAccess
                 Dim strTotalConversion As String
 
                 Dim strTotal As Single = 1.0
-                If ctlr.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Standard Then
+                If ctlr.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                     strTotal = CSng(CoreFramework.ControllerBase.InchesToMillimeters(1))
                 End If
 
@@ -455,7 +455,7 @@ Namespace IMMSSQLDBAccess
                 Dim windSpeedTotal As Single = 1.0
                 Dim convertedTempExpression As String
 
-                If ctrl.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Standard Then
+                If ctrl.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                     ' Despite its name, this multiplier scales ET and Rain, not Temp.
                     convertedTemp = CSng(CoreFramework.ControllerBase.InchesToMillimeters(1))
                     ' The converted value is aliased back to Temp, so callers see the same column

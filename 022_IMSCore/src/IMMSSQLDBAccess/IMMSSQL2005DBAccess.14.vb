@@ -222,9 +222,9 @@ Partial Public Class IMMSSQL2005DBAccess
                     .Add(New SqlParameter("@Port", SharedLib.SensorPort_e.NotSet))
                 Else
                     If accsen.IsPortA = True Then
-                        .Add(New SqlParameter("@Port", SharedLib.SensorPort_e.PortA))
+                        .Add(New SqlParameter("@Port", SharedLib.SensorPort_e.A))
                     Else
-                        .Add(New SqlParameter("@Port", SharedLib.SensorPort_e.PortB))
+                        .Add(New SqlParameter("@Port", SharedLib.SensorPort_e.B))
                     End If
                 End If
                 .Add(New SqlParameter("@SendSensor", accsen.SendSensor))

@@ -532,9 +532,9 @@ Partial Public Class IMMSSQL2005DBAccess
                     port = SensorPort_e.NotSet
                 Else
                     If fm.IsPortA Then
-                        port = SensorPort_e.PortA
+                        port = SensorPort_e.A
                     Else
-                        port = SensorPort_e.PortB
+                        port = SensorPort_e.B
                     End If
                 End If
                 .Add(New SqlClient.SqlParameter("@Port", port))

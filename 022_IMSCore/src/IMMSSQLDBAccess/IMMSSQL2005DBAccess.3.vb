@@ -357,7 +357,7 @@ Partial Public Class IMMSSQL2005DBAccess
                     End If
                     ' A meter with no sensor location has no usable address, so the port is
                     ' flagged as not set.
-                    If fm.SensorLocation = SensorLocationType.sl_NotSet Then
+                    If fm.SensorLocation = SensorLocationType.ADM1 Then
                         fm.Address = 0
                         fm.PortNotSet = True
                     Else
@@ -488,9 +488,9 @@ Partial Public Class IMMSSQL2005DBAccess
                     sensor.Address = GetReaderItem(dr, "Address", True, 0)
                     ' DomId is read from the row only when the location is not set. Otherwise it
                     ' is 0 for a controller location and 1 for any other location.
-                    If sensor.SensorLocation = SensorLocationType.sl_NotSet Then
+                    If sensor.SensorLocation = SensorLocationType.ADM1 Then
                         sensor.DOM_ID = GetReaderItem(dr, "DomId", True, 0)
-                    ElseIf sensor.SensorLocation = SensorLocationType.sl_CONTROLLER Then
+                    ElseIf sensor.SensorLocation = SensorLocationType.Controller Then
                         sensor.DOM_ID = 0
                     Else
                         sensor.DOM_ID = 1
@@ -499,10 +499,10 @@ Partial Public Class IMMSSQL2005DBAccess
                     If FieldHasValue(dr, "Port") Then
                         Dim accPortType = CType(GetReaderItem(dr, "Port", False, 0), SensorPort_e)
                         Select Case accPortType
-                            Case SensorPort_e.PortA
+                            Case SensorPort_e.A
                                 sensor.IsPortA = True
                                 sensor.PortNotSet = False
-                            Case SensorPort_e.PortB
+                            Case SensorPort_e.B
                                 sensor.IsPortA = False
                                 sensor.PortNotSet = False
                             ' With a NotSet port, IsPortA keeps its earlier value.
@@ -515,7 +515,7 @@ Partial Public Class IMMSSQL2005DBAccess
                     End If
                     ' Address and port only apply to sensors on the controller. Any other location
                     ' clears them, whatever the Port column holds.
-                    If sensor.SensorLocation <> SensorLocationType.sl_CONTROLLER Then
+                    If sensor.SensorLocation <> SensorLocationType.Controller Then
                         sensor.Address = 0
                         sensor.PortNotSet = True
                     End If

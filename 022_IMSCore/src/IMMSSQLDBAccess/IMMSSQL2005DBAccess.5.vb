@@ -212,13 +212,13 @@ Namespace IMMSSQLDBAccess
                                     .WaterFlowUnits = WaterFlowSetting_e.LPM
                                 End If
 
-                            Case FlowUnit_e.CFM
+                            Case FlowUnit_e.Gallons
 
                                 If Not (.WaterFlowUnits = WaterFlowSetting_e.GPM Or .WaterFlowUnits = WaterFlowSetting_e.GPH) Then
                                     .WaterFlowUnits = WaterFlowSetting_e.GPM
                                 End If
 
-                            Case FlowUnit_e.IMP_GPM
+                            Case FlowUnit_e.CubicMeters
 
                                 If Not .WaterFlowUnits = WaterFlowSetting_e.M3PH Then
                                     .WaterFlowUnits = WaterFlowSetting_e.M3PH
@@ -427,7 +427,7 @@ Namespace IMMSSQLDBAccess
                                 CType(ctlr, CoreFramework.ACCController).PMV1LocationType = CType(GetReaderItem(rdr, "PMV1LocationType", True, 0), ControllerEmulation.SharedLib.SensorLocationType)
 
                             Catch ex As Exception
-                                CType(ctlr, CoreFramework.ACCController).PMV1LocationType = ControllerEmulation.SharedLib.SensorLocationType.Unused
+                                CType(ctlr, CoreFramework.ACCController).PMV1LocationType = ControllerEmulation.SharedLib.SensorLocationType.Controller
 
                             End Try
 
@@ -436,7 +436,7 @@ Namespace IMMSSQLDBAccess
                                 CType(ctlr, CoreFramework.ACCController).PMV2LocationType = CType(GetReaderItem(rdr, "PMV2LocationType", True, 0), ControllerEmulation.SharedLib.SensorLocationType)
 
                             Catch ex As Exception
-                                CType(ctlr, CoreFramework.ACCController).PMV2LocationType = ControllerEmulation.SharedLib.SensorLocationType.Unused
+                                CType(ctlr, CoreFramework.ACCController).PMV2LocationType = ControllerEmulation.SharedLib.SensorLocationType.Controller
 
                             End Try
 
@@ -769,7 +769,7 @@ Namespace IMMSSQLDBAccess
                 If Not dr.IsNull("CycleSoadMode") Then
                     sta.CycleSoadMode = CType(dr.Item("CycleSoadMode"), CycleSoakMode)
                 Else
-                    sta.CycleSoadMode = CycleSoakMode.Component
+                    sta.CycleSoadMode = CycleSoakMode.Auto
 
                 End If
             Catch ex As Exception

@@ -173,7 +173,7 @@ Partial Public Class IMMSSQL2005DBAccess
             If IsDBNull(dr("CycleSoadMode")) = False Then
                 sta.CycleSoadMode = CType(dr("CycleSoadMode"), ControllerEmulation.SharedLib.CycleSoakMode)
             Else
-                sta.CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Off
+                sta.CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto
             End If
         Catch ex As Exception
             h.HandleException(ex, True)
@@ -403,26 +403,25 @@ Partial Public Class IMMSSQL2005DBAccess
                     ' Its own NULL check returns an empty string, which gives the same result.
                     sta.SafeName = CStr(IIf(IsDataNull(rdr, "SafeName"), "", GetStringData(rdr, "SafeName")))
 
-                    ' The site's flow unit overrides the stored setting. A Metric site forces
-                    ' every station to Metric. An English site keeps SiteDefault or Imperial and
-                    ' turns anything else into Imperial. A GPS_Unit site keeps the stored setting
-                    ' as read.
+                    ' The site's flow unit overrides the stored setting. A Liters site forces
+                    ' every station to LPM. A Gallons site keeps GPM or GPH and turns anything
+                    ' else into GPH. A CubicMeters site keeps the stored setting as read.
                     sta.WaterFlowSetting = GetIntData(rdr, "WaterFlowUnits")
 
                     'ACC MC Update
                     Select Case ctrl.Site.System.WaterFlowUnit
-                        Case FlowUnit_e.Metric
-                            sta.WaterFlowUnit = FlowUnit_e.Metric
+                        Case FlowUnit_e.Liters
+                            sta.WaterFlowUnit = FlowUnit_e.Liters
                             If sta.WaterFlowSetting <> WaterFlowSetting_e.LPM Then
                                 sta.WaterFlowSetting = WaterFlowSetting_e.LPM
                             End If
-                        Case FlowUnit_e.English
-                            sta.WaterFlowUnit = FlowUnit_e.English
+                        Case FlowUnit_e.Gallons
+                            sta.WaterFlowUnit = FlowUnit_e.Gallons
                             If Not (sta.WaterFlowSetting = WaterFlowSetting_e.GPM Or sta.WaterFlowSetting = WaterFlowSetting_e.GPH) Then
                                 sta.WaterFlowSetting = WaterFlowSetting_e.GPH
                             End If
-                        Case FlowUnit_e.GPS_Unit
-                            sta.WaterFlowUnit = FlowUnit_e.GPS_Unit
+                        Case FlowUnit_e.CubicMeters
+                            sta.WaterFlowUnit = FlowUnit_e.CubicMeters
                     End Select
 
                     sta.MasterValve = GetBoolData(rdr, "MasterValve")
@@ -811,7 +810,7 @@ Partial Public Class IMMSSQL2005DBAccess
             If dr.IsNull("CycleSoakMode") = False Then
                 ssg.CycleSoadMode = CType(dr("CycleSoakMode"), ControllerEmulation.SharedLib.CycleSoakMode)
             Else
-                ssg.CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Off
+                ssg.CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto
             End If
 
         Catch ex As Exception

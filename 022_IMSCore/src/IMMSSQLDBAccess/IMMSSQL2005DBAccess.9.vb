@@ -188,7 +188,7 @@ Namespace IMMSSQLDBAccess
                                 If Not .WaterFlowUnits = WaterFlowSetting_e.M3PH Then
                                     .WaterFlowUnits = WaterFlowSetting_e.M3PH
                                 End If
-                            Case FlowUnit_e.CubicFeet
+                            Case FlowUnit_e.Liters
                                 If Not .WaterFlowUnits = WaterFlowSetting_e.LPM Then
                                     .WaterFlowUnits = WaterFlowSetting_e.LPM
                                 End If

@@ -5,9 +5,7 @@ Namespace GraphicObjects
 
     Public Enum eLayerType
         User = 0
-        ltUser = User
         System = 1
-        SystemLayer = System
     End Enum
 
     ''' <summary>A map item known by its name, which it shows as its text (layers, styles, views, block categories).</summary>

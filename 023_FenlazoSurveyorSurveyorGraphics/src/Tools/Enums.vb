@@ -206,21 +206,9 @@ Namespace Tools
 
     Public Enum MapDesignation
         None = 0
-        Unknown = None
-        Unknown_e = None
         [Global] = 1
-        Global_e = [Global]
         Overview = 2
         Submap = 3
-        Site = 4
-        Site_Directory = 5
-        OtherSite = 6
-        Prime = 7
-        System = 8
-        Field = 9
-        Interior = 10
-        ChataignierMap = 11
-        [Default] = 12
     End Enum
 
     Public Enum MapType

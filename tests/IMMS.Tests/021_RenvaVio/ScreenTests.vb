@@ -75,7 +75,7 @@ Public Class ScreenTests
 
     <Fact>
     Public Sub ETSettingsShowEachStationsPrecipAndDeficitInTheSystemUnit()
-        For Each unit As FlowUnit_e In New FlowUnit_e() {FlowUnit_e.English, FlowUnit_e.Liters}
+        For Each unit As FlowUnit_e In New FlowUnit_e() {FlowUnit_e.Gallons, FlowUnit_e.Liters}
             Dim sys As IMMSSystem = BuildAccSystem(unit, 1)
             Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
             sys.PlantsObj = New Plants
@@ -88,7 +88,7 @@ Public Class ScreenTests
                 screen.Controller = ctlr
                 screen.Populate()
                 Dim row As ETSettingsItem = CType(screen.grdETSettings.DataSource, ETSettingsItems)(0)
-                If unit = FlowUnit_e.English Then
+                If unit = FlowUnit_e.Gallons Then
                     Assert.Equal("1.5", row.Precip)
                     Assert.Equal("0.25", row.Deficit)
                 Else
@@ -103,7 +103,7 @@ Public Class ScreenTests
 
     <Fact>
     Public Sub OverviewReportListsNonWaterWindowsOnlyWhenTheirFilterIsOn()
-        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.English, 1)
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
         ' Built as a load from the database builds it, so no change is flagged.
         SharedLib.LoadStatusManager.IsLoading = True

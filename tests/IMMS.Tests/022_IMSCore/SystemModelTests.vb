@@ -76,9 +76,9 @@ Public Class SystemModelTests
         sta.WaterFlowSetting = WaterFlowSetting_e.GPM
         sta.WaterFlow = 10
 
-        IMMSSQLDBAccess.IMMSSQL2005DBAccess.HandleUnitsChange(sys, FlowUnit_e.m3perhr, FlowUnit_e.GPM)
+        IMMSSQLDBAccess.IMMSSQL2005DBAccess.HandleUnitsChange(sys, FlowUnit_e.CubicMeters, FlowUnit_e.GPM)
 
-        Assert.Equal(FlowUnit_e.m3perhr, sys.WaterFlowUnit)
+        Assert.Equal(FlowUnit_e.CubicMeters, sys.WaterFlowUnit)
         Assert.Equal(22.712, site.MaxWaterFlow, 3)
         Assert.Equal(WaterFlowSetting_e.M3PH, ctlr.WaterFlowUnits)
         Assert.Equal(11.356, ctlr.MaxWaterFlow, 3)

@@ -617,12 +617,12 @@ Module SiteControllerBuilder
                 Next
             End If
 
-            ' Only CFS, M3 and GPM set the units. Any other system unit leaves the controller's
+            ' Only Liters, CubicMeters and GPM set the units. Any other system unit leaves the controller's
             ' units as they were.
             Select Case immsSystem.WaterFlowUnit
-                Case FlowUnit_e.CFS
+                Case FlowUnit_e.Liters
                     c.WaterFlowUnits = WaterFlowSetting_e.LPM
-                Case FlowUnit_e.M3
+                Case FlowUnit_e.CubicMeters
                     c.WaterFlowUnits = WaterFlowSetting_e.M3PH
                 Case FlowUnit_e.GPM
                     c.WaterFlowUnits = WaterFlowSetting_e.GPM
@@ -667,7 +667,7 @@ Module SiteControllerBuilder
                 End If
             Next
 
-            commType = CommType_e.Direct
+            commType = CommType_e.Hardwire
             If bMasterSiteDef = True Then
             Else
                 commType = CommType_e.Modem
@@ -689,9 +689,9 @@ Module SiteControllerBuilder
             NewSite.SiteName = FormatSiteName(NewSite.LocalID)
 
             Select Case immsSystem.WaterFlowUnit
-                Case FlowUnit_e.CFS
+                Case FlowUnit_e.Liters
                     NewSite.WaterFlowUnits = WaterFlowSetting_e.LPM
-                Case FlowUnit_e.M3
+                Case FlowUnit_e.CubicMeters
                     NewSite.WaterFlowUnits = WaterFlowSetting_e.M3PH
                 Case FlowUnit_e.GPM
                     NewSite.WaterFlowUnits = WaterFlowSetting_e.GPM
@@ -764,7 +764,7 @@ Module SiteControllerBuilder
 
             Controller.ControllerName = NewName + lCount
             Controller.MaxWaterFlow = 0
-            ' The default is cubic feet (LPM, as FlowUnit_e.CFS) regardless of the system's flow unit.
+            ' The default is LPM regardless of the system's flow unit.
             Controller.WaterFlowUnits = WaterFlowSetting_e.LPM
             Controller.SeasonAdjust = 100
             Controller.ValveDelay = 0
