@@ -75,7 +75,7 @@ Partial Public Class frmMainGUI
     ''' This also runs when site data changes, so saving site info returns to the previous
     ''' screen.
     ''' </summary>
-    Private Sub OnBackClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBack.Click
+    Private Sub OnBackClick() Handles mnuBack.Click, sitSiteInfo.SiteDataChanged
         Try
 
             DoSelectMenuCommand(IMMSGUIEnumerations.GUIMainToolBar_gui.backbutton)
@@ -90,7 +90,7 @@ Partial Public Class frmMainGUI
     ''' This also runs when controller settings change, so the view returns to the hardware tab
     ''' for the selected node.
     ''' </summary>
-    Private Sub OnTreeProgrammingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHardware.Click
+    Private Sub OnTreeProgrammingClick() Handles mnuHardware.Click, setControllerSettings.ControllerSettingsDataChanged
         Try
             Dim treeNode As DataTypes.CommanderTreenode = Me.ltvLeftTree.IMMSSelected()
 
