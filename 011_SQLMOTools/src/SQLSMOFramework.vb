@@ -401,8 +401,8 @@ Public Class SQLSMOFramework
                     Dim targ As String
                     Dim targL As String
 
-                    targ = My.Application.Info.DirectoryPath & "\Data\" & dbName & ".mdf"
-                    targL = My.Application.Info.DirectoryPath & "\Data\" & dbName & ".ldf"
+                    targ = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data\" & dbName & ".mdf"
+                    targL = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data\" & dbName & ".ldf"
 
                     Dim restTSQL As String = "RESTORE DATABASE " & QuoteIdentifier(dbName) & " " & _
                                     "FROM  DISK = N'" & EscapeLiteral(filePath) & "' " & _
@@ -646,7 +646,7 @@ Public Class SQLSMOFramework
             ' Runs only when targDB does not exist yet; otherwise False is returned and nothing is
             ' created.
             If Not (ActiveServer.Databases.Contains(targDB)) Then
-                dataDir = My.Application.Info.DirectoryPath & "\Data"
+                dataDir = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data"
                 ' Each path carries its own closing quote and comma so it slots straight into the
                 ' FILENAME clause. Initial sizes are 10240KB (10 MB) for data and 1280KB for the
                 ' log.

@@ -141,7 +141,7 @@ Partial Public Class frmMainGUI
                 ' function still returns True.
                 Case SQLMOTools.SMODeclarations.DBExistsEnum.ServerError
                     'Do Nothing
-                Case SQLMOTools.SMODeclarations.DBExistsEnum.DoesNotExist
+                Case SQLMOTools.SMODeclarations.DBExistsEnum.DoesNotExist, SQLMOTools.SMODeclarations.DBExistsEnum.DataFileExist
                     'The first part of the function checks if the IMMS database exists. Because it doesn't exist we want to see if 
                     'the mdf/ldf exist before we create a new one
                     'Check to see if the physical files exist

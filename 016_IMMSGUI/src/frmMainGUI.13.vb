@@ -96,6 +96,9 @@ Partial Public Class frmMainGUI
                         ' folder>\Data\IMSData.mdf.
                         settings.ActiveDatabasePath = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & settings.ActiveDatabaseName & ".mdf"
                         WriteLogLine("Settings -> " & settings.ActiveDatabasePath, writer)
+                        Using fsWriter As FileStream = New FileStream(ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Settings.xml", FileMode.Create, FileAccess.Write)
+                            xmlSerialized.Serialize(fsWriter, settings)
+                        End Using
                         Try
                             ' The old file is removed once it has been read. A failed delete
                             ' is reported and the migration goes on.
@@ -366,7 +369,7 @@ Partial Public Class frmMainGUI
                             ' Files from any subfolder land directly in the shared Data
                             ' folder. When a file of that name is already there, the source
                             ' stays where it is. A missing Data folder makes GetFiles throw,
-                            ' which also skips the attach step.
+                            ' which skips the moves; the attach step below still runs.
                             Dim dbFilesCollection As ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(appDirectory & "\Data", FileIO.SearchOption.SearchAllSubDirectories, "*.mdf")
                             Try
                                 ShowSegmentMessage("<Database files (mdf, ldf, mdb)>")
@@ -424,13 +427,13 @@ Partial Public Class frmMainGUI
 
                             UpdateProgress(100)
                             WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Attaching database --> " & currentDB, writer)
-                            ' Only the active database is attached again. The other databases
-                            ' detached above stay detached.
-                            IMMSSQL2005DBAccess.AttachDB(currentDB, currentServer)
                         Catch ex As Exception
                             Dim ueh As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("GUISupport")
                             ueh.HandleException(ex, True)
                         End Try
+                        ' Only the active database is attached again. The other databases
+                        ' detached above stay detached.
+                        IMMSSQL2005DBAccess.AttachDB(currentDB, currentServer)
                     End If
                 End Using
             End If

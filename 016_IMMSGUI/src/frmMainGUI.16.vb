@@ -505,6 +505,7 @@ Partial Public Class frmMainGUI
                 If tmpFrm IsNot Nothing Then
                     tmpFrm.Dispose()
                 End If
+                ShowNormalMode()
             Catch exNotUsed As Exception
                 _exceptionHandler.HandleException(exNotUsed, True)
 

@@ -102,7 +102,7 @@ Partial Public Class frmMainGUI
             ' Only files directly inside Data\Bak under the common application data folder are
             ' accepted, so a file in a subfolder of Bak is refused too. Setting e.Cancel keeps the
             ' dialog open so another file can be picked.
-            If restoreFile.Exists AndAlso restoreFile.Directory.FullName <> ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Bak" Then
+            If restoreFile.Exists AndAlso restoreFile.Directory.FullName.Replace("\", "/") <> (ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Bak").Replace("\", "/") Then
                 MessageBox.Show(String.Format(I18n.GetString("FRMG_INVALID_977"), ApplicationFeaturesManager.CommonApplicationDataFolderPath), I18n.GetString("FRMG_RESTORE_978"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                 e.Cancel = True
             End If

@@ -146,6 +146,7 @@ Public Class frmSaveAs
         Try
             If Not DatabaseFunctions.IsDatabaseNameValid(Trim(txtNewDatabase.Text)) Then
                 DatabaseName = ""
+                MessageBox.Show(I18n.GetString("FRMN_INVALID_1939"), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
             ' A valid but blank name clears DatabaseName and returns without starting the worker.
@@ -229,7 +230,7 @@ Public Class frmSaveAs
                     ' Reached even when the name is empty or the copy returns False. Only an
                     ' exception skips closing the form.
                     Me.Cursor = Cursors.Default
-                    KillForm(Me)
+                    Me.Close()
                 Catch eX As Exception
                     mErrorNotifier.HandleException(eX, True)
                 Finally

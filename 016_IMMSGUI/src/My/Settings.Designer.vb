@@ -48,7 +48,7 @@ Namespace My
             End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute()> _
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("<?xml version=""1.0"" encoding=""utf-16""?><ArrayOfString xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema""><string>Name=1</string><string>Program=1</string><string>Deficit=1</string><string>Cycle=1</string><string>Soak=1</string><string>Maturity=1</string><string>Soil=1</string><string>Sun=1</string><string>Precip=1</string><string>Efficiency=1</string><string>Pct=1</string><string>CycleSoakMode=1</string><string>PlantType=1</string><string>SlopePct=1</string><string>SprinklerType=1</string></ArrayOfString>")> _
         Public Property ETSettingsColumnVisibility() As Global.System.Collections.Specialized.StringCollection
             Get
                 Return CType(Me("ETSettingsColumnVisibility"), Global.System.Collections.Specialized.StringCollection)

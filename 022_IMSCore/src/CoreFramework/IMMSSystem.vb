@@ -25,7 +25,7 @@ Public Class IMMSSystem
     Implements ControllerEmulation.SharedLib.IDataObject
     Implements IFenlazoCentralDatabase
     Implements IMapReference
-    Private m_Alerts As Alerts
+    Private m_Alerts As New Alerts
     Public ControllerEmuDelegate As IMMSDelegates.ControllerEmulatorDelegate
     Public SaveMapsAfterDBLoad As Boolean
     Public Event CommStatusChange(ByVal sender As Object, ByVal blnActive As Boolean)
