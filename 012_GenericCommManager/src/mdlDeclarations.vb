@@ -3407,8 +3407,8 @@ Public Module mdlDeclarations
         None
         ArchiveDatabase
         Alarms
-        NotEnoughDBStorage
         ' Other spellings the other parts use for the same values
+        NotEnoughDBStorage = ArchiveDatabase
         Archival = ArchiveDatabase
     End Enum
 
@@ -3761,7 +3761,7 @@ Public Module mdlDeclarations
         EnableOrDisableFlow
         EnableOrDisablePress
         EnableOrDisableSensor
-        ExitEmulationNormalMode
+        ExitEmulationNormalMode = CommandLine
         FailGlobals
         GET_MODE_SSG_STATES
         GetActiveStations

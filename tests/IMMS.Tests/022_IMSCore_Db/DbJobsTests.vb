@@ -72,6 +72,8 @@ Public Class DbJobsTests
         _j.Use(_j.DbName).Dispose()
         Assert.True(DatabaseFunctions.CopySQLDB(copy, _j.DbName, settings, New IMMSSystem, True))
         Assert.Equal(copy, settings.ActiveDatabaseName)
+        ' its files in the program's Data folder, where File>Open lists them
+        Assert.True(IO.File.Exists(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & copy & ".mdf"))
         Const q As String = "select ItemValue from SystemValues where ItemKey = 'DBVERSION'"
         Assert.Equal(CStr(_j.Scalar(_j.DbName, q)), CStr(_j.Scalar(copy, q)))
         Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(copy)
