@@ -4140,8 +4140,6 @@ Public Module mdlDeclarations
 
         'Other device kinds
         Accessory
-        Calsense
-        ControlMatic
         Ctlr2WT
         CustomManual
         NimString
@@ -4152,6 +4150,9 @@ Public Module mdlDeclarations
         ACCProgram_t = ACCProgramType
         ACCSITETYPE = ACCLocationType
         BController = ControllerType
+        ' the site loader's names for the device types its windows are stored under (an ACC site's, a conventional one's)
+        Calsense = ACCLocationType
+        ControlMatic = LocationType
         BProgram_t = ProgramType
         CONTROLLER = ControllerType
         CONTROLLER_GROUP = ControllerType

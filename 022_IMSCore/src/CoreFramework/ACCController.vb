@@ -22,8 +22,8 @@ Namespace CoreFramework
         Inherits ControllerBase
 
         Private _accSensors As ACCSensors
-        Private _cms As CustomManuals
-        Private _ssgs As SSGs
+        Private _cms As New CustomManuals
+        Private _ssgs As New SSGs
         Private _Rules As IControllerRules
         Private _pmv1SettingType As IMMSEnums.ACCPMVSettingType_e
         Private _pmv2SettingType As IMMSEnums.ACCPMVSettingType_e
@@ -36,7 +36,7 @@ Namespace CoreFramework
         ''' </summary>
         <NonSerialized()> Private _modeAlarms As Object
         <NonSerialized()> Private _synchStatus As ControllerSynchStatus
-        Private _contactInfo() As String
+        Private _contactInfo(3) As String
         Private _pmvObjects As PMVObjects
         Private _retTime As DateTime
         <NonSerialized()> Private _lastComStatusSnapshot As New ComStatusSnapShotForController
@@ -46,8 +46,8 @@ Namespace CoreFramework
         <NonSerialized()> Dim _CurrentGlobals As ControllerGlobalsWrapper
         Private _numStas As Integer
         Private _htGlobals As Object
-        Private _floatFlowTotals() As Single
-        Private _floatFlowTotalsOtherDay() As Single
+        Private _floatFlowTotals(7) As Single
+        Private _floatFlowTotalsOtherDay(7) As Single
         Private _intStationCount As Integer
         Private _blnLockFlowColumn As Boolean
         Private _blnUseDaylightSavings As Boolean
@@ -272,11 +272,14 @@ Namespace CoreFramework
         End Sub
 
         ''' <summary>
-        ''' The type also picks the controller's rules.
+        ''' The type also picks the controller's rules. It is set as initializing: a new controller has no
+        ''' site yet whose system a change would mark.
         ''' </summary>
         Public Sub New(ByVal ct As IMMSEnums.ControllerType_e)
             MyBase.New()
+            Me.IsInitializing = True
             Me.ControllerType = ct
+            Me.IsInitializing = False
         End Sub
 
 

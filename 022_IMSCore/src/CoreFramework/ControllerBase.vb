@@ -1126,7 +1126,7 @@ Namespace CoreFramework
         End Property
         Private mp_dblTempthreshold As Double
 
-        Private m_enuETandRainRetrievalPoint As ACCETandRainRetrievalPoint
+        Private m_enuETandRainRetrievalPoint As New ACCETandRainRetrievalPoint
         Public Property ETandRainRetrievalPoint() As ACCETandRainRetrievalPoint Implements IETController.ETandRainRetrievalPoint
             Get
                 Return m_enuETandRainRetrievalPoint

@@ -517,7 +517,7 @@ Namespace CoreFramework
             End Set
         End Property
 
-        Private m_dsDataStatus As DataStatus_e
+        Private m_dsDataStatus As DataStatus_e = DataStatus_e.NewData
         Public Property DataStatus() As DataStatus_e Implements ControllerEmulation.SharedLib.IDataObject.DataStatus
             Get
                 Return m_dsDataStatus

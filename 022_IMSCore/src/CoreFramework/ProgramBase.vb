@@ -33,11 +33,11 @@ Namespace CoreFramework
         Private myController As ControllerBase
         Private myRuntimes As New Runtimes
         Private myDeletedRuntimes As New Runtimes
-        Private myDeletedStartTimes As StartTimes
+        Private myDeletedStartTimes As New StartTimes
         Private myTempRuntimes As Runtimes
         Private myModifiedFlag As Boolean
         Private myProgramStartTimes As StartTimes 'sets ON/OFF of backbone
-        Private mySTPB As StartTimeProgramBands 'sets ON/OFF of program contained in SP
+        Private mySTPB As New StartTimeProgramBands 'sets ON/OFF of program contained in SP
         '6/17/2012 Case 794
         Private mystartPoint As IStationDevice
         Protected myTotalProgramRuntimePerProgram As Integer 'used for AllStation Timer

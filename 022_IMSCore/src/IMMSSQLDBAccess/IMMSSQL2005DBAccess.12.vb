@@ -223,8 +223,8 @@ Namespace IMMSSQLDBAccess
                     End If
                     .Add(New SqlParameter("@RepairFlag", sit.RepairFlag))
 
-                    .Add(New SqlParameter("@DamagedDate", sit.DamagedDate))
-                    .Add(New SqlParameter("@DamagedTime", sit.DamagedTime))
+                    .Add(New SqlParameter("@DamagedDate", SQLDateTimeValue(sit.DamagedDate)))
+                    .Add(New SqlParameter("@DamagedTime", SQLDateTimeValue(sit.DamagedTime)))
                     .Add(New SqlParameter("@StartFlag", sit.StartFlag))
                     ' Only a SiteACC carries UseWriteDelay. Every other site is stored as
                     ' BaseLocation with UseWriteDelay 0, so the procedure always receives both
@@ -393,9 +393,9 @@ Namespace IMMSSQLDBAccess
                         End If
                         .Add(New SqlParameter("@PowerState", ctl.PowerState))
                         .Add(New SqlParameter("@RainOffDays", ctl.RainOffDays))
-                        .Add(New SqlParameter("@OffDate", ctl.OffDate))
-                        .Add(New SqlParameter("@UpdateDate", ctl.UpdateDate))
-                        .Add(New SqlParameter("@UpdateTime", ctl.UpdateTime))
+                        .Add(New SqlParameter("@OffDate", SQLDateTimeValue(ctl.OffDate)))
+                        .Add(New SqlParameter("@UpdateDate", SQLDateTimeValue(ctl.UpdateDate)))
+                        .Add(New SqlParameter("@UpdateTime", SQLDateTimeValue(ctl.UpdateTime)))
                         ' Every inserted controller is written with KillFlag False and
                         ' ModifiedFlag True, regardless of its state in memory.
                         .Add(New SqlParameter("@KillFlag", False))

@@ -121,7 +121,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 .Add(New SqlParameter("@Saturday", prog.ProgramSchedule.dayOfWeek(6)))
                 ' IntervalLength is sent for every schedule mode, not only the interval mode.
                 .Add(New SqlParameter("@IntervalDays", prog.ProgramSchedule.IntervalLength))
-                .Add(New SqlParameter("@FirstDate", prog.FirstDate))
+                .Add(New SqlParameter("@FirstDate", SQLDateTimeValue(prog.FirstDate)))
 
                 'This program has not been initialized, thus it is
                 'not modified, since no device has yet received it.

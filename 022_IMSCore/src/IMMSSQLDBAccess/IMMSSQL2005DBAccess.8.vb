@@ -264,7 +264,7 @@ Partial Public Class IMMSSQL2005DBAccess
                             RunTime.Program = prog
                             Dim dur As Double = GetReaderItem(rdr, "RunTime", True, 0)
                             Try
-                                If GetReaderItem(rdr, "X10") = False Then
+                                If IsDBN(rdr.Item("X10")) = False Then
                                     ' When the row's x10 flag is set, the stored value is in
                                     ' tenths, so 905 becomes 90.5. Any failure while reading the
                                     ' flag is ignored and the value is kept as read.
@@ -544,9 +544,9 @@ Partial Public Class IMMSSQL2005DBAccess
             End If
             Dim onoff As String
 
-            ' When this check is True the pattern becomes seven Ys. Otherwise the stored text goes
-            ' through GetScrubbed7DayPattern.
-            If GetReaderItem(rdr, "IntervalOnOffPattern") = True Then
+            ' A null pattern becomes seven Ys. Otherwise the stored text goes through
+            ' GetScrubbed7DayPattern.
+            If IsDBN(rdr.Item("IntervalOnOffPattern")) = True Then
                 onoff = "YYYYYYY"
             Else
                 onoff = GetScrubbed7DayPattern(GetReaderItem(rdr, "IntervalOnOffPattern", True, ""))
@@ -554,7 +554,7 @@ Partial Public Class IMMSSQL2005DBAccess
 
             prog.ProgramSchedule.IntervalOnOffPattern = onoff
 
-            If GetReaderItem(rdr, "OddEvenOnOffPattern") = True Then
+            If IsDBN(rdr.Item("OddEvenOnOffPattern")) = True Then
                 onoff = "YYYYYYY"
             Else
                 onoff = GetScrubbed7DayPattern(GetReaderItem(rdr, "OddEvenOnOffPattern", True, ""))
@@ -563,8 +563,8 @@ Partial Public Class IMMSSQL2005DBAccess
 
             prog.ProgramSchedule.OddEvenOnOffPattern = onoff
 
-            ' The same check sets the exclusion to None. Otherwise the stored number is used.
-            If GetReaderItem(rdr, "IntervalOddEvenExclusion") = True Then
+            ' A null exclusion is None. Otherwise the stored number is used.
+            If IsDBN(rdr.Item("IntervalOddEvenExclusion")) = True Then
                 prog.ProgramSchedule.IntervalOddEvenExclusion = IMMSEnums.OddEvenDayExclusion.None
             Else
                 prog.ProgramSchedule.IntervalOddEvenExclusion = GetReaderItem(rdr, "IntervalOddEvenExclusion", True, 0)

@@ -119,8 +119,8 @@ Namespace IMMSSQLDBAccess
                     End If
 
                     .Parameters.Add(New SqlClient.SqlParameter("@RepairFlag", sit.RepairFlag))
-                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedDate", sit.DamagedDate))
-                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedTime", sit.DamagedTime))
+                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedDate", SQLDateTimeValue(sit.DamagedDate)))
+                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedTime", SQLDateTimeValue(sit.DamagedTime)))
                     .Parameters.Add(New SqlClient.SqlParameter("@StartFlag", sit.StartFlag))
 
 

@@ -574,6 +574,9 @@ Module SiteControllerBuilder
             ' The new ID is one past the highest in the system.
             c.ControllerID = NextControllerId(immsSystem.SystemSites)
             InitializeControllerRuntimes(immsSystem, site, c, controllerType, ccd, data)
+            ' A new controller is written with an insert at the next save; the site's first controller,
+            ' when reused, keeps its status (a loaded or changed one can't turn into an added one).
+            c.DataStatus = SharedLib.DataStatus_e.Added
 
             If TypeOf c Is ACCController Then
                 Dim iMaxSensor As Integer
@@ -684,6 +687,8 @@ Module SiteControllerBuilder
             NewSite.SiteID = NextSiteId(immsSystem.SystemSites)
             NewSite.CommType = commType
             NewSite.System = immsSystem
+            ' A new site is written with an insert at the next save.
+            NewSite.DataStatus = SharedLib.DataStatus_e.Added
             NewSite.LocalID = NextSiteLocalId(immsSystem.SystemSites)
             ' The site name uses the local ID, not the site ID.
             NewSite.SiteName = FormatSiteName(NewSite.LocalID)
@@ -739,6 +744,7 @@ Module SiteControllerBuilder
             ' are not reused.
             Controller.ControllerID = NextControllerId(site.System.SystemSites)
             Controller.Site = site
+            Controller.DataStatus = SharedLib.DataStatus_e.Added
             Controller.LocalID = 1
             Controller.ControllerType = conType
 

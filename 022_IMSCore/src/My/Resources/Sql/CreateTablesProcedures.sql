@@ -266,7 +266,7 @@ CREATE TABLE [dbo].[RunTimes] (
     [LocalID] int NULL,
     [ProgramID] int NULL,
     [RunTime] int NULL,
-    [X10] int NULL,
+    [X10] bit NULL,
     [ModifiedFlag] bit NULL,
     [SSGID] int NULL,
     CONSTRAINT [PK_RunTimes] PRIMARY KEY ([RunTimeID])
@@ -1391,7 +1391,7 @@ IF OBJECT_ID(N'dbo.spInsert_Runtime', N'P') IS NOT NULL
     DROP PROCEDURE [dbo].[spInsert_Runtime]
 GO
 CREATE PROCEDURE [dbo].[spInsert_Runtime]
-    @RunTimeID int = NULL, @LocalID int = NULL, @ProgramID int = NULL, @Runtime int = NULL, @X10 int = NULL,
+    @RunTimeID int = NULL, @LocalID int = NULL, @ProgramID int = NULL, @Runtime int = NULL, @X10 bit = NULL,
     @ModifiedFlag bit = NULL, @SSGID int = NULL, @Transferring bit = 0, @NewID int = NULL OUTPUT
 AS
 SET NOCOUNT ON

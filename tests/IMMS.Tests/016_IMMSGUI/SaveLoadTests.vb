@@ -1,0 +1,100 @@
+Imports ControllerEmulation
+Imports DraraRen.GlobalUtility
+Imports IMSCore
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports IMSCore.IMMSSQLDBAccess
+Imports Xunit
+Imports B = App.Irrigation.SiteControllerBuilder
+
+' What the Add dialog and the program screens make is saved with File>Save and loads back, on the SQL Server stand-in.
+<Collection("IMSCore database")>
+Public Class SaveLoadTests
+
+    Private ReadOnly _j As DbJobs
+
+    Public Sub New(ByVal j As DbJobs)
+        _j = j
+    End Sub
+
+    Private Function Load(ByVal db As String) As IMMSSystem
+        Dim sys As New IMMSSystem
+        SharedLib.LoadStatusManager.IsLoading = True
+        Try
+            Using cn = _j.Use(db)
+                Assert.True(IMMSSQL2005DBAccess.GetSystem(cn, sys))
+            End Using
+        Finally
+            SharedLib.LoadStatusManager.IsLoading = False
+        End Try
+        Return sys
+    End Function
+
+    Private Function Save(ByVal db As String, ByVal sys As IMMSSystem) As IMMSSystem
+        Dim settings As New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabasePath = _j.DataDir & "\" & db & ".mdf"}
+        Assert.True(DatabaseFunctions.SaveSQLDB(settings, sys))
+        Return Load(db)
+    End Function
+
+    Private Shared Function Data(ByVal ct As ControllerType_e, ByVal stations As Short) As IMMSAddData
+        Return New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMMSStructures.ControllerData_Add(ct, stations, "", 1)}
+    End Function
+
+    <Fact>
+    Public Sub SitesControllersStationsProgramsAndAWindowAreSavedAndLoadBackWithTheirEdits()
+        Dim db As String = "Save" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString(_j.Srv.ServerName, "master")).CreateDB(_j.DataDir, db))
+        ' the system row as a new database gets it (CreateSQLDB)
+        Using cn = _j.Use(db)
+            IMMSSQL2005DBAccess.SaveDataToEmptySQLDB(cn, New IMMSSystem With {.SystemID = 1, .WaterFlowUnit = FlowUnit_e.GPM, .SystemName = "Park", .PlantsObj = New Plants, .SystemSites = New Sites,
+                .HistoricalEventsConverted = New HistoricalEventsColl, .NonWaterWindows = New NonWaterWindows, .NotesList = New Notes, .Maps = New SMMapReferences})
+        End Using
+        Dim sys As IMMSSystem = Load(db)
+
+        ' as the Add dialog's data reaches the builder (CommandHandlers.AddToSystem)
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        Dim acc As SiteBase = CType(B.NewItem, SiteBase)
+        B.AddSite(sys, SiteType_e.ConventionalSite_e)
+        Dim conv As SiteBase = CType(B.NewItem, SiteBase)
+        Dim master As ControllerBase = B.CreateController(sys, acc, ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 4), 5)
+        Dim icc As ControllerBase = B.AddController(sys, conv, CType(conv.SiteControllers(0), ControllerBase), B.ControllerDesignation_e.SiteInterface, Data(ControllerType_e.ICC, 3), 1, ControllerType_e.ICC)
+        Dim src As ControllerBase = B.CreateController(sys, conv, ControllerType_e.SRC, B.ControllerDesignation_e.Standard, Data(ControllerType_e.SRC, 2), 2)
+        CType(master.ProgramsList(0), ProgramBase).Runtimes(0).Duration = 600
+        CType(icc.ProgramsList(0), ProgramBase).Runtimes(1).Duration = 300
+        CType(icc.ProgramsList(0), ProgramBase).ProgramStartTimes(0).StartTime = "06:30"
+        Dim nww As New NonWaterWindow With {.InUse = True, .DeviceRef = conv, .StartTime = Today.AddHours(8), .EndTime = Today.AddHours(9), .Note = "mowing"}
+        nww.NonWaterWindowID = sys.NextId(TableType.NonWaterWindow)
+        conv.SiteNonWaterWindows.Add(nww)
+
+        sys = Save(db, sys)
+        Assert.Equal(2, sys.SystemSites.Count)
+        Dim acc2 As SiteBase = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteACC)
+        Dim conv2 As SiteBase = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteConventional)
+        Dim master2 As ControllerBase = acc2.SiteControllers(0)
+        Assert.Equal(master.ControllerName, master2.ControllerName)
+        Assert.Equal(4, master2.StationList.Count)
+        Assert.Equal(600, CType(master2.ProgramsList(0), ProgramBase).Runtimes(0).Duration)
+        Assert.Equal(2, conv2.SiteControllers.Count)
+        Dim icc2 As ControllerBase = conv2.SiteControllers.Cast(Of ControllerBase).Single(Function(c) c.ControllerType = ControllerType_e.ICC)
+        Assert.Equal(3, icc2.StationList.Count)
+        Assert.Equal(300, CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration)
+        Assert.Equal(CDate("06:30"), CDate(CType(icc2.ProgramsList(0), ProgramBase).ProgramStartTimes(0).StartTime))
+        Assert.Equal(2, conv2.SiteControllers.Cast(Of ControllerBase).Single(Function(c) c.ControllerType = ControllerType_e.SRC).StationList.Count)
+        Assert.Equal("mowing", conv2.SiteNonWaterWindows.Cast(Of NonWaterWindow).Single().Note)
+
+        ' an edit of each, saved again
+        acc2.SiteName = "North"
+        master2.ControllerName = "Pump House"
+        CType(icc2.StationList(0), Station).Name = "Roses"
+        CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration = 420
+        sys = Save(db, sys)
+        acc2 = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteACC)
+        Assert.Equal("North", acc2.SiteName)
+        Assert.Equal("Pump House", acc2.SiteControllers(0).ControllerName)
+        icc2 = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteConventional).SiteControllers.Cast(Of ControllerBase).Single(Function(c) c.ControllerType = ControllerType_e.ICC)
+        Assert.Equal("Roses", CType(icc2.StationList(0), Station).Name)
+        Assert.Equal(420, CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration)
+        Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
+    End Sub
+
+End Class
