@@ -36,7 +36,7 @@ Namespace CoreFramework
         ''' </summary>
         <NonSerialized()> Private _modeAlarms As Object
         <NonSerialized()> Private _synchStatus As ControllerSynchStatus
-        Private _contactInfo() As String
+        Private _contactInfo(3) As String
         Private _pmvObjects As PMVObjects
         Private _retTime As DateTime
         <NonSerialized()> Private _lastComStatusSnapshot As New ComStatusSnapShotForController
@@ -816,7 +816,7 @@ Namespace CoreFramework
             End Get
             Set(ByVal Value As String)
                 ' Entries are cut to 20 characters, so a 25-character line keeps its first 20.
-                ' _contactInfo must already be sized for iIndex, or the access throws.
+                ' _contactInfo holds the four lines 0 to 3; any other index throws.
                 If Len(Value) > 20 Then
                     Value = Microsoft.VisualBasic.Left(Value, 20)
                 End If

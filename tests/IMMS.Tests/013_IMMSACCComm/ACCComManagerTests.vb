@@ -69,11 +69,16 @@ Public Class ACCComManagerTests
         End Function
     End Class
 
-    ''' <summary>
-    ''' A TCP site with controller 1 and a season adjust command for it, handed to a manager whose
-    ''' parent is the program's CommunicationManager; failure items are collected.
-    ''' </summary>
     Private Shared Function RunSeasonAdjust(ByVal port As Integer, ByRef ctlr As ACCController, ByVal failures As List(Of CommFailureItem)) As CommActionResult_e
+        Return Run(CommActionType_e.ControllerSeasonAdjust, New SeasonAdjustValues With {.AccSeasonAdjust = 80}, port, ctlr, failures)
+    End Function
+
+    ''' <summary>
+    ''' A TCP site with controller 1 (with its default flow sensor and sensors) and a command for
+    ''' it, handed to a manager whose parent is the program's CommunicationManager; failure items
+    ''' are collected.
+    ''' </summary>
+    Private Shared Function Run(ByVal action As CommActionType_e, ByVal data As Object, ByVal port As Integer, ByRef ctlr As ACCController, ByVal failures As List(Of CommFailureItem)) As CommActionResult_e
         Dim sys As New IMMSSystem With {.SystemSites = New Sites}
         Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
             .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = port}
@@ -81,11 +86,12 @@ Public Class ACCComManagerTests
         ctlr = New ACCController With {.Site = site, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
             .ProgramsList = New Programs}
         site.SiteControllers.Add(ctlr)
+        ctlr.CreateDefaultFlowSensor()
+        ctlr.CreateDefaultSensors(1, 1)
         Dim mgr As New ACCComManager()
         Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
         AddHandler mgr.PostCommFailureItem, Sub(s, f) failures.Add(f)
-        mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.ControllerSeasonAdjust, .DevRef = ctlr,
-            .CmdData = New SeasonAdjustValues With {.AccSeasonAdjust = 80},
+        mgr.ActiveCommand = New CommAction With {.Action = action, .DevRef = ctlr, .CmdData = data,
             .PortSettings = New PortSettings(9600, 0, False, "", site, False, False, GlobalUtility.CommConnectionType.TCPIP, "127.0.0.1", port)}
         Return mgr.ExecuteCommCommand()
     End Function
@@ -104,6 +110,20 @@ Public Class ACCComManagerTests
         Assert.Equal(80, ctlr.SeasonAdjust)
         Assert.NotNull(ctlr.ModeAlarms)
         Assert.Empty(failures)
+    End Sub
+
+    <Fact>
+    Public Sub ControllerIsSynchronisedWithTheStandIn()
+        Dim ctlr As ACCController = Nothing
+        Dim failures As New List(Of CommFailureItem)
+        Using standIn As New AccControllerStandIn()
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.ControllerSynch, Nothing, standIn.Port, ctlr, failures))
+        End Using
+        ' The contact lines, pump/master valve, flow sensor and sensor settings went down; the
+        ' controller's globals came back with the stand-in's 24 stations.
+        Assert.Empty(failures)
+        Assert.True(ctlr.DownloadSucceeded)
+        Assert.Equal("24", ctlr.TrueStationSize)
     End Sub
 
     <Fact>
