@@ -147,8 +147,9 @@ Public Module IMMSTools
     ''' <summary>
     ''' The port settings of an ACC site, or of the site of an ACC controller: its connection
     ''' type, port, phone number, IP address and write delay, at the system's baud rate (4800
-    ''' when none is set). A hardwire site without a port of its own uses the system's ACC
-    ''' hardwire port, a modem site the system's modem port.
+    ''' when none is set). A hardwire ACC site without a port of its own uses the system's ACC
+    ''' hardwire port, a conventional hardwire site the system's SiCi hardwire (CCC) port, which
+    ''' the legacy sync checks before it links the hub; a modem site the system's modem port.
     ''' </summary>
     Public Function GetPortSettings(ByVal obj As Object) As GenericCommManager.mdlDeclarations.PortSettings
         Dim site As SiteBase
@@ -158,7 +159,7 @@ Public Module IMMSTools
             site = CType(obj, SiteBase)
         End If
         Dim connType As DraraRen.GlobalUtility.CommConnectionType = DraraRen.GlobalUtility.CommConnectionType.Hardwire
-        Dim port As Short = If(site.ComPort > 0, site.ComPort, CShort(site.System.ACCHardwirePort))
+        Dim port As Short = If(TypeOf site Is SiteConventional, CShort(site.System.CCCPort), If(site.ComPort > 0, site.ComPort, CShort(site.System.ACCHardwirePort)))
         Select Case site.CommType
             Case IMMSEnums.CommType_e.Modem
                 connType = DraraRen.GlobalUtility.CommConnectionType.Modem

@@ -71,4 +71,15 @@ Public Class ValviRexTests
         Next
         Return c
     End Function
+    <Fact>
+    Public Sub HardwireSiteHubIsGivenTheSiCiHardwirePortTheSyncChecks()
+        ' The legacy sync refuses a hardwire site while System.CCCPort is unset; the hub it then
+        ' links must open that port, not the ACC hardwire port.
+        Dim sys As New IMSCore.CoreFramework.IMMSSystem With {.SystemSites = New IMSCore.CoreFramework.Sites,
+            .CCCPort = GenericCommManager.mdlShared.CommPort_e.Comm_3, .ACCHardwirePort = GenericCommManager.mdlShared.CommPort_e.Comm_5}
+        Dim site As New IMSCore.CoreFramework.SiteConventional With {.System = sys, .CommType = IMSCore.IMMSEnums.CommType_e.Hardwire}
+        sys.SystemSites.Add(site)
+        Call New LegacyCommManager().AddHubToBuffer(site, Nothing)
+        Assert.Equal(GenericCommManager.mdlShared.CommPort_e.Comm_3, CType(site.HubInterface, clsHub).ComPortNumber)
+    End Sub
 End Class
