@@ -819,7 +819,7 @@ Namespace CoreFramework
             End Get
             Set(ByVal Value As String)
                 ' Entries are cut to 20 characters, so a 25-character line keeps its first 20.
-                ' _contactInfo must already be sized for iIndex, or the access throws.
+                ' _contactInfo holds the four lines 0 to 3; any other index throws.
                 If Len(Value) > 20 Then
                     Value = Microsoft.VisualBasic.Left(Value, 20)
                 End If
