@@ -2222,7 +2222,7 @@ Public Module mdlDeclarations
                 If DevRef IsNot Nothing Then
                     Try
                         Select Case CInt(DevRef.DeviceType)
-                            Case DeviceType_e.ControllerType, DeviceType_e.ACCControllerType
+                            Case DeviceType_e.ControllerType, DeviceType_e.ACCControllerType, DeviceType_e.CustomManual
                                 Return CommandLevel_e.ControllerLevel
                             Case DeviceType_e.SystemType
                                 Return CommandLevel_e.SystemLevel
@@ -3875,7 +3875,7 @@ Public Module mdlDeclarations
         CustomManualStart = ControllerStartCustomManual
         CustomManuals = ControllerSendAllCustomManuals
         DO_ACCESS_GET_FLOW_TOTALS = SystemGetSelectiveFlowTotals
-        DeviceUpload = ControllerSendCustomManual
+        DeviceUpload = ControllerRetrieveCustomManual
         GetControllerStatus = ControllerGetAlarmsAndStatus
         GetCustomManual = ControllerRetrieveCustomManual
         GetETAndRain = ControllerGetETandRainAccumulation
@@ -4087,7 +4087,7 @@ Public Module mdlDeclarations
         Site = SiteLevel
         System_IMMS = SystemLevel
         Controller_IMMS_ACTION = ControllerLevel
-        Controller_IMMS_QUERY = ControllerLevel
+        Controller_IMMS_QUERY = SiteLevel
     End Enum
 
     Public Enum CommandStatus_e

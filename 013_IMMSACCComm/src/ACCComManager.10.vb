@@ -106,6 +106,7 @@ Partial Public Class ACCComManager
             ' Nothing to contact, so no connection is opened.
             If imsSystem.SystemSites.Count = 0 Then Return CommActionResult_e.ActionSuccess
 
+            Dim mySuccess As Boolean = True
             For i As Integer = 0 To imsSystem.SystemSites.Count - 1
                 'get the subnets that are set up for ACC com, and send the global data to each one
                 Dim imsSite As SiteBase = imsSystem.SystemSites(i)
@@ -117,7 +118,6 @@ Partial Public Class ACCComManager
                     ' ACC site's settings.
                     acomAction.PortSettings = siteComSettings
                     'if success, Then...
-                    Dim mySuccess As Boolean = True
 
                     If _connect(siteComSettings, False) Then
                         If imsSite.SiteControllers.Count > 0 Then
@@ -167,6 +167,7 @@ GoNextDevice:
                 ' Runs for every site, including non-ACC sites that were skipped.
                 UpdateGUI("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
             Next
+            Return If(mySuccess, CommActionResult_e.ActionSuccess, CommActionResult_e.ActionFailed)
         Catch ex As Exception
             mUnknownExceptionHandler.HandleException(ex, True)
         End Try
@@ -183,6 +184,7 @@ GoNextDevice:
             'ensure we have connected to this site/system at some point - it we should be - at this point we are, so we will assume everything is OK
             If imsSystem.SystemSites.Count = 0 Then Return CommActionResult_e.ActionSuccess
 
+            Dim mySuccess As Boolean = True
             For i As Integer = 0 To imsSystem.SystemSites.Count - 1
                 'get the subnets that are set up for ACC com, and proceed
                 Dim imsSite As SiteBase = imsSystem.SystemSites(i)
@@ -192,7 +194,6 @@ GoNextDevice:
                     Dim siteComSettings As PortSettings = IMMSTools.GetACCSitePortSettings(imsSite)
                     acomAction.PortSettings = siteComSettings
                     'if success, Then...
-                    Dim mySuccess As Boolean = True
                     If _connect(siteComSettings, False) Then
                         If imsSite.SiteControllers.Count > 0 Then
                             For y As Integer = 0 To imsSite.SiteControllers.Count - 1
@@ -226,6 +227,7 @@ GoNextDevice:
                 End If
                 UpdateGUI("", CommMSGType_e.Clear_Message, Nothing, Nothing, False)
             Next
+            Return If(mySuccess, CommActionResult_e.ActionSuccess, CommActionResult_e.ActionFailed)
         Catch ex As Exception
             mUnknownExceptionHandler.HandleException(ex, True)
         End Try

@@ -626,7 +626,7 @@ Partial Public Class ACCComManager
                         UpdateGUI(strSyncCmdFinished, currentResult, tmpCommand.DevRef)
 
                     Case CommActionType_e.SendCustomManual
-                        currentResult = SendGlobals(tmpCommand, CType(tmpCommand.DevRef, SiteACC))
+                        currentResult = m_dlUploadComplete(tmpCommand)
                         UpdateGUI(strSyncCmdFinished, currentResult, tmpCommand.DevRef)
 
                     Case CommActionType_e.RetrieveAccessSecurityCode
@@ -745,7 +745,7 @@ Partial Public Class ACCComManager
                         currentResult = RetrieveZigBeeNetworkAddress(tmpCommand)
                         UpdateGUI(strSyncCmdFinished, currentResult)
 
-                    Case CommActionType_e.TurnEnableOnOfFCustomManualOverride
+                    Case CommActionType_e.TurnEnableOnOfFCustomManualOverride, CommActionType_e.SystemOnOff
                         If tmpCommand Is Nothing Then Exit Select
 
                         ' Without command data nothing is sent and currentResult is not

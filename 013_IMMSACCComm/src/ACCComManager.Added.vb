@@ -26,11 +26,15 @@ Partial Public Class ACCComManager
             Case CommActionType_e.SiteSeasonAdjust : result = PerformSeasonalAdjustmentAllControllers(cmd)
             Case CommActionType_e.SystemSeasonAjust : result = SendSeasonAdjust(cmd)
             Case CommActionType_e.SystemRainOff : result = SendRainOffDays(cmd)
-            Case CommActionType_e.SystemDateTime, CommActionType_e.SystemSynch : result = SendGlobalData(cmd)
+            Case CommActionType_e.SystemDateTime, CommActionType_e.SystemSynch, CommActionType_e.AutoSyncCheck : result = SendGlobalData(cmd)
+            Case CommActionType_e.AlarmSyncCheck : result = RetrieveModeAlarmsAllSites(cmd)
             Case CommActionType_e.SiteCommCheck : result = PerformSynchronization(cmd)
-            Case CommActionType_e.SiteCancelProgrammableOff : result = CancelProgrammableDaysOff(cmd)
+            Case CommActionType_e.SiteCancelProgrammableOff, CommActionType_e.SiteProgrammableOff : result = CancelProgrammableDaysOff(cmd)
+            Case CommActionType_e.SiteRainOff : result = CancelProgrammableDaysOff(cmd, CType(cmd.DevRef, SiteACC), CType(cmd.CmdData, RainOffDays).ACCProgrammableOffDays)
+            Case CommActionType_e.SiteOnOff : result = SiteOnOff(cmd, CType(cmd.DevRef, SiteACC), CType(cmd.CmdData, OnOffCommandData))
             Case CommActionType_e.ControllerClearDisplayMessages : result = ProcClearDisplay(cmd)
-            Case CommActionType_e.ControllerGetAlarmsAndStatus : result = ProcGetModeAlarms(cmd)
+            Case CommActionType_e.ControllerGetAlarmsAndStatus, CommActionType_e.ControllerGetCurrentFlow, CommActionType_e.ControllerComCheck : result = ProcGetModeAlarms(cmd)
+            Case CommActionType_e.ControllerStopStations, CommActionType_e.SystemStopStations : result = StopStations(cmd)
             Case CommActionType_e.GetNewClock : result = ProcGetNewClock(cmd)
             Case CommActionType_e.CMD_SEND_GLOBALS_ACC : result = ProcSendFPGlobals(cmd)
             Case CommActionType_e.CMD_PERFORM_IMMEDIATE_ACTION : result = PerformImmediateAction(cmd)
@@ -43,15 +47,71 @@ Partial Public Class ACCComManager
             Case CommActionType_e.ControllerRunProgram : result = ExecuteRunProgram(cmd)
             Case CommActionType_e.ControllerRunStation : result = ExecuteManualStationStart(cmd)
             Case CommActionType_e.ControllerStartCustomManual : result = ExecuteETCommander(cmd, True)
+            Case CommActionType_e.ControllerRunCustomManual : result = If(m_dlUploadComplete(cmd) = CommActionResult_e.Success, ExecuteETCommander(cmd, True), CommActionResult_e.Failed)
+            Case CommActionType_e.ControllerRetrieveCustomManual : result = ds(cmd, CType(CType(cmd.DevRef, CustomManual).Controller, ACCController), True)
             Case CommActionType_e.ControllerProgrammableOff : result = ACC_enableProgrammableOffDaysCommListener(cmd)
+            Case CommActionType_e.ControllerOnOff : result = ControllerOffDays(cmd, If(CType(cmd.CmdData, OnOffCommandData).IsOffCommand, CType(cmd.CmdData, OnOffCommandData).ACCProgOffDays, 0))
+            Case CommActionType_e.ControllerRainOff : result = ControllerOffDays(cmd, CType(cmd.CmdData, RainOffDays).ACCProgrammableOffDays)
             Case CommActionType_e.ControllerCancelProgrammableOff : result = AccCancelProgrammableDaysOffCommListener(cmd)
             Case CommActionType_e.ControllerPauseIrrigation : result = AccPauseIrrigationCommListener(cmd)
             Case CommActionType_e.ControllerCancelPauseIrrigation : result = AccMainCancelPICommListener(cmd)
-            Case CommActionType_e.DoUploadACCData : result = m_dlFacepackDownload(cmd)
+            Case CommActionType_e.DoUploadACCData, CommActionType_e.ControllerSendAllCustomManuals : result = m_dlFacepackDownload(cmd)
             Case CommActionType_e.ReturnAvailablePorts : result = If(GetValidPorts(cmd), CommActionResult_e.Success, CommActionResult_e.Failed)
             Case Else : Return False
         End Select
         Return True
+    End Function
+
+    ''' <summary>
+    ''' A site's on/off: on sends the globals to its controllers, off sets their programmed days
+    ''' off, as the system's on/off does for each ACC site.
+    ''' </summary>
+    Private Function SiteOnOff(ByVal cmd As CommAction, ByVal site As SiteACC, ByVal onOff As OnOffCommandData) As CommActionResult_e
+        If onOff.IsOffCommand Then Return CancelProgrammableDaysOff(cmd, site, onOff.ACCProgOffDays)
+        Return SendGlobals(cmd, site)
+    End Function
+
+    ''' <summary>
+    ''' A controller's days off (0 cancels them), sent as a programmable days off command.
+    ''' </summary>
+    Private Function ControllerOffDays(ByVal cmd As CommAction, ByVal days As Integer) As CommActionResult_e
+        Return ACC_enableProgrammableOffDaysCommListener(New CommAction With {.Action = cmd.Action, .DevRef = cmd.DevRef, .PortSettings = cmd.PortSettings, .CmdData = days})
+    End Function
+
+    ''' <summary>
+    ''' Stops irrigation on the command's controller, or on every controller of the system's ACC
+    ''' sites, over each site's port.
+    ''' </summary>
+    Private Function StopStations(ByVal cmd As CommAction) As CommActionResult_e
+        Dim controller As ACCController = TryCast(cmd.DevRef, ACCController)
+        Dim sites As IEnumerable = If(controller IsNot Nothing, New SiteBase() {controller.Site}, CType(cmd.DevRef, IMMSSystem).SystemSites)
+        Dim allStopped As Boolean = True
+        For Each site As SiteBase In sites
+            If Not TypeOf site Is SiteACC Then Continue For
+            Dim port As PortSettings = IMMSTools.GetACCSitePortSettings(site)
+            If _connect(port, False) Then
+                For Each acc As ACCController In site.SiteControllers
+                    If (controller Is Nothing OrElse acc Is controller) AndAlso IsValidSiteForUpload(acc) AndAlso Not ExecuteStopIrrigation(acc) Then allStopped = False
+                Next
+            Else
+                allStopped = False
+            End If
+            Disconnect(port)
+        Next
+        Return If(allStopped, CommActionResult_e.Success, CommActionResult_e.Failed)
+    End Function
+
+    ''' <summary>
+    ''' The alarm sync of the system: the mode alarms of every ACC site's controllers.
+    ''' </summary>
+    Private Function RetrieveModeAlarmsAllSites(ByVal cmd As CommAction) As CommActionResult_e
+        Dim result As CommActionResult_e = CommActionResult_e.Success
+        For Each site As SiteBase In CType(cmd.DevRef, IMMSSystem).SystemSites
+            If TypeOf site Is SiteACC AndAlso RetrieveModeAlarmsAllControllers(New CommAction With {.Action = cmd.Action, .DevRef = site, .PortSettings = IMMSTools.GetACCSitePortSettings(site)}) <> CommActionResult_e.Success Then
+                result = CommActionResult_e.Failed
+            End If
+        Next
+        Return result
     End Function
 
     ''' <summary>

@@ -941,7 +941,7 @@ Partial Public Class ctlSystemInformation
             Dim ports As New List(Of String)
             ports.Add("None")
 
-            Dim validPorts As ICollection = CType(CType(SystemData.ComMGR.ACCCommServer, IMMSACCComm.ACCComManager).AccCommServer.ValidPorts(CInt(e.Argument)), ICollection)
+            Dim validPorts As ICollection = CType(CType(SystemData.ComMGR.ACCCommServer, IMMSACCComm.ACCComManager).AccCommServer.FindValidPorts(CInt(e.Argument)), ICollection)
 
             ' The list is rebuilt as the localized none entry at index 0 followed by the scanned
             ' ports. An empty scan leaves only none.

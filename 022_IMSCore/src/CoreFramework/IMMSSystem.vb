@@ -381,7 +381,7 @@ Public Class IMMSSystem
             m_intHardwireTestAddress = value
         End Set
     End Property
-    Dim m_collLegacyCommReports As GenericCommManager.mdlDeclarations.CommTransmissionReports
+    Dim m_collLegacyCommReports As New GenericCommManager.mdlDeclarations.CommTransmissionReports
     Public Property LegacyCommReports() As GenericCommManager.mdlDeclarations.CommTransmissionReports
         Get
             Return m_collLegacyCommReports
@@ -390,7 +390,7 @@ Public Class IMMSSystem
             m_collLegacyCommReports = value
         End Set
     End Property
-    Dim m_collACCCommReports As GenericCommManager.mdlDeclarations.CommTransmissionReports
+    Dim m_collACCCommReports As New GenericCommManager.mdlDeclarations.CommTransmissionReports
     Public Property ACCCommReports() As GenericCommManager.mdlDeclarations.CommTransmissionReports
         Get
             Return m_collACCCommReports
@@ -400,7 +400,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Dim m_collMixedCommCommReports As GenericCommManager.mdlDeclarations.CommTransmissionReports
+    Dim m_collMixedCommCommReports As New GenericCommManager.mdlDeclarations.CommTransmissionReports
     Public Property MixedCommCommReports() As GenericCommManager.mdlDeclarations.CommTransmissionReports
         Get
             Return m_collMixedCommCommReports
