@@ -520,6 +520,12 @@ Partial Public Class frmMainGUI
             Dim runMnuItem As New MenuItem(I18n.GetString("MDLD_RUNPROG_398"))
 
             cmenu.MenuItems.Add(runMnuItem)
+            ' The click handler reads SelectedProgram only when the item is clicked, so it
+            ' runs the program whose menu was opened last. Both are set before the menu is shown,
+            ' since Show can return only after the click is handled. SelectedProgram is set even
+            ' when ProgramIndex falls outside 1 to 6 and no menu is shown.
+            SelectedProgram = program
+            AddHandler runMnuItem.Click, AddressOf OnProgramContextMenuClick
 
             ' Only indices 1 to 6 have a slot control; any other value shows no menu.
             Select Case program.ProgramIndex
@@ -537,12 +543,6 @@ Partial Public Class frmMainGUI
                     cmenu.Show(Me.CtlProgramming1.ctlSlot6, pnt)
 
             End Select
-
-            ' The click handler reads SelectedProgram only when the item is clicked, so it
-            ' runs the program whose menu was opened last. It is set even when ProgramIndex
-            ' falls outside 1 to 6 and no menu is shown.
-            SelectedProgram = program
-            AddHandler runMnuItem.Click, AddressOf OnProgramContextMenuClick
 
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)

@@ -900,49 +900,30 @@ Public Module IMMSEnums
         btnAddSensor
         btnAllMasterON
         btnAllMasterONSys
-        btnAllStop
-        btnAllStopACC
-        btnAllStopSys
         btnClearAllET_SiteHiFlowLock_SensorDeviceAlerts
         btnClearAllFaults
-        btnClearETFault
         btnClearETHiFlowMP
         btnClearSiteHiFlow
         btnClickDoorLatch
-        btnCntrlCommOnOff
-        btnCntrLockOffDays
-        btnCntrlOffDays
         btnCntrlProgAdvance
         btnCntrlReadCurrents
-        btnCntrlSeasonalAdjust
-        btnCntrReqTest
         btnCntrSetClockBy
-        btnCntrSetClockTo
         btnCntrVarySystemVoltage
         btnCommStat
         btnDiagFlow
         btnDiagnostic
-        btnDiagProgram
-        btnDiagStation
         btnEnableET
         btnEnableFlow
         btnEnablePressure
         btnEnableSensor
         btnFloMV
-        btnGoOut
-        btnGOut1
-        btnGOut2
-        btnGOut3
         btnHIstop
         btnImmediate
         btnMasterVOnOFF
-        btnPOut2
         btnPurgeSystem
-        btnReadFloMV
         btnResetPumpDelay
         btnRTuploadAll
         btnRTuploading
-        btnSeasonalAdjust
         btnSetAlert
         btnSetClock
         btnSetStartTime
@@ -950,8 +931,6 @@ Public Module IMMSEnums
         btnSiteClearFaults
         btnSiteLockOffDays
         btnSiteReadCurrents
-        btnSyncAddr
-        btnSynch
         BypassPoint
         Calculate_All
         Calibration
@@ -984,7 +963,6 @@ Public Module IMMSEnums
         PreExpertStationCmd
         PrintConfig
         ProgramValveCancel
-        Pump
         PumpStartCancel
         PumpStopCancel
         RainStatus
@@ -1032,6 +1010,27 @@ Public Module IMMSEnums
         AddStation = AddStations_e
         AlarmInfo = ViewAlarms
         Alarms = NavToAlarms_e
+        btnAllStop = CommSiteOnOff_e
+        btnAllStopACC = CommControllerStopStations_e
+        btnAllStopSys = CommSystemStopStations_e
+        btnClearETFault = CommControllerResetSensors_e
+        btnCntrlCommOnOff = CommControllerOnOff_e
+        btnCntrLockOffDays = WeatherSenDayOff
+        btnCntrlOffDays = CommControllerProgrammableOff_e
+        btnCntrlSeasonalAdjust = CommControllerSeasonAdjust_e
+        btnCntrReqTest = CommControllerCommCheck_e
+        btnCntrSetClockTo = CommControllerDateTime_e
+        btnDiagProgram = CommControllerRunProgram_e
+        btnDiagStation = CommControllerRunStation_e
+        btnGoOut = CommSiteRainOff_e
+        btnGOut1 = CommSystemRainOff_e
+        btnGOut2 = CommSiteProgrammableOff_e
+        btnGOut3 = CommSystemOnOff_e
+        btnPOut2 = CommSiteSeasonAdjust_e
+        btnReadFloMV = CommControllerGetCurrentFlow_e
+        btnSeasonalAdjust = CommSystemSeasonAdjust_e
+        btnSyncAddr = CommSystemSynch_e
+        btnSynch = CommAutoSync_e
         CancelControllerOffDays = CommControllerCancelProgrammableOff_e
         CancelPause = CommControllerCancelPauseMode_e
         Cancels = CommSiteCancelProgrammableOff_e
@@ -1066,6 +1065,7 @@ Public Module IMMSEnums
         ProgramDayOff = CommControllerProgrammableOff_e
         Programming = NavToScheduling
         ProgramRun = CommControllerRunProgram_e
+        Pump = CommSiteRainOff_e
         RainOff = CommSystemRainOff_e
         ResetSensors = CommControllerResetSensors_e
         RESPONSE_RUN_CUSTOM_MANUAL = CommControllerRunCustomManual_e
@@ -1088,7 +1088,7 @@ Public Module IMMSEnums
         SiteStopIrrigation = CommSiteStopIrrigation_e
         SiteStopStations = CommSiteStopIrrigation_e
         SiteSynchronize = CommSiteSynch_e
-        START_SYSTEM = CommSystemOnOff_e
+        START_SYSTEM = CommAutoSync_e
         StartCustomManual = CommControllerStartCustomManual_e
         StationRun = CommControllerRunStation_e
         [STOP] = CommControllerStopStations_e
