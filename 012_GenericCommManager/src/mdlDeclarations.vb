@@ -3731,15 +3731,12 @@ Public Module mdlDeclarations
         CheckRS485Integrity
         ClearHighFlowWarning
         ClearPumpMode
-        ClearSensorFault
         ClearSiteHiFlow
         ClearSystemFaults
         ClickDoorLatch
         CloseCom
-        CntrReqTest
         CntrSetClockBy
         CntrVarySystemVoltage
-        CntrlLockOffDays
         CntrlReadCurrents
         CommFailure
         CommandLine
@@ -3751,8 +3748,6 @@ Public Module mdlDeclarations
         CustomManualNotes
         DiagCommStat
         DiagFlow
-        DiagProgram
-        DiagStation
         DirectorLinkCheck
         DoClearACCDisplay
         DoSetAccControllerName
@@ -3781,7 +3776,6 @@ Public Module mdlDeclarations
         PetDog
         ReadAlarmHistory
         ReadData
-        ReadFlowPoint
         ReadSpecific
         ReconnectToSite
         RequestConnection
@@ -3834,9 +3828,7 @@ Public Module mdlDeclarations
         SiteReadCurrents
         SiteResetPumpDelay
         StartCycleSoak
-        StartStopAllACCFlow
         StartStopMasterValves
-        StopSystemFlow
         SyncError
         SyncStart
         TurnEnableOnOfFCustomManualOverride
@@ -3850,7 +3842,6 @@ Public Module mdlDeclarations
         ACC_T_GetAccVariableFlowTotals = SystemGetSelectiveFlowTotals
         AccDetailFlow = ControllerGetFlowDetailData
         AccGetAlarmAndStatus = ControllerGetAlarmsAndStatus
-        AllStop = SystemStopStations
         AutoSyncSystem = AutoSyncCheck
         CIAct_RetrieveAllControllers = SystemRetrieveAll
         CIAct_RetrieveControllersAtSite = SiteRetrieveAll
@@ -3930,6 +3921,15 @@ Public Module mdlDeclarations
         SystemSeasonalAdjust = SystemSeasonAjust
         TestPort = CommPortTest
         UpdateController = ControllerConfigure
+        AllStop = SiteOnOff
+        ClearSensorFault = ControllerResetSensors
+        CntrlLockOffDays = ControllerProgrammableOff
+        CntrReqTest = ControllerComCheck
+        DiagProgram = ControllerRunProgram
+        DiagStation = ControllerRunStation
+        ReadFlowPoint = ControllerGetCurrentFlow
+        StartStopAllACCFlow = ControllerStopStations
+        StopSystemFlow = SystemStopStations
 
     End Enum
 
