@@ -131,8 +131,10 @@ Public Module GUICommCommands
                     CmdAction.Action = CommActionType_e.CntrlOffDays
                     CmdAction.DevType = DeviceType_e.Conventional
                     CmdAction.DevRef = cmdrTN.IMMSItem
-                    Dim Site As SiteBase = CType(CmdAction.DevRef, BController).Site
-                    CmdAction.PortSettings = GetPortSettings(Site)
+                    ' The menus offer these off days on ACC controllers as well: they go to the ACC
+                    ' manager over their site's port, as the lock-off-days case below sends them.
+                    If TypeOf (cmdrTN.IMMSItem) Is ACCController Then CmdAction.DevType = DeviceType_e.ACC
+                    CmdAction.PortSettings = GetPortSettings(CType(CmdAction.DevRef, ControllerBase).Site)
                     CmdAction.CmdData = setoffdays.DaysOFF
                     priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                     priam.ComMGR.ExecuteCommCommand()

@@ -260,7 +260,7 @@ Partial Public Class ctlACCFlowSummaryReport
                 objFlowTotalsParams.Categories = GetFilters()
                 objFlowTotalsParams.AddRange(objSelectedControllers)
                 objFlowTotalsCommand.CmdData = objFlowTotalsParams
-                objFlowTotalsCommand.DevType = DeviceType_e.Site
+                objFlowTotalsCommand.DevType = DeviceType_e.System
                 objFlowTotalsCommand.ISACCOnly = True
                 ' The command has to be the active command before ExecuteCommCommand runs, because
                 ' it is given no argument.

@@ -576,7 +576,7 @@ CreateDataRow:
         Try
             Dim cmd As New CommAction
             cmd = New CommAction
-            cmd.DevType = DeviceType_e.Controller
+            cmd.DevType = DeviceType_e.ACC
             cmd.Action = CommActionType_e.AccDetailFlow
             cmd.DevRef = _currentSelectedController
             cmd.CmdData = arg

@@ -686,7 +686,7 @@ Public Class ctlControllerGlobals
             If TypeOf Me.Controller Is ACCController Then
                 Dim ca As New GenericCommManager.mdlDeclarations.CommAction
                 ca.DevRef = Me.Controller
-                ca.DevType = GenericCommManager.mdlDeclarations.DeviceType_e.Controller
+                ca.DevType = GenericCommManager.mdlDeclarations.DeviceType_e.ACC
                 ca.Action = CommActionType_e.GetControllerStatus 'actually, just get device status
                 ' ActiveCommand must be set before ExecuteCommCommand, which runs the command held
                 ' there.
@@ -704,7 +704,7 @@ Public Class ctlControllerGlobals
             If (TypeOf Me.Controller Is ACCController) = True Then
                 Dim ca As New GenericCommManager.mdlDeclarations.CommAction
                 ca.DevRef = Me.Controller
-                ca.DevType = DeviceType_e.Controller
+                ca.DevType = DeviceType_e.ACC
                 ca.Action = CommActionType_e.ResetSyncFlag
                 ' Unlike the status request, the reset command carries the controller's port
                 ' settings.

@@ -42,7 +42,7 @@ Partial Public Class ctlControllerSettings
             Dim currentCommand As New CommAction
             currentCommand.SwitchToHomeScreen = False
             currentCommand.DevRef = Controller
-            currentCommand.DevType = DeviceType_e.Controller
+            currentCommand.DevType = DeviceType_e.ACC
             currentCommand.Action = CommActionType_e.CommCheck
 
             currentCommand.PortSettings = IMMSTools.GetACCSitePortSettings(Controller)

@@ -255,7 +255,7 @@ Partial Public Class ctlControllerSettings
             Dim ca As CommAction
             ca = New CommAction
             ca.DevRef = Controller
-            ca.DevType = DeviceType_e.CONTROLLER
+            ca.DevType = DeviceType_e.ACC
             ca.Action = CommActionType_e.SET_CONTROLLER_ETSOURCESENSOR_MODE
             Controller.Site.System.ComMGR.ActiveCommand = ca
             Controller.Site.System.ComMGR.ExecuteCommCommand()
@@ -283,7 +283,7 @@ Partial Public Class ctlControllerSettings
             Dim ca As CommAction
             ca = New CommAction
             ca.DevRef = Controller
-            ca.DevType = DeviceType_e.CONTROLLER
+            ca.DevType = DeviceType_e.ACC
             Using f As New frmETSensorUsage
                 f.InitialValue = Controller.IsETConnected
                 Dim dr As DialogResult = f.ShowDialog

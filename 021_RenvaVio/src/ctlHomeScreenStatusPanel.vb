@@ -549,14 +549,13 @@ Public Class ctlHomeScreenStatusPanel
                 If TypeOf Me.SelectedObject Is IMSCore.CoreFramework.IMMSSystem Then
                     .DevType = DeviceType_e.SystemType
                     .Action = CommActionType_e.SYSTEMSYNC
-                    ' ISACCOnly is set only for the system-wide sync.
-                    .ISACCOnly = True
 
                     SystemObject.ComMGR.ActiveCommand = tmpAction
                     SystemObject.ComMGR.ExecuteCommCommand()
                 ElseIf TypeOf Me.SelectedObject Is IMSCore.CoreFramework.SiteACC Then
                     .DevType = DeviceType_e.ACCSITETYPE
                     .Action = CommActionType_e.ACCSITESYNC
+                    .PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Me.SelectedObject)
 
                     SystemObject.ComMGR.ActiveCommand = tmpAction
                     SystemObject.ComMGR.ExecuteCommCommand()
@@ -568,6 +567,7 @@ Public Class ctlHomeScreenStatusPanel
                     tmpSavedSel = Me.SelectedObject
                     .DevType = DeviceType_e.ACCCONTROLLER
                     .Action = CommActionType_e.CONTROLLERSYNC
+                    .PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Me.SelectedObject)
 
                     SystemObject.ComMGR.ActiveCommand = tmpAction
                     SystemObject.ComMGR.ExecuteCommCommand()

@@ -551,7 +551,7 @@ Public Class ctlProgramHeader
 
                 Dim CommAC As New CommAction
                 CommAC.DevRef = Controller
-                CommAC.DevType = DeviceType_e.Controller
+                CommAC.DevType = DeviceType_e.ACC
 
                 CommAC.Action = CommActionType_e.GET_MODE_SSG_STATES
                 ' The command must be set as ActiveCommand before ExecuteCommCommand runs it.
