@@ -476,6 +476,65 @@ Public Module GUICommCommands
                     priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                     priam.ComMGR.ExecuteCommCommand()
 
+                Case IMMSEnums.IMMSMenuCommand_e.CommControllerSynch_e, IMMSEnums.IMMSMenuCommand_e.CommControllerClearDisplayMessages_e, _
+                     IMMSEnums.IMMSMenuCommand_e.CommControllerSetPauseMode_e, IMMSEnums.IMMSMenuCommand_e.CommControllerCancelPauseMode_e, _
+                     IMMSEnums.IMMSMenuCommand_e.CommControllerCancelProgrammableOff_e, IMMSEnums.IMMSMenuCommand_e.CommControllerRepair_e, _
+                     IMMSEnums.IMMSMenuCommand_e.CommControllerConfigure_e, IMMSEnums.IMMSMenuCommand_e.CommControllerConfigureFlowSensor_e, _
+                     IMMSEnums.IMMSMenuCommand_e.CommControllerRetrieveETandRainAccumulations, IMMSEnums.IMMSMenuCommand_e.CommControllerRainOff_e
+                    ' This version's controller commands from the menus, map and settings screens:
+                    ' each sends the controller action of its name.
+                    CmdAction = New CommAction
+                    Select Case imscmd.Command
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSynch_e : CmdAction.Action = CommActionType_e.ControllerSynch
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerClearDisplayMessages_e : CmdAction.Action = CommActionType_e.ControllerClearDisplayMessages
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSetPauseMode_e : CmdAction.Action = CommActionType_e.ControllerPauseIrrigation
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerCancelPauseMode_e : CmdAction.Action = CommActionType_e.ControllerCancelPauseIrrigation
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerCancelProgrammableOff_e : CmdAction.Action = CommActionType_e.ControllerCancelProgrammableOff
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRepair_e : CmdAction.Action = CommActionType_e.ControllerRepair
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerConfigure_e : CmdAction.Action = CommActionType_e.ControllerConfigure
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerConfigureFlowSensor_e : CmdAction.Action = CommActionType_e.ControllerConfigureFlowSensor
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRetrieveETandRainAccumulations : CmdAction.Action = CommActionType_e.ControllerGetETandRainAccumulation
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRainOff_e : CmdAction.Action = CommActionType_e.ControllerRainOff
+                    End Select
+                    CmdAction.DevRef = cmdrTN.IMMSItem
+                    If TypeOf (cmdrTN.IMMSItem) Is ACCController Then
+                        CmdAction.DevType = DeviceType_e.ACC
+                    Else
+                        CmdAction.DevType = DeviceType_e.Conventional
+                    End If
+                    CmdAction.PortSettings = GetPortSettings(CType(CmdAction.DevRef, ControllerBase).Site)
+                    ' Rain off asks for its days first, as the site and system rain off do.
+                    If CmdAction.Action = CommActionType_e.ControllerRainOff Then
+                        Dim rainOff As New frmRainOffDays
+                        rainOff.StartPosition = FormStartPosition.CenterScreen
+                        rainOff.CommandObject = CType(CmdAction.DevRef, ISystemDevice)
+                        If rainOff.ShowDialog() <> Windows.Forms.DialogResult.OK Then GoTo Exit_Sub
+                        CmdAction.CmdData = rainOff.RainOffDays
+                    End If
+                    priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
+                    priam.ComMGR.ExecuteCommCommand()
+
+                Case IMMSEnums.IMMSMenuCommand_e.CommControllerRunCustomManual_e, IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManual_e, _
+                     IMMSEnums.IMMSMenuCommand_e.CommControllerStartCustomManual_e, IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManuals_e
+                    ' The custom manual screen's commands carry their manual, or to send them all
+                    ' the ACC controller, in ObjectRef; no tree node comes with them.
+                    CmdAction = New CommAction
+                    Select Case imscmd.Command
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRunCustomManual_e : CmdAction.Action = CommActionType_e.ControllerRunCustomManual
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManual_e : CmdAction.Action = CommActionType_e.ControllerSendCustomManual
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerStartCustomManual_e : CmdAction.Action = CommActionType_e.ControllerStartCustomManual
+                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManuals_e : CmdAction.Action = CommActionType_e.ControllerSendAllCustomManuals
+                    End Select
+                    CmdAction.DevRef = imscmd.ObjectRef
+                    CmdAction.DevType = DeviceType_e.ACC
+                    If TypeOf imscmd.ObjectRef Is CustomManual Then
+                        CmdAction.PortSettings = GetACCSitePortSettings(CType(imscmd.ObjectRef, CustomManual).Controller)
+                    Else
+                        CmdAction.PortSettings = GetACCSitePortSettings(imscmd.ObjectRef)
+                    End If
+                    priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
+                    priam.ComMGR.ExecuteCommCommand()
+
                 Case IMMSEnums.IMMSMenuCommand_e.btnShowFlowPoints
 
                     Using dlgshowFlow As New frmDisplayedFlowPoints()
@@ -694,6 +753,29 @@ Exit_Sub:
 
                 Case IMMSEnums.IMMSMenuCommand_e.btnMasterVOnOFF
 
+                Case IMMSEnums.IMMSMenuCommand_e.CommSiteDateTime_e, IMMSEnums.IMMSMenuCommand_e.CommSiteCommCheck_e, _
+                     IMMSEnums.IMMSMenuCommand_e.CommSiteCancelProgrammableOff_e, IMMSEnums.IMMSMenuCommand_e.CommSiteStopIrrigation_e, _
+                     IMMSEnums.IMMSMenuCommand_e.CommSiteSynch_e
+                    ' This version's site commands from the menus: each sends the site action of
+                    ' its name.
+                    CmdAction = New CommAction
+                    Select Case imscmd.Command
+                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteDateTime_e : CmdAction.Action = CommActionType_e.SiteDatetime
+                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteCommCheck_e : CmdAction.Action = CommActionType_e.SiteCommCheck
+                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteCancelProgrammableOff_e : CmdAction.Action = CommActionType_e.SiteCancelProgrammableOff
+                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteStopIrrigation_e : CmdAction.Action = CommActionType_e.SiteStopIrrigation
+                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteSynch_e : CmdAction.Action = CommActionType_e.SiteSynch
+                    End Select
+                    CmdAction.DevRef = cmdrTN.IMMSItem
+                    If TypeOf (cmdrTN.IMMSItem) Is SiteACC Then
+                        CmdAction.DevType = DeviceType_e.SiteACC
+                    Else
+                        CmdAction.DevType = DeviceType_e.SiteConventional
+                    End If
+                    CmdAction.PortSettings = GetPortSettings(CmdAction.DevRef)
+                    priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
+                    priam.ComMGR.ExecuteCommCommand()
+
             End Select
 
         Catch ex As Exception
@@ -810,6 +892,17 @@ Exit_Sub:
                     ' control all master valves on
                     CmdAction = New CommAction
                     CmdAction.Action = CommActionType_e.SystemMVOnOff
+                    If cmdrTN.IMMSItem Is Nothing OrElse Not TypeOf (cmdrTN.IMMSItem) Is IMMSSystem Then
+                        Exit Sub
+                    End If
+                    CmdAction.DevRef = cmdrTN.IMMSItem
+                    CmdAction.DevType = DeviceType_e.System
+                    priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
+                    priam.ComMGR.ExecuteCommCommand()
+
+                Case IMMSEnums.IMMSMenuCommand_e.CommSystemDateTime_e
+                    CmdAction = New CommAction
+                    CmdAction.Action = CommActionType_e.SystemDateTime
                     If cmdrTN.IMMSItem Is Nothing OrElse Not TypeOf (cmdrTN.IMMSItem) Is IMMSSystem Then
                         Exit Sub
                     End If

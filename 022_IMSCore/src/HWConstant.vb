@@ -896,7 +896,6 @@ Public Module IMMSEnums
         AddEquipment
         [Advance]
         AWT
-        Breikeeper
         btnAddSensor
         btnAllMasterON
         btnAllMasterONSys
@@ -976,7 +975,6 @@ Public Module IMMSEnums
         ReadStatus
         ReadWhoHasSWFW
         RepeatLastCommand
-        RESPONSE_RUN_CUSTOM_RESPONSE
         RestoreTraffic
         RetrieveHistoricalAlarms
         RetrieveHistoricalData
@@ -999,7 +997,6 @@ Public Module IMMSEnums
         ViewSettings
         WaterBudget
         WeatherSenDayOff
-        WeatherSenDayOn
         ' Other spellings the other parts use for the same values
         ACC_FLOW_SENSOR_CONFIG = CommControllerConfigureFlowSensor_e
         Add_Controller = AddController_e
@@ -1010,6 +1007,7 @@ Public Module IMMSEnums
         AddStation = AddStations_e
         AlarmInfo = ViewAlarms
         Alarms = NavToAlarms_e
+        Breikeeper = CommSiteCommCheck_e
         btnAllStop = CommSiteOnOff_e
         btnAllStopACC = CommControllerStopStations_e
         btnAllStopSys = CommSystemStopStations_e
@@ -1068,7 +1066,8 @@ Public Module IMMSEnums
         Pump = CommSiteRainOff_e
         RainOff = CommSystemRainOff_e
         ResetSensors = CommControllerResetSensors_e
-        RESPONSE_RUN_CUSTOM_MANUAL = CommControllerRunCustomManual_e
+        RESPONSE_RUN_CUSTOM_MANUAL = CommControllerSendCustomManuals_e
+        RESPONSE_RUN_CUSTOM_RESPONSE = CommControllerRunCustomManual_e
         RESPONSE_RUN_PROGRAM = CommControllerRunProgram_e
         RESPONSE_SEND_CUSTOM_MANUAL = CommControllerSendCustomManual_e
         ResumeIrrigation = CommControllerCancelPauseMode_e
@@ -1103,6 +1102,7 @@ Public Module IMMSEnums
         SystemSynchronize = CommSystemSynch_e
         ViewOverview = NavToOverview_e
         ViewPrograms = NavToScheduling
+        WeatherSenDayOn = CommControllerCancelProgrammableOff_e
     End Enum
 
     'retrieve station/SSG control mode

@@ -632,7 +632,7 @@ Module CommandHandlers
                      IMMSMenuCommand_e.DisplayRationData, IMMSMenuCommand_e.FlowCmd, IMMSMenuCommand_e.ReadStatus, IMMSMenuCommand_e.ReadStationTiming, IMMSMenuCommand_e.ReadDynamicStatus2, IMMSMenuCommand_e.RetrieveHistoricalData, _
                      IMMSMenuCommand_e.RetrieveHistoricalData_FirstPass, IMMSMenuCommand_e.RetrieveHistoricalData_SecondPass, IMMSMenuCommand_e.RetrieveHistoricalAlarms, IMMSMenuCommand_e.RetrieveHistoricalEventData, IMMSMenuCommand_e.ReadSiteFlow, IMMSMenuCommand_e.BypassPoint, _
                      IMMSMenuCommand_e.ClearField, IMMSMenuCommand_e.CommSystemDateTime_e To IMMSMenuCommand_e.CommControllerRetrieveAll, IMMSMenuCommand_e.CommControllerSendCustomManuals_e, _
-                     IMMSMenuCommand_e.CommAutoSync_e, IMMSMenuCommand_e.Breikeeper, IMMSMenuCommand_e.NOTMaster, IMMSMenuCommand_e.WeatherSenDayOff, IMMSMenuCommand_e.WeatherSenDayOn, IMMSMenuCommand_e.RESPONSE_RUN_CUSTOM_RESPONSE
+                     IMMSMenuCommand_e.CommAutoSync_e, IMMSMenuCommand_e.WeatherSenDayOff
                     ' communication command
                 Case Else
                     result = False
