@@ -139,7 +139,8 @@ Public Class ctlcustomManualRules
     End Sub
 
 
-    Private Sub CtlCustomManual_StartCustomManual(ByVal cm As IMSCore.CoreFramework.CustomManual) Handles CtlCustomManual1.StartCustomManual
+    Private Sub CtlCustomManual_StartCustomManual(ByVal cm As IMSCore.CoreFramework.CustomManual) Handles CtlCustomManual1.StartCustomManual, _
+        CtlCustomManual2.StartCustomManual, CtlCustomManual3.StartCustomManual, CtlCustomManual4.StartCustomManual
         Try
             RaiseEvent StartCustomManual(cm)
         Catch thisException As Exception
