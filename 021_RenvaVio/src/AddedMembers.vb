@@ -48,7 +48,7 @@ End Class
 Partial Class ctlHomeScreen
     ''' <summary>
     ''' A right click on a site or controller row selects it and asks the host for that item's menu
-    ''' at the pointer.
+    ''' at the pointer; on the row's alarm count (fourth column) for its alarm menu.
     ''' </summary>
     Private Sub lstItems_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         Try
@@ -60,7 +60,10 @@ Partial Class ctlHomeScreen
             cmd.IMMSItem = CType(item.Tag, ControllerEmulation.SharedLib.IIMMSCommander)
             Dim type As IMSCore.IMMSEnums.IMMSCommandType_e = If(TypeOf item.Tag Is IMSCore.CoreFramework.ControllerBase, _
                 IMSCore.IMMSEnums.IMMSCommandType_e.ControllerType, IMSCore.IMMSEnums.IMMSCommandType_e.SiteType)
-            RaiseEvent GeneratePopMenu(type, cmd, lstItems.PointToScreen(e.Location), IMSCore.IMMSEnums.MenuType_e.standard)
+            Dim cell As ListViewItem.ListViewSubItem = item.GetSubItemAt(e.X, e.Y)
+            Dim menu As IMSCore.IMMSEnums.MenuType_e = If(cell IsNot Nothing AndAlso item.SubItems.IndexOf(cell) = 3 AndAlso cell.Text <> "", _
+                IMSCore.IMMSEnums.MenuType_e.SiteOrControllerAlarm, IMSCore.IMMSEnums.MenuType_e.standard)
+            RaiseEvent GeneratePopMenu(type, cmd, lstItems.PointToScreen(e.Location), menu)
         Catch ex As Exception
             mHandler.HandleException(ex, True)
         End Try

@@ -492,9 +492,9 @@ Public Module IMMSEnums
         alarm
         verification
         ' Other spellings the other parts use for the same values
-        FolderMenu = none
+        FolderMenu = standard
         IMMSItem = standard
-        ItemMenu = standard
+        ItemMenu = alarm
         ItemMenuHome = standard
         RequestReport = verification
         SiteOrControllerAlarm = alarm
@@ -1030,8 +1030,8 @@ Public Module IMMSEnums
         AddController = AddController_e
         AddSite = AddSite_e
         AddStation = AddStations_e
-        AlarmInfo = ViewAlarms
-        Alarms = NavToAlarms_e
+        AlarmInfo = AcknowledgeAlarm
+        Alarms = ViewAlarms
         CancelControllerOffDays = CommControllerCancelProgrammableOff_e
         CancelPause = CommControllerCancelPauseMode_e
         Cancels = CommSiteCancelProgrammableOff_e
@@ -1039,7 +1039,7 @@ Public Module IMMSEnums
         ClearAlarm = ClearAlarms
         ClearMessages = CommControllerClearDisplayMessages_e
         CommCheck = CommControllerCommCheck_e
-        Configuration = NavToConfigureHardware
+        Configuration = ViewSettings
         ControllerEntityEditor = CommControllerOnOff_e
         ControllerETRain = CommControllerRetrieveETandRainAccumulations
         ControllerOffDays = CommControllerProgrammableOff_e
