@@ -9,8 +9,6 @@ Public Module mdlApplicationFeatures
         eNormalUser
         eProgramUser
         eAdminUser
-        AccessUser_e
-        CommissionUser_e
         Developer
         Etech
         LimitedFunctionalityUser
@@ -19,10 +17,12 @@ Public Module mdlApplicationFeatures
         PostRetrievalUser
         ReadOnlyUser
         ' Other spellings the other parts use for the same values
+        AccessUser_e = eAdminUser
         Administrator = eAdminUser
+        CommissionUser_e = eProgramUser
         Normal = eNormalUser
         ProgramUser = eProgramUser
-        User = eNormalUser
+        User = eProgramUser
         VIEW_ONLY = ReadOnlyUser
         clsImmsAdministrator = eAdminUser
         clsImmsUser = eProgramUser

@@ -44,11 +44,12 @@ Public Class frmLoginMonsta
 #Region "Methods"
     ''' <summary>
     ''' Shows the login dialog for an administrator or a program user; validateOldPassword says
-    ''' whether the old password must be given.
+    ''' whether the password given is checked against the stored ones (a login) rather than
+    ''' set as a new one with its retype.
     ''' </summary>
     Public Overloads Function ShowDialog(ByVal isAdministrator As Boolean, ByVal validateOldPassword As Boolean) As DialogResult
         me_UserType = If(isAdministrator, EnumUserType.clsImmsAdministrator, EnumUserType.clsImmsUser)
-        mb_validateOldPassword = validateOldPassword
+        mb_DisplayResetPasswords = validateOldPassword
         mss_DefaultSize = Me.Size
         LoadPasswordHintCheckbox()
         Return Me.ShowDialog()
