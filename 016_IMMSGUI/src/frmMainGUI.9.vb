@@ -734,7 +734,7 @@ Partial Public Class frmMainGUI
         Try
             ' Commands not listed here are ignored.
             Select Case cmnd.Command
-                Case IMMSEnums.IMMSMenuCommand_e.Add_, IMMSEnums.IMMSMenuCommand_e.Delete
+                Case IMMSEnums.IMMSMenuCommand_e.Add_, IMMSEnums.IMMSMenuCommand_e.Delete, IMMSEnums.IMMSMenuCommand_e.Add_Controller, IMMSEnums.IMMSMenuCommand_e.Add_Station
                     ltvLeftTree.System_IMMS = _Priam
 
                 Case IMMSEnums.IMMSMenuCommand_e.Delete_Controller
@@ -752,6 +752,7 @@ Partial Public Class frmMainGUI
                     'need to recalc the total
                     CtlProgramming1.Populate(ctlProgramming.PopulateOptions_e.All)
                     ctlSelectedObjectContainer1.Populate()
+                    If cmnd.Command = IMMSEnums.IMMSMenuCommand_e.Delete_Site Then ltvLeftTree.System_IMMS = _Priam
 
             End Select
         Catch ex As Exception
