@@ -734,7 +734,7 @@ Partial Public Class frmMainGUI
         Try
             ' Commands not listed here are ignored.
             Select Case cmnd.Command
-                Case IMMSEnums.IMMSMenuCommand_e.Add_, IMMSEnums.IMMSMenuCommand_e.Delete, IMMSEnums.IMMSMenuCommand_e.Add_Controller, IMMSEnums.IMMSMenuCommand_e.Add_Station
+                Case IMMSEnums.IMMSMenuCommand_e.Add_, IMMSEnums.IMMSMenuCommand_e.Delete, IMMSEnums.IMMSMenuCommand_e.Add_Controller
                     ltvLeftTree.System_IMMS = _Priam
 
                 Case IMMSEnums.IMMSMenuCommand_e.Delete_Controller
