@@ -27,6 +27,8 @@ Partial Class ctlControllerSettings
             ' point.
             SetDefaultSettings()
             InitFonts()
+            AddHandler CtlPMVSettings1.cboPMV1.SelectionChangeCommitted, AddressOf PMVSettingCommitted
+            AddHandler CtlPMVSettings1.cboPMV2.SelectionChangeCommitted, AddressOf PMVSettingCommitted
 
             ' The inner Try is reached only if SetDefaultSettings and InitFonts both succeed. A
             ' failure in either one skips the styling and coloring below.

@@ -320,6 +320,8 @@ Partial Public Class ctlControllerSettings
     Private Sub btnReset_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnReset.Click
         Try
             ResetContactInfo()
+            ' The host sends the reset lines to the controller.
+            If TypeOf Controller Is ACCController Then RaiseEvent SetContactInfo(Me, Controller)
         Catch ex As Exception
             exceptionHandler.HandleException(ex, True)
         End Try

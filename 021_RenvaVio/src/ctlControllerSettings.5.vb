@@ -308,6 +308,7 @@ Partial Public Class ctlControllerSettings
                                 End If
                             Next
                             Controller.CallForRefreshGUI()
+                            RaiseEvent ControllerSettingsDataChanged()
                         Else
                             ' Puts back the type captured in the MouseDown handler, so the combo
                             ' again matches the controller after the user declines.
@@ -339,6 +340,7 @@ Partial Public Class ctlControllerSettings
                             Controller.ControllerAddress = curAddress
                             cboAddresses.Text = CStr(curAddress)
                             Controller.CallForRefreshGUI()
+                            RaiseEvent ControllerSettingsDataChanged()
                         Else
                             cboType.Text = oldControllerType
                         End If
@@ -485,6 +487,8 @@ Partial Public Class ctlControllerSettings
             Controller.CallForRefreshGUI()
 
             bUpdatingController = False
+            ' The programming screens show the new station count.
+            RaiseEvent RefreshProgrammingScreen()
 
         Catch ex As Exception
             controllerUnexpectedExceptionHandler.HandleException(ex, True)

@@ -416,6 +416,24 @@ Partial Public Class ctlControllerSettings
         End Select
     End Function
 
+    ''' <summary>
+    ''' A setting the user picks for pump/master valve 1 or 2 in the pump box goes to the host as
+    ''' PumpMasterValveData1Changed or 2Changed. Only ACC controllers have these valves.
+    ''' </summary>
+    Private Sub PMVSettingCommitted(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Dim cbo As ComboBox = CType(sender, ComboBox)
+            If Not TypeOf Controller Is ACCController OrElse cbo.SelectedItem Is Nothing Then Exit Sub
+            Dim setting As ACCPMVSettingType_e = If(I18n.GetString("CTLP_NORMALL_1576") = cbo.SelectedItem.ToString(), ACCPMVSettingType_e.Normally_On, ACCPMVSettingType_e.Normally_Closed)
+            If cbo Is CtlPMVSettings1.cboPMV1 Then
+                RaiseEvent PumpMasterValveData1Changed(setting)
+            Else
+                RaiseEvent PumpMasterValveData2Changed(setting)
+            End If
+        Catch ex As Exception
+            _handler.HandleException(ex, True)
+        End Try
+    End Sub
 
 #End Region
 
