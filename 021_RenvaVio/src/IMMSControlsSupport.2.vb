@@ -20,10 +20,10 @@ Partial Public Module IMMSControlsSupport
         Next
     End Sub
 
-    ''' <summary>Centres each label of a panel across the panel's width.</summary>
+    ''' <summary>Centres the text of each label of a panel in the label, which stays where the layout put it.</summary>
     Public Sub CenterLabel(ByVal container As Control)
         For Each c As Control In container.Controls
-            If TypeOf c Is Label Then c.Left = Math.Max(0, (container.ClientSize.Width - c.Width) \ 2)
+            If TypeOf c Is Label Then DirectCast(c, Label).TextAlign = ContentAlignment.MiddleCenter
         Next
     End Sub
 
