@@ -104,10 +104,12 @@ NextSCNode:
 
         Dim itemCount As Int32
 
+        ' Neither command is used; under Mono an OleDbCommand throws from its finalizer and ends
+        ' the program, so none is made.
         Dim TotalCommand As OleDb.OleDbCommand
-        TotalCommand = New OleDb.OleDbCommand()
+        TotalCommand = Nothing
         Dim selectionCommand As OleDb.OleDbCommand
-        selectionCommand = New OleDb.OleDbCommand()
+        selectionCommand = Nothing
         Dim strCommand(9) As Object
         Dim strIrrigated As String
         Dim strValues As String
@@ -217,8 +219,8 @@ NextSCNode:
                 End Try
                 ' The dialog gets the system object before it opens and is shown only after all
                 ' rows are written.
-                bqd.SystemObj = m_IMMSSystem
-                bqd.ShowDialog()
+                m_frmReport.SystemObj = m_IMMSSystem
+                m_frmReport.ShowDialog()
             End If
         Catch Exc As Exception
             bpg.HandleException(Exc, True)

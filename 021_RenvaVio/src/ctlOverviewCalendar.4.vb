@@ -20,7 +20,7 @@ Partial Public Class ctlOverviewCalendar
 #Region " Class Variables "
 
     'Overview screen Calendar Control 
-    Private bps As Boolean
+    Private bps As Boolean = True
 
 
 #End Region

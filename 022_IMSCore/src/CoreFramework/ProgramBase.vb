@@ -37,7 +37,7 @@ Namespace CoreFramework
         Private myTempRuntimes As Runtimes
         Private myModifiedFlag As Boolean
         Private myProgramStartTimes As StartTimes 'sets ON/OFF of backbone
-        Private mySTPB As StartTimeProgramBands 'sets ON/OFF of program contained in SP
+        Private mySTPB As New StartTimeProgramBands 'sets ON/OFF of program contained in SP
         '6/17/2012 Case 794
         Private mystartPoint As IStationDevice
         Protected myTotalProgramRuntimePerProgram As Integer 'used for AllStation Timer

@@ -351,13 +351,13 @@ Namespace IMMSSQLDBAccess
                     sCmd.Parameters.Add(sParamCtrlID)
 
                     Dim sParamDateStart As New SqlClient.SqlParameter("@DateStart", SqlDbType.DateTime)
-                    ' Both bounds are cut to midnight. An end value of 18:00 is sent as 00:00 on
-                    ' the same day.
+                    ' The start is cut to midnight; the end is sent with its time, so an end of
+                    ' 23:59:59 takes in the whole day.
                     sParamDateStart.Value = dtStart.Date
                     sCmd.Parameters.Add(sParamDateStart)
 
                     Dim sParamDateEnd As New SqlClient.SqlParameter("@DateEnd", SqlDbType.DateTime)
-                    sParamDateEnd.Value = dtEnd.Date
+                    sParamDateEnd.Value = dtEnd
                     sCmd.Parameters.Add(sParamDateEnd)
 
                     ' fillAlarms closes this reader once every row has been read.
