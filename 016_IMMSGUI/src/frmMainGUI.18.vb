@@ -370,7 +370,7 @@ Partial Public Class frmMainGUI
 
 
     Private WithEvents ActiveController As ControllerBase
-    Private Sub MoveMapContainer(ByVal _device As ISystemDevice)
+    Private Sub MoveMapContainer(ByVal _device As ISystemDevice) Handles _Priam.SelectionChanged
 
         Try
             'The logic here is that the map view can be shared by all controller level tabs

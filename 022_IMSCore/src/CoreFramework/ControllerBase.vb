@@ -33,7 +33,7 @@ Namespace CoreFramework
 
         Protected m_objMapTreeNode As TreeNode
         Protected m_objLinkTag As Object
-        Protected m_colGraphicObjectRefs As SMKeyedGraphicItemsCollection
+        Protected m_colGraphicObjectRefs As New SMKeyedGraphicItemsCollection
         Protected m_blnLinkUpdated As Boolean
 
         Private m_objMapReference As SMMapReference

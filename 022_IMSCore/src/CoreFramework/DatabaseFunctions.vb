@@ -51,6 +51,7 @@ Public Module DatabaseFunctions
                 settingsObj.SyncIntervalFactor = priam.SyncIntervalFactor
                 settingsObj.ControllerAddress = priam.ACCHardwireTestAddress
                 settingsObj.ACCFlowDetailDays = ApplicationFeaturesManager.ACCFlowDetailDays
+                settingsObj.GraphicsEnabled = ApplicationFeaturesManager.GraphicsEnabled
                 writer.Serialize(xmlStream, settingsObj)
                 xmlStream.Flush()
                 xmlStream.Close()

@@ -995,7 +995,7 @@ Public MustInherit Class SiteBase
 
     Protected m_TreeNode As TreeNode
     Protected m_LinkedObject As Object
-    Protected m_SMGraphicObjects As Fenlazo.Surveyor.SurveyorGraphics.Tools.SMKeyedGraphicItemsCollection
+    Protected m_SMGraphicObjects As New Fenlazo.Surveyor.SurveyorGraphics.Tools.SMKeyedGraphicItemsCollection
     Protected m_userSet As Boolean
     Protected m_MapIndex As Integer
     Private m_Notes As String

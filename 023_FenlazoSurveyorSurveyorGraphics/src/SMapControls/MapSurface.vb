@@ -301,11 +301,11 @@ Namespace SMapControls
             SaveToFile(mapPath, False)
         End Sub
 
-        ''' <summary>Saves the active map to the file; asks first when prompt is set.</summary>
+        ''' <summary>Saves the map open under that path to its file (a path no open map has is left alone); asks first when prompt is set.</summary>
         Public Sub SaveToFile(ByVal mapPath As String, ByVal prompt As Boolean)
-            If m_activeSite Is Nothing OrElse String.IsNullOrEmpty(mapPath) Then Return
+            If String.IsNullOrEmpty(mapPath) OrElse Not m_sites.ContainsKey(mapPath) Then Return
             If prompt AndAlso MessageBox.Show("Save the changes to the map?", "Map", MessageBoxButtons.YesNo) <> DialogResult.Yes Then Return
-            m_activeSite.Database.SaveToFile(mapPath)
+            CType(m_sites(mapPath), SMSite).Database.SaveToFile(mapPath)
         End Sub
 
         ''' <summary>Saves the active map under a new path and keeps it open under that path.</summary>
