@@ -268,7 +268,7 @@ Partial Public Class ctlMapStatusPanel
                 Exit Sub
             End If
 
-            Me.panFarLeft.Visible = False
+            Me.panFarLeft.Visible = True
             Me.panelFarRight.Visible = True
             Me.panelMiddle.Visible = True
 

@@ -214,8 +214,9 @@ Public Class ToolbarMGR
         Try
             m_enumDiplay = btnEnum
             ' Each case sets every listed tool, so the result does not depend on the previous
-            ' layout. Print and Export are hidden in every case. A value not listed keeps the
-            ' current layout. If a key lookup throws, the rest of that case is skipped.
+            ' layout. Print shows where it prints (program, overview and report layouts); Export is
+            ' hidden in every case. A value not listed keeps the current layout. If a key lookup
+            ' throws, the rest of that case is skipped.
             Select Case btnEnum
                 Case IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton, IMMSGUIEnumerations.GUIMainToolBar_gui.syncallbutton  'show home homebutton only
                     'Fileoperations menu
@@ -249,7 +250,7 @@ Public Class ToolbarMGR
                     'Fileoperations menu
                     Me._ultraTbar.Toolbars(0).Tools("Home").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Back").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
-                    Me._ultraTbar.Toolbars(0).Tools("Print").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.False
+                    Me._ultraTbar.Toolbars(0).Tools("Print").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("SyncAll").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Save").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Program").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.False
@@ -277,7 +278,7 @@ Public Class ToolbarMGR
                     'Fileoperations menu
                     Me._ultraTbar.Toolbars(0).Tools("Home").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Back").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
-                    Me._ultraTbar.Toolbars(0).Tools("Print").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.False
+                    Me._ultraTbar.Toolbars(0).Tools("Print").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("SyncAll").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Save").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Program").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
@@ -331,7 +332,7 @@ Public Class ToolbarMGR
                     'Fileoperations menu
                     Me._ultraTbar.Toolbars(0).Tools("Home").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Back").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
-                    Me._ultraTbar.Toolbars(0).Tools("Print").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.False
+                    Me._ultraTbar.Toolbars(0).Tools("Print").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("SyncAll").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Save").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.True
                     Me._ultraTbar.Toolbars(0).Tools("Program").InstanceProps.Visible = Infragistics.Win.DefaultableBoolean.False

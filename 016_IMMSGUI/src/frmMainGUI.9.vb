@@ -674,6 +674,8 @@ Partial Public Class frmMainGUI
                     ' ET settings and programming receive every controller type.
                     CtlETSettings1.Controller = _coring2
                     CtlProgramming1.Controller = _coring2
+                    ctlProgramHeader1.Controller = _coring2
+                    SetProgrammingVisible(True)
 
                     ctlSelectedObjectContainer1.SelectedObject = _coring2
 

@@ -71,7 +71,7 @@ Partial Public Class ctlACCFlowSummaryReport
     ''' </summary>
     Private m_ReportSingleController As New List(Of ControllerBase)
 
-    Private m_reportMode As ACCReportSourceType
+    Private m_reportMode As ACCReportSourceType = ACCReportSourceType.LocalDB
 #End Region
 
 

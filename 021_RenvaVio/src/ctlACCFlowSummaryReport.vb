@@ -106,8 +106,10 @@ Partial Public Class ctlACCFlowSummaryReport
         'Add any initialization after the InitializeComponent() call.
 
         Try
-            ' The flow totals chart starts hidden; nothing in this constructor shows it again.
+            ' Both charts start hidden, so the grid under them (same bounds) shows; nothing in this
+            ' constructor shows them again.
             Me.ultraChartFlowTotals.Visible = False
+            Me.ultraChartDetailFlow.Visible = False
 
             ' CustomFormat only takes effect while Format is Custom, so each picker's Format is
             ' switched first.

@@ -225,8 +225,8 @@ Partial Public Class ctlETSettings
         '
         'pnlET
         '
-        Me.pnlET.Controls.Add(Me.pnlTest)
         Me.pnlET.Controls.Add(Me.grdETSettings)
+        Me.pnlET.Controls.Add(Me.pnlTest)
         Me.pnlET.Dock = System.Windows.Forms.DockStyle.Fill
         Me.pnlET.Location = New System.Drawing.Point(0, 0)
         Me.pnlET.Name = "pnlET"
@@ -239,11 +239,12 @@ Partial Public Class ctlETSettings
         Me.pnlTest.Controls.Add(Me.btnETRuntimes)
         Me.pnlTest.Controls.Add(Me.btnConfigPlant)
         Me.pnlTest.Controls.Add(Me.btnCycleSoak)
-        Me.pnlTest.Location = New System.Drawing.Point(549, 80)
+        Me.pnlTest.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlTest.Location = New System.Drawing.Point(0, 0)
         Me.pnlTest.Name = "pnlTest"
-        Me.pnlTest.Size = New System.Drawing.Size(89, 42)
+        Me.pnlTest.Size = New System.Drawing.Size(789, 42)
         Me.pnlTest.TabIndex = 13
-        Me.pnlTest.Visible = False
+        Me.pnlTest.Visible = True
         '
         'CtlETandRainValues1
         '

@@ -232,7 +232,7 @@ Public Class ctlExplorerBar
         Try
             If Not mres Is Nothing Then
                 If Not Me.SystemReference Is Nothing Then
-                    ' Only the Legends, LinksAndMonuments, Irrigation and Select toolbars are
+                    ' Only the Legends, LinksAndMonuments, Irrigation, Select and Layers toolbars are
                     ' signalled to the system. Columns and any other type are ignored, as is every
                     ' change while no system is set.
                     Select Case mres.ToolbarType
@@ -243,6 +243,8 @@ Public Class ctlExplorerBar
                         Case SMDeclarations.eToolbarTypes.Irrigation
                             Me.SystemReference.SignalMapToolbarChanged(mres)
                         Case SMDeclarations.eToolbarTypes.Select
+                            Me.SystemReference.SignalMapToolbarChanged(mres)
+                        Case SMDeclarations.eToolbarTypes.Layers
                             Me.SystemReference.SignalMapToolbarChanged(mres)
                         Case SMDeclarations.eToolbarTypes.Columns
                         Case Else

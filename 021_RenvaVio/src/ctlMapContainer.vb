@@ -282,7 +282,10 @@ Public Class ctlMapContainer
 
     Private Sub CtlMapDynamicTbar1_EditLayers(ByVal sender As System.Object)
         Try
-
+            ' L shows or hides the layers bar, as the Layers entry of the toolbars dialog does.
+            Dim tbe As SMToolbarEntry = SMDeclarations.TOOLBARSCOLL.Item("Layers")
+            tbe.IsVisible = Not Me.CtlMapLayersTbar1.Visible
+            ToolbarEntrySelection(tbe)
         Catch ex As Exception
 
         End Try

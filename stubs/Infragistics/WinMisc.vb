@@ -589,8 +589,10 @@ Namespace Infragistics.Win.UltraWinStatusBar
         Public Property Appearance As New Appearance
         Public Property ViewStyle As Integer
         Public Property ImageList As ImageList
+        ''' <summary>A button panel is a panel too: its click raises ButtonClick, then PanelClick.</summary>
         Friend Sub OnPanelButtonClick(p As UltraStatusPanel)
             RaiseEvent ButtonClick(Me, New PanelClickEventArgs(p))
+            RaiseEvent PanelClick(Me, New PanelEventArgs(p))
         End Sub
         Friend Sub OnPanelClick(p As UltraStatusPanel)
             RaiseEvent PanelClick(Me, New PanelEventArgs(p))
