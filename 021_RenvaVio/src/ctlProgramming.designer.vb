@@ -350,6 +350,7 @@ Partial Class ctlProgramming
         Me.ctlGroupBox.Controls.Add(Me.CtlRuntimes1)
         Me.ctlGroupBox.Controls.Add(Me.CtlProgramSummary1)
         Me.ctlGroupBox.Controls.Add(Me.panTop)
+        Me.ctlGroupBox.Dock = System.Windows.Forms.DockStyle.Fill
         '
         'ctlProgramming
         '
