@@ -84,6 +84,25 @@ Public Class GuiTests
     End Sub
 
     <Fact>
+    Public Sub PrintShowsOnTheLayoutsWhosePrintDoesSomething()
+        Using host As New Form
+            Dim legacyBar As New ToolBar
+            For i As Integer = 0 To 12
+                legacyBar.Buttons.Add(New ToolBarButton)
+            Next
+            Dim mgr As UltraToolbarsManager = NewToolbarManager(host)
+            Dim toolbar As New IMMSGUI.ToolbarMGR(legacyBar, mgr, New IMSCore.OverviewFilters)
+            Dim print As ToolBase = mgr.Toolbars(0).Tools("Print")
+            For Each layout As IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui In New IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui() {IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton, IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.overviewbutton, IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.reportbutton}
+                toolbar.ReorderMainToolbarButtons(layout)
+                Assert.Equal(DefaultableBoolean.True, print.InstanceProps.Visible)
+            Next
+            toolbar.ReorderMainToolbarButtons(IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
+            Assert.Equal(DefaultableBoolean.False, print.InstanceProps.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SmartMenuPublishesTheCommandOfTheClickedItemAndHidesAddSiteOnTheHomeScreen()
         Dim sys As IMMSSystem = NewSystem()
         Dim menu As New IMMSGUI.IMMSSmartMenu(SystemFonts.DefaultFont)
