@@ -30,6 +30,15 @@ Public Class GuiTests
         Return mgr
     End Function
 
+    ' The toolbar manager of the main form on that toolbar, with a legacy bar of the 13 buttons it tags.
+    Private Shared Function NewToolbarMGR(ByVal mgr As UltraToolbarsManager) As IMMSGUI.ToolbarMGR
+        Dim legacyBar As New ToolBar
+        For i As Integer = 0 To 12
+            legacyBar.Buttons.Add(New ToolBarButton)
+        Next
+        Return New IMMSGUI.ToolbarMGR(legacyBar, mgr, New IMSCore.OverviewFilters)
+    End Function
+
     <Fact>
     Public Sub MainFormOpensWithItsToolbarMenusTreeAndHomeScreenAndItsToolsReachTheirHandler()
         Using main As New IMMSGUI.frmMainGUI
@@ -47,12 +56,8 @@ Public Class GuiTests
     <Fact>
     Public Sub ToolbarShowsSettingsOnlyToTheAdministratorAndItsFilterKeysReachTheOverview()
         Using host As New Form
-            Dim legacyBar As New ToolBar
-            For i As Integer = 0 To 12
-                legacyBar.Buttons.Add(New ToolBarButton)
-            Next
             Dim mgr As UltraToolbarsManager = NewToolbarManager(host)
-            Dim toolbar As New IMMSGUI.ToolbarMGR(legacyBar, mgr, New IMSCore.OverviewFilters)
+            Dim toolbar As IMMSGUI.ToolbarMGR = NewToolbarMGR(mgr)
             toolbar.ScreenManager = New IMMSGUI.ScreenMGR
             Dim settings As ToolBase = mgr.Toolbars(0).Tools("Settings")
             Dim add As ToolBase = mgr.Toolbars(0).Tools("Add")
@@ -86,12 +91,8 @@ Public Class GuiTests
     <Fact>
     Public Sub PrintShowsOnTheLayoutsWhosePrintDoesSomething()
         Using host As New Form
-            Dim legacyBar As New ToolBar
-            For i As Integer = 0 To 12
-                legacyBar.Buttons.Add(New ToolBarButton)
-            Next
             Dim mgr As UltraToolbarsManager = NewToolbarManager(host)
-            Dim toolbar As New IMMSGUI.ToolbarMGR(legacyBar, mgr, New IMSCore.OverviewFilters)
+            Dim toolbar As IMMSGUI.ToolbarMGR = NewToolbarMGR(mgr)
             Dim print As ToolBase = mgr.Toolbars(0).Tools("Print")
             For Each layout As IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui In New IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui() {IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.programbutton, IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.overviewbutton, IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.reportbutton}
                 toolbar.ReorderMainToolbarButtons(layout)
