@@ -446,6 +446,9 @@ Partial Public Class frmMainGUI
     ''' <remarks></remarks>
     Private Sub HandleBackupMGR(ByVal enable As Boolean) Handles sysSystemInfo.CheckBackupManager
       Try
+        ' The screen wrote the box to Settings.xml from its own copy; the main form's copy, which
+        ' File>Save writes, takes it too.
+        _settings.EnableScheduledBackups = enable
         ' Repeated enable calls keep the existing manager. Disabling releases the reference, which
         ' also detaches its WithEvents handlers.
         If enable And BackupManager Is Nothing Then

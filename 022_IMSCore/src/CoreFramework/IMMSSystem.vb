@@ -372,7 +372,8 @@ Public Class IMMSSystem
             uEx.HandleException(ex, True)
         End Try
     End Sub
-    Dim m_intHardwireTestAddress As Integer
+    ' The lowest controller address, as a new Settings.xml holds it: the system screen takes 1 to 999.
+    Dim m_intHardwireTestAddress As Integer = 1
     Public Property ACCHardwireTestAddress() As Integer
         Get
             Return m_intHardwireTestAddress

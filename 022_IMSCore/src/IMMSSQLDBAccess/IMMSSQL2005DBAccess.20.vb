@@ -408,7 +408,7 @@ Namespace IMMSSQLDBAccess
 
                         .Add(New SqlClient.SqlParameter("@IntervalDays", prog.ProgramSchedule.IntervalLength))
 
-                        .Add(New SqlClient.SqlParameter("@FirstDate", prog.FirstDate))
+                        .Add(New SqlClient.SqlParameter("@FirstDate", SQLDateTimeValue(prog.FirstDate)))
                         ' Programs are always saved with @ModifiedFlag False, while ModifyRunTime
                         ' and ModifyRunTimeSSG always send True.
                         .Add(New SqlClient.SqlParameter("@ModifiedFlag", False))

@@ -308,7 +308,7 @@ Namespace IMMSSQLDBAccess
                         .Parameters.Add(New SqlClient.SqlParameter("@Temp", ctl.Tempthreshold))
                         ' ETandRainRetrievalPoint must be set. Its retrieval time and running ET
                         ' and rain totals are all saved with the controller.
-                        .Parameters.Add(New SqlClient.SqlParameter("@LastETRetrieveTime", ctl.ETandRainRetrievalPoint.RetrievalTime))
+                        .Parameters.Add(New SqlClient.SqlParameter("@LastETRetrieveTime", SQLDateTimeValue(ctl.ETandRainRetrievalPoint.RetrievalTime)))
 
                         .Parameters.Add(New SqlClient.SqlParameter("@ETMode ", ctl.ETMode))
                         .Parameters.Add(New SqlClient.SqlParameter("@ETCoast", ctl.ETCoast))
