@@ -17,23 +17,10 @@ Public Class SaveLoadTests
         _j = j
     End Sub
 
-    Private Function Load(ByVal db As String) As IMMSSystem
-        Dim sys As New IMMSSystem
-        SharedLib.LoadStatusManager.IsLoading = True
-        Try
-            Using cn = _j.Use(db)
-                Assert.True(IMMSSQL2005DBAccess.GetSystem(cn, sys))
-            End Using
-        Finally
-            SharedLib.LoadStatusManager.IsLoading = False
-        End Try
-        Return sys
-    End Function
-
     Private Function Save(ByVal db As String, ByVal sys As IMMSSystem) As IMMSSystem
         Dim settings As New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabasePath = _j.DataDir & "\" & db & ".mdf"}
         Assert.True(DatabaseFunctions.SaveSQLDB(settings, sys))
-        Return Load(db)
+        Return _j.Load(db)
     End Function
 
     Private Shared Function Data(ByVal ct As ControllerType_e, ByVal stations As Short) As IMMSAddData
@@ -44,12 +31,8 @@ Public Class SaveLoadTests
     Public Sub SitesControllersStationsProgramsAndAWindowAreSavedAndLoadBackWithTheirEdits()
         Dim db As String = "Save" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString(_j.Srv.ServerName, "master")).CreateDB(_j.DataDir, db))
-        ' the system row as a new database gets it (CreateSQLDB)
-        Using cn = _j.Use(db)
-            IMMSSQL2005DBAccess.SaveDataToEmptySQLDB(cn, New IMMSSystem With {.SystemID = 1, .WaterFlowUnit = FlowUnit_e.GPM, .SystemName = "Park", .PlantsObj = New Plants, .SystemSites = New Sites,
-                .HistoricalEventsConverted = New HistoricalEventsColl, .NonWaterWindows = New NonWaterWindows, .NotesList = New Notes, .Maps = New SMMapReferences})
-        End Using
-        Dim sys As IMMSSystem = Load(db)
+        _j.WriteNewSystem(db)
+        Dim sys As IMMSSystem = _j.Load(db)
 
         ' as the Add dialog's data reaches the builder (CommandHandlers.AddToSystem)
         B.AddSite(sys, SiteType_e.AccSite_e)
@@ -58,7 +41,7 @@ Public Class SaveLoadTests
         Dim conv As SiteBase = CType(B.NewItem, SiteBase)
         Dim master As ControllerBase = B.CreateController(sys, acc, ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 4), 5)
         Dim icc As ControllerBase = B.AddController(sys, conv, CType(conv.SiteControllers(0), ControllerBase), B.ControllerDesignation_e.SiteInterface, Data(ControllerType_e.ICC, 3), 1, ControllerType_e.ICC)
-        Dim src As ControllerBase = B.CreateController(sys, conv, ControllerType_e.SRC, B.ControllerDesignation_e.Standard, Data(ControllerType_e.SRC, 2), 2)
+        B.CreateController(sys, conv, ControllerType_e.SRC, B.ControllerDesignation_e.Standard, Data(ControllerType_e.SRC, 2), 2)
         CType(master.ProgramsList(0), ProgramBase).Runtimes(0).Duration = 600
         CType(icc.ProgramsList(0), ProgramBase).Runtimes(1).Duration = 300
         CType(icc.ProgramsList(0), ProgramBase).ProgramStartTimes(0).StartTime = "06:30"

@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports GenericCommManager.mdlApplicationFeatures
 Imports IMSCore
+Imports IMSCore.CoreFramework
 Imports Xunit
 
 ' One stand-in server for the database job tests, and one database made on it the way a new
@@ -24,6 +25,29 @@ Public Class DbJobs
     Public Function Use(ByVal db As String) As SqlConnection
         ApplicationFeaturesManager.InitSQLConnectionString(ApplicationFeaturesManager.GetConnString(Srv.ServerName, db))
         Return New SqlConnection(ApplicationFeaturesManager.CurrentConnectionString)
+    End Function
+
+    ' The system row as a new database gets it (CreateSQLDB).
+    Public Sub WriteNewSystem(ByVal db As String)
+        Dim blank As New IMMSSystem With {.SystemID = 1, .WaterFlowUnit = ControllerEmulation.FlowUnit_e.GPM, .SystemName = "Park", .PlantsObj = New Plants, .SystemSites = New Sites,
+            .HistoricalEventsConverted = New HistoricalEventsColl, .NonWaterWindows = New NonWaterWindows, .NotesList = New Notes, .Maps = New SMMapReferences}
+        Using cn = Use(db)
+            IMMSSQLDBAccess.IMMSSQL2005DBAccess.SaveDataToEmptySQLDB(cn, blank)
+        End Using
+    End Sub
+
+    ' The system as the main screen opens a database (frmMainGUI.OpenSQLDB).
+    Public Function Load(ByVal db As String) As IMMSSystem
+        Dim sys As New IMMSSystem
+        ControllerEmulation.SharedLib.LoadStatusManager.IsLoading = True
+        Try
+            Using cn = Use(db)
+                Assert.True(IMMSSQLDBAccess.IMMSSQL2005DBAccess.GetSystem(cn, sys))
+            End Using
+        Finally
+            ControllerEmulation.SharedLib.LoadStatusManager.IsLoading = False
+        End Try
+        Return sys
     End Function
 
     Public Function Scalar(ByVal db As String, ByVal sql As String) As Object

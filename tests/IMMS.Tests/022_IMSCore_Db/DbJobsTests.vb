@@ -24,27 +24,13 @@ Public Class DbJobsTests
     End Sub
 
     Private Function Load() As IMMSSystem
-        Dim sys As New IMMSSystem
-        ' as the main screen opens a database (frmMainGUI.OpenSQLDB)
-        SharedLib.LoadStatusManager.IsLoading = True
-        Try
-            Using cn = _j.Use(_j.DbName)
-                Assert.True(IMMSSQL2005DBAccess.GetSystem(cn, sys))
-            End Using
-        Finally
-            SharedLib.LoadStatusManager.IsLoading = False
-        End Try
-        Return sys
+        Return _j.Load(_j.DbName)
     End Function
 
     <Fact>
     Public Sub SystemLoadsWithItsSiteControllerStationsAndProgramsAndASavedChangeLoadsBack()
-        ' the system row as a new database gets it (CreateSQLDB), the rest as the program's procedures write them
-        Dim blank As New IMMSSystem With {.SystemID = 1, .WaterFlowUnit = FlowUnit_e.GPM, .SystemName = "Park", .PlantsObj = New Plants, .SystemSites = New Sites,
-            .HistoricalEventsConverted = New HistoricalEventsColl, .NonWaterWindows = New NonWaterWindows, .NotesList = New Notes, .Maps = New SMMapReferences}
-        Using cn = _j.Use(_j.DbName)
-            IMMSSQL2005DBAccess.SaveDataToEmptySQLDB(cn, blank)
-        End Using
+        ' the system row as a new database gets it, the rest as the program's procedures write them
+        _j.WriteNewSystem(_j.DbName)
         _j.Scalar(_j.DbName, "EXEC spInsert_Site @LocalID = 1, @SystemID = 1, @LocationName = 'North', @SiteType = 0" & vbCrLf &
             "EXEC spInsert_Controller @LocalID = 1, @LocationID = 1, @ControllerName = 'Pump House', @Type = 2, @NumberOfStations = 2" & vbCrLf &
             "EXEC spInsert_Station @LocalID = 1, @ControllerID = 1, @StationName = 'Bed 1'" & vbCrLf &
