@@ -128,6 +128,8 @@ Public Class frmAddNewLayer
                     m_layer = New SMMGRPLayer(Me.l_initLayerName, eLayerType.User)
                 End If
                 RaiseEvent NewLayer(Me, m_layer)
+                ' The name is taken now; Mono would check it again on Close and keep the dialog open.
+                Me.txtLayerName.CausesValidation = False
 			End If
 			' Closes even when no layer was built, without raising the event.
 			Me.Close()

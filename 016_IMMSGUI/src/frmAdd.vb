@@ -1158,6 +1158,8 @@ Public Class frmAdd
     End Function
     Private Sub udStationCount_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles udStationCount.Validating
         Try
+            ' A hidden spinner is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.udStationCount.Visible Then Exit Sub
             If Not Me.udStationCount_Validate() Then
                 e.Cancel = True
             End If
@@ -1261,6 +1263,8 @@ Public Class frmAdd
 
     Private Sub cboAddresses_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboAddresses.Validating
         Try
+            ' A hidden combo is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.cboAddresses.Visible Then Exit Sub
             ' e.Cancel is never set. The invalid branches clear the text, and for non-numeric or
             ' over-999 input they call Focus to return to the box.
             If Len(Me.cboAddresses.Text) > 0 Then

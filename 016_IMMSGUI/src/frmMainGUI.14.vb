@@ -590,8 +590,9 @@ Cancel:
           SaveCustomSyncMGRXML()
         Catch
         Finally
-          ' The application exits only when the user confirmed closing.
-          If Not e.Cancel Then Application.Exit()
+          ' The application exits only when the user confirmed closing. Under Mono Application.Exit
+          ' raises Closing again, so this handler is taken off first and asks only once.
+          If Not e.Cancel Then RemoveHandler Me.Closing, AddressOf IMMSShutDown : Application.Exit()
         End Try
 
       End Try

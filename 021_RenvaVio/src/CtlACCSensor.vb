@@ -1308,6 +1308,8 @@ Public Class ctlACCSensor
 
     Private Sub txtKfactor_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtKfactor.Validating
         Try
+            ' A hidden page is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.Visible Then Exit Sub
             ' Non-numeric or out-of-range input keeps focus on the field. The flow meter is
             ' updated only in the Validated handler, after this passes.
             If Not IsNumeric(txtKfactor.Text) Then
@@ -1361,6 +1363,8 @@ Public Class ctlACCSensor
 
     Private Sub txtOffset_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtOffset.Validating
         Try
+            ' A hidden page is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.Visible Then Exit Sub
             If Not IsNumeric(txtOffset.Text) Then
 
                 MessageBox.Show(GenericCommManager.I18n.GetString("CTLA_PLEASEE_1237"), "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)

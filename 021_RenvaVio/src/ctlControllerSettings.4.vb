@@ -106,6 +106,8 @@ Partial Public Class ctlControllerSettings
 
     Private Sub txtName_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles txtName.Validated
         Try
+            ' A hidden page is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.Visible Then Exit Sub
             Controller.ControllerName = Trim(txtName.Text)
             ' CmdTreeNode is Nothing when the page is not tied to a tree node; only the model is
             ' updated then.
@@ -327,6 +329,8 @@ Partial Public Class ctlControllerSettings
 
     Private Sub cboAddresses_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboAddresses.Validating
         Try
+            ' A hidden page is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.Visible Then Exit Sub
             ' An empty box is refilled with the controller's current address, so leaving it blank
             ' keeps the old value.
             If Len(cboAddresses.Text) = 0 Then

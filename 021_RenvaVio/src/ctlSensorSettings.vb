@@ -288,6 +288,8 @@ Public Class ctlSensorSettings
 
     Private Sub txtInterruptPeriod_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtInterruptPeriod.Validated
         Try
+            ' A hidden page is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.Visible Then Exit Sub
             Dim ibox As TextBox = CType(sender, TextBox)
             ' Validating has already rewritten the text, so this normally sees a number or the
             ' CTLS_MANUAL_1661 text, which is stored as 70.
@@ -323,6 +325,8 @@ Public Class ctlSensorSettings
 
     Private Sub txtStartupDelay_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtStartupDelay.Validated
         Try
+            ' A hidden page is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.Visible Then Exit Sub
             Dim ibox As TextBox = CType(sender, TextBox)
             ' Val reads only a leading number, so text without one stores 0.
             ucSensorData.SensorTriggerDelay = Val(ibox.Text)

@@ -893,6 +893,8 @@ Public Class ctlStartTimeEntry
     ''' </summary>
     Private Sub OnMinValidate(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtMinute.Validating
         Try
+            ' A hidden entry is not the one the user is in (Mono validates it on a form's close).
+            If Not Me.Visible Then Exit Sub
             Dim TB As TextBox = CType(sender, TextBox)
             If Len(TB.Text) = 0 Then
                 TB.Text = 0
