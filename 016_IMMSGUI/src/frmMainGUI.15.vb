@@ -374,9 +374,9 @@ Partial Public Class frmMainGUI
             Dim cmd As New DataTypes.IMMSCommand(IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_CONTROLLER, IMMSEnums.IMMSMenuCommand_e.STOP, "")
             CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf HandleMenuToolbarCommand_, False, IMMSEnums.ControllerType_e.Unknown_e, "", 0)
 
-            ' NEW_CONTROLLER is a site-level command, so the selected node must hold the
-            ' controller's site before the node is read again below.
-            Me.ltvLeftTree.IMMSSelected.IMMSItem = controller.Site
+            ' The new controller takes this one's LocalID, so this one leaves its site first. The
+            ' selected node still holds it, and NEW_CONTROLLER finds the site as its parent node.
+            SiteControllerBuilder.RemoveControllerFromSite(controller, controller.Site, _Priam)
 
             currentTreeViewNode = Me.ltvLeftTree.IMMSSelected
             Dim frmAddController As New frmAdd(IMMSEnums.IMMSAddType.IMMS_ADD_CONTROLLER, currentTreeViewNode)

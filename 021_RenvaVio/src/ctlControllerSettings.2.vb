@@ -15,11 +15,10 @@ Partial Public Class ctlControllerSettings
     Private m_ControllerTypeDefaultSelection As String
 
     '====================================
-    'boolean flag to prevent event handlers for 
+    'boolean flag (loadingGUI) to prevent event handlers for 
     'user/maxwind/maxrain from being fired during
     'initialization (i.e. when populating the 
     'usercontrol). Part of solution for CR3919
-    Private m_bPopulating As Boolean
 
     ' Icon - Variables that used to add or remove Computed Value
     Private m_CmdrTreeNode As CommanderTreenode
@@ -124,7 +123,7 @@ Partial Public Class ctlControllerSettings
 
     ''' <summary>
     ''' Fills every field from _controller. The work is marshalled to the UI thread, and handlers
-    ''' are suppressed through m_bPopulating until the thresholds are filled. Failures go to the
+    ''' are suppressed through loadingGUI until the thresholds are filled. Failures go to the
     ''' exception handler rather than to the caller.
     ''' </summary>
     Public Sub Populate()
@@ -162,7 +161,7 @@ Partial Public Class ctlControllerSettings
             ' This stays True until UpdateThresholds finishes, or until the Catch below runs. The
             ' early exits above return before it is set, so a skipped populate leaves the flag
             ' unchanged.
-            m_bPopulating = True
+            loadingGUI = True
 
             ' Only change the inforamtion if it is different
             ' NEW - Add logic to enable/disable the ET checkbox if we are doing a retrieve
@@ -535,7 +534,7 @@ Partial Public Class ctlControllerSettings
 
             Me.chkETInstalled.Checked = _controller.IsETConnected
 
-            ' UpdateThresholds clears m_bPopulating in its Finally block, which ends the populate
+            ' UpdateThresholds clears loadingGUI in its Finally block, which ends the populate
             ' guard set above. Keep this call last so that handlers stay suppressed until every
             ' control has been filled.
             UpdateSiteControls()
@@ -544,7 +543,7 @@ Partial Public Class ctlControllerSettings
             UpdateThresholds()
 
         Catch ex As Exception
-            m_bPopulating = False
+            loadingGUI = False
             m_UnexpectedExcptHndlr.HandleException(ex, True)
         End Try
 
@@ -577,7 +576,7 @@ Partial Public Class ctlControllerSettings
 
     ''' <summary>
     ''' Shows the rain, wind and temperature thresholds in imperial or metric units, following the
-    ''' controller's flow units. It also clears m_bPopulating on exit.
+    ''' controller's flow units. It also clears loadingGUI on exit.
     ''' </summary>
     Private Sub UpdateThresholds()
 
@@ -588,7 +587,7 @@ Partial Public Class ctlControllerSettings
                 Me.Invoke(New UpdateThresholdsDelegate(AddressOf UpdateThresholds))
                 Exit Sub
             End If
-            m_bPopulating = True
+            loadingGUI = True
             If _controller Is Nothing Then
                 Exit Sub
             End If
@@ -665,7 +664,7 @@ Partial Public Class ctlControllerSettings
         Finally
             ' This runs on every exit path, including the early exit for a missing controller. It
             ' therefore also clears the flag that Populate set.
-            m_bPopulating = False
+            loadingGUI = False
         End Try
 
     End Sub

@@ -73,7 +73,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
                             Case EditorType.Cycle : Return intPLC_MAXCYCLEMINUTES
                             Case EditorType.Soak : Return intPLC_MAXSOAKMINUTES
                         End Select
-                    Case IMMSEnums.ControllerType_e.Other
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.ICC, IMMSEnums.ControllerType_e.PROC, IMMSEnums.ControllerType_e.SRC
                         Select Case (ControlType)
                             Case EditorType.Cycle : Return intEUROTHERM_MAXCYCLEMINUTES
                             Case EditorType.Soak : Return intEUROTHERM_MAXSOAKMINUTES
@@ -310,7 +310,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
                 Dim tsTime As TimeSpan = TimeSpan.FromMinutes(iMinutes)
                 ' Only called from txtTimeAppend once m_Controller is known to be set.
                 Select Case m_Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None, IMMSEnums.ControllerType_e.ICC, IMMSEnums.ControllerType_e.PROC, IMMSEnums.ControllerType_e.SRC
                         If ControlType = EditorType.Cycle Then
                             m_StationDevice.CycleTime = tsTime.TotalMinutes
                         Else
@@ -335,7 +335,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
 
             If Not (m_StationDevice Is Nothing) Then
                 Select Case m_Controller.ControllerType
-                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None, IMMSEnums.ControllerType_e.ICC, IMMSEnums.ControllerType_e.PROC, IMMSEnums.ControllerType_e.SRC
                         If ControlType = EditorType.Cycle Then
                             m_StationDevice.CycleTime = a_tsTime.TotalMinutes
                         Else
@@ -380,7 +380,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
             'Test for controller emulation
             Select Case m_Controller.ControllerType
                 Case IMMSEnums.ControllerType_e.None, _
-                IMMSEnums.ControllerType_e.Other
+                IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.ICC, IMMSEnums.ControllerType_e.PROC, IMMSEnums.ControllerType_e.SRC
                     tsTime = TimeSpan.FromMinutes(iTime)
                     Me.m_Time = tsTime
                     'Return the Integer Value
@@ -477,7 +477,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
                         End If
                     Case IMMSEnums.ControllerType_e.None
 
-                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None, IMMSEnums.ControllerType_e.ICC, IMMSEnums.ControllerType_e.PROC, IMMSEnums.ControllerType_e.SRC
                         If iMinutes < Me.MaximumMinutes Then
                             iMinutes = iMinutes + 1     'increment banking
                         Else
@@ -492,7 +492,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
                         Else
                             iMinutes = Me.MaximumMinutes
                         End If
-                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None
+                    Case IMMSEnums.ControllerType_e.Other, IMMSEnums.ControllerType_e.None, IMMSEnums.ControllerType_e.ICC, IMMSEnums.ControllerType_e.PROC, IMMSEnums.ControllerType_e.SRC
                         If iMinutes > 0 Then
                             iMinutes = iMinutes - 1     'borrow for bank
                         Else

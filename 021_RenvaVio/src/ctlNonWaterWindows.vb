@@ -157,8 +157,8 @@ Partial Public Class ctlNonWaterWindows : Inherits System.Windows.Forms.UserCont
             win = New NonWaterWindow
 
             ' A new window starts in use and tied to the device this control shows.
-            win.InUse = True
             win.DeviceRef = m_oDev
+            win.InUse = True
             dlg.NonWW = win
             dlg.Text = I18n.GetString("CTLN_EDITNON_2042")
 

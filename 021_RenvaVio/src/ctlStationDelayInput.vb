@@ -276,11 +276,11 @@ Public Class ctlStationDelayInput
                     Minimum = 0
                     Maximum = 21600
                     Increment = 1
-                Case ControllerType_e.None
+                Case ControllerType_e.ICC
                     Minimum = 0
                     Maximum = 36000
                     Increment = 5
-                Case ControllerType_e.None
+                Case ControllerType_e.PROC
                     Minimum = 0
                     Maximum = 240 * 60
                     Increment = 1
@@ -640,9 +640,9 @@ Public Class ctlStationDelayInput
                 Dim incdir As Integer
                 ' SmallIncrementUI is called for its side effects as well. It sets TimeSpanFormat
                 ' and raises TimeSpanFormatChanged, so it must run before the format Select below.
-                ' Nodir_e keeps a Centracon delay of exactly 600 in minutes:seconds.
+                ' Nodir_e keeps an ICC delay of exactly 600 in minutes:seconds.
                 incdir = SmallIncrementUI(curDelay, IncrementDirection_e.Nodir_e)
-                ' Integer division truncates to a multiple of the step. For a Centracon delay of
+                ' Integer division truncates to a multiple of the step. For an ICC delay of
                 ' 437 seconds the multiplier is 1 and Increment is 5, so 437 \ 5 * 5 gives 435.
                 ' When Increment is 0 this throws DivideByZeroException, and the handler below
                 ' returns an all-zero string in the current format.
@@ -756,7 +756,7 @@ Public Class ctlStationDelayInput
                     RaiseEvent TimeSpanFormatChanged(TimeSpanFormat_e.HHMMSS_e)
 
                     Return 1
-                Case ControllerType_e.None
+                Case ControllerType_e.ICC
                     ' The <, > and = tests cover every value, so this branch always returns. Below
                     ' 600 seconds it shows minutes:seconds and steps by Increment seconds. Above
                     ' 600 it shows hours:minutes and steps by Increment minutes. With Increment 5
@@ -785,8 +785,8 @@ Public Class ctlStationDelayInput
                         End If
                     End If
 
-                Case ControllerType_e.None
-                    ' Bitronics switches at SECONDS_IN_MINUTE the way Centracon switches at 600,
+                Case ControllerType_e.PROC
+                    ' PROC switches at SECONDS_IN_MINUTE the way ICC switches at 600,
                     ' and the three tests again cover every value.
                     If iDelay < SECONDS_IN_MINUTE Then
                         TimeSpanFormat = TimeSpanFormat_e.MMSS_e
@@ -854,7 +854,7 @@ Public Class ctlStationDelayInput
             secUI = CInt(Value.TotalSeconds)
             iIncrementDirection = SmallIncrementUI(secUI, IncrementDirection_e.Updir_e)
             ' The step is Increment times the multiplier from SmallIncrementUI, such as 5 seconds
-            ' below 600 on a Centracon. With Increment 0 the value stays put but ValueChanged
+            ' below 600 on an ICC. With Increment 0 the value stays put but ValueChanged
             ' below is still raised.
             iIncrement = Increment * iIncrementDirection
 

@@ -165,7 +165,7 @@ Public Class frmChangeControllerParentSite
                     AndAlso m_objParentSite.SiteControllers(0).ControllerType = IMMSEnums.ControllerType_e.NullEntry Then
                         ' Only the first entry of the new site is checked for a NullEntry
                         ' placeholder, and it is removed before the real controller is added.
-                        m_objParentSite.SiteControllers.Remove(m_objParentSite.SiteControllers(0))
+                        m_objParentSite.SiteControllers.Remove((m_objParentSite.SiteControllers(0)))
                     End If
                     ' The order is add to the new site, repoint Site, then remove from the old
                     ' site. Each step has its own Try, so a failure is reported and the later

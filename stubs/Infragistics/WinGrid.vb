@@ -1043,6 +1043,11 @@ Namespace Infragistics.Win.UltraWinGrid
             AddHandler View.CellEndEdit, Sub(s, e) RaiseEvent AfterExitEditMode(Me, EventArgs.Empty)
             AddHandler View.CellValidating, AddressOf View_CellValidating
             AddHandler View.CurrentCellDirtyStateChanged, Sub(s, e) If View.IsCurrentCellDirty AndAlso ActiveCell IsNot Nothing Then RaiseEvent CellChange(Me, New CellEventArgs(ActiveCell))
+            ' Mono's text editor never marks the cell dirty: CellChange comes with each change of the editor's text, as the grid raises it.
+            AddHandler View.EditingControlShowing, Sub(s, e)
+                                                       RemoveHandler e.Control.TextChanged, AddressOf Editor_TextChanged
+                                                       AddHandler e.Control.TextChanged, AddressOf Editor_TextChanged
+                                                   End Sub
             AddHandler View.RowValidated, Sub(s, e) If RowAtView(e.RowIndex) IsNot Nothing Then RaiseEvent AfterRowUpdate(Me, New RowEventArgs(RowAtView(e.RowIndex)))
             AddHandler View.DataError, Sub(s, e)
                                            Dim a As New CellDataErrorEventArgs
@@ -1457,6 +1462,10 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Private Sub BeginInvokeIfCreated(a As Action)
             If IsHandleCreated Then BeginInvoke(a) Else a()
+        End Sub
+
+        Private Sub Editor_TextChanged(sender As Object, e As EventArgs)
+            If View.IsCurrentCellInEditMode AndAlso View.EditingControl Is sender AndAlso ActiveCell IsNot Nothing Then RaiseEvent CellChange(Me, New CellEventArgs(ActiveCell))
         End Sub
 
         Private Sub View_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs)
