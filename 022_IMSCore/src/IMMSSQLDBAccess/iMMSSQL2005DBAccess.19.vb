@@ -119,8 +119,8 @@ Namespace IMMSSQLDBAccess
                     End If
 
                     .Parameters.Add(New SqlClient.SqlParameter("@RepairFlag", sit.RepairFlag))
-                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedDate", sit.DamagedDate))
-                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedTime", sit.DamagedTime))
+                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedDate", SQLDateTimeValue(sit.DamagedDate)))
+                    .Parameters.Add(New SqlClient.SqlParameter("@DamagedTime", SQLDateTimeValue(sit.DamagedTime)))
                     .Parameters.Add(New SqlClient.SqlParameter("@StartFlag", sit.StartFlag))
 
 
@@ -308,7 +308,7 @@ Namespace IMMSSQLDBAccess
                         .Parameters.Add(New SqlClient.SqlParameter("@Temp", ctl.Tempthreshold))
                         ' ETandRainRetrievalPoint must be set. Its retrieval time and running ET
                         ' and rain totals are all saved with the controller.
-                        .Parameters.Add(New SqlClient.SqlParameter("@LastETRetrieveTime", ctl.ETandRainRetrievalPoint.RetrievalTime))
+                        .Parameters.Add(New SqlClient.SqlParameter("@LastETRetrieveTime", SQLDateTimeValue(ctl.ETandRainRetrievalPoint.RetrievalTime)))
 
                         .Parameters.Add(New SqlClient.SqlParameter("@ETMode ", ctl.ETMode))
                         .Parameters.Add(New SqlClient.SqlParameter("@ETCoast", ctl.ETCoast))
