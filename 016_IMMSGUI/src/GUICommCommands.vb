@@ -98,8 +98,9 @@ Public Module GUICommCommands
                     CmdAction.DevRef = cmdrTN.IMMSItem
 
                     Dim frmdoo As New frmOnOff
-                    Dim Site As SiteBase = CType(CmdAction.DevRef, BController).Site
-                    CmdAction.PortSettings = GetPortSettings(Site)
+                    ' The map offers on/off on ACC controllers too; they go to the ACC manager.
+                    If TypeOf (cmdrTN.IMMSItem) Is ACCController Then CmdAction.DevType = DeviceType_e.ACC
+                    CmdAction.PortSettings = GetPortSettings(CType(CmdAction.DevRef, ControllerBase).Site)
 
                     frmdoo.StartPosition = FormStartPosition.CenterScreen
 
