@@ -58,7 +58,8 @@ Public Module Program
                     SyncLock ctl
                         answer = ctl.Answer(body(0), body.Skip(1).Take(len - 1).ToArray())
                     End SyncLock
-                    Console.WriteLine("address " & address & ": " & body(0).ToString("X2") & " -> " & answer(0).ToString("X2") & " (" & answer.Length - 1 & " bytes)")
+                    ' one line a request: its address, command and data, then the command answered and its data length
+                    Console.WriteLine("address " & address & ": " & String.Join(" ", body.Take(len).Select(Function(x) x.ToString("X2"))) & " -> " & answer(0).ToString("X2") & " (" & answer.Length - 1 & " bytes)")
                     Console.Out.Flush()
                     Dim reply As New List(Of Byte) From {&H82, &H0, &HC1, head(3), head(4), CByte(answer.Length Mod 256), CByte(answer.Length \ 256)}
                     reply.AddRange(answer)

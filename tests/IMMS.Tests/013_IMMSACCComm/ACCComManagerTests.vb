@@ -8,66 +8,9 @@ Imports IMSCore
 Imports IMSCore.CoreFramework
 Imports Xunit
 
-' ACCComManager running a comm job through its ACCCommServer over TCP, against a controller
-' played by a listener on the loopback address.
+' ACCComManager running a comm job through its ACCCommServer over TCP, against the ACC controller
+' stand-in (stubs/AccController) on the loopback address.
 Public Class ACCComManagerTests
-
-    ''' <summary>
-    ''' Stand-in controller: answers each request with a frame of the same command and zeroed
-    ''' data; records every request body.
-    ''' </summary>
-    Private Class FakeController
-        Public ReadOnly Requests As New List(Of Byte())
-        Public ReadOnly Port As Integer
-        Private ReadOnly _listener As New TcpListener(IPAddress.Loopback, 0)
-
-        Public Sub New()
-            _listener.Start()
-            Port = CType(_listener.LocalEndpoint, IPEndPoint).Port
-            System.Threading.Tasks.Task.Run(AddressOf Serve)
-        End Sub
-
-        Private Sub Serve()
-            Using client As TcpClient = _listener.AcceptTcpClient(), s As NetworkStream = client.GetStream()
-                Try
-                    Do
-                        ' 5 sync bytes, 3C C3, destination, FCB, address, length; then command, data, CRC.
-                        Dim head As Byte() = Read(s, 14)
-                        Dim body As Byte() = Read(s, head(12) + 256 * head(13) + 2)
-                        SyncLock Requests
-                            Requests.Add(body)
-                        End SyncLock
-                        Dim data As Byte() = {body(0)}.Concat(New Byte(59) {}).ToArray()
-                        Dim reply As New List(Of Byte) From {&H82, &H0, &HC1, head(10), head(11), CByte(data.Length), 0}
-                        reply.AddRange(data)
-                        ' CRC-16/XMODEM over the bytes after the sync bytes, high byte first.
-                        Dim crc As Integer = 0
-                        For Each b As Byte In reply
-                            crc = crc Xor (CInt(b) << 8)
-                            For i As Integer = 1 To 8
-                                crc = If((crc And &H8000) <> 0, (crc << 1) Xor &H1021, crc << 1) And &HFFFF
-                            Next
-                        Next
-                        Dim frame As Byte() = New Byte() {&HFF, &HFF, &HFF, &HFF, &HFF, &H3C, &HC3}.Concat(reply).Concat({CByte(crc >> 8), CByte(crc And &HFF)}).ToArray()
-                        s.Write(frame, 0, frame.Length)
-                    Loop
-                Catch ex As Exception
-                    ' the manager closed the link
-                End Try
-            End Using
-        End Sub
-
-        Private Shared Function Read(ByVal s As NetworkStream, ByVal count As Integer) As Byte()
-            Dim buf(count - 1) As Byte
-            Dim n As Integer = 0
-            While n < count
-                Dim got As Integer = s.Read(buf, n, count - n)
-                If got = 0 Then Throw New IO.EndOfStreamException()
-                n += got
-            End While
-            Return buf
-        End Function
-    End Class
 
     Private Shared Function RunSeasonAdjust(ByVal port As Integer, ByRef ctlr As ACCController, ByVal failures As List(Of CommFailureItem)) As CommActionResult_e
         Return Run(CommActionType_e.ControllerSeasonAdjust, New SeasonAdjustValues With {.AccSeasonAdjust = 80}, port, ctlr, failures)
@@ -98,11 +41,12 @@ Public Class ACCComManagerTests
 
     <Fact>
     Public Sub SeasonAdjustIsSentAndTheControllerStatusReadBack()
-        Dim fake As New FakeController()
         Dim ctlr As ACCController = Nothing
         Dim failures As New List(Of CommFailureItem)
-
-        Assert.Equal(CommActionResult_e.Success, RunSeasonAdjust(fake.Port, ctlr, failures))
+        Dim fake As New AccControllerStandIn()
+        Using fake
+            Assert.Equal(CommActionResult_e.Success, RunSeasonAdjust(fake.Port, ctlr, failures))
+        End Using
 
         ' Versions and globals, the season adjust (80 = 50 hex), then alarm log and active stations.
         Assert.Equal(New Byte() {&H9A, &HA, &H2, &H23, &H74, &H72}, fake.Requests.Select(Function(r) r(0)).ToArray())

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Threading
 
 ' Runs stubs/AccController (AccControllerStandIn.exe, copied beside the tests) on a free loopback port.
 Public Class AccControllerStandIn
@@ -8,6 +9,8 @@ Public Class AccControllerStandIn
 
     Private ReadOnly _proc As Process
     Public ReadOnly Port As Integer
+    ' each request's command and data, as the stand-in logs them
+    Public ReadOnly Requests As New List(Of Byte())
 
     Public Sub New()
         Dim l As New TcpListener(IPAddress.Loopback, 0)
@@ -18,12 +21,24 @@ Public Class AccControllerStandIn
         Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & Port)
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
+        Dim listening As New ManualResetEventSlim()
         _proc = Process.Start(psi)
-        _proc.StandardOutput.ReadLine()
+        ' its first line says it listens; then one line a request: "address A: command data -> ..."
+        AddHandler _proc.OutputDataReceived, Sub(s, e)
+                                                 If e.Data Is Nothing Then Return
+                                                 If Not e.Data.Contains(" -> ") Then listening.Set() : Return
+                                                 Dim hex As String = e.Data.Substring(e.Data.IndexOf(": ") + 2).Split({" -> "}, StringSplitOptions.None)(0)
+                                                 SyncLock Requests
+                                                     Requests.Add(hex.Split(" "c).Select(Function(h) Convert.ToByte(h, 16)).ToArray())
+                                                 End SyncLock
+                                             End Sub
+        _proc.BeginOutputReadLine()
+        listening.Wait(10000)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not _proc.HasExited Then _proc.Kill()
+        ' the rest of its log is read before the caller looks at Requests
         _proc.WaitForExit()
     End Sub
 End Class
