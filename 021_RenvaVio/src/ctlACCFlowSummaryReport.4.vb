@@ -40,6 +40,8 @@ Partial Public Class ctlACCFlowSummaryReport
                     ' The first marked controller is kept in ii. Its system supplies the flow unit
                     ' for range reports, and ChangeSystem reselects it.
                     ii = accControllers.Item(0)
+                    m_ReportCurrentController = ii
+                    m_ReportSingleController = accControllers
 
                     Try
                         ib = ""
@@ -174,10 +176,10 @@ Partial Public Class ctlACCFlowSummaryReport
 
                     Using cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(cmdText, conn)
                         cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                        ' The range path uses the two pickers' dates, not xDa, with the time
-                        ' removed; both ends are inclusive.
+                        ' The range path uses the two pickers' dates, not xDa; both ends are
+                        ' inclusive, the end day up to 23:59:59.
                         cmd.Parameters.AddWithValue("@startDate", dtpStart.Value.Date)
-                        cmd.Parameters.AddWithValue("@endDate", dtpEnd.Value.Date)
+                        cmd.Parameters.AddWithValue("@endDate", dtpEnd.Value.Date.AddSeconds(86399))
                         For count As Integer = 0 To ctlrIDList.Count - 1
                             cmd.Parameters.AddWithValue("@ctlr" & count.ToString(), ctlrIDList(count))
                         Next
@@ -189,6 +191,8 @@ Partial Public Class ctlACCFlowSummaryReport
                             ' database twice.
                             Da.Fill(gq)
                             Da.Fill(gr)
+                            ' The range's rows are what the export renders and writes.
+                            m_FlowTotalTable = gr
 
                             If gq.Rows.Count > 0 Then
                                 fr = True

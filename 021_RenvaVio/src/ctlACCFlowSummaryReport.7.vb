@@ -249,8 +249,12 @@ Partial Public Class ctlACCFlowSummaryReport
 
             ' Publish the report to disk      
             ACCFlowPdfReport.Publish(reportFileName, Infragistics.Documents.Report.FileFormat.PDF)
-            ' Display the report to the user
-            System.Diagnostics.Process.Start(reportFileName)
+            ' Display the report to the user; as for the spreadsheet, a failure to open it is
+            ' ignored and the file stays on disk.
+            Try
+                System.Diagnostics.Process.Start(reportFileName)
+            Catch ex As Exception
+            End Try
 
             ' After the PDF is published the totals are queried again with toUpdateGridDataLoading
             ' True. This rebinds the grid and also writes and opens a spreadsheet, so a PDF export
