@@ -33,7 +33,7 @@ Namespace CoreFramework
         Private myController As ControllerBase
         Private myRuntimes As New Runtimes
         Private myDeletedRuntimes As New Runtimes
-        Private myDeletedStartTimes As StartTimes
+        Private myDeletedStartTimes As New StartTimes
         Private myTempRuntimes As Runtimes
         Private myModifiedFlag As Boolean
         Private myProgramStartTimes As StartTimes 'sets ON/OFF of backbone
