@@ -750,7 +750,7 @@ Public Module IMMSEnums
         Time
         ' Other spellings the other parts use for the same values
         FLOW_TOTALS = Flow
-        OVERALL_MIN = Time
+        OVERALL_MIN = Flow
         TIME_ESTIMATES = Time
         WATER_COST = WaterCost
         WATER_COSTS = WaterCost

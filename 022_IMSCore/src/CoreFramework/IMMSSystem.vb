@@ -624,7 +624,7 @@ Public Class IMMSSystem
             m_objOLEConnectionBuilder = value
         End Set
     End Property
-    Dim m_colAnalysisParams As AnalysisParams
+    Dim m_colAnalysisParams As New AnalysisParams
     Public Property AnalysisParameters() As AnalysisParams
         Get
             Return m_colAnalysisParams
