@@ -42,6 +42,7 @@ Partial Public Class ctlETSettings
                     ' The site's plant list is cached in anq for filling the plant combo in
                     ' Populate.
                     anq = _controller.Site.System.PlantsObj
+                    _plants = anq
 
                     If value.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
                         _nudDeficit.Maximum = 5

@@ -47,7 +47,7 @@ Partial Public Class ctlETSettings
     Private _eetranslator As ETEnumStringConversion
 
     'Declare an et calc object.
-    Private _etcalc As ETCalc.ETCalc
+    Private _etcalc As New ETCalc.ETCalc
 
 #Region " Grid Combobox declarations "
 
