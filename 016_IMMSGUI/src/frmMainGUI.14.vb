@@ -542,18 +542,13 @@ Cancel:
 
     End Function
 
-    Private _shuttingDown As Boolean
-
     Private Sub IMMSShutDown(ByVal sender As System.Object, _
                              ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-      ' Under Mono the Application.Exit below raises Closing again; that call lets the close go on.
-      If _shuttingDown Then Exit Sub
       Try
         ' No is the default button, so pressing Enter keeps the application open.
         If MessageBox.Show(I18n.GetString("FRMG_AREYOUS_966"), I18n.GetString("FRMG_EXITAPP_967"), _
                         MessageBoxButtons.YesNo, MessageBoxIcon.Question, _
                         MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
-          _shuttingDown = True
 
 
           My.Settings.MainFormState = WindowState
