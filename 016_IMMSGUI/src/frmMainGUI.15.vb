@@ -374,11 +374,12 @@ Partial Public Class frmMainGUI
             Dim cmd As New DataTypes.IMMSCommand(IMSCore.IMMSEnums.IMMSCommandType_e.IMMS_CONTROLLER, IMMSEnums.IMMSMenuCommand_e.STOP, "")
             CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf HandleMenuToolbarCommand_, False, IMMSEnums.ControllerType_e.Unknown_e, "", 0)
 
-            ' The new controller takes this one's LocalID, so this one leaves its site first. The
-            ' selected node still holds it, and NEW_CONTROLLER finds the site as its parent node.
+            ' The new controller takes this one's LocalID, so this one leaves its site first.
+            ' NEW_CONTROLLER is a site-level command: it gets the site's node, the selected node's
+            ' parent, and the selected node keeps the controller.
             SiteControllerBuilder.RemoveControllerFromSite(controller, controller.Site, _Priam)
 
-            currentTreeViewNode = Me.ltvLeftTree.IMMSSelected
+            currentTreeViewNode = CType(Me.ltvLeftTree.IMMSSelected.Parent, DataTypes.CommanderTreenode)
             Dim frmAddController As New frmAdd(IMMSEnums.IMMSAddType.IMMS_ADD_CONTROLLER, currentTreeViewNode)
             cmd = New DataTypes.IMMSCommand(IMMSEnums.IMMSCommandType_e.IMMS_SITE, IMMSEnums.IMMSMenuCommand_e.NEW_CONTROLLER, "")
             ' Tag carries the controller's LocalID to the NEW_CONTROLLER handler.
@@ -387,7 +388,8 @@ Partial Public Class frmMainGUI
 
 
             ' This must follow ExecuteCommand, since that call is what produces the item to
-            ' select.
+            ' select. The tree is refilled first, so it shows the new controller in the old one's place.
+            Me.ltvLeftTree.System_IMMS = _Priam
             Me.ltvLeftTree.SelectNewAddedItem(SiteControllerBuilder.NewItem)
         Catch ex As Exception
             _exceptionHandler.HandleException(ex, True)

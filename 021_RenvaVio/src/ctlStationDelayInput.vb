@@ -619,9 +619,10 @@ Public Class ctlStationDelayInput
             Return mdtValue
         End Get
         Set(ByVal Value As TimeSpan)
-            ' Setting Value raises no event; the callers in this class raise ValueChanged
-            ' themselves.
+            ' Setting Value raises no ValueChanged; the callers in this class raise it
+            ' themselves. The text box shows the new value in the current format.
             mdtValue = Value
+            txtBoxDelay.Text = DelayIntegerInSecondsToString(CInt(Value.TotalSeconds))
         End Set
     End Property
 
