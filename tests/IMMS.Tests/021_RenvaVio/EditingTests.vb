@@ -1,0 +1,68 @@
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports Xunit
+
+' Edits on the programming screen for conventional controllers, on objects built in memory.
+Public Class EditingTests
+
+    Private Shared Function ConventionalSite(ByVal sys As IMMSSystem, ByVal name As String) As SiteConventional
+        Dim site As New SiteConventional With {.System = sys, .SiteControllers = New Controllers, .SiteName = name}
+        sys.SystemSites.Add(site)
+        Return site
+    End Function
+
+    Private Shared Function Conventional(ByVal site As SiteBase, ByVal type As ControllerType_e, ByVal localId As Integer) As BController
+        Dim ctlr As New BController(type) With {.Site = site, .ControllerType = type, .LocalID = localId, .StationList = New Stations}
+        site.SiteControllers.Add(ctlr)
+        Return ctlr
+    End Function
+
+    <Fact>
+    Public Sub StationDelayRoundsToTheControllersOwnStepAndFormat()
+        Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
+        Using input As New RenvaVio.ctlStationDelayInput With {.RoundToIncrement = True}
+            ' ICC: 5-second steps shown as minutes:seconds below 600 seconds.
+            input.Controller = Conventional(site, ControllerType_e.ICC, 2)
+            input.Value = New TimeSpan(0, 0, 437)
+            Assert.Equal("07:15", input.Text)
+            ' PROC: whole minutes shown as hours:minutes above one minute.
+            input.Controller = Conventional(site, ControllerType_e.PROC, 3)
+            input.Value = New TimeSpan(0, 0, 437)
+            Assert.Equal("00:07", input.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConventionalCycleTimeIsShownAndKeptWithinAnHour()
+        Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
+        Using editor As New RenvaVio.ctlCycleSoakEditor
+            editor.Controller = Conventional(site, ControllerType_e.ICC, 2)
+            editor.Time = TimeSpan.FromMinutes(45)
+            Assert.Equal("0:45", editor.Text)
+            editor.Time = TimeSpan.FromMinutes(90)
+            Assert.Equal("1:00", editor.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MovingAControllerOntoASitesPlaceholderKeepsTheControllersAlreadyThere()
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+        Dim moving As BController = Conventional(ConventionalSite(sys, "North"), ControllerType_e.ICC, 1)
+        Dim south As SiteConventional = ConventionalSite(sys, "South")
+        Conventional(south, ControllerType_e.NullEntry, 1)
+        Dim staying As BController = Conventional(south, ControllerType_e.ICC, 2)
+
+        Using dlg As New RenvaVio.frmChangeControllerParentSite With {.Controller = moving}
+            dlg.Populate()
+            Dim sites As ComboBox = CType(dlg.Controls.Find("cboSites", True)(0), ComboBox)
+            sites.SelectedItem = south
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            dlg.GetType().GetMethod("ParentSite_SelectedIndexChanged", flags).Invoke(dlg, New Object() {sites, EventArgs.Empty})
+            dlg.GetType().GetMethod("Ok_Click", flags).Invoke(dlg, New Object() {Nothing, EventArgs.Empty})
+        End Using
+
+        Assert.Equal(New ControllerBase() {moving, staying}, south.SiteControllers.Cast(Of ControllerBase)().OrderBy(Function(c) c.LocalID).ToArray())
+        Assert.Same(south, moving.Site)
+    End Sub
+
+End Class
