@@ -1182,7 +1182,7 @@ Public Class HauntedHouse
                     .ControllerName = CStr(row.Item("ControllerName"))
                     .Description = CStr(row.Item("Description"))
                     .SeasonAdjust = CInt(row.Item("SeasonAdjust"))
-                    .GlobalStationDelay = CInt(row.Item("ValveDelay"))
+                    .ValveDelay = CInt(row.Item("ValveDelay"))
                     .LocalID = CInt(row.Item("LocalID"))
                     .PowerState = CBool(row.Item("Powerstate"))
                     .WaterFlowUnits = CType(row.Item("Waterflowunits"), WaterFlowSetting_e)

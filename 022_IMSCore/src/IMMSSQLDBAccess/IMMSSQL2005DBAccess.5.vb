@@ -196,7 +196,7 @@ Namespace IMMSSQLDBAccess
                         .ControllerName = GetReaderItem(rdr, "ControllerName", True, "")
                         .Description = GetReaderItem(rdr, "Description", True, "")
                         .SeasonAdjust = GetReaderItem(rdr, "SeasonAdjust", True, 0)
-                        .GlobalStationDelay = GetReaderItem(rdr, "ValveDelay", True, 0)
+                        .ValveDelay = GetReaderItem(rdr, "ValveDelay", True, 0)
                         .LocalID = GetReaderItem(rdr, "LocalID", True, 0)
                         .PowerState = GetReaderItem(rdr, "Powerstate", True, False)
                         .WaterFlowUnits = CType(IMMSSQL2005DBAccess.GetReaderItem(rdr, "Waterflowunits", True, 0), ControllerEmulation.WaterFlowSetting_e)

@@ -70,6 +70,7 @@ Public Class SaveLoadTests
         master2.ControllerName = "Pump House"
         CType(icc2.StationList(0), Station).Name = "Roses"
         CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration = 420
+        icc2.ValveDelay = 15
         sys = Save(db, sys)
         acc2 = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteACC)
         Assert.Equal("North", acc2.SiteName)
@@ -77,6 +78,7 @@ Public Class SaveLoadTests
         icc2 = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteConventional).SiteControllers.Cast(Of ControllerBase).Single(Function(c) c.ControllerType = ControllerType_e.ICC)
         Assert.Equal("Roses", CType(icc2.StationList(0), Station).Name)
         Assert.Equal(420, CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration)
+        Assert.Equal(15, icc2.ValveDelay)
         Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
     End Sub
 
