@@ -20,7 +20,7 @@ Public MustInherit Class CommServerBase
 
     ' The mode/alarm flags: one bit each, in the order of structModeAlarms, bit 0 of buf(Start) first
     Protected Function ACCGetByte(ByVal buf() As Byte, ByVal Start As Integer) As structModeAlarms
-        Dim MA As Object = New structModeAlarms
+        Dim MA As ValueType = New structModeAlarms
         Dim bit As Integer = 0
         For Each fld As System.Reflection.FieldInfo In GetType(structModeAlarms).GetFields()
             fld.SetValue(MA, (buf(Start + bit \ 8) And (1 << (bit Mod 8))) <> 0)

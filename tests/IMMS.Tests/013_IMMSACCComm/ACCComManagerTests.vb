@@ -71,6 +71,16 @@ Public Class ACCComManagerTests
     End Sub
 
     <Fact>
+    Public Sub PausedControllerReportsItsPauseInTheModeAlarms()
+        Dim ctlr As ACCController = Nothing
+        Using standIn As New AccControllerStandIn()
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.ControllerPauseIrrigation, Nothing, standIn.Port, ctlr, New List(Of CommFailureItem)))
+        End Using
+        ' the mode/alarm flags read back after the pause (5A) carry it
+        Assert.True(ctlr.ModeAlarms.ControllerPauseMode)
+    End Sub
+
+    <Fact>
     Public Sub UnreachableSiteIsReportedAsAFailedCommand()
         ' A port nobody listens on any more.
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
