@@ -362,7 +362,7 @@ Partial Public Class ACCComManager
 
                     Case CommActionType_e.ControllerSynch
                         ActiveController = CType(tmpCommand.DevRef, ACCController)
-                        If ds(tmpCommand, True) Then
+                        If ds(tmpCommand, True, True) Then
                             currentResult = CommActionResult_e.Success
                         Else
                             currentResult = CommActionResult_e.Failed
