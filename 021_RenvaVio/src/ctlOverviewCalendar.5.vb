@@ -212,10 +212,10 @@ Partial Public Class ctlOverviewCalendar
             End Using
 
             'Then handle the nonwaterwindows by walking down the site (system)
-            'tree once more
+            'tree once more (none before a system is loaded: the designer sets System_IMMS to Nothing)
             For i As Integer = 1 To maxNumberOfDaysDisplayd
                 currentDate = Me.calendarStartDate.AddDays(i - 1)
-                If Me.bpq.ContainsKey(currentDate.Date) Then
+                If Me.bpq.ContainsKey(currentDate.Date) AndAlso Me.AnalysisMGR.SystemObject IsNot Nothing Then
                     ctlIthSdv = CType(Me.bpq.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
                     PassThroughSystem(Me.AnalysisMGR.SystemObject, CDate(currentDate), ctlIthSdv)
                 End If
