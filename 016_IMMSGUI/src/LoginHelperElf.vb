@@ -205,7 +205,7 @@ Public Class LoginHelperElf
             ' Get value for key.
             Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey(frmssubkey, True)
             ' Set value to login store.
-            str = CType(regKey.GetValue(rKey), String)
+            str = CType(regKey?.GetValue(rKey), String)
             Return str
         Catch ex As Exception
             Dim ueh As New UnexpectedExceptionHandler("frmLoginMonsta")
