@@ -25,7 +25,7 @@ Partial Public Class ctlStationSettings
     Inherits UserControl
 
 #Region "private variable"
-    Private dib() As NumericUpDown
+    Private dib(2) As NumericUpDown
     Private dig As Boolean
     Private dii As Boolean ' =True use for retrieve only form
     Private dij As IMMSEnums.RetrieveStationSSGDisplayType_e
