@@ -1530,9 +1530,24 @@ Namespace Infragistics.Win.UltraWinGrid
                 If String.IsNullOrEmpty(ValueMember) Then SelectedItem = value Else SelectedValue = value
             End Set
         End Property
+        ' Binding selects the first row of a ComboBox; an UltraCombo's Value does not change then.
+        Private _binding As Boolean
+        Public Shadows Property DataSource As Object
+            Get
+                Return MyBase.DataSource
+            End Get
+            Set(value As Object)
+                _binding = True
+                Try
+                    MyBase.DataSource = value
+                Finally
+                    _binding = False
+                End Try
+            End Set
+        End Property
         Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
             MyBase.OnSelectedIndexChanged(e)
-            RaiseEvent ValueChanged(Me, EventArgs.Empty)
+            If Not _binding Then RaiseEvent ValueChanged(Me, EventArgs.Empty)
         End Sub
     End Class
 
