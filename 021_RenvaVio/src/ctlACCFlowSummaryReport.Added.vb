@@ -5,13 +5,13 @@ Imports IMSCore.CoreFramework
 Partial Class ctlACCFlowSummaryReport
 
     ''' <summary>
-    ''' Sets the report to yesterday as a single day, with the last week as the range, and the tree
-    ''' to the chosen report type.
+    ''' Sets the report to the single day of the picker (today until one is chosen: setting it runs
+    ''' the month view's query, and no database is open yet), with the last week as the range, and
+    ''' the tree to the chosen report type.
     ''' </summary>
     Private Sub InitControls()
         Me.dtpEnd.Value = Now.Date.AddDays(-1)
         Me.dtpStart.Value = Now.Date.AddDays(-7)
-        Me.dtpSingleDay.Value = Now.Date.AddDays(-1)
         _selectedDate = Me.dtpSingleDay.Value.Date
         Me.optReportSingleDay.Checked = True
         SetTreeSelectionMode()
