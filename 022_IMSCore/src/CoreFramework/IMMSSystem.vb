@@ -421,7 +421,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Dim m_lastComStatusSnapShot As GenericCommManager.mdlDeclarations.ComStatusSnapShotForSystem
+    Dim m_lastComStatusSnapShot As New GenericCommManager.mdlDeclarations.ComStatusSnapShotForSystem
     Public Property LastComStatusSnapShot() As GenericCommManager.mdlDeclarations.ComStatusSnapShotForSystem
         Get
             Return m_lastComStatusSnapShot
