@@ -609,7 +609,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 End If
 
                 If IsDataNull(rdr, "DecPF") = False Then
-                    decPowerFactor = GetDoubleData(rdr, "DecPF")
+                    decPowerFactor = GetIntData(rdr, "DecPF")
                 Else
                     decPowerFactor = 2.0
                 End If
