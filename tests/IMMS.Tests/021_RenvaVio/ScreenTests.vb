@@ -134,4 +134,56 @@ Public Class ScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OverviewTickingTheSystemTicksItsSitesAndControllers()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 2)
+        Using overview As New RenvaVio.ctlOverviewCalendar
+            overview.System_IMMS = sys
+            Dim tree As TreeView = Find(Of TreeView)(overview, "tvwOverview")
+            tree.Nodes(0).Checked = True
+            Assert.True(tree.Nodes(0).Nodes(0).Checked)
+            Assert.True(tree.Nodes(0).Nodes(0).Nodes(1).Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FlowAnalysisChartTableHoldsTotalFlow()
+        ' the type the analysis screen's Flow choice sets (ctlAnalysis.optEvalType)
+        Dim dt As DataTable = New RenvaVio.AnalysisChartDataSource().CreateDataTable(AnalysisType_e.FLOW_TOTALS)
+        Assert.Equal({"TotalFlow", "DateValue"}, dt.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
+    End Sub
+
+    ' The tool bars the toolbar stand-in draws inside a control.
+    Private Shared Function Bars(ByVal c As Control) As IEnumerable(Of ToolStrip)
+        Return c.Controls.OfType(Of ToolStrip).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Bars(x)))
+    End Function
+
+    <Fact>
+    Public Sub PlantsToolOfTheETTabEditsTheSystemsPlants()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        sys.PlantsObj = New Plants
+        sys.PlantsObj.Add(New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6})
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        Dim rows As Integer = -1
+        ' reads the plant editor's grid as it opens, then closes it as the user would
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                   If TypeOf f Is RenvaVio.frmEditPlantTypes Then
+                                       rows = Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdPlants").Rows.Count
+                                       f.Close()
+                                   End If
+                               Next
+                           End Sub
+        Using screen As New RenvaVio.ctlETSettings
+            screen.Controller = ctlr
+            Dim plantsTool As ToolStripItem = Bars(Find(Of Control)(screen, "CtlETandRainValues1")).SelectMany(Function(b) b.Items.Cast(Of ToolStripItem)) _
+                .First(Function(i) i.Tag IsNot Nothing AndAlso CStr(CallByName(i.Tag, "Key", CallType.Get)) = "Plants")
+            t.Start()
+            plantsTool.PerformClick()
+            t.Stop()
+        End Using
+        Assert.Equal(1, rows)
+    End Sub
+
 End Class
