@@ -1,5 +1,6 @@
 ' Stands in for CrystalDecisions.Windows.Forms.CrystalReportViewer, the Crystal Reports viewer control
-' (a report renderer that can't be had here): a plain panel that shows the report's data as a grid.
+' (a report renderer that can't be had here): a plain panel that shows the report's data as a grid,
+' with the viewer's Print (a print preview of the rows) and Export (the rows as a .csv file) buttons.
 
 Namespace CrystalDecisions.Windows.Forms
 
@@ -10,8 +11,45 @@ Namespace CrystalDecisions.Windows.Forms
             .Dock = System.Windows.Forms.DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
         Private _reportSource As Object
 
+        Private ReadOnly _bar As New System.Windows.Forms.ToolStrip() With {.Dock = System.Windows.Forms.DockStyle.Top}
+
         Public Sub New()
             Controls.Add(_grid)
+            Controls.Add(_bar)
+            _bar.Items.Add("Print", Nothing, Sub() PrintReport())
+            _bar.Items.Add("Export", Nothing, Sub() ExportReport())
+        End Sub
+
+        ' The grid's rows as lines of text, the column names first.
+        Private Function Lines(ByVal sep As String) As List(Of String)
+            Dim all As New List(Of String) From {String.Join(sep, _grid.Columns.Cast(Of System.Windows.Forms.DataGridViewColumn).Select(Function(c) c.HeaderText))}
+            For Each r As System.Windows.Forms.DataGridViewRow In _grid.Rows
+                all.Add(String.Join(sep, r.Cells.Cast(Of System.Windows.Forms.DataGridViewCell).Select(Function(c) Convert.ToString(c.Value))))
+            Next
+            Return all
+        End Function
+
+        Public Sub PrintReport()
+            Dim all As List(Of String) = Lines("   "), at As Integer = 0
+            Using doc As New System.Drawing.Printing.PrintDocument(), dlg As New System.Windows.Forms.PrintPreviewDialog() With {.Document = doc}
+                AddHandler doc.BeginPrint, Sub() at = 0
+                AddHandler doc.PrintPage, Sub(o, e)
+                                              Dim y As Single = e.MarginBounds.Top
+                                              While at < all.Count AndAlso y < e.MarginBounds.Bottom
+                                                  e.Graphics.DrawString(all(at), Font, System.Drawing.Brushes.Black, e.MarginBounds.Left, y)
+                                                  y += Font.GetHeight(e.Graphics)
+                                                  at += 1
+                                              End While
+                                              e.HasMorePages = at < all.Count
+                                          End Sub
+                dlg.ShowDialog(Me)
+            End Using
+        End Sub
+
+        Public Sub ExportReport()
+            Using dlg As New System.Windows.Forms.SaveFileDialog() With {.Filter = "CSV (*.csv)|*.csv", .DefaultExt = "csv"}
+                If dlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then System.IO.File.WriteAllLines(dlg.FileName, Lines(","))
+            End Using
         End Sub
 
         Public Property ActiveViewIndex As Integer
