@@ -64,11 +64,13 @@ Partial Public Class IMMSSQL2005DBAccess
                        "order by RetrievalTime asc"
             Else
                 Dim columnName As String
-                ' QuoteIdentifier brackets the caller's field name, so it is read as one column
-                ' name and not as SQL text.
-                Using builder As New SqlCommandBuilder()
-                    columnName = builder.QuoteIdentifier(fieldName)
-                End Using
+                ' The caller's field is a column or the unit expression the ET report builds
+                ' ("(ETAccumulation * 25.400) as [ET]"), so it is checked as GetETDataPoints checks
+                ' it rather than bracketed as one column name.
+                If fieldName IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(fieldName, "^[\w\s,\[\]()*/.+-]*$") Then
+                    Throw New ArgumentException("Invalid field name.", "fieldName")
+                End If
+                columnName = fieldName
                 sSql = "SELECT RetrievalTime, " & columnName & " " &
                        "FROM ETRetrievalEvent " &
                        "where IsValid is not null and IsValid <> 0 and ControllerID = " & ctlr.ControllerID & " and " &

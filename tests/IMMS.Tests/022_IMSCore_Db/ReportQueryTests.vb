@@ -38,4 +38,12 @@ Public Class ReportQueryTests
         Assert.Equal(1, dt.Rows.Count)
         Assert.Equal(0.508, CDbl(dt.Rows(0)("ET")), 3)
     End Sub
+
+    <Fact>
+    Public Sub ETRetrievalTimesReportReadsItsUnitExpression()
+        _j.Scalar(_j.DbName, "INSERT INTO ETRetrievalEvent (ControllerID, RetrievalTime, ETAccumulation, IsValid) VALUES (73, '2026-03-10 22:00:00.000', 0.15, 1)")
+        _j.Use(_j.DbName).Dispose()
+        Dim dt As DataTable = ACCController.GetETRetrievalEvents(Controller(73), New Date(2026, 3, 9), New Date(2026, 3, 11), "(ETAccumulation * 1.000) as [ET]")
+        Assert.Equal(0.15, CDbl(dt.Rows(0)("ET")), 3)
+    End Sub
 End Class
