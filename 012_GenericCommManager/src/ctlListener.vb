@@ -1030,6 +1030,9 @@ Public Class ctlListener
             If value Is Nothing Then
                 Exit Property
             End If
+            ' The manager posts its items from its worker threads: the handle is made here, on the
+            ' UI thread, so that InvokeRequired hands them over also while the list is not shown.
+            If Not IsHandleCreated Then CreateHandle()
             If _commMGR.IsCommunicating Then
                 btnCancel.Enabled() = True
 

@@ -362,7 +362,7 @@ Partial Public Class ACCComManager
 
                     Case CommActionType_e.ControllerSynch
                         ActiveController = CType(tmpCommand.DevRef, ACCController)
-                        If ds(tmpCommand) Then
+                        If ds(tmpCommand, True, True) Then
                             currentResult = CommActionResult_e.Success
                         Else
                             currentResult = CommActionResult_e.Failed
@@ -400,7 +400,7 @@ Partial Public Class ACCComManager
                     ' assigned here.
                     Case CommActionType_e.RetrieveSignalTimeSentSignal
 
-                    Case CommActionType_e.SendDateTime
+                    Case CommActionType_e.SendDateTime, CommActionType_e.SiteDatetime
                         If tmpCommand.DevRef IsNot Nothing Then
 
                             If TypeOf tmpCommand.DevRef Is SiteACC Then

@@ -34,7 +34,7 @@ Partial Public Class ACCComManager
             Case CommActionType_e.SiteOnOff : result = SiteOnOff(cmd, CType(cmd.DevRef, SiteACC), CType(cmd.CmdData, OnOffCommandData))
             Case CommActionType_e.ControllerClearDisplayMessages : result = ProcClearDisplay(cmd)
             Case CommActionType_e.ControllerGetAlarmsAndStatus, CommActionType_e.ControllerGetCurrentFlow, CommActionType_e.ControllerComCheck : result = ProcGetModeAlarms(cmd)
-            Case CommActionType_e.ControllerStopStations, CommActionType_e.SystemStopStations : result = StopStations(cmd)
+            Case CommActionType_e.ControllerStopStations, CommActionType_e.SiteStopIrrigation, CommActionType_e.SystemStopStations : result = StopStations(cmd)
             Case CommActionType_e.GetNewClock : result = ProcGetNewClock(cmd)
             Case CommActionType_e.CMD_SEND_GLOBALS_ACC : result = ProcSendFPGlobals(cmd)
             Case CommActionType_e.CMD_PERFORM_IMMEDIATE_ACTION : result = PerformImmediateAction(cmd)
@@ -79,12 +79,12 @@ Partial Public Class ACCComManager
     End Function
 
     ''' <summary>
-    ''' Stops irrigation on the command's controller, or on every controller of the system's ACC
-    ''' sites, over each site's port.
+    ''' Stops irrigation on the command's controller, or on every controller of its site or of the
+    ''' system's ACC sites, over each site's port.
     ''' </summary>
     Private Function StopStations(ByVal cmd As CommAction) As CommActionResult_e
         Dim controller As ACCController = TryCast(cmd.DevRef, ACCController)
-        Dim sites As IEnumerable = If(controller IsNot Nothing, New SiteBase() {controller.Site}, CType(cmd.DevRef, IMMSSystem).SystemSites)
+        Dim sites As IEnumerable = If(controller IsNot Nothing, New SiteBase() {controller.Site}, If(TypeOf cmd.DevRef Is SiteBase, New SiteBase() {CType(cmd.DevRef, SiteBase)}, CType(cmd.DevRef, IMMSSystem).SystemSites))
         Dim allStopped As Boolean = True
         For Each site As SiteBase In sites
             If Not TypeOf site Is SiteACC Then Continue For

@@ -691,6 +691,11 @@ Partial Public Class ctlETSettings
     Private Sub etControl_UpdateUI(ByVal d As Object) Handles CtlETandRainValues1.UpdateUI
 
         Try
+            ' Raised also from CommFinished on the comm worker thread.
+            If InvokeRequired Then
+                Invoke(New SavePlantsEventHandler(AddressOf etControl_UpdateUI), d)
+                Exit Sub
+            End If
             Repopulate()
             CtlETandRainValues1.Populate()
 
