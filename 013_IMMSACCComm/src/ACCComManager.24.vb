@@ -429,7 +429,7 @@ Partial Public Class ACCComManager
         Try
             ' Lets queued window messages run between communication steps so that the form stays
             ' responsive.
-            Application.DoEvents()
+            If AccServerCore.AccCoreFramework.AccCore.IsMessageThread() Then Application.DoEvents()
         Catch ex As Exception
             mUnknownExceptionHandler.HandleException(ex, True)
         End Try

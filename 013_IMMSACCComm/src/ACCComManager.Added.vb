@@ -28,6 +28,7 @@ Partial Public Class ACCComManager
             Case CommActionType_e.SystemRainOff : result = SendRainOffDays(cmd)
             Case CommActionType_e.SystemDateTime, CommActionType_e.SystemSynch, CommActionType_e.AutoSyncCheck : result = SendGlobalData(cmd)
             Case CommActionType_e.AlarmSyncCheck : result = RetrieveModeAlarmsAllSites(cmd)
+            Case CommActionType_e.SystemGetSelectiveFlowTotals : result = ReadFlowTotals(cmd)
             Case CommActionType_e.SiteCommCheck : result = PerformSynchronization(cmd)
             Case CommActionType_e.SiteCancelProgrammableOff, CommActionType_e.SiteProgrammableOff : result = CancelProgrammableDaysOff(cmd)
             Case CommActionType_e.SiteRainOff : result = CancelProgrammableDaysOff(cmd, CType(cmd.DevRef, SiteACC), CType(cmd.CmdData, RainOffDays).ACCProgrammableOffDays)
@@ -99,6 +100,20 @@ Partial Public Class ACCComManager
             Disconnect(port)
         Next
         Return If(allStopped, CommActionResult_e.Success, CommActionResult_e.Failed)
+    End Function
+
+    ''' <summary>
+    ''' The flow totals of the controllers the command lists, each read with its mode alarms over
+    ''' its site's port.
+    ''' </summary>
+    Private Function ReadFlowTotals(ByVal cmd As CommAction) As CommActionResult_e
+        Dim allRead As Boolean = True
+        For Each acc As ACCController In CType(cmd.CmdData, FlowTotalsParameters)
+            Dim port As PortSettings = IMMSTools.GetACCSitePortSettings(acc)
+            If Not (_connect(port, False) AndAlso PerformModeAlarmCom(acc, CType(cmd.CmdData, FlowTotalsParameters))) Then allRead = False
+            Disconnect(port)
+        Next
+        Return If(allRead, CommActionResult_e.Success, CommActionResult_e.Failed)
     End Function
 
     ''' <summary>

@@ -15,7 +15,7 @@ Module mdlShared
                 ' 2050 ms.
                 For i = 1 To CInt(ms_count \ 50)
                     System.Threading.Thread.Sleep(50)
-                    System.Windows.Forms.Application.DoEvents()
+                    If AccServerCore.AccCoreFramework.AccCore.IsMessageThread() Then System.Windows.Forms.Application.DoEvents()
                 Next i
             End If
         Catch ex As System.Exception

@@ -163,8 +163,9 @@ Namespace Infragistics.Win.UltraWinListView
                 Return If(_value Is Nothing, "", _value.ToString())
             End Get
         End Property
+        ' A list that is not shown has nothing to scroll (Mono's ListView loops scrolling one).
         Public Sub BringIntoView()
-            If Owner IsNot Nothing AndAlso LvItem.ListView IsNot Nothing Then LvItem.EnsureVisible()
+            If Owner IsNot Nothing AndAlso LvItem.ListView IsNot Nothing AndAlso LvItem.ListView.Visible Then LvItem.EnsureVisible()
         End Sub
         Friend Sub Sync()
             LvItem.Text = Text

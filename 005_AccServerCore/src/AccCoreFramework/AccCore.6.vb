@@ -507,7 +507,7 @@ Partial Public Class AccCore
             'M501 - see if the call is that short to warrant not calling thread.sleep
             If ms_count < 2000 Then
                 Thread.Sleep(ms_count)
-                If doEves Then
+                If doEves AndAlso IsMessageThread() Then
                     Application.DoEvents()
                 End If
                 Exit Sub
@@ -518,12 +518,21 @@ Partial Public Class AccCore
             initial = Int(ms_count) + AccCoreShared.timeGetTime()
 
             Do While AccCoreShared.timeGetTime() < initial
-                Application.DoEvents()
+                If IsMessageThread() Then Application.DoEvents() Else Thread.Sleep(10)
             Loop
         Catch exc As Exception
             Debug.Print("")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' True on the thread of the program's forms. Under Mono a DoEvents on a comm worker thread
+    ''' takes the X events the UI thread waits for (a list that scrolls then hangs), so only this
+    ''' thread pumps messages.
+    ''' </summary>
+    Public Shared Function IsMessageThread() As Boolean
+        Return Application.OpenForms.Count = 0 OrElse Not Application.OpenForms(0).InvokeRequired
+    End Function
 
     Public Function GetACCSettings() As ACCSettings
 

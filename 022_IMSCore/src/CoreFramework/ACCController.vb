@@ -22,7 +22,7 @@ Namespace CoreFramework
         Inherits ControllerBase
 
         Private _accSensors As ACCSensors
-        Private _cms As CustomManuals
+        Private _cms As New CustomManuals
         Private _ssgs As SSGs
         Private _Rules As IControllerRules
         Private _pmv1SettingType As IMMSEnums.ACCPMVSettingType_e
