@@ -28,13 +28,14 @@ Partial Public Class ACCComManager
             Case CommActionType_e.SystemRainOff : result = SendRainOffDays(cmd)
             Case CommActionType_e.SystemDateTime, CommActionType_e.SystemSynch, CommActionType_e.AutoSyncCheck : result = SendGlobalData(cmd)
             Case CommActionType_e.AlarmSyncCheck : result = RetrieveModeAlarmsAllSites(cmd)
+            Case CommActionType_e.SystemGetSelectiveFlowTotals : result = ReadFlowTotals(cmd)
             Case CommActionType_e.SiteCommCheck : result = PerformSynchronization(cmd)
             Case CommActionType_e.SiteCancelProgrammableOff, CommActionType_e.SiteProgrammableOff : result = CancelProgrammableDaysOff(cmd)
             Case CommActionType_e.SiteRainOff : result = CancelProgrammableDaysOff(cmd, CType(cmd.DevRef, SiteACC), CType(cmd.CmdData, RainOffDays).ACCProgrammableOffDays)
             Case CommActionType_e.SiteOnOff : result = SiteOnOff(cmd, CType(cmd.DevRef, SiteACC), CType(cmd.CmdData, OnOffCommandData))
             Case CommActionType_e.ControllerClearDisplayMessages : result = ProcClearDisplay(cmd)
             Case CommActionType_e.ControllerGetAlarmsAndStatus, CommActionType_e.ControllerGetCurrentFlow, CommActionType_e.ControllerComCheck : result = ProcGetModeAlarms(cmd)
-            Case CommActionType_e.ControllerStopStations, CommActionType_e.SystemStopStations : result = StopStations(cmd)
+            Case CommActionType_e.ControllerStopStations, CommActionType_e.SiteStopIrrigation, CommActionType_e.SystemStopStations : result = StopStations(cmd)
             Case CommActionType_e.GetNewClock : result = ProcGetNewClock(cmd)
             Case CommActionType_e.CMD_SEND_GLOBALS_ACC : result = ProcSendFPGlobals(cmd)
             Case CommActionType_e.CMD_PERFORM_IMMEDIATE_ACTION : result = PerformImmediateAction(cmd)
@@ -79,12 +80,12 @@ Partial Public Class ACCComManager
     End Function
 
     ''' <summary>
-    ''' Stops irrigation on the command's controller, or on every controller of the system's ACC
-    ''' sites, over each site's port.
+    ''' Stops irrigation on the command's controller, or on every controller of its site or of the
+    ''' system's ACC sites, over each site's port.
     ''' </summary>
     Private Function StopStations(ByVal cmd As CommAction) As CommActionResult_e
         Dim controller As ACCController = TryCast(cmd.DevRef, ACCController)
-        Dim sites As IEnumerable = If(controller IsNot Nothing, New SiteBase() {controller.Site}, CType(cmd.DevRef, IMMSSystem).SystemSites)
+        Dim sites As IEnumerable = If(controller IsNot Nothing, New SiteBase() {controller.Site}, If(TypeOf cmd.DevRef Is SiteBase, New SiteBase() {CType(cmd.DevRef, SiteBase)}, CType(cmd.DevRef, IMMSSystem).SystemSites))
         Dim allStopped As Boolean = True
         For Each site As SiteBase In sites
             If Not TypeOf site Is SiteACC Then Continue For
@@ -99,6 +100,20 @@ Partial Public Class ACCComManager
             Disconnect(port)
         Next
         Return If(allStopped, CommActionResult_e.Success, CommActionResult_e.Failed)
+    End Function
+
+    ''' <summary>
+    ''' The flow totals of the controllers the command lists, each read with its mode alarms over
+    ''' its site's port.
+    ''' </summary>
+    Private Function ReadFlowTotals(ByVal cmd As CommAction) As CommActionResult_e
+        Dim allRead As Boolean = True
+        For Each acc As ACCController In CType(cmd.CmdData, FlowTotalsParameters)
+            Dim port As PortSettings = IMMSTools.GetACCSitePortSettings(acc)
+            If Not (_connect(port, False) AndAlso PerformModeAlarmCom(acc, CType(cmd.CmdData, FlowTotalsParameters))) Then allRead = False
+            Disconnect(port)
+        Next
+        Return If(allRead, CommActionResult_e.Success, CommActionResult_e.Failed)
     End Function
 
     ''' <summary>
