@@ -1,0 +1,43 @@
+Imports GenericCommManager
+Imports GenericCommManager.mdlDeclarations
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports ControllerEmulation
+Imports Xunit
+
+' A comm command picked on the tree's right-click menu, handed on as the main form hands it on,
+' reaches the system's comm manager as a CommAction. A system is built in memory.
+Public Class CommCommandTests
+
+    <Fact>
+    Public Sub RightClickCommCommandOnAControllerReachesTheCommManager()
+        Dim sys As New IMMSSystem With {.SystemName = "Sys", .SystemSites = New Sites, .WaterFlowUnit = FlowUnit_e.Gallons}
+        App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.ConventionalSite_e)
+        Dim site As SiteBase = sys.SystemSites(0)
+        site.CommType = CommType_e.Hardwire
+        site.ComPort = 1
+        Dim data As New IMMSAddData(IMMSAddType.AddController_e)
+        data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 8, "", 1)
+        Dim ctlr As ControllerBase = App.Irrigation.SiteControllerBuilder.CreateController(sys, site, ControllerType_e.ICC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.Standard, data, 1)
+        sys.ComMGR = New CommunicationManager(New ValviRex.LegacyCommManager, New IMMSACCComm.ACCComManager, Nothing)
+        ' A manager that is busy takes the command as its active one and starts no worker.
+        sys.ComMGR.IsCommunicating = True
+        Dim started As Boolean = False
+        AddHandler sys.ComMGR.CommStarting, Sub(m) started = True
+
+        Dim node As New CommanderTreenode(ctlr) With {.IMMSItem = ctlr}
+        Dim menu As New IMMSGUI.IMMSSmartMenu(SystemFonts.DefaultFont) With {.HomeMode = False}
+        menu.CommanderNode = node
+        ' As frmMainGUI.ExecuteMenuCommand hands on a command its own handler leaves.
+        AddHandler menu.PublishMenuCommand, Sub(c) App.Irrigation.CommandHandlers.ExecuteCommand(c, sys, node, Nothing)
+        menu.Menu.MenuItems.OfType(Of ExtendedMenuItem)().Single(Function(m) m.Command IsNot Nothing AndAlso m.Command.Command = IMMSMenuCommand_e.ResetSensors).PerformClick()
+
+        Assert.True(started)
+        Dim action As CommAction = sys.ComMGR.ActiveCommand
+        Assert.Equal(CommActionType_e.ControllerResetSensors, action.Action)
+        Assert.Same(ctlr, action.DevRef)
+        Assert.Equal(CommActionClass_e.ConventionalAction, action.CommActionClass)
+        Assert.Equal(1, action.PortSettings.PortNumber)
+    End Sub
+
+End Class
