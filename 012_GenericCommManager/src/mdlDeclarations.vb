@@ -2222,7 +2222,7 @@ Public Module mdlDeclarations
                 If DevRef IsNot Nothing Then
                     Try
                         Select Case CInt(DevRef.DeviceType)
-                            Case DeviceType_e.ControllerType, DeviceType_e.ACCControllerType
+                            Case DeviceType_e.ControllerType, DeviceType_e.ACCControllerType, DeviceType_e.CustomManual
                                 Return CommandLevel_e.ControllerLevel
                             Case DeviceType_e.SystemType
                                 Return CommandLevel_e.SystemLevel
@@ -3407,8 +3407,8 @@ Public Module mdlDeclarations
         None
         ArchiveDatabase
         Alarms
-        NotEnoughDBStorage
         ' Other spellings the other parts use for the same values
+        NotEnoughDBStorage = ArchiveDatabase
         Archival = ArchiveDatabase
     End Enum
 
@@ -3756,7 +3756,7 @@ Public Module mdlDeclarations
         EnableOrDisableFlow
         EnableOrDisablePress
         EnableOrDisableSensor
-        ExitEmulationNormalMode
+        ExitEmulationNormalMode = CommandLine
         FailGlobals
         GET_MODE_SSG_STATES
         GetActiveStations
@@ -3866,7 +3866,7 @@ Public Module mdlDeclarations
         CustomManualStart = ControllerStartCustomManual
         CustomManuals = ControllerSendAllCustomManuals
         DO_ACCESS_GET_FLOW_TOTALS = SystemGetSelectiveFlowTotals
-        DeviceUpload = ControllerSendCustomManual
+        DeviceUpload = ControllerRetrieveCustomManual
         GetControllerStatus = ControllerGetAlarmsAndStatus
         GetCustomManual = ControllerRetrieveCustomManual
         GetETAndRain = ControllerGetETandRainAccumulation
@@ -4087,7 +4087,7 @@ Public Module mdlDeclarations
         Site = SiteLevel
         System_IMMS = SystemLevel
         Controller_IMMS_ACTION = ControllerLevel
-        Controller_IMMS_QUERY = ControllerLevel
+        Controller_IMMS_QUERY = SiteLevel
     End Enum
 
     Public Enum CommandStatus_e
@@ -4140,8 +4140,6 @@ Public Module mdlDeclarations
 
         'Other device kinds
         Accessory
-        Calsense
-        ControlMatic
         Ctlr2WT
         CustomManual
         NimString
@@ -4152,6 +4150,9 @@ Public Module mdlDeclarations
         ACCProgram_t = ACCProgramType
         ACCSITETYPE = ACCLocationType
         BController = ControllerType
+        ' the site loader's names for the device types its windows are stored under (an ACC site's, a conventional one's)
+        Calsense = ACCLocationType
+        ControlMatic = LocationType
         BProgram_t = ProgramType
         CONTROLLER = ControllerType
         CONTROLLER_GROUP = ControllerType

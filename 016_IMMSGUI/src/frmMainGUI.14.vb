@@ -446,6 +446,9 @@ Partial Public Class frmMainGUI
     ''' <remarks></remarks>
     Private Sub HandleBackupMGR(ByVal enable As Boolean) Handles sysSystemInfo.CheckBackupManager
       Try
+        ' The screen wrote the box to Settings.xml from its own copy; the main form's copy, which
+        ' File>Save writes, takes it too.
+        _settings.EnableScheduledBackups = enable
         ' Repeated enable calls keep the existing manager. Disabling releases the reference, which
         ' also detaches its WithEvents handlers.
         If enable And BackupManager Is Nothing Then
@@ -539,13 +542,18 @@ Cancel:
 
     End Function
 
+    Private _shuttingDown As Boolean
+
     Private Sub IMMSShutDown(ByVal sender As System.Object, _
                              ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+      ' Under Mono the Application.Exit below raises Closing again; that call lets the close go on.
+      If _shuttingDown Then Exit Sub
       Try
         ' No is the default button, so pressing Enter keeps the application open.
         If MessageBox.Show(I18n.GetString("FRMG_AREYOUS_966"), I18n.GetString("FRMG_EXITAPP_967"), _
                         MessageBoxButtons.YesNo, MessageBoxIcon.Question, _
                         MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+          _shuttingDown = True
 
 
           My.Settings.MainFormState = WindowState
@@ -590,8 +598,9 @@ Cancel:
           SaveCustomSyncMGRXML()
         Catch
         Finally
-          ' The application exits only when the user confirmed closing.
-          If Not e.Cancel Then Application.Exit()
+          ' The application exits only when the user confirmed closing. Under Mono Application.Exit
+          ' raises Closing again, so this handler is taken off first and asks only once.
+          If Not e.Cancel Then RemoveHandler Me.Closing, AddressOf IMMSShutDown : Application.Exit()
         End Try
 
       End Try

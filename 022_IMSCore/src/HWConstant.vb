@@ -492,9 +492,9 @@ Public Module IMMSEnums
         alarm
         verification
         ' Other spellings the other parts use for the same values
-        FolderMenu = none
+        FolderMenu = standard
         IMMSItem = standard
-        ItemMenu = standard
+        ItemMenu = alarm
         ItemMenuHome = standard
         RequestReport = verification
         SiteOrControllerAlarm = alarm
@@ -750,7 +750,7 @@ Public Module IMMSEnums
         Time
         ' Other spellings the other parts use for the same values
         FLOW_TOTALS = Flow
-        OVERALL_MIN = Time
+        OVERALL_MIN = Flow
         TIME_ESTIMATES = Time
         WATER_COST = WaterCost
         WATER_COSTS = WaterCost
@@ -1005,8 +1005,8 @@ Public Module IMMSEnums
         AddController = AddController_e
         AddSite = AddSite_e
         AddStation = AddStations_e
-        AlarmInfo = ViewAlarms
-        Alarms = NavToAlarms_e
+        AlarmInfo = AcknowledgeAlarm
+        Alarms = ViewAlarms
         Breikeeper = CommSiteCommCheck_e
         btnAllStop = CommSiteOnOff_e
         btnAllStopACC = CommControllerStopStations_e
@@ -1036,7 +1036,7 @@ Public Module IMMSEnums
         ClearAlarm = ClearAlarms
         ClearMessages = CommControllerClearDisplayMessages_e
         CommCheck = CommControllerCommCheck_e
-        Configuration = NavToConfigureHardware
+        Configuration = ViewSettings
         ControllerEntityEditor = CommControllerOnOff_e
         ControllerETRain = CommControllerRetrieveETandRainAccumulations
         ControllerOffDays = CommControllerProgrammableOff_e

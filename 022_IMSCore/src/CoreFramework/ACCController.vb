@@ -22,8 +22,8 @@ Namespace CoreFramework
         Inherits ControllerBase
 
         Private _accSensors As ACCSensors
-        Private _cms As CustomManuals
-        Private _ssgs As SSGs
+        Private _cms As New CustomManuals
+        Private _ssgs As New SSGs
         Private _Rules As IControllerRules
         Private _pmv1SettingType As IMMSEnums.ACCPMVSettingType_e
         Private _pmv2SettingType As IMMSEnums.ACCPMVSettingType_e
@@ -36,7 +36,7 @@ Namespace CoreFramework
         ''' </summary>
         <NonSerialized()> Private _modeAlarms As Object
         <NonSerialized()> Private _synchStatus As ControllerSynchStatus
-        Private _contactInfo() As String
+        Private _contactInfo(3) As String
         Private _pmvObjects As PMVObjects
         Private _retTime As DateTime
         <NonSerialized()> Private _lastComStatusSnapshot As New ComStatusSnapShotForController
@@ -46,8 +46,8 @@ Namespace CoreFramework
         <NonSerialized()> Dim _CurrentGlobals As ControllerGlobalsWrapper
         Private _numStas As Integer
         Private _htGlobals As Object
-        Private _floatFlowTotals() As Single
-        Private _floatFlowTotalsOtherDay() As Single
+        Private _floatFlowTotals(7) As Single
+        Private _floatFlowTotalsOtherDay(7) As Single
         Private _intStationCount As Integer
         Private _blnLockFlowColumn As Boolean
         Private _blnUseDaylightSavings As Boolean
@@ -272,11 +272,14 @@ Namespace CoreFramework
         End Sub
 
         ''' <summary>
-        ''' The type also picks the controller's rules.
+        ''' The type also picks the controller's rules. It is set as initializing: a new controller has no
+        ''' site yet whose system a change would mark.
         ''' </summary>
         Public Sub New(ByVal ct As IMMSEnums.ControllerType_e)
             MyBase.New()
+            Me.IsInitializing = True
             Me.ControllerType = ct
+            Me.IsInitializing = False
         End Sub
 
 
@@ -816,7 +819,7 @@ Namespace CoreFramework
             End Get
             Set(ByVal Value As String)
                 ' Entries are cut to 20 characters, so a 25-character line keeps its first 20.
-                ' _contactInfo must already be sized for iIndex, or the access throws.
+                ' _contactInfo holds the four lines 0 to 3; any other index throws.
                 If Len(Value) > 20 Then
                     Value = Microsoft.VisualBasic.Left(Value, 20)
                 End If

@@ -33,7 +33,7 @@ Namespace CoreFramework
 
         Protected m_objMapTreeNode As TreeNode
         Protected m_objLinkTag As Object
-        Protected m_colGraphicObjectRefs As SMKeyedGraphicItemsCollection
+        Protected m_colGraphicObjectRefs As New SMKeyedGraphicItemsCollection
         Protected m_blnLinkUpdated As Boolean
 
         Private m_objMapReference As SMMapReference
@@ -1126,7 +1126,7 @@ Namespace CoreFramework
         End Property
         Private mp_dblTempthreshold As Double
 
-        Private m_enuETandRainRetrievalPoint As ACCETandRainRetrievalPoint
+        Private m_enuETandRainRetrievalPoint As New ACCETandRainRetrievalPoint
         Public Property ETandRainRetrievalPoint() As ACCETandRainRetrievalPoint Implements IETController.ETandRainRetrievalPoint
             Get
                 Return m_enuETandRainRetrievalPoint

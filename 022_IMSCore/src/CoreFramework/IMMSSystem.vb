@@ -25,7 +25,7 @@ Public Class IMMSSystem
     Implements ControllerEmulation.SharedLib.IDataObject
     Implements IFenlazoCentralDatabase
     Implements IMapReference
-    Private m_Alerts As Alerts
+    Private m_Alerts As New Alerts
     Public ControllerEmuDelegate As IMMSDelegates.ControllerEmulatorDelegate
     Public SaveMapsAfterDBLoad As Boolean
     Public Event CommStatusChange(ByVal sender As Object, ByVal blnActive As Boolean)
@@ -372,7 +372,8 @@ Public Class IMMSSystem
             uEx.HandleException(ex, True)
         End Try
     End Sub
-    Dim m_intHardwireTestAddress As Integer
+    ' The lowest controller address, as a new Settings.xml holds it: the system screen takes 1 to 999.
+    Dim m_intHardwireTestAddress As Integer = 1
     Public Property ACCHardwireTestAddress() As Integer
         Get
             Return m_intHardwireTestAddress
@@ -381,7 +382,7 @@ Public Class IMMSSystem
             m_intHardwireTestAddress = value
         End Set
     End Property
-    Dim m_collLegacyCommReports As GenericCommManager.mdlDeclarations.CommTransmissionReports
+    Dim m_collLegacyCommReports As New GenericCommManager.mdlDeclarations.CommTransmissionReports
     Public Property LegacyCommReports() As GenericCommManager.mdlDeclarations.CommTransmissionReports
         Get
             Return m_collLegacyCommReports
@@ -390,7 +391,7 @@ Public Class IMMSSystem
             m_collLegacyCommReports = value
         End Set
     End Property
-    Dim m_collACCCommReports As GenericCommManager.mdlDeclarations.CommTransmissionReports
+    Dim m_collACCCommReports As New GenericCommManager.mdlDeclarations.CommTransmissionReports
     Public Property ACCCommReports() As GenericCommManager.mdlDeclarations.CommTransmissionReports
         Get
             Return m_collACCCommReports
@@ -400,7 +401,7 @@ Public Class IMMSSystem
         End Set
     End Property
 
-    Dim m_collMixedCommCommReports As GenericCommManager.mdlDeclarations.CommTransmissionReports
+    Dim m_collMixedCommCommReports As New GenericCommManager.mdlDeclarations.CommTransmissionReports
     Public Property MixedCommCommReports() As GenericCommManager.mdlDeclarations.CommTransmissionReports
         Get
             Return m_collMixedCommCommReports
@@ -624,7 +625,7 @@ Public Class IMMSSystem
             m_objOLEConnectionBuilder = value
         End Set
     End Property
-    Dim m_colAnalysisParams As AnalysisParams
+    Dim m_colAnalysisParams As New AnalysisParams
     Public Property AnalysisParameters() As AnalysisParams
         Get
             Return m_colAnalysisParams
