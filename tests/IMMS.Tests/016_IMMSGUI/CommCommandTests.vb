@@ -15,7 +15,7 @@ Public Class CommCommandTests
         App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.ConventionalSite_e)
         Dim site As SiteBase = sys.SystemSites(0)
         site.CommType = CommType_e.Hardwire
-        site.ComPort = 1
+        sys.CCCPort = GenericCommManager.mdlShared.CommPort_e.Comm_1
         Dim data As New IMMSAddData(IMMSAddType.AddController_e)
         data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 8, "", 1)
         Dim ctlr As ControllerBase = App.Irrigation.SiteControllerBuilder.CreateController(sys, site, ControllerType_e.ICC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.Standard, data, 1)
