@@ -1047,7 +1047,7 @@ Public Module IMMSEnums
         ContSeasonAdjust = CommControllerSeasonAdjust_e
         CRepair = CommControllerRepair_e
         CurrentFlow = CommControllerGetCurrentFlow_e
-        CurrentFLowDetailData = CommControllerGetFlowDetailData_e
+        CurrentFLowDetailData = CommControllerGetCurrentFlow_e
         Delete_Controller = DeleteController_e
         Delete_site = DeleteSite_e
         Delete_Station = DeleteStations_e
