@@ -485,18 +485,7 @@ Public Module GUICommCommands
                     ' This version's controller commands from the menus, map and settings screens:
                     ' each sends the controller action of its name.
                     CmdAction = New CommAction
-                    Select Case imscmd.Command
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSynch_e : CmdAction.Action = CommActionType_e.ControllerSynch
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerClearDisplayMessages_e : CmdAction.Action = CommActionType_e.ControllerClearDisplayMessages
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSetPauseMode_e : CmdAction.Action = CommActionType_e.ControllerPauseIrrigation
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerCancelPauseMode_e : CmdAction.Action = CommActionType_e.ControllerCancelPauseIrrigation
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerCancelProgrammableOff_e : CmdAction.Action = CommActionType_e.ControllerCancelProgrammableOff
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRepair_e : CmdAction.Action = CommActionType_e.ControllerRepair
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerConfigure_e : CmdAction.Action = CommActionType_e.ControllerConfigure
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerConfigureFlowSensor_e : CmdAction.Action = CommActionType_e.ControllerConfigureFlowSensor
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRetrieveETandRainAccumulations : CmdAction.Action = CommActionType_e.ControllerGetETandRainAccumulation
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRainOff_e : CmdAction.Action = CommActionType_e.ControllerRainOff
-                    End Select
+                    CmdAction.Action = CommActionOf(imscmd.Command)
                     CmdAction.DevRef = cmdrTN.IMMSItem
                     If TypeOf (cmdrTN.IMMSItem) Is ACCController Then
                         CmdAction.DevType = DeviceType_e.ACC
@@ -520,12 +509,7 @@ Public Module GUICommCommands
                     ' The custom manual screen's commands carry their manual, or to send them all
                     ' the ACC controller, in ObjectRef; no tree node comes with them.
                     CmdAction = New CommAction
-                    Select Case imscmd.Command
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerRunCustomManual_e : CmdAction.Action = CommActionType_e.ControllerRunCustomManual
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManual_e : CmdAction.Action = CommActionType_e.ControllerSendCustomManual
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerStartCustomManual_e : CmdAction.Action = CommActionType_e.ControllerStartCustomManual
-                        Case IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManuals_e : CmdAction.Action = CommActionType_e.ControllerSendAllCustomManuals
-                    End Select
+                    CmdAction.Action = CommActionOf(imscmd.Command)
                     CmdAction.DevRef = imscmd.ObjectRef
                     CmdAction.DevType = DeviceType_e.ACC
                     If TypeOf imscmd.ObjectRef Is CustomManual Then
@@ -760,13 +744,7 @@ Exit_Sub:
                     ' This version's site commands from the menus: each sends the site action of
                     ' its name.
                     CmdAction = New CommAction
-                    Select Case imscmd.Command
-                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteDateTime_e : CmdAction.Action = CommActionType_e.SiteDatetime
-                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteCommCheck_e : CmdAction.Action = CommActionType_e.SiteCommCheck
-                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteCancelProgrammableOff_e : CmdAction.Action = CommActionType_e.SiteCancelProgrammableOff
-                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteStopIrrigation_e : CmdAction.Action = CommActionType_e.SiteStopIrrigation
-                        Case IMMSEnums.IMMSMenuCommand_e.CommSiteSynch_e : CmdAction.Action = CommActionType_e.SiteSynch
-                    End Select
+                    CmdAction.Action = CommActionOf(imscmd.Command)
                     CmdAction.DevRef = cmdrTN.IMMSItem
                     If TypeOf (cmdrTN.IMMSItem) Is SiteACC Then
                         CmdAction.DevType = DeviceType_e.SiteACC
@@ -784,6 +762,34 @@ Exit_Sub:
         End Try
 Exit_Sub:
     End Sub
+
+    ''' <summary>
+    ''' The action each of this version's system, site and controller commands sends, for the
+    ''' commands the other version's Cases don't cover.
+    ''' </summary>
+    Private Function CommActionOf(ByVal command As IMMSEnums.IMMSMenuCommand_e) As CommActionType_e
+        Select Case command
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerSynch_e : Return CommActionType_e.ControllerSynch
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerClearDisplayMessages_e : Return CommActionType_e.ControllerClearDisplayMessages
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerSetPauseMode_e : Return CommActionType_e.ControllerPauseIrrigation
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerCancelPauseMode_e : Return CommActionType_e.ControllerCancelPauseIrrigation
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerCancelProgrammableOff_e : Return CommActionType_e.ControllerCancelProgrammableOff
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerRepair_e : Return CommActionType_e.ControllerRepair
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerConfigure_e : Return CommActionType_e.ControllerConfigure
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerConfigureFlowSensor_e : Return CommActionType_e.ControllerConfigureFlowSensor
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerRetrieveETandRainAccumulations : Return CommActionType_e.ControllerGetETandRainAccumulation
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerRainOff_e : Return CommActionType_e.ControllerRainOff
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerRunCustomManual_e : Return CommActionType_e.ControllerRunCustomManual
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManual_e : Return CommActionType_e.ControllerSendCustomManual
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerStartCustomManual_e : Return CommActionType_e.ControllerStartCustomManual
+            Case IMMSEnums.IMMSMenuCommand_e.CommControllerSendCustomManuals_e : Return CommActionType_e.ControllerSendAllCustomManuals
+            Case IMMSEnums.IMMSMenuCommand_e.CommSiteDateTime_e : Return CommActionType_e.SiteDatetime
+            Case IMMSEnums.IMMSMenuCommand_e.CommSiteCommCheck_e : Return CommActionType_e.SiteCommCheck
+            Case IMMSEnums.IMMSMenuCommand_e.CommSiteCancelProgrammableOff_e : Return CommActionType_e.SiteCancelProgrammableOff
+            Case IMMSEnums.IMMSMenuCommand_e.CommSiteStopIrrigation_e : Return CommActionType_e.SiteStopIrrigation
+            Case IMMSEnums.IMMSMenuCommand_e.CommSiteSynch_e : Return CommActionType_e.SiteSynch
+        End Select
+    End Function
 
     ''' <summary>
     ''' Sends system-wide commands. Every case except btnGOut1 returns without sending unless the
