@@ -74,7 +74,9 @@ Public Class ctlMapZoom
         RaiseEvent SaveMap(Me)
     End Sub
 
+    ''' <summary>Publishes the other edit mode: editing when the maps are in view mode, view mode otherwise.</summary>
     Private Sub btnToggleEditMode_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnToggleEditMode.Click
+        GraphicObjects.MapEditModeMGR.PublishGlobalMapEditMode(Me, If(GraphicObjects.MapEditModeMGR.LastPublishedEditMode = Tools.eMapHostApplicationMode.EditMode, Tools.eMapHostApplicationMode.ViewMode, Tools.eMapHostApplicationMode.EditMode))
         RaiseEvent ToggleEditMode(Me)
     End Sub
 

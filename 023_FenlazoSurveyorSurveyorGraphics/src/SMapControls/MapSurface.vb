@@ -524,11 +524,26 @@ Namespace SMapControls
             Return System.IO.Path.GetDirectoryName(If(MapPath, ""))
         End Function
 
+        Private m_dragStart As Point
+        Private m_dragTransform As PointF
+        Private m_dragging As Boolean
+
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
             MyBase.OnMouseDown(e)
-            If m_activeSite Is Nothing OrElse e.Button <> MouseButtons.Left Then Return
+            If m_activeSite Is Nothing Then Return
+            If e.Button = MouseButtons.Right Then
+                ShowHostMenu(e.Location)
+                Return
+            End If
+            If e.Button <> MouseButtons.Left Then Return
             Dim pt As PointF = ToMapPoint(e.Location)
             Dim db As SMDB = m_activeSite.Database
+            If MapMode = eMapMode.PanMode OrElse MapMode = eMapMode.ZoomWindow Then
+                m_dragStart = e.Location
+                m_dragTransform = db.Transform
+                m_dragging = True
+                Return
+            End If
             If MapStatus = eMapStatus.WaitingToStartObject AndAlso m_command IsNot Nothing Then
                 If m_inProgress Is Nothing Then
                     m_inProgress = NewPathFor(m_command)
@@ -544,6 +559,81 @@ Namespace SMapControls
             If hit IsNot Nothing Then db.CurrentSelectionSet.Add(hit)
             SelectedObject = hit
             RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs(db.CurrentSelectionSet))
+            Invalidate()
+        End Sub
+
+        ''' <summary>In pan mode a drag moves the map; in zoom window mode the dragged rectangle fills the surface on release.</summary>
+        Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+            MyBase.OnMouseMove(e)
+            If Not m_dragging OrElse MapMode <> eMapMode.PanMode Then Return
+            Dim zoom As Single = m_activeSite.Database.ZoomDecimal * MapScale
+            m_activeSite.Database.Transform = New PointF(m_dragTransform.X + (e.X - m_dragStart.X) / zoom, m_dragTransform.Y + (e.Y - m_dragStart.Y) / zoom)
+            Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            If Not m_dragging Then Return
+            m_dragging = False
+            If MapMode <> eMapMode.ZoomWindow Then Return
+            Dim a As PointF = ToMapPoint(m_dragStart)
+            Dim b As PointF = ToMapPoint(e.Location)
+            ZoomToRectangle(RectangleF.FromLTRB(Math.Min(a.X, b.X), Math.Min(a.Y, b.Y), Math.Max(a.X, b.X), Math.Max(a.Y, b.Y)), 0)
+        End Sub
+
+        ''' <summary>
+        ''' Right click: a linked object gets its host's zone menu, an unlinked one the host's link
+        ''' form, and the empty map the menu that configures the toolbars.
+        ''' </summary>
+        Private Sub ShowHostMenu(ByVal location As Point)
+            Dim db As SMDB = m_activeSite.Database
+            Dim hit As SMGraphicObject = HitTest(ToMapPoint(location))
+            If hit Is Nothing Then
+                Dim text As String = If(m_clientDB Is Nothing, "TBARS_CONFTBARS_56", m_clientDB.TranslateMapItem("TBARS_CONFTBARS_56"))
+                Dim menu As New ContextMenu(New MenuItem() {New MenuItem(text, Sub() RaiseEvent ConfigureToolbars())})
+                menu.Show(Me, location)
+                Return
+            End If
+            db.CurrentSelectionSet.Clear()
+            db.CurrentSelectionSet.Add(hit)
+            SelectedObject = hit
+            RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs(db.CurrentSelectionSet))
+            Invalidate()
+            If hit.ClientObjectRef Is Nothing Then
+                RaiseEvent ShowLinkControlZoneForm(db.CurrentSelectionSet)
+            ElseIf TypeOf hit.ClientObjectRef Is ILinkableControllerObject Then
+                RaiseEvent GenHostMenu(db.CurrentSelectionSet, eGraphicsHostMenuType.ControlZoneMenu_Controller)
+            ElseIf TypeOf hit.ClientObjectRef Is ILinkableLocationGroupObject Then
+                RaiseEvent GenHostMenu(db.CurrentSelectionSet, eGraphicsHostMenuType.ControlZoneMenu_Site)
+            Else
+                RaiseEvent GenHostMenu(db.CurrentSelectionSet, eGraphicsHostMenuType.ControlZoneMenu_Program)
+            End If
+        End Sub
+
+        ''' <summary>A host object dragged from a tree (a node whose Tag is linkable) can be dropped on a map object.</summary>
+        Private Function DraggedLinkable(ByVal e As DragEventArgs) As ILinkableClientObject
+            If e.Data Is Nothing OrElse e.Data.GetFormats().Length = 0 Then Return Nothing
+            Dim node As Object = e.Data.GetData(e.Data.GetFormats()(0))
+            If node Is Nothing OrElse node.GetType.GetProperty("Tag") Is Nothing Then Return Nothing
+            Return TryCast(node.Tag, ILinkableClientObject)
+        End Function
+
+        Protected Overrides Sub OnDragOver(ByVal e As DragEventArgs)
+            MyBase.OnDragOver(e)
+            e.Effect = If(DraggedLinkable(e) Is Nothing, DragDropEffects.None, DragDropEffects.Link)
+        End Sub
+
+        ''' <summary>Links the map object under the drop point to the dropped host object.</summary>
+        Protected Overrides Sub OnDragDrop(ByVal e As DragEventArgs)
+            MyBase.OnDragDrop(e)
+            Dim linkable As ILinkableClientObject = DraggedLinkable(e)
+            If linkable Is Nothing OrElse m_activeSite Is Nothing Then Return
+            Dim hit As SMGraphicObject = HitTest(ToMapPoint(PointToClient(New Point(e.X, e.Y))))
+            If hit Is Nothing Then Return
+            SMDeclarations.LinkGraphicObjectsToDB(linkable, New SMGraphicObject() {hit})
+            m_activeSite.Database.IsDirty = True
+            RaiseEvent RefreshClient(Me, linkable)
+            RaiseEvent MapModified(Me)
             Invalidate()
         End Sub
 

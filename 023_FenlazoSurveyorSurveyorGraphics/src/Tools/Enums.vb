@@ -300,7 +300,7 @@ Namespace Tools
         LinkDeviceToSite = 20
         LinkableDeviceLocationObjectCollection = 21
         LinkableEntityCollection = 22
-        LinkableLocations = 23
+        LinkableLocations = KEY_HEADGRP
         eLocation = LinkableLocations
         LinkableSiteGroup = 24
         LinkableZoneMainGroup = 25

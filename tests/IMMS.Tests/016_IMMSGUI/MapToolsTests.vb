@@ -1,0 +1,81 @@
+Imports System.Reflection
+Imports Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects
+Imports Fenlazo.Surveyor.SurveyorGraphics.LinkManager
+Imports Fenlazo.Surveyor.SurveyorGraphics.SMapControls
+Imports Fenlazo.Surveyor.SurveyorGraphics.Tools
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports Xunit
+Imports B = App.Irrigation.SiteControllerBuilder
+
+' The map's own tools as a user reaches them in the map container: right clicks, drops.
+Public Class MapToolsTests
+
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Dim t As Type = o.GetType()
+        While t IsNot Nothing
+            Dim f As FieldInfo = t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+            If f IsNot Nothing Then Return f.GetValue(o)
+            Dim p As PropertyInfo = t.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            t = t.BaseType
+        End While
+        Return Nothing
+    End Function
+
+    Private Shared Sub Raise(ByVal surf As MapSurface, ByVal method As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(surf, New Object() {e})
+    End Sub
+
+    ' A map with one site boundary, in a map container on the system with one site selected in the tree.
+    Private Shared Function Setup(ByRef site As SiteBase, ByRef surf As MapSurface) As RenvaVio.ctlMapContainer
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites, .Maps = New SMMapReferences}
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        site = CType(B.NewItem, SiteBase)
+        Dim item As ControllerEmulation.SharedLib.IIMMSCommander = CType(site, ControllerEmulation.SharedLib.IIMMSCommander)
+        sys.TreeviewSelection = New CommanderTreenode(item) With {.IMMSItem = item}
+        Dim map As New RenvaVio.ctlMapContainer With {.Size = New Size(600, 400)}
+        map.SystemReference = sys
+        surf = CType(Member(map, "MapSurface1"), MapSurface)
+        surf.CreateNewMap("", New SizeF(600, 400), eMapDrawingUnits.Feet)
+        surf.CreateCommand("Location Boundary")
+        For Each p As Point In {New Point(10, 10), New Point(100, 10), New Point(100, 100), New Point(10, 100)}
+            Raise(surf, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        Next
+        Raise(surf, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 10, 100, 0))
+        Return map
+    End Function
+
+    <Fact>
+    Public Sub RightClickLinksAnUnlinkedZoneToTheSiteSelectedInTheTree()
+        Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
+        Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
+            Raise(surf, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 10, 50, 0))
+            Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
+        End Using
+    End Sub
+
+    ' The menu a linked site zone gets on right click (ControlZoneMenu_Site) is the system's site menu.
+    <Fact>
+    Public Sub ASiteZoneMenuHoldsTheSiteCommands()
+        Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
+        Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
+            Dim zone As SMGraphicObject = CType(surf.GetAllDrawingEntities()(0), SMGraphicObject)
+            SMDeclarations.LinkGraphicObjectsToDB(site, {zone})
+            Dim linker As New SMControlZoneAccess(zone, eGraphicsLinkObjectType.LinkableLocations) With {.ClientDB = map.SystemReference}
+            map.SystemReference.GenerateMapMenu(linker)
+            Assert.Contains(linker.Menu.MenuItems.Cast(Of MenuItem), Function(m) m.Text.Contains(site.GetName))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATreeNodeDroppedOnAZoneLinksItsSite()
+        Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
+        Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
+            Dim node As New Infragistics.Win.UltraWinTree.UltraTreeNode(site.Key, site.FullName) With {.Tag = site}
+            Dim at As Point = surf.PointToScreen(New Point(10, 50))
+            Raise(surf, "OnDragDrop", New DragEventArgs(New DataObject(node), 0, at.X, at.Y, DragDropEffects.Link, DragDropEffects.Link))
+            Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
+        End Using
+    End Sub
+End Class
