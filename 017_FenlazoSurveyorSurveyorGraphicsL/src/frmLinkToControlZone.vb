@@ -515,10 +515,10 @@ Partial Public Class frmLinkToControlZone : Inherits System.Windows.Forms.Form :
                             End If
 
                         ElseIf TypeOf m_CurrentLinkableClientObject Is ILinkableControllerObject Then
-                            ' Central types other than these four leave linkableClient Nothing, so
-                            ' the shape is not registered.
+                            ' The central types listed, the program's own among them, find the controller; others leave
+                            ' linkableClient Nothing, so the shape is not registered.
                             Select Case ClientDB.CentralType()
-                                Case eFenlazoCentralTypes.SMM
+                                Case eFenlazoCentralTypes.SMM, eFenlazoCentralTypes.Central_Type
                                     linkableClient = ClientDB.GetControllerByKey(CurrentGraphicObject.ClientKey, "")
                                 Case eFenlazoCentralTypes.SMP
                                     linkableClient = ClientDB.GetControllerByKey(CurrentGraphicObject.ClientKey, "")

@@ -78,4 +78,22 @@ Public Class MapToolsTests
             Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
         End Using
     End Sub
+    ' Saving the link form's choice of a controller for a controller zone registers the zone with the controller.
+    <Fact>
+    Public Sub TheLinkFormRegistersAControllerZoneWithItsController()
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites, .Maps = New SMMapReferences}
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        Dim ctlr As ControllerBase = B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster,
+            New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)}, 1)
+        Dim zone As New SMControllerBoundaryGraphic
+        Dim sel As New SMSelection
+        sel.Add(zone)
+        Using f As New frmLinkToControlZone(sys, sel)
+            f.Show()
+            Dim list As ListView = CType(Member(f, "lstViewControllers"), ListView)
+            list.Items(0).Selected = True
+            CType(Member(f, "btnSave"), Button).PerformClick()
+        End Using
+        Assert.Same(zone, ctlr.GraphicObjectRefs.LastObject)
+    End Sub
 End Class
