@@ -303,6 +303,9 @@ Partial Public Class frmMainGUI
                             .DevRef = _Priam
                             .CmdData = "end"
                         End With
+                        ' The start-up tick's system sync would replace this command before it
+                        ' ends, and the exit check reads the active command.
+                        _StartUpTmr.Stop()
                         _Priam.ComMGR.ActiveCommand = _Cmds
                         _Priam.ComMGR.ExecuteCommCommand()
                     End If
