@@ -220,7 +220,7 @@ Public Class LegacyCommManager
                 Case CommActionType_e.SendStationsDelays
                     ConvertStationParameters(_commandBuffer, 0)
 
-                Case CommActionType_e.SyncSystem, CommActionType_e.SynchronizeSystem
+                Case CommActionType_e.SyncSystem, CommActionType_e.SynchronizeSystem, CommActionType_e.AutoSyncCheck
                     Me.SynchronizeSystem()
 
                 Case CommActionType_e.SyncSystemStopStations
@@ -270,7 +270,7 @@ Public Class LegacyCommManager
                     AddHubToBuffer(CType(ActiveController.Site, SiteConventional), SynchronizingObject)
                     Me.SyncControllerOnOff(ActiveController)
 
-                Case CommActionType_e.SyncControllerRainOff
+                Case CommActionType_e.SyncControllerRainOff, CommActionType_e.ControllerProgrammableOff
                     Me.SyncControllerRainOff()
 
                 Case CommActionType_e.SyncControllerRepair
