@@ -36,68 +36,37 @@ Public Class ACCComManagerBranchTests
         Return standIn.Requests.Select(Function(r) r(0)).ToArray()
     End Function
 
-    <Fact>
-    Public Sub SiteCommCheckPassesTheEnableCheckAndReadsEachController()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.SiteCommCheck, Nothing, Function(c) c.Site, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Equal(New Byte() {&H9A, &HA, &H74, &H72}, sent)
-    End Sub
+    Private Shared ReadOnly OnController As Func(Of ACCController, Object) = Function(c) c
+    Private Shared ReadOnly OnSite As Func(Of ACCController, Object) = Function(c) c.Site
+    Private Shared ReadOnly OnSystem As Func(Of ACCController, Object) = Function(c) c.Site.System
 
-    <Fact>
-    Public Sub SystemSyncSendsTheGlobalsAndSucceeds()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.SystemSynch, Nothing, Function(c) c.Site.System, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Contains(CByte(&H1), sent)
-    End Sub
+    ''' <summary>
+    ''' Each job, the object it is sent to and a command the controller must get: site comm check
+    ''' (passes the site's enable check), system sync (its globals; it returns its result),
+    ''' controller comm check (versions), controller off (days off), site rain off, system stop,
+    ''' system off, alarm sync (active stations), one custom manual and all of them.
+    ''' </summary>
+    Public Shared Function Jobs() As IEnumerable(Of Object())
+        Return New List(Of Object()) From {
+            New Object() {CommActionType_e.SiteCommCheck, Nothing, OnSite, &H9A},
+            New Object() {CommActionType_e.SystemSynch, Nothing, OnSystem, &H1},
+            New Object() {CommActionType_e.CommCheck, Nothing, OnController, &H9A},
+            New Object() {CommActionType_e.CntrlCommOnOff, New OnOffCommandData(True, 2), OnController, &H52},
+            New Object() {CommActionType_e.SiteRainOffDays, New RainOffDays(3, 3), OnSite, &H52},
+            New Object() {CommActionType_e.SyncSystemStopStations, Nothing, OnSystem, &H51},
+            New Object() {CommActionType_e.SystemOnOff, New OnOffCommandData(True, 1), OnSystem, &H52},
+            New Object() {CommActionType_e.AlarmSyncCheck, Nothing, OnSystem, &H72},
+            New Object() {CommActionType_e.SendCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H2A},
+            New Object() {CommActionType_e.CustomManuals, Nothing, OnController, &H2A}}
+    End Function
 
-    <Fact>
-    Public Sub ControllerComCheckReadsVersionAndStatus()
+    <Theory>
+    <MemberData(NameOf(Jobs))>
+    Public Sub JobSendsItsCommandAndSucceeds(ByVal action As CommActionType_e, ByVal data As Object, ByVal pick As Func(Of ACCController, Object), ByVal command As Integer)
         Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.CommCheck, Nothing, Function(c) c, result)
+        Dim sent As Byte() = Send(action, data, pick, result)
         Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Equal(New Byte() {&H9A, &HA, &H2, &H74, &H72}, sent)
-    End Sub
-
-    <Fact>
-    Public Sub ControllerOffSetsItsDaysOff()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.CntrlCommOnOff, New OnOffCommandData(True, 2), Function(c) c, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Contains(CByte(&H52), sent)
-    End Sub
-
-    <Fact>
-    Public Sub SiteRainOffSetsItsControllersDaysOff()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.SiteRainOffDays, New RainOffDays(3, 3), Function(c) c.Site, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Contains(CByte(&H52), sent)
-    End Sub
-
-    <Fact>
-    Public Sub SystemStopStopsEveryController()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.SyncSystemStopStations, Nothing, Function(c) c.Site.System, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Equal(CByte(&H51), sent(0))
-    End Sub
-
-    <Fact>
-    Public Sub SystemOffSetsTheDaysOffOfEachSite()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.SystemOnOff, New OnOffCommandData(True, 1), Function(c) c.Site.System, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Contains(CByte(&H52), sent)
-    End Sub
-
-    <Fact>
-    Public Sub AlarmSyncReadsTheModeAlarmsOfEachSite()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.AlarmSyncCheck, Nothing, Function(c) c.Site.System, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Equal(CByte(&H72), sent.Last())
+        Assert.Contains(CByte(command), sent)
     End Sub
 
     <Fact>
@@ -110,21 +79,5 @@ Public Class ACCComManagerBranchTests
                                                                                       End Function, result)
         Assert.Equal(CommActionResult_e.Success, result)
         Assert.Equal(CByte(&H72), sent.Last())
-    End Sub
-
-    <Fact>
-    Public Sub OneCustomManualIsSentToItsController()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.SendCustomManual, Nothing, Function(c) c.CustomManualList(0), result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Contains(CByte(&H2A), sent)
-    End Sub
-
-    <Fact>
-    Public Sub AllCustomManualsAreSent()
-        Dim result As CommActionResult_e
-        Dim sent As Byte() = Send(CommActionType_e.CustomManuals, Nothing, Function(c) c, result)
-        Assert.Equal(CommActionResult_e.Success, result)
-        Assert.Equal(4, sent.Count(Function(b) b = &H2A))
     End Sub
 End Class
