@@ -477,6 +477,12 @@ Partial Public Class ACCComManager
 
                                 UpdateGUI(strSyncCmdFinished, currentResult, currSite)
 
+                            ElseIf TypeOf tmpCommand.DevRef Is ACCController Then
+                                ' One controller's date and time, sent over its site's port as to
+                                ' each controller of a site.
+                                Dim currACC As ACCController = tmpCommand.DevRef
+                                currentResult = If(_connect(GetACCSitePortSettings(currACC), False) AndAlso GetControllerVersion(currACC, _SystemVersion, False, True) AndAlso SendDateTimeToController(currACC) = SendGlobalsResult.OK, CommActionResult_e.Success, CommActionResult_e.Failed)
+                                UpdateGUI(strSyncCmdFinished, currentResult)
                             End If
 
                         Else
