@@ -1,0 +1,83 @@
+Imports DraraRen
+Imports GenericCommManager
+Imports GenericCommManager.mdlDeclarations
+Imports IMMSACCComm
+Imports IMSCore
+Imports IMSCore.CoreFramework
+Imports Xunit
+
+' The comm jobs ACCComManager had no branch for, sent as the GUI builds them (the system's
+' commands carry no port, the others their site's) to the ACC controller stand-in.
+Public Class ACCComManagerBranchTests
+
+    ''' <summary>
+    ''' A system with one TCP site holding controller 1 (with its custom manuals); the command goes
+    ''' to the object pick chooses, through a manager whose parent is the program's
+    ''' CommunicationManager. Returns the commands the controller was sent.
+    ''' </summary>
+    Private Shared Function Send(ByVal action As CommActionType_e, ByVal data As Object, ByVal pick As Func(Of ACCController, Object), ByRef result As CommActionResult_e) As Byte()
+        Dim standIn As New AccControllerStandIn()
+        Using standIn
+            Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+            Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
+                .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = standIn.Port}
+            sys.SystemSites.Add(site)
+            Dim ctlr As New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
+                .ProgramsList = New Programs}
+            site.SiteControllers.Add(ctlr)
+            ctlr.CreateDefaultCustomManuals()
+            Dim mgr As New ACCComManager()
+            Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
+            Dim dev As Object = pick(ctlr)
+            mgr.ActiveCommand = New CommAction With {.Action = action, .DevRef = dev, .CmdData = data,
+                .PortSettings = If(TypeOf dev Is IMMSSystem, Nothing, IMMSTools.GetACCSitePortSettings(ctlr))}
+            result = mgr.ExecuteCommCommand()
+        End Using
+        Return standIn.Requests.Select(Function(r) r(0)).ToArray()
+    End Function
+
+    Private Shared ReadOnly OnController As Func(Of ACCController, Object) = Function(c) c
+    Private Shared ReadOnly OnSite As Func(Of ACCController, Object) = Function(c) c.Site
+    Private Shared ReadOnly OnSystem As Func(Of ACCController, Object) = Function(c) c.Site.System
+
+    ''' <summary>
+    ''' Each job, the object it is sent to and a command the controller must get: site comm check
+    ''' (passes the site's enable check), system sync (its globals; it returns its result),
+    ''' controller comm check (versions), controller off (days off), site rain off, system stop,
+    ''' system off, alarm sync (active stations), one custom manual and all of them.
+    ''' </summary>
+    Public Shared Function Jobs() As IEnumerable(Of Object())
+        Return New List(Of Object()) From {
+            New Object() {CommActionType_e.SiteCommCheck, Nothing, OnSite, &H9A},
+            New Object() {CommActionType_e.SystemSynch, Nothing, OnSystem, &H1},
+            New Object() {CommActionType_e.CommCheck, Nothing, OnController, &H9A},
+            New Object() {CommActionType_e.CntrlCommOnOff, New OnOffCommandData(True, 2), OnController, &H52},
+            New Object() {CommActionType_e.SiteRainOffDays, New RainOffDays(3, 3), OnSite, &H52},
+            New Object() {CommActionType_e.SyncSystemStopStations, Nothing, OnSystem, &H51},
+            New Object() {CommActionType_e.SystemOnOff, New OnOffCommandData(True, 1), OnSystem, &H52},
+            New Object() {CommActionType_e.AlarmSyncCheck, Nothing, OnSystem, &H72},
+            New Object() {CommActionType_e.SendCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H2A},
+            New Object() {CommActionType_e.CustomManuals, Nothing, OnController, &H2A}}
+    End Function
+
+    <Theory>
+    <MemberData(NameOf(Jobs))>
+    Public Sub JobSendsItsCommandAndSucceeds(ByVal action As CommActionType_e, ByVal data As Object, ByVal pick As Func(Of ACCController, Object), ByVal command As Integer)
+        Dim result As CommActionResult_e
+        Dim sent As Byte() = Send(action, data, pick, result)
+        Assert.Equal(CommActionResult_e.Success, result)
+        Assert.Contains(CByte(command), sent)
+    End Sub
+
+    <Fact>
+    Public Sub FlowTotalsAreReadForTheListedControllers()
+        Dim result As CommActionResult_e
+        Dim listed As New FlowTotalsParameters
+        Dim sent As Byte() = Send(CommActionType_e.DO_ACCESS_GET_FLOW_TOTALS, listed, Function(c)
+                                                                                          listed.Add(c)
+                                                                                          Return c.Site.System
+                                                                                      End Function, result)
+        Assert.Equal(CommActionResult_e.Success, result)
+        Assert.Equal(CByte(&H72), sent.Last())
+    End Sub
+End Class
