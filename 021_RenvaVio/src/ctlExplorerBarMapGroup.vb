@@ -456,7 +456,10 @@ Public Class ctlExplorerBarMapGroup
 
     Private Sub CtlMapPropertiesVert1_Event_DeleteMap(ByVal sender As Object, ByVal mapref As SMMapReference) Handles CtlMapPropertiesVert1.Event_DeleteMap
         Try
-
+            ' The map leaves the set and is no longer kept open on the surface.
+            mapref.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.DeletedFromSystem
+            MapSurface1.CachedSites.Remove(mapref.MapURI)
+            CtlMapPropertiesVert1.Populate(Nothing)
         Catch ex As Exception
             eh.HandleException(ex)
         End Try

@@ -407,7 +407,7 @@ Public Class ctlMapPropertiesVert
             Next
             Me.UltraToolbarsManager1.Enabled = True
 
-            Me.TextBox1.Enabled = False
+            Me.TextBox1.Enabled = True
             Me.UltraComboEditorMapDesignation.Enabled = True
             If Me._mapref IsNot Nothing Then
                 If Me._mapref.IsRootMap Then

@@ -412,9 +412,23 @@ Partial Public Class ctlMaps
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Copies the selected map's file under a name the user chooses; the copy joins the map set as
+    ''' a map of its own.
+    ''' </summary>
     Private Sub SaveMapAs()
         Try
-
+            Dim mr As SMMapReference = GetActiveMap()
+            Using dlg As New SaveFileDialog With {.Filter = "smp files (*.smp)|*.smp", .InitialDirectory = IO.Path.GetDirectoryName(mr.MapURI)}
+                If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+                IO.File.Copy(mr.MapURI, dlg.FileName, True)
+                Dim mrAdd As New SMMapReference With {.ParentSystem = Me.SystemReference, .MapID = Me.SystemReference.NextID(TableType.SMMapReference),
+                    .MapDesignation = MapDesignation.None, .MapType = MapType.Filename, .MapServerSource = MapServerSource.None, .MapURI = dlg.FileName}
+                Me.SystemReference.NextID(TableType.SMMapReference) += 1
+                Me.SystemReference.Maps.Add(mrAdd)
+                Me.SystemReference.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.CreatedNeedsDownload
+                Me.ReloadData()
+            End Using
         Catch ex As Exception
             ehException.HandleException(ex, True)
             Exit Sub

@@ -130,7 +130,10 @@ Public Class ctlSelectedObjectContainer
 
     Private Sub Event_DeleteMap(ByVal sender As Object, ByVal MapRef As SMMapReference) Handles CtlMapPropertiesVert1.Event_DeleteMap
         Try
-
+            ' The map leaves the set and is no longer kept open on the surface.
+            MapRef.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.DeletedFromSystem
+            MapSurface1.CachedSites.Remove(MapRef.MapURI)
+            CtlMapPropertiesVert1.Populate(Nothing)
         Catch ex As Exception
             mErrorHandler.HandleException(ex, True)
         End Try

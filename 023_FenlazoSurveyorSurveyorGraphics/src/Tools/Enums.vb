@@ -218,7 +218,7 @@ Namespace Tools
         File = 2
         Filename = File
         Custom = 3
-        MySurveyor_e = 4
+        MySurveyor_e = [Static]
         CImaging = 5
     End Enum
 
