@@ -167,8 +167,8 @@ Public Class ctlDrawingToolbar
                         Dim strTag As String = objBlockDef.BlockName
                         If Len(strTag) > 0 Then
                             ' Insertions from the menus are raised only while the last
-                            ' published edit mode is view. A click in any other mode does
-                            ' nothing.
+                            ' published edit mode is eView, the edit mode its hosts insert in.
+                            ' A click in any other mode does nothing.
                             If MapEditModeMGR.LastPublishedEditMode = eMapHostApplicationMode.eView Then
                                 RaiseEvent InsertMapObject(strTag)
                             End If
@@ -222,7 +222,7 @@ Public Class ctlDrawingToolbar
                     If TypeOf e.Button.Tag Is SMBasicBlockDefinition Then
                         Dim objBlockDef As SMBasicBlockDefinition = CType(e.Button.Tag, SMBasicBlockDefinition)
                         If Not objBlockDef Is Nothing Then
-                            ' This path raises the insertion without the view-mode check that
+                            ' This path raises the insertion without the edit-mode check that
                             ' the drop-down menu entries apply.
                             RaiseEvent InsertMapObject(objBlockDef.BlockName)
                         End If

@@ -538,6 +538,14 @@ Namespace SMapControls
             If e.Button <> MouseButtons.Left Then Return
             Dim pt As PointF = ToMapPoint(e.Location)
             Dim db As SMDB = m_activeSite.Database
+            If MapStatus = eMapStatus.InsertBlockDefinition AndAlso InsertedMapObject IsNot Nothing Then
+                ' A block the host inserted is placed where the map is clicked.
+                InsertedMapObject.Move(pt.X - InsertedMapObject.Rectangle.X, pt.Y - InsertedMapObject.Rectangle.Y)
+                MapStatus = eMapStatus.MapObjectInserted
+                RaiseEvent MapModified(Me)
+                Invalidate()
+                Return
+            End If
             If MapMode = eMapMode.PanMode OrElse MapMode = eMapMode.ZoomWindow Then
                 m_dragStart = e.Location
                 m_dragTransform = db.Transform
@@ -637,8 +645,13 @@ Namespace SMapControls
             Invalidate()
         End Sub
 
+        ''' <summary>Ends the path being drawn; on a block placed on the map, asks the host for its block editor.</summary>
         Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
             MyBase.OnMouseDoubleClick(e)
+            If m_inProgress Is Nothing AndAlso m_activeSite IsNot Nothing AndAlso TypeOf HitTest(ToMapPoint(e.Location)) Is SMBlockReference Then
+                RaiseEvent ShowBlockDefEditor(Me)
+                Return
+            End If
             If m_inProgress Is Nothing OrElse m_inProgress.Points.Count < 2 Then Return
             m_inProgress.UpdateArea()
             m_activeSite.Database.RoutAddedEntity(m_inProgress)

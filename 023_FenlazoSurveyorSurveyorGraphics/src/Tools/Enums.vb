@@ -6,7 +6,6 @@ Namespace Tools
         ViewMode = 0
         Navigation = ViewMode
         eSelectView = ViewMode
-        eView = ViewMode
         Display = ViewMode
         eMapHostApplicationMode_Displaying = ViewMode
         ZoomPanMode = ViewMode
@@ -15,6 +14,7 @@ Namespace Tools
         Edit = EditMode
         EditMapMode = EditMode
         eEditView = EditMode
+        eView = EditMode
         eMapHostApplicationMode_Editing = EditMode
         SitePrimary = EditMode
         Basic = 2
