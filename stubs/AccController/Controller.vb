@@ -4,7 +4,8 @@
 ' Set commands are answered with their own data. What a later request reads back is kept: the
 ' clock and globals (01/02), season adjust (23), programmed days off (52/54), pause and suspend
 ' (5A/5B, 53/55), manual starts (56, 5C; 51 stops all) shown by the active stations (72) and the
-' mode/alarm flags (73), the station parameters (13/33) and start time options (17/37). Logs,
+' mode/alarm flags (73), the station parameters (13/33), start time options (17/37) and custom
+' manuals (2A/4A, 50 events each, unused ones station FF). Logs,
 ' alarms and flow totals (74, 73, 7A) come back empty, other requests with zeroed data.
 Public Class Controller
     Public Const Firmware As Integer = 400      ' 4.00: the program's newer-firmware paths
@@ -32,6 +33,8 @@ Public Class Controller
     Private ReadOnly Running As New Dictionary(Of Integer, DateTime)
     Private ReadOnly StationRecords As New Dictionary(Of Integer, Byte())
     Private StartTimeOptions As Byte() = {0, 0, 0}
+    ' program number -> the custom manual as 2A sent it
+    Private ReadOnly CustomManuals As New Dictionary(Of Integer, Byte())
 
     Private ReadOnly Property Clock As DateTime
         Get
@@ -80,6 +83,18 @@ Public Class Controller
                 StartTimeOptions = data.Take(3).ToArray()
             Case &H37
                 Return New Byte() {cmd}.Concat(StartTimeOptions).ToArray()
+            Case &H2A
+                CustomManuals(data(0)) = data
+            Case &H4A
+                ' program, name, cycle/soak flag, then 50 events of station and run time
+                Dim cm As Byte() = Nothing
+                If Not CustomManuals.TryGetValue(data(0), cm) Then cm = New Byte(14) {}
+                Dim reply As New List(Of Byte) From {cmd}
+                reply.AddRange(cm.Take(14))
+                For i As Integer = 0 To 49
+                    reply.AddRange(If(i < cm(14), cm.Skip(15 + 4 * i).Take(4), New Byte() {&HFF, 0, 0, 0}))
+                Next
+                Return reply.ToArray()
             Case &H23
                 Globals(14) = data(0)
                 Globals(15) = data(1)

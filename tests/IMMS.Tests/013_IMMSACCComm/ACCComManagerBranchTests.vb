@@ -44,7 +44,7 @@ Public Class ACCComManagerBranchTests
     ''' Each job, the object it is sent to and a command the controller must get: site comm check
     ''' (passes the site's enable check), system sync (its globals; it returns its result),
     ''' controller comm check (versions), controller off (days off), site rain off, system stop,
-    ''' system off, alarm sync (active stations), one custom manual and all of them.
+    ''' system off, alarm sync (active stations), one custom manual, all of them and a retrieve.
     ''' </summary>
     Public Shared Function Jobs() As IEnumerable(Of Object())
         Return New List(Of Object()) From {
@@ -57,7 +57,8 @@ Public Class ACCComManagerBranchTests
             New Object() {CommActionType_e.SystemOnOff, New OnOffCommandData(True, 1), OnSystem, &H52},
             New Object() {CommActionType_e.AlarmSyncCheck, Nothing, OnSystem, &H72},
             New Object() {CommActionType_e.SendCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H2A},
-            New Object() {CommActionType_e.CustomManuals, Nothing, OnController, &H2A}}
+            New Object() {CommActionType_e.CustomManuals, Nothing, OnController, &H2A},
+            New Object() {CommActionType_e.ControllerRetrieveCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H4A}}
     End Function
 
     <Theory>
