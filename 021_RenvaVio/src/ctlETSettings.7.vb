@@ -691,7 +691,9 @@ Partial Public Class ctlETSettings
     Private Sub etControl_UpdateUI(ByVal d As Object) Handles CtlETandRainValues1.UpdateUI
 
         Try
-            ' Raised also from CommFinished on the comm worker thread.
+            ' Raised also from CommFinished on the comm worker thread. A screen not shown yet has no
+            ' handle to hand the call to the UI thread with; it is populated when it is shown.
+            If Not IsHandleCreated Then Exit Sub
             If InvokeRequired Then
                 Invoke(New SavePlantsEventHandler(AddressOf etControl_UpdateUI), d)
                 Exit Sub
