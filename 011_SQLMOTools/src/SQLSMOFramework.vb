@@ -401,8 +401,8 @@ Public Class SQLSMOFramework
                     Dim targ As String
                     Dim targL As String
 
-                    targ = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data\" & dbName & ".mdf"
-                    targL = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data\" & dbName & ".ldf"
+                    targ = DataFolder & "\" & dbName & ".mdf"
+                    targL = DataFolder & "\" & dbName & ".ldf"
 
                     Dim restTSQL As String = "RESTORE DATABASE " & QuoteIdentifier(dbName) & " " & _
                                     "FROM  DISK = N'" & EscapeLiteral(filePath) & "' " & _
@@ -550,7 +550,7 @@ Public Class SQLSMOFramework
     Public Function RestoreDataBaseNew(ByVal filePath As String, ByVal dbName As String, ByVal dataLogicalName As String, ByVal logLogicalName As String) As Boolean
         ' The files go where frmRestoreDB records the restored database: the common application data
         ' Data folder, named after dbName.
-        Dim dataDir As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data\"
+        Dim dataDir As String = DataFolder & "\"
         Try
             Dim restore As New Restore
             ActiveServer = New Server(New ServerConnection(CurrSrvName))
@@ -618,6 +618,9 @@ Public Class SQLSMOFramework
 
     End Function
 
+    'the program's Data folder, where its databases' files are kept
+    Private Shared ReadOnly DataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data"
+
     'wraps a name in brackets for use as a T-SQL identifier
     Private Shared Function QuoteIdentifier(ByVal name As String) As String
         ' For example, a]b becomes [a]]b].
@@ -646,7 +649,7 @@ Public Class SQLSMOFramework
             ' Runs only when targDB does not exist yet; otherwise False is returned and nothing is
             ' created.
             If Not (ActiveServer.Databases.Contains(targDB)) Then
-                dataDir = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Fenlazo Industries\IMMS\Data"
+                dataDir = DataFolder
                 ' Each path carries its own closing quote and comma so it slots straight into the
                 ' FILENAME clause. Initial sizes are 10240KB (10 MB) for data and 1280KB for the
                 ' log.

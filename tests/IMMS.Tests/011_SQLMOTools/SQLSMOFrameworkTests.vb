@@ -51,7 +51,7 @@ Public Class SQLSMOFrameworkTests
 
     <Fact>
     Public Sub CopyDatabaseRestoresTheBackupUnderTheNewNameThenDetachAndAttach()
-        ' CopyDatabase expects the source's files in the program's Data folder, beside the entry assembly.
+        ' The source's files lie in a Data folder beside the entry assembly; the copy's go to the program's Data folder.
         Dim dataDir As String = Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location), "Data")
         Dim src As String = "Src" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Exec("master", "CREATE DATABASE [" & src & "] ON PRIMARY (NAME = [" & src & "], FILENAME = '" & dataDir & "\" & src & ".mdf') LOG ON (NAME = [" & src & "_Log], FILENAME = '" & dataDir & "\" & src & ".ldf')")

@@ -11,7 +11,7 @@ Public Class DbJobs
 
     Public ReadOnly Srv As New SqlServerStandIn
     Public DbName As String = "Jobs" & Guid.NewGuid().ToString("N").Substring(0, 6)
-    ' the program's Data folder beside the EXE (here the runner's), where save as looks for the files
+    ' a Data folder beside the EXE (here the runner's) for the job databases' files
     Public ReadOnly DataDir As String = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location), "Data")
     Public ReadOnly Created As Boolean
     Private ReadOnly HadSettings As Boolean = IO.File.Exists(ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Settings.xml")
