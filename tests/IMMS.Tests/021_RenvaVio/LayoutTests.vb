@@ -9,10 +9,10 @@ Public Class LayoutTests
         Return CType(parent.Controls.Find(name, True)(0), T)
     End Function
 
-    ' Shows the screen filling a 900 x 700 form.
-    Private Shared Function Host(ByVal screen As Control) As Form
+    ' Shows the screen filling a 900 x 700 form, or docked where its container docks it.
+    Private Shared Function Host(ByVal screen As Control, Optional ByVal dock As DockStyle = DockStyle.Fill) As Form
         Dim f As New Form With {.ClientSize = New Size(900, 700)}
-        screen.Dock = DockStyle.Fill
+        screen.Dock = dock
         f.Controls.Add(screen)
         f.Show()
         Application.DoEvents()
@@ -77,7 +77,8 @@ Public Class LayoutTests
     <Fact>
     Public Sub MapStatusPanelShowsItsEditButtonInEditAndSelectView()
         Dim panel As New Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.ctlMapStatusPanel
-        Using Host(panel)
+        ' docked at the top, as the map container docks it: it caps its own height
+        Using Host(panel, DockStyle.Top)
             For Each mode As Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapHostApplicationMode In New Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapHostApplicationMode() {Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapHostApplicationMode.eEditView, Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapHostApplicationMode.eSelectView}
                 panel.EditMode = mode
                 Assert.True(Find(Of Button)(panel, "btnEdit").Visible, mode.ToString())
