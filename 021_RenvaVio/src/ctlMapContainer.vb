@@ -2003,6 +2003,7 @@ Public Class ctlMapContainer
             ' refreshed, and the system is told which database is now active.
             Me.CtlMapStatusPanel1.GraphicsDB = Me.MapSurface1.ActiveSite.Database
             Me.CtlGraphicProperties1.CurrentSMapSurface = Me.MapSurface1
+            Me.CtlGraphicProperties1.cboLayers = Me.CtlMapLayersTbar1.cboLayers
             Me.CtlMapLayersTbar1.CurrentSMapSurface = Me.MapSurface1
             Me.MapSurface1.UpdateHostObjectRefs(_systemReference)
             Me.CtlMapLayersTbar1.LoadComboLayers()

@@ -113,6 +113,16 @@ Namespace Infragistics.Win.Misc
             MyBase.OnMouseClick(e)
             If e.Y <= Font.Height + 4 Then Expanded = Not Expanded
         End Sub
+        ' Mono moves no hidden control when its parent resizes, and the parent's next ResumeLayout takes that stale
+        ' place for its anchor: a box anchored to the right edge alone is put back at its distance from it when shown.
+        Private _right As Integer?
+        Protected Overrides Sub SetVisibleCore(value As Boolean)
+            If Parent IsNot Nothing AndAlso (Anchor And (AnchorStyles.Left Or AnchorStyles.Right)) = AnchorStyles.Right Then
+                If value AndAlso _right.HasValue Then Left = Parent.DisplayRectangle.Right - _right.Value - Width
+                If Not value AndAlso Visible Then _right = Parent.DisplayRectangle.Right - Right
+            End If
+            MyBase.SetVisibleCore(value)
+        End Sub
     End Class
 
     ''' <summary>Button with an appearance: a Windows Forms Button.</summary>
