@@ -74,6 +74,19 @@ Public Class LayoutTests
         End Using
     End Sub
 
+    ' The map's toolbars dialog shows the Graphic Properties box: inside the docked map, at its right edge.
+    <Fact>
+    Public Sub MapGraphicPropertiesShowAtTheMapsRightEdge()
+        Dim map As New RenvaVio.ctlMapContainer With {.SystemReference = New IMMSSystem With {.SystemSites = New Sites}}
+        Using Host(map)
+            Dim entry As New Fenlazo.Surveyor.SurveyorGraphics.Tools.SMToolbarEntry("Graphic Properties", True, Fenlazo.Surveyor.SurveyorGraphics.Tools.SMDeclarations.eToolbarTypes.Prop)
+            GetType(RenvaVio.ctlMapContainer).GetMethod("ToolbarEntrySelection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(map, New Object() {entry})
+            Dim box As Control = Find(Of Control)(map, "ultraEGB_Properties")
+            Assert.True(box.Visible)
+            Assert.InRange(map.ClientSize.Width - box.Right, 0, 8)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub MapStatusPanelShowsItsEditButtonInEditAndSelectView()
         Dim panel As New Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.ctlMapStatusPanel
