@@ -13,6 +13,7 @@ Public Class MapSetTests
         Dim renamed As String = Nothing
         Using props As New RenvaVio.ctlMapPropertiesVert With {.SystemReference = sys}
             AddHandler props.Event_MapRenamed, Sub(s, m, old) renamed = m.MapURI
+            Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.MapEditModeMGR.PublishGlobalMapEditMode(Me, Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapHostApplicationMode.ZoomPanMode)
             props.Populate(mr)
             Dim box As TextBox = CType(props.Controls.Find("TextBox1", True)(0), TextBox)
             Assert.True(box.Enabled)
