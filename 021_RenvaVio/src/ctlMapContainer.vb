@@ -997,28 +997,6 @@ Public Class ctlMapContainer
     End Sub
 
     ''' <summary>
-    ''' The zone's skip days and program percentages are edited in their forms, starting at the
-    ''' zone's controller.
-    ''' </summary>
-    Private Sub SkipDays(ByVal ctrlKey As String) Handles m_Linker.SkipDays
-        ShowProgramAdjustments(New frmSkipDays With {.ClientDB = Me._systemReference, .InitialControllerKey = ctrlKey})
-    End Sub
-
-    Private Sub AdjustPrograms(ByVal ctrlKey As String) Handles m_Linker.AdjustPrograms
-        ShowProgramAdjustments(New frmPercentScale With {.ClientDB = Me._systemReference, .InitialControllerKey = ctrlKey})
-    End Sub
-
-    Private Sub ShowProgramAdjustments(ByVal frm As Form)
-        Try
-            frm.StartPosition = FormStartPosition.CenterParent
-            frm.ShowDialog()
-            frm.Dispose()
-        Catch ex As Exception
-            pUnexpectedExceptionHandler.HandleException(ex, True)
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' This sends the same RunStation command as ManualStart.
     ''' </summary>
     Private Sub StartSelectedStations() Handles m_Linker.StartSelectedStations
