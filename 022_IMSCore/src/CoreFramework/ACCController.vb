@@ -43,7 +43,7 @@ Namespace CoreFramework
         Dim _strTrueStationsize As String
         Dim _blnMarkedFlowSummary As Boolean
         <NonSerialized()> Dim _achiveFlowPts As ControllerEmulation.SharedLib.ACCFlowDataPointsByDate
-        <NonSerialized()> Dim _CurrentGlobals As ControllerGlobalsWrapper
+        <NonSerialized()> Dim _CurrentGlobals As New ControllerGlobalsWrapper
         Private _numStas As Integer
         Private _htGlobals As Object
         Private _floatFlowTotals(7) As Single
