@@ -3324,7 +3324,8 @@ Namespace CoreFramework
 
             End Set
         End Property
-        Private i_SmartStackProgrammableStations As Integer
+        ' a controller with no stored value has 2, as the database loaders give it
+        Private i_SmartStackProgrammableStations As Integer = 2
         Public Property SmartstackSSGMode() As ACCSmartstackSSGMode_e Implements IController.SmartstackSSGMode
             Get
                 Return m_enuSmartstackSSGMode
