@@ -431,6 +431,23 @@ Namespace Database
             Return eLayerValidationCode.Valid
         End Function
 
+        ''' <summary>
+        ''' Fills the block library of a new map with the system map objects the drawing toolbar
+        ''' offers, each in its system category.
+        ''' </summary>
+        Public Sub AddSystemBlocks()
+            For Each nameAndCategory() As String In {({SYSTEM_BLOCKDEFNAME_VIH, SYSTEM_BLOCKCATEGORYNAME_VIHSPRINKLERS}), ({SYSTEM_BLOCKDEFNAME_VSX, SYSTEM_BLOCKCATEGORYNAME_FIELDCONTROLLERS}),
+                                                     ({SYSTEM_BLOCKDEFNAME_FIELDCONTROLLER, SYSTEM_BLOCKCATEGORYNAME_FIELDCONTROLLERS}), ({SYSTEM_BLOCKDEFNAME_WEATHERSTATION, SYSTEM_BLOCKCATEGORYNAME_WEATHERSTATIONS})}
+                m_blockLibrary.Blocks.Add(NewSystemBlock(nameAndCategory(0), GetBlockCategory(nameAndCategory(1))))
+            Next
+        End Sub
+
+        ''' <summary>A system map object: a symbol whose icon and picture are embedded under its name.</summary>
+        Private Shared Function NewSystemBlock(ByVal blockName As String, ByVal category As SMBlockCategory) As SMBasicBlockDefinition
+            Dim ico As Icon = CType(GetEmbeddedImageResource(blockName, eResourceType.eIcon), Icon)
+            Return New SMBasicBlockDefinition(blockName, category) With {.IsSystemBlock = True, .Size = New SizeF(20, 20), .Icon = ico, .Image = ico.ToBitmap}
+        End Function
+
         ''' <summary>The block category of that name, added when the library has none.</summary>
         Public Function GetBlockCategory(ByVal name As String) As SMBlockCategory
             Return m_blockLibrary.GetCategory(name)

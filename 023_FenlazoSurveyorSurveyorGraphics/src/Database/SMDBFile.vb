@@ -115,8 +115,8 @@ Namespace Database
                 db.m_blockLibrary.GetCategory(ce.@name)
             Next
             For Each be As XElement In root.Element("Blocks").Elements("Block")
-                Dim b As New SMBasicBlockDefinition(be.@name, If(be.@category = "", Nothing, db.m_blockLibrary.GetCategory(be.@category)))
-                b.IsSystemBlock = CBool(be.@system)
+                Dim category As SMBlockCategory = If(be.@category = "", Nothing, db.m_blockLibrary.GetCategory(be.@category))
+                Dim b As SMBasicBlockDefinition = If(CBool(be.@system), NewSystemBlock(be.@name, category), New SMBasicBlockDefinition(be.@name, category))
                 Dim bs() As Single = Pair(be.@size)
                 b.Size = New SizeF(bs(0), bs(1))
                 For Each pe As XElement In be.Elements("Object")

@@ -257,9 +257,10 @@ Namespace SMapControls
             End Get
         End Property
 
-        ''' <summary>Opens a new empty map of that size and units under the path, and makes it active.</summary>
+        ''' <summary>Opens a new map of that size and units under the path, with no objects and the system map objects in its block library, and makes it active.</summary>
         Public Sub CreateNewMap(ByVal mapPath As String, ByVal size As SizeF, ByVal units As eMapDrawingUnits)
             Dim db As New SMDB
+            db.AddSystemBlocks()
             db.Size = size
             db.Units = units
             MapUnits = units
