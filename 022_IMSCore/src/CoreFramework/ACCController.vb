@@ -115,7 +115,7 @@ Namespace CoreFramework
             End Try
         End Function
 
-        Public Property CommandFailures As CommandFailures
+        Public Property CommandFailures As New CommandFailures
 
         Public Property ETSummary As ETSummaryData
 

@@ -27,14 +27,20 @@ Public Class ACCComManagerTests
             .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = port}
         sys.SystemSites.Add(site)
         ctlr = New ACCController With {.Site = site, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
-            .ProgramsList = New Programs}
+            .ProgramsList = New Programs, .SSGList = New SSGs}
         site.SiteControllers.Add(ctlr)
-        ctlr.CreateDefaultFlowSensor()
+        ' as SiteControllerBuilder.CreateController gives a new ACC controller
+        ctlr.CreateEmptyPrograms(sys)
+        ctlr.CreateDefaultNonWaterWindows()
+        ctlr.CreateDefaultCustomManuals()
         ctlr.CreateDefaultSensors(1, 1)
+        ctlr.CreateDefaultFlowSensor()
+        ctlr.CreateDefaultSSGs(True)
+        ACCController.AddSSGRuntimes(ctlr, True)
         Dim mgr As New ACCComManager()
         Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
         AddHandler mgr.PostCommFailureItem, Sub(s, f) failures.Add(f)
-        mgr.ActiveCommand = New CommAction With {.Action = action, .DevRef = ctlr, .CmdData = data,
+        parent.ActiveCommand = New CommAction With {.Action = action, .DevType = DeviceType_e.ACCControllerType, .DevRef = ctlr, .CmdData = data,
             .PortSettings = New PortSettings(9600, 0, False, "", site, False, False, GlobalUtility.CommConnectionType.TCPIP, "127.0.0.1", port)}
         Return mgr.ExecuteCommCommand()
     End Function
@@ -68,6 +74,17 @@ Public Class ACCComManagerTests
         Assert.Empty(failures)
         Assert.True(ctlr.DownloadSucceeded)
         Assert.Equal("24", ctlr.TrueStationSize)
+    End Sub
+
+    <Fact>
+    Public Sub ControllerIsRetrievedFromTheStandIn()
+        Dim ctlr As ACCController = Nothing
+        Using standIn As New AccControllerStandIn()
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.RetrieveController, Nothing, standIn.Port, ctlr, New List(Of CommFailureItem)))
+        End Using
+        ' the globals read first are kept as the last retrieved
+        Assert.True(ctlr.RetrieveSucceed)
+        Assert.True(ctlr.LastRetrievedGlobals.Retrieved)
     End Sub
 
     <Fact>
