@@ -6,7 +6,7 @@
 ' (5A/5B, 53/55), manual starts (56, 5C; 51 stops all) shown by the active stations (72) and the
 ' mode/alarm flags (73), the station parameters (13/33), start time options (17/37) and custom
 ' manuals (2A/4A, 50 events each, unused ones station FF). Logs,
-' alarms and flow totals (74, 73, 7A) come back empty, other requests with zeroed data.
+' alarms and flow totals (74, 73, 7A) come back empty (7A's controller totals zero), other requests with zeroed data.
 Public Class Controller
     Public Const Firmware As Integer = 400      ' 4.00: the program's newer-firmware paths
     Public Const Stations As Integer = 24
@@ -136,7 +136,9 @@ Public Class Controller
                 ' the log type asked for, then no records
                 Return {cmd, data(0), 0}
             Case &H7A
-                ' category and record offset asked for, then no records
+                ' category and record offset asked for, then the controller's own totals (one
+                ' zeroed 28-byte record) for the field controller category, no records for the others
+                If data(0) = 0 Then Return New Byte() {cmd, data(0), data(1), data(2), 1}.Concat(New Byte(27) {}).ToArray()
                 Return {cmd, data(0), data(1), data(2), 0}
         End Select
         If Reads.Contains(cmd) Then Return New Byte(200) {}.Select(Function(b, i) If(i = 0, cmd, b)).ToArray()
