@@ -82,9 +82,10 @@ Public Class ACCComManagerTests
         Using standIn As New AccControllerStandIn()
             Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.RetrieveController, Nothing, standIn.Port, ctlr, New List(Of CommFailureItem)))
         End Using
-        ' the globals read first are kept as the last retrieved
-        Assert.True(ctlr.RetrieveSucceed)
+        ' the globals read first are kept as the last retrieved; the retrieved copy the screen
+        ' shows has the stand-in's 24 stations
         Assert.True(ctlr.LastRetrievedGlobals.Retrieved)
+        Assert.Equal(24, ctlr.RetrievedController.StationList.Count)
     End Sub
 
     <Fact>
