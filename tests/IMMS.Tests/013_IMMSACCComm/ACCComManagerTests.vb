@@ -17,11 +17,11 @@ Public Class ACCComManagerTests
     End Function
 
     ''' <summary>
-    ''' A TCP site with controller 1 (with its default flow sensor and sensors) and a command for
-    ''' it, handed to a manager whose parent is the program's CommunicationManager; failure items
-    ''' are collected.
+    ''' A TCP site with controller 1 (with the programs, manuals, sensors, flow sensor and groups a
+    ''' new controller gets) and a command for it (or for the site), handed on as the program does
+    ''' through the manager's parent, the program's CommunicationManager; failure items are collected.
     ''' </summary>
-    Private Shared Function Run(ByVal action As CommActionType_e, ByVal data As Object, ByVal port As Integer, ByRef ctlr As ACCController, ByVal failures As List(Of CommFailureItem)) As CommActionResult_e
+    Private Shared Function Run(ByVal action As CommActionType_e, ByVal data As Object, ByVal port As Integer, ByRef ctlr As ACCController, ByVal failures As List(Of CommFailureItem), Optional ByVal forSite As Boolean = False) As CommActionResult_e
         Dim sys As New IMMSSystem With {.SystemSites = New Sites}
         Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
             .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = port}
@@ -40,7 +40,7 @@ Public Class ACCComManagerTests
         Dim mgr As New ACCComManager()
         Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
         AddHandler mgr.PostCommFailureItem, Sub(s, f) failures.Add(f)
-        parent.ActiveCommand = New CommAction With {.Action = action, .DevType = DeviceType_e.ACCControllerType, .DevRef = ctlr, .CmdData = data,
+        parent.ActiveCommand = New CommAction With {.Action = action, .DevType = DeviceType_e.ACCControllerType, .DevRef = If(forSite, CObj(site), ctlr), .CmdData = data,
             .PortSettings = New PortSettings(9600, 0, False, "", site, False, False, GlobalUtility.CommConnectionType.TCPIP, "127.0.0.1", port)}
         Return mgr.ExecuteCommCommand()
     End Function
@@ -77,10 +77,10 @@ Public Class ACCComManagerTests
     End Sub
 
     <Fact>
-    Public Sub ControllerIsRetrievedFromTheStandIn()
+    Public Sub SiteControllersAreRetrievedFromTheStandIn()
         Dim ctlr As ACCController = Nothing
         Using standIn As New AccControllerStandIn()
-            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.RetrieveController, Nothing, standIn.Port, ctlr, New List(Of CommFailureItem)))
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.RetrieveWholeSite, Nothing, standIn.Port, ctlr, New List(Of CommFailureItem), True))
         End Using
         ' the globals read first are kept as the last retrieved; the retrieved copy the screen
         ' shows has the stand-in's 24 stations
