@@ -494,11 +494,7 @@ Namespace IMMSSQLDBAccess
                        "' and datemarker <= '" & Format(endDate, System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.SortableDateTimePattern) & _
                        "' group by datemarker order by [DetailDate] asc "
                     Case Else
-                        ' Only field names, or the unit expressions the ET report builds from them
-                        ' ("(ET * 25.400) as [ET]"), may be placed into the query.
-                        If fieldName IsNot Nothing AndAlso Not Regex.IsMatch(fieldName, "^[\w\s,\[\]()*/.+-]*$") Then
-                            Throw New ArgumentException("Invalid field name.", "fieldName")
-                        End If
+                        CheckFieldExpression(fieldName)
                         ' Fields requested by name are returned as stored, with no unit
                         ' conversion.
                         cmdString = "Select HourMarker, datemarker as [DetailDate], " & fieldName & " FROM ETDetailDataPoints WHERE ControllerID = " & ctrl.ControllerID & _

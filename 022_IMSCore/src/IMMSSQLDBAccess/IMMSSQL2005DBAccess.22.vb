@@ -16,6 +16,16 @@ Partial Public Class IMMSSQL2005DBAccess
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     ' General utils
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+    ''' <summary>
+    ''' Lets only column names, or the unit expressions the ET reports build from them, be placed
+    ''' into a query; anything else throws.
+    ''' </summary>
+    Private Shared Sub CheckFieldExpression(ByVal fieldName As String)
+        If fieldName IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(fieldName, "^[\w\s,\[\]()*/.+-]*$") Then
+            Throw New ArgumentException("Invalid field name.", "fieldName")
+        End If
+    End Sub
+
     Public Shared Function SQLDateTimeValue(ByVal dt As Object)
         Try
             If IsNothing(dt) Then

@@ -65,11 +65,9 @@ Partial Public Class IMMSSQL2005DBAccess
             Else
                 Dim columnName As String
                 ' The caller's field is a column or the unit expression the ET report builds
-                ' ("(ETAccumulation * 25.400) as [ET]"), so it is checked as GetETDataPoints checks
-                ' it rather than bracketed as one column name.
-                If fieldName IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(fieldName, "^[\w\s,\[\]()*/.+-]*$") Then
-                    Throw New ArgumentException("Invalid field name.", "fieldName")
-                End If
+                ' ("(ETAccumulation * 25.400) as [ET]"), so it is checked rather than bracketed as
+                ' one column name.
+                CheckFieldExpression(fieldName)
                 columnName = fieldName
                 sSql = "SELECT RetrievalTime, " & columnName & " " &
                        "FROM ETRetrievalEvent " &
