@@ -292,6 +292,8 @@ Partial Public Class IMMSSQL2005DBAccess
                 CType(ctrl, CoreFramework.ACCController).CreateDefaultNonWaterWindows()
             End If
 
+            Call GetAlarms(idb, ctrl, True)
+
             ctrl.ControllerNonWaterWindows = GetNonWaterWindows(idb, ctrl, CType(GenericCommManager.DeviceType_e.NonWaterWindows, GenericCommManager.mdlDeclarations.DeviceType_e))
             ctrl.ControllerNonWaterWindows.Parent = ctrl
 

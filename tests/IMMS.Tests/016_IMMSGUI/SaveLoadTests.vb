@@ -82,4 +82,23 @@ Public Class SaveLoadTests
         Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
     End Sub
 
+    <Fact>
+    Public Sub StoredAlarmsLoadWithTheirControllerForTheAlarmWindow()
+        Dim db As String = "Alm" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString(_j.Srv.ServerName, "master")).CreateDB(_j.DataDir, db))
+        _j.WriteNewSystem(db)
+        Dim sys As IMMSSystem = _j.Load(db)
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 2), 1)
+        sys = Save(db, sys)
+        Dim id As Integer = sys.SystemSites(0).SiteControllers(0).ControllerID
+        For i As Integer = 1 To 2
+            _j.Scalar(db, "INSERT INTO Alarms (LocalID, ControllerID, Type, Date, StartTime, Duration, NotReadFlag, ACCProgramID, ACCDescriptionCode, ACCReasonCode, ACCModeCode) VALUES (" & i & ", " & id & ", 0, '2026-03-10 07:00:00.000', '2026-03-10 07:00:00.000', 0, 1, -1, 1, 1, 1)")
+        Next
+
+        ' the alarm window lists the loaded controller's alarm list
+        Assert.Equal(2, _j.Load(db).SystemSites(0).SiteControllers(0).AlarmList.Count)
+        Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
+    End Sub
+
 End Class
