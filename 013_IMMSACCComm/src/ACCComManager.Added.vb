@@ -58,6 +58,8 @@ Partial Public Class ACCComManager
             Case CommActionType_e.ControllerCancelPauseIrrigation : result = AccMainCancelPICommListener(cmd)
             Case CommActionType_e.DoUploadACCData, CommActionType_e.ControllerSendAllCustomManuals : result = m_dlFacepackDownload(cmd)
             Case CommActionType_e.ReturnAvailablePorts : result = If(GetValidPorts(cmd), CommActionResult_e.Success, CommActionResult_e.Failed)
+            Case CommActionType_e.ResetSyncFlag : result = ResetSyncFlags(cmd)
+            Case CommActionType_e.ControllerConfigureFlowSensor : result = SendFlowSensorConfiguration(cmd)
             Case Else : Return False
         End Select
         Return True
@@ -238,7 +240,27 @@ Partial Public Class ACCComManager
 
     ''' <summary>Sends the controller's settings, as a single-controller synchronisation does.</summary>
     Private Function UpdateController(ByVal cmd As CommAction, ByVal acc As ACCController) As Boolean
-        Return SyncSettingsSingleController(acc, cmd)
+        ActiveController = acc
+        Return ds(cmd, False)
+    End Function
+
+    ''' <summary>
+    ''' Raises every send flag of the command's controller, then synchronises it, so its whole
+    ''' configuration is sent.
+    ''' </summary>
+    Private Function ResetSyncFlags(ByVal cmd As CommAction) As CommActionResult_e
+        ActiveController = CType(cmd.DevRef, ACCController)
+        ACCController.ResetSyncFlags(ActiveController)
+        Return If(ds(cmd, True, True), CommActionResult_e.Success, CommActionResult_e.Failed)
+    End Function
+
+    ''' <summary>Sends the controller's flow sensor and its sensors' configuration over the site's port.</summary>
+    Private Function SendFlowSensorConfiguration(ByVal cmd As CommAction) As CommActionResult_e
+        Dim acc As ACCController = CType(cmd.DevRef, ACCController)
+        Dim port As PortSettings = IMMSTools.GetACCSitePortSettings(acc)
+        Dim isSent As Boolean = _connect(port, False) AndAlso SetControllerFlowSensor(acc) AndAlso SyncSensorConfiguration(acc)
+        Disconnect(port)
+        Return If(isSent, CommActionResult_e.Success, CommActionResult_e.Failed)
     End Function
 
     ''' <summary>Reads the controller's globals, which hold its current mode, over the site's port.</summary>

@@ -11,7 +11,7 @@ Imports Xunit
 Public Class ACCComManagerBranchTests
 
     ''' <summary>
-    ''' A system with one TCP site holding controller 1 (with its custom manuals); the command goes
+    ''' A system with one TCP site holding controller 1 (with its custom manuals and flow sensor); the command goes
     ''' to the object pick chooses, through a manager whose parent is the program's
     ''' CommunicationManager. Returns the commands the controller was sent.
     ''' </summary>
@@ -26,6 +26,7 @@ Public Class ACCComManagerBranchTests
                 .ProgramsList = New Programs}
             site.SiteControllers.Add(ctlr)
             ctlr.CreateDefaultCustomManuals()
+            ctlr.CreateDefaultFlowSensor()
             Dim mgr As New ACCComManager()
             Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
             Dim dev As Object = pick(ctlr)
@@ -44,7 +45,8 @@ Public Class ACCComManagerBranchTests
     ''' Each job, the object it is sent to and a command the controller must get: site comm check
     ''' (passes the site's enable check), system sync (its globals; it returns its result),
     ''' controller comm check (versions), controller off (days off), site rain off, system stop,
-    ''' system off, alarm sync (active stations), one custom manual, all of them and a retrieve.
+    ''' system off, alarm sync (active stations), one custom manual, all of them and a retrieve;
+    ''' reset sync flags and controller configure (contact info), flow sensor and sensor configure.
     ''' </summary>
     Public Shared Function Jobs() As IEnumerable(Of Object())
         Return New List(Of Object()) From {
@@ -58,7 +60,14 @@ Public Class ACCComManagerBranchTests
             New Object() {CommActionType_e.AlarmSyncCheck, Nothing, OnSystem, &H72},
             New Object() {CommActionType_e.SendCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H2A},
             New Object() {CommActionType_e.CustomManuals, Nothing, OnController, &H2A},
-            New Object() {CommActionType_e.ControllerRetrieveCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H4A}}
+            New Object() {CommActionType_e.ControllerRetrieveCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H4A},
+            New Object() {CommActionType_e.ResetSyncFlag, Nothing, OnController, &H11},
+            New Object() {CommActionType_e.ControllerConfigure, Nothing, New Func(Of ACCController, Object)(Function(c)
+                                                                                                              c.ContactInfo(0) = "Example Company"
+                                                                                                              Return c
+                                                                                                          End Function), &H11},
+            New Object() {CommActionType_e.ControllerConfigureFlowSensor, Nothing, OnController, &H1B},
+            New Object() {CommActionType_e.ControllerConfigureFlowSensor, Nothing, OnController, &H1C}}
     End Function
 
     <Theory>
