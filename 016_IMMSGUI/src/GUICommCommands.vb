@@ -520,6 +520,20 @@ Public Module GUICommCommands
                     priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                     priam.ComMGR.ExecuteCommCommand()
 
+                Case IMMSEnums.IMMSMenuCommand_e.ControllerFlowTotals
+                    ' The map's flow totals of a controller, read as the flow totals screen reads
+                    ' them for the controllers it lists.
+                    CmdAction = New CommAction
+                    CmdAction.Action = CommActionType_e.DO_ACCESS_GET_FLOW_TOTALS
+                    CmdAction.DevRef = priam
+                    CmdAction.DevType = DeviceType_e.System
+                    Dim flowTotals As New FlowTotalsParameters
+                    flowTotals.Add(CType(cmdrTN.IMMSItem, IController))
+                    CmdAction.CmdData = flowTotals
+                    CmdAction.ISACCOnly = True
+                    priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
+                    priam.ComMGR.ExecuteCommCommand()
+
                 Case IMMSEnums.IMMSMenuCommand_e.btnShowFlowPoints
 
                     Using dlgshowFlow As New frmDisplayedFlowPoints()

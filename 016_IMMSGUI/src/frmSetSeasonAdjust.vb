@@ -48,8 +48,8 @@ Public Class frmSetSeasonAdjust
         End Select
         udACC.Value = Math.Max(udACC.Minimum, Math.Min(udACC.Maximum, DefaultACCSeasonAdjust))
         udLegacy.Value = Math.Max(udLegacy.Minimum, Math.Min(udLegacy.Maximum, DefaultLegacySeasonAdjust))
-        lblACC.Visible = Designation <> SeasonAdjustDesignation.LegacySeasonAdjust_e : udACC.Visible = lblACC.Visible
-        lblLegacy.Visible = Designation <> SeasonAdjustDesignation.ACCSeasonAdjust_e : udLegacy.Visible = lblLegacy.Visible
+        lblACC.Visible = Designation <> SeasonAdjustDesignation.LegacySeasonAdjust_e : udACC.Visible = Designation <> SeasonAdjustDesignation.LegacySeasonAdjust_e
+        lblLegacy.Visible = Designation <> SeasonAdjustDesignation.ACCSeasonAdjust_e : udLegacy.Visible = Designation <> SeasonAdjustDesignation.ACCSeasonAdjust_e
         Dim result As DialogResult = ShowDialog()
         If result = DialogResult.OK Then action.CmdData = SeasonAdjustValues
         Return result
