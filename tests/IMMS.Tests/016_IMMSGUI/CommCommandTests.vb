@@ -7,7 +7,7 @@ Imports Xunit
 
 ' A comm command picked on the tree's right-click menu, handed on as the main form hands it on,
 ' reaches the system's comm manager as a CommAction. A system is built in memory. So do a
-' controller's season adjust, with its dialog's percentage, and a map zone's flow totals.
+' site's season adjust, with its dialog's percentage, and a map zone's flow totals.
 Public Class CommCommandTests
 
     <Fact>
@@ -56,7 +56,7 @@ Public Class CommCommandTests
     End Function
 
     <Fact>
-    Public Sub SeasonAdjustOfAnACCControllerSendsThePercentageTypedInItsDialog()
+    Public Sub SeasonAdjustOfAnACCSiteSendsThePercentageTypedInItsDialog()
         Dim ctlr As ACCController = Nothing
         Dim sys As IMMSSystem = NewACCSystem(ctlr)
         ' Once the dialog is open, 80 goes in the number box it shows, and OK is pressed.
@@ -70,7 +70,7 @@ Public Class CommCommandTests
                                     dlg.AcceptButton.PerformClick()
                                 End Sub
         answer.Start()
-        IMMSGUI.GUICommCommands.HandleControllerCommand(New IMMSCommand(IMMSCommandType_e.ControllerControl, IMMSMenuCommand_e.btnCntrlSeasonalAdjust, ""), New CommanderTreenode(ctlr) With {.IMMSItem = ctlr}, sys)
+        IMMSGUI.GUICommCommands.HandleSiteCommand(New IMMSCommand(IMMSCommandType_e.SiteControl, IMMSMenuCommand_e.SiteSeasonAdjust, ""), New CommanderTreenode(ctlr.Site) With {.IMMSItem = ctlr.Site}, sys)
         answer.Dispose()
 
         Assert.Equal(80, CType(sys.ComMGR.ActiveCommand.CmdData, SeasonAdjustValues).AccSeasonAdjust)
