@@ -241,6 +241,20 @@ Public Class frmChangeControllerParentSite
 
             End If
 
+            ' A conventional site left with no controllers of its own gets the placeholder a new
+            ' conventional site has (SiteControllerBuilder.CreateDefaultController), written at the next save.
+            If TypeOf objOriginalParentSite Is CoreFramework.SiteConventional AndAlso objOriginalParentSite.SiteControllers.Count = 0 Then
+                Dim objPlaceholder As New CoreFramework.BController(IMMSEnums.ControllerType_e.NullEntry)
+                objPlaceholder.CreateEmptySensors()
+                objPlaceholder.Site = objOriginalParentSite
+                objPlaceholder.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Added
+                objPlaceholder.LocalID = 1
+                objPlaceholder.ControllerName = GenericCommManager.I18n.GetString("SYST_CONTROL_2213") + " 01"
+                objPlaceholder.SeasonAdjust = 100
+                objPlaceholder.PowerState = True
+                objOriginalParentSite.SiteControllers.Add(objPlaceholder)
+            End If
+
             ' Marked Modified and flagged for refresh even when one of the steps above reported an
             ' exception, since those inner handlers do not stop this method.
             m_objController.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Modified
