@@ -550,6 +550,8 @@ Module SiteControllerBuilder
                     c = New BController(controllerType)
                     c.IsInitializing = True
                     CType(c, BController).CreateEmptySensors()
+                    ' Starts where a loaded one does: SeasonAdjust raises the 0 it would store to the minimum.
+                    c.SetSeasonAdjust(c.MinSeasonAdjust)
 
                     'Establish the controllers basics
                     If localID <> -1 Then
