@@ -48,6 +48,12 @@ Public Module GUICommCommands
                     ' controller's Site. Conventional commands use GetPortSettings instead. Keep
                     ' DevType and the port-settings call matched when adding a case.
                     CmdAction.PortSettings = GetACCSitePortSettings(sacc)
+                    ' The STOP a conventional controller's model change sends goes to the
+                    ' conventional manager, over its site's port.
+                    If TypeOf (cmdrTN.IMMSItem) Is BController Then
+                        CmdAction.DevType = DeviceType_e.Conventional
+                        CmdAction.PortSettings = GetPortSettings(sacc)
+                    End If
                     ' Every handler follows the same two steps: assign the finished action to
                     ' ActiveCommand, then call ExecuteCommCommand. The action must be fully built
                     ' before the assignment, because ExecuteCommCommand runs whatever

@@ -384,7 +384,7 @@ Partial Public Class frmMainGUI
             cmd = New DataTypes.IMMSCommand(IMMSEnums.IMMSCommandType_e.IMMS_SITE, IMMSEnums.IMMSMenuCommand_e.NEW_CONTROLLER, "")
             ' Tag carries the controller's LocalID to the NEW_CONTROLLER handler.
             cmd.Tag = controllerControllerType
-            CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf HandleMenuToolbarCommand_, False, controllerType, controller.ToString(), controllerAddress)
+            CommandHandlers.ExecuteCommand(cmd, Me._Priam, currentTreeViewNode, AddressOf HandleMenuToolbarCommand_, False, controllerType, controller.ControllerName, controllerAddress)
 
 
             ' This must follow ExecuteCommand, since that call is what produces the item to

@@ -2546,7 +2546,8 @@ Namespace CoreFramework
 
                 'delete flow sensors
                 Dim fm As FlowMeter = Me.FlowMeter
-                IMMSSQLDBAccess.IMMSSQL2005DBAccess.DeleteACCFlowSensor(Conn, fm)
+                ' Only ACC controllers have a flow meter, as in the write below.
+                If TypeOf Me Is ACCController Then IMMSSQLDBAccess.IMMSSQL2005DBAccess.DeleteACCFlowSensor(Conn, fm)
 
                 'delete Programs
                 IMMSSQLDBAccess.IMMSSQL2005DBAccess.DeletePrograms(Conn, Me.ControllerID)
