@@ -40,4 +40,26 @@ Public Class CommCommandTests
         Assert.Equal(1, action.PortSettings.PortNumber)
     End Sub
 
+    <Fact>
+    Public Sub TheStopAModelChangeSendsAConventionalControllerGoesToTheConventionalManager()
+        Dim sys As New IMMSSystem With {.SystemName = "Sys", .SystemSites = New Sites, .WaterFlowUnit = FlowUnit_e.Gallons}
+        App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.ConventionalSite_e)
+        sys.SystemSites(0).CommType = CommType_e.Hardwire
+        sys.CCCPort = GenericCommManager.mdlShared.CommPort_e.Comm_1
+        Dim data As New IMMSAddData(IMMSAddType.AddController_e)
+        data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 8, "", 1)
+        Dim ctlr As ControllerBase = App.Irrigation.SiteControllerBuilder.CreateController(sys, sys.SystemSites(0), ControllerType_e.ICC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.Standard, data, 1)
+        sys.ComMGR = New CommunicationManager(New ValviRex.LegacyCommManager, New IMMSACCComm.ACCComManager, Nothing)
+        sys.ComMGR.IsCommunicating = True
+
+        ' as frmMainGUI.AddNewController sends it before the controller is replaced
+        Dim node As New CommanderTreenode(ctlr) With {.IMMSItem = ctlr}
+        App.Irrigation.CommandHandlers.ExecuteCommand(New IMMSCommand(IMMSCommandType_e.IMMS_CONTROLLER, IMMSMenuCommand_e.STOP, ""), sys, node, Nothing, False)
+
+        Dim action As CommAction = sys.ComMGR.ActiveCommand
+        Assert.Same(ctlr, action.DevRef)
+        Assert.Equal(CommActionClass_e.ConventionalAction, action.CommActionClass)
+        Assert.Equal(1, action.PortSettings.PortNumber)
+    End Sub
+
 End Class

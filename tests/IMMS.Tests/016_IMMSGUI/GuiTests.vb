@@ -142,4 +142,15 @@ Public Class GuiTests
         Assert.Equal(before + 4, ctlr.StationList.Cast(Of Station)().Select(Function(s) s.LocalID).Max())
     End Sub
 
+    <Fact>
+    Public Sub ANewConventionalControllerStartsAtTheSeasonAdjustALoadedOneGets()
+        Dim sys As IMMSSystem = NewSystem()
+        App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.ConventionalSite_e)
+        Dim data As New IMMSAddData(IMMSAddType.AddController_e)
+        data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.PROC, 8, "", 2)
+        Dim ctlr As ControllerBase = App.Irrigation.SiteControllerBuilder.CreateController(sys, sys.SystemSites(0), ControllerType_e.PROC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.Standard, data, 2)
+        ' 10, as SeasonAdjust makes of the 0 a new one would otherwise store, so the screens take it.
+        Assert.Equal(10, ctlr.SeasonAdjust)
+    End Sub
+
 End Class

@@ -65,4 +65,29 @@ Public Class EditingTests
         Assert.Same(south, moving.Site)
     End Sub
 
+    <Fact>
+    Public Sub ASiteLeftWithNoControllersKeepsAPlaceholderThatSaves()
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+        Dim north As SiteConventional = ConventionalSite(sys, "North")
+        Dim moving As BController = Conventional(north, ControllerType_e.ICC, 1)
+        moving.CreateEmptySensors()
+        Dim south As SiteConventional = ConventionalSite(sys, "South")
+
+        Using dlg As New RenvaVio.frmChangeControllerParentSite With {.Controller = moving}
+            dlg.Populate()
+            Dim sites As ComboBox = CType(dlg.Controls.Find("cboSites", True)(0), ComboBox)
+            sites.SelectedItem = south
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            dlg.GetType().GetMethod("ParentSite_SelectedIndexChanged", flags).Invoke(dlg, New Object() {sites, EventArgs.Empty})
+            dlg.GetType().GetMethod("Ok_Click", flags).Invoke(dlg, New Object() {Nothing, EventArgs.Empty})
+        End Using
+
+        ' a new placeholder with the sensors the controller row is written with
+        Dim placeholder As ControllerBase = north.SiteControllers.Cast(Of ControllerBase)().Single()
+        Assert.Equal(ControllerType_e.NullEntry, placeholder.ControllerType)
+        Assert.Equal(1, placeholder.LocalID)
+        Assert.Equal(ControllerEmulation.SharedLib.DataStatus_e.Added, placeholder.DataStatus)
+        Assert.Equal(3, placeholder.Sensors.Count)
+    End Sub
+
 End Class
