@@ -81,7 +81,7 @@ Public Class SQLSMOFrameworkTests
                                               Do
                                                   l.AcceptTcpClient().Close()
                                               Loop
-                                          Catch ex As Net.Sockets.SocketException
+                                          Catch ex As Exception ' Mono may throw ObjectDisposedException rather than SocketException once the listener stops
                                           End Try
                                       End Sub)
         t.IsBackground = True
