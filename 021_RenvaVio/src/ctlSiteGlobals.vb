@@ -160,7 +160,7 @@ Public Class ctlSiteGlobals
                 Dim result As PortSettings
                 ' get the current port settings for this site to display on the controls
                 result = IMMSTools.GetACCSitePortSettings(_site)
-                Me.txtSiteName.Text = _site.FullName
+                Me.txtSiteName.Text = _site.SiteName
 
                 ' populate object properties to display on controls
                 Select Case _site.CommType
