@@ -118,8 +118,11 @@ Public Class ctlProgramming
 
                 ' Set the runtimes grid.
                 Me.CtlRuntimes1.SetControllerRef(value)
-                ' Off the Home screen the slots are not filled until a later Populate call.
-                If ApplicationFeaturesManager.ApplicationScreen = GenericCommManager.mdlDeclarations.ApplicationScreen_e.Home Then
+                ' Off the Home screen and the programming screen's scheduling tab the slots are
+                ' not filled until a later Populate call.
+                If ApplicationFeaturesManager.ApplicationScreen = GenericCommManager.mdlDeclarations.ApplicationScreen_e.Home OrElse _
+                   (ApplicationFeaturesManager.ApplicationScreen = GenericCommManager.mdlDeclarations.ApplicationScreen_e.Programming AndAlso _
+                    ApplicationFeaturesManager.ApplicationSubScreen = GenericCommManager.mdlDeclarations.ApplicationSubScreen_e.Scheduling) Then
                     Me.Populate(PopulateOptions_e.All)
                 End If
 
