@@ -281,6 +281,8 @@ Partial Public Class frmMainGUI
 
                 ElseIf a_Command = GUIMainToolBar_gui.programbutton Then
 
+                    ' Only a command given on the home screen follows the home screen's selection.
+                    Dim l_blnFromHome As Boolean = ltvLeftTree.HomeMode
                     ApplicationFeaturesManager.ApplicationScreen = ApplicationScreen_e.program
                     ltvLeftTree.HomeMode = False
                     ltvLeftTree.System_IMMS = _Priam
@@ -298,7 +300,7 @@ Partial Public Class frmMainGUI
                     ' When the home screen holds a different object, the tree is moved to that
                     ' object and the command ends there, skipping the toolbar and display updates
                     ' below.
-                    If Not scrHome.SelectedObject Is Nothing AndAlso Not l_objClickedNode.IMMSItem Is Nothing AndAlso (Not l_objClickedNode.IMMSItem Is scrHome.SelectedObject) Then
+                    If l_blnFromHome AndAlso Not scrHome.SelectedObject Is Nothing AndAlso Not l_objClickedNode.IMMSItem Is Nothing AndAlso (Not l_objClickedNode.IMMSItem Is scrHome.SelectedObject) Then
                         ltvLeftTree.SelectNode(scrHome.SelectedObject)
                         Exit Sub
                     End If
@@ -338,7 +340,7 @@ Partial Public Class frmMainGUI
                         ltvLeftTree.IMMSSelected = l_objClickedNode.Parent
 
                         _commandType = IMMSCommandType_e.Site
-                        Call ltvLeftTree.SelectItemSwitchMode(l_objClickedNode.Parent, IMMSCommandType_e.Site)
+                        Call ltvLeftTree.SelectItemSwitchMode(l_objClickedNode, IMMSCommandType_e.Site)
 
                         _Priam.SelectedObject = ltvLeftTree.IMMSSelected.IMMSItem
                         scrHome.List(l_objClickedNode, _Priam, True)
