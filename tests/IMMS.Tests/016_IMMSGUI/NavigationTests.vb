@@ -1,0 +1,96 @@
+Imports System.Reflection
+Imports GenericCommManager.mdlApplicationFeatures
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports Xunit
+Imports B = App.Irrigation.SiteControllerBuilder
+
+' Where the main form's commands land: a right-click menu of the tree or of the home list, the Home
+' key after it, the login dialog's Cancel. The system is the main form's own, built in memory.
+Public Class NavigationTests
+
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Dim t As Type = o.GetType()
+        While t IsNot Nothing
+            Dim f As FieldInfo = t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+            If f IsNot Nothing Then Return f.GetValue(o)
+            Dim p As PropertyInfo = t.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            t = t.BaseType
+        End While
+        Return Nothing
+    End Function
+
+    Private Shared Function [Call](ByVal main As IMMSGUI.frmMainGUI, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(IMMSGUI.frmMainGUI).GetMethods(BindingFlags.NonPublic Or BindingFlags.Instance).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length AndAlso (args.Length = 0 OrElse m.GetParameters()(0).ParameterType.IsInstanceOfType(args(0)))).Invoke(main, args)
+    End Function
+
+    ' A conventional site with two controllers in the main form's system, the tree built on it.
+    Private Shared Function Build(ByVal main As IMMSGUI.frmMainGUI, ByVal homeMode As Boolean, ByRef site As SiteBase) As RenvaVio.ctlLeftTreeview
+        Dim sys As IMMSSystem = CType(Member(main, "_Priam"), IMMSSystem)
+        sys.SystemSites = New Sites
+        B.AddSite(sys, SiteType_e.ConventionalSite_e)
+        site = CType(B.NewItem, SiteBase)
+        For i As Integer = 1 To 2
+            Dim data As New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 4, "", 1)}
+            B.CreateController(sys, site, ControllerType_e.ICC, B.ControllerDesignation_e.Standard, data, i)
+        Next
+        Dim tree As RenvaVio.ctlLeftTreeview = CType(Member(main, "ltvLeftTree"), RenvaVio.ctlLeftTreeview)
+        ControllerEmulation.SharedLib.LoadStatusManager.IsLoading = False
+        tree.HomeMode = homeMode
+        tree.System_IMMS = sys
+        Return tree
+    End Function
+
+    <Fact>
+    Public Sub TreeProgrammingOnAControllerShowsThatControllerNotTheHomeScreensSite()
+        Using main As New IMMSGUI.frmMainGUI
+            Dim site As SiteBase = Nothing
+            Dim tree As RenvaVio.ctlLeftTreeview = Build(main, False, site)
+            ' the home screen still holds the site it showed last
+            CType(Member(main, "scrHome"), RenvaVio.ctlHomeScreen).SelectedObject = site
+            ApplicationFeaturesManager.ApplicationScreen = GenericCommManager.mdlDeclarations.ApplicationScreen_e.Programming
+            Dim node As CommanderTreenode = CType(tree.tvwMain.Nodes(0).Nodes(0).Nodes(1), CommanderTreenode)
+            tree.tvwMain.SelectedNode = node
+            tree.IMMSSelected = node
+            [Call](main, "HandleMenuCommand", New IMMSCommand(IMMSCommandType_e.Controller, IMMSMenuCommand_e.Programming, ""), node)
+            Assert.IsAssignableFrom(Of ControllerBase)(node.IMMSItem)
+            Assert.Same(node.IMMSItem, CType(tree.tvwMain.SelectedNode, CommanderTreenode).IMMSItem)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HomeAfterAHomeListControllersMenuSelectsItsSite()
+        Using main As New IMMSGUI.frmMainGUI
+            Dim site As SiteBase = Nothing
+            Dim tree As RenvaVio.ctlLeftTreeview = Build(main, True, site)
+            ' the home list's row menu hands its own node, which is in no tree, as the selection
+            Dim ctlr As ControllerEmulation.SharedLib.IIMMSCommander = CType(site.SiteControllers(1), ControllerEmulation.SharedLib.IIMMSCommander)
+            tree.IMMSSelected = New CommanderTreenode(ctlr) With {.IMMSItem = ctlr}
+            [Call](main, "DoSelectMenuCommand", IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
+            Assert.NotNull(tree.IMMSSelected)
+            Assert.Same(site, tree.IMMSSelected.IMMSItem)
+            Assert.Same(site, CType(Member(main, "_Priam"), IMMSSystem).SelectedObject)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoginCancelEndsTheDialogSoTheMainWindowIsEnabledAgain()
+        Using main As New Form, login As New IMMSGUI.frmLoginMonsta
+            login.LoginManager = New IMMSGUI.LoginMGR()
+            main.Show()
+            AddHandler login.Shown, Sub() CType(login.Controls.Find("btnCancel", True)(0), Button).PerformClick()
+            Dim timeout As New Timer With {.Interval = 10000}
+            AddHandler timeout.Tick, Sub()
+                                         timeout.Stop()
+                                         login.DialogResult = DialogResult.Abort
+                                     End Sub
+            timeout.Start()
+            Dim result As DialogResult = login.ShowDialog(main)
+            timeout.Stop()
+            Assert.Equal(DialogResult.Cancel, result)
+            Assert.True(main.Enabled)
+        End Using
+    End Sub
+
+End Class
