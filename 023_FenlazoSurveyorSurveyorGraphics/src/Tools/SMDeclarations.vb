@@ -39,11 +39,9 @@ Namespace Tools
             Prop = 2
             GraphicPropertyEditor = Prop
             Status = 3
-            StatusBar = Status
             Zoom = 4
             Drawing = 5
-            DrawingToolbar = Drawing
-            eDrawing = Drawing
+            StatusBar = Drawing
             Layers = 6
             LayersToolbar = Layers
             [Select] = 7
@@ -51,6 +49,8 @@ Namespace Tools
             Legends = 9
             LinksAndMonuments = 10
             Columns = 11
+            DrawingToolbar = 12
+            eDrawing = DrawingToolbar
         End Enum
 
         Public Const SYSTEM_LAYERNAME_ZERO As String = "0"
@@ -93,7 +93,7 @@ Namespace Tools
             Get
                 If m_toolbars Is Nothing Then
                     m_toolbars = New SMToolbarEntries
-                    m_toolbars.Add(New SMToolbarEntry("Drawing", True, eToolbarTypes.Drawing))
+                    m_toolbars.Add(New SMToolbarEntry("Drawing", True, eToolbarTypes.DrawingToolbar))
                     m_toolbars.Add(New SMToolbarEntry("Graphic Properties", True, eToolbarTypes.GraphicPropertyEditor))
                     m_toolbars.Add(New SMToolbarEntry("Layers", True, eToolbarTypes.Layers))
                     m_toolbars.Add(New SMToolbarEntry("Status Bar", True, eToolbarTypes.StatusBar))
