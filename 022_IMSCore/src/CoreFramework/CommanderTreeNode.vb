@@ -23,6 +23,7 @@ Public Class CommanderTreenode
         End Get
         Set(ByVal Value As IIMMSCommander)
             m_IMMSItem = Value
+            Me.MapDBObject = Value
         End Set
     End Property
 

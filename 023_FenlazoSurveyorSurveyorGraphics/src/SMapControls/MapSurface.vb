@@ -539,10 +539,10 @@ Namespace SMapControls
             If e.Button <> MouseButtons.Left Then Return
             Dim pt As PointF = ToMapPoint(e.Location)
             Dim db As SMDB = m_activeSite.Database
-            If MapStatus = eMapStatus.InsertBlockDefinition AndAlso InsertedMapObject IsNot Nothing Then
+            If (MapStatus = eMapStatus.InsertBlockDefinition OrElse MapStatus = eMapStatus.MapObjectInserted) AndAlso InsertedMapObject IsNot Nothing Then
                 ' A block the host inserted is placed where the map is clicked.
                 InsertedMapObject.Move(pt.X - InsertedMapObject.Rectangle.X, pt.Y - InsertedMapObject.Rectangle.Y)
-                MapStatus = eMapStatus.MapObjectInserted
+                MapStatus = eMapStatus.None
                 RaiseEvent MapModified(Me)
                 Invalidate()
                 Return
@@ -619,10 +619,11 @@ Namespace SMapControls
             End If
         End Sub
 
-        ''' <summary>A host object dragged from a tree (a node whose Tag is linkable) can be dropped on a map object.</summary>
+        ''' <summary>A host object dragged from a tree (a map node's MapDBObject, another node's Tag) can be dropped on a map object.</summary>
         Private Function DraggedLinkable(ByVal e As DragEventArgs) As ILinkableClientObject
             If e.Data Is Nothing OrElse e.Data.GetFormats().Length = 0 Then Return Nothing
             Dim node As Object = e.Data.GetData(e.Data.GetFormats()(0))
+            If TypeOf node Is SMExtendedTreeViewNode Then Return TryCast(CType(node, SMExtendedTreeViewNode).MapDBObject, ILinkableClientObject)
             If node Is Nothing OrElse node.GetType.GetProperty("Tag") Is Nothing Then Return Nothing
             Return TryCast(node.Tag, ILinkableClientObject)
         End Function
