@@ -645,7 +645,7 @@ ContinueForEachLoop:
                         locGroupMenuItem.Tag = "Create Location Group Boundary"
                         Dim boundaryMenu As ContextMenu
                         ' Management group features are offered only on CIM centrals.
-                        If ClientDB.CentralType = eFenlazoCentralTypes.eCIM_Central Then
+                        If Not ClientDB Is Nothing AndAlso ClientDB.CentralType = eFenlazoCentralTypes.eCIM_Central Then
                             Dim mnuItemDash As New MenuItem("-")
                             Dim mGFeature As New SMExtendedMenuItem(TranslateMapItem("TBARS_CRMGFEA_18"), New EventHandler(AddressOf CreateBoundary_Clicked))
                             mGFeature.Tag = "Create ManagementGroup Feature"
