@@ -350,9 +350,9 @@ Public Class ctlDrawingToolbar
                 OrElse (strCat = SMDeclarations.SYSTEM_BLOCKCATEGORYNAME_WEATHERSTATIONS) OrElse (strCat = SMDeclarations.SYSTEM_BLOCKCATEGORYNAME_LOCATIONS) Then
                     ' On any central other than CIM, water sources and data retrieval units
                     ' are dropped entirely. The field controller, weather station and VSX
-                    ' definitions are also dropped from their categories. This branch requires
-                    ' ClientDB to be set.
-                    If ClientDB.CentralType <> eFenlazoCentralTypes.eCIM_Central Then
+                    ' definitions are also dropped from their categories. With no ClientDB,
+                    ' every definition is kept.
+                    If Not ClientDB Is Nothing AndAlso ClientDB.CentralType <> eFenlazoCentralTypes.eCIM_Central Then
                         If String.Compare(db.BlockCategory.Name, SMDeclarations.SYSTEM_BLOCKCATEGORYNAME_DATARETRIEVALUNITS, True) = 0 OrElse String.Compare(db.BlockCategory.Name, SMDeclarations.SYSTEM_BLOCKCATEGORYNAME_WATERSOURCES, True) = 0 Then
                             GoTo ContinueForEachLoop
                         ElseIf String.Compare(db.BlockName, SMDeclarations.SYSTEM_BLOCKDEFNAME_FIELDCONTROLLER, True) <> 0 AndAlso String.Compare(db.BlockName, SMDeclarations.SYSTEM_BLOCKDEFNAME_WEATHERSTATION, True) <> 0 _

@@ -1443,7 +1443,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Private _lastRow As UltraGridRow
         Private Sub View_CurrentCellChanged(sender As Object, e As EventArgs)
             If _binding Then Return
-            RaiseEvent AfterCellActivate(Me, EventArgs.Empty)
+            If View.CurrentCell IsNot Nothing Then RaiseEvent AfterCellActivate(Me, EventArgs.Empty)
             Dim r As UltraGridRow = ActiveRow
             If r IsNot _lastRow Then
                 _lastRow = r
