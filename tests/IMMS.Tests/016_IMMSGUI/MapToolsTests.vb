@@ -78,6 +78,16 @@ Public Class MapToolsTests
             Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
         End Using
     End Sub
+    ' A site dragged from the left tree (its tree node, as the tree builds it) and dropped on a zone links it.
+    <Fact>
+    Public Sub ALeftTreeNodeDroppedOnAZoneLinksItsSite()
+        Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
+        Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
+            Dim at As Point = surf.PointToScreen(New Point(10, 50))
+            Raise(surf, "OnDragDrop", New DragEventArgs(New DataObject(map.SystemReference.TreeviewSelection), 0, at.X, at.Y, DragDropEffects.Link, DragDropEffects.Link))
+            Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
+        End Using
+    End Sub
     ' Saving the link form's choice of a controller for a controller zone registers the zone with the controller.
     <Fact>
     Public Sub TheLinkFormRegistersAControllerZoneWithItsController()

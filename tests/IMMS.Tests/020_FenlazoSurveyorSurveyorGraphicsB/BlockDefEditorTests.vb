@@ -38,4 +38,25 @@ Public Class BlockDefEditorTests
         Assert.Same(def, placed.BlockDef)
     End Sub
 
+
+    ' The block editor opens on a new map's block, its drawing toolbars built without a logged exception.
+    <Fact>
+    Public Sub OpeningTheBlockEditorLogsNoException()
+        Dim made As New MapSurface
+        made.CreateNewMap("", New SizeF(600, 400), Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapDrawingUnits.Feet)
+        Dim log As String = System.IO.Path.Combine(Application.StartupPath, "UnexpectedException.log")
+        Dim before As Long = If(System.IO.File.Exists(log), New System.IO.FileInfo(log).Length, 0)
+        Using editor As New frmBlockDefEditor(made.ActiveSite, Nothing)
+            editor.Show()
+        End Using
+        Dim logged As String = ""
+        If System.IO.File.Exists(log) Then
+            Using r As New System.IO.StreamReader(log)
+                r.BaseStream.Seek(before, System.IO.SeekOrigin.Begin)
+                logged = r.ReadToEnd()
+            End Using
+        End If
+        Assert.DoesNotContain("Module: ctlCreateToolbar", logged)
+    End Sub
+
 End Class

@@ -87,6 +87,24 @@ Public Class LayoutTests
         End Using
     End Sub
 
+    ' The toolbars dialog's Status Bar entry shows and hides the box that holds the map's status panel.
+    <Fact>
+    Public Sub MapToolbarsStatusBarEntryShowsAndHidesTheStatusPanel()
+        Dim map As New RenvaVio.ctlMapContainer With {.SystemReference = New IMMSSystem With {.SystemSites = New Sites}}
+        Using Host(map)
+            Dim apply As Reflection.MethodInfo = GetType(RenvaVio.ctlMapContainer).GetMethod("ToolbarEntrySelection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Using dlg As New Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.frmConfigureToolbars(Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapHostApplicationMode.EditMode, Fenlazo.Surveyor.SurveyorGraphics.Tools.SMDeclarations.TOOLBARSCOLL, map.SystemReference)
+                AddHandler dlg.ChangeToolBarVisibility, Sub(tbe) apply.Invoke(map, New Object() {tbe})
+                dlg.Show()
+                Dim entry As ListViewItem = Find(Of ListView)(dlg, "ListViewToolbars").Items.Cast(Of ListViewItem).Single(Function(i) CType(i.Tag, Fenlazo.Surveyor.SurveyorGraphics.Tools.SMToolbarEntry).Name = "Status Bar")
+                entry.Checked = True
+                Assert.True(Find(Of Control)(map, "UltraGroupBox1").Visible)
+                entry.Checked = False
+                Assert.False(Find(Of Control)(map, "UltraGroupBox1").Visible)
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub MapStatusPanelShowsItsEditButtonInEditAndSelectView()
         Dim panel As New Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.ctlMapStatusPanel

@@ -25,4 +25,18 @@ Public Class MapBlocksTests
         End Using
     End Sub
 
+    ' A block inserted from the explorer's drawing toolbar while the map is edited sits where the map is then clicked.
+    <Fact>
+    Public Sub ABlockInsertedFromTheExplorerIsPlacedWhereTheMapIsClicked()
+        Dim surf As New MapSurface With {.Size = New Size(600, 400)}
+        surf.CreateNewMap("", New SizeF(600, 400), eMapDrawingUnits.Feet)
+        Using group As New RenvaVio.ctlExplorerBarMapGroup
+            group.MapSurface1 = surf
+            MapEditModeMGR.PublishGlobalMapEditMode(Me, eMapHostApplicationMode.Edit)
+            GetType(RenvaVio.ctlExplorerBarMapGroup).GetMethod("MapSurface_InsertBlock", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(group, {SMDeclarations.SYSTEM_BLOCKDEFNAME_VIH})
+            GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(surf, {New MouseEventArgs(MouseButtons.Left, 1, 200, 150, 0)})
+            Assert.Equal(surf.ToMapPoint(New Point(200, 150)), surf.InsertedMapObject.Rectangle.Location)
+        End Using
+    End Sub
+
 End Class

@@ -23,4 +23,25 @@ Public Class MapSetTests
         End Using
         Assert.EndsWith("\North.smp", renamed)
     End Sub
+
+    ' The map set list shows the system's maps, its grid's first row active, without a logged exception.
+    <Fact>
+    Public Sub TheMapSetListShowsItsMapsWithoutLoggingAnException()
+        Dim sys As New IMMSSystem With {.Maps = New SMMapReferences}
+        sys.Maps.Add(New SMMapReference With {.MapType = Fenlazo.Surveyor.SurveyorGraphics.Tools.MapType.Static, .MapURI = "Maps\Park.smp"})
+        Dim log As String = IO.Path.Combine(Application.StartupPath, "UnexpectedException.log")
+        Dim before As Long = If(IO.File.Exists(log), New IO.FileInfo(log).Length, 0)
+        Using f As New RenvaVio.frmConfigureMaps With {.SystemReference = sys}
+            f.Show()
+            Application.DoEvents()
+        End Using
+        Dim logged As String = ""
+        If IO.File.Exists(log) Then
+            Using r As New IO.StreamReader(log)
+                r.BaseStream.Seek(before, IO.SeekOrigin.Begin)
+                logged = r.ReadToEnd()
+            End Using
+        End If
+        Assert.DoesNotContain("Module: ctlMaps", logged)
+    End Sub
 End Class
