@@ -63,6 +63,13 @@ Namespace Infragistics.Win.Misc
                 e.Graphics.FillRectangle(b, ClientRectangle)
             End Using
         End Sub
+        ''' <summary>Without a header text there is no header: the content area starts at the top, 3 pixels in at the sides.</summary>
+        Public Overrides ReadOnly Property DisplayRectangle As Rectangle
+            Get
+                If Text <> "" Then Return MyBase.DisplayRectangle
+                Return New Rectangle(3, 0, Math.Max(0, Width - 6), Math.Max(0, Height - 3))
+            End Get
+        End Property
         Public Property Appearance As New Appearance
         Public Property ContentAreaAppearance As New Appearance
         Public Property HeaderAppearance As New Appearance
