@@ -381,10 +381,10 @@ Public Class ctlLayers
         Try
             Try
                 With e.Row
-                    ' The layer is looked up by the row's list index (VisibleIndex is -1 while the
-                    ' grid binds). A failed lookup leaves Tag empty,
+                    ' The layer is looked up by VisibleIndex, so this holds only while grid rows
+                    ' stay in list order and none are hidden. A failed lookup leaves Tag empty,
                     ' and BeforeEnterEditMode then refuses editing.
-                    .Tag = layers(e.Row.Index)
+                    .Tag = layers(e.Row.VisibleIndex)
                 End With
             Catch ex As Exception
                 m_HandleException.HandleException(ex, True)

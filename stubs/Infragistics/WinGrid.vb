@@ -803,9 +803,10 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return _index
             End Get
         End Property
+        ''' <summary>The row's place among the grid's shown rows, also while the grid binds (InitializeRow).</summary>
         Public ReadOnly Property VisibleIndex As Integer
             Get
-                Return If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
+                Return If(Grid Is Nothing, -1, Grid.Rows.List.Where(Function(r) Not r.Hidden).ToList().IndexOf(Me))
             End Get
         End Property
         Private _hidden As Boolean
@@ -822,22 +823,22 @@ Namespace Infragistics.Win.UltraWinGrid
         Friend ExplicitHeight As Integer
         Public Property Height As Integer
             Get
-                Dim i As Integer = VisibleIndex
+                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
                 Return If(i >= 0, Grid.View.Rows(i).Height, ExplicitHeight)
             End Get
             Set(value As Integer)
                 ExplicitHeight = value
-                Dim i As Integer = VisibleIndex
+                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
                 If i >= 0 AndAlso value > 2 Then Grid.View.Rows(i).Height = value
             End Set
         End Property
         Public Property Selected As Boolean
             Get
-                Dim i As Integer = VisibleIndex
+                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
                 Return i >= 0 AndAlso Grid.View.Rows(i).Selected
             End Get
             Set(value As Boolean)
-                Dim i As Integer = VisibleIndex
+                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
                 If i >= 0 Then Grid.View.Rows(i).Selected = value
             End Set
         End Property

@@ -186,4 +186,37 @@ Public Class ScreenTests
         Assert.Equal(1, rows)
     End Sub
 
+    <Fact>
+    Public Sub StationSettingsAddsTheSelectedStationsToTheGroupClickedInTheGrid()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        For i As Integer = 1 To 3
+            ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .LocalID = i, .SSGID = i, .Name = "G" & i})
+            ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i})
+        Next
+        ' a message box the screen puts up (an error, or no group selected) is closed, so that it fails the test
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                   If f.Modal Then f.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        Using host As New Form, screen As New RenvaVio.ctlStationSettings
+            host.Controls.Add(screen)
+            host.Show()
+            t.Start()
+            screen.Controller = ctlr
+            screen.Populate()
+            ' the group of the row the user clicks takes the station picked from the list
+            screen.grdSSGs.Rows(1).Activate()
+            Dim stations As ListView = Find(Of ListView)(screen, "lvwStations")
+            stations.SelectedItems.Clear()
+            stations.Items(2).Selected = True
+            Find(Of Button)(screen, "btnAddStation").PerformClick()
+            t.Stop()
+            Assert.Equal(1, ctlr.SSGList(1).Count)
+            Assert.Same(ctlr.StationList(2), ctlr.SSGList(1).Item(0))
+        End Using
+    End Sub
+
 End Class
