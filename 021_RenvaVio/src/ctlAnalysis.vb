@@ -479,9 +479,10 @@ Done:
         Try
             ChartDataSource = New AnalysisChartDataSource
             ' Fills the chart and returns the grid table and the unit text through m_AnlLabels
-            ' and m_AnlDataSource. These are used later for the export and the column
-            ' captions.
+            ' and m_AnlDataSource. The table is bound to the report grid; both are used later
+            ' for the export and the column captions.
             success = ChartDataSource.CreateDataSet(Me.AnalysisMGR, Me.UltraChart1, AnalysisGridData, m_AnlLabels, m_AnlDataSource, lblReportType) 'data source independent
+            Me.UltraGrid1.DataSource = m_AnlLabels
 
             okExportActuals = False
             If Not AnalysisMGR Is Nothing Then

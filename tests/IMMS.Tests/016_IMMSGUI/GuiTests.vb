@@ -142,4 +142,30 @@ Public Class GuiTests
         Assert.Equal(before + 4, ctlr.StationList.Cast(Of Station)().Select(Function(s) s.LocalID).Max())
     End Sub
 
+    <Fact>
+    Public Sub AnalysisUpdateFillsTheReportGridWithEachDaysFlowOfTheScheduledProgram()
+        Dim sys As IMMSSystem = NewSystem()
+        App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.AccSite_e)
+        Dim data As New IMMSAddData(IMMSAddType.AddController_e)
+        data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)
+        Dim ctlr As ControllerBase = App.Irrigation.SiteControllerBuilder.CreateController(sys, CType(App.Irrigation.SiteControllerBuilder.NewItem, SiteBase), ControllerType_e.ACC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.ACCMaster, data, 1)
+        ' program A waters station 1 for ten minutes at 10 gpm from 6 AM
+        Dim prog As ProgramBase = CType(ctlr.ProgramsList(0), ProgramBase)
+        prog.ProgramStartTimes(0).StartTime = "6:00 AM"
+        CType(prog.Runtimes(0), RuntimeBase).Duration = 600
+        CType(ctlr.StationList(0), Station).WaterFlow = 10
+
+        Using host As New Form, screen As New RenvaVio.ctlAnalysis
+            host.Controls.Add(screen)
+            host.Show()
+            screen.SystemObject = sys
+            CType(screen.Controls.Find("dteEndDate", True)(0), Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).Value = Date.Today.AddDays(3)
+            CType(screen.Controls.Find("btnRunAnalysis", True)(0), Button).PerformClick()
+            ' one row a day from today, the end day left out
+            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = CType(screen.Controls.Find("UltraGrid1", True)(0), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Assert.Equal(3, grid.Rows.Count)
+            Assert.Equal(100.0F, CSng(grid.Rows(2).Cells("TotalFlow").Value))
+        End Using
+    End Sub
+
 End Class
