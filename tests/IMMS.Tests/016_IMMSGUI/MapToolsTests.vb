@@ -11,7 +11,7 @@ Imports B = App.Irrigation.SiteControllerBuilder
 ' The map's own tools as a user reaches them in the map container: right clicks, drops.
 Public Class MapToolsTests
 
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+    Friend Shared Function Member(ByVal o As Object, ByVal name As String) As Object
         Dim t As Type = o.GetType()
         While t IsNot Nothing
             Dim f As FieldInfo = t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)

@@ -9,25 +9,13 @@ Imports B = App.Irrigation.SiteControllerBuilder
 ' key after it, the login dialog's Cancel. The system is the main form's own, built in memory.
 Public Class NavigationTests
 
-    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
-        Dim t As Type = o.GetType()
-        While t IsNot Nothing
-            Dim f As FieldInfo = t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-            If f IsNot Nothing Then Return f.GetValue(o)
-            Dim p As PropertyInfo = t.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-            If p IsNot Nothing Then Return p.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
-    End Function
-
     Private Shared Function [Call](ByVal main As IMMSGUI.frmMainGUI, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Return GetType(IMMSGUI.frmMainGUI).GetMethods(BindingFlags.NonPublic Or BindingFlags.Instance).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length AndAlso (args.Length = 0 OrElse m.GetParameters()(0).ParameterType.IsInstanceOfType(args(0)))).Invoke(main, args)
     End Function
 
     ' A conventional site with two controllers in the main form's system, the tree built on it.
     Private Shared Function Build(ByVal main As IMMSGUI.frmMainGUI, ByVal homeMode As Boolean, ByRef site As SiteBase) As RenvaVio.ctlLeftTreeview
-        Dim sys As IMMSSystem = CType(Member(main, "_Priam"), IMMSSystem)
+        Dim sys As IMMSSystem = CType(MapToolsTests.Member(main, "_Priam"), IMMSSystem)
         sys.SystemSites = New Sites
         B.AddSite(sys, SiteType_e.ConventionalSite_e)
         site = CType(B.NewItem, SiteBase)
@@ -35,7 +23,7 @@ Public Class NavigationTests
             Dim data As New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 4, "", 1)}
             B.CreateController(sys, site, ControllerType_e.ICC, B.ControllerDesignation_e.Standard, data, i)
         Next
-        Dim tree As RenvaVio.ctlLeftTreeview = CType(Member(main, "ltvLeftTree"), RenvaVio.ctlLeftTreeview)
+        Dim tree As RenvaVio.ctlLeftTreeview = CType(MapToolsTests.Member(main, "ltvLeftTree"), RenvaVio.ctlLeftTreeview)
         ControllerEmulation.SharedLib.LoadStatusManager.IsLoading = False
         tree.HomeMode = homeMode
         tree.System_IMMS = sys
@@ -48,7 +36,7 @@ Public Class NavigationTests
             Dim site As SiteBase = Nothing
             Dim tree As RenvaVio.ctlLeftTreeview = Build(main, False, site)
             ' the home screen still holds the site it showed last
-            CType(Member(main, "scrHome"), RenvaVio.ctlHomeScreen).SelectedObject = site
+            CType(MapToolsTests.Member(main, "scrHome"), RenvaVio.ctlHomeScreen).SelectedObject = site
             ApplicationFeaturesManager.ApplicationScreen = GenericCommManager.mdlDeclarations.ApplicationScreen_e.Programming
             Dim node As CommanderTreenode = CType(tree.tvwMain.Nodes(0).Nodes(0).Nodes(1), CommanderTreenode)
             tree.tvwMain.SelectedNode = node
@@ -70,7 +58,7 @@ Public Class NavigationTests
             [Call](main, "DoSelectMenuCommand", IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
             Assert.NotNull(tree.IMMSSelected)
             Assert.Same(site, tree.IMMSSelected.IMMSItem)
-            Assert.Same(site, CType(Member(main, "_Priam"), IMMSSystem).SelectedObject)
+            Assert.Same(site, CType(MapToolsTests.Member(main, "_Priam"), IMMSSystem).SelectedObject)
         End Using
     End Sub
 
