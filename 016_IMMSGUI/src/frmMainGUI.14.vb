@@ -542,6 +542,16 @@ Cancel:
 
     End Function
 
+    ''' <summary>
+    ''' Mono's close validates every box of the window, also those the user never touched, so a box
+    ''' still showing an old value stored it back. As on Windows, only the box being left is
+    ''' validated: the focus moves off it, as the toolbar commands do.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+      txtBoxForFocus.Focus()
+      Return True
+    End Function
+
     Private Sub IMMSShutDown(ByVal sender As System.Object, _
                              ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
       Try

@@ -29,6 +29,24 @@ Public Class SelectionTests
     End Sub
 
     <Fact>
+    Public Sub ClosingTheMainWindowKeepsASiteRenamedOnTheSitesTabThoughTheSidePanelShowsTheOldName()
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+        Dim site As New SiteConventional With {.System = sys, .SiteControllers = New Controllers, .SiteName = "Site 02", .LocalID = 2}
+        sys.SystemSites.Add(site)
+        Using main As New IMMSGUI.frmMainGUI
+            main.ctlSelectedObjectContainer1.SystemReference = sys
+            main.ctlSelectedObjectContainer1.SelectedObject = site
+            main.sitSiteInfo.SiteData = site
+            Dim box As TextBox = Find(Of TextBox)(main.sitSiteInfo, "txtSiteName")
+            box.Text = "North"
+            GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, New Object() {New ComponentModel.CancelEventArgs})
+            ' what the window's close calls under Mono
+            main.ValidateChildren()
+            Assert.Equal("North", site.SiteName)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SchedulingTabShowsTheProgramsOfTheControllerPickedWhileItIsOpen()
         Dim sys As New IMMSSystem With {.SystemSites = New Sites}
         B.AddSite(sys, SiteType_e.ConventionalSite_e)
