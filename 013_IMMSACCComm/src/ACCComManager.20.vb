@@ -96,9 +96,10 @@ Partial Public Class ACCComManager
                 Me.cs = True
             End If
             ' _commNumber is raised by 2 only while LoadControllerGlobals runs and is lowered again after it. Its result
-            ' does not change the flow.
+            ' does not change the flow. The globals are kept as the last retrieved and the controller is
+            ' stamped with this communication's time, under which its flow totals are stored.
             Me._commNumber += 2
-            If Not Me.LoadControllerGlobals(controller) Then
+            If Not Me.LoadControllerGlobals(controller, True) Then
             End If
             Me._commNumber -= 2
             Me.SYNC_FLOWTOT(controller, True)

@@ -21,7 +21,7 @@ Public Class ACCComManagerTests
     ''' new controller gets) and a command for it (or for the site), handed on as the program does
     ''' through the manager's parent, the program's CommunicationManager; failure items are collected.
     ''' </summary>
-    Private Shared Function Run(ByVal action As CommActionType_e, ByVal data As Object, ByVal port As Integer, ByRef ctlr As ACCController, ByVal failures As List(Of CommFailureItem), Optional ByVal forSite As Boolean = False) As CommActionResult_e
+    Friend Shared Function Run(ByVal action As CommActionType_e, ByVal data As Object, ByVal port As Integer, ByRef ctlr As ACCController, ByVal failures As List(Of CommFailureItem), Optional ByVal forSite As Boolean = False) As CommActionResult_e
         Dim sys As New IMMSSystem With {.SystemSites = New Sites}
         Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
             .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = port}
