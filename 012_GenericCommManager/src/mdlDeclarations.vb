@@ -382,13 +382,14 @@ Public Module mdlDeclarations
     Public Enum ACCReportSourceType As Integer
         FlowTotals = 0
         FlowDetailData
-        ControllerView
-        SystemAverageView
         LocalDB
         Piccolo
-        acc_CS3000
-        acc_ET2000e
-        ' Other spellings the other parts use for the same values
+        ' Other spellings the other parts use for the same values: the flow report's two types, the
+        ' totals of the marked controllers and one controller's detail flow
+        SystemAverageView = FlowTotals
+        acc_CS3000 = FlowTotals
+        ControllerView = FlowDetailData
+        acc_ET2000e = FlowDetailData
         ACCReportSourceType_AtControllersView = ControllerView
     End Enum
 
@@ -425,10 +426,10 @@ Public Module mdlDeclarations
     Public Enum ACCReportViewType As Integer
         GridStyle = 0
         ChartStyle
-        acc_Average
-        acc_Comprehensive
-        ' Other spellings the other parts use for the same values
+        ' Other spellings the other parts use for the same values (the flow report's two views)
         Chart = ChartStyle
+        acc_Average = GridStyle
+        acc_Comprehensive = ChartStyle
     End Enum
 
     Public Class ACCReportViewTypeWrapper

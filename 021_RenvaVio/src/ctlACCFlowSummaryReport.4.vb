@@ -191,8 +191,10 @@ Partial Public Class ctlACCFlowSummaryReport
                             ' database twice.
                             Da.Fill(gq)
                             Da.Fill(gr)
-                            ' The range's rows are what the export renders and writes.
+                            ' The range's rows are what the export renders and writes, and what its
+                            ' PDF lists.
                             m_FlowTotalTable = gr
+                            ACCFlowDetailReportDataSource = gr
 
                             If gq.Rows.Count > 0 Then
                                 fr = True
@@ -489,6 +491,9 @@ Partial Public Class ctlACCFlowSummaryReport
     Public Sub InitializeForFlowDetail(ByVal ctlr As IMSCore.CoreFramework.ACCController)
         Try
             Me.cboReportType.SelectedIndex = 1
+            ' The tree takes the controller view's mode, as choosing the type does, so selecting the
+            ' node below makes ctlr the current controller.
+            SetTreeSelectionMode()
             ' The tree is rebuilt first so the node for ctlr exists when it is selected. ir() runs
             ' last, so it reports yesterday as a single day.
             RefreshControllerTreeview()

@@ -24,7 +24,6 @@ Partial Public Class ctlACCFlowSummaryReport
     Private _isInitialized As Boolean
     Private _selectedDate As Date
     Private _reportSourceType As ACCReportSourceType
-    Private _reportViewType As ACCReportViewType
     Private _controlKey As String
 
     Private _controllers As New List(Of ControllerBase)
@@ -580,6 +579,8 @@ CreateDataRow:
             cmd.Action = CommActionType_e.AccDetailFlow
             cmd.DevRef = _currentSelectedController
             cmd.CmdData = arg
+            ' as the program's other commands to a controller, over its site's port
+            cmd.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(_currentSelectedController)
 
             ' Without a selected controller the command is built but never sent.
             If _currentSelectedController IsNot Nothing Then
@@ -622,7 +623,7 @@ CreateDataRow:
             If cboViewType.SelectedItem IsNot Nothing Then
                 Dim item As ACCReportViewTypeWrapper = CType(cboViewType.SelectedItem, ACCReportViewTypeWrapper)
 
-                _reportViewType = item.Value
+                _reportView = item.Value
                 SetTreeSelectionMode()
                 If item IsNot Nothing Then
 

@@ -34,6 +34,10 @@ Partial Class ctlACCFlowSummaryReport
         If optReportSingleDay.Checked Then
             PopulateFlowTotalDataGridNoThreadSafe()
         End If
+        ' A range in the Chart view shows its chart in place of the grid, as GenerateDataSources
+        ' lays them out.
+        ultraChartFlowTotals.Visible = optReportRange.Checked AndAlso _reportView = GenericCommManager.mdlDeclarations.ACCReportViewType.Chart
+        gridACCFlowTotals.Visible = Not ultraChartFlowTotals.Visible
         UpdatePrintButtonStatus()
     End Sub
 
