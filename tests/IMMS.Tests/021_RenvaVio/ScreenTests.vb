@@ -25,6 +25,31 @@ Public Class ScreenTests
     End Function
 
     <Fact>
+    Public Sub FlowDetailOfAControllerSendsItsRetrieveToThatControllersSite()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 2)
+        Dim site As SiteBase = sys.SystemSites(0)
+        site.CommType = CommType_e.TCPIP : site.IPAddress = "127.0.0.1" : site.IPPort = 4100
+        Dim c2 As ACCController = CType(site.SiteControllers(1), ACCController)
+        sys.ComMGR = New GenericCommManager.CommunicationManager(Nothing, New IMMSACCComm.ACCComManager, Nothing)
+        ' A manager that is busy takes the command as its active one and starts no worker.
+        sys.ComMGR.IsCommunicating = True
+
+        ' as the controller's Flow Detail shows the screen and sets it up for the controller
+        Using f As New Form, report As New RenvaVio.ctlACCFlowSummaryReport
+            f.Controls.Add(report)
+            report.SystemObject = sys
+            f.Show()
+            report.InitializeForFlowDetail(c2)
+            Find(Of Button)(report, "btnRetrieveFlowDetailData").PerformClick()
+        End Using
+
+        Dim action As GenericCommManager.mdlDeclarations.CommAction = sys.ComMGR.ActiveCommand
+        Assert.Equal(GenericCommManager.mdlDeclarations.CommActionType_e.AccDetailFlow, action.Action)
+        Assert.Same(c2, action.DevRef)
+        Assert.Equal(4100, action.PortSettings.IpPort)
+    End Sub
+
+    <Fact>
     Public Sub FlowSummaryTotalsAreTheMarkedControllersInTheSystemUnit()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Liters, 2)
         Dim c1 As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
