@@ -5,8 +5,9 @@
 ' clock and globals (01/02), season adjust (23), programmed days off (52/54), pause and suspend
 ' (5A/5B, 53/55), manual starts (56, 5C; 51 stops all) shown by the active stations (72) and the
 ' mode/alarm flags (73), the station parameters (13/33), start time options (17/37) and custom
-' manuals (2A/4A, 50 events each, unused ones station FF). Logs,
-' alarms and flow totals (74, 73, 7A) come back empty (7A's controller totals zero), other requests with zeroed data.
+' manuals (2A/4A, 50 events each, unused ones station FF), a day's flow detail (7B: every minute,
+' no flow). Logs, alarms and flow totals (74, 73, 7A) come back empty (7A's controller totals zero),
+' other requests with zeroed data.
 Public Class Controller
     Public Const Firmware As Integer = 400      ' 4.00: the program's newer-firmware paths
     Public Const Stations As Integer = 24
@@ -140,6 +141,11 @@ Public Class Controller
                 ' zeroed 28-byte record) for the field controller category, no records for the others
                 If data(0) = 0 Then Return New Byte() {cmd, data(0), data(1), data(2), 1}.Concat(New Byte(27) {}).ToArray()
                 Return {cmd, data(0), data(1), data(2), 0}
+            Case &H7B
+                ' the day asked for (4 bytes) and a point offset (low byte first), then the day's
+                ' flow detail from there, sixty points a page, one a minute and no flow
+                Dim n As Integer = Math.Max(0, Math.Min(60, 1440 - (data(4) + 256 * data(5))))
+                Return New Byte() {cmd, 0, 0, 0, 0, 0, 0, CByte(n)}.Concat(New Byte(2 * n - 1) {}).ToArray()
         End Select
         If Reads.Contains(cmd) Then Return New Byte(200) {}.Select(Function(b, i) If(i = 0, cmd, b)).ToArray()
         Return New Byte() {cmd}.Concat(data).ToArray()
