@@ -999,8 +999,9 @@ Public Class Engine
         If v Is Nothing Then Return DBNull.Value
         If TypeOf v Is Boolean Then Return If(CBool(v), 1, 0)
         If TypeOf v Is Date Then Return CDate(v).ToString("yyyy-MM-dd HH:mm:ss.fff", Inv)
-        ' a date sent as text (the sortable form, for one) is kept and compared as the dates are
-        If TypeOf v Is String AndAlso DateLiteral(CStr(v)) IsNot Nothing Then Return DateLiteral(CStr(v))
+        ' a date sent as text in the sortable form is kept and compared as the dates are; other text,
+        ' such as a date shown in a text column, stays as it was sent
+        If TypeOf v Is String AndAlso Regex.IsMatch(CStr(v), "^\d{4}-\d{2}-\d{2}T\d{2}:\d{2}:\d{2}$") Then Return DateLiteral(CStr(v))
         If TypeOf v Is Decimal Then Return CDbl(v)
         If TypeOf v Is Guid Then Return v.ToString()
         Return v
