@@ -820,25 +820,31 @@ Namespace Infragistics.Win.UltraWinGrid
                 Grid?.RowsChanged()
             End Set
         End Property
+        ''' <summary>The row's index in the drawn view, -1 while it has none.</summary>
+        Private ReadOnly Property ViewIndex As Integer
+            Get
+                Return If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
+            End Get
+        End Property
         Friend ExplicitHeight As Integer
         Public Property Height As Integer
             Get
-                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
+                Dim i As Integer = ViewIndex
                 Return If(i >= 0, Grid.View.Rows(i).Height, ExplicitHeight)
             End Get
             Set(value As Integer)
                 ExplicitHeight = value
-                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
+                Dim i As Integer = ViewIndex
                 If i >= 0 AndAlso value > 2 Then Grid.View.Rows(i).Height = value
             End Set
         End Property
         Public Property Selected As Boolean
             Get
-                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
+                Dim i As Integer = ViewIndex
                 Return i >= 0 AndAlso Grid.View.Rows(i).Selected
             End Get
             Set(value As Boolean)
-                Dim i As Integer = If(Grid Is Nothing, -1, Grid.ViewIndexOf(Me))
+                Dim i As Integer = ViewIndex
                 If i >= 0 Then Grid.View.Rows(i).Selected = value
             End Set
         End Property
