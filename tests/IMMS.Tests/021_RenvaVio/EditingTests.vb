@@ -17,6 +17,18 @@ Public Class EditingTests
         Return ctlr
     End Function
 
+    ' The controller moved to that site in the change-site dialog: the site picked, then OK.
+    Private Shared Sub MoveToSite(ByVal moving As BController, ByVal site As SiteBase)
+        Using dlg As New RenvaVio.frmChangeControllerParentSite With {.Controller = moving}
+            dlg.Populate()
+            Dim sites As ComboBox = CType(dlg.Controls.Find("cboSites", True)(0), ComboBox)
+            sites.SelectedItem = site
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+            dlg.GetType().GetMethod("ParentSite_SelectedIndexChanged", flags).Invoke(dlg, New Object() {sites, EventArgs.Empty})
+            dlg.GetType().GetMethod("Ok_Click", flags).Invoke(dlg, New Object() {Nothing, EventArgs.Empty})
+        End Using
+    End Sub
+
     <Fact>
     Public Sub StationDelayRoundsToTheControllersOwnStepAndFormat()
         Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
@@ -52,14 +64,7 @@ Public Class EditingTests
         Conventional(south, ControllerType_e.NullEntry, 1)
         Dim staying As BController = Conventional(south, ControllerType_e.ICC, 2)
 
-        Using dlg As New RenvaVio.frmChangeControllerParentSite With {.Controller = moving}
-            dlg.Populate()
-            Dim sites As ComboBox = CType(dlg.Controls.Find("cboSites", True)(0), ComboBox)
-            sites.SelectedItem = south
-            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-            dlg.GetType().GetMethod("ParentSite_SelectedIndexChanged", flags).Invoke(dlg, New Object() {sites, EventArgs.Empty})
-            dlg.GetType().GetMethod("Ok_Click", flags).Invoke(dlg, New Object() {Nothing, EventArgs.Empty})
-        End Using
+        MoveToSite(moving, south)
 
         Assert.Equal(New ControllerBase() {moving, staying}, south.SiteControllers.Cast(Of ControllerBase)().OrderBy(Function(c) c.LocalID).ToArray())
         Assert.Same(south, moving.Site)
@@ -73,14 +78,7 @@ Public Class EditingTests
         moving.CreateEmptySensors()
         Dim south As SiteConventional = ConventionalSite(sys, "South")
 
-        Using dlg As New RenvaVio.frmChangeControllerParentSite With {.Controller = moving}
-            dlg.Populate()
-            Dim sites As ComboBox = CType(dlg.Controls.Find("cboSites", True)(0), ComboBox)
-            sites.SelectedItem = south
-            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-            dlg.GetType().GetMethod("ParentSite_SelectedIndexChanged", flags).Invoke(dlg, New Object() {sites, EventArgs.Empty})
-            dlg.GetType().GetMethod("Ok_Click", flags).Invoke(dlg, New Object() {Nothing, EventArgs.Empty})
-        End Using
+        MoveToSite(moving, south)
 
         ' a new placeholder with the sensors the controller row is written with
         Dim placeholder As ControllerBase = north.SiteControllers.Cast(Of ControllerBase)().Single()
