@@ -49,6 +49,7 @@ Namespace SMapControls
         Private m_clientDB As IFenlazoCentralDatabase
         Private m_command As String
         Private m_inProgress As SMPathGraphic
+        Private m_sides As Integer = 6
 
         Public Sub New()
             Me.DoubleBuffered = True
@@ -426,11 +427,19 @@ Namespace SMapControls
 #End Region
 
 #Region " Editing "
-        ''' <summary>Starts drawing the named kind of object: clicks place its points, a double click ends it.</summary>
+        ''' <summary>
+        ''' Starts drawing the named kind of object: clicks place its points, a double click ends it.
+        ''' A rectangle (two corners), circle and N-sided polygon (centre, then a point on the rim) end
+        ''' at their second click; the polygon asks for its number of sides first.
+        ''' </summary>
         Public Sub CreateCommand(ByVal command As String)
             m_command = command
             m_inProgress = Nothing
             MapStatus = eMapStatus.WaitingToStartObject
+            If command.ToLowerInvariant.Contains("n-sided") Then
+                Dim n As Integer = CInt(Val(InputBox("Number of sides (3 or more):", command, CStr(m_sides))))
+                If n < 3 Then ResetInprogress() Else m_sides = n
+            End If
         End Sub
 
         Public Sub ResetInprogress()
@@ -560,6 +569,11 @@ Namespace SMapControls
                     m_inProgress.GraphicProperties.Layer = db.ActiveLayer
                 End If
                 m_inProgress.AddPoint(pt)
+                Dim shape As GraphicsPath = If(m_inProgress.Points(0) = pt, Nothing, ShapePath(m_inProgress.Points(0), pt))
+                If shape IsNot Nothing Then
+                    m_inProgress.UpdateGPath(shape.PathPoints, shape.PathTypes)
+                    EndInProgress()
+                End If
                 Invalidate()
                 Return
             End If
@@ -655,12 +669,41 @@ Namespace SMapControls
                 Return
             End If
             If m_inProgress Is Nothing OrElse m_inProgress.Points.Count < 2 Then Return
+            EndInProgress()
+        End Sub
+
+        ''' <summary>Puts the object drawn on the map.</summary>
+        Private Sub EndInProgress()
             m_inProgress.UpdateArea()
             m_activeSite.Database.RoutAddedEntity(m_inProgress)
             InsertedMapObject = m_inProgress
             ResetInprogress()
             RaiseEvent MapModified(Me)
         End Sub
+
+        ''' <summary>
+        ''' The outline a two-click command makes from its clicks: a rectangle on two corners, a circle
+        ''' (as lines) or an N-sided polygon about the centre a through the rim point b; Nothing for the others.
+        ''' </summary>
+        Private Function ShapePath(ByVal a As PointF, ByVal b As PointF) As GraphicsPath
+            Dim c As String = m_command.ToLowerInvariant
+            Dim r As Single = CSng(Math.Sqrt(CDbl(b.X - a.X) ^ 2 + CDbl(b.Y - a.Y) ^ 2))
+            Dim gp As New GraphicsPath
+            If c.Contains("rect") Then
+                gp.AddRectangle(RectangleF.FromLTRB(Math.Min(a.X, b.X), Math.Min(a.Y, b.Y), Math.Max(a.X, b.X), Math.Max(a.Y, b.Y)))
+            ElseIf c.Contains("circ") Then
+                gp.AddEllipse(a.X - r, a.Y - r, 2 * r, 2 * r)
+                gp.Flatten()
+                gp.CloseFigure()
+            ElseIf c.Contains("n-sided") Then
+                Dim start As Double = Math.Atan2(b.Y - a.Y, b.X - a.X)
+                gp.AddPolygon(Enumerable.Range(0, m_sides).Select(Function(i) New PointF(CSng(a.X + r * Math.Cos(start + 2 * Math.PI * i / m_sides)),
+                                                                                       CSng(a.Y + r * Math.Sin(start + 2 * Math.PI * i / m_sides)))).ToArray)
+            Else
+                Return Nothing
+            End If
+            Return gp
+        End Function
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             MyBase.OnKeyDown(e)
@@ -685,6 +728,7 @@ Namespace SMapControls
             If c.Contains("non") AndAlso c.Contains("lateral") Then Return New SMNonPressurizedLateral
             If c.Contains("lateral") Then Return New SMPressurizedLateral
             If c.Contains("pipe") Then Return New SMPipeMainlineGraphic
+            If c.Contains("n-sided") Then Return New SMRegularPolygon
             If c.Contains("closed") OrElse c.Contains("polygon") OrElse c.Contains("rect") OrElse c.Contains("circ") Then Return New SMShapeGraphic
             Return New SMPathGraphic
         End Function
