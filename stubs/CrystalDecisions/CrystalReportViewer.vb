@@ -1,6 +1,7 @@
 ' Stands in for CrystalDecisions.Windows.Forms.CrystalReportViewer, the Crystal Reports viewer control
 ' (a report renderer that can't be had here): a plain panel that shows the report's data as a grid,
-' with the viewer's Print (a print preview of the rows) and Export (the rows as a .csv file) buttons.
+' narrowed by the report's record selection formula, with the viewer's Print (a print preview of the
+' rows) and Export (the rows as a .csv file) buttons.
 
 Namespace CrystalDecisions.Windows.Forms
 
@@ -66,7 +67,8 @@ Namespace CrystalDecisions.Windows.Forms
                 Dim r = TryCast(value, CrystalDecisions.CrystalReports.Engine.ReportDocument)
                 Dim ds = If(r Is Nothing, Nothing, TryCast(r.DataSource, System.Data.DataSet))
                 If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
-                    _grid.DataSource = ds.Tables(0)
+                    ' The report's selection formula ("{Table.Field} = value") narrows the rows, as a row filter on Field.
+                    _grid.DataSource = New System.Data.DataView(ds.Tables(0)) With {.RowFilter = System.Text.RegularExpressions.Regex.Replace(r.DataDefinition.RecordSelectionFormula, "\{\w+\.(\w+)\}", "[$1]")}
                 ElseIf r IsNot Nothing Then
                     _grid.DataSource = r.DataSource
                 Else
