@@ -179,4 +179,18 @@ Public Class GuiTests
         End Using
     End Sub
 
+    ' The controller Hardware tab as large as the main form gives it: the settings panel takes the room
+    ' below the sensors, so the settings group shows down to its last row (the contact lines).
+    <Fact>
+    Public Sub ControllerHardwareTabShowsTheWholeSettingsGroup()
+        Using main As New IMMSGUI.frmMainGUI, host As New Form With {.ClientSize = New Size(792, 621)}
+            Dim tab As Control = CType(GetType(IMMSGUI.frmMainGUI).GetProperty("pnlController", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), Control)
+            host.Controls.Add(tab)
+            host.Show()
+            Dim panel As Control = tab.Controls("pnlControllerSettings")
+            Dim lastRow As Control = panel.Controls.Find("pnlContactInfo", True)(0)
+            Assert.True(panel.RectangleToScreen(panel.ClientRectangle).Contains(lastRow.RectangleToScreen(lastRow.ClientRectangle)), panel.Size.ToString())
+        End Using
+    End Sub
+
 End Class
