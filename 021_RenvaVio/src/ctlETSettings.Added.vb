@@ -41,8 +41,21 @@ Partial Public Class ctlETSettings
         UpdateAllSelectedCells(value)
     End Sub
 
-    ''' <summary>Refills the grid and the ET values from the controller.</summary>
+    ''' <summary>
+    ''' Refills the grid and the ET values from the controller. After a rainfall adjust
+    ''' (_showETAndRainValues) each station and group first takes the adjusted deficit.
+    ''' </summary>
     Private Sub Repopulate()
+        If _showETAndRainValues AndAlso _controller IsNot Nothing Then
+            For Each station As Station In _controller.StationList
+                station.Deficit = _waterDeficit
+            Next
+            If TypeOf _controller Is ACCController Then
+                For Each ssg As SSG In CType(_controller, ACCController).SSGList
+                    ssg.Deficit = _waterDeficit
+                Next
+            End If
+        End If
         RefreshETSettingsGrid()
     End Sub
 

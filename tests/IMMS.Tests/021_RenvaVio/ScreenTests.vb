@@ -127,6 +127,40 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub ETSettingsRainfallAdjustGivesTheStationsAndTheGridTheAdjustedDeficit()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
+        sys.PlantsObj = New Plants
+        sys.PlantsObj.Add(plant)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, .PctETAdjustment = 100}
+        ctlr.StationList.Add(sta)
+        ' the rainfall dialog takes 0.25 of ET and 0.10 of rain and is adjusted
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                   If TypeOf f Is RenvaVio.frmRainfallET Then
+                                       Find(Of NumericUpDown)(f, "nudETAmount").Value = 0.25D
+                                       Find(Of NumericUpDown)(f, "nudRainAmount").Value = 0.1D
+                                       Find(Of Button)(f, "btnAdjust").PerformClick()
+                                   End If
+                               Next
+                           End Sub
+        Using host As New Form, screen As New RenvaVio.ctlETSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            t.Start()
+            Find(Of Button)(screen, "btnRainfall").PerformClick()
+            t.Stop()
+            ' 0.25 of ET less 80 % of 0.10 of rain
+            Assert.Equal(0.17, sta.Deficit, 6)
+            Assert.Equal("0.17", CType(screen.grdETSettings.DataSource, ETSettingsItems)(0).Deficit)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OverviewReportListsNonWaterWindowsOnlyWhenTheirFilterIsOn()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
