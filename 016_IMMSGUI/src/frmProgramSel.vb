@@ -130,7 +130,7 @@ Public Class frmProgramSel
 
 #Region "DisplayForm"
     ''' <summary>
-    ''' This shadows Form.ShowDialog and blocks until OK or Cancel hides the form. Afterwards the
+    ''' This shadows Form.ShowDialog and blocks until OK or Cancel closes the form. Afterwards the
     ''' caller reads Cancelled and SelectedProgram.
     ''' </summary>
     Public Sub ShowDialog(ByRef ctrl As ControllerBase, Optional ByVal index As Integer = 0)
@@ -174,13 +174,13 @@ Public Class frmProgramSel
 #End Region
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        ' Hiding ends the modal loop without disposing the form, so its properties stay readable.
-        Me.Hide()
+        ' Closing a modal form ends its loop without disposing it, so its properties stay readable.
+        Me.Close()
         m_bCancelled = True
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Me.Hide()
+        Me.Close()
         m_bCancelled = False
     End Sub
 

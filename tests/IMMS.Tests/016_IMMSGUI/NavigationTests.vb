@@ -81,4 +81,27 @@ Public Class NavigationTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ProgramSelectorOKEndsTheDialogSoTheMainWindowIsEnabledAgain()
+        Dim sys As New IMMSSystem With {.SystemName = "Sys", .SystemSites = New Sites, .WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons}
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        Dim data As New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)}
+        Dim ctlr As ControllerBase = B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, data, 1)
+        Using main As New Form, sel As New IMMSGUI.frmProgramSel
+            main.Show()
+            AddHandler sel.Shown, Sub() CType(sel.Controls.Find("btnOK", True)(0), Button).PerformClick()
+            Dim timeout As New Timer With {.Interval = 10000}
+            AddHandler timeout.Tick, Sub()
+                                         timeout.Stop()
+                                         sel.DialogResult = DialogResult.Abort
+                                     End Sub
+            timeout.Start()
+            sel.ShowDialog(ctlr, 1)
+            timeout.Stop()
+            Assert.False(sel.Cancelled)
+            Assert.Same(ctlr.ProgramsList(1), sel.SelectedProgram)
+            Assert.True(main.Enabled)
+        End Using
+    End Sub
+
 End Class
