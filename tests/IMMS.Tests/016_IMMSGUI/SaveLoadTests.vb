@@ -101,4 +101,26 @@ Public Class SaveLoadTests
         Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
     End Sub
 
+    <Fact>
+    Public Sub AFlowMeterSetOnTheSensorsTabIsSavedAndLoadsBack()
+        Dim db As String = "Flow" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString(_j.Srv.ServerName, "master")).CreateDB(_j.DataDir, db))
+        _j.WriteNewSystem(db)
+        Dim sys As IMMSSystem = _j.Load(db)
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 2), 1)
+        sys = Save(db, sys)
+
+        ' as the Sensors tab sets them on the loaded controller's flow meter
+        Dim fm As FlowMeter = sys.SystemSites(0).SiteControllers(0).FlowMeter
+        fm.FlowMeterType = FlowMeterType_e.OTHER
+        fm.KFactor = 1.25
+        fm.Offset = 0.5
+        fm = Save(db, sys).SystemSites(0).SiteControllers(0).FlowMeter
+        Assert.Equal(FlowMeterType_e.OTHER, fm.FlowMeterType)
+        Assert.Equal(1.25, fm.KFactor)
+        Assert.Equal(0.5, fm.Offset)
+        Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
+    End Sub
+
 End Class
