@@ -6,8 +6,10 @@
 ' (5A/5B, 53/55), manual starts (56, 5C; 51 stops all) shown by the active stations (72) and the
 ' mode/alarm flags (73), the station parameters (13/33), start time options (17/37) and custom
 ' manuals (2A/4A, 50 events each, unused ones station FF), a day's flow detail (7B: every minute,
-' no flow). Logs, alarms and flow totals (74, 73, 7A) come back empty (7A's controller totals zero),
-' other requests with zeroed data.
+' no flow). Its ET sensor counts ET at ETPerDay through the day and keeps rain as loaded (F1 02): the
+' ET and rain accumulation since its last reset (A2: 00 reads, 01 resets) or load, the 24-hour rate
+' (A1), the hours of a day (A3) and the usage settings (A4/A5). Logs, alarms and flow totals (74, 73,
+' 7A) come back empty (7A's controller totals zero), other requests with zeroed data.
 Public Class Controller
     Public Const Firmware As Integer = 400      ' 4.00: the program's newer-firmware paths
     Public Const Stations As Integer = 24
@@ -36,6 +38,11 @@ Public Class Controller
     Private StartTimeOptions As Byte() = {0, 0, 0}
     ' program number -> the custom manual as 2A sent it
     Private ReadOnly CustomManuals As New Dictionary(Of Integer, Byte())
+    ' the ET sensor (hundredths of an inch): ET a day, the accumulation as last loaded and from when, usage settings
+    Public Const ETPerDay As Integer = 24
+    Private ETHeld, RainHeld As Integer
+    Private ETFrom As DateTime = DateTime.Now.Date
+    Private ETUsage As Byte() = {0, 0}
 
     Private ReadOnly Property Clock As DateTime
         Get
@@ -146,6 +153,35 @@ Public Class Controller
                 ' flow detail from there, sixty points a page, one a minute and no flow
                 Dim n As Integer = Math.Max(0, Math.Min(60, 1440 - (data(4) + 256 * data(5))))
                 Return New Byte() {cmd, 0, 0, 0, 0, 0, 0, CByte(n)}.Concat(New Byte(2 * n - 1) {}).ToArray()
+            Case &HA1
+                ' revision, 24-hour ET, minutes since the last reading, then weather and the rain
+                Return {cmd, 1, ETPerDay, 0, 0, 0, 0, 0, 0, CByte(RainHeld Mod 256), CByte(RainHeld \ 256), 0, 0, 0}
+            Case &HA2
+                Dim et As Integer = ETHeld + CInt(Math.Floor((DateTime.Now - ETFrom).TotalHours * ETPerDay / 24))
+                If data(0) = 1 Then
+                    ETHeld = 0 : RainHeld = 0 : ETFrom = DateTime.Now
+                Else
+                    Return {cmd, CByte(et Mod 256), CByte(et \ 256), CByte(RainHeld Mod 256), CByte(RainHeld \ 256), 0}
+                End If
+            Case &HA3
+                ' the day, month, year and hour asked for, then the 24 hours up to that hour (9 bytes
+                ' each: ET, solar, temperature, humidity, rain, wind), ET in the hours gone by
+                Dim last As DateTime = New DateTime(data(2) + 256 * data(3), data(1), data(0)).AddHours(data(4))
+                Dim reply As New List(Of Byte)(New Byte() {cmd}.Concat(data.Take(6)))
+                reply.Add(24)
+                For h As Integer = 23 To 0 Step -1
+                    reply.AddRange({CByte(If(last.AddHours(-h) < DateTime.Now, ETPerDay \ 24, 0)), 0, 0, 0, 0, 0, 0, 0, 0})
+                Next
+                Return reply.ToArray()
+            Case &HA4
+                ETUsage = data.Take(2).ToArray()
+            Case &HA5
+                Return New Byte() {cmd}.Concat(ETUsage).ToArray()
+            Case &HF1
+                ' C3 3C, then 02: the ET and rain accumulation to hold (low byte first)
+                If data(2) = 2 Then
+                    ETHeld = data(3) + 256 * data(4) : RainHeld = data(5) + 256 * data(6) : ETFrom = DateTime.Now
+                End If
         End Select
         If Reads.Contains(cmd) Then Return New Byte(200) {}.Select(Function(b, i) If(i = 0, cmd, b)).ToArray()
         Return New Byte() {cmd}.Concat(data).ToArray()
