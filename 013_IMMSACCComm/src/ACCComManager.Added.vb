@@ -60,6 +60,7 @@ Partial Public Class ACCComManager
             Case CommActionType_e.ReturnAvailablePorts : result = If(GetValidPorts(cmd), CommActionResult_e.Success, CommActionResult_e.Failed)
             Case CommActionType_e.ResetSyncFlag : result = ResetSyncFlags(cmd)
             Case CommActionType_e.ControllerConfigureFlowSensor : result = SendFlowSensorConfiguration(cmd)
+            Case CommActionType_e.SystemGetETandRainAccumulation : result = If(_getETandRainFromSources(cmd), CommActionResult_e.Success, CommActionResult_e.Failed)
             Case Else : Return False
         End Select
         Return True

@@ -82,7 +82,7 @@ Public MustInherit Class SiteBase
     Private m_VerViolations As VerificationViolations
     Private m_System As IMMSSystem
     Private m_LastCommTime As String
-    Private m_ETSources As Collection(Of ControllerEmulation.IETController)
+    Private m_ETSources As New Collection(Of ControllerEmulation.IETController)
     Private m_HubInterface As Object
     Private m_isLoading As Boolean
     Private m_commEnabled As Boolean
