@@ -280,7 +280,7 @@ Partial Public Class ACCComManager
                         isConnected = ds(tmpCommand, True, True)
 
                         If isConnected Then
-                            If SaveACCFlowDetail(ActiveController, Nothing) Then
+                            If ds(tmpCommand, ActiveController) Then
                                 currentResult = CommActionResult_e.Success
                             Else
                                 currentResult = CommActionResult_e.Failed
