@@ -19,7 +19,8 @@ Partial Class ctlACCFlowSummaryReport
 
     ''' <summary>
     ''' Rebuilds the report for the controllers marked in the tree: the day's (or range's) flow is
-    ''' read from the database, then the summary grid is rebuilt from the totals.
+    ''' read from the database, then the summary grid is rebuilt from the totals. Flow Detail's
+    ''' single day shows the controller's points of that day, laid out by GenerateDataSources.
     ''' </summary>
     Private Sub RefreshSummaryGrid()
         If Me.InvokeRequired Then
@@ -30,6 +31,13 @@ Partial Class ctlACCFlowSummaryReport
         HideNoDataToDisplay()
         GetMarkedController()
         gu = If(optReportSingleDay.Checked, dtpSingleDay.Value.Date, dtpStart.Value.Date)
+        If _reportSourceType = GenericCommManager.mdlDeclarations.ACCReportSourceType.ControllerView AndAlso optReportSingleDay.Checked Then
+            _reportSource = _reportSourceType
+            _daCtrl = _currentSelectedController
+            _dtmReportDate = gu
+            GenerateDataSources()
+            Return
+        End If
         CtlCommReportMonthView1_PostActiveDay(Me, gu)
         If optReportSingleDay.Checked Then
             PopulateFlowTotalDataGridNoThreadSafe()
@@ -38,6 +46,7 @@ Partial Class ctlACCFlowSummaryReport
         ' lays them out.
         ultraChartFlowTotals.Visible = optReportRange.Checked AndAlso _reportView = GenericCommManager.mdlDeclarations.ACCReportViewType.Chart
         gridACCFlowTotals.Visible = Not ultraChartFlowTotals.Visible
+        ultraChartDetailFlow.Visible = False
         UpdatePrintButtonStatus()
     End Sub
 
