@@ -1,0 +1,44 @@
+Imports ControllerEmulation
+Imports ControllerEmulation.SharedLib
+Imports IMSCore.CoreFramework
+Imports IMSCore.IMMSEnums
+Imports Xunit
+
+' A controller's Flow Detail on the flow report, read from the database on the SQL Server stand-in.
+<Collection("IMSCore database")>
+Public Class FlowDetailTests
+
+    Private ReadOnly _j As DbJobs
+
+    Public Sub New(ByVal j As DbJobs)
+        _j = j
+    End Sub
+
+    <Fact>
+    Public Sub FlowDetailOfADayShowsThatDaysPointsInTheDetailChart()
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Gallons, .SystemName = "Sys", .SystemSites = New Sites}
+        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .SiteName = "North"}
+        sys.SystemSites.Add(site)
+        Dim ctlr As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations,
+            .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = 93, .ControllerName = "C93"}
+        site.SiteControllers.Add(ctlr)
+        ' yesterday's first hour, a point a minute, stored as a retrieve stores them
+        Dim pts As New ACCFlowDataPoints With {.RetrievalDate = Today.AddDays(-1)}
+        For m As Integer = 0 To 59
+            pts.Add(New FlowPoint With {.MinuteVal = m, .Flow = 5})
+        Next
+        _j.Use(_j.DbName).Dispose()
+        ACCController.AddDetailFlowDataPoints(ctlr, pts, GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CurrentConnectionString)
+
+        ' as the controller's Flow Detail opens the report on yesterday
+        Using f As New Form, report As New RenvaVio.ctlACCFlowSummaryReport
+            f.Controls.Add(report)
+            report.SystemObject = sys
+            f.Show()
+            report.InitializeForFlowDetail(ctlr)
+            Dim chart As Infragistics.Win.UltraWinChart.UltraChart = CType(report.Controls.Find("ultraChartDetailFlow", True)(0), Infragistics.Win.UltraWinChart.UltraChart)
+            Assert.True(chart.Visible)
+            Assert.Equal(60, CType(chart.DataSource, DataTable).Rows.Count)
+        End Using
+    End Sub
+End Class
