@@ -826,6 +826,7 @@ Partial Class ctlACCSensor
         Me.ctlGroupBox.Controls.Add(Me.pnlBtm)
         Me.ctlGroupBox.Controls.Add(Me.pnlSendContainer)
         Me.ctlGroupBox.Controls.Add(Me.pnlTop)
+        Me.ctlGroupBox.Dock = System.Windows.Forms.DockStyle.Fill
         '
         'ctlACCSensor
         '

@@ -180,7 +180,8 @@ Public Class GuiTests
     End Sub
 
     ' The controller Hardware tab as large as the main form gives it: the settings panel takes the room
-    ' below the sensors, so the settings group shows down to its last row (the contact lines).
+    ' beside the sensors, so the settings group shows down to its last row (the contact lines), and the
+    ' flow sensor group shows down to its Send button, uncut by any panel that holds it.
     <Fact>
     Public Sub ControllerHardwareTabShowsTheWholeSettingsGroup()
         Using main As New IMMSGUI.frmMainGUI, host As New Form With {.ClientSize = New Size(792, 621)}
@@ -190,6 +191,11 @@ Public Class GuiTests
             Dim panel As Control = tab.Controls("pnlControllerSettings")
             Dim lastRow As Control = panel.Controls.Find("pnlContactInfo", True)(0)
             Assert.True(panel.RectangleToScreen(panel.ClientRectangle).Contains(lastRow.RectangleToScreen(lastRow.ClientRectangle)), panel.Size.ToString())
+            Dim send As Control = tab.Controls("pnlControllerSensors").Controls.Find("btnSend", True)(0), holder As Control = send
+            Do Until holder Is tab
+                holder = holder.Parent
+                Assert.True(holder.RectangleToScreen(holder.ClientRectangle).Contains(send.RectangleToScreen(send.ClientRectangle)), holder.Name & holder.Size.ToString())
+            Loop
         End Using
     End Sub
 
