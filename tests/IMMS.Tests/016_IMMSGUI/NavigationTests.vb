@@ -9,6 +9,20 @@ Imports B = App.Irrigation.SiteControllerBuilder
 ' key after it, the login dialog's Cancel. The system is the main form's own, built in memory.
 Public Class NavigationTests
 
+    ''' <summary>Shows the main window, then runs showDialog with the dialog's button clicked once it shows; a dialog still open after 10 s is ended.</summary>
+    Private Shared Sub ClickOnShown(ByVal main As Form, ByVal dialog As Form, ByVal button As String, ByVal showDialog As Action)
+        main.Show()
+        AddHandler dialog.Shown, Sub() CType(dialog.Controls.Find(button, True)(0), Button).PerformClick()
+        Dim timeout As New Timer With {.Interval = 10000}
+        AddHandler timeout.Tick, Sub()
+                                     timeout.Stop()
+                                     dialog.DialogResult = DialogResult.Abort
+                                 End Sub
+        timeout.Start()
+        showDialog()
+        timeout.Stop()
+    End Sub
+
     Private Shared Function [Call](ByVal main As IMMSGUI.frmMainGUI, ByVal name As String, ByVal ParamArray args() As Object) As Object
         Return GetType(IMMSGUI.frmMainGUI).GetMethods(BindingFlags.NonPublic Or BindingFlags.Instance).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length AndAlso (args.Length = 0 OrElse m.GetParameters()(0).ParameterType.IsInstanceOfType(args(0)))).Invoke(main, args)
     End Function
@@ -66,16 +80,8 @@ Public Class NavigationTests
     Public Sub LoginCancelEndsTheDialogSoTheMainWindowIsEnabledAgain()
         Using main As New Form, login As New IMMSGUI.frmLoginMonsta
             login.LoginManager = New IMMSGUI.LoginMGR()
-            main.Show()
-            AddHandler login.Shown, Sub() CType(login.Controls.Find("btnCancel", True)(0), Button).PerformClick()
-            Dim timeout As New Timer With {.Interval = 10000}
-            AddHandler timeout.Tick, Sub()
-                                         timeout.Stop()
-                                         login.DialogResult = DialogResult.Abort
-                                     End Sub
-            timeout.Start()
-            Dim result As DialogResult = login.ShowDialog(main)
-            timeout.Stop()
+            Dim result As DialogResult
+            ClickOnShown(main, login, "btnCancel", Sub() result = login.ShowDialog(main))
             Assert.Equal(DialogResult.Cancel, result)
             Assert.True(main.Enabled)
         End Using
@@ -88,16 +94,7 @@ Public Class NavigationTests
         Dim data As New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)}
         Dim ctlr As ControllerBase = B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, data, 1)
         Using main As New Form, sel As New IMMSGUI.frmProgramSel
-            main.Show()
-            AddHandler sel.Shown, Sub() CType(sel.Controls.Find("btnOK", True)(0), Button).PerformClick()
-            Dim timeout As New Timer With {.Interval = 10000}
-            AddHandler timeout.Tick, Sub()
-                                         timeout.Stop()
-                                         sel.DialogResult = DialogResult.Abort
-                                     End Sub
-            timeout.Start()
-            sel.ShowDialog(ctlr, 1)
-            timeout.Stop()
+            ClickOnShown(main, sel, "btnOK", Sub() sel.ShowDialog(ctlr, 1))
             Assert.False(sel.Cancelled)
             Assert.Same(ctlr.ProgramsList(1), sel.SelectedProgram)
             Assert.True(main.Enabled)

@@ -23,6 +23,16 @@ Public Class SaveLoadTests
         Return _j.Load(db)
     End Function
 
+    ''' <summary>A new database holding an ACC site with one two-station ACC controller, saved and loaded back.</summary>
+    Private Function SavedAccController(ByVal db As String) As IMMSSystem
+        Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString(_j.Srv.ServerName, "master")).CreateDB(_j.DataDir, db))
+        _j.WriteNewSystem(db)
+        Dim sys As IMMSSystem = _j.Load(db)
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 2), 1)
+        Return Save(db, sys)
+    End Function
+
     Private Shared Function Data(ByVal ct As ControllerType_e, ByVal stations As Short) As IMMSAddData
         Return New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMMSStructures.ControllerData_Add(ct, stations, "", 1)}
     End Function
@@ -85,12 +95,7 @@ Public Class SaveLoadTests
     <Fact>
     Public Sub StoredAlarmsLoadWithTheirControllerForTheAlarmWindow()
         Dim db As String = "Alm" & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString(_j.Srv.ServerName, "master")).CreateDB(_j.DataDir, db))
-        _j.WriteNewSystem(db)
-        Dim sys As IMMSSystem = _j.Load(db)
-        B.AddSite(sys, SiteType_e.AccSite_e)
-        B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 2), 1)
-        sys = Save(db, sys)
+        Dim sys As IMMSSystem = SavedAccController(db)
         Dim id As Integer = sys.SystemSites(0).SiteControllers(0).ControllerID
         For i As Integer = 1 To 2
             _j.Scalar(db, "INSERT INTO Alarms (LocalID, ControllerID, Type, Date, StartTime, Duration, NotReadFlag, ACCProgramID, ACCDescriptionCode, ACCReasonCode, ACCModeCode) VALUES (" & i & ", " & id & ", 0, '2026-03-10 07:00:00.000', '2026-03-10 07:00:00.000', 0, 1, -1, 1, 1, 1)")
@@ -104,12 +109,7 @@ Public Class SaveLoadTests
     <Fact>
     Public Sub AFlowMeterSetOnTheSensorsTabIsSavedAndLoadsBack()
         Dim db As String = "Flow" & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString(_j.Srv.ServerName, "master")).CreateDB(_j.DataDir, db))
-        _j.WriteNewSystem(db)
-        Dim sys As IMMSSystem = _j.Load(db)
-        B.AddSite(sys, SiteType_e.AccSite_e)
-        B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 2), 1)
-        sys = Save(db, sys)
+        Dim sys As IMMSSystem = SavedAccController(db)
 
         ' as the Sensors tab sets them on the loaded controller's flow meter
         Dim fm As FlowMeter = sys.SystemSites(0).SiteControllers(0).FlowMeter
