@@ -295,7 +295,8 @@ Public Class TdsSession
             Dim b As Byte = p(r.Pos)
             If b = &H80 OrElse b = &HFF Then Exit While
             Dim prm As New RpcParam
-            prm.Name = r.Str(r.B())
+            ' a name is matched as the server compares names, without trailing spaces ("@ETMode ")
+            prm.Name = r.Str(r.B()).TrimEnd()
             prm.IsOutput = (r.B() And 1) <> 0
             prm.Type = r.TypeInfo()
             prm.Value = r.Value(prm.Type)
