@@ -680,6 +680,12 @@ Partial Public Class frmMainGUI
                     ctlSelectedObjectContainer1.SelectedObject = _coring2
 
                     UpdateControllerPanels(_coring2)
+                    ' The Hardware tab's settings fill on its activation; with that tab already shown
+                    ' they are filled here for the controller just bound.
+                    If tabControllerProgramming.Tabs("Controller Hardware").Selected Then
+                        setControllerSettings.Populate()
+                        CtlACCSensor1.Populate()
+                    End If
 
 
                     SetCommPanelsEnabled(True)

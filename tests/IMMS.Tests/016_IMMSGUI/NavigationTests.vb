@@ -77,6 +77,29 @@ Public Class NavigationTests
     End Sub
 
     <Fact>
+    Public Sub AControllerPickedWithTheHardwareTabOpenShowsItsOwnSettings()
+        Using main As New IMMSGUI.frmMainGUI, host As New Form
+            Dim site As SiteBase = Nothing
+            Dim tree As RenvaVio.ctlLeftTreeview = Build(main, False, site)
+            site.System.ComMGR = New GenericCommManager.CommunicationManager(New ValviRex.LegacyCommManager, New IMMSACCComm.ACCComManager, Nothing)
+            Dim nodes As TreeNodeCollection = tree.tvwMain.Nodes(0).Nodes(0).Nodes
+            CType(CType(nodes(0), CommanderTreenode).IMMSItem, ControllerBase).Description = "first"
+            CType(CType(nodes(1), CommanderTreenode).IMMSItem, ControllerBase).Description = "second"
+            ' the controller tabs shown, so that picking a tab activates it
+            Dim tabs As Infragistics.Win.UltraWinTabControl.UltraTabControl = CType(MapToolsTests.Member(main, "tabControllerProgramming"), Infragistics.Win.UltraWinTabControl.UltraTabControl)
+            host.Controls.Add(tabs)
+            host.Show()
+            ' the first controller's Hardware tab opened, then the second controller picked in the tree
+            For i As Integer = 0 To 1
+                tree.tvwMain.SelectedNode = nodes(i)
+                main.HandleTreeViewSelect(IMMSCommandType_e.mController)
+                tabs.Tabs("Controller Hardware").Selected = True
+            Next
+            Assert.Equal("second", CType(MapToolsTests.Member(main, "setControllerSettings"), Control).Controls.Find("txtDescription", True)(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LoginCancelEndsTheDialogSoTheMainWindowIsEnabledAgain()
         Using main As New Form, login As New IMMSGUI.frmLoginMonsta
             login.LoginManager = New IMMSGUI.LoginMGR()
