@@ -14,6 +14,14 @@ Public Class GuiTests
         Return New IMMSSystem With {.SystemName = "Sys", .SystemSites = New Sites, .WaterFlowUnit = FlowUnit_e.Gallons}
     End Function
 
+    ''' <summary>A new ACC site in sys with a four-station ACC master controller, as the Add dialog makes them.</summary>
+    Friend Shared Function NewAccController(ByVal sys As IMMSSystem) As ControllerBase
+        App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.AccSite_e)
+        Dim data As New IMMSAddData(IMMSAddType.AddController_e)
+        data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)
+        Return App.Irrigation.SiteControllerBuilder.CreateController(sys, CType(App.Irrigation.SiteControllerBuilder.NewItem, SiteBase), ControllerType_e.ACC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.ACCMaster, data, 1)
+    End Function
+
     ' The main toolbar as the designer builds it: the keys ToolbarMGR tags, Report, Month and the
     ' four filters as state buttons, docked on a form so that its buttons can be clicked.
     Private Shared Function NewToolbarManager(ByVal host As Form) As UltraToolbarsManager
@@ -156,10 +164,7 @@ Public Class GuiTests
     <Fact>
     Public Sub AnalysisUpdateFillsTheReportGridWithEachDaysFlowOfTheScheduledProgram()
         Dim sys As IMMSSystem = NewSystem()
-        App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.AccSite_e)
-        Dim data As New IMMSAddData(IMMSAddType.AddController_e)
-        data.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)
-        Dim ctlr As ControllerBase = App.Irrigation.SiteControllerBuilder.CreateController(sys, CType(App.Irrigation.SiteControllerBuilder.NewItem, SiteBase), ControllerType_e.ACC, App.Irrigation.SiteControllerBuilder.ControllerDesignation_e.ACCMaster, data, 1)
+        Dim ctlr As ControllerBase = NewAccController(sys)
         ' program A waters station 1 for ten minutes at 10 gpm from 6 AM
         Dim prog As ProgramBase = CType(ctlr.ProgramsList(0), ProgramBase)
         prog.ProgramStartTimes(0).StartTime = "6:00 AM"

@@ -92,9 +92,7 @@ Public Class MapToolsTests
     <Fact>
     Public Sub TheLinkFormRegistersAControllerZoneWithItsController()
         Dim sys As New IMMSSystem With {.SystemSites = New Sites, .Maps = New SMMapReferences}
-        B.AddSite(sys, SiteType_e.AccSite_e)
-        Dim ctlr As ControllerBase = B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster,
-            New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)}, 1)
+        Dim ctlr As ControllerBase = GuiTests.NewAccController(sys)
         Dim zone As New SMControllerBoundaryGraphic
         Dim sel As New SMSelection
         sel.Add(zone)

@@ -113,9 +113,7 @@ Public Class NavigationTests
     <Fact>
     Public Sub ProgramSelectorOKEndsTheDialogSoTheMainWindowIsEnabledAgain()
         Dim sys As New IMMSSystem With {.SystemName = "Sys", .SystemSites = New Sites, .WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons}
-        B.AddSite(sys, SiteType_e.AccSite_e)
-        Dim data As New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)}
-        Dim ctlr As ControllerBase = B.CreateController(sys, CType(B.NewItem, SiteBase), ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, data, 1)
+        Dim ctlr As ControllerBase = GuiTests.NewAccController(sys)
         Using main As New Form, sel As New IMMSGUI.frmProgramSel
             ClickOnShown(main, sel, "btnOK", Sub() sel.ShowDialog(ctlr, 1))
             Assert.False(sel.Cancelled)
