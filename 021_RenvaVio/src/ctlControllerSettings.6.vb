@@ -34,7 +34,15 @@ Partial Public Class ctlControllerSettings
 
     Private _oldSelection As Integer
     Private _reload As Boolean
-    Private _populating As Boolean
+    ''' <summary>Populate's guard, which Populate and UpdateThresholds hold as loadingGUI.</summary>
+    Private Property _populating As Boolean
+        Get
+            Return loadingGUI
+        End Get
+        Set(ByVal value As Boolean)
+            loadingGUI = value
+        End Set
+    End Property
     Private _frmETSources As frmETSources
     Private _handler As UnexpectedExceptionHandler
 #End Region

@@ -127,7 +127,7 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub ETSettingsRainfallAdjustGivesTheStationsAndTheGridTheAdjustedDeficit()
+    Public Sub ETSettingsRainfallAdjustMovesEachStationFromItsOwnDeficitAndCancelKeepsIt()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
         sys.PlantsObj = New Plants
@@ -135,14 +135,15 @@ Public Class ScreenTests
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
         Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, .PctETAdjustment = 100}
         ctlr.StationList.Add(sta)
-        ' the rainfall dialog takes 0.25 of ET and 0.10 of rain and is adjusted
+        ' the rainfall dialog takes 0.25 of ET and 0.10 of rain and is adjusted, or is cancelled
+        Dim button As String = "btnAdjust"
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                    If TypeOf f Is RenvaVio.frmRainfallET Then
                                        Find(Of NumericUpDown)(f, "nudETAmount").Value = 0.25D
                                        Find(Of NumericUpDown)(f, "nudRainAmount").Value = 0.1D
-                                       Find(Of Button)(f, "btnAdjust").PerformClick()
+                                       Find(Of Button)(f, button).PerformClick()
                                    End If
                                Next
                            End Sub
@@ -153,10 +154,44 @@ Public Class ScreenTests
             screen.Populate()
             t.Start()
             Find(Of Button)(screen, "btnRainfall").PerformClick()
+            ' 0.10 plus 0.25 of ET less 80 % of 0.10 of rain
+            Assert.Equal(0.27, sta.Deficit, 6)
+            Assert.Equal("0.27", CType(screen.grdETSettings.DataSource, ETSettingsItems)(0).Deficit)
+            button = "btnCancel"
+            Find(Of Button)(screen, "btnRainfall").PerformClick()
             t.Stop()
-            ' 0.25 of ET less 80 % of 0.10 of rain
-            Assert.Equal(0.17, sta.Deficit, 6)
-            Assert.Equal("0.17", CType(screen.grdETSettings.DataSource, ETSettingsItems)(0).Deficit)
+            Assert.Equal(0.27, sta.Deficit, 6)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ControllerSettingsFilledForAnETSourceAsksNothingAndKeepsIt()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        sys.ComMGR = New GenericCommManager.CommunicationManager(Nothing, New IMMSACCComm.ACCComManager, Nothing)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ctlr.IsETConnected = True
+        ctlr.ETSource = ctlr
+        ' a prompt is counted and closed, which answers it No
+        Dim prompts As Integer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                   If f.Modal Then
+                                       prompts += 1
+                                       f.Close()
+                                   End If
+                               Next
+                           End Sub
+        Using host As New Form, screen As New RenvaVio.ctlControllerSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            t.Start()
+            screen.Populate()
+            t.Stop()
+            Assert.Equal(0, prompts)
+            Assert.True(Find(Of CheckBox)(screen, "chkETInstalled").Checked)
+            Assert.Same(ctlr, ctlr.ETSource)
         End Using
     End Sub
 
