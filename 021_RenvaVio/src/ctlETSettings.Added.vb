@@ -41,23 +41,46 @@ Partial Public Class ctlETSettings
         UpdateAllSelectedCells(value)
     End Sub
 
+    ''' <summary>The rainfall dialog's amounts, which AddRain zeroes on the controller before its adjusted refresh.</summary>
+    Private _dialogETAmount, _dialogRainfall As Double
+
     ''' <summary>
-    ''' Refills the grid and the ET values from the controller. After a rainfall adjust
-    ''' (_showETAndRainValues) each station and group first takes the adjusted deficit.
+    ''' Refills the grid and the ET values from the controller. A refresh outside a rainfall adjust
+    ''' notes the controller's ET and rain (the dialog's amounts); the adjusted refresh
+    ''' (_showETAndRainValues) first moves each station's and group's own deficit by them.
     ''' </summary>
     Private Sub Repopulate()
-        If _showETAndRainValues AndAlso _controller IsNot Nothing Then
+        If _controller IsNot Nothing AndAlso Not _showETAndRainValues Then
+            _dialogETAmount = _controller.ETAmount
+            _dialogRainfall = _controller.Rainfall
+        ElseIf _controller IsNot Nothing Then
             For Each station As Station In _controller.StationList
-                station.Deficit = _waterDeficit
+                station.Deficit = AdjustedDeficit(station.Deficit, station.Soil, station.Plant, station.PctETAdjustment)
             Next
             If TypeOf _controller Is ACCController Then
                 For Each ssg As SSG In CType(_controller, ACCController).SSGList
-                    ssg.Deficit = _waterDeficit
+                    ssg.Deficit = AdjustedDeficit(ssg.Deficit, ssg.Soil, ssg.Plant, ssg.PctETAdjustment)
                 Next
             End If
         End If
         RefreshETSettingsGrid()
     End Sub
+
+    ''' <summary>
+    ''' A deficit moved by the dialog's amounts through the screen's calculator, which holds it
+    ''' between 0 and the TAW of the given soil and plant (as CalculateDeficit sets them).
+    ''' </summary>
+    Private Function AdjustedDeficit(ByVal deficit As Double, ByVal soil As ETCalc.ETCalc.eSoilType, ByVal plant As Plant, ByVal pctETAdjustment As Integer) As Double
+        _etcalc.SoilType = soil
+        _etcalc.PlantType = plant.Type
+        _etcalc.CustomRootDepth = CType(plant.RootDepth, Single)
+        _etcalc.ScalingFactor = CType(pctETAdjustment / 100, Single)
+        _etcalc.WaterDeficit = deficit
+        _etcalc.ETAmount = _dialogETAmount
+        _etcalc.Rainfall = _dialogRainfall
+        _etcalc.AdjustDeficit()
+        Return System.Math.Round(_etcalc.WaterDeficit, 2)
+    End Function
 
     Private Sub UpdateGrid()
         RefreshETSettingsGrid()
