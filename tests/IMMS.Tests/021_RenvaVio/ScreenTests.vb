@@ -24,6 +24,17 @@ Public Class ScreenTests
         Return CType(parent.Controls.Find(name, True)(0), T)
     End Function
 
+    ' A timer that, once started, hands every open form to act each 100 ms, as a user answering it would.
+    Private Shared Function EachOpenForm(ByVal act As Action(Of Form)) As Timer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                   act(f)
+                               Next
+                           End Sub
+        Return t
+    End Function
+
     <Fact>
     Public Sub FlowDetailOfAControllerSendsItsRetrieveToThatControllersSite()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 2)
@@ -137,16 +148,13 @@ Public Class ScreenTests
         ctlr.StationList.Add(sta)
         ' the rainfall dialog takes 0.25 of ET and 0.10 of rain and is adjusted, or is cancelled
         Dim button As String = "btnAdjust"
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If TypeOf f Is RenvaVio.frmRainfallET Then
-                                       Find(Of NumericUpDown)(f, "nudETAmount").Value = 0.25D
-                                       Find(Of NumericUpDown)(f, "nudRainAmount").Value = 0.1D
-                                       Find(Of Button)(f, button).PerformClick()
-                                   End If
-                               Next
-                           End Sub
+        Dim t As Timer = EachOpenForm(Sub(f)
+                                          If TypeOf f Is RenvaVio.frmRainfallET Then
+                                              Find(Of NumericUpDown)(f, "nudETAmount").Value = 0.25D
+                                              Find(Of NumericUpDown)(f, "nudRainAmount").Value = 0.1D
+                                              Find(Of Button)(f, button).PerformClick()
+                                          End If
+                                      End Sub)
         Using host As New Form, screen As New RenvaVio.ctlETSettings
             host.Controls.Add(screen)
             host.Show()
@@ -173,15 +181,12 @@ Public Class ScreenTests
         ctlr.ETSource = ctlr
         ' a prompt is counted and closed, which answers it No
         Dim prompts As Integer
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If f.Modal Then
-                                       prompts += 1
-                                       f.Close()
-                                   End If
-                               Next
-                           End Sub
+        Dim t As Timer = EachOpenForm(Sub(f)
+                                          If f.Modal Then
+                                              prompts += 1
+                                              f.Close()
+                                          End If
+                                      End Sub)
         Using host As New Form, screen As New RenvaVio.ctlControllerSettings
             host.Controls.Add(screen)
             host.Show()
@@ -260,15 +265,12 @@ Public Class ScreenTests
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
         Dim rows As Integer = -1
         ' reads the plant editor's grid as it opens, then closes it as the user would
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If TypeOf f Is RenvaVio.frmEditPlantTypes Then
-                                       rows = Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdPlants").Rows.Count
-                                       f.Close()
-                                   End If
-                               Next
-                           End Sub
+        Dim t As Timer = EachOpenForm(Sub(f)
+                                          If TypeOf f Is RenvaVio.frmEditPlantTypes Then
+                                              rows = Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdPlants").Rows.Count
+                                              f.Close()
+                                          End If
+                                      End Sub)
         Using screen As New RenvaVio.ctlETSettings
             screen.Controller = ctlr
             Dim plantsTool As ToolStripItem = Bars(Find(Of Control)(screen, "CtlETandRainValues1")).SelectMany(Function(b) b.Items.Cast(Of ToolStripItem)) _
@@ -289,12 +291,9 @@ Public Class ScreenTests
             ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i})
         Next
         ' a message box the screen puts up (an error, or no group selected) is closed, so that it fails the test
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                   If f.Modal Then f.DialogResult = DialogResult.OK
-                               Next
-                           End Sub
+        Dim t As Timer = EachOpenForm(Sub(f)
+                                          If f.Modal Then f.DialogResult = DialogResult.OK
+                                      End Sub)
         Using host As New Form, screen As New RenvaVio.ctlStationSettings
             host.Controls.Add(screen)
             host.Show()
