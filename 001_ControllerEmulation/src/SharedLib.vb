@@ -341,7 +341,7 @@ Public Module SharedLib
         newPoint.lastRainAccumulation = lastRainAccumulation
         newPoint.RetrievalTime = RetrievalTime
         newPoint.LastRetrievalTime = LastRetrievalTime
-        newPoint.WeeklyETAverage = CStr(WeeklyETAverage.Clone())
+        newPoint.WeeklyETAverage = WeeklyETAverage
         newPoint.CumulativeET = CumulativeET
         newPoint.CumulativeRainfall = CumulativeRainfall
         newPoint.IsValid = IsValid

@@ -3757,7 +3757,6 @@ Public Module mdlDeclarations
         EnableOrDisableFlow
         EnableOrDisablePress
         EnableOrDisableSensor
-        ExitEmulationNormalMode = CommandLine
         FailGlobals
         GET_MODE_SSG_STATES
         GetActiveStations
@@ -3792,8 +3791,6 @@ Public Module mdlDeclarations
         RetrieveTimeSignal
         RetrieveZigBeeNetworkAddress
         RetryHardwire
-        SET_CONTROLLER_ETSOURCESENSOR_MODE
-        SET_CONTROLLER_USE_ETSOURCESENSOR
         SendAllowAccess
         SendETBathThreshold
         SendETGroundHardwired
@@ -3868,6 +3865,7 @@ Public Module mdlDeclarations
         CustomManuals = ControllerSendAllCustomManuals
         DO_ACCESS_GET_FLOW_TOTALS = SystemGetSelectiveFlowTotals
         DeviceUpload = ControllerRetrieveCustomManual
+        ExitEmulationNormalMode = CommandLine
         GetControllerStatus = ControllerGetAlarmsAndStatus
         GetCustomManual = ControllerRetrieveCustomManual
         GetETAndRain = ControllerGetETandRainAccumulation
@@ -3885,12 +3883,14 @@ Public Module mdlDeclarations
         SendCustomManual = ControllerSendCustomManual
         SendDateTime = ControllerDateTime
         SendETSensorConfiguration = ControllerSendETSensorConfiguration
+        SET_CONTROLLER_ETSOURCESENSOR_MODE = ControllerSendETSensorConfiguration
         SendParameters = ControllerConfigure
         SendProgram = ControllerSendProgram
         SendProgramming = ControllerSendProgram
         SetACCClockToPC = ControllerDateTime
         SetPause = ControllerPauseIrrigation
         SetupETUsage = ControllerETSensorUsage
+        SET_CONTROLLER_USE_ETSOURCESENSOR = ControllerETSensorUsage
         SiteOffDays = SiteProgrammableOff
         SiteRainOffDays = SiteRainOff
         SiteSeasonalAdjust = SiteSeasonAdjust

@@ -161,7 +161,7 @@ Partial Public Class ACCComManager
 
             ' A blank message separates this action from earlier output in the message list.
             UpdateGUI("", GenericCommManager.mdlDeclarations.CommMSGType_e.Blank, Nothing, Nothing, False)
-            UpdateGUI("Sending ET Sensor Usage = " & IIf(blnOn = True, "(Yes)", "(No)"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, devObj.Site, devObj, False)
+            UpdateGUI("Sending ET Sensor Usage = " & If(blnOn = True, "(Yes)", "(No)"), GenericCommManager.mdlDeclarations.CommMSGType_e.Information, devObj.Site, devObj, False)
 
             Dim errCode As AccServerCore.AccCoreFramework.AccCore.CommErrors
 

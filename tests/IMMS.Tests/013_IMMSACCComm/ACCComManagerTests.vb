@@ -99,6 +99,21 @@ Public Class ACCComManagerTests
     End Sub
 
     <Fact>
+    Public Sub ETSensorThresholdsAndUsageAreSentUnderTheControllerHardwareTabsActions()
+        Dim ctlr As ACCController = Nothing
+        Dim standIn As New AccControllerStandIn()
+        Using standIn
+            ' Send ET sensor, then Use sensor's Yes and No, as the tab's toolbar hands them on
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.SET_CONTROLLER_ETSOURCESENSOR_MODE, Nothing, standIn.Port, ctlr, New List(Of CommFailureItem)))
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.SET_CONTROLLER_USE_ETSOURCESENSOR, True, standIn.Port, ctlr, New List(Of CommFailureItem)))
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.SET_CONTROLLER_USE_ETSOURCESENSOR, False, standIn.Port, ctlr, New List(Of CommFailureItem)))
+        End Using
+        ' the thresholds went down once; the sensor flag as 1, then 0
+        Assert.Single(standIn.Requests, Function(r) r(0) = &HA6)
+        Assert.Equal(New Byte() {1, 0}, standIn.Requests.Where(Function(r) r(0) = &HA4).Select(Function(r) r(1)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub UnreachableSiteIsReportedAsAFailedCommand()
         ' A port nobody listens on any more.
         Dim listener As New TcpListener(IPAddress.Loopback, 0)

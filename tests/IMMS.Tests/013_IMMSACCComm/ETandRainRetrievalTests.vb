@@ -12,9 +12,10 @@ Imports Xunit
 Public Class ETandRainRetrievalTests
 
     <Fact>
-    Public Sub TheETSourceOfEachSiteIsReadAndItsAccumulationKept()
+    Public Sub TheETSourceOfEachSiteIsReadAndItsAccumulationKeptAndPassedToADependent()
         Dim requests As List(Of Byte())
         Dim ctlr As ACCController
+        Dim dependent As ACCController
         Dim result As CommActionResult_e
         Using standIn As New AccControllerStandIn()
             ' the sensor's accumulation: 0.37 ET and 0.12 rain
@@ -30,11 +31,16 @@ Public Class ETandRainRetrievalTests
             site.SiteControllers.Add(ctlr)
             ctlr.ETSource = ctlr
             site.ETSources.Add(ctlr)
+            dependent = New ACCController With {.Site = site, .ControllerAddress = 2, .StationList = New Stations,
+                .ProgramsList = New Programs, .SSGList = New SSGs, .ETSource = ctlr}
+            site.SiteControllers.Add(dependent)
             Dim mgr As New ACCComManager()
             Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
             mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.SystemGetETandRainAccumulation, .DevRef = ctlr,
                 .CmdData = New Dictionary(Of Integer, IETSite) From {{site.SiteID, site}}}
             result = mgr.ExecuteCommCommand()
+            ' as a trickle-down passes it on; nothing sets the point's WeeklyETAverage
+            ACCComManager.SyncControllerETValues(ctlr, dependent)
             requests = standIn.Requests
         End Using
 
@@ -43,5 +49,6 @@ Public Class ETandRainRetrievalTests
         Assert.True(ctlr.ETandRainRetrieved)
         Assert.Equal(0.37, ctlr.ETandRainRetrievalPoint.LastETAccumulation, 2)
         Assert.Equal(0.12, ctlr.ETandRainRetrievalPoint.lastRainAccumulation, 2)
+        Assert.Equal(0.37, dependent.ETandRainRetrievalPoint.LastETAccumulation, 2)
     End Sub
 End Class
