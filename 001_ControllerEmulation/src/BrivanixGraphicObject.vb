@@ -204,7 +204,7 @@ Imports System.Windows.Forms
 			Return _IsSelected
 		End Get
 		Set(ByVal Value As Boolean)
-			_IsSelected = False
+			_IsSelected = Value
 		End Set
 	End Property
 
@@ -250,7 +250,7 @@ Imports System.Windows.Forms
 	Public Overridable Function HitTest(ByVal pt As System.Drawing.PointF) As Boolean
 
 		'build a graphics path
-		Dim m_path As New GraphicsPath, m As New Matrix
+		Using m_path As New GraphicsPath, m As New Matrix
 		' The test shape is built from X, Y, Width and Height, not from Rectangle. Rotation is in
 		' degrees and turns the shape about its top-left corner (X, Y), not its center, and a
 		' rotation of 0 leaves the matrix as identity. For example, a 10 x 10 item at 0,0 rotated
@@ -262,6 +262,7 @@ Imports System.Windows.Forms
 		m_path.Transform(m)
 		'check if the point is within the path
 		Return m_path.IsVisible(pt)
+		End Using
 
 	End Function
 
@@ -274,7 +275,7 @@ Imports System.Windows.Forms
 	Public Overridable Function HitTest(ByVal rect As System.Drawing.RectangleF) As Boolean
 
 		'build a graphics path
-		Dim m_path As New GraphicsPath, m As New Matrix
+		Using m_path As New GraphicsPath, m As New Matrix
 		' This builds the same rotated rectangle as the point test, about the top-left corner.
 		m_path.AddRectangle(New RectangleF(X, Y, Width, Height))
 		'rotate the path at x,y
@@ -288,6 +289,7 @@ Imports System.Windows.Forms
 		' rectangle that merely overlaps the item, or sits inside it, returns False, which suits
 		' rubber-band selection.
 		Return rect.Contains(rc)
+		End Using
 
 	End Function
 
