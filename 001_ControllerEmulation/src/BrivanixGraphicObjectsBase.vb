@@ -74,6 +74,7 @@ Imports System.Drawing.Printing
 
             g.EndContainer(gc)
             g.Transform = mtrxSave
+            mtrxSave.Dispose()
         Catch ex As Exception
             ' Failures outside the per-object loop, such as in the transform calls, go to the
             ' handler instead of to the caller.
@@ -183,12 +184,12 @@ Imports System.Drawing.Printing
         Dim enumeratedList As IEnumerable
 
         ''' <summary>
-        ''' Wraps the given collection's own enumerator. Reset and MoveNext are passed through
+        ''' Wraps an enumerator over the given collection's values. Reset and MoveNext are passed through
         ''' unchanged.
         ''' </summary>
         Public Sub New(ByVal mappings As BrivanixGraphicObjects)
             Me.enumeratedList = mappings
-            baseEnumerator = enumeratedList.GetEnumerator
+            baseEnumerator = mappings.Values.GetEnumerator
         End Sub
 
         Sub Reset()
