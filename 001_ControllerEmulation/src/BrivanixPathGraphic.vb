@@ -565,8 +565,8 @@ Public MustInherit Class BrivanixPathGraphic
         If xScale > 10.0 Then xScale = 10.0
         If yScale > 10.0 Then yScale = 10.0
 
-        scaleX = refPt.X - gPathModified.GetBounds.X
-        scaleY = refPt.Y - gPathModified.GetBounds.Y
+        scaleX = -refPt.X
+        scaleY = -refPt.Y
 
         'scale relative to the drawing reference point
         mtrx.Translate(scaleX, scaleY)
@@ -732,9 +732,8 @@ Public MustInherit Class BrivanixPathGraphic
                         segKey = newKey
                     End If
                     found = True
-                    ' foundPts receives the triple of the last segment that passed the test, which
-                    ' is not necessarily the nearest one.
-                    foundPts = validsegpts
+                    ' foundPts receives the triple of the segment currently held as nearest.
+                    If segKey = newKey Then foundPts = validsegpts
                 End If
             Next
 
@@ -772,9 +771,9 @@ Public MustInherit Class BrivanixPathGraphic
                 'before swapping pathLength = 0
                 'swap paths
                 oent.UpdateLength()
-                ' Length was computed from the path before the insertion and is not recalculated
-                ' after this swap.
+                ' Length is recalculated from the new path after this swap.
                 oent.GPath = New Drawing2D.GraphicsPath(newPtArrayList, newByteArray)
+                oent.UpdateLength()
                 oent.GPathTransformed = oent.GPath
                 oent.Rectangle = oent.GPath.GetBounds
                 'as a nasty alert against programming future mods - dont update point
@@ -840,17 +839,24 @@ Public MustInherit Class BrivanixPathGraphic
                     End If
                 End If
                 'blue path is the path max and min fit to
+                gp.Dispose()
                 gp = GPath.Clone
                 ' Filled paths are hit anywhere inside. Unfilled paths are hit only within a pen
                 ' 1.35 times the line width around the outline; for example, a line width of 2
                 ' gives a 2.7-unit pen.
                 If Me.GraphicProperties.Fill Then
                     Dim rgn As New Region(Me.GPath)
-                    Return rgn.IsVisible(pt)
+                    Dim hit As Boolean = rgn.IsVisible(pt)
+                    rgn.Dispose()
+                    gp.Dispose()
+                    Return hit
                 Else
                     'No Fill, spline criteria calcs the gr props
                     Dim pn As New Pen(Color.Blue, Me.GraphicProperties.LineWidth * 1.35)
-                    Return gp.IsOutlineVisible(pt, pn)
+                    Dim hit As Boolean = gp.IsOutlineVisible(pt, pn)
+                    pn.Dispose()
+                    gp.Dispose()
+                    Return hit
                 End If
             Else
                 gp.Dispose()
@@ -987,11 +993,15 @@ Public MustInherit Class BrivanixPathGraphic
                 If True = Me.IsClosed Then
                     'fill the closed shape with the selcolx
                     'should be as close to the real shape as possible
-                    g.FillPath(New SolidBrush(EmuDeclarations.COL_SELECTED_BORDER), Me.GPathTransformed)
+                    Using br As New SolidBrush(EmuDeclarations.COL_SELECTED_BORDER)
+                        g.FillPath(br, Me.GPathTransformed)
+                    End Using
                 End If
                 'only outline the red if it looks like were slection a bent-pin thing
                 gp.Widen(blueVein)
-                g.FillPath(New SolidBrush(EmuDeclarations.COL_SELECTED), gp)
+                Using br As New SolidBrush(EmuDeclarations.COL_SELECTED)
+                    g.FillPath(br, gp)
+                End Using
                 g.DrawPath(myRed, gp) 'line tracing the actual profile path
             Else
                 'we do have a point arr
@@ -1002,11 +1012,15 @@ Public MustInherit Class BrivanixPathGraphic
                     If True = Me.IsClosed Then
                         'fill the closed shape with the selcolx
                         'should be as close to the real shape as possible
-                        g.FillPath(New SolidBrush(EmuDeclarations.COL_SELECTED_BORDER), gp)
+                        Using br As New SolidBrush(EmuDeclarations.COL_SELECTED_BORDER)
+                            g.FillPath(br, gp)
+                        End Using
                     End If
                     'only outline the red if it looks like were slection a bent-pin thing
                     gp.Widen(blueVein)
-                    g.FillPath(New SolidBrush(EmuDeclarations.COL_SELECTED), gp)
+                    Using br As New SolidBrush(EmuDeclarations.COL_SELECTED)
+                        g.FillPath(br, gp)
+                    End Using
                     g.DrawPath(myRed, gp)
                 Else
                     ' With no usable path, this only loads mPathPts and mPtTypes from Points for a
@@ -1066,13 +1080,20 @@ Public MustInherit Class BrivanixPathGraphic
                     GraphicProperties.Fill) Then
                     'were dealing with a multi-line segment with more than one point
                     isHitByRect = reg.IsVisible(rect)
+                    reg.Dispose()
+                    gp.Dispose()
                     Return isHitByRect
                 ElseIf PathPoints.GetUpperBound(0) >= 1 Then
                     'one line seg, the simplest region: a line!
                     Try
-                        gp.Widen(New Pen(Color.Black, GraphicProperties.LineWidth))
+                        Using wp As New Pen(Color.Black, GraphicProperties.LineWidth)
+                            gp.Widen(wp)
+                        End Using
+                        reg.Dispose()
                         reg = New Region(gp)
                         isHitByRect = reg.IsVisible(rect)
+                        reg.Dispose()
+                        gp.Dispose()
                         Return isHitByRect
                     Catch idk As Exception
                         gp.Dispose()
@@ -1127,7 +1148,9 @@ Public MustInherit Class BrivanixPathGraphic
 
             Try
                 If Me.GraphicProperties.Fill = True Then
-                    g.FillPath(New SolidBrush(Me.GraphicProperties.FillColor), Me.GPathTransformed)
+                    Using br As New SolidBrush(Me.GraphicProperties.FillColor)
+                        g.FillPath(br, Me.GPathTransformed)
+                    End Using
                 End If
 
                 'make sure we dont draw a zero length profile, this will crash the
@@ -1145,14 +1168,15 @@ Public MustInherit Class BrivanixPathGraphic
                     End Try
                 End If
 
-                pn.Dispose()
-                g.Transform = trns 'reset the transform order from the Translate0
-                g.EndContainer(svState)
             Catch ex As Exception
                 ' IsValidPath may rebuild GPath from the stored points, so a later draw can
                 ' succeed.
                 Dim bx As Boolean = Me.IsValidPath
 
+            Finally
+                pn.Dispose()
+                g.Transform = trns 'reset the transform order from the Translate0
+                g.EndContainer(svState)
             End Try
         Catch ex As Exception
             Dim bx As Boolean = Me.IsValidPath
