@@ -218,25 +218,13 @@ Public Class EMUSubEvent
                     Else
                         If Me.ParentRuntTime.StationDevice.LocalID = emu2.ParentRuntTime.StationDevice.LocalID Then
                             If Date.Compare(stdate2, sdate1) > 0 Then
+                                Return 1
+                            ElseIf Date.Compare(stdate2, sdate1) = 0 Then
                                 If Date.Compare(Me.StartTimeEmulated, emu2.StartTimeEmulated) > 0 Then
                                     Return 1
                                 ElseIf Date.Compare(Me.StartTimeEmulated, emu2.StartTimeEmulated) = 0 Then
                                     ' Two events with the same emulated start are told apart
                                     ' by their raw StartTimeSAM.
-                                    If Me.StartTimeSAM > emu2.StartTimeSAM Then
-                                        Return 1
-                                    ElseIf Me.StartTimeSAM = emu2.StartTimeSAM Then
-                                        Return 0
-                                    Else
-                                        Return -1
-                                    End If
-                                Else
-                                    Return -1
-                                End If
-                            ElseIf Date.Compare(stdate2, sdate1) = 0 Then
-                                If Date.Compare(Me.StartTimeEmulated, emu2.StartTimeEmulated) > 0 Then
-                                    Return 1
-                                ElseIf Date.Compare(Me.StartTimeEmulated, emu2.StartTimeEmulated) = 0 Then
                                     If Me.StartTimeSAM > emu2.StartTimeSAM Then
                                         Return 1
                                     ElseIf Me.StartTimeSAM = emu2.StartTimeSAM Then
@@ -285,7 +273,9 @@ Public Class EMUSubEvent
             myClone.StartTimeDesired = Me.StartTimeDesired
             ' The override derives this from the shared band, so the copy reports the same
             ' time while that band is unchanged.
-            myClone.StartTimeEmulated = Me.StartTimeEmulated
+            If Me.ParentStartTimeBand IsNot Nothing Then
+                myClone.StartTimeEmulated = Me.StartTimeEmulated
+            End If
             myClone.StartTimeID = Me.StartTimeID
             myClone.StartTimeSAM = Me.StartTimeSAM
             myClone.Status = Me.Status
