@@ -46,9 +46,10 @@ Partial Public Class EmuDisplay
 
         InitializeComponent()
 
-        ' A default empty database means painting and mouse handling find a database before
+        ' Default empty databases mean painting and mouse handling find databases before
         ' PopulateDatabase is first called.
         _graphicsDb = New EmuGraphicObjectsDB
+        _nonWWGraphicsDatabase = New EmuGraphicObjectsDB
 
         ' Enable double buffering
         EnableDoubleBuffering()
@@ -143,7 +144,7 @@ Partial Public Class EmuDisplay
 
             ' Check whether "NO PROGRAMS" case
             Dim szf As New SizeF
-            Dim rowHt As Single
+            Dim rowHt As Single = Me.RowHeight
 
             ' Run bars are built only when the collection has an entry for this 0-based day.
             ' Non-water windows are still processed when it does not.
