@@ -171,6 +171,7 @@ Public Class EmuDisplayHeader
 
             fTopRect = New RectangleF(leftpos, iTopX, fWidth, iTopY / 2)
             fBottomR = New RectangleF(leftpos, iTopY / 2, fWidth, iTopY / 2)
+            If m_fntHeaders IsNot Nothing Then m_fntHeaders.Dispose()
             m_fntHeaders = New Drawing.Font(Me.Font.FontFamily, 7.0!, FontStyle.Regular)
 
             grfx.DrawString(strTime, m_fntHeaders, m_brushTextColor, fTopRect)
@@ -178,6 +179,7 @@ Public Class EmuDisplayHeader
             If bUnderline Then
                 ' The suffix font scales with the cell height: 31.5 * 0.45 is about 14.2 for a
                 ' control 64 px high.
+                m_fntHeaders.Dispose()
                 m_fntHeaders = New Drawing.Font(Me.Font.FontFamily, CType(fTopRect.Height * 0.45, Single), FontStyle.Bold)
             End If
             ' For hours without a suffix this draws an empty string using the 7-point font.
