@@ -144,6 +144,7 @@ Public Class EmuDisplayItemsColumn
                         ' lookup or cast leaves that row blank.
                         If Controller.EmulatorPrograms.Count > 0 Then
                             Try
+                                strNum = ""
                                 prgProgram = CType(Controller.EmulatorPrograms.Item(iRow - 1), IProgram)
 
                                 If prgProgram IsNot Nothing Then
@@ -238,9 +239,11 @@ Public Class EmuDisplayItemsColumn
                     sfReportRow.Alignment = Drawing.StringAlignment.Near
 
                     e.Graphics.DrawString(strNum, DrawFont2, m_brushTextColor, New PointF(2, CType(fPosY - Me.RowHeight, Single)), sfReportRow)
+                    sfReportRow.Dispose()
 
                     ' Drawing stops at the first row whose bottom edge reaches the panel's height.
                     If iRow * RowHeight >= pnlAllRows.Height Then
+                        DrawFont2.Dispose()
                         Exit Sub
                     End If
 
