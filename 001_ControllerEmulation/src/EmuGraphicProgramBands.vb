@@ -88,7 +88,7 @@ Public Class EmuGraphicProgramBands
                 ' Only shape objects get the outline and grips. Other objects show only their own
                 ' DrawSelected output.
                 If TypeOf GraphicObject Is BrivanixShapeGraphicObject Then
-                    g.DrawRectangle(selPen, GraphicObject.X, GraphicObject.Y, GraphicObject.Width, GraphicObject.Height)
+                    g.DrawRectangle(scaledPen, GraphicObject.X, GraphicObject.Y, GraphicObject.Width, GraphicObject.Height)
 
                     Dim topGrip As New RectangleF((GraphicObject.X + (GraphicObject.Width / 2)) - (gripHeight / 2), _
                                  GraphicObject.Y, _
@@ -148,6 +148,7 @@ Public Class EmuGraphicProgramBands
         '   Restore Paging Values
         '   ---------------------
         g.EndContainer(gc)
+        scaledPen.Dispose()
     End Sub
 
     ''' <summary>
