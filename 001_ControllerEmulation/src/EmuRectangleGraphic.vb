@@ -49,12 +49,13 @@ Public Class EmuRectangleGraphic
         Try
             Dim contA As GraphicsContainer = g.BeginContainer()
             Dim Matrix As Drawing2D.Matrix = g.Transform
-            ' Rotation is in degrees about the top-left (X, Y), appended after the caller's
-            ' world transform. The container restores that transform at EndContainer.
+            ' Rotation is in degrees about the top-left (X, Y), applied in world coordinates
+            ' before the caller's world transform. The container restores that transform at EndContainer.
             If Me.Rotation <> 0 Then
-                Matrix.RotateAt(Me.Rotation, New PointF(X, Y), MatrixOrder.Append)
+                Matrix.RotateAt(Me.Rotation, New PointF(X, Y), MatrixOrder.Prepend)
                 g.Transform = Matrix
             End If
+            Matrix.Dispose()
             Dim pathRect As RectangleF = New RectangleF(X, Y, Width, Height)
             Dim fillBrush As New HatchBrush(HatchStyle.LightUpwardDiagonal, _
             Color.LightCoral, Color.IndianRed)
@@ -105,7 +106,9 @@ Public Class EmuRectangleGraphic
                                     If pth IsNot Nothing Then pth.Dispose()
                                 End Try
                             Case eGraphicStyleFillType.eFillTypeSolid
-                                g.FillRectangle(New SolidBrush(Me.GraphicProperties.FillColor), pathRect)
+                                Using solidBrush As New SolidBrush(Me.GraphicProperties.FillColor)
+                                    g.FillRectangle(solidBrush, pathRect)
+                                End Using
                             ' Texture and unknown fill types leave the interior unfilled. The
                             ' outline is still drawn.
                             Case eGraphicStyleFillType.eFillTypeTexture
@@ -116,7 +119,9 @@ Public Class EmuRectangleGraphic
                             If TypeOf Me.ObjectRef Is IACCProgram Then
                                 g.FillRectangle(fillBrush, pathRect)
                             Else
-                                g.FillRectangle(New SolidBrush(Me.GraphicProperties.FillColor), pathRect)
+                                Using solidBrush As New SolidBrush(Me.GraphicProperties.FillColor)
+                                    g.FillRectangle(solidBrush, pathRect)
+                                End Using
                             End If
                         End If
                     End If
@@ -152,7 +157,8 @@ Public Class EmuRectangleGraphic
                     If Me.Text.Length > 0 Then
                         ' The label is 8pt bold Courier New. With Center alignment it is
                         ' anchored at the top centre, otherwise at the top-left.
-                        Dim textFont As Font = New Font(New FontFamily("Courier New"), 8, FontStyle.Bold)
+                        Dim textFamily As New FontFamily("Courier New")
+                        Dim textFont As Font = New Font(textFamily, 8, FontStyle.Bold)
                         Dim textBrush As New SolidBrush(Color.Black)
                         Try
                             Dim textFormat As StringFormat = Me.GraphicProperties.StringFormat
@@ -165,14 +171,16 @@ Public Class EmuRectangleGraphic
                             g.DrawString(Me.Text, textFont, textBrush, textPoint, textFormat)
                         Finally
                             If textBrush IsNot Nothing Then textBrush.Dispose()
+                            textFont.Dispose()
+                            textFamily.Dispose()
                         End Try
                     End If
                 Finally
                     If pen IsNot Nothing Then pen.Dispose()
                 End Try
-                g.EndContainer(contA)
             Finally
                 If fillBrush IsNot Nothing Then fillBrush.Dispose()
+                g.EndContainer(contA)
             End Try
         Catch ex As Exception
             ' Any drawing failure goes to the handler and does not propagate out of the paint
@@ -184,7 +192,9 @@ Public Class EmuRectangleGraphic
     Public Overrides Sub DrawSelected(ByVal g As Drawing.Graphics)
         Try
             ' Example: LineWidth 2 gives a dotted outline 5 wide over the COL_SELECTED fill.
-            g.FillRectangle(New SolidBrush(COL_SELECTED), Me.Rectangle)
+            Using selBrush As New SolidBrush(COL_SELECTED)
+                g.FillRectangle(selBrush, Me.Rectangle)
+            End Using
             Using pen As New Pen(Color.LightYellow, Me.GraphicProperties.LineWidth * 2.5)
                 pen.DashStyle = DashStyle.Dot
                 g.DrawRectangle(pen, Me.X, Me.Y, Me.Width, Me.Height)
@@ -210,15 +220,18 @@ Public Class EmuRectangleGraphic
     Public Overrides Function HitTest(ByVal rect As System.Drawing.RectangleF) As Boolean
         ' Rotates the outline about (X, Y) as Draw does. Returns true when any part of rect
         ' lies inside the shape.
-        Dim pth As New Drawing2D.GraphicsPath
-        pth.AddRectangle(New RectangleF(New PointF(X, Y), GetSize))
-        If Me.Rotation <> 0 Then
-            Dim matrix As New Drawing2D.Matrix
-            matrix.RotateAt(Me.Rotation, New PointF(X, Y))
-            pth.Transform(matrix)
-        End If
-        Dim region As New Drawing.Region(pth)
-        Return region.IsVisible(rect)
+        Using pth As New Drawing2D.GraphicsPath
+            pth.AddRectangle(New RectangleF(New PointF(X, Y), GetSize))
+            If Me.Rotation <> 0 Then
+                Using matrix As New Drawing2D.Matrix
+                    matrix.RotateAt(Me.Rotation, New PointF(X, Y))
+                    pth.Transform(matrix)
+                End Using
+            End If
+            Using region As New Drawing.Region(pth)
+                Return region.IsVisible(rect)
+            End Using
+        End Using
     End Function
 
     Public Overrides Function Clone() As Object
@@ -257,13 +270,15 @@ Public Class EmuRectangleGraphic
 
     Public Overrides Sub DrawInProgress(ByVal g As Drawing.Graphics, ByVal scaleVal As Single, ByVal grProps As EmuGraphicStyle)
         Try
-            g.FillRectangle(New SolidBrush(grProps.FillColor), Me.Rectangle)
+            Using progressBrush As New SolidBrush(grProps.FillColor)
+                g.FillRectangle(progressBrush, Me.Rectangle)
+            End Using
             ' The width is divided by scaleVal: at scale 2 the pen is half
             ' PATH_SELECTED_WIDTH. The supplied style is used, not GraphicProperties.
-            Dim pen As New Pen(grProps.LineColor, PATH_SELECTED_WIDTH / scaleVal)
-            pen.DashStyle = grProps.DashStyle
-            g.DrawRectangle(pen, Me.X, Me.Y, Me.Width, Me.Height)
-            pen.Dispose()
+            Using pen As New Pen(grProps.LineColor, PATH_SELECTED_WIDTH / scaleVal)
+                pen.DashStyle = grProps.DashStyle
+                g.DrawRectangle(pen, Me.X, Me.Y, Me.Width, Me.Height)
+            End Using
         Catch ex As Exception
 
         End Try
