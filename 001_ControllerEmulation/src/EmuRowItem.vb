@@ -25,7 +25,9 @@ Public Class EmuRowItem
         ' Translucent yellow (alpha 45 of 255) with a solid LightSlateGray outline 2.5 times
         ' the line width. This method has no handler, so errors reach the caller;
         ' DrawHightlighted catches them.
-        g.FillRectangle(New SolidBrush(Color.FromArgb(45, Color.Yellow)), Me.Rectangle)
+        Using selBrush As New SolidBrush(Color.FromArgb(45, Color.Yellow))
+            g.FillRectangle(selBrush, Me.Rectangle)
+        End Using
 
         Dim pen As New Pen(Color.LightSlateGray, Me.GraphicProperties.LineWidth * 2.5)
         pen.DashStyle = DashStyle.Solid
@@ -39,9 +41,10 @@ Public Class EmuRowItem
             Dim contA As GraphicsContainer = g.BeginContainer()
             Dim Matrix As Drawing2D.Matrix = g.Transform
             If Me.Rotation <> 0 Then
-                Matrix.RotateAt(Me.Rotation, New PointF(X, Y), MatrixOrder.Append)
+                Matrix.RotateAt(Me.Rotation, New PointF(X, Y), MatrixOrder.Prepend)
                 g.Transform = Matrix
             End If
+            Matrix.Dispose()
             Dim pathRect As RectangleF = New RectangleF(X, Y, Width, Height)
             Dim fillBrush As New HatchBrush(HatchStyle.LightUpwardDiagonal, _
             Color.LightCoral, Color.IndianRed)
@@ -67,9 +70,12 @@ Public Class EmuRowItem
                                 Dim pgb As New Drawing2D.PathGradientBrush(pth)
                                 egs2.LinkPathGradientBrush(pgb)
                                 g.FillRectangle(pgb, pathRect)
+                                pgb.Dispose()
                                 pth.Dispose()
                             Case eGraphicStyleFillType.eFillTypeSolid
-                                g.FillRectangle(New SolidBrush(Me.GraphicProperties.FillColor), pathRect)
+                                Using solidBrush As New SolidBrush(Me.GraphicProperties.FillColor)
+                                    g.FillRectangle(solidBrush, pathRect)
+                                End Using
                             ' Texture and unknown fill types leave the interior unfilled. The
                             ' outline is still drawn.
                             Case eGraphicStyleFillType.eFillTypeTexture
@@ -80,7 +86,9 @@ Public Class EmuRowItem
                             If TypeOf Me.ObjectRef Is IACCProgram Then
                                 g.FillRectangle(fillBrush, pathRect)
                             Else
-                                g.FillRectangle(New SolidBrush(Me.GraphicProperties.FillColor), pathRect)
+                                Using refBrush As New SolidBrush(Me.GraphicProperties.FillColor)
+                                    g.FillRectangle(refBrush, pathRect)
+                                End Using
                             End If
                         End If
                     End If
@@ -98,16 +106,21 @@ Public Class EmuRowItem
                             ' Font size is twice the row height, rounded by CInt; height 6
                             ' gives 12pt. A height below 0.25 rounds to 0, and Font then
                             ' throws, which the handler below receives.
-                            Dim FNF As Font = New Font(New FontFamily("Courier New"), CInt(Me.Height * 2), FontStyle.Bold)
+                            Dim FNFam As New FontFamily("Courier New")
+                            Dim FNF As Font = New Font(FNFam, CInt(Me.Height * 2), FontStyle.Bold)
                             Dim sz As SizeF = g.MeasureString("No Water", FNF)
                             Dim dx As Single = sz.Width / 2
                             Dim centralFormat As New StringFormat
                             centralFormat.Alignment = StringAlignment.Center
                             Dim strBounds As RectangleF = Me.Rectangle
                             ' The label is centred horizontally on the top edge.
-                            g.DrawString(strWaterClass, FNF, New SolidBrush(Color.Black), _
+                            Dim textBrush As New SolidBrush(Color.Black)
+                            g.DrawString(strWaterClass, FNF, textBrush, _
                             New PointF(Me.Rectangle.Location.X + Me.Rectangle.Width / 2, Me.Rectangle.Location.Y), _
                             centralFormat)
+                            textBrush.Dispose()
+                            FNF.Dispose()
+                            FNFam.Dispose()
                             g.EndContainer(cont)
                         End If
                     End If
@@ -116,9 +129,9 @@ Public Class EmuRowItem
                 End Try
             Finally
                 If fillBrush IsNot Nothing Then fillBrush.Dispose()
+                ' Restores the caller's transform, which the rotation above changed.
+                g.EndContainer(contA)
             End Try
-            ' Restores the caller's transform, which the rotation above changed.
-            g.EndContainer(contA)
         Catch ex As Exception
             Dim exprocessor As New UnexpectedExceptionHandler("EmuGraphics")
             exprocessor.HandleException(ex, True)
