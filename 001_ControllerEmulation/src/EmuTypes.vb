@@ -716,7 +716,7 @@ Public Class SMVector
         ' Single precision even though the other terms are Double.
         Dim nscalar As Double = Sigma / VDist
 
-        Return Math.Sqrt(QDist2 - ((CSng(nscalar)) ^ 2))
+        Return Math.Sqrt(Math.Max(0.0, QDist2 - ((CSng(nscalar)) ^ 2)))
 
     End Function
 
@@ -1123,6 +1123,7 @@ Public Class PointList
 
             ElseIf i = n - 1 Then
                 ptsOut.Add(ptsIn(i))
+                Exit For
             Else
                 tmpVec.StartPoint = ptsIn(idxSt)
                 tmpVec.EndPoint = ptsIn(idxEnd)
