@@ -587,7 +587,7 @@
                         newBand.StartTimeID = st.ID
                         startTimeValue = CDate(st.StartTime)
                         secondsAfterMidnight = Hour(startTimeValue) * 3600
-                        secondsAfterMidnight = secondsAfterMidnight + Minute(startTimeValue)
+                        secondsAfterMidnight = secondsAfterMidnight + Minute(startTimeValue) * 60
                         newBand.StartTimeSAM = secondsAfterMidnight
                         newBand.StartTimeID = st.ID
                         ' NextWaterDate gives "NONE" when there is no next date. A band is kept
@@ -862,10 +862,12 @@
             If DateDiff("s", DateAdd("s", waterEvent.Duration, waterEvent.StartDate.Date + waterEvent.StartTimeEmulated.TimeOfDay), currentTime) >= 0 Then
                 waterEvent.Status = ProgramEventStatus_e.Finished_e
 
-                ' An SSG band gives back 4 slots. Counts are clamped at zero because a band can be
-                ' released here without having been counted at its start: UpdateProgramEventList
-                ' does not count program F or ICC program D bands.
-                If waterEvent.SlotFactor >= 4 Then
+                ' An SSG band gives back 4 slots. Program F and ICC program D bands give back none,
+                ' as UpdateProgramEventList does not count them at their start. Counts are clamped
+                ' at zero.
+                If waterEvent.IsICCProgramD Or waterEvent.IsProgramF Then
+                    ' No counted slots to release
+                ElseIf waterEvent.SlotFactor >= 4 Then
                     m_RunningSSGPrograms -= 1
                     If m_RunningSSGPrograms < 0 Then m_RunningSSGPrograms = 0
                     CurRunningPrograms -= 4
@@ -941,14 +943,14 @@
 
                             If duration < 60 Then duration = 60
 
-                            sdate1 = minAllowableClock.AddSeconds(sBnd.StartTimeDesired.TimeOfDay.Seconds)
+                            sdate1 = (sBnd.StartDate.Date + sBnd.StartTimeEmulated.TimeOfDay).AddSeconds(duration)
 
                             If sdate1 < earliestTime Then
                                 earliestTime = sdate1
                             End If
 
                         ElseIf sBnd.Status = ProgramEventStatus_e.NotFinished_e Then
-                            sdate1 = sBnd.StartTimeDesired
+                            sdate1 = sBnd.StartDate.Date + sBnd.StartTimeDesired.TimeOfDay
 
                             If sdate1 < earliestTime Then
                                 earliestTime = sdate1
