@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Orders events by a text key of start date, emulated start time and station. For example,
-''' station 7 at 06:05:00 gives "MM-dd-yyyy-06-05-00-007". Exceptions are logged, not shown, and
+''' station 7 at 06:05:00 gives "yyyy-MM-dd-06-05-00-007". Exceptions are logged, not shown, and
 ''' the pair then compares as 0.
 ''' </summary>
 Public Class SortEmuByStartThenStation
@@ -21,7 +21,7 @@ Public Class SortEmuByStartThenStation
                 hour = Format(x.StartTimeEmulated.Hour, "00")
                 minute = Format(x.StartTimeEmulated.Minute, "00")
                 second = Format(x.StartTimeEmulated.Second, "00")
-                arr = New String() {month, day, year, hour, minute, second}
+                arr = New String() {year, month, day, hour, minute, second}
                 text = String.Join("-", arr)
                 Return text
             End If
