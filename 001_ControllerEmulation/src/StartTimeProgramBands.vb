@@ -1,4 +1,5 @@
 Imports L337Toolkit
+Imports System.Runtime.Serialization
 
 ''' <summary>
 ''' A list of StartTimeProgramBand. Sort orders it by StartTimeProgramBand.CompareTo.
@@ -8,13 +9,18 @@ Public Class StartTimeProgramBands
     Inherits CollectionBase
 
     ''' <summary>
-    ''' Field initializers don't run when a serialized instance is read back, so after
-    ''' deserialization this is Nothing.
+    ''' Field initializers don't run when a serialized instance is read back, so it is
+    ''' recreated after deserialization.
     ''' </summary>
     <NonSerialized()> _
     Private m_ExceptionHandler As New UnexpectedExceptionHandler("IMMSSystem")
 
     Private m_EmulationDate As String = Now.ToShortDateString
+
+    <OnDeserialized()> _
+    Private Sub RestoreExceptionHandler(ByVal context As StreamingContext)
+        m_ExceptionHandler = New UnexpectedExceptionHandler("IMMSSystem")
+    End Sub
 
     Public Sub New()
         MyBase.new()
@@ -38,6 +44,7 @@ Public Class StartTimeProgramBands
                         ",Start Time Index : " & stpBand.ParentStartTime.LocalID.ToString & ", StartTime = " & stpBand.StartTimeDesired.ToString & _
                         ",StartTime Emulated = " & stpBand.StartTimeEmulated.ToShortTimeString & _
                         ", ProgramStartTimeEvent Duration : " & (TimeSpan.FromSeconds(stpBand.Duration)).ToString
+                    System.Diagnostics.Debug.WriteLine(str)
                 End If
             Next
         Catch ex As Exception
