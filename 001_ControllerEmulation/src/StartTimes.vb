@@ -12,7 +12,7 @@ Public Class StartTimes
 
     ''' <summary>
     ''' Default cap when the parameterless constructor is used. add drops new entries once Count
-    ''' equals this value.
+    ''' reaches or exceeds this value.
     ''' </summary>
     Private m_MaxTimes As Integer = 8
 
@@ -46,7 +46,7 @@ Public Class StartTimes
     ''' At the cap the entry is dropped with no error, so callers can't tell it was refused.
     ''' </summary>
     Public Sub add(ByVal st As IStartTime)
-        If Me.InnerList.Count = MaxTimes Then Exit Sub
+        If Me.InnerList.Count >= MaxTimes Then Exit Sub
         Me.InnerList.Add(st)
     End Sub
     ''' <summary>
@@ -349,6 +349,16 @@ Public Class StartTimes
                 Dim ueh As New L337Toolkit.UnexpectedExceptionHandler("IMMSSystem")
                 ueh.HandleException(ex, True)
             End Try
+
+            ' The items live in the inner list, which the field and property passes don't reach.
+            Dim srcItem As Object
+            For Each srcItem In Me.InnerList
+                If TypeOf srcItem Is ICloneable Then
+                    CType(objCopy, StartTimes).InnerList.Add(CType(srcItem, ICloneable).Clone())
+                Else
+                    CType(objCopy, StartTimes).InnerList.Add(srcItem)
+                End If
+            Next
 
             Return objCopy
 
