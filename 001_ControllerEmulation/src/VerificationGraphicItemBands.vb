@@ -88,7 +88,7 @@ Public Class VerificationGraphicItemBands
 
                 ' The outline and grips are drawn only for shape objects.
                 If TypeOf GraphicObject Is BrivanixShapeGraphicObject Then
-                    g.DrawRectangle(selPen, GraphicObject.X, GraphicObject.Y, GraphicObject.Width, GraphicObject.Height)
+                    g.DrawRectangle(scaledPen, GraphicObject.X, GraphicObject.Y, GraphicObject.Width, GraphicObject.Height)
 
                     Dim topGrip As New RectangleF((GraphicObject.X + (GraphicObject.Width / 2)) - (gripHeight / 2), _
                                  GraphicObject.Y, _
@@ -139,6 +139,7 @@ Public Class VerificationGraphicItemBands
 
         '   End Graph
         '   ---------
+        scaledPen.Dispose()
         g.EndContainer(gcInside)
 
 
