@@ -132,6 +132,7 @@ Public Class ctlACCFlowDetailData
                 Me.CtlNoData1.Visible = True
                 m_StdevPoly = Nothing
                 m_DataPoly = Nothing
+                m_DetailData = Nothing
                 m_ListOfGraphObjects.Clear()
                 Me.Refresh()
                 Return
@@ -197,6 +198,7 @@ Public Class ctlACCFlowDetailData
             If m_Max = 0 Then m_Max = 1
             If m_Max = 0 Then m_Max = 1
             'The x axis spans the range of the data points
+            If m_Range = 0 Then m_Range = 1
             m_ScalingFactorX = bounds.Width / m_Range
             ' Pixels per unit. With a height of 416 and a maximum of 52, this is 8.
             m_ScalingFactorY = bounds.Height / m_Max
@@ -269,6 +271,7 @@ Public Class ctlACCFlowDetailData
             tcollection.TransformPoints(thisPF)
             testpoint = thisPF(0)
             gp.Add(testpoint)
+            tcollection.Dispose()
 
             'Shading
             m_DataPoly = New BrivanixPolylineGraphic
@@ -469,7 +472,10 @@ Public Class ctlACCFlowDetailData
                     Dim strft As StringFormat = New StringFormat
                     strft.Alignment = StringAlignment.Center
                     g.DrawString(msg, fnt, xfnt2, txtRect)
+                    strft.Dispose()
                 Next
+                fnt.Dispose()
+                WBrush.Dispose()
                 pn2.Dispose()
                 pn.Dispose()
                 xfnt2.Dispose()
@@ -527,10 +533,13 @@ Public Class ctlACCFlowDetailData
                     g.DrawLine(pn, p1, p2)
                     g.DrawString(msg, fnt, xfnt2, txtR)
                 Next
-                pnss.Dispose()
-                xfnt2.Dispose()
+                WBrush.Dispose()
+                fnt.Dispose()
 
             End If
+            pnss.Dispose()
+            xfnt2.Dispose()
+            pn.Dispose()
         Catch ex As Exception
             g_Err.HandleException(ex, False)
         Finally
