@@ -131,6 +131,7 @@ Partial Public Class ctlSystemTreeView
             tvwMain.EndUpdate()
 
         Catch exc As Exception
+            tvwMain.EndUpdate()
             g_isError.HandleException(exc)
         End Try
 
