@@ -248,6 +248,8 @@ Public Class ctlVerificationGantt
             ' Every populate starts from empty databases. Resize calls this method again, and the
             ' bar positions depend on Me.Width at the time they are built.
             Me.GraphicsDatabase = New EmuGraphicObjectsDB()
+            ' The new database takes the scroll of the current active row.
+            Me.ActiveRowIndex = Me.ActiveRowIndex
             Me.NonWWGraphicsDB = New EmuGraphicObjectsDB()
             Me.GraphicsRowItems = New EmuGraphicObjectsDB()
             ' The list is cleared so Non Water Windows overlaid on a previous build are drawn
@@ -310,9 +312,10 @@ Public Class ctlVerificationGantt
         Try
             xPos = 0                                                                'Place the rectangle at zero
 
-            ' DateDiff compares the full date-times and returns a whole number, so minutes are not
-            ' part of the bar length. The week arguments only matter for week intervals.
-            barHours = DateDiff(DateInterval.Hour, CType(nwwObject, INonWaterWindow).StartTime, CType(nwwObject, INonWaterWindow).EndTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+            ' DateDiff compares the two times of day on the start's date and returns a whole
+            ' number, so minutes are not part of the bar length. The week arguments only matter
+            ' for week intervals.
+            barHours = DateDiff(DateInterval.Hour, CType(nwwObject, INonWaterWindow).StartTime, CType(nwwObject, INonWaterWindow).StartTime.Date.Add(CType(nwwObject, INonWaterWindow).EndTime.TimeOfDay), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
 
             ' A negative difference means the end comes before the start. The window is split into
             ' two pieces: midnight to the end time, and the start time to 24:00. For example,
@@ -386,7 +389,7 @@ Public Class ctlVerificationGantt
                     ' of month. A start on the 31st never matches a month that has fewer days.
                     If (DateValue(currentDate) = DateValue(startDate)) Then
                         bShow = True
-                    ElseIf (Month(currentDate) >= Month(startDate) And Year(currentDate) >= Year(startDate)) Then
+                    ElseIf (currentDate.Date >= startDate) Then
                         If DateAndTime.Day(currentDate) = DateAndTime.Day(startDate) Then
                             bShow = True
                         End If
@@ -665,11 +668,12 @@ Public Class ctlVerificationGantt
                 If (TypeOf controllerProg Is IACCProgram) Then 'We can cast a BR PROGRAM TO ACC PROGRAm
                     _using = CType(controllerProg, IACCProgram)     'Cast the B_BProgram to an ACC Program
                     If (_using.NonWaterWindowRef Is Nothing = False) Then 'We have a Program that uses a NON Water Window Valid or not to show on Gantt chart
-                        ' This method never adds to nonWaterWindowList. Only
-                        ' AddProgramNonWaterWindowBars does that.
+                        ' Each window is drawn here once and then added to
+                        ' nonWaterWindowList.
                         If (nonWaterWindowList.Contains(_using.NonWaterWindowRef) = False) Then
                             If _using.NonWaterWindowRef.InUse() Then
                                 GetTimeBarLines = True
+                                nonWaterWindowList.Add(_using.NonWaterWindowRef)
                                 Dim tNwwTimeStart As System.TimeSpan = _using.NonWaterWindowRef.StartTime.TimeOfDay()
                                 Dim timeOfDay As System.TimeSpan = _using.NonWaterWindowRef.EndTime.TimeOfDay()   'Get the time of day Timespan from the nnon water window
                                 ' When the start and end times are equal, neither branch runs:
@@ -1007,9 +1011,11 @@ Public Class ctlVerificationGantt
             Dim rectLowerCell As New RectangleF(xPos, rowHeight / 2, colWidth, rowHeight / 2)
             ' The font size is 0.53 of the half-cell height, which is about 15.6 with 29.5 pixel
             ' halves.
+            If Me.hourFont IsNot Nothing Then Me.hourFont.Dispose()
             Me.hourFont = New Font(Me.Font.FontFamily, CSng(rectUpperCell.Height * 0.53), FontStyle.Regular)
             g.DrawString(div3Hour, Me.hourFont, hourBrush, rectUpperCell)
             If is12HourTimeFormat Then
+                hourFont.Dispose()
                 hourFont = New Font(Me.Font.FontFamily, CSng(rectUpperCell.Height * 0.53), FontStyle.Bold)
             End If
             g.DrawString(hourStr, Me.hourFont, hourBrush, rectLowerCell)
