@@ -34,6 +34,11 @@ Public Class ctlGraphicProperties
     ''' programmatic changes are not applied to the selection.
     ''' </summary>
     Private bDashStyleCB As Boolean = True
+    ''' <summary>
+    ''' True in normal use. It is set False only while code loads numUDTextHeight from a
+    ''' selected text, so that loading does not rebuild that text's font.
+    ''' </summary>
+    Private bTextHeightUD As Boolean = True
     Private bPropertyComboLayer As Boolean = True
     Private bPropertyCombo As Boolean
     Private lGraphicIcons As ImageList = New ImageList
@@ -355,7 +360,7 @@ Public Class ctlGraphicProperties
         Dim tgos As GraphicObjects.SMGraphicObject
         Try
 
-            If Not Me.CurrentSMapSurface Is Nothing Then
+            If Me.bTextHeightUD AndAlso Not Me.CurrentSMapSurface Is Nothing Then
                 If Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet.Count > 0 Then
                     For Each tgos In Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet
                         If TypeOf tgos Is GraphicObjects.SMTextGraphic Then
@@ -442,11 +447,11 @@ Public Class ctlGraphicProperties
         Dim sgo As GraphicObjects.SMGraphicObject
         Try
 
-            Me.colDialog.ShowDialog(Me.ParentForm)
+            If Me.colDialog.ShowDialog(Me.ParentForm) <> System.Windows.Forms.DialogResult.OK Then Return
             Me.btnTextColor.BackColor = colDialog.Color
-            Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.TextColor = colDialog.Color
 
             If Not Me.CurrentSMapSurface Is Nothing Then
+                Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.TextColor = colDialog.Color
                 If Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet.Count > 0 Then
                     For Each sgo In Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet
                         If TypeOf sgo Is GraphicObjects.SMTextGraphic Then
@@ -463,14 +468,14 @@ Public Class ctlGraphicProperties
     Private Sub btnLineColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLineColor.Click
         Dim sgo As GraphicObjects.SMGraphicObject
         Try
-            Me.colDialog.ShowDialog()
+            If Me.colDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
 
             ' Color.FromArgb needs the slider value within 0 to 255. The button shows the picked
             ' color at the slider's alpha, while the stored colors below take the dialog color as
             ' returned.
             Me.btnLineColor.BackColor = System.Drawing.Color.FromArgb(Me.CtlTransparencyLineColor.Value, Me.colDialog.Color)
-            Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.LineColor = Me.colDialog.Color
             If Not Me.CurrentSMapSurface Is Nothing Then
+                Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.LineColor = Me.colDialog.Color
                 If Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet.Count > 0 Then
                     For Each sgo In Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet
                         ' Controller and location boundaries keep their own styles in every editor
@@ -482,8 +487,8 @@ Public Class ctlGraphicProperties
                         End If
                     Next
                 End If
+                Me.CurrentSMapSurface.Invalidate()
             End If
-            Me.CurrentSMapSurface.Invalidate()
 
         Catch ex As Exception
             Me.br.HandleException(ex, True)
@@ -503,8 +508,8 @@ Public Class ctlGraphicProperties
             Dim tmpIn As Byte
             tmpIn = value
             Me.btnFillColor.BackColor = System.Drawing.Color.FromArgb(tmpIn, tmpColor.R, tmpColor.G, tmpColor.B)
-            Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.FillColor = Me.btnFillColor.BackColor
             If Not Me.CurrentSMapSurface Is Nothing Then
+                Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.FillColor = Me.btnFillColor.BackColor
                 If Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet.Count > 0 Then
                     For Each sgo In Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet
                         If Not (TypeOf sgo Is GraphicObjects.SMControllerBoundaryGraphic) And Not (TypeOf sgo Is GraphicObjects.SMLocationBoundaryGraphic) Then
@@ -530,8 +535,8 @@ Public Class ctlGraphicProperties
             Dim tmpIn As Byte
             tmpIn = Value
             Me.btnLineColor.BackColor = System.Drawing.Color.FromArgb(tmpIn, tmpColor.R, tmpColor.G, tmpColor.B)
-            Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.LineColor = Me.btnLineColor.BackColor
             If Not Me.CurrentSMapSurface Is Nothing Then
+                Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.LineColor = Me.btnLineColor.BackColor
                 If Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet.Count > 0 Then
                     For Each sgo In Me.CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet
                         If Not (TypeOf sgo Is GraphicObjects.SMControllerBoundaryGraphic) And Not (TypeOf sgo Is GraphicObjects.SMLocationBoundaryGraphic) Then
@@ -671,7 +676,7 @@ Public Class ctlGraphicProperties
                     If Not Me.CurrentSMapSurface.ActiveSite.Database.NamedStyles.Contains(namedStyle) And Not Database.SMDB.SystemStyles.Contains(namedStyle) Then
                         sns = New GraphicObjects.SMGraphicStyle()
                         sns.Name = namedStyle
-                        If Me.cboLayers.SelectedIndex = -1 Then
+                        If Me.cboLayers Is Nothing OrElse Me.cboLayers.SelectedIndex = -1 Then
                             sns.Layer = Database.SMDB.SystemLayers("0")
                         Else
                             If Me.CurrentSMapSurface.ActiveSite.Database.UserLayers.Contains(Me.cboLayers.Text) Then
@@ -891,11 +896,11 @@ Public Class ctlGraphicProperties
         Try
 
 
-            Me.colDialog.ShowDialog(Me.ParentForm)
+            If Me.colDialog.ShowDialog(Me.ParentForm) <> System.Windows.Forms.DialogResult.OK Then Return
             Me.btnFillColor.BackColor = System.Drawing.Color.FromArgb(Me.CtlTransparencyFillColor.Value, Me.colDialog.Color)
 
-            Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.FillColor = Me.colDialog.Color
             If Not Me.CurrentSMapSurface Is Nothing Then
+                Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.FillColor = Me.colDialog.Color
                 If CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet.Count > 0 Then
                     For Each sgo In CurrentSMapSurface.ActiveSite.Database.CurrentSelectionSet()
                         If Not (TypeOf sgo Is GraphicObjects.SMLocationBoundaryGraphic) And Not (TypeOf sgo Is GraphicObjects.SMControllerBoundaryGraphic) Then
@@ -1013,7 +1018,13 @@ Public Class ctlGraphicProperties
                     If TypeOf sgo Is GraphicObjects.SMTextGraphic Then
                         Me.btnTextProperties.Enabled = True
                         Me.btnTextColor.BackColor = sgo.GraphicProperties.TextColor
-
+                        ' The text's size is its font size; the text height control edits that.
+                        Me.bTextHeightUD = False
+                        Try
+                            Me.numUDTextHeight.Value = CType(sgo, GraphicObjects.SMTextGraphic).Font.Size
+                        Finally
+                            Me.bTextHeightUD = True
+                        End Try
                         Me.numUDTextHeight.Invalidate()
                     Else
                         Me.btnTextColor.BackColor = sgo.GraphicProperties.TextColor
