@@ -73,7 +73,7 @@ Partial Public Class ctlVerticalTabbedStrip
         Dim asm As System.Reflection.Assembly
         Dim i As Integer
         Dim sAsmName As String
-        Dim fStream As System.IO.Stream
+        Dim fStream As System.IO.Stream = Nothing
 
         Try
 
@@ -268,6 +268,10 @@ Partial Public Class ctlVerticalTabbedStrip
                     mIconSurveyorObjectCategory_16 = New Icon(fStream)
                     Me.btnViewSurveyorObjectsByController.Image = mIconSurveyorObjectCategory_16.ToBitmap
                 End If
+                If fStream IsNot Nothing Then
+                    fStream.Close()
+                    fStream = Nothing
+                End If
             Next
 
 
@@ -276,6 +280,8 @@ Partial Public Class ctlVerticalTabbedStrip
             ' that is still Nothing. Fields for resources later in the array then stay
             ' Nothing.
             mUnexpectedExceptionHandler.HandleException(ex, True)
+        Finally
+            If fStream IsNot Nothing Then fStream.Close()
         End Try
     End Sub
 #End Region
@@ -288,6 +294,19 @@ Partial Public Class ctlVerticalTabbedStrip
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            For Each ico As Icon In New Icon() {mIconControlZone, mIconLocationBoundaryUnLinked,
+                    mIconLocationBoundaryLinked, mIconControllerBoundaryUnLinked, mIconControllerBoundaryLinked,
+                    mIconSubgroupBoundaryUnLinked, mIconSubgroupBoundaryLinked, mIconVIHUnLinked, mIconVIHLinked,
+                    mIconRCVUnLinked, mIconRCVLinked, mIconSprinklerUnLinked, mIconSprinklerLinked,
+                    mIconControllerUnLinked, mIconControllerLinked, mIconBlocKCategory, mIconBlocKLibrary,
+                    mIconNewMapObject, mIconDistributionPipes, mIconPressurizedLateralPipes,
+                    mIconGravityLateralPipes, mIconManagementGroup_16, mIconSurveyorObjectCategory_16,
+                    mIconNewMapObjectUtility, mIconDistributionPipe, mIconPressurizedLateral,
+                    mIconGravityLateral, mIconManagementGroup, mIconSubgroupUnLinked, mIconSubgroupLinked,
+                    mIconStationUnLinked, mIconStationLinked}
+                If ico IsNot Nothing Then ico.Dispose()
+            Next
+            If mCursorObjectLinked IsNot Nothing Then mCursorObjectLinked.Dispose()
         End If
         ' The base call runs in both cases so the base control can release its own resources.
         MyBase.Dispose(disposing)
