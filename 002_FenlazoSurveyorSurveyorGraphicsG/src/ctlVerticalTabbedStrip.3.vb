@@ -340,36 +340,46 @@ Partial Public Class ctlVerticalTabbedStrip
                         ' skips every resource still unscanned.
                         cLayerStateImageList.Add(0, m_Icon)
                     End If
+                    m_IconStream.Close()
                 ElseIf sAST(i) Like "*.layerstateoff.ico" Then
                     m_IconStream = CurrentAssembly.GetManifestResourceStream(sAST(i))
                     m_Icon = New Icon(m_IconStream)
                     If Not m_Icon Is Nothing Then
                         cLayerStateImageList.Add(1, m_Icon)
                     End If
+                    m_IconStream.Close()
                 ElseIf sAST(i) Like "*.ToggleLayerState.ico" Then
                     m_IconStream = CurrentAssembly.GetManifestResourceStream(sAST(i))
                     m_Icon = New Icon(m_IconStream)
                     If Not m_Icon Is Nothing Then
                         btnToggleLayerState.Image = m_Icon.ToBitmap
                     End If
+                    m_IconStream.Close()
+                    m_Icon.Dispose()
                 ElseIf sAST(i) Like "*.layeradd.ico" Then
                     m_IconStream = CurrentAssembly.GetManifestResourceStream(sAST(i))
                     m_Icon = New Icon(m_IconStream)
                     If Not m_Icon Is Nothing Then
                         btnLayerAdd.Image = m_Icon.ToBitmap
                     End If
+                    m_IconStream.Close()
+                    m_Icon.Dispose()
                 ElseIf sAST(i) Like "*.layerdelete.ico" Then
                     m_IconStream = CurrentAssembly.GetManifestResourceStream(sAST(i))
                     m_Icon = New Icon(m_IconStream)
                     If Not m_Icon Is Nothing Then
                         btnLayerDelete.Image = m_Icon.ToBitmap
                     End If
+                    m_IconStream.Close()
+                    m_Icon.Dispose()
                 ElseIf sAST(i) Like "*.layerrename.ico" Then
                     m_IconStream = CurrentAssembly.GetManifestResourceStream(sAST(i))
                     m_Icon = New Icon(m_IconStream)
                     If Not m_Icon Is Nothing Then
                         btnRenameLayer.Image = m_Icon.ToBitmap
                     End If
+                    m_IconStream.Close()
+                    m_Icon.Dispose()
                 End If
             Next
 
