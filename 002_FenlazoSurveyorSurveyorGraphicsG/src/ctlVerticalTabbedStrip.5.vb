@@ -295,7 +295,7 @@ Partial Public Class ctlVerticalTabbedStrip
                                                 ' String.Compare. This two-argument form is
                                                 ' case-sensitive and culture-sensitive, so category
                                                 ' names must match in case.
-                                                If String.Compare(CType(snSub.MapDBObject, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMBlockCategory).Name, CType(o, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMBlockReference).BlockDef.BlockCategory.Name) = 0 Then
+                                                If Not CType(o, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMBlockReference).BlockDef.BlockCategory Is Nothing AndAlso String.Compare(CType(snSub.MapDBObject, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMBlockCategory).Name, CType(o, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMBlockReference).BlockDef.BlockCategory.Name) = 0 Then
                                                     Dim osn As SMExtendedTreeViewNode = New SMExtendedTreeViewNode
                                                     osn.Text = CType(o, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMBlockReference).BlockDef.BlockName
                                                     osn.MapDBObject = o
@@ -369,6 +369,7 @@ Partial Public Class ctlVerticalTabbedStrip
             ' additions.
             Me.mwTVGraphicObjects.EndUpdate()
         Catch ex As Exception
+            Me.mwTVGraphicObjects.EndUpdate()
             mbUnexpectedExceptionHandler.HandleException(ex, True)
             Exit Sub
         End Try
