@@ -337,7 +337,7 @@ Partial Public Class ctlVerticalTabbedStrip
                                 End If
                             Next
 
-                            If bFound Then
+                            If bFound AndAlso Not subGNode Is Nothing Then
                                 ' Replaces the Text and Tag set by CreateStationNode once the
                                 ' controller is known.
                                 cNode.Text = sObj.GetStationName
