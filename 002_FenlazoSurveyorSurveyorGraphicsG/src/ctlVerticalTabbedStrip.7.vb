@@ -130,7 +130,7 @@ Partial Public Class ctlVerticalTabbedStrip
                     node.Text = category.Name
                     node.MapDBObject = category
                     AddGraphicsObjectTreeProperties(node)
-                    If hshGrouped.Contains(node) = False Then hshGrouped.Add(category.Name, node)
+                    If hshGrouped.ContainsKey(category.Name) = False Then hshGrouped.Add(category.Name, node)
                     mSpace.Nodes.Add(node)
                 Next
 
@@ -146,6 +146,8 @@ Partial Public Class ctlVerticalTabbedStrip
                             Dim ndRefs As SMExtendedTreeViewNode
 
                             Dim category As SMBlockCategory = CType(SMGraphicObject, SMBlockReference).BlockDef.BlockCategory
+                            ' A reference whose definition has no category is not filed.
+                            If category Is Nothing Then Continue For
 
                             ' Groups are keyed by category name, so two categories with the same
                             ' name share one group node.
