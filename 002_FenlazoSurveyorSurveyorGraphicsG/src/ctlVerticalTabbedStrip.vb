@@ -132,16 +132,16 @@ Partial Public Class ctlVerticalTabbedStrip
 
     'Add any initialization after the InitializeComponent() call.
     Try
-      SetupViewByOptions()
-      SetupViewByNodesForMapObjects()
-      LoadControlLayerData()
-
-      ' AddHandler is used so that one handler serves all three view buttons. If anything in the
-      ' setup calls above throws, these lines are skipped and the buttons do nothing.
+      ' AddHandler is used so that one handler serves all three view buttons. These lines run
+      ' before the setup calls below, so the buttons stay attached if those calls throw.
       AddHandler btnViewGraphicObjects.Click, AddressOf btnViewButtons_Click
       AddHandler btnViewSurveyorObjectsByMGRP.Click, AddressOf btnViewButtons_Click
       AddHandler btnViewSurveyorObjectsByController.Click, AddressOf btnViewButtons_Click
       AddHandler btnRefresh.Click, AddressOf btnRefresh_Click
+
+      SetupViewByOptions()
+      SetupViewByNodesForMapObjects()
+      LoadControlLayerData()
 
     Catch exc As Exception
       ep.HandleException(exc, True)
@@ -207,6 +207,7 @@ Partial Public Class ctlVerticalTabbedStrip
         Case eUnlinkedViewOptions.BySurveyorCTLRs
           ' Every BeginUpdate must be matched by EndUpdate, or the tree stops repainting.
           mwtvwSurveyorObjects.BeginUpdate()
+          Try
           ' The tree is cleared even when ClientDB is Nothing, so the controller view then shows
           ' an empty tree.
           mwtvwSurveyorObjects.Nodes.Clear()
@@ -220,7 +221,9 @@ Partial Public Class ctlVerticalTabbedStrip
               mwtvwSurveyorObjects.Nodes.AddRange(nca)
             End If
           End If
-          mwtvwSurveyorObjects.EndUpdate()
+          Finally
+            mwtvwSurveyorObjects.EndUpdate()
+          End Try
           mwTVGraphicObjects.Visible = False
           mwtvwSurveyorObjects.Visible = True
         Case eUnlinkedViewOptions.None
@@ -279,6 +282,7 @@ Partial Public Class ctlVerticalTabbedStrip
     Try
       If Database IsNot Nothing Then
         lvwLayers.BeginUpdate()
+        Try
         ' The single column is as wide as the list at load time. It does not follow later resizes.
         lvwLayers.View = View.Details
         lvwLayers.Columns.Clear()
@@ -315,8 +319,10 @@ Partial Public Class ctlVerticalTabbedStrip
           lviNewUser.Tag = lyr
           lvwLayers.Items.Add(lviNewUser)
         Next
+        Finally
+          lvwLayers.EndUpdate()
+        End Try
       End If
-      lvwLayers.EndUpdate()
     Catch exc As Exception
       ep.HandleException(exc, True)
     End Try
