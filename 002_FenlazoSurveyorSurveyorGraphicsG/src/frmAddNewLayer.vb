@@ -21,6 +21,7 @@ Public Class frmAddNewLayer
 		InitializeComponent()
 
 		'Add any initialization after the InitializeComponent() call
+		Me.btnCancel.CausesValidation = False
     End Sub
 
     Private m_db As SMDB
@@ -176,6 +177,12 @@ Public Class frmAddNewLayer
         Catch ex As Exception
             m_UnhandledException.HandleException(ex, True)
         End Try
+    End Sub
+
+    Private Sub frmAddNewLayer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
+            e.Cancel = False
+        End If
     End Sub
 
 	Private Sub frmAddNewLayer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
