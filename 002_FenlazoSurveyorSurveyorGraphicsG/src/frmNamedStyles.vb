@@ -146,15 +146,16 @@ Partial Public Class frmNamedStyles
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         Try
-            ' _blnChanged is set by edits, deletes and renames. Any answer other than Yes,
-            ' Cancel included, closes the form without raising the event.
+            ' _blnChanged is set by edits, deletes and renames. No closes the form without
+            ' raising the event; Cancel leaves the form open.
             If _blnChanged Then
-                If MsgBox("Do you want to save changes?", MsgBoxStyle.YesNoCancel, "Edit Named Styles") = MsgBoxResult.Yes Then
+                Dim oAnswer As MsgBoxResult = MsgBox("Do you want to save changes?", MsgBoxStyle.YesNoCancel, "Edit Named Styles")
+                If oAnswer = MsgBoxResult.Yes Then
                     ' The event carries a fresh Clone of the working copy.
                     _oNamedStyles = _oNamedStyles.Clone
                     RaiseEvent ModifiedNamedStyles(_oNamedStyles)
                     Me.Close()
-                Else
+                ElseIf oAnswer = MsgBoxResult.No Then
                     Me.Close()
                 End If
             Else
@@ -179,6 +180,7 @@ Partial Public Class frmNamedStyles
                     ' Items are matched to working-copy entries by their text. Items tagged
                     ' "Reserved" in InitForm are skipped and reported once after the loop.
                     If oItem.Tag.ToString <> "Reserved" Then
+                        If Not _oNamedStyle Is Nothing AndAlso _oNamedStyle.Name = Trim(oItem.Text) Then _oNamedStyle = Nothing
                         _oNamedStyles.Remove(oItem.Text)
                         oItem.Remove()
                         _blnChanged = True
@@ -287,11 +289,11 @@ Partial Public Class frmNamedStyles
         Try
             If lvNamedStyles.SelectedItems.Count = 1 Then
                 sStyleName = Trim(lvNamedStyles.SelectedItems(0).Text)
-                ' _oNamedStyle comes from Database.NamedStyles, not from the working copy. The
-                ' edit handlers change that object in place and then copy each value to the
-                ' working-copy entry of the same name. A name missing from the database leaves
-                ' _oNamedStyle Nothing, and edits are ignored until another style is chosen.
-                _oNamedStyle = Database.NamedStyles.Item(sStyleName)
+                ' _oNamedStyle comes from the working copy, not from Database.NamedStyles. The
+                ' edit handlers change that working-copy entry in place. A name missing from
+                ' the working copy leaves _oNamedStyle Nothing, and edits are ignored until
+                ' another style is chosen.
+                _oNamedStyle = _oNamedStyles.Item(sStyleName)
                 If _oNamedStyle Is Nothing Then Exit Sub
             Else
                 ' With zero or several items selected, _oNamedStyle keeps the last single
@@ -431,8 +433,8 @@ Partial Public Class frmNamedStyles
             If Not _oNamedStyle Is Nothing AndAlso CtlLayerCombo1.SelectedIndex <> -1 AndAlso Len(CtlLayerCombo1.Text) > 0 Then
                 Dim sSelect As String = Trim(CtlLayerCombo1.Text)
                 ' User layers are tried before system layers, so a user layer sharing a system
-                ' layer's name wins. Layer changes do not set _blnChanged, so on their own
-                ' they do not bring up the save prompt.
+                ' layer's name wins. Layer changes set _blnChanged like the other edits.
+                _blnChanged = True
                 If Database.UserLayers.Contains(sSelect) Then
                     _oNamedStyle.Layer = (Database.UserLayers.Item(sSelect))
                 ElseIf SMDB.SystemLayers.Contains(sSelect) Then
@@ -477,13 +479,12 @@ Partial Public Class frmNamedStyles
     Private Sub btnFillColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFillColor.Click
         Try
 
-            colDialog.ShowDialog()
+            If colDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
             If Not _oNamedStyle Is Nothing Then
                 _blnChanged = True
-                ' ShowDialog's result is not checked, so after Cancel colDialog.Color still
-                ' holds the last colour picked. ColorDialog colours have alpha 255, so this
-                ' also drops any fill transparency while the slider keeps its position.
+                ' ColorDialog colours have alpha 255, so this also drops any fill
+                ' transparency while the slider keeps its position.
                 _oNamedStyle.FillColor = colDialog.Color
                 btnFillColor.BackColor = colDialog.Color
                 If Not _oNamedStyles.Contains(_oNamedStyle.Name) Then
@@ -502,7 +503,7 @@ Partial Public Class frmNamedStyles
     Private Sub btnLineColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLineColor.Click
         Try
 
-            colDialog.ShowDialog()
+            If colDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
             If Not _oNamedStyle Is Nothing Then
                 _blnChanged = True
@@ -524,10 +525,11 @@ Partial Public Class frmNamedStyles
 
     Private Sub btnTextColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTextColor.Click
         Try
+            If colDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+
             If Not _oNamedStyle Is Nothing Then
                 _blnChanged = True
-                ' No dialog opens here; the text colour becomes whatever colDialog last
-                ' returned for fill or line.
+                ' The text colour becomes the colour picked in the dialog.
                 _oNamedStyle.TextColor = colDialog.Color
                 btnTextColor.BackColor = colDialog.Color
                 If Not _oNamedStyles.Contains(_oNamedStyle.Name) Then
