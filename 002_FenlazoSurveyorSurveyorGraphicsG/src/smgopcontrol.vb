@@ -228,6 +228,7 @@ Public Class smgopcontrol
             m_frmAddNewLayer.ClientDB = ClientDB
             m_frmAddNewLayer.ShowDialog()
             Me.m_LMGR.RefreshLayers(Me)
+            m_frmAddNewLayer.Dispose()
         Catch ex As Exception
             Me.ExHandler.HandleException(ex, True)
         End Try
@@ -832,6 +833,11 @@ Public Class smgopcontrol
 
     Public Sub LinkToMapSurfaceControl(ByRef smapctrl As MapSurface)
         Try
+            If Not m_SMapControl Is Nothing Then
+                RemoveHandler m_SMapControl.ModifiedViews, AddressOf Me.ModifiedViews_Handler
+                RemoveHandler m_SMapControl.SelectionChanged, AddressOf Me.SelectionChangedHandler
+                RemoveHandler m_SMapControl.MapLoaded, AddressOf Me.MapLoadedHandler
+            End If
             ' Setting the property also reloads the layer combo and rebuilds the named-views
             ' menu from the surface's database.
             Me.CurrentSMapSurface = smapctrl
@@ -939,10 +945,11 @@ Public Class smgopcontrol
                     ' OpenOrCreate creates an empty SMap.ini in the common application data
                     ' folder when none exists. An empty file gives no entries, so the map
                     ' scale stays as loaded.
-                    Dim stream As System.IO.Stream = System.IO.File.Open(iniPath, IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
+                    Dim stream As System.IO.Stream = System.IO.File.Open(iniPath, IO.FileMode.OpenOrCreate, System.IO.FileAccess.Read)
                     Dim streamreader As System.IO.StreamReader = New IO.StreamReader(stream)
                     m_Site = New SMIniEntries
                     SMDeclarations.PopulateIniDictionary(streamreader, m_Site)
+                    streamreader.Close()
                     If m_Site.Count > 0 Then
                         Try
                             ' The scale is read from the "MapScale" key of the "MapScale"
@@ -1445,6 +1452,8 @@ Public Class smgopcontrol
                     ' next go on it.
                     If (l.LayerType = eLayerType.System Or l.Equals(SMDB.SystemLayers.Item(SMDeclarations.SYSTEM_LAYERNAME_ZERO))) Then
                         Me.CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.Layer = Me.CurrentSMapSurface.ActiveSite.Database.SetActiveLayer(Me.cboLayers.Text)
+                    Else
+                        Me.CurrentSMapSurface.ActiveSite.Database.SetActiveLayer(l.Name)
                     End If
 
                     If (l.LayerOn()) Then
@@ -1831,11 +1840,11 @@ Public Class smgopcontrol
                             End If
                         End If
                     Next
-                    ' In EditMode a selected shape hides the panel and the add-path button. In
+                    ' In EditMode a selected shape shows the panel and hides the add-path button. In
                     ' other modes their visibility is left as it was.
                     If MapEditModeMGR.LastPublishedEditMode = eMapHostApplicationMode.EditMode Then
                         Me.m_btnAddGraphicsPath.Visible = False
-                        Me.panCustom.Visible = False
+                        Me.panCustom.Visible = True
                     End If
                 Else
                     ' Any other single object, and any selection of zero or several objects,
