@@ -232,8 +232,8 @@ Public Class UnexpectedExceptionHandler
 
                 Try
                     If Len(strVersion) > 0 Then
-                        ' Here only 2.4.x builds log next to the executable.
-                        If strVersion Like "2.4.*" Then
+                        ' Here 2.4.x and 2.2.x builds log next to the executable.
+                        If strVersion Like "2.4.*" Or strVersion Like "2.2.*" Then
                             g_ExceptionLogFileName = Application.StartupPath + "\UnexpectedException.log"
                         Else
                             g_ExceptionLogFileName = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\GarviNia\IMMS\UnexpectedException.log"
