@@ -340,6 +340,7 @@ Public Module GlobalUtility
                     swSpecial.Close()
                 End Using
             End If
+            WriteToETLog = True
 
 
         Catch ex As Exception
