@@ -438,7 +438,7 @@ Partial Public Class ACCCommServer
                     If FT.Flow Is Nothing Then
                         ReDim FT.Flow(TempStationCount - 1)
                     Else
-                        ReDim Preserve FT.Flow(FT.Flow.Length + TempStationCount)
+                        ReDim Preserve FT.Flow(FT.Flow.Length + TempStationCount - 1)
                     End If
 
                     For i As Integer = 0 To TempStationCount - 1
@@ -534,7 +534,7 @@ Partial Public Class ACCCommServer
                         If FDP.FlowPoints Is Nothing Then
                             ReDim FDP.FlowPoints(TempStationCount - 1)
                         Else
-                            ReDim Preserve FDP.FlowPoints(FDP.FlowPoints.Length + TempStationCount)
+                            ReDim Preserve FDP.FlowPoints(FDP.FlowPoints.Length + TempStationCount - 1)
                         End If
 
                         For LoopCount = 0 To TempStationCount - 1
@@ -578,7 +578,7 @@ Partial Public Class ACCCommServer
                     If AlarmEL Is Nothing Then
                         ReDim AlarmEL(TempStationCount - 1)
                     Else
-                        ReDim Preserve AlarmEL(AlarmEL.Length + TempStationCount)
+                        ReDim Preserve AlarmEL(AlarmEL.Length + TempStationCount - 1)
                     End If
 
                     ' Records are 14 bytes long and start at offset 10, so record i starts at
@@ -603,7 +603,8 @@ Partial Public Class ACCCommServer
                             ' Bits 10 to 14 of the mode word hold the SSG number, read only
                             ' for these three event types when StationNo is 98 or less.
                             ' Example: a mode word of 3077 (&H0C05) gives SSG 3 and program 5.
-                            AlarmEL(ArrayPos).ModeID = CType((TempModeID And 1008) / 31, AccCoreFramework.enumModeID)  'A*16
+                            ' The mode sits in bits 5 to 9, above the program's five bits.
+                            AlarmEL(ArrayPos).ModeID = CType((TempModeID And 1008) \ 32, AccCoreFramework.enumModeID)  'A*32
 
                             AlarmEL(ArrayPos).SSGNo = -1
 
