@@ -74,7 +74,7 @@ GetMoreData:
                 ReDim StationEL(intNumOfEvents - 1)
             Else
                 ' We will extend this array to include the new data
-                ReDim Preserve StationEL(StationEL.Length + intNumOfEvents)
+                ReDim Preserve StationEL(StationEL.Length + intNumOfEvents - 1)
             End If
 
             ' Byte 9 holds the record count, and records start at byte 10, 14 bytes apart. Record
@@ -88,6 +88,7 @@ GetMoreData:
                 Dim intRecordIndex As Integer = intRecordNum - 1
                 ' If any field is not valid, this flag will be set to false
                 StationEL(intRecordIndex).IsValid = True
+                strMarkFields.Clear()
 
                 Try
                     ' TranslateDateForLogs catches its own errors and returns 1 Jan 2001, plus the
@@ -155,7 +156,7 @@ GetMoreData:
                 End Try
 
                 Try
-                    StationEL(intRecordIndex).ModeID = CType(CInt((EventID And &H3F0) / 31), enumModeID)
+                    StationEL(intRecordIndex).ModeID = CType(CInt((EventID And &H3F0) \ 32), enumModeID)
                 Catch ex As Exception
                     StationEL(intRecordIndex).IsValid = False
                     InvalidLogFields = InvalidLogFields Or InvalidStationLogFields.InvalidModeID
@@ -257,7 +258,7 @@ GetMoreData:
                 ReDim SystemEL(intNumOfEvents - 1)
             Else
                 ' We will extend this array to include the new data
-                ReDim Preserve SystemEL(SystemEL.Length + intNumOfEvents)
+                ReDim Preserve SystemEL(SystemEL.Length + intNumOfEvents - 1)
             End If
 
             intPosition = 10    ' Start here
@@ -463,7 +464,7 @@ GetMoreData:
     End Sub
 
     Public Function ClosePort() As Boolean
-        ACore.ClosePort()
+        Return ACore.ClosePort()
     End Function
 
 #Region "Event Wiring"
