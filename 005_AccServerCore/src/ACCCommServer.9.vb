@@ -179,7 +179,7 @@ Partial Public Class ACCCommServer
                     SSSR.Temp75MinRaw = Buffer(13)
                     SSSR.Solar75minRaw = Buffer(14)
                     SSSR.TempLastRaw = Buffer(15)
-                    SSSR.SolarLastRaw = ACore.TwoBytesToInt(Buffer, 16)
+                    SSSR.SolarLastRaw = Buffer(16)
                     SSSR.Temp1HrCalc = Buffer(17)
                     SSSR.Solar1HrCalc = ACore.TwoBytesToInt(Buffer, 18)
                     SSSR.Temp75MinCalc = Buffer(20)
@@ -317,7 +317,7 @@ Partial Public Class ACCCommServer
                         ' When ETDD already holds data, the new records are appended, starting at
                         ' the index equal to the old length.
                         PointArx = ETDD.Length + 1
-                        ReDim Preserve ETDD(ETDD.Length + Counter)
+                        ReDim Preserve ETDD(ETDD.Length + Counter - 1)
                     End If
 
                     For i = 0 To Counter - 1
