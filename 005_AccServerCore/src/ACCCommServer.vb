@@ -343,12 +343,12 @@ Partial Public Class ACCCommServer
             If File.Exists(SettingsFileName) Then
                 Using fs As New FileStream(SettingsFileName, FileMode.Open, FileAccess.Read)
                     Try
-                        ' If the settings file cannot be deserialized, the error is swallowed and
+                        ' If the settings file cannot be deserialized, the error is reported and
                         ' CustomModemInitValue keeps its previous value.
                         m_ACCSettings = CType(m_xmlSerializer.Deserialize(fs), GlobalUtility.ACCSettings)
                         ACore.CustomModemInitValue = m_ACCSettings.ModemInitialization
                     Catch ex As Exception
-
+                        exHandler.HandleException(ex, True)
                     End Try
                     fs.Close()
                 End Using
