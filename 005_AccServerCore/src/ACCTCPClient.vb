@@ -216,6 +216,7 @@ Public Class ACCTCPClient
         Dim se As SocketException
         Dim x As Exception
         Try
+            If _socket IsNot Nothing Then _socket.Close()
             _socket = New TcpClient()
             Try
                 _socket.Connect(ip, port)
@@ -307,6 +308,7 @@ Public Class ACCTCPClient
                 End If
 
                 ' Reached when the proxy connect fails or CustomCommand returns False.
+                disConnect()
                 RaiseEvent TCPconnectionUnexpectedlyClosed()
                 Return False
 
@@ -314,6 +316,7 @@ Public Class ACCTCPClient
 
         Catch ex As Exception
             exHandler.HandleException(ex, True)
+            disConnect()
             Return False
         End Try
 
