@@ -86,16 +86,16 @@ Partial Public Class AccCore
             End If
 
             If TCPbufferBytes.Length > 0 Then
-                ' This counts every byte of the accumulated buffer, including bytes kept from
-                ' earlier calls.
+                ' The hex text covers every byte of the accumulated buffer, including bytes kept
+                ' from earlier calls; only the newly received bytes are counted.
                 For Each t As Byte In TCPbufferBytes
                     If Hex(t).ToString.Length < 2 Then
                         sHexMsg &= "0" & Hex(t) & " "
                     Else
                         sHexMsg &= Hex(t) & " "
                     End If
-                    NUMbytesPROCESSED += 1
                 Next
+                NUMbytesPROCESSED += bytes.Length
             End If
             Dim sBytes As String = "TCP Data Received ACCCore (" & System.DateTime.Now.ToShortTimeString + " + " + System.DateTime.Now.Second.ToString + "." + System.DateTime.Now.Millisecond.ToString + " s): "
 
@@ -528,6 +528,7 @@ Partial Public Class AccCore
                         SetCommError(CommErrors.InvalidCRC)
                         RaiseEvent StopContinuous()
 
+                        NeedCompleteClearOutOfMsg = True
                         CleanUpAccCoreVars()
                         Return False
                     End If
@@ -537,6 +538,7 @@ Partial Public Class AccCore
                         GetLastCommError()
                         RaiseEvent Message("ERR: Command Response Error:  " & LastCommError.ToString)
 
+                        NeedOneClearOutOfMsg = True
                         Return False
                     End If
                     'check if this msg is hearbeat , else parse normally (back out)
@@ -556,9 +558,9 @@ Partial Public Class AccCore
                         Dim RcvdStations As structActiveStations
                         Dim idAddressID2 As Integer
                         DecodeActiveStations(bytesIn, RcvdStations)
-                        ' The station address is read from offset 1 here, while the ACC parser
-                        ' reads it from offset 3.
-                        idAddressID2 = TwoBytesToInt(bytesIn, 1)
+                        ' The station address is the two bytes after the FCB, high byte first in
+                        ' packed BCD, as AddINTRO writes it for mixed VSX.
+                        idAddressID2 = doBCD2Dec(bytesIn(2) * 256 + bytesIn(3))
 
                         If dataFCB = &HC1 Then
                             RaiseEvent ReportStations(RcvdStations, idAddressID2, False)
@@ -738,10 +740,12 @@ Partial Public Class AccCore
             If SerialCommandPending Or IncomingMessageCompleted Then
                 Return
             End If
+            Dim lockTaken As Boolean = False
             Try
                 ' When the lock is held elsewhere the read is skipped, but parsing below still
                 ' runs outside the lock.
-                If Monitor.TryEnter(SerialLock) Then
+                lockTaken = Monitor.TryEnter(SerialLock)
+                If lockTaken Then
                     If ReceiveBytesFromPorts() = False Then
                         ' A receive-buffer overflow ends the handler before any parsing.
                         If CommunicationError = CommErrors.ReceiveBufferOverflow Then
@@ -753,7 +757,9 @@ Partial Public Class AccCore
                 ex = innerEx
                 SerialExceptionHandler.HandleException(ex, True)
             Finally
-                Monitor.Exit(SerialLock)
+                If lockTaken Then
+                    Monitor.Exit(SerialLock)
+                End If
             End Try
             If Not SerialCommandPending Then
                 If IsMixedVSX = False Then
@@ -764,13 +770,14 @@ Partial Public Class AccCore
                     HandleParsedSerialMessage()
                 End If
             End If
-            ' Only AccessToPortDenied is reported to listeners. The outer Catch swallows every
-            ' other exception from this handler.
+            ' Only AccessToPortDenied is reported to listeners. The outer Catch passes every
+            ' other exception from this handler to the serial exception handler.
             Select Case CommunicationError
                 Case CommErrors.AccessToPortDenied
                     RaiseEvent PostPortProblemMSG(Me, CommunicationError)
             End Select
         Catch ex As Exception
+            SerialExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
