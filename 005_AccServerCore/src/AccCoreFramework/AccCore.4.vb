@@ -138,6 +138,7 @@ Partial Public Class AccCore
                     If (mintParsingIteration <= ITERATIONS) And (mblnGotStartByte = True) Then
                         ReDim Preserve ReceiveRaw(ReceiveCount - 1)  ' truncate serial port input buffer
                         RaiseEvent MessageReceived(ReceiveRaw, False)
+                        ReDim Preserve ReceiveRaw(4000)
                         delay_ms(75, True)
 
                         If LoopBackDeviceDetected = True Then Return False
@@ -164,6 +165,7 @@ Partial Public Class AccCore
                     ElseIf mLastCommError > 200 Then
                         ReDim Preserve ReceiveRaw(ReceiveCount - 1)
                         RaiseEvent MessageReceived(ReceiveRaw, False)
+                        ReDim Preserve ReceiveRaw(4000)
                         RaiseEvent Message("Comm Error: " & mLastCommError.ToString)
 
                         ' repetitive, re-request until the request times out or until we get a good response.
@@ -182,16 +184,18 @@ Partial Public Class AccCore
 
                     ' Attempt to receive bytes.
                     Dim blnSuccess As Boolean = False
+                    Dim blnLockTaken As Boolean = False
                     Try
                         ' If another thread holds MyLock, nothing is read this pass and blnSuccess
                         ' stays False.
                         If Monitor.TryEnter(MyLock) = True Then
+                            blnLockTaken = True
                             blnSuccess = ReceiveBytesFromPorts()
                         End If
                     Catch ex As Exception
                         TestExHandler.HandleException(ex, True)
                     Finally
-                        Monitor.Exit(MyLock)
+                        If blnLockTaken Then Monitor.Exit(MyLock)
                     End Try
 
                     If blnSuccess = True Then
