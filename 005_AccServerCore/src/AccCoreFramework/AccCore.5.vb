@@ -40,7 +40,7 @@ Partial Public Class AccCore
             StartIdx = -1
             VSXStart = -1
             VSXLen = -1
-            SyncLock ReceiveBuffer.SyncRoot
+            SyncLock ReceiveBufferLock
                 ' This trims the array to the bytes actually received, so every later Length test
                 ' measures real data. A ReceiveCount of 0 gives an empty array.
                 ReDim Preserve ReceiveBuffer(ReceiveCount - 1)
@@ -125,8 +125,10 @@ Partial Public Class AccCore
                         End If
                         ' The last byte is the checksum itself, so it is left out of the sum it is
                         ' compared against.
-                        Checksum = CalcChecksum(ReceiveBuffer, True)
-                        If Checksum = ReceiveBuffer(ReceiveBuffer.Length - 1) Then
+                        Dim MsgBytes(MsgLen + 5) As Byte
+                        Array.Copy(ReceiveBuffer, MsgBytes, MsgBytes.Length)
+                        Checksum = CalcChecksum(MsgBytes, True)
+                        If Checksum = MsgBytes(MsgBytes.Length - 1) Then
                             RaiseEvent Message("Response received w/ good checksum")
                         Else
                             RaiseEvent Message("ERR: Response Received with Incorrect checksum")
@@ -166,7 +168,7 @@ Partial Public Class AccCore
                         If ReceiveBuffer(5) = 114 Then
                             Stations = New structActiveStations()
                             DecodeActiveStations(ReceiveBuffer, Stations)
-                            StationsAddress = TwoBytesToInt(ReceiveBuffer, 1)
+                            StationsAddress = doBCD2Dec(ReceiveBuffer(2) * 256 + ReceiveBuffer(3))
                             If FCB = 193 Then
                                 RaiseEvent ReportStations(Stations, StationsAddress, False)
                             Else
@@ -210,7 +212,8 @@ Partial Public Class AccCore
             ' CByte throws OverflowException for a count above 255, and the catch below handles
             ' it.
             ASTA.StationCount = CByte(TwoBytesToInt(ibuf, 23))
-            ' This gives 12 slots, indexes 0 to 11, filled in ascending station order.
+            ' This starts with 12 slots, indexes 0 to 11, grows as needed, and is filled in
+            ' ascending station order.
             ReDim ASTA.ActiveStations(11)
 
             For i = 0 To 12 Step 1
@@ -220,6 +223,7 @@ Partial Public Class AccCore
                     ' 2 of byte 25 is station 3, and bit 0 of byte 26 is station 9. Bits past
                     ' StationCount are ignored.
                     If i * 8 + Stationbit + 1 <= ASTA.StationCount AndAlso (ibuf(i + 8 + 17) And BitVal) = BitVal Then
+                        If StationcountCTR > ASTA.ActiveStations.GetUpperBound(0) Then ReDim Preserve ASTA.ActiveStations(StationcountCTR)
                         ASTA.ActiveStations(StationcountCTR) = (i * 8) + Stationbit + 1
                         StationcountCTR += 1
                     End If
@@ -239,7 +243,7 @@ Partial Public Class AccCore
             Application.DoEvents()
             ReceiveTimer.Enabled = False
             ReceiveTimerFiring = False
-            SyncLock ReceiveBuffer.SyncRoot
+            SyncLock ReceiveBufferLock
                 ReDim ReceiveBuffer(4000)
             End SyncLock
             ReceiveCount = 0
@@ -266,7 +270,7 @@ Partial Public Class AccCore
             ClearComDriverBuffers()
             bufferCtr = 0
             ReceiveMessageFlag = False
-            SyncLock ReceiveBuffer.SyncRoot
+            SyncLock ReceiveBufferLock
                 ReDim ReceiveBuffer(4000)
             End SyncLock
             SetCommError(CommErrors.NoError)
@@ -289,7 +293,7 @@ Partial Public Class AccCore
             ReceiveTimerFiring = False
             SendTimeoutCtr = 0
             CommCancelPending = False
-            SyncLock ReceiveBuffer.SyncRoot
+            SyncLock ReceiveBufferLock
                 ReDim ReceiveBuffer(4000)
             End SyncLock
             SetCommError(CommErrors.NoError)
@@ -723,6 +727,7 @@ Partial Public Class AccCore
 #Region " Class Variable Definitions "
 
     Private ReceiveBuffer() As Byte
+    Private ReadOnly ReceiveBufferLock As New Object()
     Private ORIGreceiveBuffer() As Byte     'Copy of the received data before the leading bytes are stripped
     Private bufferCtr As Integer
     Private UnhandledException As UnexpectedExceptionHandler
