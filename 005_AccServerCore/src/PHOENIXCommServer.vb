@@ -504,11 +504,10 @@ Public Class PHOENIXCommServer
                 For j = 0 To Snd(2) - 1 '13 stations max in 56 bytes packet
                     i = index - Snd(2) + j  ' i=-(13 - j) + index - 0 (for first packet)
                     'Event No.
-                    ACore.IntToTwoBytes(IIf(RT(i).IsBlock, RT(i).EventNumber + 1000, RT(i).EventNumber)). _
+                    ' A delay goes out as SET_OFF in the event number; a block adds 1000.
+                    ACore.IntToTwoBytes(IIf(RT(i).IsDelay, SET_OFF, IIf(RT(i).IsBlock, RT(i).EventNumber + 1000, RT(i).EventNumber))). _
                     CopyTo(Snd, 4 + (4 * j))
                     'Runtime
-                    ACore.IntToTwoBytes(IIf(RT(i).IsDelay, SET_OFF, RT(i).EventNumber)). _
-                    CopyTo(Snd, 4 + (4 * j))
                     ' The runtime is written into the second two bytes of the 4-byte record at 6 +
                     ' 4j.
                     ACore.IntToTwoBytes(RT(i).Runtime).CopyTo(Snd, 6 + (4 * j))
@@ -844,8 +843,8 @@ Public Class PHOENIXCommServer
         Dim Str As String
         Dim boxtype As Boolean
         'Set program no to access.
-        Snd(0) = PN.ProgNo
-        ' The request carries PN.ProgNo; it is overwritten afterwards by reply byte 8.
+        Snd(0) = progNo
+        ' The request carries progNo; PN.ProgNo is overwritten afterwards by reply byte 8.
         Try
             boxtype = DeviceType(CAddress)
             If ACore.SendMessage(CMcmdPHXData, CAddress, boxtype, 2, Snd, Reply, phxStatus, True, _
@@ -916,16 +915,16 @@ Public Class PHOENIXCommServer
                             BP.Blk(BlockPos).BlockID = Reply(pos) 'ReportBlockNo
                             Dim tName As String = unicodeConverter.GetString(Reply, pos + 1, 24)
                             BP.Blk(BlockPos).Name = Left(tName, 12) 'ReportBlockName
-                            BP.Blk(BlockPos).Station1 = BytesToWord(Reply, pos + 26)
-                            BP.Blk(BlockPos).Station2 = BytesToWord(Reply, pos + 28)
-                            BP.Blk(BlockPos).Station3 = BytesToWord(Reply, pos + 30)
-                            BP.Blk(BlockPos).Station4 = BytesToWord(Reply, pos + 32)
-                            BP.Blk(BlockPos).Station5 = BytesToWord(Reply, pos + 34)
-                            BP.Blk(BlockPos).Station6 = BytesToWord(Reply, pos + 36)
-                            BP.Blk(BlockPos).Station7 = BytesToWord(Reply, pos + 38)
-                            BP.Blk(BlockPos).Station8 = BytesToWord(Reply, pos + 40)
-                            BP.Blk(BlockPos).Station9 = BytesToWord(Reply, pos + 42)
-                            BP.Blk(BlockPos).Station10 = BytesToWord(Reply, pos + 44)
+                            BP.Blk(BlockPos).Station1 = BytesToWord(Reply, pos + 25)
+                            BP.Blk(BlockPos).Station2 = BytesToWord(Reply, pos + 27)
+                            BP.Blk(BlockPos).Station3 = BytesToWord(Reply, pos + 29)
+                            BP.Blk(BlockPos).Station4 = BytesToWord(Reply, pos + 31)
+                            BP.Blk(BlockPos).Station5 = BytesToWord(Reply, pos + 33)
+                            BP.Blk(BlockPos).Station6 = BytesToWord(Reply, pos + 35)
+                            BP.Blk(BlockPos).Station7 = BytesToWord(Reply, pos + 37)
+                            BP.Blk(BlockPos).Station8 = BytesToWord(Reply, pos + 39)
+                            BP.Blk(BlockPos).Station9 = BytesToWord(Reply, pos + 41)
+                            BP.Blk(BlockPos).Station10 = BytesToWord(Reply, pos + 43)
                             ' Returns as soon as BP.Count blocks have been read, even if the reply
                             ' holds more.
                             Loop1 = Loop1 + 1
@@ -1607,10 +1606,10 @@ Public Class PHOENIXCommServer
                     End If
 
                     pos = 10
-                    ' markedFields is cleared once per batch, not per record.
-                    markedFields.Clear()
+                    ' markedFields is cleared once per record.
                     For i = 0 To NumOfRecords - 1
                         p = m - 1
+                        markedFields.Clear()
 
                         SL(p).IsValid = True
                         ' Each field is parsed in its own Try. A bad field marks the record
@@ -1676,7 +1675,7 @@ Public Class PHOENIXCommServer
                         End Try
 
                         Try
-                            SL(p).ModeID = ((addonInfo And &H3F0) / 31)
+                            SL(p).ModeID = ((addonInfo And &H3F0) \ 32)
                         Catch ex As Exception
                             SL(p).IsValid = False
                             invalidFields = invalidFields Or InvalidStationLogFields.InvalidModeID
@@ -1777,7 +1776,7 @@ Public Class PHOENIXCommServer
                             ' value with no +1.
                             AL(p).ProgramNo = addonInfo And &H1F    'program number
 
-                            AL(p).ModeID = ((addonInfo And &H3F0) / 31) '2^4 ... MODE ID
+                            AL(p).ModeID = ((addonInfo And &H3F0) \ 32) '2^5 ... MODE ID
                             AL(p).BlockNo = -1
                             Select Case AL(p).Description
                                 Case enumAlarmEventLog.RTCFault
