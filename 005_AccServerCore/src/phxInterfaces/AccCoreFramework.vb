@@ -130,7 +130,11 @@ Namespace AccCoreFramework
 		''' 32 bits wide and wraps to zero about every 49.7 days (2^32 ms), so a later reading can
 		''' be smaller than an earlier one.
 		''' </summary>
-		Public Declare Function timeGetTime Lib "WINMM.DLL" () As Long
+		Public Function timeGetTime() As Long
+			Return CLng(timeGetTimeNative()) And &HFFFFFFFFL
+		End Function
+
+		Private Declare Function timeGetTimeNative Lib "WINMM.DLL" Alias "timeGetTime" () As Integer
 	End Module
 
 #Region " phoenixEnums"
