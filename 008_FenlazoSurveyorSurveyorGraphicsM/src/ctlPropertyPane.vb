@@ -28,9 +28,9 @@ Public Class ctlPropertyPane
             Dim grfx As Graphics = ctltarget.CreateGraphics
             Dim szF As SizeF = grfx.MeasureString(stMeasure, ctltarget.Font)
             grfx.Dispose()
-            ' Narrow results are replaced by a fixed size rather than the measured one.
+            ' Narrow results get a fixed width but keep the measured height.
             If szF.Width < 10 Then
-                Return New SizeF(20, 150)
+                Return New SizeF(20, szF.Height)
             Else
                 Return szF
             End If
@@ -140,6 +140,7 @@ Public Class ctlPropertyPane
     ''' docking.
     ''' </summary>
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         Try
             Dim wd As Integer = Me.Width
             Prop1.Width = CType(wd * 0.45, Integer)
