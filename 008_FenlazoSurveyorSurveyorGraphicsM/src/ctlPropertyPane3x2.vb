@@ -176,6 +176,7 @@ Public Class ctlPropertyPane3x2
     End Property
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         Try
             ' Row1 takes half the height less one pixel, so a height of 72 gives 35. Row2 is
             ' docked Fill and takes what is left after the 3-pixel splitter (34 for 72).
