@@ -476,7 +476,7 @@ Public Class ETCalc
             inchLost = CSng(mintPrintMinutes * Sprinkler_Precip_Rate() * Sprinkler_Efficiency() / (60 * Crop_Factor()))
 
             ' Apply the delivered amount to the deficit
-            WaterDeficit = WaterDeficit + inchLost
+            WaterDeficit = WaterDeficit - inchLost
 
         End Set
     End Property
@@ -573,10 +573,10 @@ Public Class ETCalc
             ' Capture the capacity percentage from the water deficit
             mstrCapacityPercentage = Format(((Total_Available_Water() - WaterDeficit) / Total_Available_Water()), " ##%")
 
-            ' Inches become minutes as 60 * deficit * Kc / (PR * efficiency), and the inner
-            ' CInt rounds the numerator before dividing. Example: deficit 0.5, Kc 0.5375,
-            ' rotor (0.5, 0.9): 16.125 rounds to 16, and 16 / 0.45 = 35.6, so 36 minutes.
-            Return CInt(CInt(60 * WaterDeficit * Crop_Factor()) / (Sprinkler_Precip_Rate() * Sprinkler_Efficiency()))
+            ' Inches become minutes as 60 * deficit * Kc / (PR * efficiency), and the
+            ' result is rounded once after dividing. Example: deficit 0.5, Kc 0.5375,
+            ' rotor (0.5, 0.9): 16.125 / 0.45 = 35.8, so 36 minutes.
+            Return CInt((60 * WaterDeficit * Crop_Factor()) / (Sprinkler_Precip_Rate() * Sprinkler_Efficiency()))
 
         Catch ex As Exception
             udtHandleException.HandleException(ex, True)
