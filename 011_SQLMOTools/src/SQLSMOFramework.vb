@@ -51,10 +51,13 @@ Public Class SQLSMOFramework
                 Return False
             End If
 
-            ' Wait=True blocks until NET.EXE exits, so a later retry sees the service state after
+            ' WaitForExit blocks until NET.EXE exits, so a later retry sees the service state after
             ' the start attempt.
-            hex = Shell("NET.EXE START " & Chr(34) & "SQL Server (" & SQLInstance & ")" & Chr(34), AppWinStyle.NormalFocus, True)
-            If hex >= 0 Then
+            Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start("NET.EXE", "START " & Chr(34) & "SQL Server (" & SQLInstance & ")" & Chr(34))
+                p.WaitForExit()
+                hex = p.ExitCode
+            End Using
+            If hex = 0 Then
                 Return True
             Else
                 Return False
@@ -397,7 +400,7 @@ Public Class SQLSMOFramework
                     ' The database to detach is named after the backup's data file. For example, a
                     ' PhysicalName of C:\Data\Sales.mdf detaches "Sales", and the same name is
                     ' reattached below.
-                    Me.DetachDB(System.IO.Path.GetFileNameWithoutExtension(dbFile), True)
+                    Dim detached As Boolean = Me.DetachDB(System.IO.Path.GetFileNameWithoutExtension(dbFile), True)
                     Dim targ As String
                     Dim targL As String
 
@@ -416,7 +419,13 @@ Public Class SQLSMOFramework
                     ' Replaces the shared ActiveServer, so ServerRef returns the new object after
                     ' this call.
                     ActiveServer = New Server(srvconn)
-                    ActiveServer.Databases("master").ExecuteNonQuery(restTSQL)
+                    Dim restored As Boolean = False
+                    Try
+                        ActiveServer.Databases("master").ExecuteNonQuery(restTSQL)
+                        restored = True
+                    Catch rEx As Exception
+                        PctHdl.HandleException(rEx, True)
+                    End Try
                     ' The source is reattached from the files the backup lists, where it was
                     ' detached from.
                     Dim file As StringCollection = New StringCollection()
@@ -425,9 +434,11 @@ Public Class SQLSMOFramework
                     'add the log file 
                     file.Add(logFile)
                     'reattach the db to the server 
-                    Me.AttachDB(System.IO.Path.GetFileNameWithoutExtension(dbFile), file)
+                    If (restored OrElse detached) Then
+                        Me.AttachDB(System.IO.Path.GetFileNameWithoutExtension(dbFile), file)
+                    End If
 
-                    Return True
+                    Return restored
 
                 Catch ex As Exception
                     PctHdl.HandleException(ex, True)
@@ -660,9 +671,8 @@ Public Class SQLSMOFramework
                 "LOG ON (NAME = " & QuoteIdentifier(targDB & "_Log") & ", FILENAME = '" & blogPath & "SIZE = 1280KB, MAXSIZE = 2048GB, FILEGROWTH = 10%) COLLATE " & _
                 GetCollation(Thread.CurrentThread.CurrentCulture.ToString)
                 ActiveServer.Databases("master").ExecuteNonQuery(crTblSQL)
-                ' True is returned once CREATE DATABASE has run, whatever the restore returns.
-                Me.RestoreDatabaseTSQL(bakToRestore, targDB)
-                Return True
+                ' Once CREATE DATABASE has run, the result of the restore is returned.
+                Return Me.RestoreDatabaseTSQL(bakToRestore, targDB)
             End If
         Catch ex As Exception
             PctHdl.HandleException(ex, True)
@@ -719,6 +729,7 @@ Public Class SQLSMOFramework
                 backup.SqlBackup(ActiveServer)
             Catch ex As Exception
                 PctHdl.HandleException(ex, True)
+                Return False
             Finally
                 ' The device is removed even after a failed backup; errors here are ignored.
                 Try
@@ -729,8 +740,8 @@ Public Class SQLSMOFramework
 
             End Try
 
-            ' Backup errors are handled by the inner Catch, so True is returned once the backup
-            ' has been attempted.
+            ' Backup errors are handled by the inner Catch, which returns False, so True is
+            ' returned only once the backup has completed.
             Return True
         Catch ex As Exception
             PctHdl.HandleException(ex, True)
