@@ -201,7 +201,7 @@ Public MustInherit Class BasicTask
                             Dim thisYear As Short = CType(CType(dtIn, Date).Year, Short)
                             Dim taskYear As Short = CType(dtNow.Year, Short)
                             If Me.m_intervalValue > 0 Then
-                                If ((taskYear) - (thisYear)) Mod Me.m_intervalValue = 0 Then
+                                If ((taskYear) - (thisYear)) Mod Me.m_intervalValue = 0 AndAlso dtNow.Month = CType(dtIn, Date).Month AndAlso dtNow.Day = CType(dtIn, Date).Day Then
                                     Return True
                                 Else
                                     Return False
