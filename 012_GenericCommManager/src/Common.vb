@@ -102,7 +102,7 @@ Public Module mdlShared
             sf.DefaultExt = "xls"
             sf.InitialDirectory = initialFolder
             sf.Filter = "Excel files (*.xls)|*.xls"
-            initialFolder = initialFolder & fileName
+            initialFolder = initialFolder & "\" & fileName
             sf.FileName = initialFolder
             Select Case sf.ShowDialog()
                 ' Yes is accepted alongside OK as a confirming result.
