@@ -98,8 +98,8 @@ Public Class CommunicationManager
             ' SynchronizingObject must be set before this runs.
             _TaskMGR = New TaskManager(SynchronizingObject)
             _TaskMGR.SyncIntervalFactor = sysObj.SyncIntervalFactor
-            InitializeSystemTasks(_TaskMGR)
             SystemObject = sysObj
+            InitializeSystemTasks(_TaskMGR)
             SystemObject.ComMGR.TaskMGR = _TaskMGR
         Catch ex As Exception
             _ex.HandleException(ex, True)
@@ -261,7 +261,7 @@ Public Class CommunicationManager
     Public Function RunAlarmSync() As Boolean
         Try
             SaveHistory()
-            AutoSynchronizeSystem(False)
+            AutoSynchronizeSystem(True)
         Catch ex As Exception
             _ex.HandleException(ex, True)
         End Try
@@ -299,6 +299,9 @@ Public Class CommunicationManager
             cmd.DevType = DeviceType_e.SystemType
             ' Must stay False for the conventional pass of a system command to run.
             cmd.ISACCOnly = False
+            If _commWorker.IsBusy Then
+                Exit Sub
+            End If
             ActiveCommand = cmd
             ExecuteCommCommand()
 
@@ -792,7 +795,7 @@ Public Class CommunicationManager
     Public Shared Sub HideForm(ByVal frm As Form)
         Try
             If frm IsNot Nothing Then
-                frm.BeginInvoke(New HideFormDelegate(AddressOf frm.Hide))
+                frm.BeginInvoke(New HideFormDelegate(AddressOf frm.Hide), frm)
             End If
         Catch ex As Exception
             Dim ueh As New UnexpectedExceptionHandler("CommMGR")
