@@ -78,6 +78,7 @@ Public Class DatabaseArchivalMGR
                         ' third failure. Other errors are not retried.
                         If retryCount < 3 Then GoTo 1
                     End If
+                    Throw
                 End Try
             End Using
             Return returnTable
@@ -138,6 +139,7 @@ Public Class DatabaseArchivalMGR
                     ' The database name is sent as a quoted string, so each ' is doubled to keep
                     ' it inside the literal, e.g. O'Hare becomes 'O''Hare'.
                     Dim table As DataTable = GetDataTable("exec dba_Spaceused '" & Replace(mdlApplicationFeatures.ApplicationFeaturesManager.ActiveDatabase, "'", "''") & "'")
+                    If table Is Nothing Then Exit Sub
                     If table.Rows.Count > 0 Then
                         Dim rows() As DataRow = table.Select("TabName='ACCControllerLevelFlowHistories'")
                         If rows.Length > 0 Then
