@@ -210,8 +210,10 @@ Public Class DayDrawFilter
 				' Insets the 14x14 report icon by one pixel from the element's top-left corner.
 				pntTopLeft.Offset(1, 1)
 
-				drawParams.Graphics.DrawImage(My.Resources.hasreport.ToBitmap(), _
-											  New Rectangle(pntTopLeft.X, pntTopLeft.Y, 14, 14))
+				Using ico As Icon = My.Resources.hasreport, bmp As Bitmap = ico.ToBitmap()
+					drawParams.Graphics.DrawImage(bmp, _
+												  New Rectangle(pntTopLeft.X, pntTopLeft.Y, 14, 14))
+				End Using
 			Else
 				drawParams.AppearanceData.FontData.Bold = DefaultableBoolean.True
 				drawParams.AppearanceData.ForeColor = Color.DarkGreen
@@ -227,8 +229,10 @@ Public Class DayDrawFilter
 				Dim rctTopLeft As Rectangle = element.Rect
 				Dim pntTopLeft As Point = rctTopLeft.Location
 				pntTopLeft.Offset(1, 1)
-				drawParams.Graphics.DrawImage(My.Resources.hasreport.ToBitmap(), _
-											  New Rectangle(pntTopLeft.X, pntTopLeft.Y, 14, 14))
+				Using ico As Icon = My.Resources.hasreport, bmp As Bitmap = ico.ToBitmap()
+					drawParams.Graphics.DrawImage(bmp, _
+												  New Rectangle(pntTopLeft.X, pntTopLeft.Y, 14, 14))
+				End Using
 			Else
 				drawParams.AppearanceData.FontData.Bold = DefaultableBoolean.False
 				drawParams.AppearanceData.ForeColor = Color.Sienna
