@@ -122,7 +122,7 @@ Public Class I18n
             da.Fill(dt)
             da = Nothing
         Catch ex As Exception
-
+            Throw
         Finally
         End Try
 
@@ -272,7 +272,7 @@ Public Class I18n
             ' returning Nothing, which fails on conn.State inside the Try.
             Return 0
         Finally
-
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Function
@@ -313,7 +313,7 @@ Public Class I18n
             error_handler.HandleException(ex, True)
             Return 0
         Finally
-
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Function
@@ -353,7 +353,7 @@ Public Class I18n
             error_handler.HandleException(ex, True)
             Return 0
         Finally
-
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Function
@@ -393,7 +393,7 @@ Public Class I18n
             error_handler.HandleException(ex, True)
             Return 0
         Finally
-
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Function
