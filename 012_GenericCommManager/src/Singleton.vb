@@ -62,6 +62,7 @@ Public Module Singleton
                                 End If
                             Catch ex As Exception
                                 ' The handler is called and the getter still returns the instance.
+                                myHash = New TranslationMan
                                 Dim _ex As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("I18n")
                                 _ex.HandleException(ex, True)
                             End Try
@@ -252,12 +253,13 @@ Public Module Singleton
                         Return key
                     End If
                 End If
+                Return key
 
             Catch ex As Exception
-                ' Any exception, including a failed query or an unreadable settings file, makes
-                ' the full exception text the returned display string rather than the key.
-                Dim reason = ex.ToString
-                Return ex.ToString
+                ' Any exception, including a failed query or an unreadable settings file, is
+                ' reported and the key is returned as the display string.
+                _ex.HandleException(ex, True)
+                Return key
             End Try
         End Function
 
@@ -280,7 +282,7 @@ Public Module Singleton
                             'is it language?
                             If InStr(valueStr, "language", CompareMethod.Text) > 0 Then
                                 'parse out the junk
-                                language = Replace(valueStr, "language=", "")
+                                language = Replace(valueStr, "language=", "", 1, -1, CompareMethod.Text)
                                 Exit While
                             End If
                         End While
