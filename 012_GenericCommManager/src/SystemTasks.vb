@@ -11,7 +11,7 @@ Public Class AutoSyncTask
     Inherits SyncTask
 
     Public Overrides Function ToString() As String
-        Return "Alarm Sync"
+        Return "Auto Sync"
     End Function
 
     Public Overrides ReadOnly Property IsMutable() As Boolean
