@@ -48,6 +48,7 @@ Public MustInherit Class WorkerThreadBase
     Public Sub Start(ByVal argument As Object, ByVal argument2 As Object)
 
         _argument = argument
+        _argument2 = argument2
         ' A second call throws ThreadStateException.
         Thread.Start()
 
@@ -107,7 +108,7 @@ Public MustInherit Class WorkerThreadBase
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Function
