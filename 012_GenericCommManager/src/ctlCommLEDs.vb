@@ -56,7 +56,7 @@ Public Class ctlCommLEDs
                                 ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlLeft.Paint
         Try
             Dim bmp As System.Drawing.Bitmap
-            Dim rect As System.Drawing.Rectangle = e.ClipRectangle
+            Dim rect As System.Drawing.Rectangle = pnlLeft.ClientRectangle
             e.Graphics.Clear(Me.BackColor)
             ' The left light shows the transmit image only while Transmitting. Receiving leaves it
             ' idle.
@@ -71,8 +71,8 @@ Public Class ctlCommLEDs
             ' A field stays Nothing when its resource was missing or not an Icon, so nothing is
             ' drawn.
             If bmp IsNot Nothing Then
-                ' The image is centred in the clip rectangle and always drawn at 16x16. With a
-                ' 72x32 clip and a 16x16 bitmap it lands at (28, 8).
+                ' The image is centred in the panel's client area and always drawn at 16x16. With a
+                ' 72x32 panel and a 16x16 bitmap it lands at (28, 8).
                 e.Graphics.DrawImage(bmp, (rect.Width - bmp.Width) \ 2, (rect.Height - bmp.Height) \ 2, 16, 16)
             End If
         Catch ex As Exception
@@ -82,7 +82,7 @@ Public Class ctlCommLEDs
                                 ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlRight.Paint
         Try
             Dim bmp As System.Drawing.Bitmap
-            Dim rect As System.Drawing.Rectangle = e.ClipRectangle
+            Dim rect As System.Drawing.Rectangle = pnlRight.ClientRectangle
             e.Graphics.Clear(Me.BackColor)
             ' The right light shows the receive image only while Receiving.
             Select Case Me.LEDStatus
@@ -108,5 +108,10 @@ Public Class ctlCommLEDs
             Me.Invalidate(True)
         Catch ex As Exception
         End Try
+    End Sub
+    Private Sub ctlCommLEDs_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        If _transmitbmp IsNot Nothing Then _transmitbmp.Dispose()
+        If _receivebmp IsNot Nothing Then _receivebmp.Dispose()
+        If _idlebmp IsNot Nothing Then _idlebmp.Dispose()
     End Sub
 End Class
