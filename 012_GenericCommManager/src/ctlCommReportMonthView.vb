@@ -441,8 +441,7 @@ Public Class ctlCommReportMonthView
 
             'Get data source for entire month
             If _ctlrIDs Is Nothing Then
-                ' Unlike the other handlers, the Catch below is empty, so a failure here is not
-                ' passed to _ex.
+                ' As in the other handlers, the Catch below passes a failure here to _ex.
                 _dataSource = GetDataSourceForDateRange(UltraMonthViewSingle1.FirstVisibleDay.Date, DateAdd(DateInterval.Month, 1, UltraMonthViewSingle1.FirstVisibleDay.Date), _controllerID)
             Else
                 _dataSource = GetDataSourceForDateRange(UltraMonthViewSingle1.FirstVisibleDay.Date, DateAdd(DateInterval.Month, 1, UltraMonthViewSingle1.FirstVisibleDay.Date), _ctlrIDs)
@@ -452,7 +451,7 @@ Public Class ctlCommReportMonthView
             DayDrawFilter = New DayDrawFilter(_dataSource)
             UltraMonthViewSingle1.DrawFilter = DayDrawFilter
         Catch ex As Exception
-
+            _ex.HandleException(ex, True)
         End Try
 
     End Sub
