@@ -56,8 +56,11 @@ Public Class ctlCurrentFlow
                 Case FlowUnit_e.Liters
                     Multiplier = 3.785F
                 Case FlowUnit_e.CubicMeters
-                    Multiplier = 0.2271247F
+                    Multiplier = 0.003785F
             End Select
+            ' The totals are volumes in gallons, the current flow a rate in GPM: cubic meters per
+            ' hour take 60 times the volume factor for it.
+            Dim RateMultiplier As Single = If(_controller.GetSystemWaterFlowUnit() = FlowUnit_e.CubicMeters, 0.2271247F, Multiplier)
 
             ' "N" uses the current thread culture's grouping and decimals, e.g. 1234.5 shows as
             ' "1,234.50" under en-US.
@@ -75,13 +78,13 @@ Public Class ctlCurrentFlow
             Select Case (_controller.GetControllerWaterFlowSetting())
                 Case WaterFlowSetting_e.GPM, WaterFlowSetting_e.GPH
                     szUnits = " " & UNITS_GPM
-                    lblCurrentVal.Text = (_controller.LastCheckedFlow * Multiplier).ToString("N", us) & szUnits
+                    lblCurrentVal.Text = (_controller.LastCheckedFlow * RateMultiplier).ToString("N", us) & szUnits
                 Case WaterFlowSetting_e.LPM
                     szUnits = " " & UNITS_LPM
-                    lblCurrentVal.Text = (_controller.LastCheckedFlow * Multiplier).ToString("N", us) & szUnits
+                    lblCurrentVal.Text = (_controller.LastCheckedFlow * RateMultiplier).ToString("N", us) & szUnits
                 Case WaterFlowSetting_e.M3PH
                     szUnits = " " & UNITS_M3PH
-                    lblCurrentVal.Text = (_controller.LastCheckedFlow * Multiplier).ToString("N", us) & szUnits
+                    lblCurrentVal.Text = (_controller.LastCheckedFlow * RateMultiplier).ToString("N", us) & szUnits
             End Select
         Catch ex As Exception
             exHandler.HandleException(ex, True)
