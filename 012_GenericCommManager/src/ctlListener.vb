@@ -326,8 +326,8 @@ Public Class ctlListener
             If strMSG Is Nothing Then strMSG = ""
 
             ' Carriage returns are removed so a message stays on one list row.
-            strMSG = Replace(strMSG, Chr(13), "")
             strMSG = Replace(strMSG, vbCrLf, "")
+            strMSG = Replace(strMSG, Chr(13), "")
 
             ' Whatever text arrives with a cancellation is replaced by the translated cancellation
             ' text.
@@ -1131,6 +1131,7 @@ Public Class ctlListener
                 lpi.SiteName = ""
                 lpi.ControllerName = ""
                 listenerPrintItems.Add(lpi)
+                lpi = New CommListenerPrintItem
                 lpi.DisplayedTime = ""
                 lpi.Message = ""
                 lpi.SiteName = ""
