@@ -131,7 +131,9 @@ Public Class frmActivitySnapShot
                     Me.lblLastYearValue.Text = GetActivityValue(controllerSnapshot.LastFlowSummary.GetFormattedValue(ControllerFlowSummaryType_e.LastYear, smallMultiplier))
 
                     'Update the selected controller text
-                    Me.lblSelectedControllerHeader.Text = I18n.GetString("CTLR_SELECTE_1630") & Me.LastStatusSnapshot.Parent.ToString
+                    If Not Me.LastStatusSnapshot.Parent Is Nothing Then
+                        Me.lblSelectedControllerHeader.Text = I18n.GetString("CTLR_SELECTE_1630") & Me.LastStatusSnapshot.Parent.ToString
+                    End If
 
                 ElseIf TypeOf Me.LastStatusSnapshot Is ComStatusSnapShotForSite Then
                 ElseIf TypeOf Me.LastStatusSnapshot Is ComStatusSnapShotForSystem Then
