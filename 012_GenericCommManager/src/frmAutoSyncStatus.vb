@@ -197,7 +197,7 @@ Public Class frmAutoSyncStatus
 
 
             Me.lvwReport.Items.Add(itm)
-            Dim i1 As Int16 = Me.lvwReport.Items.Count - 1
+            Dim i1 As Integer = Me.lvwReport.Items.Count - 1
             Me.lvwReport.EnsureVisible(CInt(i1))
         Catch ex As Exception
             oUnhandledException.HandleException(ex, False)
