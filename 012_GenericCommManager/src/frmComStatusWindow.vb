@@ -191,7 +191,7 @@ Partial Public Class frmComStatusWindow
                                  ByVal blnBold As Boolean)
         Dim iSpaces As Short
         Dim sPadding As String
-        Dim indViz As Short
+        Dim indViz As Integer
         Dim listItm As System.Windows.Forms.ListViewItem
         Dim strControllerName As String
 
@@ -843,7 +843,7 @@ Partial Public Class frmComStatusWindow
             btnReport.Enabled = True
             mHasReportBeenShown = True
             Me.Cursor = Cursors.Default
-            If Not HideOkayButton Then btnReport.Visible = True
+            If Not HideOkayButton Then btnOkay.Enabled = True
             btnCancel.Enabled = True
         Catch Exc As Exception
             mClassUnexpectedExceptionHandler.HandleException(Exc, False)
