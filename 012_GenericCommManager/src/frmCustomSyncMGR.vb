@@ -63,9 +63,11 @@ Public Class frmCustomSyncMGR
         Try
             csi = _csm.Item(CtlCustomSynchMGR1.ActiveRowIndex)
             If csi IsNot Nothing Then
-                With New frmEditCustomSyncEntry
+                Using frm As New frmEditCustomSyncEntry
+                With frm
                     .SelectedEntry = csi
                     .StartPosition = FormStartPosition.CenterScreen
+                    .ShowDialog()
                     ' The index is saved before SyncMGR is reassigned so the same row can be
                     ' reactivated afterwards.
                     i = CtlCustomSynchMGR1.ActiveRowIndex
@@ -74,6 +76,7 @@ Public Class frmCustomSyncMGR
                     CtlCustomSynchMGR1.UltraGrid1.ActiveRow = CtlCustomSynchMGR1.UltraGrid1.Rows.Item(i)
                     CtlCustomSynchMGR1.UltraGrid1.ActiveRow.Activate()
                 End With
+                End Using
             End If
         Catch ex As Exception
             _ex.HandleException(ex, True)
@@ -118,7 +121,7 @@ Public Class frmCustomSyncMGR
     Private Sub udSyncIntervalFactor_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles udSyncIntervalFactor.ValueChanged
         Try
             ' Late-bound, so the Decimal is converted to whatever type the target property has.
-            _sysObj.SyncIntervalFactor = udSyncIntervalFactor.Value
+            If _sysObj IsNot Nothing Then _sysObj.SyncIntervalFactor = udSyncIntervalFactor.Value
         Catch ex As Exception
             _ex.HandleException(ex, True)
         End Try
