@@ -190,10 +190,10 @@ Public Class frmDisplayedFlowPoints
 
                 Dim sql As String
                 ' Time is ReportDate plus MinuteVal minutes, so MinuteVal 90 on a given day plots
-                ' at 01:30. TOP 1439 caps the rows returned for one day.
-                sql = "Select TOP 1439 DATEADD(mi,minuteval,[ReportDate]) as [Time], (" & _
+                ' at 01:30. TOP 1440 caps the rows returned for one day.
+                sql = "Select TOP 1440 DATEADD(mi,minuteval,[ReportDate]) as [Time], (" & _
                                             "Flow * @Factor) as Flow " & _
-                                            "from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @ReportDate"
+                                            "from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @ReportDate order by minuteval"
 
                 Using _sqlCmd As New SqlClient.SqlCommand(sql, _sqlConn)
                     _sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
@@ -290,6 +290,7 @@ Public Class frmDisplayedFlowPoints
                 Dim flowdatapoints As SharedLib.ACCFlowDataPoints = DirectCast(prams.Value, SharedLib.ACCFlowDataPoints)
 
                 _sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
+                _sqlCmd.Connection = conn
                 With _sqlCmd.Parameters
                     .Add(New SqlClient.SqlParameter("@Transferring", isTransferring))
                     .Add(New SqlClient.SqlParameter("@SiteID", ctl.Site.SiteID))
@@ -297,7 +298,7 @@ Public Class frmDisplayedFlowPoints
 
                     .Add(New SqlClient.SqlParameter("@Flow", fp.Flow))
                     .Add(New SqlClient.SqlParameter("@MinuteVal", fp.MinuteVal))
-                    .Add(New SqlClient.SqlParameter("@ReportDate", flowdatapoints.RetrievalDate & "'"))
+                    .Add(New SqlClient.SqlParameter("@ReportDate", flowdatapoints.RetrievalDate))
                 End With
 
                 _sqlCmd.CommandText = "spInsert_ACCFlowDetailPoint"
