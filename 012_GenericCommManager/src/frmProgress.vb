@@ -55,4 +55,9 @@ Public Class frmProgress
         End Try
     End Sub
 
+    Private Sub frmProgress_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ' Shown starts the timer again if the form is shown once more.
+        _tmr.Stop()
+    End Sub
+
 End Class
