@@ -148,8 +148,8 @@ Public Class frmPurgeCommReportRange
         SaveFileDialog.InitialDirectory = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Reports"
         SaveFileDialog.Filter = "Comm Reports (*.rpts)|*.rpts"
 
-        Dim sDate As String = dtStart.Value.Date.ToShortDateString()
-        Dim eDate As String = dtEnd.Value.Date.ToShortDateString()
+        Dim sDate As String = dtStart.Value.Date.ToShortDateString().Replace("/", "-").Replace("\", "-")
+        Dim eDate As String = dtEnd.Value.Date.ToShortDateString().Replace("/", "-").Replace("\", "-")
 
         If Not (SelectedReports Is Nothing) AndAlso SelectedReports.ReportIDs.Count > 0 Then
             SaveFileDialog.FileName = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Reports\CommReports_Selected_" & sDate & "_" & eDate
