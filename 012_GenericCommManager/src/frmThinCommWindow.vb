@@ -53,7 +53,7 @@ Public Class frmThinCommWindow
     Private Sub frmThinCommWindow_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             'Cancel a running communication before the window is hidden
-            If _comMGR.IsCommunicating Then
+            If _comMGR IsNot Nothing AndAlso _comMGR.IsCommunicating Then
                 ' The cancel runs while the manager is still attached; the Finally block detaches
                 ' it only after this click and the 1500 wait.
                 CtlListener1.btnCancel.PerformClick()
