@@ -16,7 +16,11 @@ Public Module mdlDeclarations
     ''' Returns the milliseconds since Windows started. The 32-bit count wraps about every 49.7
     ''' days, so compare two readings by their difference.
     ''' </summary>
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Function timeGetTime() As Long
+        Return CLng(timeGetTimeNative()) And &HFFFFFFFFL
+    End Function
+
+    Private Declare Function timeGetTimeNative Lib "winmm.dll" Alias "timeGetTime" () As Integer
 
     '----- API constants 
     Public ReadOnly NOT_SET As Object = GetString("MDLD_NOTSET_380")
@@ -113,13 +117,14 @@ Public Module mdlDeclarations
     Public ReadOnly COMM_MSG_CONVERTSTATIONPARAMETERS As String = GetString("MDLD_CONVERT_453")
 
     ''' <summary>
-    ''' Failures from the shared utility are swallowed, so the caller gets no sign that the option
+    ''' Failures from the shared utility are passed on to the caller, so it knows when the option
     ''' was not stored.
     ''' </summary>
     Sub SET_MODEM_DTR(ByVal moddtr As String)
         Try
             Call DraraRen.GlobalUtility.SetModemDTROption(moddtr)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -976,7 +981,7 @@ Public Module mdlDeclarations
         End Property
 
         Overloads Overrides Function ToString() As String
-            Return _reportDate.ToLongTimeString
+            Return _reportTime.ToLongTimeString
         End Function
         Public Property TransmissionType() As CommServerActivityType_e
             Get
@@ -1904,10 +1909,10 @@ Public Module mdlDeclarations
                     c.SiteName = SiteRef.FullName
                 End If
                 c.Time = Me.ErrorTime
-                ' OverrideMessage never returns Nothing; when unset it returns "Not Specified",
-                ' which has a length above zero. The RootCommand text below is therefore used only
-                ' when the override was set to an empty string.
-                If Len(TransmittedCommand.OverrideMessage) > 0 Then
+                ' OverrideMessage never returns Nothing; when unset it returns "Not Specified".
+                ' That placeholder is used as the message only when there is no RootCommand to
+                ' show instead.
+                If Len(TransmittedCommand.OverrideMessage) > 0 AndAlso (TransmittedCommand.OverrideMessage <> "Not Specified" OrElse RootCommand Is Nothing) Then
                     c.Message = TransmittedCommand.OverrideMessage
                 Else
                     ' IIf evaluates both branches before choosing one, so RootCommand.ToString
@@ -2900,17 +2905,18 @@ Public Module mdlDeclarations
             Try
 
                 Dim newComRecord As System.Object = System.Activator.CreateInstance(Me.GetType)
-                ' GetFields() with no binding flags lists only public fields. Private backing
-                ' fields such as _lastCommRecord and the controller flow fields are not visited,
-                ' so the clone keeps whatever its own constructor set for them.
-                Dim Fields() As System.Reflection.FieldInfo = newComRecord.GetType.GetFields()
+                ' Public and private instance fields of the runtime type are visited. Private
+                ' fields declared in this base class are not listed for a derived type, so they
+                ' are copied after the loop.
+                Dim fieldFlags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic
+                Dim Fields() As System.Reflection.FieldInfo = newComRecord.GetType.GetFields(fieldFlags)
                 Dim i As Integer = 0
                 ' Index i pairs this array with Fields. The pairing holds only because both arrays
                 ' come from the same runtime type and so list the fields in the same order.
-                For Each p As System.Reflection.FieldInfo In Me.GetType.GetFields()
+                For Each p As System.Reflection.FieldInfo In Me.GetType.GetFields(fieldFlags)
                     ' The interface lookup by name ignores case.
                     Dim cloneType As Type = p.FieldType.GetInterface("ICloneable", True)
-                    If Not cloneType Is Nothing Then
+                    If Not cloneType Is Nothing AndAlso p.GetValue(Me) IsNot Nothing Then
                         'The current property has a .Clone() method and therefore needs to get cloned
                         Dim clonableFieldValue As ICloneable = CType(p.GetValue(Me), ICloneable)
                         Fields(i).SetValue(newComRecord, clonableFieldValue.Clone())
@@ -2919,7 +2925,7 @@ Public Module mdlDeclarations
                         Fields(i).SetValue(newComRecord, p.GetValue(Me))
                     End If
                     Dim IEnumerableType As Type = p.FieldType.GetInterface("IEnumerable", True)
-                    If Not IEnumerableType Is Nothing Then
+                    If Not IEnumerableType Is Nothing AndAlso p.GetValue(Me) IsNot Nothing Then
                         Dim aCollection As System.Collections.IEnumerable = CType(p.GetValue(Me), System.Collections.IEnumerable)
                         Dim IListType As Type = Fields(i).FieldType.GetInterface("IList", True)
                         Dim IDictionaryType As Type = Fields(i).FieldType.GetInterface("IDictionary", True)
@@ -2928,7 +2934,7 @@ Public Module mdlDeclarations
                             'Its an IList
                             Dim anIList As System.Collections.IList = CType(Fields(i).GetValue(newComRecord), System.Collections.IList)
                             For Each item As Object In aCollection
-                                cloneType = item.GetType.GetInterface("ICloneable", True)
+                                cloneType = If(item Is Nothing, Nothing, item.GetType.GetInterface("ICloneable", True))
                                 If Not cloneType Is Nothing Then
                                     Dim clonedItem As ICloneable = CType(item, ICloneable)
                                     ' The list is written by position j, which counts every
@@ -2955,6 +2961,11 @@ Public Module mdlDeclarations
                     End If
                     i += 1
                 Next
+                With CType(newComRecord, ComStatusSnapShotBase)
+                    ._lastCommRecord = _lastCommRecord
+                    ._parent = _parent
+                    ._datastatus = _datastatus
+                End With
                 Return newComRecord
             Catch ex As Exception
             End Try
