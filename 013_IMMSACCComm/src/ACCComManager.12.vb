@@ -70,10 +70,10 @@ Partial Public Class ACCComManager
                     '!!NOTE: English Only for Comm Logging.
                     flowunit = UNITS_LPM
                 Case FlowUnit_e.CubicMeters
-                    ' 1 GPM is about 0.2271 m³/h, so a raw 100 logs as 22.71. If WaterFlowUnit
+                    ' 1 gallon is about 0.003785 m³, so a raw 100 logs as 0.38. If WaterFlowUnit
                     ' matches none of these cases, flowunit stays Nothing and the unit line logs
                     ' an empty unit.
-                    multiplier = 0.22712470704
+                    multiplier = 0.003785411784
                     '!!NOTE: English Only for Comm Logging.
                     flowunit = UNITS_M3PH
             End Select
