@@ -75,6 +75,7 @@ Partial Public Class ACCComManager
                 Try
 
                     Dim filepath As String = GetFolderPath2MoveLogFile()
+                    If String.IsNullOrEmpty(filepath) Then Exit Sub
 
                     ' Month and day are not padded, so the name looks like
                     ' "ETComm_3.7.<year>_1405.09.pm.log". Each DateTime.Now read is separate.
