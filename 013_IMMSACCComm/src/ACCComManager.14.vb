@@ -93,11 +93,12 @@ Partial Public Class ACCComManager
                                         ' all zeros, is treated as no reading and is not written.
                                         If dataValue >= 0.0005 Then
                                             Try
-                                                ' A failed write is dropped and the loop moves on to
+                                                ' A failed write is logged and the loop moves on to
                                                 ' the next hour.
                                                 .WriteToDB(tmpConnection)
                                             Catch ex As Exception
-
+                                                WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                                                                          ": Failed to write ET Detail Data Point: " & .HourMarker & " - " & ex.Message, controllerIn.HasSeparateDebugFile, False)
                                             End Try
                                         End If
                                     Else
@@ -127,7 +128,8 @@ Partial Public Class ACCComManager
     ''' Adds each of the last 1 to 6 days that lacks exactly 24 stored rows to BAnyOutOfData. It
     ''' then re-reads every listed day from the controller and replaces its rows. The list is
     ''' appended to, not cleared, so dates the caller passed in are retrieved too and can appear
-    ''' twice. Returns True only when the list is non-empty and the run isn't cancelled.
+    ''' twice. Returns True only when the list is non-empty, no write fails and the run isn't
+    ''' cancelled.
     ''' </summary>
     Private Function AccComSyncETDetailData(ByVal actionin As GenericCommManager.mdlDeclarations.CommAction, _
                                              ByVal controllerIn As ACCController, _
@@ -175,8 +177,7 @@ Partial Public Class ACCComManager
                             bctmp = New SqlCommand
                             '
                             Using bctmp
-                                ' A query error for one day is swallowed and that day is not
-                                ' listed, so it counts as complete.
+                                ' A query error for one day lists that day for retrieval.
                                 Try
                                     With bctmp
                                         .CommandTimeout = GlobalUtility.IMMSCommandTimeout
@@ -204,7 +205,7 @@ Partial Public Class ACCComManager
                                         End Using
                                     End With
                                 Catch ex As Exception
-
+                                    BAnyOutOfData.Add(previousDay)
                                 End Try
                             End Using
                         Next
@@ -292,7 +293,9 @@ Partial Public Class ACCComManager
                                             Try
                                                 .WriteToDB(ACCETDetailConn)
                                             Catch ex As Exception
-
+                                                fail = True
+                                                WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
+                                                                          ": Failed to write ET Detail Data Point: " & .HourMarker & " - " & ex.Message, controllerIn.HasSeparateDebugFile, False)
                                             End Try
                                         Else
                                             WriteToCommLog(controllerIn.Site.FullName & ", " & controllerIn.FullName & _
@@ -314,7 +317,7 @@ Partial Public Class ACCComManager
                         ' fix for case 12234 -- do not fail
                     End If
                 Next
-                ' fail is never set, so the result depends only on whether any day was listed.
+                ' fail is set when a write fails; otherwise the result depends only on whether any day was listed.
                 If fail = True Then
                     ' fail
                 Else
