@@ -62,7 +62,7 @@ Partial Public Class ACCComManager
                         ' it only when the last error was a time-out.
                         If SyncProgramData(loopProgram) Then
                             UpdateGUI( _
-                                String.Format(I18n.GetString("SYNC_PROGRAM_655"), loopProgram.ProgramLetter), CommMSGType_e.Error, Nothing, Nothing, False)
+                                String.Format(I18n.GetString("SYNC_PROGRAM_655"), loopProgram.ProgramLetter), CommMSGType_e.Complete, Nothing, Nothing, False)
 
 
                             Call ResetTimeoutCounter(o)
@@ -80,7 +80,7 @@ Partial Public Class ACCComManager
                             state = False
                             SetTimeoutToFailure(o)
                             UpdateGUI( _
-                                  String.Format(I18n.GetString("SYNC_PROGRAM_656"), loopProgram.ProgramLetter), CommMSGType_e.Complete, Nothing, Nothing, False)
+                                  String.Format(I18n.GetString("SYNC_PROGRAM_656"), loopProgram.ProgramLetter), CommMSGType_e.Error, Nothing, Nothing, False)
                         End If
                     End If
                 Next
