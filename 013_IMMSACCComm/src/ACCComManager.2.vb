@@ -34,6 +34,9 @@ Partial Public Class ACCComManager
         Try
             If ActiveCommand IsNot Nothing Then
                 strStats = ActiveCommand.GetNameForGUI
+            Else
+                currentResult = CommActionResult_e.FailedNoAction
+                Exit Try
             End If
 
             ' The finish message is built once here and reused by almost every branch below,
@@ -465,10 +468,12 @@ Partial Public Class ACCComManager
                                     End If
 
                                     Disconnect(tmpPortSetting)
+                                Else
+                                    globalsplusFPVerSentSuccessfully = False
                                 End If
 
-                                ' If the site connection fails the flag is still True, so this
-                                ' gives Success.
+                                ' If the site connection fails the flag is cleared, so this
+                                ' gives Failed.
                                 If Not globalsplusFPVerSentSuccessfully Then
                                     currentResult = CommActionResult_e.Failed
                                 Else
@@ -758,8 +763,8 @@ Partial Public Class ACCComManager
                         ' assigned.
                         If tmpCommand.CmdData IsNot Nothing Then
                             ' The inner Try catches a failed cast of CmdData and any error
-                            ' from the sends below. Such an error ends this branch with no
-                            ' result set and no finish message, and skips the outer handler.
+                            ' from the sends below. Such an error ends this branch with a
+                            ' Failed result and the finish message, and skips the outer handler.
                             Try
                                 Dim turnOnOffOverrideIsSuccess As Boolean = True
 
@@ -827,7 +832,8 @@ Partial Public Class ACCComManager
 
                                 UpdateGUI(strSyncCmdFinished, currentResult)
                             Catch ex As Exception
-
+                                currentResult = CommActionResult_e.Failed
+                                UpdateGUI(strSyncCmdFinished, currentResult)
                             End Try
 
                         End If
