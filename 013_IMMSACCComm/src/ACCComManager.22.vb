@@ -152,7 +152,7 @@ Partial Public Class ACCComManager
 
                 End With
             Next i
-            Return SendGlobalsResult.OK
+            Return SendGlobalsResult.Failed
         Catch ex As Exception
             mUnknownExceptionHandler.HandleException(ex, True)
         Finally
@@ -232,8 +232,9 @@ Partial Public Class ACCComManager
                     ssgParams.SSG(arrayIndex).SoakTime = ssg.SoakTime
 
                     ' Every slot starts at 256. Only Station1 to Station4 are filled from the
-                    ' group, so Station5 to Station8 always stay 256 and stations past the fourth
-                    ' are not sent.
+                    ' group: an ACC station group runs at most four stations together (the station
+                    ' settings screen refuses a fifth, the read-back takes four), so Station5 to
+                    ' Station8 stay 256.
                     ssgParams.SSG(arrayIndex).Station1 = 256
                     ssgParams.SSG(arrayIndex).Station2 = 256
                     ssgParams.SSG(arrayIndex).Station3 = 256
