@@ -107,6 +107,7 @@ Partial Public Class ACCComManager
                     overrideMessage = I18n.GetString("SYNC_COMMDIS_487")
                 End If
             End If
+            failedCommand.Action = action
             failedCommand.OverrideMessage = overrideMessage
             commError.TransmittedCommand = failedCommand
 
@@ -239,7 +240,7 @@ Partial Public Class ACCComManager
 
             If Not controller Is Nothing Then
                 item.ControllerID = controller.ControllerID
-                item.ControllerName = controller.FullName
+                item.ControllerName = controllerName
 
             Else
                 item.ControllerID = -1
@@ -446,7 +447,8 @@ Partial Public Class ACCComManager
             End If
 
         Catch ex As Exception
-
+            mUnknownExceptionHandler.HandleException(ex, True)
+            Return CommActionResult_e.Failure
         Finally
             Disconnect(settings)
 
@@ -486,7 +488,7 @@ Partial Public Class ACCComManager
                 points = QueryFlowData(controller, request)
 
                 ' Only non-empty sets are stored.
-                If points.Count > 0 Then
+                If Not points Is Nothing AndAlso points.Count > 0 Then
                     IMSCore.CoreFramework.ACCController.AddDetailFlowDataPoints(controller, points, ApplicationFeaturesManager.CurrentConnectionString)
                 End If
 
@@ -662,7 +664,7 @@ Partial Public Class ACCComManager
 
                                     End If
 
-                                    If points.Count > 0 Then
+                                    If Not points Is Nothing AndAlso points.Count > 0 Then
                                         IMSCore.CoreFramework.ACCController.AddDetailFlowDataPoints(controller, points, ApplicationFeaturesManager.CurrentConnectionString)
                                     End If
 
