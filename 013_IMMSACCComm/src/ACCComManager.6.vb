@@ -46,9 +46,9 @@ Partial Public Class ACCComManager
             FCPProgram.ProgramStarts = New AccServerCore.AccCoreFramework.FCPStartTime(9) {}
             ACCCntrl.RAW_FCPPrograms.Clear()
 
-            ' With no programs the function exits with the Boolean default, False, after
+            ' With no programs the function returns True, after
             ' RAW_FCPPrograms has already been cleared.
-            If Controller.ProgramsList.Count = 0 Then Exit Function
+            If Controller.ProgramsList.Count = 0 Then Return True
             For ProgramNumber = 0 To Controller.ProgramsList.Count - 1
                 Prog = Controller.ProgramsList.Item(ProgramNumber)
                 ' Each program starts from a fresh structure and start-time array, so the entry
