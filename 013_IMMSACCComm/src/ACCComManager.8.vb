@@ -227,10 +227,10 @@ Partial Public Class ACCComManager
 
             'adjust for any SSGS made master
             If (overrun > 0) Then
-                ' When the controller reports fewer groups, every entry is removed, not only the
-                ' surplus. Walking backward keeps RemoveAt from shifting the indexes still to be
+                ' When the controller reports fewer groups, only the surplus entries at the end
+                ' are removed. Walking backward keeps RemoveAt from shifting the indexes still to be
                 ' visited.
-                For removeIndex = irrigationController.SSGList.Count - 1 To 0 Step -1
+                For removeIndex = irrigationController.SSGList.Count - 1 To irrigationController.SSGList.Count - overrun Step -1
                     irrigationController.SSGList.RemoveAt(removeIndex)
                 Next
             End If
