@@ -564,6 +564,7 @@ Partial Public Class ACCComManager
 
             End If
         Catch ex As Exception
+            mUnknownExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
