@@ -161,10 +161,11 @@ Partial Public Class ACCComManager
 #Region "Device Event Handlers"
 
     Private Sub D_m_com_ForcedDisconnect(ByVal obj As Object) Handles _accCommServer.ForcedDisconnect
-        ' Exceptions thrown by ForcedDisconnect subscribers are dropped here without being logged.
+        ' Exceptions thrown by ForcedDisconnect subscribers are passed to the unexpected-exception handler.
         Try
             RaiseEvent ForcedDisconnect(Me)
         Catch exp As Exception
+            mUnknownExceptionHandler.HandleException(exp, True)
         End Try
 
     End Sub
