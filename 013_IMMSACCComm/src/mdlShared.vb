@@ -2,7 +2,7 @@ Option Strict On
 
 Module mdlShared
 
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Declare Function timeGetTime Lib "winmm.dll" () As Integer
 
     Public Sub delay_ms(ByVal ms_count As Long)
         Try
