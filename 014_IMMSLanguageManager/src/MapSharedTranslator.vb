@@ -30,6 +30,7 @@ Public Class MapSharedTranslator
                             End If
 
                         Catch ex As Exception
+                            myHash = New TranslationMan
                             Dim _unEx As New UnexpectedExceptionHandler("I18n")
                             _unEx.HandleException(ex, True)
                         End Try
