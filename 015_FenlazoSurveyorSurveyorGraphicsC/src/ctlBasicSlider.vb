@@ -340,6 +340,7 @@ Public Class ctlBasicSlider
             _max = Value
 
             SliderBar.Maximum = Value
+            Me.Value = _value
             Invalidate(True)
         End Set
     End Property
@@ -362,6 +363,7 @@ Public Class ctlBasicSlider
 
             _min = Value
             SliderBar.Minimum = Value
+            Me.Value = _value
             Invalidate(True)
         End Set
     End Property
@@ -490,6 +492,7 @@ Public Class ctlBasicSlider
 
         ' Set before the Try, so a drag is still in progress even if this first update fails.
         _clicked = True
+        MyBase.OnMouseDown(e)
         Dim val As Single
         Try
             If e.X < 0 Then
@@ -520,6 +523,7 @@ Public Class ctlBasicSlider
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         ' Ends dragging. Later moves only clear the tooltip.
         _clicked = False
+        MyBase.OnMouseUp(e)
     End Sub
 
 #End Region
@@ -536,6 +540,7 @@ Public Class ctlBasicSlider
         ' raised.
         Dim sliderHeight As Integer = CInt(Me.Height * 0.35)
         SliderBar.BarHeight = sliderHeight
+        SliderPosition = ValueToPosition(_value)
         Invalidate(True)
     End Sub
 
@@ -567,6 +572,7 @@ Public Class ctlBasicSlider
 
     'specifies what kind of found happens on dbl click on slider bar
     Protected Overrides Sub OnDoubleClick(ByVal e As System.EventArgs)
+        MyBase.OnDoubleClick(e)
         ' Empty input, including Cancel, leaves Value unchanged. Entered text is clamped by
         ' the Value setter, and ValueChanged is not raised.
         Try
@@ -611,6 +617,7 @@ Public Class ctlBasicSlider
     ''	redisplayed
     ''/
     Protected Overrides Sub OnMouseEnter(ByVal e As System.EventArgs)
+        MyBase.OnMouseEnter(e)
         Try
             tt.SetToolTip(Me, CInt(Value).ToString)
         Catch
@@ -689,8 +696,12 @@ Public Class SMSliderBarMarker
             g.TranslateTransform(0, yShift)
 
             ' A height of ht - 1 keeps the 1 pixel outline within ht.
-            g.FillRectangle(New SolidBrush(FillColor), markerX, markerY, _MARKER_WIDTH, (ht - 1))
-            g.DrawRectangle(New Pen(Color.Black, 1), markerX, markerY, _MARKER_WIDTH, (ht - 1))
+            Using br As New SolidBrush(FillColor)
+                g.FillRectangle(br, markerX, markerY, _MARKER_WIDTH, (ht - 1))
+            End Using
+            Using pn As New Pen(Color.Black, 1)
+                g.DrawRectangle(pn, markerX, markerY, _MARKER_WIDTH, (ht - 1))
+            End Using
             g.EndContainer(gCont)
         Catch exp As Exception
             _ueh.HandleException(exp, False)
