@@ -21,6 +21,7 @@ Partial Class ctlLayerCombo
         Me.Name = "Layers"
         Me.Size = New System.Drawing.Size(288, 21)
         Me.TabIndex = 0
+        Me.ResumeLayout(False)
     End Sub
 
 End Class
