@@ -66,18 +66,21 @@ Public Class ctlLayerCombo
                 If resNames(cnt) Like "*.layerstateoff.ico" Then
                     sr = myAssembly.GetManifestResourceStream(resNames(cnt))
                     i = New Icon(sr)
+                    sr.Close()
                     If Not i Is Nothing Then
                         _showLayerOffIcon = i
                     End If
                 ElseIf resNames(cnt) Like "*.layerstateon.ico" Then
                     sr = myAssembly.GetManifestResourceStream(resNames(cnt))
                     i = New Icon(sr)
+                    sr.Close()
                     If Not i Is Nothing Then
                         _showLayerOnIcon = i
                     End If
                 ElseIf resNames(cnt) Like "*.ControlZone.ico" Then
                     sr = myAssembly.GetManifestResourceStream(resNames(cnt))
                     i = New Icon(sr)
+                    sr.Close()
                     If Not i Is Nothing Then
                         _controlZoneLayerIcon = i
                     End If
@@ -85,6 +88,7 @@ Public Class ctlLayerCombo
                 ElseIf resNames(cnt) Like "*.PipeLayerType.ico" Then
                     sr = myAssembly.GetManifestResourceStream(resNames(cnt))
                     i = New Icon(sr)
+                    sr.Close()
                     If Not i Is Nothing Then
                         _pipeLayerIcon = i
                     End If
@@ -92,6 +96,7 @@ Public Class ctlLayerCombo
                 ElseIf resNames(cnt) Like "*.MGRPLayer.ico" Then
                     sr = myAssembly.GetManifestResourceStream(resNames(cnt))
                     i = New Icon(sr)
+                    sr.Close()
                     If Not i Is Nothing Then
                         _MGRPLayerIcon = i
                     End If
@@ -140,8 +145,12 @@ Public Class ctlLayerCombo
             Dim font As Font
             Dim fontBrush As SolidBrush
             Dim layer As SMLayer
-            ' With an empty list, e.Index is -1. That index, or an item that is not an
-            ' SMLayer, makes this line throw, and the row is not drawn.
+            ' With an empty list, e.Index is -1 and only the background is drawn. An item that
+            ' is not an SMLayer makes this line throw, and the row is not drawn.
+            If e.Index < 0 Then
+                e.DrawBackground()
+                Return
+            End If
             layer = CType(Items(e.Index), SMLayer)
 
             ' Inset by 2 pixels on each side. A 288x20 row at (0,0) gives (2,2) and 284x16.
