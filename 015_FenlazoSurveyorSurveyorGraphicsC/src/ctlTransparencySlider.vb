@@ -47,12 +47,12 @@ Public Class ctlTransparencySlider
             Return _Min
         End Get
         Set(ByVal Value As Single)
-            ' Negative input becomes 0, and input above Maximum becomes Maximum - 1. A value
-            ' equal to Maximum is kept as is.
+            ' Negative input becomes 0, and input above Maximum becomes Maximum - 1, but never
+            ' below 0. A value equal to Maximum is kept as is.
             If Value < 0 Then
                 Value = 0
             ElseIf Value > Maximum Then
-                Value = CSng(Maximum - 1)
+                Value = Math.Max(0.0F, CSng(Maximum - 1))
             End If
             _Min = Value
         End Set
