@@ -110,6 +110,7 @@ Module CommandHandlers
             ' check DialogResult.
             If frmStaSel.SelectedStation Is Nothing Then
                 frmStaSel.DialogResult = DialogResult.Cancel
+                frmTime.Dispose()
                 Return frmStaSel
             Else
                 ' The runtime range depends on the controller type: 1 to 360 for ACC controllers,
@@ -130,6 +131,7 @@ Module CommandHandlers
             End If
         End If
         ' DialogResult is OK only when both a station and a runtime were chosen.
+        frmTime.Dispose()
         Return frmStaSel
     End Function
 
@@ -597,6 +599,7 @@ Module CommandHandlers
                             SiteControllerBuilder.RemoveStations(CType(ctn.IMMSItem, ControllerBase), CShort(frmdelUs.StationsToDel), ims)
                             SystemDataChangeDel(DeleteMenuCmd)
                         End If
+                        frmdelUs.Dispose()
                     End If
             End Select
         Catch ex As Exception
