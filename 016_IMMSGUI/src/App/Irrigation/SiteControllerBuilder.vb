@@ -94,12 +94,14 @@ Module SiteControllerBuilder
         Try
             For Each program As ProgramBase In controller.ProgramsList
                 If program.Runtimes.Count >= 1 Then
-                    ' Only the last runtime of each program is checked, and it is removed only
-                    ' when it points at this station. Programs with no runtimes are skipped.
-                    Dim rt As RuntimeBase = program.Runtimes(program.Runtimes.Count - 1)
-                    If rt.StationDevice IsNot Nothing AndAlso rt.StationDevice.StationID = station.StationID Then
-                        program.Runtimes.Remove(rt)
-                    End If
+                    ' Every runtime of each program is checked, and those that point at this
+                    ' station are removed. Programs with no runtimes are skipped.
+                    For rtIdx As Integer = program.Runtimes.Count - 1 To 0 Step -1
+                        Dim rt As RuntimeBase = program.Runtimes(rtIdx)
+                        If rt.StationDevice IsNot Nothing AndAlso TypeOf rt.StationDevice Is Station AndAlso CType(rt.StationDevice, Station).StationID = station.StationID Then
+                            program.Runtimes.Remove(rt)
+                        End If
+                    Next
                 End If
             Next
         Catch ex As Exception
@@ -353,7 +355,7 @@ Module SiteControllerBuilder
                 If c.StationList.Count < c.Rules.MaxStations Then
                     If data IsNot Nothing Then
                         If c.StationList.Count < data.ControllerData.stationsToAdd Then
-                            AddStations(c, data.ControllerData.stationsToAdd, immsSystem, c.WaterFlowUnits)
+                            AddStations(c, data.ControllerData.stationsToAdd - c.StationList.Count, immsSystem, c.WaterFlowUnits)
                         End If
                     End If
                 ElseIf c.StationList.Count > c.Rules.MaxStations Then
@@ -374,7 +376,8 @@ Module SiteControllerBuilder
 
                     If TypeOf c Is ACCController Then
                         For Each ssgItem As SSG In CType(c, ACCController).SSGList
-                            Dim ssgrtBase As New RuntimeBase(immsSystem.NextID(TableType.eRuntime), 0, program, ssgItem)
+                            Dim ssgrtBase As New RuntimeBase(immsSystem.NextID(TableType.eSSGRuntime), 0, program, ssgItem)
+                            CType(program, ACCProgram).RuntimesSSGs.Add(ssgrtBase)
                             immsSystem.NextID(TableType.eSSGRuntime) += 1
                         Next
                     End If
@@ -457,6 +460,7 @@ Module SiteControllerBuilder
                                              Optional data As IMMSAddData = Nothing, Optional controllerAddress As Integer = 0, _
                                              Optional name As String = "", Optional localID As Integer = -1) As ControllerBase
         Dim c As ControllerBase = Nothing
+        Dim bExisting As Boolean = False
         Try
             If site Is Nothing Then
                 Return Nothing
@@ -495,6 +499,7 @@ Module SiteControllerBuilder
                         c = New BController(controllerType)
                     Else
                         c = site.SiteControllers(0)
+                        bExisting = True
                     End If
 
                     c.IsInitializing = True
@@ -573,9 +578,12 @@ Module SiteControllerBuilder
             End If
 
             c.EmulationReactor = immsSystem.ControllerEmuDelegate
-            ' The new ID is one past the highest in the system.
-            c.ControllerID = NextControllerId(immsSystem.SystemSites)
-            InitializeControllerRuntimes(immsSystem, site, c, controllerType, ccd, data)
+            ' The new ID is one past the highest in the system. The site's first controller, when
+            ' reused, keeps its ID and is not added to the site's list a second time.
+            If Not bExisting Then
+                c.ControllerID = NextControllerId(immsSystem.SystemSites)
+            End If
+            InitializeControllerRuntimes(immsSystem, site, c, controllerType, ccd, data, bExisting)
             ' A new controller is written with an insert at the next save; the site's first controller,
             ' when reused, keeps its status (a loaded or changed one can't turn into an added one).
             c.DataStatus = SharedLib.DataStatus_e.Added
@@ -602,7 +610,9 @@ Module SiteControllerBuilder
 
             ' The controller counter is set to one past this controller's ID rather than
             ' incremented.
-            immsSystem.NextID(TableType.eController) = c.ControllerID + 1
+            If Not bExisting Then
+                immsSystem.NextID(TableType.eController) = c.ControllerID + 1
+            End If
             ' The plant is set on each station and group only when the system has one.
             Dim plt As Plant = c.Site.System.GetFULLETPlant()
             For Each sta As Station In c.StationList
