@@ -63,7 +63,7 @@ Friend Module StartupModule
                 Using sr As New StreamReader(Global.IMMSGUI.My.Application.Info.DirectoryPath + "\SQLServer.config")
                     Do Until sr.EndOfStream Or l >= kl
                         x = sr.ReadLine
-                        If InStr(x, "SQLServer=", CompareMethod.Text) > 0 Then
+                        If InStr(Replace(x, " ", ""), "SQLServer=", CompareMethod.Text) > 0 Then
                             ' RemoveEmptyEntries drops the empty part after a bare "SQLServer=",
                             ' so that line is skipped and scanning goes on. A value containing "="
                             ' keeps only the text before its next "=".
@@ -96,8 +96,8 @@ Friend Module StartupModule
     'find all subfolders underneath the source folder and copy them at the respective subfolder within the destination folder
 
     Private Sub copyDirectory(ByVal fromDirPath As String, ByVal toDirPath As String, ByVal recursive As Boolean)
-        ' If a target file already exists, CopyTo with overwrite False throws. The handler below
-        ' then ends the whole copy, so any files and folders not yet copied are left out.
+        ' If a target file already exists, CopyTo overwrites it, so a repeated copy goes on
+        ' with the remaining files and folders.
         Dim sPath As New DirectoryInfo(fromDirPath)
 
         Dim sfi() As FileInfo
@@ -129,7 +129,7 @@ Friend Module StartupModule
 
             For Each sFile In sfi
                 tempPath = System.IO.Path.Combine(toDirPath, sFile.Name)
-                sFile.CopyTo(tempPath, False)
+                sFile.CopyTo(tempPath, True)
             Next
 
             'Copy the child folders.
@@ -183,7 +183,13 @@ Friend Module StartupModule
                 For Each p As Process In ary
                     ' Instances with major file version 1 are ignored, so they never stop this one
                     ' from starting.
-                    If p.MainModule.FileVersionInfo.FileMajorPart <> 1 Then
+                    Dim isVersionOne As Boolean = False
+                    Try
+                        isVersionOne = p.MainModule.FileVersionInfo.FileMajorPart = 1
+                    Catch ex As System.ComponentModel.Win32Exception
+                        ' The module of this process cannot be read, so its version is not 1.
+                    End Try
+                    If Not isVersionOne Then
                         If p.Id <> Process.GetCurrentProcess.Id Then
                             ' The handle is zero when that process has no main window, and the
                             ' result is then None.
