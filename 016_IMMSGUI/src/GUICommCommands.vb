@@ -26,8 +26,8 @@ Public Module GUICommCommands
     ''' Sends controller-level commands for the item held by cmdrTN. Most cases cast cmdrTN.IMMSItem
     ''' to ControllerBase, BController, ACCController or IController. A node of another type raises
     ''' InvalidCastException, which the Catch below reports, and no command reaches the
-    ''' communication manager. ctrl, progIdx and showfrmprogonce are read only by the program and
-    ''' station diagnostics. A Command value not listed here does nothing.
+    ''' communication manager. ctrl, progIdx and showfrmprogonce are read only by the program
+    ''' diagnostic. A Command value not listed here does nothing.
     ''' </summary>
     Public Sub HandleControllerCommand(ByVal imscmd As IMMSCommand, _
                                             ByVal cmdrTN As CommanderTreenode, _
@@ -113,7 +113,10 @@ Public Module GUICommCommands
                     frmdoo.CommandObject = CType(CmdAction.DevRef, ISystemDevice)
                     ' Anything other than OK jumps to Exit_Sub before the action is handed to the
                     ' communication manager, so nothing is sent.
-                    If frmdoo.ShowDialog() <> Windows.Forms.DialogResult.OK Then GoTo Exit_Sub
+                    If frmdoo.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                        frmdoo.Dispose()
+                        GoTo Exit_Sub
+                    End If
                     Try
                         If frmdoo IsNot Nothing Then frmdoo.Dispose()
                     Catch ex As Exception
@@ -129,7 +132,10 @@ Public Module GUICommCommands
                     setoffdays.IsSiCi = True
                     setoffdays.StartPosition = FormStartPosition.CenterScreen
 
-                    If setoffdays.ShowDialog() <> Windows.Forms.DialogResult.OK Then GoTo Exit_Sub
+                    If setoffdays.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                        setoffdays.Dispose()
+                        GoTo Exit_Sub
+                    End If
                     Try
                         If setoffdays IsNot Nothing Then setoffdays.Dispose()
                     Catch ex As Exception
@@ -164,7 +170,10 @@ Public Module GUICommCommands
 
                 Case IMMSEnums.IMMSMenuCommand_e.btnCntrLockOffDays
                     Dim setoffdays As New frmACCOffDays()
-                    If setoffdays.ShowDialog() <> Windows.Forms.DialogResult.OK Then GoTo Exit_Sub
+                    If setoffdays.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                        setoffdays.Dispose()
+                        GoTo Exit_Sub
+                    End If
                     Try
                         If setoffdays IsNot Nothing Then setoffdays.Dispose()
                     Catch ex As Exception
@@ -253,14 +262,13 @@ Public Module GUICommCommands
                     If (showfrmprogonce) Then
                         progSelector.ShowDialog(ctrl, progIdx)
                     Else
+                        progSelector.Dispose()
                         progSelector = CType(CommandHandlers.ShowProgramSelector(cmdrTN), frmProgramSel)
                     End If
                     ' A cancelled dialog and a dialog closed with no program selected both end the
                     ' command without sending anything.
-                    If progSelector.Cancelled Then
-                        GoTo Exit_Sub
-                    End If
-                    If progSelector.SelectedProgram Is Nothing Then
+                    If progSelector.Cancelled OrElse progSelector.SelectedProgram Is Nothing Then
+                        progSelector.Dispose()
                         GoTo Exit_Sub
                     End If
                     CmdAction = New CommAction
@@ -313,18 +321,18 @@ Public Module GUICommCommands
                             priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                             priam.ComMGR.ExecuteCommCommand()
                         End If
+                        frmstat.Dispose()
                     Else
                         Dim ctrlr As ControllerBase = CType(cmdrTN.IMMSItem, ControllerBase)
                         CmdAction = New CommAction()
                         CmdAction.Action = CommActionType_e.DiagStation
                         CmdAction.DevRef = cmdrTN.IMMSItem
                         CmdAction.CmdData = imscmd.Tag
-                        Dim setTime As New frmInputSetting()
+                        Using setTime As New frmInputSetting()
                         setTime.Controller = ctrlr
-                        ' The allowed range comes from the optional ctrl argument, not from
-                        ' cmdrTN.IMMSItem. When ctrl is Nothing, TypeOf is False and the 1 to 30
-                        ' range applies even if the tree node holds an ACC controller.
-                        If TypeOf (ctrl) Is ACCController Then
+                        ' The allowed range follows the controller held by cmdrTN.IMMSItem: 1 to
+                        ' 360 for an ACC controller and 1 to 30 for any other controller.
+                        If TypeOf (ctrlr) Is ACCController Then
                             setTime.Min = 1
                             setTime.Max = 360
                         Else
@@ -351,6 +359,7 @@ Public Module GUICommCommands
                             priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                             priam.ComMGR.ExecuteCommCommand()
                         End If
+                        End Using
                     End If
 
 
@@ -378,6 +387,7 @@ Public Module GUICommCommands
                     ' action is sent.
                     AVF.ShowDialog(CmdAction)
                     If AVF.DialogResult <> Windows.Forms.DialogResult.OK Then
+                        AVF.Dispose()
                         GoTo Exit_Sub
                     End If
                     Try
@@ -504,8 +514,12 @@ Public Module GUICommCommands
                         Dim rainOff As New frmRainOffDays
                         rainOff.StartPosition = FormStartPosition.CenterScreen
                         rainOff.CommandObject = CType(CmdAction.DevRef, ISystemDevice)
-                        If rainOff.ShowDialog() <> Windows.Forms.DialogResult.OK Then GoTo Exit_Sub
+                        If rainOff.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                            rainOff.Dispose()
+                            GoTo Exit_Sub
+                        End If
                         CmdAction.CmdData = rainOff.RainOffDays
+                        rainOff.Dispose()
                     End If
                     priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                     priam.ComMGR.ExecuteCommCommand()
@@ -623,8 +637,12 @@ Exit_Sub:
                     Dim onoffdlg As New frmOnOff
                     onoffdlg.StartPosition = FormStartPosition.CenterScreen
                     onoffdlg.CommandObject = CType(CmdAction.DevRef, ISystemDevice)
-                    If onoffdlg.ShowDialog() <> Windows.Forms.DialogResult.OK Then GoTo Exit_Sub
+                    If onoffdlg.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                        onoffdlg.Dispose()
+                        GoTo Exit_Sub
+                    End If
                     CmdAction.CmdData = onoffdlg.OnOffData
+                    onoffdlg.Dispose()
                     priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                     priam.ComMGR.ExecuteCommCommand()
 
@@ -646,6 +664,7 @@ Exit_Sub:
                             priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                             priam.ComMGR.ExecuteCommCommand()
                         End If
+                        out.Dispose()
                     End If
 
                 Case IMMSEnums.IMMSMenuCommand_e.btnPOut2
@@ -667,11 +686,13 @@ Exit_Sub:
                     AVD.DefaultLegacySeasonAdjust = 100
                     AVD.ShowDialog(CmdAction)
                     If AVD.DialogResult <> Windows.Forms.DialogResult.OK Then
+                        AVD.Dispose()
                         GoTo Exit_Sub
                     Else
                         ' The site handler copies SeasonAdjustValues into CmdData. The system
                         ' handler sends the action without that step.
                         CmdAction.CmdData = AVD.SeasonAdjustValues
+                        AVD.Dispose()
                         priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                         priam.ComMGR.ExecuteCommCommand()
                     End If
@@ -695,9 +716,13 @@ Exit_Sub:
 
                     ' The off-days dialog opens before the action exists, so cancelling leaves
                     ' nothing to undo.
-                    If out.ShowDialog <> Windows.Forms.DialogResult.OK Then GoTo Exit_Sub
+                    If out.ShowDialog <> Windows.Forms.DialogResult.OK Then
+                        out.Dispose()
+                        GoTo Exit_Sub
+                    End If
                     CmdAction = New CommAction
                     CmdAction.CmdData = out.DaysOFF
+                    out.Dispose()
                     CmdAction.Action = CommActionType_e.SiteOffDays
                     CmdAction.DevRef = cmdrTN.IMMSItem
 
@@ -868,7 +893,7 @@ Exit_Sub:
                     End If
                     CmdAction.DevRef = cmdrTN.IMMSItem
                     CmdAction.DevType = DeviceType_e.System
-                    Dim frmOO As New frmOnOff
+                    Using frmOO As New frmOnOff
                     ' The system on/off dialog is given the IMMSSystem through SystemObject, while
                     ' the site and controller on/off dialogs receive CommandObject.
                     frmOO.SystemObject = priam
@@ -878,13 +903,14 @@ Exit_Sub:
                         priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                         priam.ComMGR.ExecuteCommCommand()
                     End If
+                    End Using
 
                 Case IMMSEnums.IMMSMenuCommand_e.btnGOut1
                     CmdAction = New CommAction
                     CmdAction.Action = CommActionType_e.SystemRainOffDays
                     CmdAction.DevRef = cmdrTN.IMMSItem
                     CmdAction.DevType = DeviceType_e.System
-                    Dim out As New frmRainOffDays
+                    Using out As New frmRainOffDays
                     ' This case does not check the node type first. A node that does not implement
                     ' ISystemDevice fails this CType, and the Catch reports it.
                     out.CommandObject = CType(CmdAction.DevRef, ISystemDevice)
@@ -894,6 +920,7 @@ Exit_Sub:
                         priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                         priam.ComMGR.ExecuteCommCommand()
                     End If
+                    End Using
                 Case IMMSEnums.IMMSMenuCommand_e.btnSeasonalAdjust
                     ' control for system new value
                     CmdAction = New CommAction
@@ -909,8 +936,10 @@ Exit_Sub:
                     AVD.DefaultLegacySeasonAdjust = 100
                     AVD.ShowDialog(CmdAction)
                     If AVD.DialogResult <> Windows.Forms.DialogResult.OK Then
+                        AVD.Dispose()
                         GoTo Exit_Sub
                     Else
+                        AVD.Dispose()
                         priam.ComMGR.ActiveCommand = CType(CmdAction, CommAction)
                         priam.ComMGR.ExecuteCommCommand()
                     End If
