@@ -65,45 +65,47 @@ Public Class IMMS
             g.TranslateTransform(0.5F, 0.5F)
 
             'Draw ver... and loading text.
-            Using br As New SolidBrush(fontColor)
+            Using br As New SolidBrush(fontColor), boldFont As New Font(fontName, em, FontStyle.Bold, GraphicsUnit.Point), regFont As New Font(fontName, em, FontStyle.Regular, GraphicsUnit.Point)
                 g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 'Draw the copyright information.
                 Dim copyright As String = String.Format(GenericCommManager.I18n.GetString("FRMG_HUNTERI_970"), Chr(169))
-                g.DrawString(copyright, New Font(fontName, em, FontStyle.Bold, GraphicsUnit.Point), CType(br, Brush), New PointF(u.Left + 40, 185))
+                g.DrawString(copyright, boldFont, CType(br, Brush), New PointF(u.Left + 40, 185))
                 'Draw the current version.
                 Dim version As String = GetApplicationVersion()
                 ' The format receives ':' as argument 0 and the version string as argument 1.
                 version = String.Format(GenericCommManager.I18n.GetString("GUIS_VERSION_1098"), ":"c, version)
-                g.DrawString(version, New Font(fontName, em, FontStyle.Bold, GraphicsUnit.Point), CType(br, Brush), New PointF(u.Left + 278, 185))
+                g.DrawString(version, boldFont, CType(br, Brush), New PointF(u.Left + 278, 185))
                 'Set up the StringFormat class.
-                Dim sf As New Drawing.StringFormat
+                Using sf As New Drawing.StringFormat
                 sf.Alignment = Drawing.StringAlignment.Center
                 'Set up the pt variable.
                 Dim pt As New System.Drawing.Point(CInt(u.Width / 2), 157)
                 'Draw the loading string. (v 3.2.6)
-                g.DrawString(GenericCommManager.I18n.GetString("GUIS_LOADING_1099"), New Font(fontName, em, FontStyle.Regular, GraphicsUnit.Point), CType(br, Brush), pt, sf)
+                g.DrawString(GenericCommManager.I18n.GetString("GUIS_LOADING_1099"), regFont, CType(br, Brush), pt, sf)
+                End Using
             End Using
 
             ' This undoes the half-pixel shift, so the second pass draws at the true coordinates.
             g.TranslateTransform(-0.5F, -0.5F)
             g.SmoothingMode = Drawing2D.SmoothingMode.None
 
-            Using shadBrush As New SolidBrush(shadColor)
+            Using shadBrush As New SolidBrush(shadColor), boldFont As New Font(fontName, em, FontStyle.Bold, GraphicsUnit.Point), regFont As New Font(fontName, em, FontStyle.Regular, GraphicsUnit.Point)
                 g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 'Draw the copyright information.
                 Dim copyright As String = String.Format(GenericCommManager.I18n.GetString("FRMG_HUNTERI_970"), Chr(169))
-                g.DrawString(copyright, New Font(fontName, em, FontStyle.Bold, GraphicsUnit.Point), CType(shadBrush, Brush), New PointF(u.Left + 40, 185))
+                g.DrawString(copyright, boldFont, CType(shadBrush, Brush), New PointF(u.Left + 40, 185))
                 'Draw the current version.
                 Dim version As String = GetApplicationVersion()
                 version = String.Format(GenericCommManager.I18n.GetString("GUIS_VERSION_1098"), ":"c, version)
-                g.DrawString(version, New Font(fontName, em, FontStyle.Bold, GraphicsUnit.Point), CType(shadBrush, Brush), New PointF(u.Left + 278, 185))
+                g.DrawString(version, boldFont, CType(shadBrush, Brush), New PointF(u.Left + 278, 185))
                 'Set up the StringFormat class.
-                Dim sf As New Drawing.StringFormat
+                Using sf As New Drawing.StringFormat
                 sf.Alignment = Drawing.StringAlignment.Center
                 'Set up the pt variable.
                 Dim pt As New System.Drawing.Point(CInt(u.Width / 2), 157)
                 'Draw the loading string. (v 3.2.6)
-                g.DrawString(GenericCommManager.I18n.GetString("GUIS_LOADING_1099"), New Font(fontName, em, FontStyle.Regular, GraphicsUnit.Point), CType(shadBrush, Brush), pt, sf)
+                g.DrawString(GenericCommManager.I18n.GetString("GUIS_LOADING_1099"), regFont, CType(shadBrush, Brush), pt, sf)
+                End Using
             End Using
         Catch ex As Exception
             Dim i As New L337Toolkit.UnexpectedExceptionHandler("GuiSupport")
