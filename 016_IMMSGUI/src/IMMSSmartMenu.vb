@@ -109,7 +109,15 @@ Public Class IMMSSmartMenu
     Public Sub GenerateMenuItems(ByVal mt As MenuType_e, Optional ByVal sourceObj As Object = Nothing)
         Try
             'clear the old menu
+            Dim oldItems(Menu.MenuItems.Count - 1) As MenuItem
+            Menu.MenuItems.CopyTo(oldItems, 0)
             Menu.MenuItems.Clear()
+            For Each oldItem As MenuItem In oldItems
+                If TypeOf oldItem Is ExtendedMenuItem AndAlso DirectCast(oldItem, ExtendedMenuItem).Bitmap IsNot Nothing Then
+                    DirectCast(oldItem, ExtendedMenuItem).Bitmap.Dispose()
+                End If
+                oldItem.Dispose()
+            Next
             If CommanderNode Is Nothing Then
                 Exit Sub
             End If
@@ -321,7 +329,7 @@ Public Class IMMSSmartMenu
             Try
                 If backgroundBrush IsNot Nothing Then backgroundBrush.Dispose()
                 If foreBrush IsNot Nothing Then foreBrush.Dispose()
-                If brushText IsNot Nothing Then brushText.Dispose()
+                If brushText IsNot Nothing AndAlso brushText IsNot SystemBrushes.HighlightText Then brushText.Dispose()
             Catch ex As Exception
             End Try
         End Try
@@ -684,7 +692,7 @@ Public Class IMMSSmartMenu
             End If
 
         Catch ex As Exception
-            Return ComDisabledEnum_e.ComOK
+            Return ComDisabledEnum_e.InvalidObject
         End Try
 
     End Function
