@@ -149,6 +149,7 @@ Public Class IMMSTabNavmaster
                         mdlApplicationFeatures.ApplicationFeaturesManager.Language = frm.Language()
                         _priam.SignalLanguageChange()
                     End If
+                    frm.Dispose()
 
                 ' Report and Month only set the flag and do not redraw anything.
                 Case IMMSGUIEnumerations.NavMode_gui.Report
@@ -179,6 +180,7 @@ Public Class IMMSTabNavmaster
                                 .VerifyUserPriveleges(.UserType, True)
                         End Select
                     End With
+                    frm.Dispose()
                 ' These two modes do nothing here. The programming screens are reached through
                 ' SystemProgramming_e with cmdLevel.
                 Case IMMSGUIEnumerations.NavMode_gui.SiteProgramming_e
@@ -259,6 +261,7 @@ Public Class IMMSTabNavmaster
                     Case ControllerEmulation.FlowUnit_e.GPM
                         Select Case site.WaterFlowUnits
                             Case ControllerEmulation.WaterFlowSetting_e.GPH
+                                site.MaxWaterFlow = CSng(site.MaxWaterFlow / 60)
                             Case ControllerEmulation.WaterFlowSetting_e.GPM
                             Case ControllerEmulation.WaterFlowSetting_e.LPM
                                 ' 0.2642007926 is 1/3.785, the inverse of the LPM factor.
@@ -272,6 +275,7 @@ Public Class IMMSTabNavmaster
                         For Each ctrl As IMSCore.CoreFramework.ControllerBase In site.SiteControllers
                             Select Case ctrl.WaterFlowUnits
                                 Case ControllerEmulation.WaterFlowSetting_e.GPH
+                                    ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow / 60)
                                 Case ControllerEmulation.WaterFlowSetting_e.GPM
                                 Case ControllerEmulation.WaterFlowSetting_e.LPM
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 0.2642007926023778)
