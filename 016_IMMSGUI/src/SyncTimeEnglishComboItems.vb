@@ -22,7 +22,10 @@ Public Class SyncTimeEnglishComboItems
         Get
             ' Values and Text both follow the enum's declaration order, so matching indices pair a
             ' value with its label.
-            Return System.Enum.GetValues(_enumType)
+            Dim enumValues As Array = System.Enum.GetValues(_enumType)
+            Dim result(enumValues.Length - 1) As Object
+            Array.Copy(enumValues, result, enumValues.Length)
+            Return result
         End Get
     End Property
 
