@@ -88,17 +88,19 @@ Public Class frmAdd
 
             Dim i As Integer = 1
             Dim SCont As CoreFramework.ControllerBase
-            ' Each pass walks the site's controllers once, in collection order, and moves i past
-            ' every controller whose address equals the current i. The result is then listed and i
-            ' moves on. With controllers at 1 then 2, the first pass lifts i from 1 to 3, so the
-            ' list starts 3, 4, 5. With no controllers the list runs from 1 to 999.
+            ' Each address from 1 to 999 is listed unless a controller on the site already holds
+            ' it, whatever the collection order. With controllers at 1 and 2, the list starts
+            ' 3, 4, 5. With no controllers the list runs from 1 to 999.
             While i <= 999
+                Dim used As Boolean = False
                 For Each SCont In e.SiteControllers
                     If SCont.ControllerAddress = i Then
-                        i = i + 1
+                        used = True
                     End If
                 Next
-                Me.cboAddresses.Items.Add(i)
+                If Not used Then
+                    Me.cboAddresses.Items.Add(i)
+                End If
                 i = i + 1
             End While
 
@@ -931,7 +933,7 @@ Public Class frmAdd
                         End Select
                         'handles the addition of stations or controllers to a size thats over what is allowable. 
 
-                        Me.mAddData.ControllerData = New IMMSStructures.ControllerData_Add(Me.mControllerT, CType(iotmp, Int16), strName, addr)
+                        Me.mAddData.ControllerData = New IMMSStructures.ControllerData_Add(Me.mControllerT, CType(iotmp, Int16), strName, Me.ControllerAddress)
                     End If
 
                 Case IMMSEnums.IMMSAddType.Station
@@ -1151,7 +1153,7 @@ Public Class frmAdd
                 Dim nmbrStas As Int32 = ((CType(Me.udStationCount.Value, Int32) \ Me.mType_e.PROC.StationModuleSize) * Me.mType_e.PROC.StationModuleSize)
                 Me.udStationCount.Value = CType(nmbrStas, Decimal)
             Case IMMSEnums.ControllerType_e.SRC
-                Dim nmbrStas As Int32 = ((CType(Me.udStationCount.Value, Int32) \ Me.mType_e.SRC.StationModuleSize) * Me.mType_e.PROC.StationModuleSize)
+                Dim nmbrStas As Int32 = ((CType(Me.udStationCount.Value, Int32) \ Me.mType_e.SRC.StationModuleSize) * Me.mType_e.SRC.StationModuleSize)
                 Me.udStationCount.Value = CType(nmbrStas, Decimal)
         End Select
         Return True
