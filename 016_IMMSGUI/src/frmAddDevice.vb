@@ -147,7 +147,7 @@ Public Class frmAddDevice
                     txtAddDevice.Text = String.Format(I18n.GetString("FRMA_ADDTO0_874"), CType(lCmdTN.IMMSItem, ControllerBase).Site.FullName)
 
                 ElseIf lCmdTN.IMMSItem.IMMSType = IMMSEnums.IMMSCommandType_e.Site Then
-                    txtAddDevice.Text = String.Format(I18n.GetString("FRMA_ADDTO0_872"), CType(lCmdTN.IMMSItem, SiteBase).FullName)
+                    txtAddDevice.Text = String.Format(I18n.GetString("FRMA_ADDTO0_874"), CType(lCmdTN.IMMSItem, SiteBase).FullName)
                 End If
             ElseIf radStation.Checked Then
                 txtAddDevice.Top = radStation.Top + 5
