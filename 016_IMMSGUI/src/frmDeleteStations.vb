@@ -218,16 +218,17 @@ Public Class frmDeleteStations
         ' make sure that we have a selected item
         If Not Me.cboStationsToDel.SelectedItem Is Nothing Then
             Dim stationsToDel As Integer
-            ' The value is read from the combo text rather than the selected item, so text typed
-            ' over a selection is what gets parsed.
-            If IsNumeric(Me.cboStationsToDel.Text) Then
+            ' The value is read from the combo text, so text typed over a selection is what gets
+            ' parsed; it is taken only when it is one of the listed totals.
+            If IsNumeric(Me.cboStationsToDel.Text) AndAlso _
+              Me.cboStationsToDel.FindStringExact(Me.cboStationsToDel.Text) >= 0 Then
                 stationsToDel = CInt(Me.cboStationsToDel.Text)
                 Me.Cancelled = False
                 Me.StationsToDel = stationsToDel
                 Me.Close()
             Else
-                ' Text that is not numeric closes the dialog as cancelled, and StationsToDel keeps
-                ' its previous value.
+                ' Text that is not numeric or not a listed total closes the dialog as cancelled,
+                ' and StationsToDel keeps its previous value.
                 Me.Cancelled = True
                 Me.Close()
             End If
