@@ -102,6 +102,7 @@ Public Class frmInputSetting
         End Get
         Set(ByVal Value As Integer)
             Me._Stepl = Value
+            Me.udRuntime.Increment = Value
         End Set
     End Property
 
@@ -119,7 +120,7 @@ Public Class frmInputSetting
     Private Sub btnOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnOK.Click
         ' IIf evaluates both branches, so the time conversion and the spinner read always run.
         ' Runtime changes only on OK. Cancel leaves it as it was.
-        Runtime = CType(IIf(Me.GetIsACCController, Me.GetTimeAsSecondsShort, Me.udRuntime.Value), Long)
+        Runtime = CType(IIf(Me.GetIsACCController, CType(Me.CtlBasicHMS1.Time.TotalSeconds, Long), Me.udRuntime.Value), Long)
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
