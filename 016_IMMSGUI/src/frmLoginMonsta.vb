@@ -265,6 +265,8 @@ Public Class frmLoginMonsta
 
                             If strpassword.Length > 0 Then
                                 flag_LoadPasswordClick = SetPasswordLevel(strpassword, hlpr)
+                            Else
+                                Exit Sub
                             End If
                         ElseIf mb_DisplayResetPasswords = True Then
                             Dim str As String
@@ -275,6 +277,8 @@ Public Class frmLoginMonsta
                                 Else
                                     MessageBox.Show(I18n.GetString("FRML_NORMALU_997"), I18n.GetString("FRML_IMMSINF_996"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 End If
+                            Else
+                                Exit Sub
                             End If
                         End If
                     Case EnumUserType.clsImmsUser
@@ -290,6 +294,8 @@ Public Class frmLoginMonsta
                                 Else
                                     MessageBox.Show(I18n.GetString("FRML_NORMALU_997"), I18n.GetString("FRML_IMMSINF_996"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 End If
+                            Else
+                                Exit Sub
                             End If
                         ElseIf mb_DisplayResetPasswords = True Then
                             Dim str As String
@@ -300,6 +306,8 @@ Public Class frmLoginMonsta
                                 Else
                                     MessageBox.Show(I18n.GetString("FRML_NORMALU_997"), I18n.GetString("FRML_IMMSINF_996"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 End If
+                            Else
+                                Exit Sub
                             End If
                         End If
                 End Select
