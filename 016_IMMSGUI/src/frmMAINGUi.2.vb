@@ -157,14 +157,15 @@ Partial Public Class frmMainGUI
         If ms Is Nothing Then
             'Try to read culture from the config file because we could not read it from the settings file.
             Try
-                Dim sr As New StreamReader(ApplicationFeaturesManager.CommonApplicationDataFolderPath + "\initialCulture.config")
+                Using sr As New StreamReader(ApplicationFeaturesManager.CommonApplicationDataFolderPath + "\initialCulture.config")
                 Do While Not sr.EndOfStream
                     Dim configline As String = sr.ReadLine
                     configline = configline.Trim
                     If InStr(configline, "Culture", CompareMethod.Text) > 0 Then
-                        culture = Replace(configline, "culture=", "")
+                        culture = Replace(configline, "culture=", "", 1, -1, CompareMethod.Text)
                     End If
                 Loop
+                End Using
             Catch ex As Exception
                 'no "culture config" file .. read from windows 
                 culture = "en-US"
