@@ -72,10 +72,10 @@ Partial Public Class frmMainGUI
                         scheduleTitle.Alignment = New Rpt.TextAlignment(Rpt.Alignment.Left, Rpt.Alignment.Middle)
                         scheduleTitle.Height = New Rpt.RelativeHeight(75)
                         scheduleTitle.AddContent(GenericCommManager.I18n.GetString("FRMG_SCHEDUL_940"))
-                        ' The runtimes grid is loaded from this controller only when it has no
-                        ' data source yet. Once it is bound, its current contents are exported as
-                        ' they stand.
-                        If CtlProgramming1.CtlRuntimes1.grdStationEvents.DataSource Is Nothing Then
+                        ' The runtimes grid is loaded from this controller when it has no data
+                        ' source yet or was loaded for another controller. Otherwise its current
+                        ' contents are exported as they stand.
+                        If CtlProgramming1.CtlRuntimes1.grdStationEvents.DataSource Is Nothing OrElse CtlProgramming1.CtlRuntimes1.Controller IsNot controller Then
                             CtlProgramming1.CtlRuntimes1.Controller = controller
                             CtlProgramming1.Populate(PopulateOptions_e.All)
                         End If
@@ -312,8 +312,8 @@ Partial Public Class frmMainGUI
             Next
 
             If maxStartCount > 0 Then
-                ' Starts are matched by position in each program's list, so a program whose start
-                ' at that position is OFF shows the OFF text. The "Starts" label appears only in
+                ' Row n shows the nth active start of each program, so a program with fewer
+                ' active starts shows the OFF text. The "Starts" label appears only in
                 ' the first row; later rows leave column 0 blank.
                 For startIndex As Integer = 0 To maxStartCount - 1
                     gridRow = grid.AddRow()
@@ -330,8 +330,8 @@ Partial Public Class frmMainGUI
                             End If
                         Else
                             Dim program As ProgramBase = controller.ProgramsList.Item(columnIndex - 1)
-                            Dim programStart As ControllerEmulation.StartTime = CType(program.ProgramStartTimes(startIndex), ControllerEmulation.StartTime)
-                            If programStart.IsOFF() Then
+                            Dim programStart As ControllerEmulation.StartTime = GetActiveStart(program, startIndex)
+                            If programStart Is Nothing OrElse programStart.IsOFF() Then
                                 startText.AddRichContent(GenericCommManager.I18n.GetString("EMUL_OFF_148"))
                             Else
                                 startText.AddRichContent(programStart.StartTime)
@@ -344,8 +344,23 @@ Partial Public Class frmMainGUI
                 Next
             End If
         Catch ex As Exception
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
+
+    ''' <summary>Returns the start at the given position among the program's non-OFF starts, or Nothing</summary>
+    Private Function GetActiveStart(ByVal program As ProgramBase, ByVal activeIndex As Integer) As ControllerEmulation.StartTime
+        Dim activeCount As Integer = 0
+        For Each programStart As ControllerEmulation.StartTime In program.ProgramStartTimes
+            If Not programStart.IsOFF() Then
+                If activeCount = activeIndex Then
+                    Return programStart
+                End If
+                activeCount += 1
+            End If
+        Next
+        Return Nothing
+    End Function
 
 #End Region
 
@@ -372,6 +387,7 @@ Partial Public Class frmMainGUI
                             End If
                         End If
                     End If
+                    reportForm.Dispose()
 
                 Case IMMSMenuCommand_e.ViewPrograms
                     DoSelectMenuCommand(GUIMainToolBar_gui.programbutton)
