@@ -229,6 +229,9 @@ Partial Public Class frmMainGUI
         Return False
     End Function
 
+    ' Set while a failed Settings.xml has been deleted and not rebuilt, so it is not written back.
+    Private _settingsFileDiscarded As Boolean = False
+
 #Region "LOAD APPLICATION SETTINGS"
     Private Sub LoadSettings()
         ' Every branch that selects the default database resets the controller address to this
@@ -243,6 +246,7 @@ Partial Public Class frmMainGUI
                 Me.Invoke(New LoadSettingsDelegate(AddressOf LoadSettings))
                 Exit Sub
             End If
+            _settingsFileDiscarded = False
 
             Try
                 Dim sSettingsFilePathName As String = mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Settings.xml"
@@ -343,14 +347,16 @@ Partial Public Class frmMainGUI
                             ' Deleting Settings.xml sends the next start down the missing-file
                             ' branch, which rebuilds the settings from defaults.
                             File.Delete(sSettingsFilePathName)
+                            _settingsFileDiscarded = True
                         Catch ex1 As Exception
-                            _exceptionHandler.HandleException(ex, True)
+                            _exceptionHandler.HandleException(ex1, True)
                             'If there is an error deleting the settings file then do nothing
                         End Try
 
                         Select Case MessageBox.Show("The last known database path could not be read from the ""Settings.xml"" file.  Would you like to open the default database called """ & mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName & """.  Note, you can still open another database once the application is loaded.", "Load Default Database", MessageBoxButtons.YesNo)
                             Case Windows.Forms.DialogResult.OK, Windows.Forms.DialogResult.Yes
                                 If ConfigureDatabase() Then
+                                    _settingsFileDiscarded = False
                                     _settings.ActiveDatabaseName = mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName
                                     _settings.ControllerAddress = MinimumControllerAddress
                                     _settings.ActiveDatabasePath = mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & mdlApplicationFeatures.ApplicationFeaturesManager.DefaultDataBaseName & ".mdf"
@@ -368,7 +374,7 @@ Partial Public Class frmMainGUI
                         Dim sCultureName As String
                         Try
                             If (File.Exists(mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\initialCulture.config")) Then
-                                Dim oInitialSettingFile As StreamReader = New StreamReader(mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\initialCulture.config")
+                                Using oInitialSettingFile As StreamReader = New StreamReader(mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\initialCulture.config")
                                 Dim sReadFromCFG As String
                                 While Not oInitialSettingFile.EndOfStream
                                     sReadFromCFG = oInitialSettingFile.ReadLine
@@ -381,6 +387,7 @@ Partial Public Class frmMainGUI
                                         sCultureName = Replace(sReadFromCFG, "culture=", "", 1, -1, CompareMethod.Text)
                                     End If
                                 End While
+                                End Using
                             Else
                                 sCultureName = Thread.CurrentThread.CurrentCulture.Name
                             End If
@@ -445,9 +452,11 @@ Partial Public Class frmMainGUI
             End If
             ControllerEmulation.SharedLib.LoadStatusManager.IsLoading = False
             UpdateStatusBar(GenericCommManager.mdlDeclarations.GuiStatus.Ready)
-            ' Settings are written on every exit path, including after a failed load, so whatever
-            ' is in _settings at this point becomes the stored file.
-            IMSCore.CoreFramework.DatabaseFunctions.SaveSettingsXML(_settings, _Priam)
+            ' Settings are written on every exit path, including after a failed load, unless a
+            ' failed Settings.xml was deleted and not rebuilt.
+            If Not _settingsFileDiscarded Then
+                IMSCore.CoreFramework.DatabaseFunctions.SaveSettingsXML(_settings, _Priam)
+            End If
         End Try
 
     End Sub
