@@ -297,7 +297,7 @@ Partial Public Class frmMainGUI
                         Dim ueh As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("frmGUI")
                         ueh.HandleException(ex, True)
                     End Try
-                    If smoFramework.DatabaseExists("master") Then
+                    If smoFramework IsNot Nothing AndAlso smoFramework.DatabaseExists("master") Then
                         Try
                             WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Detaching active database '" & currentDB & "'", writer)
                         Catch ex As Exception
@@ -334,7 +334,7 @@ Partial Public Class frmMainGUI
                             ' Maps and Bak are moved before the recursive database file
                             ' search. This way their files travel with their folders instead
                             ' of being flattened into Data. Errors in these two moves are
-                            ' swallowed without a log entry.
+                            ' reported.
                             If Directory.Exists(appDirectory & "\Data\Maps") Then
                                 Try
                                     ShowSegmentMessage("<Maps>")
@@ -346,7 +346,8 @@ Partial Public Class frmMainGUI
                                 Try
                                     My.Computer.FileSystem.MoveDirectory((appDirectory & "\Data\Maps"), (ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Maps"))
                                 Catch ex As Exception
-
+                                    Dim ueh As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("frmGUI")
+                                    ueh.HandleException(ex, True)
                                 End Try
                             End If
 
@@ -362,7 +363,8 @@ Partial Public Class frmMainGUI
                                 Try
                                     My.Computer.FileSystem.MoveDirectory((appDirectory & "\Data\Bak"), (ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Bak"))
                                 Catch ex As Exception
-
+                                    Dim ueh As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("frmGUI")
+                                    ueh.HandleException(ex, True)
                                 End Try
                             End If
 
