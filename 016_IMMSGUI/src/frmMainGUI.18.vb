@@ -276,13 +276,15 @@ Partial Public Class frmMainGUI
                             ApplicationFeaturesManager.ApplicationScreen = ApplicationScreen_e.Programming
                         End If
                         selectMapTab = True
+                    ElseIf TypeOf clientObject Is ILinkableLocationGroupObject Then
+                        selectMapTab = True
                     End If
                     ltvLeftTree.SelectNode(DirectCast(clientObject, ISystemDevice))
                     If selectMapTab Then
                         If TypeOf clientObject Is ILinkableControllerObject Then
                             tabControllerProgramming.SelectedTab = tabControllerProgramming.Tabs("Controller Map View")
                         ElseIf TypeOf clientObject Is ILinkableLocationGroupObject Then
-                            tabControllerProgramming.SelectedTab = tabSiteProgramming.Tabs("Site Map View")
+                            tabSiteProgramming.SelectedTab = tabSiteProgramming.Tabs("Site Map View")
                         End If
                     End If
                 End If
