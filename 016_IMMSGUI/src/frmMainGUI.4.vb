@@ -378,6 +378,8 @@ Partial Public Class frmMainGUI
                         panel.Style = Infragistics.Win.UltraWinStatusBar.PanelStyle.Date
                         panel.SizingMode = Infragistics.Win.UltraWinStatusBar.PanelSizingMode.Spring
                         panel.Padding = New Size(1, 1)
+                    Case Else
+                        Continue For
                 End Select
 
                 UltraStatusBar1.Panels.Add(panel)
