@@ -557,7 +557,8 @@ Partial Class frmMainGUI
                             Return False
                         End If
                     Catch ex As Exception
-                        SaveAsAccessDatabase = False
+                        _exceptionHandler.HandleException(ex, True)
+                        Return False
                     End Try
                 End If
             Else
