@@ -609,6 +609,8 @@ Partial Public Class frmMainGUI
                     End If
                 Catch ex As Exception
                     _exceptionHandler.HandleException(ex, True)
+                Finally
+                    fs.Dispose()
                 End Try
             Else
                 ' Without the XML file an empty manager is used.
@@ -690,7 +692,7 @@ Partial Public Class frmMainGUI
                     Return False
                 End Try
 
-                Dim sqlcn As New SqlConnection(ApplicationFeaturesManager.GetConnString(serverName, newDbPath))
+                Using sqlcn As New SqlConnection(ApplicationFeaturesManager.GetConnString(serverName, newDbPath))
 
                 If sqlhelper IsNot Nothing AndAlso Not sqlhelper.DatabaseExists(newDbPath) Then
                     MessageBox.Show(String.Format(I18n.GetString("FRMG_DATABAS_921"), newDbPath))
@@ -708,6 +710,7 @@ Partial Public Class frmMainGUI
                 RefreshAfterOpen()
 
                 Return True
+                End Using
 
             End If
 
