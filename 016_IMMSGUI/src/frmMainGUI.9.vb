@@ -590,10 +590,12 @@ Partial Public Class frmMainGUI
 
                             ' Indexes 0 to 2, so the first controller of a non-ACC site must hold
                             ' at least three sensors. A site with no controllers skips this block,
-                            ' and the three sensor controls keep whatever data they showed before.
+                            ' and the sensor panel is hidden instead.
                             senSiteSensor1.SensorData = _coring.Sensors.Item(0)
                             senSiteSensor2.SensorData = _coring.Sensors.Item(1)
                             senSiteSensor3.SensorData = _coring.Sensors.Item(2)
+                        Else
+                            pnlSiteSensors.Visible = False
                         End If
 
                         SetCommPanelsEnabled(False)
