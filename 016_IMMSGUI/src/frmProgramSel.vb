@@ -117,7 +117,7 @@ Public Class frmProgramSel
                 ' cboBeginningStationDevice. So it must follow the SelectedProgram assignment
                 ' above and come before the next line.
                 cboStartType.SelectedIndex = 0
-                cboBeginningStationDevice.SelectedIndex = 0
+                If cboBeginningStationDevice.Items.Count > 0 Then cboBeginningStationDevice.SelectedIndex = 0
             Else
                 grpStationBeginning.Visible = False
             End If
