@@ -90,6 +90,7 @@ Public Class frmStationEventsReport
             If Not (StationEventsViewer.ReportSource Is Nothing) Then
                 StationEventsViewer.ReportSource = Nothing
             End If
+            ReleaseReports()
 
             Dim strSQL As String
             Dim rpView As String
@@ -210,6 +211,17 @@ Public Class frmStationEventsReport
         Catch ex As Exception
             _ExceptionHandler.HandleException(ex, True)
         End Try
+    End Sub
+
+    Private Sub ReleaseReports()
+        If _crStationEvents IsNot Nothing Then _crStationEvents.Dispose() : _crStationEvents = Nothing
+        If _crProcStations IsNot Nothing Then _crProcStations.Dispose() : _crProcStations = Nothing
+        If _crICCStations IsNot Nothing Then _crICCStations.Dispose() : _crICCStations = Nothing
+        If _crSRCStations IsNot Nothing Then _crSRCStations.Dispose() : _crSRCStations = Nothing
+    End Sub
+
+    Private Sub frmStationEventsReport_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        ReleaseReports()
     End Sub
 
 #End Region
