@@ -75,7 +75,8 @@ Public Class frmVerResults
 
     ''' <summary>
     ''' Resets the verification flags on the system, its sites and their controllers, so a new run
-    ''' starts at zero flow with no open violation. Returns only the checked controllers, each once.
+    ''' starts at zero flow with no open violation, and gives each site and controller an empty
+    ''' violation list to record into. Returns only the checked controllers, each once.
     ''' </summary>
     Private Function determineVerificationLists() As ICollection
         Try
@@ -100,12 +101,14 @@ Public Class frmVerResults
                 CType(siteNode.IMMSItem, IVerify).Ver_IsRunning = False
                 CType(siteNode.IMMSItem, IVerify).Ver_SimFlow = 0
                 CType(siteNode.IMMSItem, IVerify).Ver_WindowViolation = False
+                CType(siteNode.IMMSItem, IVerify).Violations = New VerificationViolations
 
                 For Each ctlNode As CommanderTreenode In siteNode.Nodes
                     CType(ctlNode.IMMSItem, IVerify).Ver_FlowViolation = False
                     CType(ctlNode.IMMSItem, IVerify).Ver_IsRunning = False
                     CType(ctlNode.IMMSItem, IVerify).Ver_SimFlow = 0
                     CType(ctlNode.IMMSItem, IVerify).Ver_WindowViolation = False
+                    CType(ctlNode.IMMSItem, IVerify).Violations = New VerificationViolations
                     If ctlNode.Checked Then
                         If Not VerifyControllerArry.Contains(ctlNode.IMMSItem) Then VerifyControllerArry.Add(ctlNode.IMMSItem)
                     End If
@@ -197,9 +200,10 @@ Public Class frmVerResults
             Next
 
 
-            TreeView1.EndUpdate()
         Catch ex As Exception
             aUnexpectedExceptionHandler.HandleException(ex, True)
+        Finally
+            TreeView1.EndUpdate()
         End Try
     End Sub
 
@@ -488,7 +492,7 @@ Public Class frmVerResults
                 'flow violation has ended
                 vEntity.Ver_FlowViolation = False
                 ' A flow violation is recorded only when it closes. One still open at the end of
-                ' the interval adds no entry.
+                ' the interval is closed at the interval's end.
                 vEntity.Ver_FlowViolationEnd = CurrentSimulationDate
                 Dim returnobj As Object = vEntity.AddViolation(vEntity.ToString, Id, level, ViolationType_e.FlowViolation, vEntity.Ver_FlowViolationStart, vEntity.Ver_FlowViolationEnd)
                 ' ObjectRef ties the violation back to its device.
@@ -700,10 +704,10 @@ Public Class frmVerResults
                                                     Dim intermediateViolation As VerificationViolation = New VerificationViolation()
                                                     intermediateViolation.EntityName = rtu.ControllerName & "-" & prg.ProgramName
                                                     intermediateViolation.ObjectRef = rtu
-                                                    ' Entries are placed relative to Date.Today, not to
-                                                    ' the chosen start date. startdate holds only a time
+                                                    ' Entries are placed relative to the first simulated
+                                                    ' day, so entry 1 falls on it. startdate holds only a time
                                                     ' of day.
-                                                    Dim daysToSunday As Integer = DateDiff(DateInterval.Day, startdate, Date.Today) 'calc days between today and startdate of acc program run
+                                                    Dim daysToSunday As Integer = DateDiff(DateInterval.Day, startdate.Date, CurrentSimulationDate.Date) - 1 'calc days between the simulation start and startdate of acc program run
                                                     Dim startdatenew As Date
                                                     Dim EndDateNew As Date
                                                     ' A window whose start is later than its end crosses
@@ -759,11 +763,11 @@ Public Class frmVerResults
                 Id = Id * -1
             End If
 
-            vEntity.Ver_IsRunning = Not (isOff)
             ' Id carries a flow amount in this overload, not a device id. Turning on adds it and
-            ' turning off subtracts it: on 10, on 5, then off 10 leaves 5. Ver_IsRunning reflects
-            ' only the last event applied.
+            ' turning off subtracts it: on 10, on 5, then off 10 leaves 5. Ver_IsRunning stays
+            ' set while flow remains after an event ends.
             vEntity.Ver_SimFlow = vEntity.Ver_SimFlow + Id
+            vEntity.Ver_IsRunning = Not (isOff) OrElse vEntity.Ver_SimFlow <> 0
         Catch ex As Exception
             aUnexpectedExceptionHandler.HandleException(ex, True)
         End Try
@@ -887,8 +891,26 @@ Public Class frmVerResults
                 simulationTime = DateAdd("n", 1, simulationTime)
                 minuteIndex += 1
             Loop
+            CloseOpenViolations(priam, simulationTime, Verifier)
             ' The grid is filled once, after every minute has been processed.
             populateGrid()
+        Catch ex As Exception
+            aUnexpectedExceptionHandler.HandleException(ex, True)
+        End Try
+    End Sub
+
+    Private Sub CloseOpenViolations(ByRef priam As IMMSSystem, ByVal endTime As Date, ByVal Verifier As CVerifyMgr)
+        Try
+            ' With all flow off, one more status pass closes and records what is still open.
+            _isACCTestMode = False
+            For Each aSite As SiteBase In priam.SystemSites
+                For Each rtu As ControllerBase In aSite.SiteControllers
+                    CType(rtu, IVerify).Ver_IsRunning = False
+                    CType(rtu, IVerify).Ver_SimFlow = 0
+                Next
+                CType(aSite, IVerify).Ver_SimFlow = 0
+            Next
+            VerifyObjectStatuses(priam, endTime, Verifier)
         Catch ex As Exception
             aUnexpectedExceptionHandler.HandleException(ex, True)
         End Try
