@@ -36,6 +36,7 @@ Public Class frmVerifyList
 
         ' Setting SystemObj rebuilds the tree before the form is shown.
         SystemObj = sys
+        m_Cancelled = True
         MyBase.ShowDialog()
 
     End Sub
@@ -69,6 +70,7 @@ Public Class frmVerifyList
                 .EndUpdate()
             End With
         Catch ex As Exception
+            tvwVerifyItems.EndUpdate()
             m_ExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
