@@ -342,6 +342,7 @@ Public Class SMControlZoneAccess
                     Else
                         'user exit before starting
                     End If
+                    objSemiAutoStart.Dispose()
                 Else
                     ' For other central types, this object is the sender rather than the menu
                     ' item. Handlers read the current keys and fields from it.
@@ -917,12 +918,14 @@ Public Class SMControlZoneAccess
                 End If
             Next
             'if it gets here, the object hasn;t been retrieved
-            Return New Bitmap(32, 32)
+            If resType = eResourceType.eImage Then Return New Bitmap(32, 32)
+            Return Nothing
         Catch exUnexpected As Exception
             m_UEH.HandleException(exUnexpected, True)
-            ' Both failure paths return a blank 32x32 Bitmap, so this function never returns
-            ' Nothing. The result is a Bitmap even when an icon was requested.
-            Return New Bitmap(32, 32)
+            ' Both failure paths return a blank 32x32 Bitmap when an image was requested,
+            ' and Nothing when an icon was requested.
+            If resType = eResourceType.eImage Then Return New Bitmap(32, 32)
+            Return Nothing
         End Try
 
     End Function
@@ -1011,7 +1014,7 @@ Public Class SMControlZoneAccess
             ' past it.
             If Not m_icoLocationGroup_16 Is Nothing Then
                 'draw image
-                g.DrawImage(m_icoLocationGroup_16.ToBitmap, objRect.X + 5, objRect.Y - 1, 16, 16)
+                g.DrawIcon(m_icoLocationGroup_16, New Rectangle(objRect.X + 5, objRect.Y - 1, 16, 16))
             End If
 
 
