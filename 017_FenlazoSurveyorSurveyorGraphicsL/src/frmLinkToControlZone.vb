@@ -131,14 +131,14 @@ Partial Public Class frmLinkToControlZone : Inherits System.Windows.Forms.Form :
 
                         If Not ClientDB Is Nothing Then
 
-                            Me.PopulateSubGroups()
+                            Me.PopulateStationsAndHeads()
 
                         End If
 
-                        Me.lstViewSubGroups.Visible = True
+                        Me.lstViewSubGroups.Visible = False
                         Me.lstViewLGs.Visible = False
                         Me.lstViewControllers.Visible = False
-                        Me.lstViewStations.Visible = False
+                        Me.lstViewStations.Visible = True
 
                 End Select
 
@@ -491,7 +491,7 @@ Partial Public Class frmLinkToControlZone : Inherits System.Windows.Forms.Form :
                     ' below read it back from CurrentGraphicObject.ClientKey. For example, a
                     ' selected key " 12 " is stored and looked up as "12".
                     CurrentGraphicObject.ClientKey = Trim(Me.CurrentKey)
-                    CurrentGraphicObject.Name = Trim(Me.CurrentObjectName)
+                    If Len(Me.CurrentObjectName) > 0 Then CurrentGraphicObject.Name = Trim(Me.CurrentObjectName)
                     CurrentGraphicObject.ClientObjectRef = Me.HostDataobject
 
                     linkableClient = Nothing
