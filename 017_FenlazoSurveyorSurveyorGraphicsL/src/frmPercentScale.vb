@@ -370,7 +370,7 @@ Public Class frmPercentScale
                         'SET THE FILTER FOR THE DATAGRID VIEW
                         'CREATE A NEW DATA VIEW FOR THE DATAGRID
                         'WHEN CHANGING VIEWS
-                        m_dv = New DataView
+                        m_dv = New DataView(m_ProgramsTable)
                         'CURRENTLY FILTERED BY MGRP
 
                         If Me._bShowUnassignedFCPs = True Then 'FCPS WITH -1 AS MGRPS
@@ -613,8 +613,8 @@ Public Class frmPercentScale
         End Try
     End Sub
     ''' <summary>
-    ''' Writes the edited percent scale of each tracked program back to the program objects as
-    ''' WaterBudget. SmartLink programs are matched by FCPID, and SMTV programs by programID,
+    ''' Writes the edited percent scale of each tracked program back to the program objects, as
+    ''' WaterBudget for SmartLink and as seasonadjust for SMTV. SmartLink programs are matched by FCPID, and SMTV programs by programID,
     ''' which is the value loaded into the FCPId column. A program is written only when the
     ''' view, filtered to its id, holds exactly one row. Nothing is written when no edit was
     ''' tracked.
@@ -668,7 +668,7 @@ Public Class frmPercentScale
                                         If m_dv.Count = 1 Then 'CHECK IF STORED VALUES ARE DIFERENT THAT CURRENT ROW VALUES AND UPDATE
                                             For Each pRowView In Me.m_dv
                                                 'UPDATE THE DATA WITH WHWAT IS IN THE VIEW
-                                                oProg.WaterBudget = CInt(pRowView.Item("PercentScale"))
+                                                oProg.seasonadjust = CInt(pRowView.Item("PercentScale"))
                                             Next pRowView
                                         Else
                                             'MORE THAN ONE OCCURENCE, SO MESSUP
@@ -713,6 +713,10 @@ Public Class frmPercentScale
         ' Draws the item.
         Try
             Dim gfx As Graphics = e.Graphics
+            If e.Index < 0 Then
+                e.DrawBackground()
+                Exit Sub
+            End If
             Dim Value As Object = cboControllers.Items(e.Index)
             ' The fill rectangle is inset 2 pixels on each side, leaving a border of the
             ' background drawn by DrawBackground.
