@@ -61,6 +61,8 @@ Public Class frmSemiAutoStart
         Try
             If Not Me.ClientDB Is Nothing AndAlso Not controller Is Nothing Then
                 Me.lstBoxPrograms.Items.Clear()
+                Me.CurrentProgram = Nothing
+                Me.btnStart.Enabled = False
                 Select Case Me.ClientDB.CentralType
                     Case eFenlazoCentralTypes.IMMS
                         ' Programs is resolved by late binding at run time, so a controller
@@ -126,6 +128,7 @@ Public Class frmSemiAutoStart
             If Not Me.cboControllers.SelectedItem Is Nothing Then
 
                 Dim controller As ILinkableControllerObject = CType(Me.cboControllers.SelectedItem(), ILinkableControllerObject)
+                Me.CurrentController = controller
 
                 Me.PopulatePrograms(controller)
 
