@@ -45,7 +45,7 @@ Public Class ACCComManagerBranchTests
     ''' Each job, the object it is sent to and a command the controller must get: site comm check
     ''' (passes the site's enable check), system sync (its globals; it returns its result),
     ''' controller comm check (versions), controller off (days off), site rain off, system stop,
-    ''' system off, alarm sync (active stations), one custom manual, all of them and a retrieve;
+    ''' system off, alarm sync (active stations), one custom manual, all of them, a retrieve and a start;
     ''' reset sync flags and controller configure (contact info), flow sensor and sensor configure.
     ''' </summary>
     Public Shared Function Jobs() As IEnumerable(Of Object())
@@ -61,6 +61,7 @@ Public Class ACCComManagerBranchTests
             New Object() {CommActionType_e.SendCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H2A},
             New Object() {CommActionType_e.CustomManuals, Nothing, OnController, &H2A},
             New Object() {CommActionType_e.ControllerRetrieveCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H4A},
+            New Object() {CommActionType_e.ControllerStartCustomManual, Nothing, New Func(Of ACCController, Object)(Function(c) c.CustomManualList(0)), &H5D},
             New Object() {CommActionType_e.ResetSyncFlag, Nothing, OnController, &H11},
             New Object() {CommActionType_e.ControllerConfigure, Nothing, New Func(Of ACCController, Object)(Function(c)
                                                                                                               c.ContactInfo(0) = "Example Company"

@@ -114,6 +114,20 @@ Public Class ACCComManagerTests
     End Sub
 
     <Fact>
+    Public Sub SiteDateTimeSucceedsOnlyWhenTheSiteIsReached()
+        Dim ctlr As ACCController = Nothing
+        Using standIn As New AccControllerStandIn()
+            Assert.Equal(CommActionResult_e.Success, Run(CommActionType_e.SiteDatetime, Nothing, standIn.Port, ctlr, New List(Of CommFailureItem), True))
+        End Using
+        ' a port nobody listens on any more: nothing was sent, so the site's date/time failed
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        Assert.Equal(CommActionResult_e.Failed, Run(CommActionType_e.SiteDatetime, Nothing, port, ctlr, New List(Of CommFailureItem), True))
+    End Sub
+
+    <Fact>
     Public Sub UnreachableSiteIsReportedAsAFailedCommand()
         ' A port nobody listens on any more.
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
