@@ -112,6 +112,36 @@ Public Class GenericCommManagerTests
     End Sub
 
     <Fact>
+    Public Sub CommFailureNamesItsCommandInTheListAndInThePrintedReport()
+        ' A failure posted with no message of its own names the command it was part of.
+        Dim root As New CommAction With {.Action = CommActionType_e.ControllerRetrieveAll}
+        Dim err As New GenericCommError With {.TransmittedCommand = New CommAction With {.Action = CommActionType_e.ControllerComCheck}, .RootCommand = root}
+        Dim cfi As CommFailureItem = err.AsCommFailureItem()
+        Assert.Equal(root.ToString, cfi.Message)
+
+        ' The printed report heads the failures with their title row, then a blank row.
+        Dim mgr As New CommunicationManager(New FakeServer, New FakeServer, Nothing)
+        mgr.LastCommReport.CommFailures.Add(cfi)
+        Using listener As New ctlListener
+            listener.ComMGR = mgr
+            Dim rows As IList = listener.GetDataSource()
+            Assert.Equal(3, rows.Count)
+            Assert.Equal(I18n.GetString("CTLL_COMMFAI_274"), CType(rows(0), CommListenerPrintItem).Message)
+            Assert.Equal("", CType(rows(1), CommListenerPrintItem).Message)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HideFormHidesAWindowThatAScheduledSyncPutsAside()
+        Using f As New Form
+            f.Show()
+            CommunicationManager.HideForm(f)
+            Application.DoEvents()
+            Assert.False(f.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GetConnStringBuildsTheConnectionFromTheServerSetting()
         Dim b As New SqlConnectionStringBuilder(ApplicationFeaturesManager.GetConnString("127.0.0.1,14330", "IMSData"))
         Assert.Equal("127.0.0.1,14330", b.DataSource)
