@@ -370,8 +370,8 @@ Partial Public Class ctlACCFlowSummaryReport
                     dtmQueryEnd = dtmQueryStart
 
                     ' DATEADD puts each minute offset onto the report day, so minuteval 90 gives
-                    ' 01:30 on that date. At most 1439 rows are returned.
-                    mySQL = "Select TOP 1439 DATEADD(mi,minuteval,[ReportDate]) as [Time], (Flow * " & convertFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate"
+                    ' 01:30 on that date. At most 1440 rows are returned.
+                    mySQL = "Select TOP 1440 DATEADD(mi,minuteval,[ReportDate]) as [Time], (Flow * " & convertFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate order by minuteval"
 
                     Dim dbcTot As New SqlCommand
 
@@ -445,7 +445,7 @@ Partial Public Class ctlACCFlowSummaryReport
                     dtmQueryStart = dtpStart.Value.Date
                     dtmQueryEnd = dtmQueryStart
 
-                    mySQL = "Select TOP 1439 DATEADD(mi,minuteval,[ReportDate]) as [Time], (Flow * " & convertFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate"
+                    mySQL = "Select TOP 1440 DATEADD(mi,minuteval,[ReportDate]) as [Time], (Flow * " & convertFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate order by minuteval"
 
                     Dim dbcTot As New SqlCommand
                     Try
