@@ -5,6 +5,7 @@ Imports IMSCore.IMMSEnums
 Imports Infragistics.Win
 Imports Infragistics.Win.UltraWinToolbars
 Imports Xunit
+Imports B = App.Irrigation.SiteControllerBuilder
 
 ' The main form's parts, behind the licence check: its toolbar manager, its smart menu and the
 ' builder that the Add dialog's data goes to. A system is built in memory; no database is reached.
@@ -202,6 +203,84 @@ Public Class GuiTests
                 Assert.True(holder.RectangleToScreen(holder.ClientRectangle).Contains(send.RectangleToScreen(send.ClientRectangle)), holder.Name & holder.Size.ToString())
             Loop
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASiteInterfaceTakesOverTheSitesFirstControllerOnceWithTheStationsAsked()
+        Dim sys As IMMSSystem = NewSystem()
+        B.AddSite(sys, SiteType_e.ConventionalSite_e)
+        Dim site As SiteBase = sys.SystemSites(0)
+        Dim first As ControllerBase = site.SiteControllers(0)
+        B.AddController(sys, site, first, B.ControllerDesignation_e.SiteInterface, New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 3, "", 1)}, 1, ControllerType_e.ICC)
+        Dim id As Integer = first.ControllerID
+
+        ' Yes to "is this the site interface": the site's first controller is made the new one.
+        Dim ctlr As ControllerBase = B.CreateController(sys, site, ControllerType_e.ICC, B.ControllerDesignation_e.SiteInterface, New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ICC, 5, "", 1)}, 1)
+        Assert.Same(first, ctlr)
+        Assert.Equal(1, site.SiteControllers.Count)
+        Assert.Equal(id, ctlr.ControllerID)
+        Assert.Equal(5, ctlr.StationList.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AnACCControllerAddedOnA3200KeepsARuntimeForEachOfItsStationGroups()
+        Dim sys As IMMSSystem = NewSystem()
+        B.AddSite(sys, SiteType_e.AccSite_e)
+        Dim site As SiteBase = CType(B.NewItem, SiteBase)
+        ' a 3200 with its station groups, as a loaded ACC site holds it
+        Dim c As New ACCController(ControllerType_e.None) With {.Site = site}
+        site.SiteControllers.Add(c)
+        c.CreateDefaultSSGs()
+
+        B.AddController(sys, site, c, B.ControllerDesignation_e.ACCMaster, New IMMSAddData(IMMSAddType.AddController_e) With {.ControllerData = New IMSCore.IMMSStructures.ControllerData_Add(ControllerType_e.ACC, 4, "", 1)}, 1, ControllerType_e.ACC)
+        For Each program As IMSCore.CoreFramework.ACCProgram In c.ProgramsList
+            Assert.Equal(4, program.Runtimes.Count)
+            Assert.Equal(c.SSGList.Count, program.RuntimesSSGs.Count)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SwitchingToGPMScalesMaximumFlowsKeptInGallonsPerHour()
+        Dim sys As IMMSSystem = NewSystem()
+        B.AddSite(sys, SiteType_e.ConventionalSite_e)
+        Dim site As SiteBase = sys.SystemSites(0)
+        Dim ctlr As ControllerBase = site.SiteControllers(0)
+        site.WaterFlowUnits = WaterFlowSetting_e.GPH
+        site.MaxWaterFlow = 600
+        ctlr.WaterFlowUnits = WaterFlowSetting_e.GPH
+        ctlr.MaxWaterFlow = 120
+
+        Using analysis As New RenvaVio.ctlAnalysis
+            IMMSGUI.IMMSTabNavmaster.DoUnitsChange(sys, analysis, FlowUnit_e.GPM)
+        End Using
+        Assert.Equal(10.0F, site.MaxWaterFlow)
+        Assert.Equal(2.0F, ctlr.MaxWaterFlow)
+    End Sub
+
+    <Fact>
+    Public Sub MainFormStatusBarShowsEachOfItsPanelsOnce()
+        Using main As New IMMSGUI.frmMainGUI
+            Dim bar As Infragistics.Win.UltraWinStatusBar.UltraStatusBar = CType(MapToolsTests.Member(main, "UltraStatusBar1"), Infragistics.Win.UltraWinStatusBar.UltraStatusBar)
+            Assert.Equal(New String() {"Status", "CommHistory", "EmulationGraph", "Alarms", "Alerts", "Time", "DatePanel"}, bar.Panels.Cast(Of Infragistics.Win.UltraWinStatusBar.UltraStatusPanel)().Select(Function(p) p.Key).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ControllerReportListsAProgramsStartsAfterAnOffOne()
+        Dim sys As IMMSSystem = NewSystem()
+        Dim ctlr As ControllerBase = NewAccController(sys)
+        ' program A: its first start left OFF, its second at 6 AM
+        Dim prog As ProgramBase = CType(ctlr.ProgramsList(0), ProgramBase)
+        prog.ProgramStartTimes(1).StartTime = "6:00 AM"
+        Dim report As New Infragistics.Documents.Report.Report()
+        Dim file As String = IO.Path.GetTempFileName()
+        Using main As New IMMSGUI.frmMainGUI
+            GetType(IMMSGUI.frmMainGUI).GetMethod("AddProgramScheduleGrid", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {ctlr, report.AddSection().AddBand()})
+        End Using
+        report.Publish(file, Infragistics.Documents.Report.FileFormat.Text)
+        Dim starts As String() = IO.File.ReadAllLines(file).Single(Function(l) l.StartsWith(GenericCommManager.I18n.GetString("FRMG_STARTS_959") & vbTab)).Split(ControlChars.Tab)
+        IO.File.Delete(file)
+        Assert.Equal(CStr(prog.ProgramStartTimes(1).StartTime), starts(1))
     End Sub
 
 End Class
