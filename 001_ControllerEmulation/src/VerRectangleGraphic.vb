@@ -76,7 +76,7 @@ Public Class VerRectangleGraphic
         If Rotation <> 0 Then
             ' Rotation is in degrees about the top-left corner (X, Y). HitTest uses the same
             ' pivot.
-            mtrxSave.RotateAt(Rotation, New PointF(X, Y), MatrixOrder.Append)
+            mtrxSave.RotateAt(Rotation, New PointF(X, Y), MatrixOrder.Prepend)
             g.Transform = mtrxSave
         End If
 
@@ -106,11 +106,14 @@ Public Class VerRectangleGraphic
                         clrProps.LinkPathGradientBrush(br)
 
                         g.FillRectangle(br, rect)
+                        br.Dispose()
                         path.Dispose()
 
 
                     Case EmuDeclarations.eGraphicStyleFillType.eFillTypeSolid
-                        g.FillRectangle(New SolidBrush(GraphicProperties.FillColor), rect)
+                        Using br As New SolidBrush(GraphicProperties.FillColor)
+                            g.FillRectangle(br, rect)
+                        End Using
 
                     ' A texture fill paints no fill; only the outline below is drawn.
                     Case EmuDeclarations.eGraphicStyleFillType.eFillTypeTexture
@@ -118,7 +121,9 @@ Public Class VerRectangleGraphic
                 End Select
             Else
                 ' Styles that are not EmuGraphicStyle2 always get a solid fill.
-                g.FillRectangle(New SolidBrush(GraphicProperties.FillColor), rect)
+                Using br As New SolidBrush(GraphicProperties.FillColor)
+                    g.FillRectangle(br, rect)
+                End Using
             End If
         End If
 
@@ -138,6 +143,7 @@ Public Class VerRectangleGraphic
         '   Set regions for rotation
         '   ------------------------
         g.EndContainer(gcInside)
+        mtrxSave.Dispose()
 
     End Sub
 
@@ -149,7 +155,9 @@ Public Class VerRectangleGraphic
 
         '   Draw Solid
         '   ----------
-        g.FillRectangle(New SolidBrush(EmuDeclarations.COL_SELECTED), Rectangle)
+        Using br As New SolidBrush(EmuDeclarations.COL_SELECTED)
+            g.FillRectangle(br, Rectangle)
+        End Using
 
         '   Draw Line
         '   ---------
@@ -197,7 +205,10 @@ Public Class VerRectangleGraphic
 
         m_Rgn = New Region(m_Path)
 
-        Return m_Rgn.IsVisible(pt)
+        HitTest = m_Rgn.IsVisible(pt)
+        m_Rgn.Dispose()
+        m_Path.Dispose()
+        If matrix IsNot Nothing Then matrix.Dispose()
 
     End Function
 
@@ -218,7 +229,10 @@ Public Class VerRectangleGraphic
         m_Rgn = New Region(m_Path)
 
         ' True when any part of rect overlaps the shape, not only when rect lies fully inside it.
-        Return m_Rgn.IsVisible(rect)
+        HitTest = m_Rgn.IsVisible(rect)
+        m_Rgn.Dispose()
+        m_Path.Dispose()
+        If matrix IsNot Nothing Then matrix.Dispose()
 
     End Function
 
@@ -266,7 +280,9 @@ Public Class VerRectangleGraphic
         Try
             '   Draw Value
             '   ----------
-            g.FillRectangle(New SolidBrush(grProps.FillColor), Rectangle)
+            Using br As New SolidBrush(grProps.FillColor)
+                g.FillRectangle(br, Rectangle)
+            End Using
 
             '   Draw Line
             '   ---------
