@@ -10,9 +10,12 @@ Public Class TestController
     Public Mode As ControllerMode_e = ControllerMode_e.Conventional_e
     Public MaxSlots As Integer = 6
     Public Emulator As Emulator
+    Public Family As ControllerFamily_e = ControllerFamily_e.ACCFamily
+    Public ControllerNonWaterWindows As New ArrayList
 
-    Public Function AddProgram(ByVal index As Integer, ByVal setting As ProgramStackOverlapSetting, ByVal start As String, ByVal runtime As Integer) As ACCProgram
-        Dim p As New ACCProgram With {.ProgramIndex = index, .ProgramID = index, .Setting = setting, .Runtime = runtime, .ParentCtl = Me}
+    Public Function AddProgram(ByVal index As Integer, ByVal setting As ProgramStackOverlapSetting, ByVal start As String, ByVal runtime As Integer, Optional ByVal p As ACCProgram = Nothing) As ACCProgram
+        If p Is Nothing Then p = New ACCProgram
+        p.ProgramIndex = index : p.ProgramID = index : p.Setting = setting : p.Runtime = runtime : p.ParentCtl = Me
         p.ProgramStartTimes.add(New StartTime(start, index * 10, 1, p))
         Programs.Add(p)
         Return p
@@ -35,6 +38,10 @@ Public Class TestController
     End Property
     Public Property SmartstackSSGMode As ACCSmartstackSSGMode_e Implements IController.SmartstackSSGMode
     Public ReadOnly Property ControllerFamily As ControllerFamily_e Implements IController.ControllerFamily
+        Get
+            Return Family
+        End Get
+    End Property
     Public ReadOnly Property ProgramSlots As Integer Implements IController.ProgramSlots
         Get
             Return 6
@@ -94,9 +101,16 @@ End Class
 
 ''' <summary>Runs every day, with one fixed runtime (seconds) for each of its start times.</summary>
 Public Class ACCProgram
-    Implements IProgram
+    Implements IProgram, IACCProgram
 
     Public Runtime As Integer
+    Public NonWaterWindow As INonWaterWindow
+    Public Property StationDelay As Integer Implements IACCProgram.StationDelay
+    Public ReadOnly Property NonWaterWindowRef As INonWaterWindow Implements IACCProgram.NonWaterWindowRef
+        Get
+            Return NonWaterWindow
+        End Get
+    End Property
     Public Setting As ProgramStackOverlapSetting
     Public ParentCtl As IController
 
@@ -137,6 +151,28 @@ Public Class ACCProgram
     End Function
     Public Sub SetDataStatus(dstatus As SharedLib.DataStatus_e) Implements IProgram.SetDataStatus
     End Sub
+    Public Function GetPosition() As PointF Implements IDrawableItem.GetPosition
+        Return PointF.Empty
+    End Function
+End Class
+
+''' <summary>A B controller's program: the emulator picks its band class by this type name.</summary>
+Public Class BProgram
+    Inherits ACCProgram
+End Class
+
+''' <summary>repeatType is read late-bound by the Gantt: 0 once, 1 daily, 2 weekly, 3 monthly.</summary>
+Public Class TestNonWaterWindow
+    Implements INonWaterWindow
+
+    Public repeatType As Integer
+    Public Sub New(ByVal startTime As Date, ByVal endTime As Date, ByVal repeat As Integer)
+        Me.StartTime = startTime : Me.EndTime = endTime : repeatType = repeat
+    End Sub
+    Public Property StartTime As Date Implements INonWaterWindow.StartTime
+    Public Property EndTime As Date Implements INonWaterWindow.EndTime
+    Public Property InUse As Boolean = True Implements INonWaterWindow.InUse
+    Public Property GraphicObject As EmuRectangleGraphic Implements IDrawableItem.GraphicObject
     Public Function GetPosition() As PointF Implements IDrawableItem.GetPosition
         Return PointF.Empty
     End Function

@@ -17,6 +17,15 @@ Public Class EmulatorTests
         Throw New Xunit.Sdk.XunitException("no band for program " & prog.ProgramIndex)
     End Function
 
+    Private Shared Function BarsOf(ByVal db As EmuGraphicObjectsDB) As List(Of EmuRectangleGraphic)
+        Dim bars As New List(Of EmuRectangleGraphic)
+        For Each de As DictionaryEntry In db.GraphicObjects
+            bars.Add(CType(de.Value, EmuRectangleGraphic))
+        Next
+        bars.Sort(Function(p, q) p.X.CompareTo(q.X))
+        Return bars
+    End Function
+
     <Fact>
     Public Sub ConventionalDayStacksProgramsAndOverlapsTheRest()
         Dim ctl As New TestController
@@ -65,5 +74,52 @@ Public Class EmulatorTests
         Assert.Equal(2 * 20, bars(0).Width, 1)
         Assert.True(bars(1).X < bars(0).X + bars(0).Width)   ' they overlap in time...
         Assert.NotEqual(bars(0).Y, bars(1).Y)                 ' ...and sit on separate rows
+    End Sub
+
+    <Fact>
+    Public Sub IccProgramDEndingDoesNotFreeTheStackOfAProgramStillRunning()
+        ' A B controller stacks every band; its program D runs beside them and takes no stack.
+        Dim ctl As New TestController With {.Family = ControllerFamily_e.BControllerFamily}
+        ctl.AddProgram(1, ProgramStackOverlapSetting.Stack_e, "06:00", 3600, New BProgram)
+        ctl.AddProgram(4, ProgramStackOverlapSetting.Stack_e, "06:10", 600, New BProgram)
+        Dim b = ctl.AddProgram(2, ProgramStackOverlapSetting.Stack_e, "06:25", 600, New BProgram)
+
+        Assert.Equal(New TimeSpan(7, 0, 0), StartOf(Run(ctl), b))   ' waits for A, not for D's end at 06:20
+    End Sub
+
+    <Fact>
+    Public Sub VerificationGanttDrawsEachNonWaterWindowOnceWithinTheDay()
+        Dim ctl As New TestController With {.Family = ControllerFamily_e.BControllerFamily}
+        ctl.AddProgram(1, ProgramStackOverlapSetting.Stack_e, "06:00", 3600)
+        ' The controller's windows: daily from 22:00 the day before to 06:00, and monthly on the
+        ' 10th since November of the year before.
+        ctl.ControllerNonWaterWindows.Add(New TestNonWaterWindow(Day.AddHours(-2), Day.AddHours(6), 1))
+        ctl.ControllerNonWaterWindows.Add(New TestNonWaterWindow(New Date(2025, 11, 10, 12, 0, 0), New Date(2025, 11, 10, 14, 0, 0), 3))
+        ' Two programs with no run that day share one window, 16:00 to 17:00.
+        Dim common As New TestNonWaterWindow(Day.AddHours(16), Day.AddHours(17), 1)
+        ctl.AddProgram(2, ProgramStackOverlapSetting.Stack_e, "06:00", 0).NonWaterWindow = common
+        ctl.AddProgram(3, ProgramStackOverlapSetting.Stack_e, "06:00", 0).NonWaterWindow = common
+        Run(ctl)
+
+        Dim gantt As New ctlVerificationGantt With {.Width = 480}
+        gantt.PopulateDatabase(ctl, 1, Day, 1)
+
+        Dim bars = BarsOf(gantt.NonWWGraphicsDB)
+        Assert.Equal(New Single() {0, 12 * 20, 16 * 20, 22 * 20}, bars.Select(Function(r) r.X).ToArray())
+        Assert.Equal(New Single() {6 * 20, 2 * 20, 1 * 20, 2 * 20}, bars.Select(Function(r) r.Width).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub EmuDisplayDrawsNonWaterBandsInTheirRowOnADayWithoutBands()
+        Dim ctl As New TestController
+        ctl.AddProgram(2, ProgramStackOverlapSetting.Overlap_e, "06:00", 1800).NonWaterWindow = New TestNonWaterWindow(Day.AddHours(12), Day.AddHours(14), 1)
+        Run(ctl)
+
+        Dim disp As New EmuDisplay With {.Width = 480}
+        disp.PopulateDatabase(ctl.Emulator, 2)     ' only day 1 was emulated
+
+        Dim bar = BarsOf(disp.NonWWGraphicsDB).Single()
+        Assert.Equal(15 * 0.25, bar.Height, 2)       ' a quarter of the 15 px row
+        Assert.Equal(15 + 15 * 0.35, bar.Y, 2)       ' about mid-height in program 2's row
     End Sub
 End Class
