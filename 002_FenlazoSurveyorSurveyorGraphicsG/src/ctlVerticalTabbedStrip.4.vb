@@ -234,7 +234,7 @@ Partial Public Class ctlVerticalTabbedStrip
             Dim _linkableObj As Fenlazo.Surveyor.SurveyorGraphics.Tools.eGraphicsLinkObjectType = GetLinkableObjectType(igraphicObj)
 
             'Deal with the master station linkable objects here
-            If DirectCast(igraphicObj, SMBlockReference).BlockDef.BlockCategory.Name = SYSTEM_BLOCKCATEGORYNAME_UNASSIGNED Then
+            If DirectCast(igraphicObj, SMBlockReference).BlockDef.BlockCategory Is Nothing OrElse DirectCast(igraphicObj, SMBlockReference).BlockDef.BlockCategory.Name = SYSTEM_BLOCKCATEGORYNAME_UNASSIGNED Then
               iExtendedTreeViewNode.ImageIndex = 17
               iExtendedTreeViewNode.SelectedImageIndex = iExtendedTreeViewNode.ImageIndex
             Else
@@ -288,7 +288,7 @@ Partial Public Class ctlVerticalTabbedStrip
           Dim _linkableObj As Fenlazo.Surveyor.SurveyorGraphics.Tools.eGraphicsLinkObjectType = GetLinkableObjectType(igraphicObj)
 
           'Deal with the master station linkable objects here
-          If DirectCast(igraphicObj, SMBlockReference).BlockDef.BlockCategory.Name = SYSTEM_BLOCKCATEGORYNAME_UNASSIGNED Then
+          If DirectCast(igraphicObj, SMBlockReference).BlockDef.BlockCategory Is Nothing OrElse DirectCast(igraphicObj, SMBlockReference).BlockDef.BlockCategory.Name = SYSTEM_BLOCKCATEGORYNAME_UNASSIGNED Then
             iExtendedTreeViewNode.ImageIndex = 17
             iExtendedTreeViewNode.SelectedImageIndex = iExtendedTreeViewNode.ImageIndex
           Else
