@@ -637,6 +637,10 @@ Public Class frmSkipDays
             Dim g As Graphics = e.Graphics
             Dim lbr As Brush
             Dim clientCntlrObj As ILinkableControllerObject
+            If e.Index < 0 Then
+                e.DrawBackground()
+                Exit Sub
+            End If
             Dim obj As Object = cboControllers.Items(e.Index)
             Dim clientCntlrName As String
             Dim r As New Rectangle(e.Bounds.Location.X + 2, _
