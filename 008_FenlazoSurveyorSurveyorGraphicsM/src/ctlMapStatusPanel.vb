@@ -1252,6 +1252,10 @@ Partial Public Class ctlMapStatusPanel
 
             Dim g As Graphics = e.Graphics
             Dim oAbstractLinkableStationObject As ILinkableStationObject
+            If e.Index < 0 Then
+                e.DrawBackground()
+                Exit Sub
+            End If
             oAbstractLinkableStationObject = CType(cboFilteredStations.Items(e.Index), ILinkableStationObject)
 
             ' Worked number: bounds of 124 by 16 at (0, 0) give a fill rectangle of 120 by 12 at
