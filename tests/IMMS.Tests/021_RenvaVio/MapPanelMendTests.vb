@@ -1,0 +1,53 @@
+Imports System.Reflection
+Imports Fenlazo.Surveyor.SurveyorGraphics.Database
+Imports Fenlazo.Surveyor.SurveyorGraphics.GraphicObjectProperties
+Imports Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects
+Imports Fenlazo.Surveyor.SurveyorGraphics.SMapControls
+Imports Fenlazo.Surveyor.SurveyorGraphics.Tools
+Imports Xunit
+
+' The map's style panels: what they show of the picked object or style, and what they store.
+Public Class MapPanelMendTests
+
+    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+        Return CType(parent.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function NewMap() As MapSurface
+        Dim surf As New MapSurface With {.Size = New Size(600, 400)}
+        surf.CreateNewMap("", New SizeF(600, 400), eMapDrawingUnits.Feet)
+        Return surf
+    End Function
+
+    ' Picking one text shows its size in the text height box and leaves the text as it was.
+    <Fact>
+    Public Sub PickingATextShowsItsSizeAndKeepsItsFont()
+        Dim surf As MapSurface = NewMap()
+        Dim db As SMDB = surf.ActiveSite.Database
+        Dim text As New SMTextGraphic("Gate", New PointF(10, 10)) With {.Font = New Font("Arial", 14)}
+        db.CurrentSelectionSet.Add(text)
+        Using panel As New ctlGraphicProperties
+            panel.CurrentSMapSurface = surf
+            GetType(ctlGraphicProperties).GetMethod("m_SMapSurface_SelectionChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(panel, {surf, New SelectionChangedEventArgs(db.CurrentSelectionSet)})
+            Assert.Equal(14D, Find(Of NumericUpDown)(panel, "numUDTextHeight").Value)
+            Assert.Equal(14.0F, db.CurrentGraphicProperties.TextHeight)
+            Assert.Equal(14.0F, text.Font.Size)
+            Assert.False(text.Font.Bold)
+        End Using
+    End Sub
+
+    ' An edit in the named styles form stays in the form until it is saved.
+    <Fact>
+    Public Sub NamedStyleEditsLeaveTheMapsStyleUntilSaved()
+        Dim db As SMDB = NewMap().ActiveSite.Database
+        db.NamedStyles.Add(New SMGraphicStyle("Fence") With {.LineWidth = 1})
+        Using f As New frmNamedStyles
+            f.InitForm(db, db.NamedStyles)
+            f.Show()
+            Find(Of ListView)(f, "lvNamedStyles").Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Fence").Selected = True
+            Find(Of NumericUpDown)(f, "numUDLineWidth").Value = 3
+        End Using
+        Assert.Equal(1.0F, db.NamedStyles("Fence").LineWidth)
+    End Sub
+
+End Class
