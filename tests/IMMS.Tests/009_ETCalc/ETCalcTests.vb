@@ -18,8 +18,19 @@ Public Class ETCalcTests
         Dim calc = EstablishedFescueOnSand()
         calc.WaterDeficit = 0.5
         Assert.Equal(0.5375, calc.Kc, 6)
-        ' 60 * 0.5 * 0.5375 = 16.125 -> 16; 16 / (0.5 * 0.9) = 35.6 -> 36 minutes
+        ' 60 * 0.5 * 0.5375 / (0.5 * 0.9) = 35.8 -> 36 minutes
         Assert.Equal(36, calc.Runtime)
+    End Sub
+
+    <Fact>
+    Public Sub RuntimeIsRoundedOnceAfterDividing()
+        Dim calc = EstablishedFescueOnSand()
+        ' 60 * 0.01 * 0.5375 / (0.5 * 0.9) = 0.72 -> 1 minute, not 0
+        calc.WaterDeficit = 0.01
+        Assert.Equal(1, calc.Runtime)
+        ' 60 * 0.2 * 0.5375 / 0.45 = 14.3 -> 14 minutes
+        calc.WaterDeficit = 0.2
+        Assert.Equal(14, calc.Runtime)
     End Sub
 
     <Fact>
