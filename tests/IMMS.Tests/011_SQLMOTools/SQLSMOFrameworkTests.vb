@@ -72,6 +72,19 @@ Public Class SQLSMOFrameworkTests
     End Sub
 
     <Fact>
+    Public Sub AFailedBackupOrCopyIsReported()
+        Dim db As String = NewDb("Fail")
+        ' A backup into a folder that is a file cannot be written.
+        Dim blocker As String = Path.Combine(_srv.DataDir, db & ".blocker")
+        File.WriteAllText(blocker, "")
+        Assert.False(_smo.BackupDatabase(db, Path.Combine(blocker, db & ".bak")))
+        ' A copy from a backup that is not there copies nothing.
+        Assert.False(_smo.CopyDatabase(db, db & "Copy", Path.Combine(_srv.DataDir, db & ".none.bak")))
+        _smo.DropDB(db & "Copy")
+        _smo.DropDB(db)
+    End Sub
+
+    <Fact>
     Public Sub ServerThatFailsTheConnectionSetsTheConnectErrorFlag()
         ' A listener that drops every connection fails at once (a closed port makes SqlClient retry for 15 s).
         Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
