@@ -185,4 +185,20 @@ Public Class MapLinkTests
         Assert.Same(other.Controller, copy.ClientObjectRef)
     End Sub
 
+    ' Linking a named controller zone through the link form keeps the zone's name.
+    <Fact>
+    Public Sub LinkFormKeepsTheNameOfTheZoneItLinks()
+        Dim central As New FakeCentral
+        Dim zone As New SMControllerBoundaryGraphic With {.Name = "North field"}
+        Dim sel As New SMSelection
+        sel.Add(zone)
+        Using f As New frmLinkToControlZone(central, sel)
+            f.Show()
+            CType(f.Controls.Find("lstViewControllers", True)(0), ListView).Items(0).Selected = True
+            CType(f.Controls.Find("btnSave", True)(0), Button).PerformClick()
+        End Using
+        Assert.Same(central.Controller, zone.ClientObjectRef)
+        Assert.Equal("North field", zone.Name)
+    End Sub
+
 End Class
