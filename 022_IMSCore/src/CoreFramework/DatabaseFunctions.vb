@@ -118,7 +118,7 @@ Public Module DatabaseFunctions
     ''' <summary>
     ''' What happens depends on what DoesSQLDBExist reports for dbName: copy through a backup,
     ''' attach detached files, or switch to an existing online database. Returns False on
-    ''' UnknownError, a failed attach or any exception.
+    ''' UnknownError, a failed backup, copy or attach, or any exception.
     ''' </summary>
     Public Function CopySQLDB(ByRef dbName As String, ByVal curDBName As String, ByRef settingsObj As ImmsSettings, ByRef priam As IMMSSystem, _
                               ByVal blnSaveAll As Boolean) As Boolean
@@ -143,10 +143,10 @@ Public Module DatabaseFunctions
                         If (System.IO.File.Exists(bkupPath)) Then
                             System.IO.File.Delete(bkupPath)
                         End If
-                        featureTools.BackupDatabase(curDBName, bkupPath)
+                        If Not featureTools.BackupDatabase(curDBName, bkupPath) Then Return False
                         ' The order matters: the backup must exist before CopyDatabase restores it
                         ' under the new name.
-                        featureTools.CopyDatabase(curDBName, dbName, bkupPath)
+                        If Not featureTools.CopyDatabase(curDBName, dbName, bkupPath) Then Return False
                         'Set directory
                         settingsObj.ActiveDatabasePath = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbName & ".mdf"
                         settingsObj.ActiveDatabaseName = dbName
