@@ -22,9 +22,9 @@ Public Class FlowDetailTests
         Dim ctlr As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations,
             .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = 93, .ControllerName = "C93"}
         site.SiteControllers.Add(ctlr)
-        ' yesterday, all 1440 minutes, a point a minute, stored as a retrieve stores them
+        ' yesterday's first hour, a point a minute, stored as a retrieve stores them
         Dim pts As New ACCFlowDataPoints With {.RetrievalDate = Today.AddDays(-1)}
-        For m As Integer = 0 To 1439
+        For m As Integer = 0 To 59
             pts.Add(New FlowPoint With {.MinuteVal = m, .Flow = 5})
         Next
         _j.Use(_j.DbName).Dispose()
@@ -38,6 +38,15 @@ Public Class FlowDetailTests
             report.InitializeForFlowDetail(ctlr)
             Dim chart As Infragistics.Win.UltraWinChart.UltraChart = CType(report.Controls.Find("ultraChartDetailFlow", True)(0), Infragistics.Win.UltraWinChart.UltraChart)
             Assert.True(chart.Visible)
+            Assert.Equal(60, CType(chart.DataSource, DataTable).Rows.Count)
+
+            ' the rest of the day's 1440 minutes retrieved: each reading is shown
+            For m As Integer = 60 To 1439
+                pts.Add(New FlowPoint With {.MinuteVal = m, .Flow = 5})
+            Next
+            ACCController.AddDetailFlowDataPoints(ctlr, pts, GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CurrentConnectionString)
+            report.InitializeForFlowDetail(ctlr)
+            chart = CType(report.Controls.Find("ultraChartDetailFlow", True)(0), Infragistics.Win.UltraWinChart.UltraChart)
             Assert.Equal(1440, CType(chart.DataSource, DataTable).Rows.Count)
         End Using
     End Sub
