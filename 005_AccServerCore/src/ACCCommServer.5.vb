@@ -322,7 +322,7 @@ Partial Public Class ACCCommServer
                             Idx = StaNum - 1
                             ' The controller numbers stations from zero; the struct numbers them
                             ' from one.
-                            SParms.Station(Idx).Number = CShort(RData(Offset) + RData(Offset + 1) * UNUSED_STATION + 1)
+                            SParms.Station(Idx).Number = CShort(ACore.TwoBytesToInt(RData, Offset) + 1)
                             SParms.Station(Idx).Name = ACore.StringFromByteArr(RData, Offset + 2, 12)
                             SParms.Station(Idx).UsePump1 = CBool(RData(Offset + 14) And 1)
                             SParms.Station(Idx).UsePump2 = CBool(RData(Offset + 14) And 2)
