@@ -17,10 +17,8 @@ Public Module mdlDeclarations
     ''' days, so compare two readings by their difference.
     ''' </summary>
     Public Function timeGetTime() As Long
-        Return CLng(timeGetTimeNative()) And &HFFFFFFFFL
+        Return AccServerCore.AccCoreFramework.AccCoreShared.timeGetTime()
     End Function
-
-    Private Declare Function timeGetTimeNative Lib "winmm.dll" Alias "timeGetTime" () As Integer
 
     '----- API constants 
     Public ReadOnly NOT_SET As Object = GetString("MDLD_NOTSET_380")
