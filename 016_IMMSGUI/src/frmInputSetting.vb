@@ -106,17 +106,6 @@ Public Class frmInputSetting
         End Set
     End Property
 
-    ''' <remarks>Returns seconds as a short</remarks>
-    Private Function GetTimeAsSecondsShort() As Short
-        Try
-            ' Above 32767 seconds (9:06:07) the Int16 conversion overflows. The exception is
-            ' swallowed and the function returns 0.
-            Return CType(CtlBasicHMS1.Time.TotalSeconds, Int16)
-        Catch ex As Exception
-
-        End Try
-    End Function
-
     Private Sub btnOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnOK.Click
         ' IIf evaluates both branches, so the time conversion and the spinner read always run.
         ' Runtime changes only on OK. Cancel leaves it as it was.
