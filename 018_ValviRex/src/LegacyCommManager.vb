@@ -2047,12 +2047,13 @@ CancelLoop1:
                 Next
             End If
 
-            ' This clears the site-level AlarmsRetrieved. The hub flags tested above are left
-            ' unchanged.
+            ' This clears the site-level AlarmsRetrieved and the hub flags tested above, so each
+            ' upload is read only once.
             If Me.System.SystemSites.Count > 0 Then
                 For SiteCnt_Renamed = 0 To Me.System.SystemSites.Count - 1
                     objSite = Me.System.SystemSites.Item(SiteCnt_Renamed)
                     objSite.AlarmsRetrieved = False
+                    If TypeOf objSite.HubInterface Is clsHub Then CType(objSite.HubInterface, clsHub).AlarmsRetrieved = False
                 Next
             End If
 
