@@ -117,8 +117,8 @@ Public Module RomGen
   ''' vArguments(1), with the station 1-based. An unlisted command leaves iResult as passed in.
   ''' </summary>
   Public Sub SRC_ROMMap(ByRef iResult() As Integer, eccAction As RomGen.EnumControllerCommand, ParamArray vArguments() As Object)
-    ' Exceptions are caught here and not rethrown, so iResult keeps whatever words were written
-    ' before the failure.
+    ' Exceptions are caught here and rethrown, so a partly written iResult is never returned as
+    ' a result.
     Try
       Dim nOffset As Integer
       Dim nBuffer As Integer
@@ -219,6 +219,7 @@ Public Module RomGen
 
       End Select
     Catch ex As Exception
+      Throw
     End Try
   End Sub
 
@@ -412,7 +413,7 @@ Public Module RomGen
   End Sub
 
   ''' <summary>
-  ''' ICC programs lie 512 cells apart. Exceptions are caught without rethrow, as in SRC_ROMMap.
+  ''' ICC programs lie 512 cells apart. Exceptions are caught and rethrown, as in SRC_ROMMap.
   ''' </summary>
   Public Function ICC_ROMMap(ByRef iResult() As Integer, eccAction As RomGen.EnumControllerCommand, ParamArray vArguments() As Object)
     Dim nOffset As Integer
@@ -472,8 +473,8 @@ Public Module RomGen
           nOffset += 1
           iResult(2) = EncodeNibble(nOffset, (nBuffer And &HF00) \ 256)
           nOffset += 1
-          ' This fourth nibble gets the same low nibble of the day mask as the first word.
-          iResult(3) = EncodeNibble(nOffset, nBuffer And &HF)
+          ' This fourth nibble gets bits 12-15 of the day mask.
+          iResult(3) = EncodeNibble(nOffset, (nBuffer And &HF000) \ 4096)
 
           nBuffer = CInt(vArguments(2))
           nOffset += 1
@@ -603,6 +604,7 @@ Public Module RomGen
 
       End Select
     Catch ex As Exception
+      Throw
     End Try
   End Function
 
@@ -666,6 +668,7 @@ Public Module RomGen
           iResult(0) = EncodeNibble(SRR_MANUAL_STOP_OFFSET, SRR_MANUAL_ALL_STATIONS_OFF)
       End Select
     Catch ex As Exception
+      Throw
     End Try
   End Function
 
