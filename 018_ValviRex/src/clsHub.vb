@@ -1259,9 +1259,9 @@ Partial Public Class clsHub
                         Case CRC_NAK
 
                             wasSent = True 'at least one of these better be true during a NAK
-                            ' Only the byte counter moves back, by data length + 6. packetStart is
+                            ' Only the byte counter moves back, by data length + 8. packetStart is
                             ' left as it is, so the same packet is sent again.
-                            BytesInPkt = BytesInPkt - (firstByte + 6)   'Subtract this 
+                            BytesInPkt = BytesInPkt - (firstByte + 8)   'Subtract this 
                             'reset to transmit value
                             m_SendBufferTimer = 0
 
@@ -1597,7 +1597,7 @@ Partial Public Class clsHub
     ''' <summary>
     ''' Opens at a fixed 1200 baud, 8N1, no handshake, with DTR and RTS on, then hails with
     ''' HailLoopTest. The port name is set only while the port is closed. Open errors are mapped by
-    ''' Err.Number to CommInUse and CommPortInvalid; any other failure gives CommTestError.
+    ''' exception type to CommInUse and CommPortInvalid; any other failure gives CommTestError.
     ''' </summary>
     Private Function OpenCOMLoopTest() As ComPortResponse
         Try
@@ -1626,6 +1626,12 @@ Partial Public Class clsHub
 
             Return HailLoopTest()
 
+        Catch ex As UnauthorizedAccessException
+            Return ComPortResponse.CommInUse
+        Catch ex As IO.IOException
+            Return ComPortResponse.CommPortInvalid
+        Catch ex As ArgumentException
+            Return ComPortResponse.CommPortInvalid
         Catch ex As Exception
             Select Case Err.Number
                 Case 8005
@@ -2372,7 +2378,11 @@ Partial Public Class clsHub
                                 SendByte(CRC_NAK)
                             End If
                         End If
-                        If Not blnNakSent And Not blnSeqError And Not blnPacketDone Then
+                        If blnNakSent Or blnSeqError Then
+                            Exit For
+                        ElseIf blnPacketDone Then
+                            blnPacketDone = False
+                        Else
                             packetIndex = packetIndex + 1
                         End If
                     Next
@@ -2741,7 +2751,7 @@ Partial Public Class clsHub
         Dim hailType As Integer = 2
         Try
             Do While Not blnAlarmsOK And tries < 3
-                If CarrierDetect Then
+                If Not CarrierDetect Then
                     CarrierDetect = ConnectLink(True)
                 Else
                     CarrierDetect = True
@@ -2781,7 +2791,7 @@ Partial Public Class clsHub
             hiByteValue = Buf(2)
             loByteValue = Buf(3)
             Dim hubId As Integer = hiByteValue
-            hubId = ShiftLeftByte(hubId)
+            hubId = hubId * 256
             rtn = hubId Or loByteValue
         Else
             rtn = 65535
@@ -2858,7 +2868,7 @@ Partial Public Class clsHub
     ''' Opens the port, sends ATV1Q0 and waits for "OK" plus CR LF, then sends ATI7 and keeps its
     ''' reply in ModemQueryResponse. ePortState is 3 on success and 2 when the modem does not
     ''' answer, with lastModemRes then set to NoDialtone_e. An exception gives 4, 5 or 6 by
-    ''' Err.Number. The port is always closed in Finally, which adds 2 s. Baud 0 or any rate not
+    ''' exception type. The port is always closed in Finally, which adds 2 s. Baud 0 or any rate not
     ''' listed uses 19200.
     ''' </summary>
     Public Function TryToOpen(ByVal intPortNum As Integer, ByRef ePortState As Integer, Optional ByVal blnClosePort As Boolean = True, Optional ByVal timeout_millisec As Integer = 10000) As Boolean
@@ -2927,6 +2937,12 @@ Partial Public Class clsHub
                 strExpected = "OK"
             Loop
             ModemQueryResponse = strResponse
+        Catch ex As UnauthorizedAccessException
+            ePortState = 4
+        Catch ex As IO.IOException
+            ePortState = 5
+        Catch ex As ArgumentException
+            ePortState = 5
         Catch ex As Exception
             Select Case Err.Number
                 Case 8005
