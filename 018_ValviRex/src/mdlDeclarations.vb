@@ -4,7 +4,7 @@ Imports GenericCommManager
 
 ' -----------------------------------------------------------
 Public Module mdlDeclarations
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Declare Function timeGetTime Lib "winmm.dll" () As UInteger
     ' ---------   com port ------------------
 #If TRACE Then
     ''' <summary>
