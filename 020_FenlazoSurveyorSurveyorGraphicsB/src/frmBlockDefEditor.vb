@@ -26,6 +26,7 @@ Public Class frmBlockDefEditor
     Private m_bMapModified As Boolean
     Private m_zNodesDict As Hashtable
     Public Modified As Boolean
+    Private m_originalGridDashStyle As DashStyle = DashStyle.Solid
 
     Private WithEvents m_MapEditMode As New MapEditModeMGR
     Public BlockDefinition As SMBasicBlockDefinition
@@ -234,9 +235,9 @@ Public Class frmBlockDefEditor
                 Next
                 SMDeclarations.UpdateBlockDefinition(blkRef.BlockDef, selSet, Me.MapSurface1.ActiveSite.Database)
 
-                ' With the default update mode, the binding writes the edited text into BlockName
-                ' when the text box validates. That happens before its Validated event runs.
-                Me.txtBlockName.DataBindings.Add(New Binding("Text", blkRef.BlockDef, "BlockName"))
+                ' The binding only shows BlockName. The edited text is applied to the definition
+                ' and the library key in the text box's Validated event.
+                Me.txtBlockName.DataBindings.Add(New Binding("Text", blkRef.BlockDef, "BlockName", False, DataSourceUpdateMode.Never))
 
                 ' Clearing the scratch map leaves only this definition's items on it.
                 ' GetAllDrawingEntities on exit therefore returns those items plus whatever the
@@ -505,14 +506,16 @@ Public Class frmBlockDefEditor
                         sFname = .FileName
                         bdef = ActiveSite.Database.BlockLibrary.GetBlockDef(Me.m_CurrentBlockDef.BlockName)
                         If bdef IsNot Nothing Then
-                            ' This matches ".ico" anywhere in the full path, ignoring case. Icon
+                            ' This checks the file's extension for ".ico", ignoring case. Icon
                             ' files go through Icon, and every other file is loaded as a Bitmap.
-                            If InStr(.FileName, ".ico", CompareMethod.Text) > 0 Then
+                            If String.Compare(IO.Path.GetExtension(sFname), ".ico", StringComparison.OrdinalIgnoreCase) = 0 Then
                                 blankicon = New Icon(sFname)
                                 btmap = blankicon.ToBitmap
                                 bFromFile = False
                             Else
-                                btmap = New Bitmap(sFname)
+                                Using fileBitmap As New Bitmap(sFname)
+                                    btmap = New Bitmap(fileBitmap)
+                                End Using
                                 bFromFile = True
                             End If
 
@@ -545,7 +548,8 @@ Public Class frmBlockDefEditor
             If Me.ActiveSite IsNot Nothing Then
                 If Me.ActiveSite.Database.GridPen IsNot Nothing Then
                     ' The host site's grid pen is switched to dash-dot-dot while this form is
-                    ' open. Closing sets it to Solid.
+                    ' open. Closing restores its previous style.
+                    Me.m_originalGridDashStyle = Me.ActiveSite.Database.GridPen.DashStyle
                     Me.ActiveSite.Database.GridPen.DashStyle = DashStyle.DashDotDot
                 End If
             End If
@@ -718,8 +722,8 @@ Public Class frmBlockDefEditor
 
             If Me.ActiveSite IsNot Nothing Then
                 If Me.ActiveSite.Database.GridPen IsNot Nothing Then
-                    ' This always sets Solid, whatever style the pen had before the form opened.
-                    Me.ActiveSite.Database.GridPen.DashStyle = DashStyle.Solid
+                    ' This restores the style the pen had before the form opened.
+                    Me.ActiveSite.Database.GridPen.DashStyle = Me.m_originalGridDashStyle
                 End If
             End If
         Catch exp As Exception
