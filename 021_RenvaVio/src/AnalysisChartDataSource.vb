@@ -297,9 +297,9 @@ Public Class AnalysisChartDataSource
                             Case FlowUnit_e.CubicMeters
                                 sngConvFactor = 0.22712470704
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("CTLA_CUBICME_1214") 'M3
-                                ' Volume = Duration / 60 * rate * factor. Example: 1800 s at 10
-                                ' gpm gives 300 gallons.
-                                dblFlow = histData.Duration / 60 * histData.WaterFlow * sngConvFactor
+                                ' Volume = Duration / 3600 * rate * factor. Example: 1800 s at 10
+                                ' gpm gives about 1.14 m3.
+                                dblFlow = histData.Duration / 3600 * histData.WaterFlow * sngConvFactor
                                 strConvString = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                             Case FlowUnit_e.GALLONS
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("EMUD_GALLONS_140") 'Gallons
@@ -324,7 +324,7 @@ Public Class AnalysisChartDataSource
                             Case FlowUnit_e.CubicMeters
                                 sngConvFactor = 1
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("CTLA_CUBICME_1214") 'M3
-                                dblFlow = histData.Duration / 60 * histData.WaterFlow * sngConvFactor
+                                dblFlow = histData.Duration / 3600 * histData.WaterFlow * sngConvFactor
                                 strConvString = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                             Case FlowUnit_e.GALLONS
                                 WaterFlowPressureComp = GenericCommManager.I18n.GetString("EMUD_GALLONS_140") 'Gallons
@@ -361,7 +361,11 @@ Public Class AnalysisChartDataSource
                     Case FlowUnit_e.CubicMeters
                         strConvString = GenericCommManager.I18n.GetString("CTLA_MHR_1270")
                 End Select
-                dblFlow = histData.Duration / 60 * histData.WaterFlow * sngConvFactor
+                If fuFlowUnit = FlowUnit_e.CubicMeters Then
+                    dblFlow = histData.Duration / 3600 * histData.WaterFlow * sngConvFactor
+                Else
+                    dblFlow = histData.Duration / 60 * histData.WaterFlow * sngConvFactor
+                End If
             End If
 
             ' Each event is rounded to 0.1 before it is added, so the day total is a sum of
