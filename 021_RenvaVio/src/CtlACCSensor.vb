@@ -1145,7 +1145,7 @@ Public Class ctlACCSensor
                                             End If
                                             Dim selBrush As New SolidBrush(Color.FromArgb(200, Color.MediumBlue))
                                             Dim linePen As New Pen(Color.FromArgb(200, Color.LightSteelBlue), e.Bounds.Height)
-                                            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                                             ' The pen is as wide as the item, so a line through
                                             ' its middle fills the whole item. Example: Y 0 and
                                             ' height 15 give CInt(7.5) = 8, so the line is drawn
@@ -1156,6 +1156,9 @@ Public Class ctlACCSensor
                                             Dim sf As New StringFormat()
                                             sf.Alignment = StringAlignment.Center
                                             e.Graphics.DrawString(itemText, boldFont, selBrush, textPoint, sf)
+                                            selBrush.Dispose()
+                                            boldFont.Dispose()
+                                            sf.Dispose()
                                             Dim rect As Rectangle = e.Bounds
                                             rect.Inflate(-1, -1)
                                             rect.Location.Offset(-1, -5)
@@ -1168,12 +1171,15 @@ Public Class ctlACCSensor
                                                 itemText = "----"
                                             End If
                                             Dim textBrush As New SolidBrush(Color.Black)
-                                            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                                             Dim textPoint As New PointF(CSng(e.Bounds.Width / 2), e.Bounds.Y)
                                             Dim regularFont As New Font(cboFSDecAddress.Font, GenericCommManager.I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                                             Dim sf As New StringFormat()
                                             sf.Alignment = StringAlignment.Center
                                             e.Graphics.DrawString(itemText, regularFont, textBrush, textPoint, sf)
+                                            textBrush.Dispose()
+                                            regularFont.Dispose()
+                                            sf.Dispose()
                                         End If
                                     End If
                                     e.DrawFocusRectangle()
@@ -1194,13 +1200,16 @@ Public Class ctlACCSensor
                                             End If
                                             Dim selBrush As New SolidBrush(Color.FromArgb(200, Color.MediumBlue))
                                             Dim linePen As New Pen(Color.FromArgb(200, Color.LightSteelBlue), e.Bounds.Height)
-                                            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                                             e.Graphics.DrawLine(linePen, e.Bounds.X, e.Bounds.Bottom - CInt(e.Bounds.Height / 2), e.Bounds.Right, e.Bounds.Bottom - CInt(e.Bounds.Height / 2))
                                             Dim textPoint As New PointF(CSng(e.Bounds.Width / 2), e.Bounds.Y)
                                             Dim boldFont As New Font(cboFSDecAddress.Font, GenericCommManager.I18n.GetFontStyle("FNT_STYLE_BOLD"))
                                             Dim sf As New StringFormat()
                                             sf.Alignment = StringAlignment.Center
                                             e.Graphics.DrawString(portText, boldFont, selBrush, textPoint, sf)
+                                            selBrush.Dispose()
+                                            boldFont.Dispose()
+                                            sf.Dispose()
                                             Dim rect As Rectangle = e.Bounds
                                             rect.Inflate(-1, -1)
                                             rect.Location.Offset(-1, -5)
@@ -1213,12 +1222,15 @@ Public Class ctlACCSensor
                                                 portText = "---"
                                             End If
                                             Dim textBrush As New SolidBrush(Color.Black)
-                                            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                                             Dim textPoint As New PointF(CSng(e.Bounds.Width / 2), e.Bounds.Y)
                                             Dim regularFont As New Font(cboFSDecAddress.Font, GenericCommManager.I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                                             Dim sf As New StringFormat()
                                             sf.Alignment = StringAlignment.Center
                                             e.Graphics.DrawString(portText, regularFont, textBrush, textPoint, sf)
+                                            textBrush.Dispose()
+                                            regularFont.Dispose()
+                                            sf.Dispose()
                                         End If
                                     End If
                                     e.DrawFocusRectangle()
@@ -1343,9 +1355,8 @@ Public Class ctlACCSensor
     Private Sub txtKfactor_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtKfactor.Validated
         Try
             If Not Me._ctrl Is Nothing Then
-                ' Val always reads "." as the decimal separator and stops at the first character
-                ' it cannot parse. IsNumeric and CType in Validating follow the current culture.
-                Me.Controller.FlowMeter.KFactor = Val(txtKfactor.Text)
+                ' Parsed with the current culture, the same as IsNumeric and CType in Validating.
+                Me.Controller.FlowMeter.KFactor = CDbl(txtKfactor.Text)
 
             End If
         Catch exp As Exception
@@ -1392,8 +1403,8 @@ Public Class ctlACCSensor
     Private Sub txtOffset_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtOffset.Validated
         Try
             If Not Me._ctrl Is Nothing Then
-                ' Same parsing as the K-factor: Val, with "." as the decimal separator.
-                Me.Controller.FlowMeter.Offset = Val(txtOffset.Text)
+                ' Same parsing as the K-factor: the current culture, as in Validating.
+                Me.Controller.FlowMeter.Offset = CDbl(txtOffset.Text)
 
             End If
         Catch exp As Exception
