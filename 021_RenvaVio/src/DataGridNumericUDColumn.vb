@@ -47,6 +47,13 @@ Public Class DataGridNumericUDColumn
         _numericUD.Visible = False
     End Sub
     Protected Overrides Sub Edit(ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal bounds As Rectangle, ByVal [readOnly] As Boolean, ByVal instantText As String, ByVal cellIsVisible As Boolean)
+        If [readOnly] Then
+            _currentRow = -1
+            Return
+        End If
+        Dim cellValue As Object = GetColumnValueAtRow(source, rowNum)
+        ' Value throws outside Minimum..Maximum, so a stored number is brought into the spinner's range.
+        If Not IsDBNull(cellValue) Then _numericUD.Value = Math.Min(_numericUD.Maximum, Math.Max(_numericUD.Minimum, Convert.ToDecimal(cellValue)))
         Dim mouse As Point = Me.DataGridTableStyle.DataGrid.PointToClient(Cursor.Position)
         Dim MyBounds As Rectangle = MyControlBounds(bounds)
         Dim CellRect As New Rectangle(mouse.X, mouse.Y, 1, 1)
@@ -80,7 +87,9 @@ Public Class DataGridNumericUDColumn
         If Not value.Controls.Contains(_numericUD) Then value.Controls.Add(_numericUD)
     End Sub
     Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal source As System.Windows.Forms.CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As System.Drawing.Brush, ByVal foreBrush As System.Drawing.Brush, ByVal alignToRight As Boolean)
-        g.FillRectangle(New SolidBrush(Color.White), bounds)
+        Using whiteBrush As New SolidBrush(Color.White)
+            g.FillRectangle(whiteBrush, bounds)
+        End Using
 
 
         Dim textFormat As New StringFormat
@@ -92,7 +101,7 @@ Public Class DataGridNumericUDColumn
 
         Dim CellBounds As Rectangle = MyControlBounds(bounds)
 
-        Dim szText As String = _numericUD.Value.ToString
+        Dim szText As String = Convert.ToString(GetColumnValueAtRow(source, rowNum))
         Dim TextRect As New RectangleF(CellBounds.X + 1, CellBounds.Y + 4, CellBounds.Width - 3, CInt(g.MeasureString(szText, _numericUD.Font).Height))
         g.DrawString(szText, _numericUD.Font, foreBrush, TextRect)
 
@@ -104,7 +113,7 @@ Public Class DataGridNumericUDColumn
         Dim upButtonRect As Rectangle
         Dim x As Integer = CellBounds.Right - 16 - 1
         Dim y As Integer = CellBounds.Top - 1
-        Dim cx As Integer = CellBounds.Width - 2
+        Dim cx As Integer = 16
         Dim cy As Integer = CellBounds.Height - 2
 
         ' Division here yields a Double that is rounded back to Integer with banker's rounding. A
@@ -120,6 +129,7 @@ Public Class DataGridNumericUDColumn
 
         ControlPaint.DrawScrollButton(g, upButtonRect, ScrollButton.Down, ButtonState.Normal)
 
+        textFormat.Dispose()
     End Sub
     Private Sub NumericUD_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         ControlSize = _numericUD.Size
