@@ -145,6 +145,7 @@ Public Class DataGridStartTimeEntryColumn
         ' The control is placed at the padded offset inside the cell, and m_currentRow records
         ' which row Commit may write back.
         Dim r As Rectangle = GetControlBounds(bounds)
+        m_ctlStartTimeEntryColumn.StartTime = Convert.ToString(Me.GetColumnValueAtRow(source, rowNum))
         m_ctlStartTimeEntryColumn.Location = New Point(r.X, r.Y)
         m_ctlStartTimeEntryColumn.Visible = True
         m_currentRow = rowNum
@@ -180,12 +181,12 @@ Public Class DataGridStartTimeEntryColumn
     ' as string)
     Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal source As System.Windows.Forms.CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As System.Drawing.Brush, ByVal foreBrush As System.Drawing.Brush, ByVal alignToRight As Boolean)
         ' The background is always white, whatever backBrush is passed.
-        g.FillRectangle(New SolidBrush(Color.White), bounds)
+        g.FillRectangle(Brushes.White, bounds)
         Dim cellStringFormat As New StringFormat()
         cellStringFormat.Alignment = StringAlignment.Near
         cellStringFormat.LineAlignment = StringAlignment.Center
         Dim cellBounds As Rectangle = GetControlBounds(bounds)
-        Dim strText As String = Me.m_ctlStartTimeEntryColumn.StartTime
+        Dim strText As String = Convert.ToString(Me.GetColumnValueAtRow(source, rowNum))
         Dim f As Font = Me.m_ctlStartTimeEntryColumn.Font
         ' Text starts 1 pixel right and 4 down inside the control bounds and is 3 narrower, so it
         ' stays clear of the sunken border.
@@ -202,6 +203,7 @@ Public Class DataGridStartTimeEntryColumn
         ' With cellBounds X 8 and width 100, the inflated X is 10, so the 16-wide button spans 90
         ' to 106, 2 pixels inside the border at 108.
         ControlPaint.DrawComboButton(g, buttonBounds.X + (cellBounds.Width - 20), buttonBounds.Y, 16, 17, ButtonState.Normal)
+        cellStringFormat.Dispose()
     End Sub
 
     ' an event handler method to the ctlStartTimeEntry SizeChanged event that sets
