@@ -568,6 +568,7 @@ Partial Public Module IMMSControlsSupport
                     ' built from DX/DY alone rotate from the origin.
                     vecArr(0) = vecIn.GeneratePtOnVector(vecIn.StartPoint, vecIn.EndPoint, 12)
                     tfMat.TransformPoints(vecArr)
+                    tfMat.Dispose()
                     retVec = New Vector(vecIn.StartPoint, vecArr(0))
                     retVec.UpdateVector()
                     Return retVec
@@ -613,7 +614,7 @@ Partial Public Module IMMSControlsSupport
 
         Overrides Function Add(ByVal value As Object) As Integer
             If TypeOf (value) Is IMSCore.CoreFramework.Alarm Then
-                MyBase.Add(value)
+                Return MyBase.Add(value)
             End If
 
 
@@ -795,10 +796,11 @@ Partial Public Module IMMSControlsSupport
 
                 If node.Tag Is Nothing Then
 
-                    Dim font As System.Drawing.Font = New Font(drawParams.Font.FontFamily, drawParams.Font.Size, I18n.GetFontStyle("FNT_STYLE_REGULAR"), GraphicsUnit.Point)
+                    Using font As System.Drawing.Font = New Font(drawParams.Font.FontFamily, drawParams.Font.Size, I18n.GetFontStyle("FNT_STYLE_REGULAR"), GraphicsUnit.Point)
                     Using brush As New SolidBrush(Color.Black)
                         Dim rect As RectangleF = CType(drawParams.Element.RectInsideBorders, RectangleF)
                         drawParams.Graphics.DrawString(node.Text, font, brush, rect)
+                    End Using
                     End Using
                 End If
             End If
