@@ -85,12 +85,12 @@ Public Class ProgramStartTimeItem
 
         Try
             If Me.IsStartTimeOff() Then
-                If Me.IsStartTimeObjOff(CStr(obj)) Then
+                If Me.IsStartTimeObjOff(tempStartTime.StartTime) Then
                     Return (tempStartTime.LocalID - LocalID)
                 Else
                     Return (1)
                 End If
-            ElseIf Me.IsStartTimeObjOff(CStr(obj)) Then
+            ElseIf Me.IsStartTimeObjOff(tempStartTime.StartTime) Then
                 Return (-1)
             Else
                 Try
