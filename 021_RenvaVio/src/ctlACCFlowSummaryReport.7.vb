@@ -132,7 +132,7 @@ Partial Public Class ctlACCFlowSummaryReport
                         Case FlowUnit_e.Liters
                             flowUnitsConversionFactor = 3.785
                         Case FlowUnit_e.CubicMeters
-                            flowUnitsConversionFactor = 0.22712470704
+                            flowUnitsConversionFactor = 0.003785411784
                     End Select
 
                     ' In range mode the PDF is rendered before the grid DataSource check below.
@@ -155,7 +155,7 @@ Partial Public Class ctlACCFlowSummaryReport
                     Case FlowUnit_e.Liters
                         flowUnitsConversionFactor = 3.785
                     Case FlowUnit_e.CubicMeters
-                        flowUnitsConversionFactor = 0.22712470704
+                        flowUnitsConversionFactor = 0.003785411784
                 End Select
 
                 RenderACCFlowReportPDF(flowUnitsConversionFactor)
@@ -435,14 +435,14 @@ Partial Public Class ctlACCFlowSummaryReport
         Dim strSelectFlowSummarySql As String
 
         Dim mculinfo As CultureInfo
-        Dim Digits2format As String = "{0:0.000}"
+        Dim Digits2format As String = "{0:0.000000}"
         Try
 
             ' Retrieve Flow Totals
 
             mculinfo = New CultureInfo("en-US")
             ' The factor is formatted with en-US so the SQL text always has a decimal point, never
-            ' a comma. It is rounded to three places: 0.22712470704 becomes "0.227".
+            ' a comma. It is rounded to six places: 0.003785411784 becomes "0.003785".
             strFlowUnitsConversionRate = String.Format(mculinfo, Digits2format, flowUnitsConversionFactor)
 
             ' Each date becomes a pivot column, and the factor is multiplied into TotalFlow before
@@ -627,14 +627,15 @@ Partial Public Class ctlACCFlowSummaryReport
             Dim targetwidth As Single
             Dim targetheight As Single
             ' Fits the chart to the page and keeps its aspect ratio. A wide chart takes the full
-            ' page width, and a tall one takes the full page height. For example, an 800 x 400
+            ' page width, and a tall one is scaled to fit both page width and height. For example, an 800 x 400
             ' chart on a 600-wide page becomes 600 x 300.
             If (sourcewidth > sourceheight) Then
                 targetwidth = sizePDF.Width()
                 targetheight = sourceheight * (sizePDF.Width() / sourcewidth)
             Else
-                targetwidth = sourcewidth * (sizePDF.Height() / sourceheight)
-                targetheight = sizePDF.Height()
+                Dim fitScale As Single = Math.Min(sizePDF.Width() / sourcewidth, sizePDF.Height() / sourceheight)
+                targetwidth = sourcewidth * fitScale
+                targetheight = sourceheight * fitScale
             End If
 
             'Render the chart to the drawing      
