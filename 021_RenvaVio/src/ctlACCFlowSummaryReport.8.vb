@@ -171,11 +171,13 @@ CreateDataRow:
                     For i As Integer = 0 To 1
                         Dim valueString As String
 
-                        ' A null value adds no cell, so that row has fewer cells than the two
-                        ' columns and later values shift left.
+                        ' A null value adds an empty cell, so that row keeps one cell for each
+                        ' of the two columns.
                         If dt.Rows(j).IsNull(i) Then
 
                             valueString = ""
+                            gridLowerCell = gridLowerRow.AddCell
+                            HeaderCellPattern2.Apply(gridLowerCell)
 
                         Else
 
@@ -605,7 +607,7 @@ CreateDataRow:
             ' requests.
             If (tvwSystem.CheckBoxes = False) Then
                 Dim controllers As List(Of IController) = GetSelectedACCControllers()
-                If Not controllers Is Nothing Then
+                If Not controllers Is Nothing AndAlso controllers.Count > 0 Then
                     _currentSelectedController = controllers(0)
                 Else
                     _currentSelectedController = Nothing
