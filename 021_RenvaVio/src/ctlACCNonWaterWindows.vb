@@ -110,8 +110,8 @@ Public Class ctlACCNonWaterWindows
             Else
                 Dim prg As ACCProgram
                 For c As Integer = 0 To _indicators.Count - 1
-                    ' With an empty program list the indicators keep their current visibility.
-                    If _controller.ProgramsList.Count > 0 Then
+                    ' Indicators past the end of the program list are hidden.
+                    If c < _controller.ProgramsList.Count Then
                         prg = _controller.ProgramsList(c)
                         If Not prg.NonWaterWindowACC Is Nothing Then
                             If prg.NonWaterWindowACC.InUse Then
@@ -122,6 +122,8 @@ Public Class ctlACCNonWaterWindows
                         Else
                             _indicators.Item(c).visible = False
                         End If
+                    Else
+                        _indicators.Item(c).visible = False
                     End If
                 Next
             End If
@@ -149,7 +151,11 @@ Public Class ctlACCNonWaterWindows
     Public Sub Populate()
 
         Try
-            If _controller Is Nothing Then Return
+            If _controller Is Nothing Then
+                SetVisibility()
+                Me.ugdACCNWW.DataSource = New ACCNonWaterWindowsMatrix
+                Return
+            End If
             Dim WWMX As New ACCNonWaterWindowsMatrix
             Dim WWITEM As ACCNonWaterWindowsItems
             Dim prg As ACCProgram
