@@ -535,13 +535,16 @@ Partial Public Class ctlACCSensorSiteResponse
 
                     Dim borderColor As New Pen(Color.FromArgb(200, Color.LightSteelBlue), e.Bounds.Height)
 
-                    e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                    e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                     e.Graphics.DrawLine(borderColor, e.Bounds.X, e.Bounds.Bottom - CInt(e.Bounds.Height / 2), e.Bounds.Right, e.Bounds.Bottom - CInt(e.Bounds.Height / 2))
 
                     Dim smallFont As New Font(Me.Font, I18n.GetFontStyle("FNT_STYLE_BOLD"))
                     Dim stringFormat As New StringFormat()
                     stringFormat.Alignment = StringAlignment.Near
                     e.Graphics.DrawString(stringToDisplay, smallFont, fontBrush, e.Bounds, stringFormat)
+                    fontBrush.Dispose()
+                    smallFont.Dispose()
+                    stringFormat.Dispose()
 
                     Dim r2 As Rectangle = e.Bounds
                     r2.Inflate(-1, -1)
@@ -577,12 +580,15 @@ Partial Public Class ctlACCSensorSiteResponse
 
                     stringToDisplay = Replace(stringToDisplay, "_", " ")
                     Dim fontBrush As New SolidBrush(Color.Black)
-                    e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                    e.Graphics.FillRectangle(Brushes.White, e.Bounds)
 
                     Dim regularFont As New Font(Me.Font, I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                     Dim stringFormat As New StringFormat()
                     stringFormat.Alignment = StringAlignment.Near
                     e.Graphics.DrawString(stringToDisplay, regularFont, fontBrush, e.Bounds, stringFormat)
+                    fontBrush.Dispose()
+                    regularFont.Dispose()
+                    stringFormat.Dispose()
 
                 End If
             End If
@@ -630,7 +636,7 @@ Partial Public Class ctlACCSensorSiteResponse
 
                                         Dim borderColor As New Pen(Color.FromArgb(200, Color.LightSteelBlue), e.Bounds.Height)
 
-                                        e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                        e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                                         ' The pen is as wide as the item and runs along its middle
                                         ' line, filling the row with a translucent band. For a
                                         ' 13-pixel row the line sits at Bottom - 6, since CInt
@@ -646,6 +652,9 @@ Partial Public Class ctlACCSensorSiteResponse
                                         Dim stringFormat As New StringFormat()
                                         stringFormat.Alignment = StringAlignment.Center
                                         e.Graphics.DrawString(stringToDisplay, smallFont, fontBrush, pointF, stringFormat)
+                                        fontBrush.Dispose()
+                                        smallFont.Dispose()
+                                        stringFormat.Dispose()
 
                                         Dim r2 As Rectangle = e.Bounds
                                         ' Shrinking by one pixel keeps the red border inside the
@@ -665,13 +674,16 @@ Partial Public Class ctlACCSensorSiteResponse
                                             stringToDisplay = "----"
                                         End If
                                         Dim fontBrush As New SolidBrush(Color.Black)
-                                        e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                        e.Graphics.FillRectangle(Brushes.White, e.Bounds)
 
                                         Dim pointF As New PointF(e.Bounds.Width / 2, e.Bounds.Y)
                                         Dim regularFont As New Font(cboDecAddress.Font, I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                                         Dim stringFormat As New StringFormat()
                                         stringFormat.Alignment = StringAlignment.Center
                                         e.Graphics.DrawString(stringToDisplay, regularFont, fontBrush, pointF, stringFormat)
+                                        fontBrush.Dispose()
+                                        regularFont.Dispose()
+                                        stringFormat.Dispose()
                                     End If
                                 End If
                                 e.DrawFocusRectangle()
@@ -704,7 +716,7 @@ Partial Public Class ctlACCSensorSiteResponse
 
                                             Dim borderColor As New Pen(Color.FromArgb(200, Color.LightSteelBlue), e.Bounds.Height)
 
-                                            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                                             e.Graphics.DrawLine(borderColor, e.Bounds.X, e.Bounds.Bottom - CInt(e.Bounds.Height / 2), e.Bounds.Right, e.Bounds.Bottom - CInt(e.Bounds.Height / 2))
 
                                             Dim pointF As New PointF(e.Bounds.Width / 2, e.Bounds.Y)
@@ -712,6 +724,9 @@ Partial Public Class ctlACCSensorSiteResponse
                                             Dim stringFormat As New StringFormat()
                                             stringFormat.Alignment = StringAlignment.Center
                                             e.Graphics.DrawString(stringToDisplay, smallFont, fontBrush, pointF, stringFormat)
+                                            fontBrush.Dispose()
+                                            smallFont.Dispose()
+                                            stringFormat.Dispose()
 
                                             Dim r2 As Rectangle = e.Bounds
                                             r2.Inflate(-1, -1)
@@ -733,12 +748,15 @@ Partial Public Class ctlACCSensorSiteResponse
                                                 stringToDisplay = "---"
                                             End If
                                             Dim fontBrush As New SolidBrush(Color.Black)
-                                            e.Graphics.FillRectangle(New SolidBrush(Color.White), e.Bounds)
+                                            e.Graphics.FillRectangle(Brushes.White, e.Bounds)
                                             Dim pointF As New PointF(e.Bounds.Width / 2, e.Bounds.Y)
                                             Dim regularFont As New Font(cboDecAddress.Font, I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                                             Dim stringFormat As New StringFormat()
                                             stringFormat.Alignment = StringAlignment.Center
                                             e.Graphics.DrawString(stringToDisplay, regularFont, fontBrush, pointF, stringFormat)
+                                            fontBrush.Dispose()
+                                            regularFont.Dispose()
+                                            stringFormat.Dispose()
                                         End If
                                     End If
                                     e.DrawFocusRectangle()
