@@ -19,6 +19,7 @@ Public Class ctlACCStackOverlapMode
     Private Const horzWidth As Integer = 25
     Private _maximumHeight As Integer = 40
     Private m_Handler As L337Toolkit.UnexpectedExceptionHandler = New UnexpectedExceptionHandler("ctlACCStackOverlapMode")
+    Private _labelFont As System.Drawing.Font
 
 #Region "Events"
     Public Event StackOverlapSettingChanged(pgm As ACCProgram, newSetting As ProgramStackOverlapSetting)
@@ -97,7 +98,7 @@ Public Class ctlACCStackOverlapMode
                     Select Case oCurrentMode
                         Case ControllerMode_e.Dwell
                             bEnable = True
-                            Me.lblStackOverlapMode.Font = New System.Drawing.Font(lblStackOverlapMode.Font, I18n.GetFontStyle("FNT_STYLE_REGULAR"))
+                            SetLabelFontStyle(I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                             Select Case _program.ProgramStackOverlapSetting
                                 Case ProgramStackOverlapSetting.Overlap
                                     lblStackOverlapMode.Text = I18n.GetString("FORM_OVERLAP_73")
@@ -114,7 +115,7 @@ Public Class ctlACCStackOverlapMode
                             If _program.ProgramIndex < 6 Then
                                 bEnable = False
                                 lblStackOverlapMode.Text = I18n.GetString("SYNC_SMARTST_674")
-                                lblStackOverlapMode.Font = New System.Drawing.Font(lblStackOverlapMode.Font, I18n.GetFontStyle("FNT_STYLE_ITALIC"))
+                                SetLabelFontStyle(I18n.GetFontStyle("FNT_STYLE_ITALIC"))
                                 lblStackOverlapMode.BackColor = System.Drawing.SystemColors.ControlLight
                             Else
                                 ' From index 6 up, MMU can always be toggled, but TS2Type2 can be
@@ -123,7 +124,7 @@ Public Class ctlACCStackOverlapMode
                                 If oCurrentMode = ControllerMode_e.MMU Then
                                     Select Case _program.ProgramStackOverlapSetting
                                         Case ProgramStackOverlapSetting.Overlap
-                                            lblStackOverlapMode.Font = New System.Drawing.Font(lblStackOverlapMode.Font, I18n.GetFontStyle("FNT_STYLE_REGULAR"))
+                                            SetLabelFontStyle(I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                                             lblStackOverlapMode.Text = I18n.GetString("FORM_OVERLAP_73")
                                             Me.lblStackOverlapMode.BackColor = Color.White
                                         Case ProgramStackOverlapSetting.Stack
@@ -131,33 +132,33 @@ Public Class ctlACCStackOverlapMode
                                             ' italics, but on a white background, so a chosen
                                             ' stack can be told apart from a forced one.
                                             lblStackOverlapMode.Text = I18n.GetString("SYNC_SMARTST_674")
-                                            Me.lblStackOverlapMode.Font = New System.Drawing.Font(lblStackOverlapMode.Font, I18n.GetFontStyle("FNT_STYLE_ITALIC"))
+                                            SetLabelFontStyle(I18n.GetFontStyle("FNT_STYLE_ITALIC"))
                                             Me.lblStackOverlapMode.BackColor = Color.White
                                     End Select
                                     bEnable = True
                                 ElseIf _program.Controller.SmartstackSSGMode = ACCSmartstackSSGMode_e.AllStack Then
                                     Select Case _program.ProgramStackOverlapSetting
                                         Case ProgramStackOverlapSetting.Overlap
-                                            lblStackOverlapMode.Font = New System.Drawing.Font(lblStackOverlapMode.Font, I18n.GetFontStyle("FNT_STYLE_REGULAR"))
+                                            SetLabelFontStyle(I18n.GetFontStyle("FNT_STYLE_REGULAR"))
                                             lblStackOverlapMode.Text = I18n.GetString("FORM_OVERLAP_73")
                                             Me.lblStackOverlapMode.BackColor = Color.White
                                         Case ProgramStackOverlapSetting.Stack
                                             lblStackOverlapMode.Text = I18n.GetString("SYNC_SMARTST_674")
-                                            Me.lblStackOverlapMode.Font = New System.Drawing.Font(lblStackOverlapMode.Font, I18n.GetFontStyle("FNT_STYLE_ITALIC"))
+                                            SetLabelFontStyle(I18n.GetFontStyle("FNT_STYLE_ITALIC"))
                                             Me.lblStackOverlapMode.BackColor = Color.White
                                     End Select
                                     bEnable = True
                                 Else
                                     bEnable = False
                                     lblStackOverlapMode.Text = I18n.GetString("SYNC_SMARTST_674")
-                                    lblStackOverlapMode.Font = New System.Drawing.Font(lblStackOverlapMode.Font, I18n.GetFontStyle("FNT_STYLE_ITALIC"))
+                                    SetLabelFontStyle(I18n.GetFontStyle("FNT_STYLE_ITALIC"))
                                     lblStackOverlapMode.BackColor = System.Drawing.SystemColors.ControlLight
                                 End If
                             End If
                             'End of MMU/TS2 case
                     End Select 'oCurrentMMode
                 End If
-                Me.Refresh()
+                If Not Me.InvokeRequired Then Me.Refresh()
             End If 'If not nothing
         Catch ex As Exception
             m_Handler.HandleException(ex, True)
@@ -165,13 +166,20 @@ Public Class ctlACCStackOverlapMode
             ' Enabled is only set here. bEnable starts False, so a null program, a thrown
             ' exception before bEnable is set, or a controller mode not listed below leaves the
             ' control disabled.
-            Me.Enabled = bEnable
+            If Not Me.InvokeRequired Then Me.Enabled = bEnable
         End Try
 
 
         
 
 
+    End Sub
+
+    Private Sub SetLabelFontStyle(ByVal style As System.Drawing.FontStyle)
+        Dim oldFont As System.Drawing.Font = _labelFont
+        _labelFont = New System.Drawing.Font(lblStackOverlapMode.Font, style)
+        lblStackOverlapMode.Font = _labelFont
+        If oldFont IsNot Nothing Then oldFont.Dispose()
     End Sub
 
     Private Sub StackOverlapControl_Paint _
