@@ -2,6 +2,7 @@ Option Compare Text
 Option Explicit On
 
 Imports System.Math
+Imports System.Globalization
 Imports Infragistics.UltraChart.Shared.Styles
 Imports Infragistics.UltraChart.Resources.Appearance
 Imports Infragistics.Win.UltraWinGrid
@@ -554,9 +555,14 @@ Done:
 
     Private Sub txtWaterFlowCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtWaterFlowCost.Validated
         Try
-            ' Val reads only the leading number and always uses '.' as the decimal point. For
-            ' example, "1.5x" gives 1.5 and empty text gives 0.
-            SystemObject.WaterCost = CType(Val(Me.txtWaterFlowCost.Text), Single)
+            ' The text is read as a number in the current culture first. If that fails, Val
+            ' reads only the leading number with '.' as the decimal point. For example, "1.5x"
+            ' gives 1.5 and empty text gives 0.
+            Dim cost As Single
+            If Not Single.TryParse(Me.txtWaterFlowCost.Text, NumberStyles.Float, CultureInfo.CurrentCulture, cost) Then
+                cost = CType(Val(Me.txtWaterFlowCost.Text), Single)
+            End If
+            SystemObject.WaterCost = cost
             AnalysisMGR.Cost = SystemObject.WaterCost
             RunAnalysis = True
         Catch ex As Exception
@@ -566,9 +572,9 @@ Done:
 
     Private Sub txtWaterCostFactor_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtWaterCostFactor.Validated
         Try
-            ' Val gives 0 for empty or non-numeric text, so a blank or zero unit size falls
-            ' back to 1.
-            If Val(Me.txtWaterCostFactor.Text) = 0 Then
+            ' Val gives 0 for empty or non-numeric text, so a blank unit size, or one that
+            ' rounds to zero, falls back to 1.
+            If CType(Val(Me.txtWaterCostFactor.Text), Int32) = 0 Then
                 Me.txtWaterCostFactor.Text = CStr(1.0)
                 Me.txtWaterCostFactor.ToString()
             End If
@@ -584,11 +590,11 @@ Done:
     End Sub
 
     Private Sub txtWaterFlowCost_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtWaterFlowCost.KeyPress
-        ' Only digits and '.' get through. A second '.' can still be typed, and Val then stops
-        ' at it, so "1.2.3" reads as 1.2.
+        ' Only digits, Backspace and '.' get through. A second '.' can still be typed, and Val
+        ' then stops at it, so "1.2.3" reads as 1.2.
         If e.KeyChar = "." Then
             e.Handled = False
-        ElseIf Not IsNumeric(e.KeyChar) Then
+        ElseIf Not IsNumeric(e.KeyChar) AndAlso e.KeyChar <> ControlChars.Back Then
             e.Handled = True
         Else
             e.Handled = False
@@ -598,7 +604,7 @@ Done:
     Private Sub txtWaterCostFactor_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtWaterCostFactor.KeyPress
         If e.KeyChar = "." Then
             e.Handled = False
-        ElseIf Not IsNumeric(e.KeyChar) Then
+        ElseIf Not IsNumeric(e.KeyChar) AndAlso e.KeyChar <> ControlChars.Back Then
             e.Handled = True
         Else
             e.Handled = False
