@@ -40,8 +40,9 @@ Public Class ctlBTypeStations
 #Region "Refresh Data Injector Info: Start"
     Private Sub RefreshStationView()
         Try
-            ' Assigning Nothing leaves the grid bound to the previous controller's list.
+            ' Assigning Nothing clears the grid.
             If mBController Is Nothing Then
+                grdStations.DataSource = Nothing
                 Exit Sub
             End If
             grdStations.DataSource = mBController.StationList
