@@ -102,9 +102,11 @@ Public Class ctlCommEnabled
                     End If
 
                 End If
-                ' RefreshView sets the box from the device's stored value. If that differs from
-                ' the box, CheckedChanged fires again with the guard off.
+                ' RefreshView sets the box from the device's stored value. The guard is on while
+                ' it does, so a change to the box here does not raise a prompt or a write.
+                mbSelectedIsSet = True
                 RefreshView()
+                mbSelectedIsSet = False
 
 
             End If
