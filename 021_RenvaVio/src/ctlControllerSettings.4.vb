@@ -272,6 +272,7 @@ Partial Public Class ctlControllerSettings
         Try
             ' Characters rejected by IsACCCharacterValid skip the length check entirely.
             If Not IMMSTools.IsACCCharacterValid(e.KeyChar) Then
+                e.Handled = True
                 Exit Sub
             End If
             ' Contact lines are limited to 20 characters, measured on trimmed text before the
@@ -405,7 +406,7 @@ Partial Public Class ctlControllerSettings
             ' Enter commits the address and relabels this node only; it does not call
             ' RefreshSiteNodes.
             If e.KeyChar = ControlChars.Cr Then
-                If IsNumeric(cboAddresses.Text) Then
+                If IsNumeric(cboAddresses.Text) AndAlso CInt(cboAddresses.Text) > 0 AndAlso CInt(cboAddresses.Text) <= 999 Then
                     Controller.ControllerAddress = CInt(cboAddresses.Text)
                     If Not IsUniqueAddress(Controller) Then
                         MsgBox(I18n.GetString("FRMA_PLEASEE_865"), MsgBoxStyle.Information)
@@ -508,7 +509,7 @@ Partial Public Class ctlControllerSettings
         Try
             ' The length is read before the pressed key is added.
             Dim nameLength As Integer = txtName.Text.Length
-            If nameLength > 30 Then
+            If nameLength > 30 OrElse (nameLength = 30 AndAlso Not Char.IsControl(e.KeyChar) AndAlso txtName.SelectionLength = 0) Then
                 MessageBox.Show(I18n.GetString("CTLC_LIMITTH_1340"), "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 txtName.Text = Strings.Left(Trim(txtName.Text), 30)
                 e.Handled = True
