@@ -46,6 +46,10 @@ Public Class ctlCustomManual
 
     Private WithEvents _frmCustomManual As frmEditCustomManual = New frmEditCustomManual
 
+    Private Sub ctlCustomManual_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        _frmCustomManual.Dispose()
+    End Sub
+
     Public Event StartCustomManual(ByVal cm As CustomManual)
     Public Event SendCustomManual(ByVal cm As CustomManual)
     Public Event RunCustomManual(ByVal cm As CustomManual)
@@ -88,9 +92,9 @@ Public Class ctlCustomManual
             Next cEvent
             lblEvents.Text = String.Format(I18n.GetString("CTLC_0EVENTS_1359"), eventCount)
             Dim t As TimeSpan = TimeSpan.FromSeconds(runtime)
-            ' Runtime is in seconds and t.Hours drops whole days. For example, 90061 s shows as
-            ' 1:01:01.
-            lblRuntime.Text = Format(t.Hours, "0") & ":" & Format(t.Minutes, "00") & ":" & Format(t.Seconds, "00")
+            ' Runtime is in seconds and whole days are counted as hours. For example, 90061 s shows as
+            ' 25:01:01.
+            lblRuntime.Text = Format(t.Days * 24 + t.Hours, "0") & ":" & Format(t.Minutes, "00") & ":" & Format(t.Seconds, "00")
 
         Catch ex As Exception
             _handler.HandleException(ex, True)
@@ -229,8 +233,9 @@ Public Class ctlCustomManual
 
                 If target IsNot Nothing Then
                     Dim customManualEvent0 As CustomManualEvent = target.CustomManualEvents.Item(ev.LocalID - 1)
-                    customManualEvent0.CustomManual = target
                     If customManualEvent0 IsNot Nothing Then
+                        customManualEvent0.CustomManual = target
+                        retrEvCount += 1
                         customManualEvent0.LocalID = retrEvCount
                         customManualEvent0.Runtime = ev.RunTime
                         If (ev.IsSSG) Then
@@ -277,6 +282,7 @@ Public Class ctlCustomManual
                 If frmCMs.RetrieveAccepted = True Then
                     For idx As Integer = 0 To Me.CustomManual.CustomManualEvents.Count - 1 Step 1
                         _customManual.CustomManualEvents.Item(idx) = frmCMs.CustomManual.CustomManualEvents.Item(idx)
+                        _customManual.CustomManualEvents.Item(idx).CustomManual = _customManual
                         _customManual.CustomManualEvents.Item(idx).SetDataStatus(DataStatus_e.Revised)
                     Next idx
                     CustomManual.UseStationCycleAndSoak = frmCMs.CustomManual.UseStationCycleAndSoak
