@@ -38,8 +38,8 @@ Public Class ctlCustomScroller
     End Sub
     Private Sub OnValueChanged(ByVal o As Object, ByVal e As EventArgs) Handles VScrollBar1.ValueChanged
         Try
-            ' The sender passed on is the inner scroll bar, not this control.
-            RaiseEvent ValueChanged(o, e)
+            ' The sender passed on is this control, not the inner scroll bar.
+            RaiseEvent ValueChanged(Me, e)
         Catch ex As Exception
             myEh.HandleException(ex, True)
         End Try
