@@ -8,8 +8,9 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
 
     Public Overrides Function ToString() As String
         Try
-            ctlTextHasBeenEdited()
+            Return txtTime.Text
         Catch ex As Exception
+            m_utilobjErrorHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -260,7 +261,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
                     If ((Val(Trim(arrstr(0))) * 3600) + (Val(Trim(arrstr(1))) * 60) + (Val(Trim(arrstr(2))))) > Integer.MaxValue Then
                         intReturnValue = Integer.MaxValue 'It's Max'ed out....
                     Else
-                        intReturnValue = CInt((Val(Trim(arrstr(0))) * 3600) + (Val(Trim(arrstr(1))) * 60) + CInt(Trim(arrstr(2))))    'calculate it out
+                        intReturnValue = CInt((Val(Trim(arrstr(0))) * 3600) + (Val(Trim(arrstr(1))) * 60) + Val(Trim(arrstr(2))))    'calculate it out
                     End If
                 Else
                     'If it's Max'ed Out.... handle it....
@@ -638,6 +639,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
     ''' </summary>
     Protected Overrides Sub OnLeave(ByVal e As System.EventArgs)
         If (m_bNeedOnChangeFired) Then
+            ctlTextHasBeenEdited()
             RaiseEvent Change(Me.Text)
             m_bNeedOnChangeFired = False
         End If
@@ -646,6 +648,7 @@ Public Class ctlCycleSoakEditor : Inherits UserControl
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         ResizeScrollBoxAndMe()
     End Sub
 
