@@ -183,7 +183,7 @@ Public Class ctlETReporting
                             ' The alias embeds windUnitRate, so the kph and mph strings must
                             ' produce exactly the column names "Wind (kph)" and "Wind (mph)" that
                             ' the wind axis range below reads back with Compute.
-                            selectedData = "(Wind * " & windSpeedConversionFactor & ") as [Wind " & windUnitRate & "]"
+                            selectedData = "(Wind * " & windMultiplier & ") as [Wind " & windUnitRate & "]"
                     End Select
                     dt = ACCController.GetETDetailData(_controller, _reportStart, _reportEnd, selectedData)
                 Case AccCoreFramework.ETReportType.DailySummaryData                                                           'See if Summary Report selected
