@@ -50,7 +50,7 @@ Partial Public Class ctlETSettings
             ' which cell to edit in a multi-cell selection.
             If grdETSettings.Selected.Cells.Count <> 1 Then Exit Sub
 
-            Dim gr As Infragistics.Win.UltraWinGrid.UltraGrid = CType(d, UltraGrid)
+            Dim gr As Infragistics.Win.UltraWinGrid.UltraGrid = grdETSettings
             'Handle double click to enter edit mode
             gr.PerformAction(UltraGridAction.EnterEditMode)
 
