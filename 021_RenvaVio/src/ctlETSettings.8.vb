@@ -78,8 +78,8 @@ Partial Public Class ctlETSettings
                     srDrawStringFormat.Alignment = StringAlignment.Near
                     Dim rfDrawRect As RectangleF
                     clBackColor = Color.White
-                    If dDeficitAsPercentOfTaw > 255 Then
-                        dDeficitAsPercentOfTaw = 255
+                    If dDeficitAsPercentOfTaw > 100 Then
+                        dDeficitAsPercentOfTaw = 100
                     End If
                     ' Below the controller's allowable depletion the red end has alpha 0, so the
                     ' bar reads as plain white. At or above it, alpha grows with the deficit: 60
@@ -109,10 +109,11 @@ Partial Public Class ctlETSettings
                     ' Disposal runs even when drawing fails, and errors from it go to amt instead
                     ' of leaving the method.
                     Try
-                        dcStartLinGrad.Dispose()
+                        If Not dcStartLinGrad Is Nothing Then dcStartLinGrad.Dispose()
                         If Not grGraph Is Nothing Then
                             grGraph.Dispose()
                         End If
+                        bmDeficitAsPercentOfTawImage.Dispose()
                     Catch ex As Exception
 
                         amt.HandleException(ex, True)
@@ -184,8 +185,8 @@ Partial Public Class ctlETSettings
                     srDrawStringFormat.Alignment = StringAlignment.Near
                     Dim rfDrawRect As RectangleF
                     clBackColor = Color.White
-                    If dDeficitAsPercentOfTaw > 255 Then
-                        dDeficitAsPercentOfTaw = 255
+                    If dDeficitAsPercentOfTaw > 100 Then
+                        dDeficitAsPercentOfTaw = 100
                     End If
                     ' At or above the allowable depletion the bar fades from LightBlue to red.
                     ' Below it, start and end colors are both LightBlue, so the cell shows a plain
@@ -218,8 +219,9 @@ Partial Public Class ctlETSettings
                 Finally
                     ' Errors while disposing are ignored here rather than passed to amt.
                     Try
-                        dcStartLinGrad.Dispose()
-                        grGraph.Dispose()
+                        If Not dcStartLinGrad Is Nothing Then dcStartLinGrad.Dispose()
+                        If Not grGraph Is Nothing Then grGraph.Dispose()
+                        bmDeficitAsPercentOfTawImage.Dispose()
                     Catch ex As Exception
 
                     End Try
