@@ -134,7 +134,8 @@ Partial Public Class ctlETandRainValues
                         ' from midnight on is counted.
                         If (islikeMike) Then
                             Query = "select sum(ET) as TotalET from ETDetailDataPoints where controllerid = @controllerId" &
-                                    " and datemarker >= @today"
+                                    " and datemarker >= @today" &
+                                    " and (ET <> 2.55)"
                         Else
                             Query = "select sum(ETAccumulation) as TotalET from ETRetrievalEvent where controllerid = @controllerId" &
                                     " and RetrievalTime >= @today"
@@ -154,7 +155,7 @@ Partial Public Class ctlETandRainValues
                         End Using
 
                         ' Only the manual-mode rain queries filter on ET and rain values. Today's
-                        ' ET query has no such filter.
+                        ' ET query filters on ET values only.
                         If (isLikeMike) Then
                             Query = "select sum(rain) as TotalRain from ETDetailDataPoints where controllerid = @controllerId" &
                                                " and datemarker >= @today" &
