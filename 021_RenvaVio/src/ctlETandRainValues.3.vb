@@ -240,8 +240,8 @@ Partial Public Class ctlETandRainValues
                     optManual.Checked = False
 
                     pnlETMinMax.Enabled = True
-                    udMinRate.Value = _controller.ETRateMin
-                    udMaxRate.Value = _controller.ETRateMax
+                    udMinRate.Value = Math.Round(_controller.ETRateMin * divisor, 2)
+                    udMaxRate.Value = Math.Round(_controller.ETRateMax * divisor, 2)
 
                 Else
                     optAuto.Checked = False
@@ -726,9 +726,9 @@ Partial Public Class ctlETandRainValues
         Try
 
 
-            ' Only characters that IsNumeric accepts reach the box. Every other keystroke is
-            ' discarded.
-            If IsNumeric(e.KeyChar) = False Then
+            ' Only characters that IsNumeric accepts, and Backspace, reach the box. Every other
+            ' keystroke is discarded.
+            If IsNumeric(e.KeyChar) = False AndAlso e.KeyChar <> ControlChars.Back Then
 
                 e.Handled = True
             End If
