@@ -227,7 +227,8 @@ Public Class ctlExplorerBarMapGroup
                             End If
                         End If
                     Else
-                        Dim mr As SMMapReference = CType(SelectedObject, IMSCore.CoreFramework.IMapReference).GetMapRef
+                        Dim mr As SMMapReference = Nothing
+                        If SelectedObject IsNot Nothing Then mr = CType(SelectedObject, IMSCore.CoreFramework.IMapReference).GetMapRef
                         m_existingMap = New SMMapReference
                         m_existingMap.ParentSystem = SystemReference
                         ' The ID is read before the counter is bumped, so each new map gets a
@@ -276,6 +277,7 @@ Public Class ctlExplorerBarMapGroup
                     CtlMapPropertiesVert1.Populate(m_existingMap)
                 End If
             End If
+            fs.Dispose()
 
         Catch ex As Exception
             eh.HandleException(ex)
@@ -376,6 +378,7 @@ Public Class ctlExplorerBarMapGroup
             _frmy.Height = 500
             _frmy.Width = 300
             _frmy.ShowDialog()
+            _frmy.Dispose()
 
         Catch ex As Exception
             eh.HandleException(ex)
@@ -448,6 +451,7 @@ Public Class ctlExplorerBarMapGroup
                     NewSMPMap(npath, newmapdes)
                 End If
             End If
+            newm.Dispose()
         Catch ex As Exception
             eh.HandleException(ex)
         End Try
@@ -697,19 +701,20 @@ Public Class ctlExplorerBarMapGroup
                             If dlg.FileName.Length > 0 Then
                                 If System.IO.File.Exists(dlg.FileName) Then
                                     Try
-                                        Dim fbitmap As New Bitmap(dlg.FileName)
-                                        ' An image is accepted only when both sides are under 200
-                                        ' pixels. For example, 150x180 is applied, while 150x250
-                                        ' is silently ignored.
-                                        If (fbitmap.Size.Width < 200) And (fbitmap.Size.Height < 200) Then
-                                            ' The stored image is loaded from the file a second
-                                            ' time, apart from fbitmap, and the icon is built from
-                                            ' fbitmap's HICON.
-                                            blkref.BlockDef.Image = New Bitmap(dlg.FileName)
-                                            blkref.BlockDef.Icon = Icon.FromHandle(fbitmap.GetHicon)
-                                        End If
+                                        Using fbitmap As New Bitmap(dlg.FileName)
+                                            ' An image is accepted only when both sides are under 200
+                                            ' pixels. For example, 150x180 is applied, while 150x250
+                                            ' is silently ignored.
+                                            If (fbitmap.Size.Width < 200) And (fbitmap.Size.Height < 200) Then
+                                                ' The stored image is loaded from the file a second
+                                                ' time, apart from fbitmap, and the icon is built from
+                                                ' fbitmap's HICON.
+                                                blkref.BlockDef.Image = New Bitmap(dlg.FileName)
+                                                blkref.BlockDef.Icon = Icon.FromHandle(fbitmap.GetHicon)
+                                            End If
+                                        End Using
                                     Catch ex As Exception
-
+                                        MessageBox.Show(ex.Message, btnChangeSymbol.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                     End Try
 
                                 End If
