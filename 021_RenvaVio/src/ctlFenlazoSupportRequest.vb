@@ -276,9 +276,9 @@ Public Class ctlFenlazoSupportRequest
 #Region " btnCreateZipFile_Click "
     Private Sub btnCreateZipFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCreateZipFile.Click
         Try
-            ' AddStandardFiles clears the attachment list and rebuilds it from the standard log
-            ' and settings files. Files added by hand are dropped here.
-            AddStandardFiles()
+            ' Unless files were added by hand, AddStandardFiles clears the attachment list and
+            ' rebuilds it from the standard log and settings files.
+            If blnFilesAdded = False Then AddStandardFiles()
             AddStationSettings()
             ' Saving first writes the current contact details to disk before the files are
             ' collected and zipped.
@@ -319,8 +319,8 @@ Public Class ctlFenlazoSupportRequest
                     objFenlazoSupportPackage.FileAttachments.Add(strFileName)
                 End If
                 ' lstFilesAdded is both the grid's row source here and the exact list
-                ' CreateZipFile packs. InitializeRow looks up icons by row index into this list,
-                ' so its order must match the grid's rows.
+                ' CreateZipFile packs. InitializeRow takes each row's path from the row's own
+                ' list item.
                 lstFilesAdded.Clear()
                 lstFilesAdded.AddRange(objFenlazoSupportPackage.FileAttachments)
                 ' Map files go after the regular attachments, so rows for map files follow the
@@ -334,6 +334,9 @@ Public Class ctlFenlazoSupportRequest
                 _bworker.Start()
             Else
                 ' Without a backup, the zip is built immediately on the UI thread.
+                lstFilesAdded.Clear()
+                lstFilesAdded.AddRange(objFenlazoSupportPackage.FileAttachments)
+                lstFilesAdded.AddRange(objFenlazoSupportPackage.MapFileAttachments)
                 CreateZipFile()
             End If
         Catch ex As Exception
@@ -661,9 +664,9 @@ Public Class ctlFenlazoSupportRequest
         Try
             If lstFilesAdded IsNot Nothing Then
                 If lstFilesAdded.Count = 0 Then Exit Sub
-                ' The grid row index must fall within lstFilesAdded. Otherwise this throws, the
-                ' exception is handled, and that row gets no icon.
-                Dim strFileName As String = lstFilesAdded(e.Row.Index)
+                ' The path is taken from the list item the row is bound to, whichever list the
+                ' grid is bound to.
+                Dim strFileName As String = TryCast(e.Row.ListObject, String)
                 If Len(strFileName) > 0 Then
                     Dim fi As New System.IO.FileInfo(strFileName)
 
