@@ -871,7 +871,9 @@ Public Class ctlHomeScreen
                                     Dim bIS As Boolean = (CType(l, CoreFramework.SensorACC).SensorLocation > 2)
                                     If Not l.SensorType = IMSCore.IMMSEnums.SensorTypes_e.None Or bIS Then SiteSensorCounts += 1
                                 Next
-                                If Not d.FlowMeter.FlowMeterType = IMSCore.IMMSEnums.FlowMeterType_e.None Then SiteSensorCounts += 1
+                                If Not d.FlowMeter Is Nothing Then
+                                    If Not d.FlowMeter.FlowMeterType = IMSCore.IMMSEnums.FlowMeterType_e.None Then SiteSensorCounts += 1
+                                End If
 
                                 If d.IsETConnected Then SiteSensorCounts += 1
                             End If
@@ -1047,7 +1049,9 @@ Public Class ctlHomeScreen
                         ' sensors gives 3.
                         Dim cbit As Integer = 0
                         If TypeOf r Is CoreFramework.ACCController Then
-                            If Not r.FlowMeter.FlowMeterType = IMSCore.IMMSEnums.FlowMeterType_e.None Then cbit += 1
+                            If Not r.FlowMeter Is Nothing Then
+                                If Not r.FlowMeter.FlowMeterType = IMSCore.IMMSEnums.FlowMeterType_e.None Then cbit += 1
+                            End If
                             If r.IsETConnected Then cbit += 1
 
                             For Each d As CoreFramework.SensorACC In r.Sensors
