@@ -122,6 +122,7 @@ Public Class ctlHomeScreenGrid
                         itemToDisplay.Type = CStr(IIf(TypeOf item Is SiteConventional, _
                                                  I18n.GetString("CTLH_TRADITI_1501"), _
                                                 I18n.GetString("FRMA_ACCSITE_853")))
+                        _homeScreenDisplayedItems.Add(itemToDisplay)
 
                     Next
 
