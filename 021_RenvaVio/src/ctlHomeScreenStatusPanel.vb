@@ -221,6 +221,7 @@ Public Class ctlHomeScreenStatusPanel
 
                         ' Assigned last so that the CommEnablementChanged handler is attached only
                         ' once the control already shows this site.
+                        Me._selectedController = Nothing
                         Me._selectedSite = obj
 
                     ElseIf TypeOf obj Is IMSCore.CoreFramework.ControllerBase Then
@@ -247,6 +248,7 @@ Public Class ctlHomeScreenStatusPanel
 
                         ' Hooks this controller's CommEnablementChanged, which refreshes
                         ' CtlCommEnabled1 without a full status update.
+                        Me._selectedSite = Nothing
                         Me._selectedController = obj
 
                     End If
