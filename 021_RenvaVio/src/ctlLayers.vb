@@ -21,8 +21,8 @@ Public Class ctlLayers
     Private myLayer As SMLayer
 
     ''' <summary>
-    ''' Bound to the grid and also indexed by row position in InitializeRow, so row order must match
-    ''' list order: system layers first, then user layers.
+    ''' Bound to the grid; InitializeRow tags each row with its bound item. List order: system
+    ''' layers first, then user layers.
     ''' </summary>
     Private layers As List(Of Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMLayer) = New List(Of Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.SMLayer)
 
@@ -118,7 +118,7 @@ Public Class ctlLayers
             m_LMGR.RefreshLayers(Me)
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -158,8 +158,7 @@ Public Class ctlLayers
 
     Private Sub gridLayers_BeforeEnterEditMode(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles gridLayers.BeforeEnterEditMode
         Try
-            ' myLayer is set only here, and Delete acts on it rather than on the active row. It
-            ' therefore names the row that last tried to enter edit mode.
+            ' myLayer is set only here. It names the row that last tried to enter edit mode.
             myLayer = CType(gridLayers.ActiveRow.Tag, SMLayer)
 
             If Not myLayer Is Nothing Then
@@ -348,9 +347,9 @@ Public Class ctlLayers
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
         Try
             If Not gridLayers.ActiveRow Is Nothing Then
-                ' myLayer stays Nothing until some row has tried to enter edit mode. The Name
-                ' access then throws and goes to the handler below.
-                Dim tempLayer As SMLayer = CType(myLayer, SMLayer)
+                ' A row without a layer Tag makes the Name access throw, which goes to the
+                ' handler below.
+                Dim tempLayer As SMLayer = CType(gridLayers.ActiveRow.Tag, SMLayer)
                 Dim tempResp As Fenlazo.Surveyor.SurveyorGraphics.Tools.eLayerDeletionCode = DeleteValidLayer(tempLayer.Name)
                 Select Case tempResp
                     Case Fenlazo.Surveyor.SurveyorGraphics.Tools.eLayerDeletionCode.User_Layer
@@ -381,10 +380,10 @@ Public Class ctlLayers
         Try
             Try
                 With e.Row
-                    ' The layer is looked up by VisibleIndex, so this holds only while grid rows
-                    ' stay in list order and none are hidden. A failed lookup leaves Tag empty,
-                    ' and BeforeEnterEditMode then refuses editing.
-                    .Tag = layers(e.Row.VisibleIndex)
+                    ' The layer is the row's bound list object, so sorting or hiding rows does
+                    ' not change it. A failed lookup leaves Tag empty, and BeforeEnterEditMode
+                    ' then refuses editing.
+                    .Tag = e.Row.ListObject
                 End With
             Catch ex As Exception
                 m_HandleException.HandleException(ex, True)
