@@ -598,6 +598,7 @@ SkipSites:
                         If acx.IMMSItem Is st Then
                             IMMSSelected = acx
                             tvwMain.SelectedNode = acx
+                            Selectnode_afterListViewItemDblClicked = acx
                         End If
                     Next
                 Case IMMSCommandType_e.controller
@@ -611,6 +612,7 @@ SkipSites:
                                 If c.IMMSItem Is ctrlr Then
                                     IMMSSelected = c
                                     tvwMain.SelectedNode = c
+                                    Selectnode_afterListViewItemDblClicked = c
                                 End If
                             Next
                         End If
