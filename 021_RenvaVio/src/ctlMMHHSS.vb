@@ -44,6 +44,7 @@ Public Class ctlMMHHSS
     Public Overrides Function ToString() As String
         Try
             GetValue()
+            ToString = txtTime.Text
         Catch ex As Exception
             fUnexpectedExceptionHandler.HandleException(ex, True)
         End Try
@@ -850,11 +851,12 @@ Public Class ctlMMHHSS
 
     ''' <summary>
     ''' Guards the scroll handler against re-entry, because Application.DoEvents can dispatch
-    ''' another Scroll before the first one finishes. Finally always clears it.
+    ''' another Scroll before the first one finishes. Finally clears it only in the call that set it.
     ''' </summary>
     Private m_UIShutdown As Boolean
 
     Private Sub VScrollBar1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles VScrollBar1.Scroll
+        Dim ownsGuard As Boolean = False
         Try
             Dim sText As String
 
@@ -864,6 +866,7 @@ Public Class ctlMMHHSS
                 If (e Is Nothing) Then Exit Sub
 
                 m_UIShutdown = True
+                ownsGuard = True
 
                 Application.DoEvents()
 
@@ -892,7 +895,7 @@ Public Class ctlMMHHSS
                 fUnexpectedExceptionHandler.HandleException(ex, True)
             End Try
         Finally
-            m_UIShutdown = False
+            If (ownsGuard) Then m_UIShutdown = False
         End Try
     End Sub
 
