@@ -298,12 +298,12 @@ Public Class ctlMapContainer
     End Sub
 
     ''' <summary>
-    ''' Unlike most handlers in this control, an exception here is swallowed without being
-    ''' reported.
+    ''' Like most handlers in this control, an exception here is reported through the
+    ''' unexpected exception handler.
     ''' </summary>
     Private Sub CtlMapDynamicTbar1_MapOptions(ByVal sender As System.Object)
         Try
-            Dim fMapOptions As New Fenlazo.Surveyor.SurveyorGraphics.SMapControls.frmMapOptions
+            Using fMapOptions As New Fenlazo.Surveyor.SurveyorGraphics.SMapControls.frmMapOptions
             fMapOptions.ClientDB = SystemReference
             ' The map XML is reloaded before the dialog copies MapSurface1.MapXMLData, so the
             ' dialog starts from what the file holds.
@@ -344,8 +344,10 @@ Public Class ctlMapContainer
 
                 Me.MapSurface1.Invalidate()
             End If
+            End Using
 
         Catch ex As Exception
+            pUnexpectedExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1366,6 +1368,7 @@ Public Class ctlMapContainer
                 End If
 
             End If
+            selectFile.Dispose()
         Catch ex As Exception
             pUnexpectedExceptionHandler.HandleException(ex, True)
         End Try
@@ -1615,12 +1618,12 @@ Public Class ctlMapContainer
                     If sEntry.IsVisible Then
                         If MapEditModeMGR.LastPublishedEditMode = eMapHostApplicationMode.SitePrimary Then
                             Me.CtlGraphicProperties1.Visible = sEntry.IsVisible
+                            Me.ultraEGB_Properties.Visible = sEntry.IsVisible
                         End If
                     Else
                         Me.CtlGraphicProperties1.Visible = sEntry.IsVisible
+                        Me.ultraEGB_Properties.Visible = sEntry.IsVisible
                     End If
-                    Me.CtlGraphicProperties1.Visible = sEntry.IsVisible
-                    Me.ultraEGB_Properties.Visible = sEntry.IsVisible
                 Case SMDeclarations.eToolbarTypes.Status
                 Case SMDeclarations.eToolbarTypes.Zoom
                 Case SMDeclarations.eToolbarTypes.Drawing
@@ -1878,8 +1881,8 @@ Public Class ctlMapContainer
                                     End If
                                 End If
                             End If
+                            RaiseEvent RefreshMapProps(Me, CType(a, IMSCore.CoreFramework.IMapReference).GetMapRef)
                         End If
-                        RaiseEvent RefreshMapProps(Me, CType(a, IMSCore.CoreFramework.IMapReference).GetMapRef)
                     End If
 
                 End If
@@ -1914,8 +1917,8 @@ Public Class ctlMapContainer
                                 End If
                             End If
                         End If
+                        RaiseEvent RefreshMapProps(Me, CType(a, IMSCore.CoreFramework.IMapReference).GetMapRef)
                     End If
-                    RaiseEvent RefreshMapProps(Me, CType(a, IMSCore.CoreFramework.IMapReference).GetMapRef)
                 End If
 
             End If
@@ -1937,12 +1940,12 @@ Public Class ctlMapContainer
                     If tbe.IsVisible Then
                         If MapEditModeMGR.LastPublishedEditMode = eMapHostApplicationMode.SitePrimary Then
                             Me.CtlGraphicProperties1.Visible = tbe.IsVisible
+                            Me.ultraEGB_Properties.Visible = tbe.IsVisible
                         End If
                     Else
                         Me.CtlGraphicProperties1.Visible = tbe.IsVisible
+                        Me.ultraEGB_Properties.Visible = tbe.IsVisible
                     End If
-                    Me.CtlGraphicProperties1.Visible = tbe.IsVisible
-                    Me.ultraEGB_Properties.Visible = tbe.IsVisible
 
                 Case SMDeclarations.eToolbarTypes.Status
                 Case SMDeclarations.eToolbarTypes.Zoom
