@@ -120,6 +120,7 @@ Public Class ctlMapLayersTbar
             m_frmAddNewLayer.InitForm(CurrentSMapSurface.ActiveSite.Database)
             m_frmAddNewLayer.ClientDB = ClientDB
             m_frmAddNewLayer.ShowDialog()
+            m_frmAddNewLayer.Dispose()
         Catch ex As Exception
             m_exHandler.HandleException(ex, True)
         End Try
