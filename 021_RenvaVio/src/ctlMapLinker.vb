@@ -68,12 +68,12 @@ Public Class ctlMapLinker
                 Exit Sub
             End If
             If TypeOf obj Is Station Then
-                v_treeStations_AfterSelect(_selectedclientobject)
+                If TypeOf _selectedclientobject Is ControllerBase Then v_treeStations_AfterSelect(CType(_selectedclientobject, ControllerBase))
             ElseIf TypeOf obj Is SiteBase Then
                 Me.Populate()
             Else
                 Me.Populate()
-                v_treeStations_AfterSelect(_selectedclientobject)
+                If TypeOf _selectedclientobject Is ControllerBase Then v_treeStations_AfterSelect(CType(_selectedclientobject, ControllerBase))
             End If
         Catch ex As Exception
             beHandler.HandleException(ex, True)
@@ -90,6 +90,7 @@ Public Class ctlMapLinker
             If _system Is Nothing Then
                 Exit Sub
             End If
+            DisposeNodeImages(Me.treeLinker.Nodes)
             Me.treeLinker.Nodes.Clear()
 
             ' The overlay and icons are drawn on clones from the image list, so the list's own
@@ -162,6 +163,7 @@ Public Class ctlMapLinker
                     Me.treeLinker.Nodes.Add(n)
                 End If
             Next
+            linkImage.Dispose()
             ' GetNodeByKey returns Nothing when the selected item was deleted or filtered out.
             ' BringIntoView then throws, and the empty Catch drops that exception, so the
             ' selection is simply lost.
@@ -186,6 +188,7 @@ Public Class ctlMapLinker
     ''' </summary>
     Private Sub v_treeStations_AfterSelect(ByVal c As ControllerBase)
         Try
+            DisposeNodeImages(Me.treeStations.Nodes)
             Me.treeStations.Nodes.Clear()
             If _system Is Nothing Then
                 Exit Sub
@@ -241,6 +244,8 @@ Public Class ctlMapLinker
                 ns.Tag = s
                 Me.treeStations.Nodes.Add(ns)
             Next
+            LinkImage.Dispose()
+            cImage.Dispose()
 
             ' This reselects the last station chosen in treeStations, if it is still under this
             ' controller. A missing key throws inside the empty Catch.
@@ -436,8 +441,8 @@ Public Class ctlMapLinker
     End Sub
 
     ''' <summary>
-    ''' Any mouse move with the left button held starts a drag of the tree's ActiveNode, so one
-    ''' press-and-move drags whatever node is active. DoDragDrop does not return until the drop
+    ''' A mouse move with the left button held, beyond the system drag size, starts a drag of the
+    ''' tree's ActiveNode when there is one. DoDragDrop does not return until the drop
     ''' finishes or is cancelled. Drop targets receive an UltraTreeNode and must accept Copy or
     ''' Link.
     ''' </summary>
@@ -459,7 +464,9 @@ Public Class ctlMapLinker
 
                 ' Send the drag-and-drop data and specify that both Copy and Link effects     
                 ' are initially supported. 
-                t.DoDragDrop(t.ActiveNode, DragDropEffects.Copy Or DragDropEffects.Link)
+                If Not rectDragStart.Contains(p) AndAlso t.ActiveNode IsNot Nothing Then
+                    t.DoDragDrop(t.ActiveNode, DragDropEffects.Copy Or DragDropEffects.Link)
+                End If
 
             End If
         Catch ex As Exception
@@ -469,6 +476,15 @@ Public Class ctlMapLinker
 
     Private m_Dragging As Boolean
     Private m_Scrolling As Boolean
+
+    Private Sub DisposeNodeImages(ByVal nodes As TreeNodesCollection)
+        For Each nd As UltraTreeNode In nodes
+            DisposeNodeImages(nd.Nodes)
+            For Each o As Object In nd.LeftImages
+                If TypeOf o Is Image Then CType(o, Image).Dispose()
+            Next
+        Next
+    End Sub
 
     Private Sub v_treeStations_MouseMove_Call(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles treeStations.MouseMove
         Dim t As UltraTree = CType(sender, UltraTree)
@@ -485,7 +501,9 @@ Public Class ctlMapLinker
 
                 ' Send the drag-and-drop data and specify that both Copy and Link effects     
                 ' are initially supported. 
-                t.DoDragDrop(t.ActiveNode, DragDropEffects.Copy Or DragDropEffects.Link)
+                If Not rectDragStart.Contains(p) AndAlso t.ActiveNode IsNot Nothing Then
+                    t.DoDragDrop(t.ActiveNode, DragDropEffects.Copy Or DragDropEffects.Link)
+                End If
 
             End If
         Catch ex As Exception
