@@ -146,7 +146,7 @@ Public Class ctlMapProperties
                 Exit Sub
             End If
 
-            If MapNameExists(TextBox1.Text) Then
+            If MapNameExists(TextBox1.Text) AndAlso (_m Is Nothing OrElse String.Compare(GetFileNameWithoutExtension(_m.MapURI), TextBox1.Text, True) <> 0) Then
                 MessageBox.Show("Map name already exists. Please enter a new name.", "New Map Name", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 e.Cancel = True
                 Exit Sub
