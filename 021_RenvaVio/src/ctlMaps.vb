@@ -217,7 +217,7 @@ Partial Public Class ctlMaps
 
     Private Sub LoadMap()
         Try
-            Dim sfile As New frmSelectFile
+            Using sfile As New frmSelectFile
             ' This is the same folder NewMapFileURI writes to, so new map files are offered here
             ' too.
             sfile.DirectoryPath = GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Maps\" & GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.ActiveDatabase
@@ -260,6 +260,7 @@ Partial Public Class ctlMaps
 
                 End If
             End If
+            End Using
 
         Catch ex As Exception
             ehException.HandleException(ex, True)
