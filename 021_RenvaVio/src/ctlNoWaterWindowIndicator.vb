@@ -240,6 +240,7 @@ Public Class ctlNoWaterWindowIndicator
                             '//Center string horizontally
                             '//Draw string to screen.
                             g.DrawString(strNone, fntNotInUse, pbrFont, CType(((Me.pnlWindowSurface.Width / 2) - (stringSize.Width / 2)), Single), 0)
+                            fntNotInUse.Dispose()
                         End If
                     Else
 
@@ -260,6 +261,7 @@ Public Class ctlNoWaterWindowIndicator
                         '//Center string horizontally
                         '//Draw string to screen.
                         g.DrawString(strNone, fntNotInUse, pbrFont, CType(((Me.pnlWindowSurface.Width / 2) - (stringSize.Width / 2)), Single), 0)
+                        fntNotInUse.Dispose()
                     End If
                 End Using
             End Using
