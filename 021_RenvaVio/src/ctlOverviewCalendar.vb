@@ -412,16 +412,19 @@ Partial Public Class ctlOverviewCalendar
             End If
 
             ' Skipped when the controller has no emulator or its status is already Initialized.
-            ' Done is raised only after RunEmulator returns; if it throws, listeners get
-            ' Initialized with no matching Done.
+            ' Done is raised after RunEmulator returns or throws, so listeners always get
+            ' a Done to match Initialized.
             If Not ctlr.Emulator Is Nothing AndAlso ctlr.Emulator.Status <> ControllerEmulation.EmulatorStatus_e.Initialized Then
                 ' The range comes from the AnalysisManager, not from the date pickers.
                 Dim iniTime As Date = m_AnalysisMgr.StartDate
                 Dim endTime As Date = m_AnalysisMgr.EndDate
                 RaiseEvent StatusChanged(Me, ControllerEmulation.EmulatorStatus_e.Initialized)
                 ' CStr turns both dates into text in the current culture's date format.
-                ctlr.Emulator.RunEmulator(Nothing, emuOpt, CStr(iniTime), CStr(endTime))
-                RaiseEvent StatusChanged(Me, ControllerEmulation.EmulatorStatus_e.Done)
+                Try
+                    ctlr.Emulator.RunEmulator(Nothing, emuOpt, CStr(iniTime), CStr(endTime))
+                Finally
+                    RaiseEvent StatusChanged(Me, ControllerEmulation.EmulatorStatus_e.Done)
+                End Try
             End If
 
         Catch ex As Exception
