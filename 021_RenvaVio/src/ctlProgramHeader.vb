@@ -73,6 +73,7 @@ Public Class ctlProgramHeader
             If Value Is Nothing Then Exit Property
             ' Limits are set before Populate because a NumericUpDown throws when Value is outside
             ' Minimum..Maximum. A season adjust of 200 would fail on a 10..150 box.
+            Loaded = False
             SetupNUDsLimits()
             Try
                 Me.ctlStationDelayInput1.Controller = Value
