@@ -57,12 +57,12 @@ Public Class ctlProgramSeasonAdjust
 
 
             'Add any initialization after the InitializeComponent() call.
-            Program = pgm
             ' Whole percentages from 0 to 300.
             udProgramSeasonAdjust.Minimum = 0
             udProgramSeasonAdjust.Maximum = 300
             udProgramSeasonAdjust.Increment = 1
             udProgramSeasonAdjust.DecimalPlaces = 0
+            Program = pgm
             lblUseGlobal.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
             lblUseGlobal.Appearance.TextVAlign = Infragistics.Win.VAlign.Middle
 
