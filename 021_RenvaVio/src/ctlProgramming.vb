@@ -92,8 +92,8 @@ Public Class ctlProgramming
 
 #Region "Program Summary Slot and RuntimeslCurrent_Cell"
     ''' <summary>
-    ''' Its Catch is empty, so any exception from summary, grid or emulator setup is dropped without
-    ''' logging and the setter's own handler never sees it.
+    ''' Its Catch rethrows, so any exception from summary, grid or emulator setup reaches the
+    ''' setter's own handler, which logs it.
     ''' </summary>
     Private Sub SetControllerSlot(ByVal value As ControllerBase)
         Try
@@ -135,6 +135,7 @@ Public Class ctlProgramming
                 End If
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -448,6 +449,8 @@ Public Class ctlProgramming
                     Case 4
                         ctlSlot4.Visible = True
                     Case 5
+                        ctlSlot4.Visible = True
+                        ctlSlot5.Visible = True
                     Case 6
                         ctlSlot4.Visible = True
                         ctlSlot5.Visible = True
@@ -564,12 +567,12 @@ Public Class ctlProgramming
 
     Private Sub HandleETModeChange2(ByVal sender As Object) Handles ctlSlot2.ETModeChanged
         Try
-            ' This Catch is empty, so an exception from a listener or from Populate is dropped
-            ' without logging.
+            ' An exception from a listener or from Populate is logged by this Catch.
             RaiseEvent ETModeChanged(sender)
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
+            loogger.HandleException(ex, True)
         End Try
     End Sub
 
@@ -610,6 +613,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
+            loogger.HandleException(ex, True)
         End Try
     End Sub
 
@@ -649,6 +653,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
+            loogger.HandleException(ex, True)
         End Try
     End Sub
 
@@ -687,6 +692,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
+            loogger.HandleException(ex, True)
         End Try
     End Sub
 
@@ -695,6 +701,8 @@ Public Class ctlProgramming
 
 
         Try
+            'set pgm and chngs as changed for cell color change in program LegacyCommon.SLetteres_e
+            ctlSlot5.ReactToSeasonAdjustChange()
             'Update runtimes grid
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
@@ -706,6 +714,8 @@ Public Class ctlProgramming
     Private Sub HandleSeasonAdjustModeChange5(ByVal sender As Object) Handles ctlSlot5.SeasonAdjustModeChanged
         'Update runtimes grid
         Try
+            'set pgm and chngs as changed for cell color change in program LegacyCommon.SLetteres_e
+            ctlSlot5.ReactToSeasonAdjustChange()
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
@@ -718,12 +728,15 @@ Public Class ctlProgramming
             RaiseEvent ETModeChanged(sender)
             CtlRuntimes1.Populate()
         Catch ex As Exception
+            loogger.HandleException(ex, True)
         End Try
     End Sub
 
     Private Sub HandleSeasonAdjustChange6(ByVal sender As Object) Handles ctlSlot6.SeasonAdjustChanged
         ' Update program summary tab and runtimes grid.
         Try
+            'set pgm and chngs as changed for cell color change in program LegacyCommon.SLetteres_e
+            ctlSlot6.ReactToSeasonAdjustChange()
             'Update runtimes grid
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
@@ -735,6 +748,8 @@ Public Class ctlProgramming
     Private Sub HandleSeasonAdjustModeChange6(ByVal sender As Object) Handles ctlSlot6.SeasonAdjustModeChanged
         ' Update program summary tab and runtimes grid.
         Try
+            'set pgm and chngs as changed for cell color change in program LegacyCommon.SLetteres_e
+            ctlSlot6.ReactToSeasonAdjustChange()
             'Update runtimes grid
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
