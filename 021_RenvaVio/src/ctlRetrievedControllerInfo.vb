@@ -302,7 +302,7 @@ Public Class ctlRetrievedControllerInfo
             ' SelectedController as it was.
             If _RetrieveActionRequested Then
 
-                SelectedController = CtlLeftTreeview1.IMMSSelected.IMMSItem
+                SelectedController = TryCast(CtlLeftTreeview1.IMMSSelected.IMMSItem, ACCController)
             End If
 
             ' Completion of a non-retrieve command must not rebuild the tree or switch views.
@@ -589,6 +589,7 @@ Public Class ctlRetrievedControllerInfo
 
             _dataTarget.Init(_RetrievedControllers, True)
             _dataTarget.ShowDialog()
+            _dataTarget.Dispose()
             MassageSaveButtonStatus()
             ' After clearing, the tree is reloaded and the earlier node reselected, so stale
             ' retrieved data is no longer displayed.
