@@ -342,7 +342,7 @@ Public Class ctlRetrievedProgramHeaders
 
             CtlNoWaterWindowIndicator1.NonWaterWindow = m_Program.NonWaterWindowACC
 
-            If m_Program.NonWaterWindowACC.InUse = False Then
+            If m_Program.NonWaterWindowACC Is Nothing OrElse m_Program.NonWaterWindowACC.InUse = False Then
                 timeEndTime.Enabled = False
                 timeStartTime.Enabled = False
             Else
@@ -352,8 +352,10 @@ Public Class ctlRetrievedProgramHeaders
 
             ' These assignments raise ValueChanged, but the handlers return early because
             ' m_IsPopulating is still True.
-            timeStartTime.Time = m_Program.NonWaterWindowACC.StartTime
-            timeEndTime.Time = m_Program.NonWaterWindowACC.EndTime
+            If m_Program.NonWaterWindowACC IsNot Nothing Then
+                timeStartTime.Time = m_Program.NonWaterWindowACC.StartTime
+                timeEndTime.Time = m_Program.NonWaterWindowACC.EndTime
+            End If
 
             CtlProgramSeasonAdjust1.Program = m_Program
             CtlStationDelayInput1.Program = m_Program
@@ -762,6 +764,7 @@ Public Class ctlRetrievedProgramHeaders
 
     Private Sub nudRemainingDays_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles nudRemainingDays.ValueChanged
         Try
+            If m_IsPopulating Then Exit Sub
             If ActiveProgram Is Nothing Then Exit Sub
 
             Dim RemainingDays As Integer = System.Convert.ToInt32(nudRemainingDays.Value)
