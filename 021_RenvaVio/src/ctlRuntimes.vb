@@ -444,7 +444,7 @@ Public Class ctlRuntimes
             If grdStationEvents.Selected.Columns.Count > 0 Then
                 Dim i As Integer
 
-                For i = 0 To grdStationEvents.Selected.Columns.Count - 1
+                For i = grdStationEvents.Selected.Columns.Count - 1 To 0 Step -1
                     If grdStationEvents.Selected.Columns(i).Selected Then
                         grdStationEvents.Selected.Columns(i).Selected = False
                     End If
@@ -1169,8 +1169,8 @@ Public Class ctlRuntimes
                 'If more cells were copied than are selected now then use the number of copied cells
                 If globalTotalSelectedCells > grdStationEvents.Selected.Cells.Count Then
                     ' When fewer cells are selected than were copied, the paste runs down
-                    ' consecutive row indices from the first selected row. 4 copied cells with row
-                    ' 7 selected go to rows 7, 8, 9 and 10. Row indices include hidden rows.
+                    ' the visible rows from the first selected row. 4 copied cells with row
+                    ' 7 selected go to rows 7, 8, 9 and 10 when none of them is hidden.
                     ReDim rowLocationBeforeMouseOrKeyStrokeOcccurred(globalTotalSelectedCells - 1)
                     ReDim SelectedCellArrayLastUsed(globalTotalSelectedCells - 1)
 
@@ -1178,12 +1178,17 @@ Public Class ctlRuntimes
                     RowLocationByIndexCellValue = grdStationEvents.Selected.Cells(0).Row.Index
 
                     For iCnt = 0 To globalTotalSelectedCells - 1
+                        Do While grdStationEvents.Rows(RowLocationByIndexCellValue).Hidden
+                            RowLocationByIndexCellValue = RowLocationByIndexCellValue + 1
+                        Loop
                         rowLocationBeforeMouseOrKeyStrokeOcccurred(iCnt) = RowLocationByIndexCellValue
                         RowLocationByIndexCellValue = RowLocationByIndexCellValue + 1
                     Next
 
                 Else
-                    For iCnt = 0 To grdStationEvents.Selected.Cells.Count - 1
+                    ReDim rowLocationBeforeMouseOrKeyStrokeOcccurred(globalTotalSelectedCells - 1)
+                    ReDim SelectedCellArrayLastUsed(globalTotalSelectedCells - 1)
+                    For iCnt = 0 To globalTotalSelectedCells - 1
                         rowLocationBeforeMouseOrKeyStrokeOcccurred(iCnt) = grdStationEvents.Selected.Cells(iCnt).Row.Index
 
                     Next
@@ -1226,12 +1231,17 @@ Public Class ctlRuntimes
                     RowLocationByIndexCellValue = grdStationEvents.Selected.Cells(0).Row.Index
 
                     For iCnt = 0 To GlobalEntryToTimeConversion - 1
+                        Do While grdStationEvents.Rows(RowLocationByIndexCellValue).Hidden
+                            RowLocationByIndexCellValue = RowLocationByIndexCellValue + 1
+                        Loop
                         rowLocationBeforeMouseOrKeyStrokeOcccurred(iCnt) = RowLocationByIndexCellValue
                         RowLocationByIndexCellValue = RowLocationByIndexCellValue + 1
                     Next
 
                 Else
-                    For iCnt = 0 To grdStationEvents.Selected.Cells.Count - 1
+                    ReDim rowLocationBeforeMouseOrKeyStrokeOcccurred(GlobalEntryToTimeConversion - 1)
+                    ReDim SelectedCellArrayLastUsed(GlobalEntryToTimeConversion - 1)
+                    For iCnt = 0 To GlobalEntryToTimeConversion - 1
                         rowLocationBeforeMouseOrKeyStrokeOcccurred(iCnt) = grdStationEvents.Selected.Cells(iCnt).Row.Index
 
                     Next
@@ -2190,7 +2200,8 @@ Public Class ctlRuntimes
                                     ' BController cells show h:mm, so seconds round to the nearest
                                     ' minute. 150 seconds (2 min 30 s) shows as 0:03, and 149
                                     ' seconds shows as 0:02.
-                                    rtstr = String.Format("{0:0}:{1:0#}", rtspan.Hours, rtspan.Minutes + SecondToMinConversion)
+                                    rtspan = rtspan.Add(TimeSpan.FromMinutes(SecondToMinConversion))
+                                    rtstr = String.Format("{0:0}:{1:0#}", rtspan.Hours, rtspan.Minutes)
                                 Else
                                     rtspan = TimeSpan.FromSeconds(rtminutes)
                                     rtstr = String.Format("{0:0}:{1:0#}:{2:0#}", rtspan.Hours, rtspan.Minutes, rtspan.Seconds)
@@ -2574,7 +2585,7 @@ Public Class ctlRuntimes
     ''' </summary>
     Private Sub grdStationEvents_BeforeRowRegionScroll(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.BeforeRowRegionScrollEventArgs) Handles grdStationEvents.BeforeRowRegionScroll
         Try
-            If Me._ctlMultipleCellsEdit.Visible Or Me.ctlTimeEntry.Visible Then
+            If Me._ctlMultipleCellsEdit.Visible Or Me.ctlTimeEntry.Visible Or Me._ctlMultiCycleSoakEdit.Visible Or Me.ctlCycleSoak.Visible Then
                 e.Cancel = True
             End If
         Catch ex As Exception
@@ -2585,7 +2596,7 @@ Public Class ctlRuntimes
     Private Sub grdStationEvents_BeforeColRegionScroll(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.BeforeColRegionScrollEventArgs) Handles grdStationEvents.BeforeColRegionScroll
         Try
 
-            If Me._ctlMultiCycleSoakEdit.Visible Or Me.ctlTimeEntry.Visible Then
+            If Me._ctlMultipleCellsEdit.Visible Or Me.ctlTimeEntry.Visible Or Me._ctlMultiCycleSoakEdit.Visible Or Me.ctlCycleSoak.Visible Then
                 e.Cancel = True
             End If
         Catch ex As Exception
