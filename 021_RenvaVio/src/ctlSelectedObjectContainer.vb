@@ -54,6 +54,7 @@ Public Class ctlSelectedObjectContainer
             _frmy.Height = 500
             _frmy.Width = 300
             _frmy.ShowDialog()
+            _frmy.Dispose()
         Catch ex As Exception
             mErrorHandler.HandleException(ex, True)
         End Try
@@ -101,7 +102,7 @@ Public Class ctlSelectedObjectContainer
         Try
             Dim newurl As String
             Dim mapdes As MapDesignation = 2
-            Dim _frmx As New frmNewMap
+            Using _frmx As New frmNewMap
 
             _frmx.StartPosition = FormStartPosition.CenterParent
             _frmx.SystemReference = SystemReference
@@ -122,6 +123,7 @@ Public Class ctlSelectedObjectContainer
                     NewSMPMap(newurl, mapdes)
                 End If
             End If
+            End Using
 
         Catch ex As Exception
             mErrorHandler.HandleException(ex, True)
@@ -171,7 +173,7 @@ Public Class ctlSelectedObjectContainer
 
     Public Sub AddMapToMapSet()
         Try
-            Dim frm As New frmSelectFile
+            Using frm As New frmSelectFile
             frm.DirectoryPath = mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Maps\" & _
             mdlApplicationFeatures.ApplicationFeaturesManager.ActiveDatabase
             frm.FileFilter = "*.smp"
@@ -217,7 +219,7 @@ Public Class ctlSelectedObjectContainer
                         End If
                     Else
                         'Create a new map reference
-                        Dim _rootmr As SMMapReference = CType(SelectedObject, IMapReference).GetMapRef()
+                        Dim _rootmr As SMMapReference = If(SelectedObject IsNot Nothing, CType(SelectedObject, IMapReference).GetMapRef(), Nothing)
 
                         SmpRef = New SMMapReference
                         SmpRef.ParentSystem = SystemReference
@@ -264,6 +266,7 @@ Public Class ctlSelectedObjectContainer
                     CtlMapPropertiesVert1.Populate(SmpRef)
                 End If
             End If
+            End Using
         Catch ex As Exception
             mErrorHandler.HandleException(ex, True)
         End Try
@@ -543,9 +546,11 @@ Public Class ctlSelectedObjectContainer
                 iHeight += 30
             End If
             If Me.ultraEGB_Maps.Expanded Then
-                ' Only ImmsSettings, SiteBase and ControllerBase add map height. Any other
+                ' Only ImmsSettings, IMMSSystem, SiteBase and ControllerBase add map height. Any other
                 ' selection, including Nothing, adds zero while the map group is expanded.
                 If TypeOf (SelectedObject) Is ImmsSettings Then
+                    iHeight += 100
+                ElseIf TypeOf (SelectedObject) Is IMMSSystem Then
                     iHeight += 100
                 ElseIf TypeOf (SelectedObject) Is SiteBase Then
                     iHeight += 100
