@@ -306,6 +306,7 @@ Public Class ctlSensorSettings
             Else
                 ucSensorData.SensorShutdownTime = 0
             End If
+            txtInterruptPeriod.Tag = CStr(ucSensorData.SensorShutdownTime)
         Catch excep As Exception
             ucExceptionHandler.HandleException(excep, True)
         End Try
