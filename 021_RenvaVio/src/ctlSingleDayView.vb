@@ -300,12 +300,12 @@ Public Class ctlSingleDayView
                 lblWeekdayName.BackColor = System.Drawing.Color.LightGray
             End If
 
-            ' This runs after the month shading, so today's colours override grey. Day and month
-            ' are compared, not year.
+            ' This runs after the month shading, so today's colours override grey. Day, month
+            ' and year are compared.
             If m_dtmDisplayDay.Day() = Now.Day Then
                 'Now.day = display day
                 'Check Month
-                If m_dtmDisplayDay.Month() = Now.Month() Then
+                If m_dtmDisplayDay.Month() = Now.Month() AndAlso m_dtmDisplayDay.Year() = Now.Year() Then
                     'Now month == display month
                     pnlDisplay.BackColor = Color.LightGoldenrodYellow
                     lblWeekdayName.BackColor = Color.LightGreen
@@ -454,11 +454,11 @@ Public Class ctlSingleDayView
             'Set the bounds
             rectTopLeft = New Rectangle(5, 5, imgIconSize, imgIconVstSize)
             ' Width comes from image 0 and height from image 1. For example, with 16-pixel icons
-            ' on the 102 by 86 designer panel, the right-hand rectangles start at x 86 and the
-            ' bottom ones at y 70.
-            rectTopRight = New Rectangle((intTopHz - imgIconSize), 5, imgIconSize, imgIconVstSize)
-            rectBottomLeft = New Rectangle(5, (intBottomVt - imgIconVstSize), imgIconSize, imgIconVstSize)
-            rectBottomRight = New Rectangle((intTopHz - imgIconSize), (intBottomVt - imgIconVstSize), imgIconSize, imgIconVstSize)
+            ' on the 102 by 86 designer panel, the right-hand rectangles start at x 81 and the
+            ' bottom ones at y 65.
+            rectTopRight = New Rectangle((intTopHz - imgIconSize - ICON_MARGIN), 5, imgIconSize, imgIconVstSize)
+            rectBottomLeft = New Rectangle(5, (intBottomVt - imgIconVstSize - ICON_MARGIN), imgIconSize, imgIconVstSize)
+            rectBottomRight = New Rectangle((intTopHz - imgIconSize - ICON_MARGIN), (intBottomVt - imgIconVstSize - ICON_MARGIN), imgIconSize, imgIconVstSize)
 
             m_rectBounds(0) = rectTopLeft
             m_rectBounds(1) = rectTopRight
@@ -699,7 +699,7 @@ Public Class ctlSingleDayView
                                 For Each ctlBase As IMSCore.CoreFramework.ControllerBase In Me.AnalysisMGR.InludedControllers
                                     csHistEvents = ctlBase.GetHistoricalIrrigationEventsForDay(Me.DisplayDate.Date, ctlBase.ControllerID, cnHistEvents, False)
                                     'Do an initial check on the first table for content
-                                    If csHistEvents.Rows.Count > 0 Then
+                                    If csHistEvents IsNot Nothing AndAlso csHistEvents.Rows.Count > 0 Then
                                         converted = True
                                     End If
 
@@ -855,6 +855,8 @@ Public Class ctlSingleDayView
             End Select
         Catch exc As Exception
             m_ExceptionHandler.HandleException(exc, True)
+        Finally
+            If dlgNoteInput IsNot Nothing Then dlgNoteInput.Dispose()
         End Try
     End Sub
 
@@ -886,6 +888,9 @@ Public Class ctlSingleDayView
                     dlgNote.RefDate = Me.DisplayDate
                     dlgNote.NoteReference = currNote
                     dlgNote.ShowDialog()
+                    If dlgNote.DialogResult <> DialogResult.OK Then
+                        Return Nothing
+                    End If
 
                     'Fire off if
                     If CType(Len(dlgNote.NoteReference.NoteMessage), Boolean) = False Then
@@ -921,6 +926,9 @@ Public Class ctlSingleDayView
             End If
         Catch exc As Exception
             m_ExceptionHandler.HandleException(exc, True)
+        Finally
+            If dlgNote IsNot Nothing Then dlgNote.Dispose()
+            If newDlgNote IsNot Nothing Then newDlgNote.Dispose()
         End Try
     End Function
 
@@ -1005,6 +1013,7 @@ Public Class ctlSingleDayView
 
                     End If
                 End With
+                fntMessage.Dispose()
             End If
 
 
@@ -1040,9 +1049,9 @@ Public Class ctlSingleDayView
 
             'Set the bounds
             rectTopLeft = New Rectangle(5, 5, imgIconSize, imgIconVstSize)
-            rectTopRight = New Rectangle((intTopHz - imgIconSize), 5, imgIconSize, imgIconVstSize)
-            rectBottomLeft = New Rectangle(5, (intBottomVt - imgIconVstSize), imgIconSize, imgIconVstSize)
-            rectBottomRight = New Rectangle((intTopHz - imgIconSize), (intBottomVt - imgIconVstSize), imgIconSize, imgIconVstSize)
+            rectTopRight = New Rectangle((intTopHz - imgIconSize - ICON_MARGIN), 5, imgIconSize, imgIconVstSize)
+            rectBottomLeft = New Rectangle(5, (intBottomVt - imgIconVstSize - ICON_MARGIN), imgIconSize, imgIconVstSize)
+            rectBottomRight = New Rectangle((intTopHz - imgIconSize - ICON_MARGIN), (intBottomVt - imgIconVstSize - ICON_MARGIN), imgIconSize, imgIconVstSize)
 
             m_rectBounds(0) = rectTopLeft
             m_rectBounds(1) = rectTopRight
