@@ -119,6 +119,7 @@ Public Class ctlSiteGlobals
                 ' are then set there, not on the calling thread.
                 Dim d As New LoadPropertiesCallback(AddressOf LoadProperties)
                 Me.Invoke(d)
+                Exit Sub
             Else
 
                 ' disable triggering event updates
@@ -259,8 +260,8 @@ Public Class ctlSiteGlobals
                 End If
 
             End If
-            ' This block sits outside the Else, so it runs after both the direct path and the
-            ' Invoke path. The disconnect border colour follows whatever Enabled state is current.
+            ' This block sits outside the Else but runs only on the UI thread, because the Invoke
+            ' path exits above. The disconnect border colour follows whatever Enabled state is current.
             If btnDisconnect.Enabled = True Then
                 btnDisconnect.FlatAppearance.BorderColor = Color.MediumBlue
             Else
