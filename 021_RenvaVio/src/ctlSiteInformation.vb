@@ -104,6 +104,7 @@ Partial Public Class ctlSiteInformation
                 Me.cboGPM.Items.Clear()
 
                 Dim eOpt As ControllerEmulation.WaterFlowSetting_e
+                Dim iSel As Integer = 0
                 For Each eOpt In oSettings
                     ' Only units for the system's flow unit are offered: Gallons gives GPM and GPH,
                     ' Liters gives LPM, CubicMeters gives M3PH. Any other unit leaves the list empty.
@@ -135,10 +136,13 @@ Partial Public Class ctlSiteInformation
                         Case Else
                             Continue For
                     End Select
+                    If eOpt = Me.mSiteData.WaterFlowUnits Then
+                        iSel = Me.cboGPM.Items.Count - 1
+                    End If
                 Next
                 ' This raises SelectedIndexChanged, which is ignored because mbIgnoreEvents is
                 ' still True.
-                Me.cboGPM.SelectedIndex = 0
+                Me.cboGPM.SelectedIndex = iSel
 
                 ' The list holds one entry per CommType_e name, in enum order. This relies on each
                 ' member's integer value matching its position in that list.
