@@ -93,7 +93,7 @@ Public Class ctlStartTimeEntry
 
     ''' <summary>
     ''' Setting the off text, in any casing, switches the control off. Any other value is parsed by
-    ''' SetStartTime and shows image 0. Reading returns m_sStartTime, which DisplayTimeSettings
+    ''' SetStartTime and shows image 0, or switches the control off when it is not a date. Reading returns m_sStartTime, which DisplayTimeSettings
     ''' rebuilds from the fields.
     ''' </summary>
     Public Property StartTime() As String
@@ -109,8 +109,12 @@ Public Class ctlStartTimeEntry
                 lblTime.ForeColor = Color.Black
             Else
                 SetStartTime(Value)
-                lblOnOff.ImageIndex = 0
-                lblOnOff.Visible = True
+                If m_bIsOff Then
+                    DisableTimeEntryControl()
+                Else
+                    lblOnOff.ImageIndex = 0
+                    lblOnOff.Visible = True
+                End If
             End If
 
 
@@ -336,14 +340,14 @@ Public Class ctlStartTimeEntry
                         IncrementTimeEntry(DEFAULT_MIN)
                     End If
                 ElseIf m_iMinField < 0 Then
+                    ' Borrowing from 00 lands on the last step of the previous hour. With
+                    ' Increment 15, 3:00 -15 gives 2:45; with Increment 1 it gives 2:59.
+                    m_iMinField = 60 - m_iIncrement
                     If m_iIncrement = DEFAULT_MIN Then
                         IncrementTimeEntry(-m_iIncrement)
                     Else
                         IncrementTimeEntry(-DEFAULT_MIN)
                     End If
-                    ' Borrowing from 00 lands on the last step of the previous hour. With
-                    ' Increment 15, 3:00 -15 gives 2:45; with Increment 1 it gives 2:59.
-                    m_iMinField = 60 - m_iIncrement
                 End If
             End If
 
@@ -652,8 +656,8 @@ Public Class ctlStartTimeEntry
                     e.Handled = True
                     Exit Sub
                 Case Keys.Up, Keys.Down
-                    ChangeAMPM()
                     m_bTextChanged = True
+                    ChangeAMPM()
                     txtAMPM.SelectionStart = 2
                     e.Handled = True
                 Case Keys.Left
@@ -747,7 +751,7 @@ Public Class ctlStartTimeEntry
 
     ''' <summary>
     ''' KeyPress fires before the typed digit reaches the box, so this tests the text already there
-    ''' and resets anything over 12 to 12. Non-numeric text throws in CType and goes to the
+    ''' and resets anything over 12 to 12 (over 23 to 23 in 24-hour format). Non-numeric text throws in CType and goes to the
     ''' exception handler.
     ''' </summary>
     Private Sub OnKeyPressJustNumbersHour(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtHour.KeyPress
@@ -755,7 +759,12 @@ Public Class ctlStartTimeEntry
             If Char.IsDigit(e.KeyChar) Then
                 m_bTextChanged = True
                 If Len(txtHour.Text) > 0 Then
-                    If CType(txtHour.Text, Integer) > DEFAULT_12_HOUR Then
+                    If IMMSTools.Is24HourFormat Then
+                        If CType(txtHour.Text, Integer) > DEFAULT_24_HOUR Then
+                            txtHour.Text = DEFAULT_24_HOUR
+                            m_iHourField = DEFAULT_24_HOUR
+                        End If
+                    ElseIf CType(txtHour.Text, Integer) > DEFAULT_12_HOUR Then
                         txtHour.Text = DEFAULT_12_HOUR
                         m_iHourField = DEFAULT_12_HOUR
                     End If
