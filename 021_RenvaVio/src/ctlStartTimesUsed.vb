@@ -251,7 +251,9 @@ Public Class ctlStartTimesUsed
 
                 ' Every slot gets a black outline first; used and ET slots are then painted over
                 ' it.
-                g.FillRectangles(New SolidBrush(BackColor), mrectList)
+                Using backBrush As New SolidBrush(BackColor)
+                    g.FillRectangles(backBrush, mrectList)
+                End Using
                 g.DrawRectangles(Pens.Black, mrectList)
 
                 x = 0
@@ -298,7 +300,7 @@ Public Class ctlStartTimesUsed
                         ' black outline stays visible.
                         rect.Inflate(-1, -1)
 
-                        g.FillRectangle(New SolidBrush(Color.LightGreen), rect)
+                        g.FillRectangle(Brushes.LightGreen, rect)
 
 
                         Using pen As Pen = New Pen(Color.DarkGreen, 0.2)
@@ -318,12 +320,12 @@ Public Class ctlStartTimesUsed
                         'Mark the off differently than those OFF and truly unprogrammed.
                         If (st Is mProgram.ProgramStartTimes(0)) Then
                             'Set different color for OFF time due to ET duration
-                            g.FillRectangle(New SolidBrush(Color.WhiteSmoke), rect)
+                            g.FillRectangle(Brushes.WhiteSmoke, rect)
                             Using pen As Pen = New Pen(Color.Gray, 0.2)
                                 g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height)
                             End Using
                         Else
-                            g.FillRectangle(New SolidBrush(Color.DarkGray), rect)
+                            g.FillRectangle(Brushes.DarkGray, rect)
                             Using pen As Pen = New Pen(Color.Black, 0.2)
                                 g.DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height)
                             End Using
