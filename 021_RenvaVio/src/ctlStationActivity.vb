@@ -373,10 +373,11 @@ Public Class ctlStationActivity
         Try
             If Me.rePopulating Then Exit Sub
 
-            ' Moving the start past the end pushes the end to the day after the start. Setting
+            ' Moving the start past the end pushes the end to the day after the start, or to the
+            ' latest allowed date when that day is beyond it. Setting
             ' dtEnd fires dtpEnd_ValueChanged, which also refreshes the report.
             If Me.dtEnd.Value < Me.dtStart.Value Then
-                Me.dtEnd.Value = Me.dtStart.Value.Date.AddDays(1)
+                Me.dtEnd.Value = If(Me.dtStart.Value.Date.AddDays(1) > Me.dtEnd.MaxDate, Me.dtEnd.MaxDate, Me.dtStart.Value.Date.AddDays(1))
             End If
             PopulateCommandActivityReport()
 
