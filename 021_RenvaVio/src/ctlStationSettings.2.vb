@@ -444,9 +444,12 @@ Partial Public Class ctlStationSettings
                 ' Fills the group grid before its first row is read below.
                 dkw()
 
-                ' Rows(0) needs at least one group row. With an empty SSGList this throws, and the
-                ' rest of Populate is skipped through the handler.
-                [dim] = CType(grdSSGs.Rows(0).Tag, CoreFramework.SSG)
+                ' The first group row is read only when the grid has at least one row.
+                If grdSSGs.Rows.Count > 0 Then
+                    [dim] = CType(grdSSGs.Rows(0).Tag, CoreFramework.SSG)
+                Else
+                    [dim] = Nothing
+                End If
                 If [dim] IsNot Nothing Then
                     grdSSGs_AfterSelectChange([dim])
                 Else
