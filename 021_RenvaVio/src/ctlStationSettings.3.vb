@@ -314,6 +314,7 @@ Partial Public Class ctlStationSettings
          Me.m_SelectedSSG = GetSSG()
          If Me.m_SelectedSSG Is Nothing Then
             MessageBox.Show(I18n.GetString("CTLS_PLEASES_1711"))
+            Return
          Else
 
             ' A group holds at most four stations, so a full group is refused before anything is
