@@ -54,6 +54,8 @@ Partial Public Class ctlStationSettings
                 ' Members are removed only after the user confirms with OK.
                 If MsgBox(msg, MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                     RemoveSelectedSSGMembers()
+                Else
+                    Exit Sub
                 End If
 
             Else
@@ -61,8 +63,8 @@ Partial Public Class ctlStationSettings
                 Exit Sub
             End If
 
-            ' The first remaining member is reselected and the change is raised even if the user
-            ' cancelled. An empty selection leaves through the Exit above without raising it.
+            ' The first remaining member is reselected and the change is raised after removal. A
+            ' cancel or an empty selection leaves through an Exit above without raising it.
             If lvwSSGMembers.Items.Count > 0 Then
                 lvwSSGMembers.Items(0).Selected = True
             End If
@@ -79,8 +81,8 @@ Partial Public Class ctlStationSettings
     Private Function ActiveSSG() As SSG
         Try
             If _Controller Is Nothing Then Return Nothing
-            ' With no active row, reading Tag throws. The handler reports it and Nothing is
-            ' returned.
+            ' With no active row there is no group, so Nothing is returned.
+            If grdSSGs.ActiveRow Is Nothing Then Return Nothing
             Dim s As SSG = CType(grdSSGs.ActiveRow.Tag, SSG)
             If Not s Is Nothing Then Return s
 
@@ -192,8 +194,8 @@ Partial Public Class ctlStationSettings
     End Function
 
     ''' <summary>
-    ''' This handler also receives key presses from lvwSSGMembers, but it always moves within
-    ''' gridStations.
+    ''' Only gridStations' keys reach this handler (lvwSSGMembers has its own KeyDown in piece
+    ''' 6), and it always moves within gridStations.
     ''' </summary>
     Private Sub gridStations_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gridStations.KeyDown
         Dim key As String = Nothing
@@ -285,6 +287,10 @@ Partial Public Class ctlStationSettings
             End If
 
             Dim key As String = gridStations.ActiveCell.Column.Key
+            ' CanBeginNumericEdit takes key ByRef and overwrites it with the column of the first
+            ' selected cell, so the role check and the Select below follow the selection's column,
+            ' not the active cell's. It is empty when nothing is selected.
+            Dim bResult As Boolean = CanBeginNumericEdit(key, False)
 
             '***Fix for calling secure information from non secure user
             If ApplicationFeaturesManager.UserType = EnumUserType.Operator Then
@@ -313,11 +319,6 @@ Partial Public Class ctlStationSettings
             sTag = CType(gridStations.ActiveRow.Tag, ControllerEmulation.IStationDevice)
 
             If sTag Is Nothing Then Exit Sub
-            Dim bResult As Boolean
-            ' CanBeginNumericEdit takes key ByRef and overwrites it with the column of the first
-            ' selected cell, so the Select below follows the selection's column, not the active
-            ' cell's. It is empty when nothing is selected.
-            bResult = CanBeginNumericEdit(key, False)
             Dim cellElement As Infragistics.Win.UIElement
 
 
