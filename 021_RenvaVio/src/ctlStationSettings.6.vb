@@ -129,9 +129,9 @@ Partial Public Class ctlStationSettings
             End If
 
 
-            ' This runs after any key that is not Delete, and after a cancelled or completed
-            ' removal, so the first member is selected again.
-            If lvwSSGMembers.Items.Count > 0 Then
+            ' This runs after a cancelled or completed removal, so the first member is
+            ' selected again.
+            If e.KeyCode = Keys.Delete AndAlso lvwSSGMembers.Items.Count > 0 Then
                 lvwSSGMembers.Items(0).Selected = True
             End If
 
@@ -291,8 +291,8 @@ Partial Public Class ctlStationSettings
                             If _Controller.Site.System.WaterFlowUnit = FlowUnit_e.Gallons Then
                                 iStation.WaterFlow = Convert.ToSingle(_flowEditor.Value)
                             ElseIf _Controller.Site.System.WaterFlowUnit = FlowUnit_e.Liters Then
-                                ' The editor holds the value in the site's display unit, and this
-                                ' factor converts it before storing. For example, 10 in the editor
+                                ' The editor holds liters, and this factor converts them to the
+                                ' gallons WaterFlow is stored in. For example, 10 in the editor
                                 ' stores 10 × 0.2642007926023778 ≈ 2.642.
                                 iStation.WaterFlow = Convert.ToDouble(_flowEditor.Value) * 0.2642007926023778
                             Else
