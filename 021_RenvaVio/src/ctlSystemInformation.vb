@@ -201,7 +201,7 @@ Partial Public Class ctlSystemInformation
             ' file nor raises CheckBackupManager.
             _settings = GetIMMSSettings()
 
-            chkBackupEnabled.Checked = _settings.EnableScheduledBackups
+            If _settings IsNot Nothing Then chkBackupEnabled.Checked = _settings.EnableScheduledBackups
 
             ' The designer range is 1 to 30. An out-of-range stored factor throws and skips the
             ' port list fill below.
@@ -473,6 +473,10 @@ Partial Public Class ctlSystemInformation
             btnCCCTest.Focus()
         Catch ex As Exception
             _errorHandler.HandleException(ex, True)
+        Finally
+            btnModemTest.Enabled = True
+            btnCCCTest.Enabled = True
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
@@ -509,7 +513,7 @@ Partial Public Class ctlSystemInformation
                 Catch ex As Exception
                     _errorHandler.HandleException(ex, True)
                 Finally
-                    _mdmDetailsLog.Close()
+                    If _mdmDetailsLog IsNot Nothing Then _mdmDetailsLog.Close()
                 End Try
 
             End If
@@ -521,6 +525,8 @@ Partial Public Class ctlSystemInformation
         Catch ex As Exception
             _errorHandler.HandleException(ex, True)
         Finally
+            btnModemTest.Enabled = True
+            btnCCCTest.Enabled = True
             Cursor = Cursors.Default
         End Try
     End Sub
@@ -799,6 +805,7 @@ Partial Public Class ctlSystemInformation
                 SaveACCSettingsXML(_accSettings)
             End If
         Catch ex As Exception
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1134,7 +1141,8 @@ Partial Public Class ctlSystemInformation
     ''' </summary>
     Private Sub _dtrChecker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _dtrChecker.RunWorkerCompleted
         Try
-            Dim response As ModemResponses = LastCheckPortResponse
+            If e.Result Is Nothing Then Exit Sub
+            Dim response As ModemResponses = CType(e.Result, ModemResponses)
             Dim desiredDTR As String = CurCheckingPort
             Select Case response
                 Case ModemResponses.Ok
