@@ -148,10 +148,10 @@ Partial Public Class ctlTimeControl
                 ' Any text that IsDate rejects, including an empty string, resets the value to
                 ' 12:00 AM.
                 If Hour24 Then
-                    m_Hour = 12
+                    m_Hour = 0
                     m_Minute = 0
                     m_AMPM = I18n.FormatAMPMValue("AM")
-                    m_TimeInterval = CDate("12" & TimeSeparator & "00").TimeOfDay
+                    m_TimeInterval = TimeSpan.Zero
                 Else
                     m_Hour = 12
                     m_Minute = 0
@@ -221,14 +221,14 @@ Partial Public Class ctlTimeControl
                 Case Keys.Up
                     e.Handled = True
                     IncrementTimeValue(1, False)
-                    ' With the caret at 1, a following Left press moves to the hour box.
-                    txtMinute.SelectionStart = 1
+                    ' With the caret at 0, a following Left press moves to the hour box.
+                    txtMinute.SelectionStart = 0
                 Case Keys.Down
                     e.Handled = True
                     IncrementTimeValue(-1, False)
-                    txtMinute.SelectionStart = 1
+                    txtMinute.SelectionStart = 0
                 Case Keys.Left
-                    If txtMinute.SelectionStart = 1 Then
+                    If txtMinute.SelectionStart = 0 Then
                         e.Handled = True
                         txtHour.Focus()
                     End If
@@ -262,7 +262,7 @@ Partial Public Class ctlTimeControl
                     RaiseEvent ValueChanged(Me)
                     m_SetByUser = False
                 Case Keys.Left
-                    If txtAMPM.SelectionStart = 1 Then
+                    If txtAMPM.SelectionStart = 0 Then
                         e.Handled = True
                         txtMinute.Focus()
                     End If
@@ -303,7 +303,7 @@ Partial Public Class ctlTimeControl
 
             Try
                 'Break the value into a components
-                omtDateObj = Me.Time
+                If IsDate(Me.Time) Then omtDateObj = Me.Time
                 ' Add Hours
                 If hourMinute Then
                     If Not Hour24 Then
@@ -409,13 +409,13 @@ Partial Public Class ctlTimeControl
 
 #Region " Time field modifiers "
     ''' <summary>
-    ''' Hours are kept within 0 to 24 in 24-hour mode and 1 to 12 otherwise. Values outside the
+    ''' Hours are kept within 0 to 23 in 24-hour mode and 1 to 12 otherwise. Values outside the
     ''' range are clamped, not rejected.
     ''' </summary>
     Private Sub SetHour(ByVal hour As Integer)
         Try
             If Me.Hour24 Then
-                If hour > 24 Then hour = 24
+                If hour > 23 Then hour = 23
                 If hour < 0 Then hour = 0
             Else
                 If hour > 12 Then hour = 12
