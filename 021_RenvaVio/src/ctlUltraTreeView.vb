@@ -333,6 +333,10 @@ Public Class ctlUltraTreeView
 #End Region
 #Region " Private trVwCtlrs_MouseMove; Drag and  Drop "
 
+    Private Sub trVwCtlrs_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles trViewUnassigned.MouseDown
+        nodeDragStartLoc = e.Location
+    End Sub
+
     Private Sub trVwCtlrs_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles trViewUnassigned.MouseMove
         Try
             Dim trView As Infragistics.Win.UltraWinTree.UltraTree = CType(sender, Infragistics.Win.UltraWinTree.UltraTree)
@@ -342,6 +346,7 @@ Public Class ctlUltraTreeView
 
                 dragRect.X -= (System.Windows.Forms.SystemInformation.DragSize.Width / 2)
                 dragRect.Y -= (System.Windows.Forms.SystemInformation.DragSize.Height / 2)
+                If dragRect.Contains(e.Location) OrElse trView.ActiveNode Is Nothing Then Exit Sub
 
                 ' Begin a drag-and-drop operation with the node being dragged.
                 If etHierarchyView = ETHierarchyViewType.etview Then
@@ -522,8 +527,7 @@ Public Class ctlUltraTreeView
             Dim ctlrdepcoll As New Collection(Of ControllerBase)
             If Me.trViewMain.SelectedNodes.Count > 0 Then
                 For Each nd As Infragistics.Win.UltraWinTree.UltraTreeNode In Me.trViewMain.SelectedNodes
-                    ' A selected node that is untagged or not a controller ends the whole method
-                    ' at once, with no Populate, even if earlier nodes were already changed.
+                    ' A selected node that is untagged or not a controller is skipped.
                     If Not nd.Tag Is Nothing Then
                         'Only Handle Controllers
                         If TypeOf nd.Tag Is ControllerBase Then
@@ -578,12 +582,12 @@ Public Class ctlUltraTreeView
 
                         Else
                             'Bad, Error
-                            Exit Sub
+                            Continue For
                         End If
 
                     Else
                         'Bad COde Return Back
-                        Exit Sub
+                        Continue For
                     End If
                 Next
                 'Item was Handled so refresh tree
