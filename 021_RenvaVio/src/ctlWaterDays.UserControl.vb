@@ -217,8 +217,9 @@ Public Class ctlWaterDays
 
         Try
 
-            Dim frm As New frmWaterdaySchedule
-            frm.ShowDialog(_program)
+            Using frm As New frmWaterdaySchedule
+                frm.ShowDialog(_program)
+            End Using
 
             'reset the display
             SetDays()
