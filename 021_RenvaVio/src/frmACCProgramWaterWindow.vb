@@ -10,6 +10,7 @@ Public Class frmACCProgramWaterWindow
     Public _cancelPressed As Boolean
     Private _tmpStartTime As Date
     Private _tmpEndTime As Date
+    Private _tmpNote As String
     Public Sub New()
 
         ' This call is required by the Windows Form Designer.
@@ -87,10 +88,10 @@ Public Class frmACCProgramWaterWindow
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 
-        ' Only the start and end times are reverted here; any Note written by the key handler
-        ' stays on the object.
+        ' The start and end times and the Note written by the key handler are reverted here.
         _AccNonWW.StartTime = _tmpStartTime
         _AccNonWW.EndTime = _tmpEndTime
+        _AccNonWW.Note = _tmpNote
         _cancelPressed = True
         Me.Close()
     End Sub
@@ -148,6 +149,7 @@ Public Class frmACCProgramWaterWindow
                 If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Back) Then
                     txtDescription.Text.Remove(count - 1, 1)
                 Else
+                    If Not Char.IsControl(e.KeyChar) Then e.Handled = True
                     _AccNonWW.Note = txtDescription.Text
                 End If
             Else
@@ -160,9 +162,10 @@ Public Class frmACCProgramWaterWindow
     End Sub
     
     Private Sub frmWaterWindowProperties_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Captures the times Cancel restores, so AccNonWW must be assigned before the form loads,
+        ' Captures the times and note Cancel restores, so AccNonWW must be assigned before the form loads,
         ' because Load reads it without a check.
         _tmpStartTime = _AccNonWW.StartTime
         _tmpEndTime = _AccNonWW.EndTime
+        _tmpNote = _AccNonWW.Note
     End Sub
 End Class
