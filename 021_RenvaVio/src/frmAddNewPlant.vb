@@ -71,8 +71,8 @@ Public Class frmAddNewPlant
             With m_oPlant
                 .IsNewPlant = True
                 If ValidName() = True Then
-                    ' The name is stored untrimmed, even though it was compared trimmed.
-                    .Name = txtPlantName.Text
+                    ' The name is stored trimmed, as it was compared trimmed.
+                    .Name = txtPlantName.Text.Trim()
                 Else
                     Return False
                 End If
@@ -164,9 +164,9 @@ Public Class frmAddNewPlant
     Private Function ValidName() As Boolean
         Dim oPlant As Plant
         Try
-            ' The length check uses the raw text, but the duplicate check trims it and ignores
-            ' case. For example, " Rose" matches an existing "rose".
-            If txtPlantName.TextLength > 0 Then
+            ' The length check and the duplicate check both trim the text, and the duplicate
+            ' check ignores case. For example, " Rose" matches an existing "rose".
+            If txtPlantName.Text.Trim().Length > 0 Then
                 For Each oPlant In m_Plants
                     If String.Compare(oPlant.Name, txtPlantName.Text.Trim(), True) = 0 Then
                         MessageBox.Show(I18n.GetString("FRMA_THEPLAN_1749"), I18n.GetString("FRMA_INVALID_1750"), MessageBoxButtons.OK, MessageBoxIcon.Information)
