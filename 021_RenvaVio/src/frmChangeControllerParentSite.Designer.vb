@@ -202,7 +202,7 @@ Partial Class frmChangeControllerParentSite
         '
         'frmChangeControllerParentSite
         '
-        Me.AcceptButton = Me.btnCancel
+        Me.AcceptButton = Me.btnOK
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(509, 139)
