@@ -64,7 +64,7 @@ Public Class frmChangeControllerParentSite
                 End If
             Next
             cboSites.Items.Clear()
-            cboSites.ValueMember = GenericCommManager.I18n.GetString("FRMC_NAME_294")
+            cboSites.ValueMember = "FullName"
             cboSites.DisplayMember = "FullName"
             cboSites.DataSource = objNewSiteList
             ' Preselects the current site by its display text.
@@ -108,6 +108,11 @@ Public Class frmChangeControllerParentSite
     Private Sub ParentSite_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboSites.SelectionChangeCommitted
         Try
             Dim objNewSite As CoreFramework.SiteBase = CType(cboSites.SelectedItem, CoreFramework.SiteBase)
+            ' Going back to the controller's current site means no move.
+            If objNewSite Is m_objController.Site Then
+                m_objParentSite = Nothing
+                Exit Sub
+            End If
             ' Picking the same site that was selected at MouseDown needs no duplicate check.
             If m_objInitialParentSite Is objNewSite Then Exit Sub
 
@@ -168,13 +173,14 @@ Public Class frmChangeControllerParentSite
                         m_objParentSite.SiteControllers.Remove((m_objParentSite.SiteControllers(0)))
                     End If
                     ' The order is add to the new site, repoint Site, then remove from the old
-                    ' site. Each step has its own Try, so a failure is reported and the later
-                    ' steps still run.
+                    ' site. Each step has its own Try; a failed add is reported and stops the move,
+                    ' while a later failure is reported and the remaining steps still run.
                     Try
                         'add controller to the new site
                         m_objParentSite.SiteControllers.Add(m_objController)
                     Catch objException As Exception
                         m_objExceptionHandler.HandleException(objException, True)
+                        Exit Sub
                     End Try
 
                     'change its site pointer to the new site
@@ -200,6 +206,7 @@ Public Class frmChangeControllerParentSite
                         m_objParentSite.SiteControllers.Add(m_objController)
                     Catch objException As Exception
                         m_objExceptionHandler.HandleException(objException, True)
+                        Exit Sub
                     End Try
 
                     'change its site pointer to the new site
@@ -224,6 +231,7 @@ Public Class frmChangeControllerParentSite
                     m_objParentSite.SiteControllers.Add(m_objController)
                 Catch objException As Exception
                     m_objExceptionHandler.HandleException(objException, True)
+                    Exit Sub
                 End Try
 
                 'change its site pointer to the new site
@@ -231,6 +239,8 @@ Public Class frmChangeControllerParentSite
                     m_objController.Site = m_objParentSite
                 Catch objException As Exception
                     m_objExceptionHandler.HandleException(objException, True)
+                    m_objParentSite.SiteControllers.SilentRemove(m_objController)
+                    Exit Sub
                 End Try
                 'now remove it from the old site
                 Try
@@ -256,7 +266,7 @@ Public Class frmChangeControllerParentSite
             End If
 
             ' Marked Modified and flagged for refresh even when one of the steps above reported an
-            ' exception, since those inner handlers do not stop this method.
+            ' exception, since not every inner handler stops this method.
             m_objController.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Modified
             Me.RefreshTreeView = True
         Catch objException As Exception
