@@ -11,6 +11,7 @@ Public Class frmConfigureMaps
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
+        SetCaptions()
         Try
             ' The form is drawn 70 percent opaque.
             Me.Opacity = 0.7
