@@ -621,6 +621,7 @@ Public Class frmDisplayList
 
                     theItem.SubItems.Add(strController)
                     theItem.SubItems.Add("-----")
+                    theItem.SubItems.Add("-----")
                     theItem.SubItems.Add(alarmDT)
                     theItem.SubItems.Add(response)
                     theItem.SubItems.Add(description)
@@ -906,11 +907,11 @@ Public Class frmDisplayList
                                 Case FlowUnit_e.CubicMeters
                                     ConvFactor = 0.22712470704
                                     defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
-                                    ' Duration / 60 turns seconds into minutes before multiplying
+                                    ' Duration / 3600 turns seconds into hours before multiplying
                                     ' by the station flow and the factor. For example, 1800
-                                    ' seconds at a flow of 10 gives 30 * 10 * 0.22712470704 =
-                                    ' 68.137..., which is shown as 68.1.
-                                    Flow = singlestationevent.Duration / 60 * singlestationevent.ParentRuntTime.StationDevice.WaterFlow * ConvFactor
+                                    ' seconds at a flow of 10 gives 0.5 * 10 * 0.22712470704 =
+                                    ' 1.1356..., which is shown as 1.1.
+                                    Flow = singlestationevent.Duration / 3600 * singlestationevent.ParentRuntTime.StationDevice.WaterFlow * ConvFactor
                                     FlowString = I18n.GetString("CTLA_MHR_1270")
                                 Case FlowUnit_e.Gallons
                                     defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
@@ -949,7 +950,7 @@ Public Class frmDisplayList
                                 Case FlowUnit_e.CubicMeters
                                     ConvFactor = 1
                                     defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
-                                    Flow = singlestationevent.Duration / 60 * singlestationevent.ParentRuntTime.StationDevice.WaterFlow * ConvFactor
+                                    Flow = singlestationevent.Duration / 3600 * singlestationevent.ParentRuntTime.StationDevice.WaterFlow * ConvFactor
                                     FlowString = I18n.GetString("CTLA_MHR_1270")
                                 Case FlowUnit_e.Gallons
                                     defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
@@ -1102,11 +1103,12 @@ Public Class frmDisplayList
                     'Initialize local variables.
 
                     siteString = ""
-                    ' The names and the factor are reset for every row, so a failed lookup does
-                    ' not reuse the previous row's text.
+                    ' The names, the factor and the flow are reset for every row, so a failed
+                    ' lookup does not reuse the previous row's text or flow.
                     controllerString = ""
                     StationString = ""
                     ConvFactor = 1.0
+                    Flow = 0
                     strProgramName = ""
 
                     ' The row's LocalID column identifies the controller.
@@ -1117,6 +1119,7 @@ Public Class frmDisplayList
                     ' flow unit then comes from the system-wide setting.
                     If Not theController Is Nothing Then
                         theSite = theController.Site
+                        theProgram = Nothing
 
                         For Each prog As CoreFramework.ProgramBase In theController.ProgramsList
                             If prog.ProgramID = histIrrEv.ProgramLocalID Then
@@ -1125,7 +1128,7 @@ Public Class frmDisplayList
                             End If
                         Next
 
-                        Dim theStationActivity As Object
+                        Dim theStationActivity As Object = Nothing
 
 
                         ' An SSGID greater than zero marks a station-group row, which is looked up
@@ -1207,7 +1210,7 @@ Public Class frmDisplayList
                                     Case FlowUnit_e.CubicMeters
                                         ConvFactor = 0.22712470704
                                         defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
-                                        Flow = histIrrEv.Duration / 60 * histIrrEv.WaterFlow * ConvFactor
+                                        Flow = histIrrEv.Duration / 3600 * histIrrEv.WaterFlow * ConvFactor
                                         FlowString = I18n.GetString("CTLA_MHR_1270")
                                     Case FlowUnit_e.Gallons
                                         defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
@@ -1236,7 +1239,7 @@ Public Class frmDisplayList
                                     Case FlowUnit_e.CubicMeters
                                         ConvFactor = 1.0
                                         defaultGUnit = I18n.GetString("CTLA_CUBICME_1214")
-                                        Flow = histIrrEv.Duration / 60 * histIrrEv.WaterFlow * ConvFactor
+                                        Flow = histIrrEv.Duration / 3600 * histIrrEv.WaterFlow * ConvFactor
                                         FlowString = I18n.GetString("CTLA_MHR_1270")
                                     Case FlowUnit_e.Gallons
                                         defaultGUnit = I18n.GetString("EMUD_GALLONS_140")
@@ -1270,6 +1273,9 @@ Public Class frmDisplayList
                         controllerString = IIf(theRow.IsNull("ControllerName"), "", theRow.Item("ControllerName"))
                         StationString = IIf(theRow.IsNull("StationName"), "", theRow.Item("StationName"))
                         strProgramName = IIf(theRow.IsNull("ProgramName"), "", theRow.Item("ProgramName"))
+                        DateString = histIrrEv.EventDate.ToShortDateString
+                        stime = histIrrEv.StartTime.ToShortTimeString
+                        duration = Format(histIrrEv.Duration \ 3600, "0") & ":" & Format((histIrrEv.Duration Mod 3600) \ 60, "00")
                         Select Case Me.AnalysisMGR.SystemObject.WaterFlowUnit
                             Case FlowUnit_e.Gallons
 
@@ -1281,8 +1287,12 @@ Public Class frmDisplayList
 
                         End Select
                         ' In this branch ConvFactor stays at the 1.0 set above, so the flow is
-                        ' minutes times the stored flow. defaultGUnit is not set here.
-                        Flow = histIrrEv.Duration / 60 * histIrrEv.WaterFlow * ConvFactor
+                        ' minutes (hours for m3/h) times the stored flow. defaultGUnit is not set here.
+                        If Me.AnalysisMGR.SystemObject.WaterFlowUnit = FlowUnit_e.CubicMeters Then
+                            Flow = histIrrEv.Duration / 3600 * histIrrEv.WaterFlow * ConvFactor
+                        Else
+                            Flow = histIrrEv.Duration / 60 * histIrrEv.WaterFlow * ConvFactor
+                        End If
                     End If
 
                     Flow = Math.Round(Flow, 1)
@@ -1500,7 +1510,7 @@ Public Class frmDisplayList
                         Me.btnOK.Enabled = True
                         Me.btnDelete.Enabled = True
                         Dim lvwItem As ListViewItem = Me.lvwInformation.Items(i)
-                        Me.mobj_SelectedNote = CType(lvwItem.Tag, CoreFramework.Note)
+                        Me.mobj_SelectedNote = TryCast(lvwItem.Tag, CoreFramework.Note)
 
                     End If
 
