@@ -29,7 +29,7 @@ Public Class frmETSources
             Try
                 CtlUltraTreeView1.SystemObject = value
             Catch ex As Exception
-
+                _errorHandler.HandleException(ex, True)
             End Try
         End Set
     End Property
