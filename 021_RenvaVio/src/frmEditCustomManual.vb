@@ -886,6 +886,7 @@ Public Class frmEditCustomManual
                                 If Not cms Is Nothing AndAlso cell.Row.Cells("Events_Delays").Value <> "-----" Then
                                     cell.Value = _ctlMultipleCellsEdit.CvtIntToTime(intRunTime)
                                     cms.Runtime = intRunTime
+                                    MyDev.DataStatus = DataStatus_e.Changed
                                 End If
                             Next
                     End Select
