@@ -530,9 +530,12 @@ Public Class frmEditPlantTypes
                  Me.mEditFieldName.ToUpper = "ROOTDEPTHMETERS" Then
 
                     ' Text is read instead of Value because typed digits may not have reached
-                    ' Value yet. Val always takes "." as the decimal point and stops at the first
-                    ' other character: "1.25" gives 1.25, "1,25" gives 1, and empty text gives 0.
-                    Me.grdPlants.ActiveCell.Value = Val(Me.NumericUpDown1.Text)
+                    ' Value yet. The text is read with the current culture's decimal separator,
+                    ' and empty or unreadable text gives 0.
+                    Dim aTypedValue As Double
+                    Double.TryParse(Me.NumericUpDown1.Text, System.Globalization.NumberStyles.Number, _
+                        System.Globalization.CultureInfo.CurrentCulture, aTypedValue)
+                    Me.grdPlants.ActiveCell.Value = aTypedValue
                     Me.mIsInEditMode = False
                 End If
             End If
