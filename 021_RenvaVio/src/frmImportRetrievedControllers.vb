@@ -262,8 +262,6 @@ Public Class frmImportRetrievedControllers
                         newCtrlStation.FlowLimitPercentage = controllerData_stationACC.FlowLimitPercentage
                         newCtrlStation.FlowAlarmDelay = controllerData_stationACC.FlowAlarmDelay
                         newCtrlStation.FlowDesignation = controllerData_stationACC.FlowDesignation
-                        controller.Site.System.NextID(TableType.Station) += 1
-                        newCtrlStation.StationID = controller.Site.System.NextID(TableType.Station)
                         ' New stations are marked Inserted, while stations updated in place are
                         ' marked Loaded.
                         newCtrlStation.SetDataStatus(DataStatus_e.Inserted)
