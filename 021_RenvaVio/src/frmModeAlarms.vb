@@ -38,7 +38,7 @@ Public Class frmModeAlarms
         Set(ByVal Value As ACCController)
             prCtrlr = Value
             '  initialize the grid
-            If Value IsNot Nothing Then _sys = Value.Site.System
+            If Value IsNot Nothing Then _sys = Value.Site.System Else _sys = Nothing
             InitializeGrid()
         End Set
     End Property
@@ -192,6 +192,10 @@ Public Class frmModeAlarms
         Catch ex As Exception
             enh.HandleException(ex, True)
         End Try
+    End Sub
+
+    Private Sub frmModeAlarms_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        _sys = Nothing
     End Sub
 
 End Class
