@@ -40,6 +40,8 @@ Public Class frmOverviewReport
                 End If
                 Dim exp As New SqlDataAdapter(strSQL, SqlConn)
 
+                If rptOverview IsNot Nothing Then rptOverview.Dispose()
+                If dsOverview IsNot Nothing Then dsOverview.Dispose()
                 dsOverview = New dsOverview
                 rptOverview = New crOverview
                 ' Rows from the view are loaded without checking the typed dataset's keys and
