@@ -24,7 +24,7 @@ Public Class frmStartTimes
     ''' Grid row index of the cell being edited. BeforeEnterEditMode sets it, and
     ''' StartTimeEntry_Change uses it to index both the grid rows and Program.ProgramStartTimes.
     ''' </summary>
-    Private Shared Row As Integer
+    Private Row As Integer
 
     Public Sub New()
 
