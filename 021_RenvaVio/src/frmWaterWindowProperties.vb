@@ -126,8 +126,9 @@ Public Class frmWaterWindowProperties
                 ' holds only the date and the time lives in timStartTime.
                 dtpStartDate.Value = CDate(m_nonwwACC.StartTime.ToShortDateString)
                 txtDescription.Text = DirectCast(m_nonwwACC, NonWaterWindow).Note
-                ' For ACC controllers the end group box gets a different caption, and the enabled
-                ' box and repeat combo are not loaded in this branch.
+                chkBoxEnabled.Checked = m_nonwwACC.InUse
+                ' For ACC controllers the end group box gets a different caption, and the repeat
+                ' combo is not loaded in this branch.
                 grbEndDateAndTime.Text = I18n.GetString("FRMW_PROGRAM_1903")
             Else
                 If m_nonww Is Nothing Then Exit Sub
@@ -189,6 +190,7 @@ Public Class frmWaterWindowProperties
 
             Me.Close()
         Catch ex As Exception
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             m_hand.HandleException(ex, True)
         End Try
     End Sub
