@@ -629,7 +629,7 @@ Public Class frmWaterdaySchedule
 
         ' CDate parses with the current culture, and an unparsable string throws. This function
         ' has no handler of its own, so the exception reaches the caller's catch.
-        Return WeekdayName(Weekday(CDate(dateSo)))
+        Return WeekdayName(Weekday(CDate(dateSo), FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday)
 
     End Function
 
