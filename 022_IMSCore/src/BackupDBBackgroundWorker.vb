@@ -80,8 +80,11 @@ Public Class BackupDBBackgroundWorker
             If (_filePath.Length > 0) Then
                 ' RunWorkerAsync throws InvalidOperationException while a backup is still running,
                 ' and the Catch below handles it. A Nothing path also throws there. With an empty
-                ' path nothing starts, _working stays True and WorkCompleted is not raised.
+                ' path nothing starts, so _working is reset and WorkCompleted is raised at once.
                 _worker.RunWorkerAsync()
+            Else
+                _working = False
+                RaiseEvent WorkCompleted(Me)
             End If
 
 
@@ -126,6 +129,7 @@ Public Class BackupDBBackgroundWorker
 
         ' Performs the backup in a seperate thread so that the user interface is not frozen
         _worker.WorkerReportsProgress = True
+        _worker.WorkerSupportsCancellation = True
 
         ' Specify whether the database service should be reloaded or not
         Me._blnReloadDB = blnReloadDB
@@ -170,7 +174,6 @@ Public Class BackupDBBackgroundWorker
 
         Catch ex As Exception
             Mgr.HandleException(ex, True)
-            RaiseEvent WorkCompleted(Me)
 
         End Try
 
