@@ -523,7 +523,8 @@ Namespace CoreFramework
                 ' On any failure the controller is still marked as a decoder, keeping whatever
                 ' stations were added before the error.
                 Me.ControllerType = IMMSEnums.ControllerType_e.ACCDecoder_Controller
-                _ueh.HandleException(ex, True)
+                Dim ueh As New UnexpectedExceptionHandler("IMMSSystem")
+                ueh.HandleException(ex, True)
             End Try
         End Sub
 
@@ -540,7 +541,8 @@ Namespace CoreFramework
                     End If
                 End If
             Catch ex As Exception
-                _ueh.HandleException(ex, True)
+                Dim ueh As New UnexpectedExceptionHandler("IMMSSystem")
+                ueh.HandleException(ex, True)
             End Try
         End Sub
 
@@ -608,7 +610,8 @@ Namespace CoreFramework
                 ' gone.
                 Me.ControllerType = IMMSEnums.ControllerType_e.ACC_Controller
             Catch ex As Exception
-                _ueh.HandleException(ex, True)
+                Dim ueh As New UnexpectedExceptionHandler("IMMSSystem")
+                ueh.HandleException(ex, True)
             End Try
         End Sub
 
@@ -847,7 +850,7 @@ Namespace CoreFramework
                 ' once after the loop, so a failure partway leaves it unchanged.
                 intSysID = Site.System(IMMSEnums.TableType.CustMans_tt_e)
                 intNewID = 1
-                intStart = CustomManualList.Count
+                intStart = CustomManualList.Count + 1
                 ' Existing manuals are renumbered 1, 2, 3 in list order, whatever LocalIDs they
                 ' had before.
                 For Each cm In CustomManualList
@@ -897,7 +900,8 @@ Namespace CoreFramework
                     SSGList.Add(ssgItem)
                 Next
             Catch ex As Exception
-                _ueh.HandleException(ex, True)
+                Dim ueh As New UnexpectedExceptionHandler("IMMSSystem")
+                ueh.HandleException(ex, True)
             End Try
         End Sub
 
