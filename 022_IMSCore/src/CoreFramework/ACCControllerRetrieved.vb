@@ -86,6 +86,11 @@ Namespace CoreFramework
             Try
                 'Create a new object of same type and declare clone varaible
                 Dim _obj As Object = Activator.CreateInstance(Me.GetType())
+                ' Copy the keyed sensor entries, which live in the base dictionary's own storage.
+                Dim _dictClone As ACCDecoderPortAddressMGR = CType(_obj, ACCDecoderPortAddressMGR)
+                For Each _entry As KeyValuePair(Of String, ControllerEmulation.SharedLib.IACCSensor) In Me
+                    _dictClone.Add(_entry.Key, _entry.Value)
+                Next
                 ' _counter pairs each source member with the clone's member at the same index.
                 ' Both arrays come from the same runtime type, so their order matches.
                 Dim _counter As Integer = 0
@@ -210,8 +215,8 @@ Namespace CoreFramework
                             If Not icl Is Nothing Then
                                 Dim clble As ICloneable = CType(_propinfo.GetValue(Me, Nothing), ICloneable)
                                 ' Read-only properties such as Count, Keys and Values are never
-                                ' assigned. Their values on the clone come only from what the
-                                ' constructor set up.
+                                ' assigned. Their values on the clone come from the constructor
+                                ' and the entries copied at the start.
                                 If _propinfo.CanWrite Then
                                     Try
                                         _properties(_counter).SetValue(_obj, clble.Clone(), Nothing)
