@@ -71,6 +71,7 @@ Namespace CoreFramework
             End If
 
         Catch ex As Exception
+            If oExceptHandler Is Nothing Then oExceptHandler = New UnexpectedExceptionHandler("IMMSSystem")
             oExceptHandler.HandleException(ex, True)
         End Try
 
@@ -367,7 +368,7 @@ Namespace CoreFramework
 
             'SCR 297 if we have one runtime in a SSG, we will consider this in the total ACC runtime
 
-            Select Case Controller.ControllerMode
+            Select Case If(Controller Is Nothing, ControllerMode_e.primary_cm, Controller.ControllerMode)
                 ' Primary and secondary controllers count only the plain station runtimes. An SSG
                 ' sub-controller counts both station and SSG runtimes.
                 Case ControllerMode_e.primary_cm, ControllerMode_e.secondary_cm
@@ -395,10 +396,10 @@ Namespace CoreFramework
                     If Me.SeasonAdjustMode = ACCSeasonAdjustMode.ControllerLevelSeasonAdjust_e Then
                         seasonAdj = 1
                     Else
-                        seasonAdj = Controller.SeasonAdjust / 100
+                        seasonAdj = Me.SeasonAdjust / 100
                     End If
                 Else
-                    seasonAdj = Controller.SeasonAdjust / 100
+                    seasonAdj = 1
                 End If
             End If
             'Return Zero before results- SpeedControl (Caching)
@@ -418,7 +419,7 @@ Namespace CoreFramework
                     If TypeOf runtime.StationDevice Is StationACC Then
                         ' On an SSG sub-controller, runtimes for stations that are SSG members are
                         ' skipped here.
-                        If CType(runtime.StationDevice, StationACC).IsSSGMember AndAlso Controller.ControllerMode = ControllerMode_e.ssg_scm_cm Then
+                        If CType(runtime.StationDevice, StationACC).IsSSGMember AndAlso Controller IsNot Nothing AndAlso Controller.ControllerMode = ControllerMode_e.ssg_scm_cm Then
                             'Continue if in SSG sub controller and Runtime is not a SSG runtime.
                             Continue For
                         End If
