@@ -301,7 +301,8 @@ Public Class ACCSensorResponse
                         ElseIf currentProperty.CanWrite Then
                             Try
                                 ' Goes through the public setter, so setter side effects, such as
-                                ' marking Changed when not loading, apply to the clone.
+                                ' marking Changed when not loading, apply to the clone. The send
+                                ' flag and status are copied back from the source after this pass.
                                 targetProperties(index).SetValue(newObject, currentProperty.GetValue(Me, Nothing), Nothing)
                             Catch ex As Exception
                                 Dim handleEx As New L337Toolkit.UnexpectedExceptionHandler("IMMSSystem")
@@ -346,6 +347,10 @@ Public Class ACCSensorResponse
                 ' A failure in the property pass still returns the partly filled clone.
                 handleEx.HandleException(ex, True)
             End Try
+
+            Dim copy As ACCSensorResponse = CType(newObject, ACCSensorResponse)
+            copy._sendSensorOperation = _sendSensorOperation
+            copy.m_DataStatus = m_DataStatus
 
             'Return clone
             Return newObject
@@ -605,6 +610,11 @@ Public Class ACCSensorResponses
                 Dim handleEx As New L337Toolkit.UnexpectedExceptionHandler("IMMSSystem")
                 handleEx.HandleException(ex, True)
             End Try
+
+            Dim copy As ACCSensorResponses = CType(newObject, ACCSensorResponses)
+            For Each srs As ACCSensorResponse In MyBase.InnerList
+                copy.add(CType(srs.Clone(), ACCSensorResponse))
+            Next
 
             'Return clone
             Return newObject
