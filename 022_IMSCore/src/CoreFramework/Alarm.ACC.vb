@@ -127,12 +127,14 @@ Public Class AlarmACC
                                 Select Case Me.pUserPrgIndex
                                     Case 4 : retVal = "Polling Turned On"
                                     Case 5 : retVal = "Polling Turned Off"
+                                    Case Else : retVal = "-----"
 
                                 End Select
                             Else
                                 Select Case Me.pUserPrgIndex
                                     Case 0 : retVal = "Port A"
                                     Case 1 : retVal = "Port B"
+                                    Case Else : retVal = "-----"
                                 End Select
                             End If
 
@@ -187,7 +189,10 @@ Public Class AlarmACC
                             Case 5, 8, 9, 11
                                 retVal = "-----"
                             Case 4
-                                Dim SnName As String = "Cust. Man. #" & pUserPrgIndex
+                                ' The custom manual index is zero-based and shown one-based, as
+                                ' for description 32 below: index 0 gives "Cust. Man. #1".
+                                Dim SnName As String = "Cust. Man. #" & (pUserPrgIndex + 1)
+                                retVal = SnName
                             Case Else
                                 Dim text As String = GenericCommManager.I18n.GetString("CTLA_PROGRAM_1213")
 
@@ -247,6 +252,7 @@ Public Class AlarmACC
                         End If
                 End Select
             Catch ex As Exception
+                retVal = "-----"
             End Try
             Return retVal
         End Get
