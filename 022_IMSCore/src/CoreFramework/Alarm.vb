@@ -287,7 +287,11 @@ Public Class Alarm
                         IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifyAlarm(Conn, Me)
                 End Select
             End If
+            Return True
         Catch ex As Exception
+            Dim handle As New L337Toolkit.UnexpectedExceptionHandler("IMMSSystem")
+            handle.HandleException(ex, True)
+            Return False
         End Try
 
     End Function
