@@ -334,7 +334,7 @@ Public Class BController
             mControllerType = value
             Select Case value
 
-                Case IMMSEnums.ControllerType_e.ICC_Controller, IMMSEnums.ControllerType_e.ProC_Controller
+                Case IMMSEnums.ControllerType_e.ICC_Controller, IMMSEnums.ControllerType_e.ProC_Controller, IMMSEnums.ControllerType_e.SRC_Controller
 
 
                 Case Else
@@ -397,7 +397,7 @@ Public Class BController
             End If
             Dim dt As Date = Me.OffDate
             Dim offDays As Integer = Me.RainOffDays
-            Dim rainOffExpired As Boolean = CBool((DateDiff("d", mRainOffDate, Now) <= offDays) And offDays)
+            Dim rainOffExpired As Boolean = CBool((DateDiff("d", dt, Now) <= offDays) And offDays)
 
             If rainOffExpired Then
                 Return True
@@ -431,6 +431,8 @@ Public Class BController
                     Return New PROCRules
                 Case IMMSEnums.ControllerType_e.SRC_Controller
                     Return New SRCRules
+                Case Else
+                    Return Me.mRules
             End Select
         End Get
     End Property
