@@ -24,9 +24,9 @@ Namespace CoreFramework
         End Set
     End Property
     Public Sub Add(ByVal cm As CustomManual)
-        ' Adds only while the list holds MAXMANUALS items or fewer. Later calls are ignored
+        ' Adds only while the list holds fewer than MAXMANUALS items. Later calls are ignored
         ' without error.
-        If InnerList.Count <= MAXMANUALS Then
+        If InnerList.Count < MAXMANUALS Then
             InnerList.Add(cm)
         End If
     End Sub
