@@ -168,6 +168,8 @@ Namespace CoreFramework
                         For Each row As DataRow In tabHistoricalEvents.Rows
                             If Not row.IsNull("StationID") Then
                                 intStationId = CType(row("StationID"), Integer)
+                            Else
+                                intStationId = 0
                             End If
                             If Not row.IsNull("SSGID") Then
                                 intSSGId = CType(row("SSGID"), Integer)
@@ -1006,6 +1008,8 @@ Namespace CoreFramework
                                     ' conversion. For example, 30 minutes logged on an SSG of 3
                                     ' members are converted as 10 minutes.
                                     waterAppliedDepth = objETCalc.ConvertMinutesToDepth(objSSG.WaterAppliedMinutes / objSSG.Count)
+                                Else
+                                    waterAppliedDepth = 0
                                 End If
 
                                 If ctlr.Site.System.IsCommunicating Then
@@ -1432,6 +1436,7 @@ Namespace CoreFramework
                     rt.DataStatus = DataStatus_e.ReadyToAdd
                     rt.IsInitializing = True
                     prog.Runtimes.Add(rt)
+                    rt.IsInitializing = False
 
                     If priam IsNot Nothing Then
                         priam(IMMSEnums.TableType.RunTimes_tt_e) += 1
@@ -2189,7 +2194,7 @@ Namespace CoreFramework
 
                 ' Normal is handled like Modified, so every save rewrites the controller row and
                 ' walks all its children. Only this modify path resets the status to Normal; add
-                ' and delete leave the status as it is. Errors on any path are swallowed here.
+                ' and delete leave the status as it is. Errors on any path make this return False.
                 Select Case enuDS
 
 
@@ -2208,7 +2213,9 @@ Namespace CoreFramework
                         DataStatus = DataStatus_e.Normal
 
                 End Select 'Select Case enuDS
+                Return True
             Catch ex As Exception
+                Return False
             End Try
         End Function
         ''' <summary>
@@ -2392,6 +2399,7 @@ Namespace CoreFramework
                 End If
 
             Catch ex As Exception
+                Throw
             End Try
         End Sub
         ''' <summary>
@@ -2400,8 +2408,8 @@ Namespace CoreFramework
         ''' events before custom manuals, SSG members before SSGs, and the controller row last.
         ''' After each database delete, the same items are removed from the in-memory lists. Those
         ''' loops run backwards so a removal does not shift the indexes still to be visited. Any
-        ''' exception ends the whole sequence silently, possibly after part of the rows are already
-        ''' gone.
+        ''' exception ends the whole sequence and goes to the caller, possibly after part of the
+        ''' rows are already gone.
         ''' </summary>
         Private Sub DeleteFromDB(ByRef Conn As System.Data.IDbConnection)
             Try
@@ -2562,6 +2570,7 @@ Namespace CoreFramework
                 IMMSSQLDBAccess.IMMSSQL2005DBAccess.DeleteController(Conn, Me)
 
             Catch ex As Exception
+                Throw
             End Try
 
         End Sub
@@ -2937,6 +2946,7 @@ Namespace CoreFramework
 
                 Dim eh As New UnexpectedExceptionHandler("IMMSSystem")
                 eh.HandleException(ex, True)
+                Throw
             End Try
         End Sub
 
