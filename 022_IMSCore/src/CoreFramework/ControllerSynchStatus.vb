@@ -322,13 +322,17 @@ Public Class ControllerSynchStatus
 
                 i = 0 'reset
 
+                ' The copy's Set* setters drop writes while IsPopulatingGUI is True, so clear it
+                ' first and give it the source's value after the properties are copied.
+                CType(other, ControllerSynchStatus).IsPopulatingGUI = False
+
                 ' Iterate through the properties.
                 For Each pi As PropertyInfo In Me.GetType.GetProperties
 
 
                     ' VB names default indexers Item. Reading one with GetValue(Me, Nothing) would
                     ' throw because it needs index arguments.
-                    If pi.Name <> "Item" Then
+                    If pi.Name <> "Item" AndAlso pi.Name <> "IsPopulatingGUI" Then
 
                         ' Is this property cloneable?
                         Dim ti As Type = pi.PropertyType.GetInterface("ICloneable", True)
@@ -340,11 +344,9 @@ Public Class ControllerSynchStatus
                             ' And add it to the empty instance.
                             If pi.CanWrite Then
                                 Try
-                                    ' On the copy, a Set* value only sticks if IsPopulatingGUI has
-                                    ' already been written there as False. Otherwise the copy
-                                    ' keeps the field defaults. GetProperties promises no order,
-                                    ' so whether the flags carry over depends on the order it
-                                    ' returns.
+                                    ' On the copy, IsPopulatingGUI was set to False before this
+                                    ' loop, so each Set* value sticks whatever order
+                                    ' GetProperties returns.
                                     pis(i).SetValue(other, obj.Clone, Nothing)
                                 Catch ex As Exception
                                     Dim Handler As New L337Toolkit.UnexpectedExceptionHandler("IMMSSystem")
@@ -433,6 +435,8 @@ Public Class ControllerSynchStatus
                 Handler.HandleException(ex, True)
             End Try
 
+
+            CType(other, ControllerSynchStatus).IsPopulatingGUI = Me.IsPopulatingGUI
 
             ' The new object is fully populated; return it.
             Return other
