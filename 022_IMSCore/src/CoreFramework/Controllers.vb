@@ -58,6 +58,9 @@ Public Class Controllers
                 MyBase.Remove(obj)
             End If
         Catch ex As Exception
+            If m_unexHandler Is Nothing Then
+                m_unexHandler = New L337Toolkit.UnexpectedExceptionHandler("Controllers")
+            End If
             m_unexHandler.HandleException(ex, True)
         End Try
     End Sub
@@ -108,7 +111,11 @@ Public Class Controllers
                     Remove(ctlr)
                 End If
             Next
+            Return True
         Catch ex As Exception
+            If m_unexHandler Is Nothing Then
+                m_unexHandler = New L337Toolkit.UnexpectedExceptionHandler("Controllers")
+            End If
             m_unexHandler.HandleException(ex, True)
         End Try
     End Function
