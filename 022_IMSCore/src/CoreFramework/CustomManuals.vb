@@ -35,7 +35,7 @@ Namespace CoreFramework
                 Dim Controller As ControllerBase
                 Dim bFound As Boolean
                 Dim sensor As SensorACC
-                For Each sensor In CType(Controller, ACCController).Sensors
+                For Each sensor In InnerList
                     If sensor.SensorID = sensorLocalID Then
                         bFound = True
                         Exit For
@@ -313,6 +313,7 @@ Namespace CoreFramework
                         ' swallowed.
                         Me.DataStatus = DataStatus_e.dsLoadedFromDB
                 End Select
+                Return True
             Catch ex As Exception
             End Try
         End Function
@@ -623,7 +624,7 @@ Namespace CoreFramework
                     Exit Sub
                 End If
 
-                For i = 0 To 50
+                For i = 0 To 49
                     Dim cme As New CustomManualEvent()
                     ' The parent is set before Runtime. Outside of loading, the Runtime setter
                     ' marks the event dirty, and the dirty path reaches
@@ -774,6 +775,7 @@ Namespace CoreFramework
                         ' delete, _DataStatus keeps its value here. Exceptions are swallowed.
                         Me.DataStatus = DataStatus_e.dsLoadedFromDB
                 End Select
+                Return True
             Catch ex As Exception
             End Try
         End Function
