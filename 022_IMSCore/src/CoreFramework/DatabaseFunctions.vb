@@ -150,6 +150,7 @@ Public Module DatabaseFunctions
                         'Set directory
                         settingsObj.ActiveDatabasePath = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbName & ".mdf"
                         settingsObj.ActiveDatabaseName = dbName
+                        priam.DatabasePath = settingsObj.ActiveDatabasePath
                         Return True
                     Case SQLMOTools.SMODeclarations.DBExistsEnum.DataFileExist
                         Dim sMDFFile As String = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & dbName & ".mdf"
@@ -244,11 +245,11 @@ Public Module DatabaseFunctions
                                     priam.SyncInterval = SyncInterval_e.daily
                                     priam.SyncStartTime = "12:00 AM"
                                     priam.SpecialistAccount = ""
-                                    priam.SpecialistAddress = "'"
+                                    priam.SpecialistAddress = ""
                                     priam.SpecialistEMail = ""
                                     priam.SpecialistFax = ""
                                     priam.SpecialistName = ""
-                                    priam.SpecialistPhone = "'"
+                                    priam.SpecialistPhone = ""
                                     priam.AlarmSyncInterval = AlarmSyncInterval_e.UseAutoSync
                                     priam.LastCommReport = Nothing
                                     priam.MixedCommCommReports = New CommTransmissionReports
