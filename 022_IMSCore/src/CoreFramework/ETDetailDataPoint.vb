@@ -161,6 +161,7 @@ Namespace CoreFramework
             Case DataStatus_e.NewData
                 ' CType throws InvalidCastException if Conn is not a SqlConnection.
                 IMMSSQLDBAccess.IMMSSQL2005DBAccess.AddETDataPoint(CType(Conn, System.Data.SqlClient.SqlConnection), Me)
+                Return True
         End Select
     End Function
 
