@@ -8,9 +8,16 @@ Namespace CoreFramework
 Public Class ETEnumStringConversion
     ''' <summary>
     ''' NonSerialized keeps this handler out of the serialized form. Deserialization does not rerun
-    ''' field initializers, so on a deserialized instance this field is Nothing.
+    ''' field initializers, so RestoreHandler recreates it on a deserialized instance.
     ''' </summary>
     <NonSerialized()> Private mUEH As New L337Toolkit.UnexpectedExceptionHandler("ETEnumStringConversion")
+
+    <System.Runtime.Serialization.OnDeserialized()> _
+    Private Sub RestoreHandler(ByVal context As System.Runtime.Serialization.StreamingContext)
+        If mUEH Is Nothing Then
+            mUEH = New L337Toolkit.UnexpectedExceptionHandler("ETEnumStringConversion")
+        End If
+    End Sub
 
     Public Sub New()
 
