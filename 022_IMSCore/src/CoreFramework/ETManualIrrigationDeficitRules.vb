@@ -244,11 +244,15 @@ Namespace CoreFramework
             End If
         End Sub
 
+        Private Shared ReadOnly s_Rand As System.Random = New Random
+
         Public Sub New()
             Try
-                Dim rand As System.Random = New Random
+                Dim rand As System.Random = s_Rand
                 ' Random.Next excludes its upper bound, so ID falls in 2000 through 99999.
-                ID = rand.Next(2000, 100000)
+                SyncLock rand
+                    ID = rand.Next(2000, 100000)
+                End SyncLock
             Catch ex As Exception
 
             End Try
