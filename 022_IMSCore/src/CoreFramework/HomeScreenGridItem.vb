@@ -75,7 +75,7 @@ End Class
 ''' Collection(Of T) gives access by index and allows duplicate items and Nothing items.
 ''' </summary>
 Public Class HomeScreenGridItems
-    Inherits Collection(Of HomeScreenDisplayedItem)
+    Inherits Collection(Of HomeScreenGridItem)
 
 End Class
 End Namespace
