@@ -628,6 +628,7 @@ Public MustInherit Class SiteBase
                     Me.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.eNeutral
 
             End Select
+            Return True
         Catch ex As Exception
             m_UnexpectedErrorHandler.HandleException(ex, True)
         End Try
