@@ -155,11 +155,11 @@ Namespace CoreFramework
                                 dtNextStartTime = Me.StartTime
                                 dtNextEndTime = Me.EndTime.Date.AddDays(1)
                             Case RepeatType_rt.Daily
-                                ' Each piece is moved forward by the whole days elapsed from its
-                                ' own anchor to pointOfViewDate.
+                                ' Both pieces are moved forward by the same whole days, from
+                                ' EndTime's midnight to pointOfViewDate.
                                 dtLastStartTime = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.EndTime.Date, pointOfViewDate), Me.EndTime.Date)
-                                dtLastEndTime = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.EndTime, pointOfViewDate), Me.EndTime)
-                                dtNextStartTime = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.StartTime, pointOfViewDate), Me.StartTime)
+                                dtLastEndTime = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.EndTime.Date, pointOfViewDate), Me.EndTime)
+                                dtNextStartTime = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.EndTime.Date, pointOfViewDate), Me.StartTime)
                                 dtNextEndTime = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.EndTime.Date, pointOfViewDate), Me.EndTime.Date.AddDays(1))
                             Case RepeatType_rt.Weekly
                                 Dim lngDaysAhead As Long = DateDiff("d", Me.StartTime, pointOfViewDate)
@@ -170,12 +170,12 @@ Namespace CoreFramework
                                 dtLastStartTime = CDate(Me.EndTime.Date).AddDays(lngDaysAhead)
                                 dtLastEndTime = CDate(Me.EndTime).AddDays(lngDaysAhead)
                                 dtNextStartTime = CDate(Me.StartTime).AddDays(lngDaysAhead)
-                                dtNextEndTime = CDate(Me.EndTime.Date).AddDays(lngDaysAhead)
+                                dtNextEndTime = CDate(Me.EndTime.Date).AddDays(lngDaysAhead + 1)
                                 If pointOfViewDate > dtNextEndTime Then
                                     dtLastStartTime = CDate(Me.EndTime.Date).AddDays(lngDaysAhead + 7)
                                     dtLastEndTime = CDate(Me.EndTime).AddDays(lngDaysAhead + 7)
                                     dtNextStartTime = CDate(Me.StartTime).AddDays(lngDaysAhead + 7)
-                                    dtNextEndTime = CDate(Me.EndTime.Date).AddDays(lngDaysAhead + 7)
+                                    dtNextEndTime = CDate(Me.EndTime.Date).AddDays(lngDaysAhead + 8)
                                 End If
                             Case RepeatType_rt.Monthly
                                 Dim lngmonthDiff As Long
@@ -183,12 +183,12 @@ Namespace CoreFramework
                                 dtLastStartTime = CDate(Me.EndTime.Date).AddMonths(lngmonthDiff)
                                 dtLastEndTime = CDate(Me.EndTime).AddMonths(lngmonthDiff)
                                 dtNextStartTime = CDate(Me.StartTime).AddMonths(lngmonthDiff)
-                                dtNextEndTime = CDate(Me.EndTime.Date).AddMonths(lngmonthDiff)
+                                dtNextEndTime = CDate(Me.EndTime.Date).AddMonths(lngmonthDiff).AddDays(1)
                                 If pointOfViewDate > dtNextEndTime Then
                                     dtLastStartTime = CDate(Me.EndTime.Date).AddMonths(lngmonthDiff + 1)
                                     dtLastEndTime = CDate(Me.EndTime).AddMonths(lngmonthDiff + 1)
                                     dtNextStartTime = CDate(Me.StartTime).AddMonths(lngmonthDiff + 1)
-                                    dtNextEndTime = CDate(Me.EndTime.Date).AddMonths(lngmonthDiff + 1)
+                                    dtNextEndTime = CDate(Me.EndTime.Date).AddMonths(lngmonthDiff + 1).AddDays(1)
                                 End If
                             Case RepeatType_rt.Anually
                                 Dim lngyearDiff As Long
@@ -196,12 +196,12 @@ Namespace CoreFramework
                                 dtLastStartTime = CDate(Me.EndTime.Date).AddYears(lngyearDiff)
                                 dtLastEndTime = CDate(Me.EndTime).AddYears(lngyearDiff)
                                 dtNextStartTime = CDate(Me.StartTime).AddYears(lngyearDiff)
-                                dtNextEndTime = CDate(Me.EndTime.Date).AddYears(lngyearDiff)
+                                dtNextEndTime = CDate(Me.EndTime.Date).AddYears(lngyearDiff).AddDays(1)
                                 If pointOfViewDate > dtNextEndTime Then
                                     dtLastStartTime = CDate(Me.EndTime.Date).AddYears(lngyearDiff + 1)
                                     dtLastEndTime = CDate(Me.EndTime).AddYears(lngyearDiff + 1)
                                     dtNextStartTime = CDate(Me.StartTime).AddYears(lngyearDiff + 1)
-                                    dtNextEndTime = CDate(Me.EndTime.Date).AddYears(lngyearDiff + 1)
+                                    dtNextEndTime = CDate(Me.EndTime.Date).AddYears(lngyearDiff + 1).AddDays(1)
                                 End If
                         End Select
                     Else
@@ -273,7 +273,7 @@ Namespace CoreFramework
                         dtE = Me.EndTime
                     Case RepeatType_rt.Daily
                         dtS = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.StartTime, pointOfViewDate), Me.StartTime)
-                        dtE = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.EndTime, pointOfViewDate), Me.EndTime)
+                        dtE = DateAdd(DateInterval.Day, DateDiff(DateInterval.Day, Me.StartTime, pointOfViewDate), Me.EndTime)
                     Case RepeatType_rt.Weekly
                         NextWeekTimes(dtS, dtE, pointOfViewDate)
                     Case RepeatType_rt.Monthly
@@ -606,10 +606,10 @@ Namespace CoreFramework
                         End If
                 End Select
             Catch ex As Exception
-
+                Return False
             End Try
-            ' Nothing as a Boolean is False, so every path returns False.
-            Return Nothing
+            ' A failed write returns False from the handler above; reaching here means no error.
+            Return True
         End Function
 
 
