@@ -115,6 +115,7 @@ Public Class NonWaterWindows
                     InnerList.Remove(nw)
                 End If
             Next
+            Return True
 
         Catch ex As Exception
 
