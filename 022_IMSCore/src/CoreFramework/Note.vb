@@ -143,7 +143,7 @@ Namespace CoreFramework
         ''' <summary>
         ''' Chooses insert, delete or update from DataStatus. New notes need Conn to be a
         ''' SqlClient.SqlConnection; any other connection type fails the cast, and the Catch ends
-        ''' the write silently.
+        ''' the write and returns False.
         ''' </summary>
         Public Function WriteToDB(ByRef Conn As System.Data.IDbConnection) As Boolean Implements IDataObject.WriteToDB
             Try
@@ -155,8 +155,9 @@ Namespace CoreFramework
                     Case DataStatus_e.Modified
                         Call IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifyNote(Conn, Me)
                 End Select
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         End Function
         Public Sub New()
