@@ -424,9 +424,10 @@ Namespace CoreFramework
 
 
             End Select
+            Return True
 
         Catch ex As Exception
-
+            Return False
         End Try
     End Function
 
