@@ -148,8 +148,10 @@ Namespace CoreFramework
                 End If
             Next
 
+            Return True
         Catch ex As Exception
-
+            m_errorHandler.HandleException(ex, True)
+            Return False
         End Try
 
     End Function
