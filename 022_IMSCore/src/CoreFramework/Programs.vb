@@ -175,8 +175,10 @@ Public Class Programs
                     InnerList.Remove(prog)
                 End If
             Next
+            Return True
 
         Catch ex As Exception
+            Return False
         End Try
     End Function
 #End Region
