@@ -458,7 +458,7 @@ Namespace CoreFramework
             If TypeOf Me.Program Is ACCProgram Then
                 Return CType(Me.Program, ACCProgram).StationDelay
             Else
-                Return CType(Me.Program, BController).ValveDelay
+                Return CType(CType(Me.Program, BProgram).Controller, BController).ValveDelay
             End If
         Catch ex As Exception
         End Try
@@ -697,9 +697,10 @@ Namespace CoreFramework
 
 
             End Select
+            Return True
 
         Catch ex As Exception
-
+            Return False
         End Try
     End Function
 
