@@ -459,7 +459,7 @@ Namespace CoreFramework
         Try
             ' Original is written with AddSSG and Modified with ModifySSG. Deleted first deletes
             ' and detaches each member, then deletes the group. Any other status writes nothing,
-            ' and errors are swallowed here.
+            ' and an error returns False.
             Select Case Me.mds
                 Case ControllerEmulation.SharedLib.DataStatus_e.Original
                     IMSCore.IMMSSQLDBAccess.IMMSSQL2005DBAccess.AddSSG(CType(Conn, System.Data.SqlClient.SqlConnection), CType(Me, SSG), False)
@@ -477,7 +477,9 @@ Namespace CoreFramework
                 Case ControllerEmulation.SharedLib.DataStatus_e.Modified
                     IMSCore.IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifySSG(Conn, CType(Me, SSG))
             End Select
+            Return True
         Catch ex As Exception
+            Return False
         End Try
     End Function
 
@@ -791,6 +793,11 @@ Namespace CoreFramework
 
             ' Create a new instance of our object
             thisObj = System.Activator.CreateInstance(Me.GetType)
+
+            ' The member list is not public, so its stations are copied by reference here
+            For Each member As Object In Me.InnerList
+                CType(thisObj, SSG).InnerList.Add(member)
+            Next
 
             ' Get all our metadata (Fields)
             i = 0
