@@ -319,13 +319,13 @@ Namespace CoreFramework
                 iDiff = DateDiff("d", dtInputDate, dtCurrentDate)
                 If iDiff > 0 Then
                     'get number of intervals
-                    If m_iIntervalLength <> 0 Then
+                    If IntervalLength <> 0 Then
                         ' Rounds the elapsed days up to whole intervals, since -Int(-x) is a
                         ' ceiling. A first date 10 days ago with interval 3 gives 10/3 = 3.33, so
                         ' 4 intervals.
-                        iDiff = -Int(-(iDiff / m_iIntervalLength))
+                        iDiff = -Int(-(iDiff / IntervalLength))
                         'get that xdate
-                        iDiff = DateDiff("d", dtCurrentDate, DateAdd("d", iDiff * m_iIntervalLength, dtInputDate))
+                        iDiff = DateDiff("d", dtCurrentDate, DateAdd("d", iDiff * IntervalLength, dtInputDate))
                     Else
                         iDiff = 0
                     End If
