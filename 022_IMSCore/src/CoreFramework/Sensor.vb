@@ -217,8 +217,12 @@ Namespace CoreFramework
 
                     End Select
                 End If
+                Return True
             Catch ex As Exception
 
+                Dim ueh As New UnexpectedExceptionHandler("IMMSSystem")
+                ueh.HandleException(ex, True)
+                Return False
             End Try
         End Function
 
