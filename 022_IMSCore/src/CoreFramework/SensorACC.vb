@@ -161,6 +161,7 @@ Namespace CoreFramework
         ''' </summary>
         Public Sub New(ByVal ctlr As ACCController, Optional ByRef nextID As Integer = -1, Optional ByRef nextSRSID As Integer = -1)
             MyBase.New()
+            mController = ctlr
 
             ' Replaces the empty collection from the field initialiser with one tied to this
             ' controller and sensor.
