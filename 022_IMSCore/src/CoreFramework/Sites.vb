@@ -158,7 +158,7 @@ Public Class Sites
                     End If
                 Next
             End Using
-
+            Return True
         Catch ex As Exception
             eh.HandleException(ex, True)
         End Try
