@@ -755,8 +755,8 @@ Namespace CoreFramework
 
         ''' <summary>
         ''' The action depends on _DataStatus; any status other than these three writes nothing.
-        ''' This method does not reset _DataStatus, and errors from the database calls are
-        ''' swallowed.
+        ''' This method does not reset _DataStatus, and an error from the database calls makes it
+        ''' return False.
         ''' </summary>
         Public Function WriteToDB(ByRef Conn As IDbConnection) As Boolean Implements SharedLib.IDataObject.WriteToDB
             Try
@@ -770,9 +770,10 @@ Namespace CoreFramework
                         IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifyStation(Conn, Me)
 
                 End Select
+                Return True
 
             Catch ex As Exception
-
+                Return False
             End Try
         End Function
 
