@@ -326,7 +326,7 @@ Public Class frmSkipDays
                             Me.gridPrograms.DataSource = Me.m_dv
                         End If
                     Else
-                        Me.m_dv = New DataView()
+                        Me.m_dv = New DataView(m_ProgramsTable)
                         If Me.m_ShowUnassignedPrograms Then
                             Dim PhraseCtlr1 As String = "ManagementGroupID = -1"
                             Me.m_dv.RowFilter = PhraseCtlr1
