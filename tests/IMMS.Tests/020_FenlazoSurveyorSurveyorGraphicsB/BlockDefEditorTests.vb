@@ -38,6 +38,26 @@ Public Class BlockDefEditorTests
         Assert.Same(def, placed.BlockDef)
     End Sub
 
+    ' A name typed into the editor's name box renames the definition and its library key together.
+    <Fact>
+    Public Sub RenamingTheBlockInTheEditorRekeysTheLibrary()
+        Dim db As New SMDB
+        Dim def As New SMBasicBlockDefinition("Gate valve", db.GetBlockCategory("Valves"))
+        def.Primitives.Add(New SMShapeGraphic(New PointF() {New PointF(0, 0), New PointF(10, 0), New PointF(10, 10)}))
+        db.BlockLibrary.Blocks.Add(def)
+        Dim placed As SMBlockReference = db.InsertBlock("Gate valve", New PointF(100, 100), 10, 10)
+
+        Using editor As New frmBlockDefEditor(New SMSite(db, ""), Nothing)
+            editor.InitForSingleBlockRef(placed)
+            editor.Show()
+            editor.Controls.Find("txtBlockName", True)(0).Text = "Globe valve"
+            editor.ValidateChildren()
+        End Using
+
+        Assert.Equal("Globe valve", def.BlockName)
+        Assert.Same(def, db.BlockLibrary.Blocks("Globe valve"))
+        Assert.False(db.BlockLibrary.Blocks.Contains("Gate valve"))
+    End Sub
 
     ' The block editor opens on a new map's block, its drawing toolbars built without a logged exception.
     <Fact>
