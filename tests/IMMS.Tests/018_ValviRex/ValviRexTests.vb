@@ -34,6 +34,17 @@ Public Class ValviRexTests
     End Sub
 
     <Fact>
+    Public Sub IccWaterdayWordsHoldTheMaskAndABadStartRaises()
+        Dim w() As Integer = Nothing
+        ' Program 1 at 16 + 512: Monday, Wednesday and Friday (&H2A) in four nibbles, then interval 3, day 1.
+        RomGen.ICC_ROMMap(w, RomGen.EnumControllerCommand.eProgramWaterday, 1,
+            RomGen.EnumProgramWaterday.eWDMonday Or RomGen.EnumProgramWaterday.eWDWednesday Or RomGen.EnumProgramWaterday.eWDFriday, 3, 1, 0)
+        Assert.Equal(New Integer() {528 * 16 + &HA, 529 * 16 + 2, 530 * 16, 531 * 16, 532 * 16 + 3, 533 * 16, 534 * 16 + 1, 535 * 16}, w)
+        ' A start that is no time gives no words to send.
+        Assert.ThrowsAny(Of Exception)(Sub() RomGen.ICC_ROMMap(w, RomGen.EnumControllerCommand.eProgramStartTime, 1, 1, "noon"))
+    End Sub
+
+    <Fact>
     Public Sub RepairCommandIsFramedForTheHub()
         Dim hub As New clsHub With {.RFidentity = 44134}
         hub.AssignIF(3, 5)
