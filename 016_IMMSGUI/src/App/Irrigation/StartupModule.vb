@@ -40,7 +40,7 @@ Namespace Global.App.Irrigation
 Friend Module StartupModule
 
     'API call to retrieve the current number of milliseconds elapsed since the system was started.
-    Declare Ansi Function TimeGetTime Lib "winmm.dll" Alias "timeGetTime" () As Long
+    Declare Ansi Function TimeGetTime Lib "winmm.dll" Alias "timeGetTime" () As UInteger
     Public Declare Function OpenIcon Lib "user32.dll" Alias "OpenIcon" (ByVal hWnd As Long) As Long
     Public Declare Function SetForegroundWindow Lib "user32.dll" Alias "SetForegroundWindow" (ByVal hWnd As Long) As Long
 
