@@ -152,7 +152,7 @@ Partial Public Class ctlACCFlowSummaryReport
                             flowRate = 3.785
                             flowUnit = "Liters"
                         Case ControllerEmulation.FlowUnit_e.CubicMeters
-                            flowRate = 0.22712470704
+                            flowRate = 0.003785411784
                             flowUnit = "Cubic Meters"
                     End Select
 
@@ -160,10 +160,10 @@ Partial Public Class ctlACCFlowSummaryReport
                     ' the SQL text. A culture that uses a comma would turn sum(TotalFlow * 3.785)
                     ' into sum(TotalFlow * 3,785), which is a syntax error.
                     Dim culture As System.Globalization.CultureInfo = New System.Globalization.CultureInfo("en-US")
-                    ' Only three decimals reach the SQL, so the M3 factor becomes 0.227 in the
-                    ' query while flowRate keeps full precision for SetupForACCFlowSummary. A
-                    ' TotalFlow of 1000 charts as 227, not 227.12.
-                    Dim flowString As String = String.Format(culture, "{0:0.000}", flowRate)
+                    ' TotalFlow is in gallons, so the M3 factor is the size of one gallon in cubic
+                    ' metres. Six decimals reach the SQL: it becomes 0.003785, so a TotalFlow of
+                    ' 1000 charts as 3.785.
+                    Dim flowString As String = String.Format(culture, "{0:0.000000}", flowRate)
 
                     ' Grouping by commdate gives one row per date with data, so days without rows
                     ' are absent rather than zero. IDs and dates go in as parameters; only the
