@@ -42,4 +42,30 @@ Public Class FlowRangeTests
             Assert.Equal({100.0, 200.0, 300.0}, rows.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("Flow"))).ToArray())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RangeInCubicMetresShowsTheGallonTotalsAsCubicMetres()
+        Dim first As Date = Today.AddDays(-5)
+        Using cn = _j.Use(_j.DbName)
+            cn.Open()
+            Dim cmd As New SqlClient.SqlCommand("Insert into ACCFlowTotals (ControllerID,TotalFlow,CommDate,ReportType,IsComplete) VALUES   (92, 1000, @CommDate,0,1) ", cn)
+            cmd.Parameters.AddWithValue("@CommDate", Format(first, GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetSortableDateTimeFormatString()))
+            cmd.ExecuteNonQuery()
+        End Using
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.CubicMeters, .SystemName = "Sys", .SystemSites = New Sites}
+        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .SiteName = "North"}
+        sys.SystemSites.Add(site)
+        site.SiteControllers.Add(New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations,
+            .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = 92, .ControllerName = "C92"})
+
+        Using report As New RenvaVio.ctlACCFlowSummaryReport
+            report.SystemObject = sys
+            CType(report.Controls.Find("optReportRange", True)(0), RadioButton).PerformClick()
+            CType(report.Controls.Find("dtpEnd", True)(0), DateTimePicker).Value = first
+            CType(report.Controls.Find("dtpStart", True)(0), DateTimePicker).Value = first
+            ' 1000 gallons are 3.785 cubic metres
+            Dim rows As DataTable = CType(report.gridACCFlowTotals.DataSource, DataTable)
+            Assert.Equal(3.785, CDbl(rows.Rows(0)("Flow")), 3)
+        End Using
+    End Sub
 End Class

@@ -252,6 +252,33 @@ Public Class ScreenTests
         Assert.Equal({"TotalFlow", "DateValue"}, dt.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub AnalysisHistoryInCubicMetresIsTheVolumeOfEachRun()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.CubicMeters, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = 1, .StationID = 7, .Name = "S1"})
+        ' history rows as a past day's read gives them (LocalID holds the controller's ID)
+        Dim dt As New DataTable
+        For Each c As String In New String() {"HistID", "LocalID", "ProgramLocalID", "StationID", "Duration", "WaterFlowSetting", "SSGID"}
+            dt.Columns.Add(c, GetType(Integer))
+        Next
+        dt.Columns.Add("WaterFlow", GetType(Single))
+        dt.Columns.Add("StartTime", GetType(Date))
+        dt.Columns.Add("EventDate", GetType(Date))
+        For Each c As String In New String() {"SiteName", "ControllerName", "StationName", "ProgramName", "SafeName"}
+            dt.Columns.Add(c, GetType(String))
+        Next
+        Dim accumulate As Reflection.MethodInfo = GetType(RenvaVio.AnalysisChartDataSource).GetMethod("AccumulateTotalFlow", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        ' half an hour at 10 gpm on the ACC station: 300 gallons; an hour at 2 m3/h of a controller
+        ' no longer in the system: 2 m3
+        For Each run As Object() In New Object()() {New Object() {1, 1800, 10.0F, 1.1F}, New Object() {99, 3600, 2.0F, 2.0F}}
+            Dim row As DataRow = dt.Rows.Add(1, run(0), 1, 7, run(1), 0, -1, run(2), Today.AddDays(-1).AddHours(6), Today.AddDays(-1), "North", "C", "S1", "A", "A")
+            Dim args As Object() = {row, New IMSCore.AnalysisManager(sys), 0.0F, 0}
+            accumulate.Invoke(New RenvaVio.AnalysisChartDataSource, args)
+            Assert.Equal(CSng(run(3)), CSng(args(2)))
+        Next
+    End Sub
+
     ' The tool bars the toolbar stand-in draws inside a control.
     Private Shared Function Bars(ByVal c As Control) As IEnumerable(Of ToolStrip)
         Return c.Controls.OfType(Of ToolStrip).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Bars(x)))
