@@ -57,6 +57,20 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub HeaderMovedFromAnACCToAnICCKeepsTheICCsSeasonAdjust()
+        Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
+        Dim acc As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations, .ProgramsList = New Programs}
+        acc.SeasonAdjust = 5
+        Dim icc As BController = Conventional(site, ControllerType_e.ICC, 2)
+        icc.SeasonAdjust = 100
+        Using header As New RenvaVio.ctlProgramHeader
+            header.Controller = acc
+            header.Controller = icc
+            Assert.Equal(100, icc.SeasonAdjust)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MovingAControllerOntoASitesPlaceholderKeepsTheControllersAlreadyThere()
         Dim sys As New IMMSSystem With {.SystemSites = New Sites}
         Dim moving As BController = Conventional(ConventionalSite(sys, "North"), ControllerType_e.ICC, 1)

@@ -339,4 +339,20 @@ Public Class ScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StationSettingsOfAControllerWithNoGroupsShowsItsStations()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        For i As Integer = 1 To 3
+            ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i})
+        Next
+        Using host As New Form, screen As New RenvaVio.ctlStationSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            Assert.Equal("3", Find(Of TextBox)(screen, "txtStationCount").Text)
+        End Using
+    End Sub
+
 End Class
