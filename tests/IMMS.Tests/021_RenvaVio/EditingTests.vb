@@ -17,14 +17,16 @@ Public Class EditingTests
         Return ctlr
     End Function
 
-    ' The controller moved to that site in the change-site dialog: the site picked, then OK.
-    Private Shared Sub MoveToSite(ByVal moving As BController, ByVal site As SiteBase)
+    ' The controller moved to that site in the change-site dialog: the sites picked in turn, then OK.
+    Private Shared Sub MoveToSite(ByVal moving As BController, ByVal ParamArray picked As SiteBase())
         Using dlg As New RenvaVio.frmChangeControllerParentSite With {.Controller = moving}
             dlg.Populate()
             Dim sites As ComboBox = CType(dlg.Controls.Find("cboSites", True)(0), ComboBox)
-            sites.SelectedItem = site
             Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-            dlg.GetType().GetMethod("ParentSite_SelectedIndexChanged", flags).Invoke(dlg, New Object() {sites, EventArgs.Empty})
+            For Each site As SiteBase In picked
+                sites.SelectedItem = site
+                dlg.GetType().GetMethod("ParentSite_SelectedIndexChanged", flags).Invoke(dlg, New Object() {sites, EventArgs.Empty})
+            Next
             dlg.GetType().GetMethod("Ok_Click", flags).Invoke(dlg, New Object() {Nothing, EventArgs.Empty})
         End Using
     End Sub
@@ -100,6 +102,28 @@ Public Class EditingTests
         Assert.Equal(1, placeholder.LocalID)
         Assert.Equal(ControllerEmulation.SharedLib.DataStatus_e.Added, placeholder.DataStatus)
         Assert.Equal(3, placeholder.Sensors.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PickingAnotherSiteThenItsOwnAgainLeavesTheControllerWhereItWas()
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+        Dim north As SiteConventional = ConventionalSite(sys, "North")
+        Dim moving As BController = Conventional(north, ControllerType_e.ICC, 2)
+        Dim south As SiteConventional = ConventionalSite(sys, "South")
+        ' answers any warning the dialog puts up, as the user would
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
+                                   f.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
+        MoveToSite(moving, south, north)
+        t.Stop()
+
+        Assert.Same(north, moving.Site)
+        Assert.Contains(moving, north.SiteControllers.Cast(Of ControllerBase)())
+        Assert.DoesNotContain(moving, south.SiteControllers.Cast(Of ControllerBase)())
     End Sub
 
 End Class
