@@ -355,4 +355,20 @@ Public Class ScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub WaterDayScheduleNamesTheWeekdayOfADateWhereWeeksStartOnMonday()
+        Dim before As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using frm As New RenvaVio.frmWaterdaySchedule
+                ' 7 January 2024 is a Sunday
+                Dim name As Object = frm.GetType().GetMethod("GetWeekdayFromDate", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                    .Invoke(frm, New Object() {New Date(2024, 1, 7).ToShortDateString()})
+                Assert.Equal(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetDayName(DayOfWeek.Sunday), name)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = before
+        End Try
+    End Sub
+
 End Class
