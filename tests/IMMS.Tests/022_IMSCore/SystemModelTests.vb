@@ -85,4 +85,33 @@ Public Class SystemModelTests
         Assert.Equal(WaterFlowSetting_e.M3PH, sta.WaterFlowSetting)
         Assert.Equal(2.271, sta.WaterFlow, 3)
     End Sub
+
+    <Fact>
+    Public Sub AStationAddedLaterHasItsRuntimeEditsSentInEveryProgram()
+        Dim sys As New IMMSSystem
+        Dim ctlr As BController = BuildController(sys, ControllerType_e.ICC_Controller, 1)
+        Dim sta As New Station With {.Controller = ctlr, .LocalID = 2, .StationID = sys(TableType.Stations_tt_e)}
+        ctlr.StationList.Add(sta)
+        ControllerBase.AddStationRuntimes(sys, ctlr, sta)
+
+        For Each p As ProgramBase In ctlr.ProgramsList
+            p.SendRuntimes = False
+            p.Runtimes(1).Duration = 10
+            Assert.True(p.SendRuntimes)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MissingCustomManualsAreAddedUpToFourNumberedOneToFour()
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers}
+        sys.SystemSites.Add(site)
+        Dim ctlr As New ACCController With {.Site = site}
+        ctlr.CustomManualList.Add(New CustomManual With {.Controller = ctlr, .LocalID = 1})
+        ctlr.CustomManualList.Add(New CustomManual With {.Controller = ctlr, .LocalID = 3})
+
+        ctlr.AddMissingCustomManuals()
+
+        Assert.Equal({1, 2, 3, 4}, ctlr.CustomManualList.Cast(Of CustomManual).Select(Function(cm) cm.LocalID).ToArray())
+    End Sub
 End Class
