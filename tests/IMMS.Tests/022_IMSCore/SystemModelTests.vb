@@ -114,4 +114,20 @@ Public Class SystemModelTests
 
         Assert.Equal({1, 2, 3, 4}, ctlr.CustomManualList.Cast(Of CustomManual).Select(Function(cm) cm.LocalID).ToArray())
     End Sub
+
+    ' A repeating non-water window is active on a later day at a time inside its hours, and not
+    ' outside them; a window whose start is later than its end runs over midnight.
+    <Fact>
+    Public Sub RepeatingNonWaterWindowIsActiveOnLaterDaysInsideItsHours()
+        Dim d As Date = #3/4/2024#
+        Dim daily As New NonWaterWindow With {.DeviceRef = New IMMSSystem, .StartTime = d.AddHours(8), .EndTime = d.AddHours(10), .RepeatType = NonWaterWindow.RepeatType_rt.Daily}
+        Assert.True(daily.IsActiveAtTime(d.AddDays(5).AddHours(9), d.AddDays(5).AddHours(9)))
+
+        Dim weekly As New NonWaterWindow With {.DeviceRef = New IMMSSystem, .StartTime = d.AddHours(22), .EndTime = d.AddHours(6), .RepeatType = NonWaterWindow.RepeatType_rt.Weekly}
+        Assert.True(weekly.IsActiveAtTime(d.AddDays(7).AddHours(23), d.AddDays(7).AddHours(23)))
+
+        Dim overnight As New NonWaterWindow With {.DeviceRef = New IMMSSystem, .StartTime = d.AddHours(22), .EndTime = d.AddHours(6), .RepeatType = NonWaterWindow.RepeatType_rt.Daily}
+        Assert.True(overnight.IsActiveAtTime(d.AddDays(5).AddHours(3), d.AddDays(5).AddHours(3)))
+        Assert.False(overnight.IsActiveAtTime(d.AddDays(5).AddHours(12), d.AddDays(5).AddHours(12)))
+    End Sub
 End Class
