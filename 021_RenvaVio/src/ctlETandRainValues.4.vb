@@ -209,14 +209,20 @@ Partial Public Class ctlETandRainValues
 
     Private Sub udMaxRate_ValueChanged(ByVal m As Object, ByVal n As System.EventArgs) Handles udMaxRate.ValueChanged
         Try
-            If Me.applyingValues = True Then Exit Sub
+            ' Populate fills the editors with _firstLoad set; nothing is written back then.
+            If Me.applyingValues = True OrElse _firstLoad Then Exit Sub
             ' The comparison is strict, so equal minimum and maximum values are allowed. Example:
             ' min 2 and max entered as 1 shows the message, resets max to 2, and stores 2.
             If (udMaxRate.Value < udMinRate.Value) Then
                 MessageBox.Show(I18n.GetString("CTLE_MAXETRA_1431"), I18n.GetString("CTLE_MINMAXE_1432"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                 udMaxRate.Value = udMinRate.Value
             End If
-            _controller.ETRateMax = Convert.ToDouble(udMaxRate.Value)
+            ' Metric entries go back to inches, matching the divisor used by Populate.
+            If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
+                _controller.ETRateMax = Convert.ToDouble(udMaxRate.Value)
+            Else
+                _controller.ETRateMax = IMSCore.CoreFramework.ControllerBase.MillimetersToInches(Convert.ToDouble(udMaxRate.Value))
+            End If
         Catch exc As Exception
             uEH.HandleException(exc, True)
         End Try
@@ -224,14 +230,20 @@ Partial Public Class ctlETandRainValues
 
     Private Sub udMinRate_ValueChanged(ByVal m As Object, ByVal n As System.EventArgs) Handles udMinRate.ValueChanged
         Try
-            If Me.applyingValues = True Then Exit Sub
+            ' Populate fills the editors with _firstLoad set; nothing is written back then.
+            If Me.applyingValues = True OrElse _firstLoad Then Exit Sub
             ' Mirror of the max check. Example: max 5 and min entered as 6 shows the message,
             ' resets min to 5, and stores 5.
             If (udMinRate.Value > udMaxRate.Value) Then
                 MessageBox.Show(I18n.GetString("CTLE_MINETRA_1433"), I18n.GetString("CTLE_MINMAXE_1432"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                 udMinRate.Value = udMaxRate.Value
             End If
-            _controller.ETRateMin = Convert.ToDouble(udMinRate.Value)
+            ' Metric entries go back to inches, matching the divisor used by Populate.
+            If _controller.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
+                _controller.ETRateMin = Convert.ToDouble(udMinRate.Value)
+            Else
+                _controller.ETRateMin = IMSCore.CoreFramework.ControllerBase.MillimetersToInches(Convert.ToDouble(udMinRate.Value))
+            End If
         Catch exc As Exception
             uEH.HandleException(exc, True)
         End Try
