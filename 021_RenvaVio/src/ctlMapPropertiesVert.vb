@@ -175,8 +175,8 @@ Public Class ctlMapPropertiesVert
                 e.Cancel = True
                 Exit Sub
             End If
-            'Check for name uniqueness
-            If MapNameExists(TextBox1.Text) Then
+            'Check for name uniqueness; the map's own file, named in another case, does not count
+            If MapNameExists(TextBox1.Text) AndAlso (Me._mapref Is Nothing OrElse String.Compare(System.IO.Path.GetFileNameWithoutExtension(Me._mapref.MapURI), TextBox1.Text, True) <> 0) Then
                 MessageBox.Show("Map name already exists. Please enter a new name.", "New Map Name", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 e.Cancel = True
                 Exit Sub
