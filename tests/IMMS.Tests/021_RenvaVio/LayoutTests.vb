@@ -74,14 +74,19 @@ Public Class LayoutTests
         End Using
     End Sub
 
-    ' The map's toolbars dialog shows the Graphic Properties box: inside the docked map, at its right edge.
+    ' In edit mode the map's toolbars dialog shows the Graphic Properties box: inside the docked map,
+    ' at its right edge. In view mode, where a new map starts, it stays hidden.
     <Fact>
     Public Sub MapGraphicPropertiesShowAtTheMapsRightEdge()
         Dim map As New RenvaVio.ctlMapContainer With {.SystemReference = New IMMSSystem With {.SystemSites = New Sites}}
         Using Host(map)
             Dim entry As New Fenlazo.Surveyor.SurveyorGraphics.Tools.SMToolbarEntry("Graphic Properties", True, Fenlazo.Surveyor.SurveyorGraphics.Tools.SMDeclarations.eToolbarTypes.Prop)
-            GetType(RenvaVio.ctlMapContainer).GetMethod("ToolbarEntrySelection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(map, New Object() {entry})
+            Dim apply As Reflection.MethodInfo = GetType(RenvaVio.ctlMapContainer).GetMethod("ToolbarEntrySelection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            apply.Invoke(map, New Object() {entry})
             Dim box As Control = Find(Of Control)(map, "ultraEGB_Properties")
+            Assert.False(box.Visible)
+            Fenlazo.Surveyor.SurveyorGraphics.GraphicObjects.MapEditModeMGR.PublishGlobalMapEditMode(Me, Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapHostApplicationMode.EditMode)
+            apply.Invoke(map, New Object() {entry})
             Assert.True(box.Visible)
             Assert.InRange(map.ClientSize.Width - box.Right, 0, 8)
         End Using

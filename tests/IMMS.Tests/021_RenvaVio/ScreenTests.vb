@@ -110,6 +110,36 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub ETMinMaxRatesShowInTheSystemUnitAndAnEditIsStoredInInches()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Liters, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ctlr.ETandRainRetrievalPoint = New SharedLib.ACCETandRainRetrievalPoint
+        ctlr.ETSource = ctlr
+        ctlr.ETMode = SharedLib.ETMode.Calculated
+        ctlr.ETRateMin = 0.05 : ctlr.ETRateMax = 0.3
+        ' a min-above-max message is counted and closed
+        Dim prompts As Integer
+        Dim t As Timer = EachOpenForm(Sub(f)
+                                          prompts += 1
+                                          f.Close()
+                                      End Sub)
+        Using screen As New RenvaVio.ctlETandRainValues
+            t.Start()
+            screen.Controller = ctlr
+            screen.Populate()
+            Assert.Equal(1.27D, Find(Of NumericUpDown)(screen, "udMinRate").Value)
+            Assert.Equal(7.62D, Find(Of NumericUpDown)(screen, "udMaxRate").Value)
+            Assert.Equal(0.05, ctlr.ETRateMin, 6)
+            Assert.Equal(0.3, ctlr.ETRateMax, 6)
+            ' 5.08 mm typed as the maximum is stored as 0.2 in
+            Find(Of NumericUpDown)(screen, "udMaxRate").Value = 5.08D
+            t.Stop()
+            Assert.Equal(0.2, ctlr.ETRateMax, 6)
+            Assert.Equal(0, prompts)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ETSettingsShowEachStationsPrecipAndDeficitInTheSystemUnit()
         For Each unit As FlowUnit_e In New FlowUnit_e() {FlowUnit_e.Gallons, FlowUnit_e.Liters}
             Dim sys As IMMSSystem = BuildAccSystem(unit, 1)
