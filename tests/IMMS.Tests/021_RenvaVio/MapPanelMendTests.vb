@@ -50,4 +50,27 @@ Public Class MapPanelMendTests
         Assert.Equal(1.0F, db.NamedStyles("Fence").LineWidth)
     End Sub
 
+    ' Delete removes the layer of the row the user selected, not the one last opened for editing.
+    <Fact>
+    Public Sub LayersDeleteRemovesTheSelectedRowsLayer()
+        Dim db As SMDB = NewMap().ActiveSite.Database
+        db.UserLayers.Add(New SMLayer("Fence", eLayerType.User))
+        db.UserLayers.Add(New SMLayer("Trees", eLayerType.User))
+        Using f As New Form, layers As New RenvaVio.ctlLayers With {.Database = db}
+            f.Controls.Add(layers)
+            f.Show()
+            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+            GetType(RenvaVio.ctlLayers).GetMethod("ReBindGrid", flags).Invoke(layers, Nothing)
+            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(layers, "gridLayers")
+            Dim rowOf = Function(name As String) grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) CType(r.ListObject, SMLayer).Name = name)
+            ' Fence is opened for editing, which enables Delete; Trees is then selected
+            rowOf("Fence").Activate()
+            GetType(RenvaVio.ctlLayers).GetMethod("gridLayers_BeforeEnterEditMode", flags).Invoke(layers, {grid, New System.ComponentModel.CancelEventArgs})
+            rowOf("Trees").Activate()
+            Find(Of Button)(layers, "btnDelete").PerformClick()
+        End Using
+        Assert.True(db.UserLayers.Contains("Fence"))
+        Assert.False(db.UserLayers.Contains("Trees"))
+    End Sub
+
 End Class
