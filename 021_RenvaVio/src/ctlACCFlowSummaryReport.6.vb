@@ -354,6 +354,10 @@ Partial Public Class ctlACCFlowSummaryReport
                 ' 0.227, so 1000 gallons comes out as 227 in SQL, while the unrounded factor
                 ' passed to FormatACGFlowDetailGrid gives 227.1247.
                 Dim convertFactor As String = String.Format(myCI, "{0:0.000}", sngConversionFactor)
+                ' Totals add up gallons, so in cubic metres they take the size of one gallon,
+                ' not the gpm to m3/h rate of the chart's points.
+                Dim totalFactor As String = convertFactor
+                If _daCtrl.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.CubicMeters Then totalFactor = String.Format(myCI, "{0:0.000000}", 0.003785411784)
 
 
                 Dim mySQL As String
@@ -383,7 +387,7 @@ Partial Public Class ctlACCFlowSummaryReport
                             DBConn.Open()
                         End If
 
-                        Dim strTotalSQL As String = "Select sum(Flow * " & convertFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate "
+                        Dim strTotalSQL As String = "Select sum(Flow * " & totalFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate "
 
                         dbcTot.Connection = DBConn
                         dbcTot.CommandText = strTotalSQL
@@ -457,7 +461,7 @@ Partial Public Class ctlACCFlowSummaryReport
                             DBConn.Open()
                         End If
 
-                        Dim strTotalSQL As String = "Select sum(Flow * " & convertFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate "
+                        Dim strTotalSQL As String = "Select sum(Flow * " & totalFactor & ") as Flow from ACCFlowDetailPoints where controllerid = @ControllerID and reportdate = @StartDate "
 
                         dbcTot.Connection = DBConn
                         dbcTot.CommandText = strTotalSQL
@@ -516,7 +520,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
                     ' Rows are grouped and ordered by CommDate, so there is one bar per day in
                     ' date order, and both end dates are inclusive.
-                    mySQL = "Select CommDate as [ReportDate], sum(TotalFlow * " & convertFactor & ") as Flow from ACCFlowTotals where controllerid = @ControllerID and CommDate >= @StartDate and CommDate <= @EndDate group by CommDate order by CommDate "
+                    mySQL = "Select CommDate as [ReportDate], sum(TotalFlow * " & totalFactor & ") as Flow from ACCFlowTotals where controllerid = @ControllerID and CommDate >= @StartDate and CommDate <= @EndDate group by CommDate order by CommDate "
 
 
                     chartObj.TitleBottom.Text = "Controller: " & _daCtrl.Site.FullName & "\" & _daCtrl.FullName & "     Report Date: " & Format(dtpStart.Value.Date, System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.ShortDatePattern) & " ---> " & Format(dtpEnd.Value.Date, System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.ShortDatePattern)
