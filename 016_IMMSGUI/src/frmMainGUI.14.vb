@@ -124,6 +124,7 @@ Partial Public Class frmMainGUI
             DisplayEmulationGraph()
           ElseIf myPanel.Key = "Alarms" Then
             'display the mode alarms
+            If _frmModeAlarms IsNot Nothing Then _frmModeAlarms.Dispose()
             _frmModeAlarms = New frmModeAlarms
             ' A new alarms form is created on every click and kept on top of other windows.
             _frmModeAlarms.TopMost = True
