@@ -76,6 +76,7 @@ Public Class ctlControllerGlobals
                     ' Must run before Populate. It sets udSeasonAdjust's range for this controller
                     ' type, and NumericUpDown throws if Value is set outside Minimum and Maximum,
                     ' for example a 250 on a control limited to 10 to 150.
+                    _loaded = False
                     SyncVisibility()
                     Populate()
                     Me.Enabled = True

@@ -70,6 +70,12 @@ Public Class EditingTests
             header.Controller = icc
             Assert.Equal(100, icc.SeasonAdjust)
         End Using
+        ' The side panel's controller globals switch the same way.
+        Using globals As New RenvaVio.ctlControllerGlobals
+            globals.Controller = acc
+            globals.Controller = icc
+            Assert.Equal(100, icc.SeasonAdjust)
+        End Using
     End Sub
 
     <Fact>
