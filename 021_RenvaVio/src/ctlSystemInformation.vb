@@ -518,9 +518,6 @@ Partial Public Class ctlSystemInformation
 
             End If
 
-            btnModemTest.Enabled = True
-            btnCCCTest.Enabled = True
-
 
         Catch ex As Exception
             _errorHandler.HandleException(ex, True)
