@@ -52,7 +52,6 @@ Namespace CoreFramework
         Private _blnLockFlowColumn As Boolean
         Private _blnUseDaylightSavings As Boolean
         Private _blnRetrieveSucceed As Boolean
-        <NonSerialized()> Private _ueh As UnexpectedExceptionHandler
 
         ''' <summary>
         ''' Returns False if the write throws; the error goes to the handler instead of the caller.
