@@ -39,6 +39,7 @@ Public Class StationDevices
         Catch iof As IndexOutOfRangeException
             Throw iof
         Catch ex As Exception
+            If eh Is Nothing Then eh = New L337Toolkit.UnexpectedExceptionHandler("Stations")
             eh.HandleException(ex, True)
         End Try
     End Function
