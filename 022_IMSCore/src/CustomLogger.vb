@@ -87,6 +87,10 @@ Public Class CustomLogger
             Try
                 ' Reopens with the last path and option so later lines can be written; the
                 ' failed line is not written again, and a failed reopen is ignored.
+                Try
+                    Logger.Close()
+                Catch exC As Exception
+                End Try
                 Me.CreateLogger(_filePath, _logOpt)
             Catch exB As Exception
             End Try
