@@ -125,6 +125,7 @@ Public Class DBCreation
             End Using
 
             Dim smoconn As SQLMOTools.SQLSMOFramework = Nothing
+            Dim activeConn As String = GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CurrentConnectionString
             Try
                 ' Points the shared connection string at the new database before SMO and the
                 ' scripts use it.
@@ -138,8 +139,11 @@ Public Class DBCreation
             DraraRen.GlobalUtility.delay_ms(3000)
             Windows.Forms.Application.DoEvents()
             ' If the SMO step failed, smoconn is Nothing and the call below throws inside its own
-            ' Try, so the result is False.
-            Return CreateInitDatabaseObjectsNew(smoconn)
+            ' Try, so the result is False. A database not made leaves the shared connection string
+            ' where it was.
+            If CreateInitDatabaseObjectsNew(smoconn) Then Return True
+            GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.InitSQLConnectionString(activeConn)
+            Return False
 
         Catch ex As Exception
             Dim exname As String = ex.ToString
@@ -193,7 +197,7 @@ Public Class DBCreation
     End Function
 
     ''' <summary>
-    ''' Every exception is swallowed; the result is True only when UpdateLoop reports an update.
+    ''' Exceptions are passed to the caller; the result is True only when UpdateLoop reports an update.
     ''' </summary>
     Private Function AddSystemValues(ByVal conn As SqlClient.SqlConnection) As Boolean
         Try
@@ -214,7 +218,7 @@ Public Class DBCreation
                 Return True
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
