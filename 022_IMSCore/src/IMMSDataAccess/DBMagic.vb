@@ -113,9 +113,9 @@ Namespace IMMSDataAccess
                     Try
                         ptrCmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        ' A failed insert leaves the loop with no DBVERSION row, and the update
-                        ' below then changes no record.
-                        Exit While
+                        ' A failed insert goes to the outer handler, so no version is returned
+                        ' as if it had been stored.
+                        Throw
                     End Try
                 End While
 
@@ -128,8 +128,7 @@ Namespace IMMSDataAccess
                 If ptrDT.Rows.Count > 0 Then
                     ' Changing any row marks it Modified, which is what makes the adapter send
                     ' UpdateCommand once. The value sent comes from the parameter, and the WHERE
-                    ' clause, not this row, picks the DBVERSION record. With an empty table
-                    ' nothing is marked and no statement is sent, yet strVer is still returned.
+                    ' clause, not this row, picks the DBVERSION record.
                     ptrDT.Rows(0)("itemvalue") = strVer
                 End If
                 ' OleDb binds parameters by position through "?" placeholders while SqlClient
@@ -401,6 +400,7 @@ Namespace IMMSDataAccess
                     Return False
                 End If
             End While
+            Return True
         End Function
 
         ''' <summary>
@@ -1654,8 +1654,8 @@ Namespace IMMSDataAccess
             Dim strVersusQueryString As String
             Dim ptrCmd As IDbCommand
 
-            ' Unlike the other steps, errors here are caught without reaching the handler. The
-            ' step still returns Nothing, which stops UpdateLoop.
+            ' As in the other steps, errors here go to the handler. The step still returns
+            ' Nothing, which stops UpdateLoop.
             Try
                 If DoesTableExist("ACCSensors") = False Then
                     strVersusQueryString = "CREATE TABLE ACCSensors (SensorID IDENTITY, " & _
@@ -1668,6 +1668,7 @@ Namespace IMMSDataAccess
                 End If
                 Return WriteVersionToDB("1.13")
             Catch exThrown As Exception
+                Call m_exceptionHandler.HandleException(exThrown, True)
             End Try
         End Function
         ''' <summary>
