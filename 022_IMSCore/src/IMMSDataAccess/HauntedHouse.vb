@@ -54,22 +54,23 @@ Public Class HauntedHouse
 
     ''' <summary>
     ''' Returns the flow unit kept under the registry Settings key, or GPM when the value is missing
-    ''' or will not convert. The parent key is opened for writing. If that open throws, the
-    ''' exception is swallowed before GPM is assigned, and the function returns the enum's zero
-    ''' value.
+    ''' or will not convert. The keys are opened read-only. If an open throws, the exception is
+    ''' swallowed before GPM is assigned, and the function returns the enum's zero value.
     ''' </summary>
     Private Function GetLegacyWaterFlowUnits() As ControllerEmulation.FlowUnit_e
         Dim v As Object
         Dim pcf As FlowUnit_e
         Try
 
-            Dim rKey As RegistryKey = Registry.LocalMachine.OpenSubKey(REGSUBKEY_IMMS, True)
+            Dim rKey As RegistryKey = Registry.LocalMachine.OpenSubKey(REGSUBKEY_IMMS, False)
 
             GetLegacyWaterFlowUnits = FlowUnit_e.GPM
             If Not rKey Is Nothing Then
                 ' A missing Settings subkey leaves rKey as Nothing. QueryRegistry then reports the
                 ' exception and returns Nothing, so GPM stands.
+                Dim pKey As RegistryKey = rKey
                 rKey = rKey.OpenSubKey("Settings")
+                pKey.Close()
                 pcf = FlowUnit_e.GPM
                 v = QueryRegistry(rKey, "WaterFlowSetting")
                 If Not v Is Nothing Then
@@ -82,6 +83,7 @@ Public Class HauntedHouse
                         GetLegacyWaterFlowUnits = pcf
                     End Try
                 End If
+                If Not rKey Is Nothing Then rKey.Close()
 
             End If
         Catch e As Exception
@@ -98,10 +100,12 @@ Public Class HauntedHouse
         Dim wc As Single
         Dim wcu As Single
         Try
-            Dim rKey As RegistryKey = Registry.LocalMachine.OpenSubKey(REGSUBKEY_IMMS, True)
+            Dim rKey As RegistryKey = Registry.LocalMachine.OpenSubKey(REGSUBKEY_IMMS, False)
 
             If Not rKey Is Nothing Then
+                Dim pKey As RegistryKey = rKey
                 rKey = rKey.OpenSubKey("Settings")
+                pKey.Close()
                 Dim bps As Integer = 1200
                 Dim pcf As FlowUnit_e = FlowUnit_e.GPM
                 Dim v As Object = QueryRegistry(rKey, "WaterFlowSetting")
@@ -542,13 +546,11 @@ Public Class HauntedHouse
                 Dim FLUD As New frmFlowUnitDialog
                 flowUnitsLegacy = GetLegacyWaterFlowUnits()
                 Dim tmpZomby As New ZombieIsland
-                Dim cmd As New System.Data.OleDb.OleDbCommand
+                Dim cmd As IDbCommand = idb.CreateCommand()
                 ' This update has no WHERE clause, so it reaches every Systems row, and it carries
                 ' the registry unit rather than the dialog's choice. A failure is ignored and
                 ' loading goes on.
                 cmd.CommandText = "Update Systems Set WaterFlowUnit = " & CInt(flowUnitsLegacy)
-
-                cmd.Connection = CType(idb, OleDbConnection)
 
                 Try
                     tmpZomby.DBExecuteSQL(idb, cmd, False)
@@ -566,6 +568,7 @@ Public Class HauntedHouse
                 If flowUnitsLegacy <> FLUD.FlowUnit Then
                     retrieveConversion = True
                 End If
+                FLUD.Dispose()
 
 
             End If
@@ -581,7 +584,11 @@ Public Class HauntedHouse
             GetLegacySettings(priam)
 
             ' LOAD SITES
+            ' While a conversion is pending, sites load against the legacy unit so that the
+            ' conversion at the end still sees each controller's source unit.
+            If retrieveConversion Then priam.WaterFlowUnit = flowUnitsLegacy
             LoadSites(idb, priam, True)
+            If retrieveConversion Then priam.WaterFlowUnit = flowUnits
             ' LOAD GLOBAL NON WATER WINDOWS
             priam.NonWaterWindows = LoadNonWaterWindows(idb, priam, CType(0, DeviceType_e))
 
@@ -589,7 +596,9 @@ Public Class HauntedHouse
             LoadNotes(idb, priam)
 
             ' LOAD HistoricalEvents
-            LoadHistoricalEvents(CType(idb, OleDbConnection), priam)
+            If TypeOf idb Is OleDbConnection Then
+                LoadHistoricalEvents(CType(idb, OleDbConnection), priam)
+            End If
 
             ' This runs last because it walks the loaded sites, controllers and stations.
             ' Historical events were already loaded and rescaled above, against the units as they
@@ -2526,6 +2535,7 @@ Public Class HauntedHouse
 
                             Dim cRows As DataRow() = allctrls.Select("ControllerID=" & CStr(sens.ControllerID) & "AND SensorInput=" & CStr(snsr.SensorNumber), "LocalID ASC")
                             For Each row As DataRow In cRows
+                                sr = Nothing
                                 Try
 
                                     sr = snsr.SensorResponses(CInt(row("LocalID") - 1))
