@@ -67,6 +67,9 @@ Namespace IMMSDataAccess
                 GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.InitConnectionString(_conn, ConnectionString)
                 Return success
             Catch ex As Exception
+                If _conn.State = ConnectionState.Open Then
+                    _conn.Close()
+                End If
                 mw.HandleException(ex, True)
                 Return False
             End Try
@@ -106,6 +109,9 @@ Namespace IMMSDataAccess
                     Return False
                 End If
             Catch ex As Exception
+                If _conn.State = ConnectionState.Open Then
+                    _conn.Close()
+                End If
                 mw.HandleException(ex, True)
             End Try
 
