@@ -321,6 +321,7 @@ Namespace IMMSDataAccess
                                     ' figures do not carry into the next.
                                     TotalTime = 0
                                     WF = 0
+                                    InsertTest = False
                                 End If
                             Next
                         Next
@@ -343,7 +344,7 @@ Namespace IMMSDataAccess
                             End If
 
                             ' Adds new events
-                            If InsertTest = True Then
+                            If Not DBTable2.GetChanges(DataRowState.Added) Is Nothing Then
 
                                 y = DBTable2.GetChanges(DataRowState.Added)
                                 _da.Update(y)
@@ -352,7 +353,7 @@ Namespace IMMSDataAccess
                             End If
 
                         Catch ex As Exception
-
+                            errHandler.HandleException(ex, True)
                         End Try
                     End If
                 End Using
@@ -405,7 +406,6 @@ Namespace IMMSDataAccess
                 DeleteCommand.DataAdapter = _da
                 MyCmdWrite = DeleteCommand.GetInsertCommand()
                 _da.InsertCommand = MyCmdWrite
-                MyCmdWrite.CommandText = DelString
                 MyCmdWrite.CommandType = CommandType.Text
                 If MyCmdWrite.Connection.State = ConnectionState.Closed Then
                     MyCmdWrite.Connection.Open()
@@ -1151,7 +1151,7 @@ Namespace IMMSDataAccess
                     If SaveControllerData() Then
                         If SaveAllSites() Then
                             If SaveOffDates() Then
-                                SaveNotes()
+                                If Not SaveNotes() Then saveFailed = True
                             Else
                                 saveFailed = True
                             End If
@@ -1262,8 +1262,8 @@ Namespace IMMSDataAccess
                     "'," & CInt(imsSystem.ACCHardwirePort) &
                     "," & CInt(imsSystem.AlarmSyncInterval) &
                     ",'" & ReplaceSingleQuote(imsSystem.AlarmSyncStartTime) &
-                    "','" & ReplaceSingleQuote(imsSystem.LastAlarmSyncTime) &
                     "','" & ReplaceSingleQuote(imsSystem.LastAlarmSyncDate) &
+                    "','" & ReplaceSingleQuote(imsSystem.LastAlarmSyncTime) &
                     "','" & ReplaceSingleQuote(imsSystem.BackupTime) &
                     "'," & CInt(imsSystem.WaterFlowUnit) &
                     ")"
@@ -2924,7 +2924,7 @@ Namespace IMMSDataAccess
                 Return True
             Catch ex As Exception
                 errHandler.HandleException(ex, True)
-                Return True
+                Return False
             End Try
         End Function
 
