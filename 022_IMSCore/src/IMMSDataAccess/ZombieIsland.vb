@@ -64,10 +64,15 @@ ByVal strSQL As String) As Boolean
 					' AddWithKey also loads primary key information into the filled table.
 					oleDA.MissingSchemaAction = MissingSchemaAction.AddWithKey
 					oleDA.Fill(dt)
+					LastError = Nothing
 					Return dt
 				Else
 					Dim dt2 As New DataTable
+					Using rdr As IDataReader = cmd.ExecuteReader()
+						dt2.Load(rdr)
+					End Using
 					LastError = Nothing
+					Return dt2
 				End If
 			End If
 
@@ -91,10 +96,15 @@ ByVal strSQL As String) As Boolean
 				oleDA = New System.Data.OleDb.OleDbDataAdapter(cmd)
 				oleDA.Fill(dt)
 				oleDA = Nothing
+				LastError = Nothing
 				Return dt
 			Else
 				Dim dt2 As New DataTable
+				Using rdr As IDataReader = cmd.ExecuteReader()
+					dt2.Load(rdr)
+				End Using
 				LastError = Nothing
+				Return dt2
 			End If
 		Catch ex As Exception
 			LastError = ex
