@@ -16,10 +16,10 @@ Namespace IMMSSQLDBAccess
         ''' </summary>
         Public Shared Function GetPlants(ByRef idb As IDbConnection, ByVal priam As CoreFramework.IMMSSystem) As Boolean
             Dim eh As New UnexpectedExceptionHandler("GetPlants")
+            Dim rdr As SqlDataReader = Nothing
             Try
 
                 Dim plants As New CoreFramework.Plants, plant As CoreFramework.Plant
-                Dim rdr As SqlDataReader
                 Dim sql As String
 
                 sql = "SELECT * FROM Plants"
@@ -131,10 +131,15 @@ Namespace IMMSSQLDBAccess
 
                 'Set our plants into the system.
                 priam.PlantsObj = plants
+                Return True
             Catch ex As Exception
                 eh.HandleException(ex, True)
             Finally
                 Try
+                    If Not rdr Is Nothing Then
+                        rdr.Close()
+                        rdr.Dispose()
+                    End If
                 Catch ex As Exception
                     eh.HandleException(ex, True)
                 End Try
@@ -147,9 +152,9 @@ Namespace IMMSSQLDBAccess
         ''' </summary>
         Public Shared Function GetMaps(ByRef idb As IDbConnection, ByVal priam As CoreFramework.IMMSSystem)
             Dim eh As New UnexpectedExceptionHandler("GetMaps")
+            Dim rdr As SqlDataReader = Nothing
             Try
                 Dim sql As String
-                Dim rdr As SqlDataReader
                 Dim m As CoreFramework.SMMapReference
                 Dim hasRootMap As Boolean
 
@@ -218,6 +223,15 @@ Namespace IMMSSQLDBAccess
 
             Catch ex As Exception
                 eh.HandleException(ex, True)
+            Finally
+                Try
+                    If Not rdr Is Nothing Then
+                        rdr.Close()
+                        rdr.Dispose()
+                    End If
+                Catch ex As Exception
+                    eh.HandleException(ex, True)
+                End Try
             End Try
         End Function
 
