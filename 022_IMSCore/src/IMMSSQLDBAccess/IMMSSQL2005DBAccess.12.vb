@@ -168,6 +168,8 @@ Namespace IMMSSQLDBAccess
                 priam.DataStatus = DataStatus_e.Processed
                 cmd.Dispose()
 
+                Return True
+
             Catch ex As Exception
                 exHandler.HandleException(ex, True)
             End Try
