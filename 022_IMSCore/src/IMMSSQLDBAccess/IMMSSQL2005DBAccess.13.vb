@@ -436,8 +436,13 @@ Partial Public Class IMMSSQL2005DBAccess
     Public Shared Function AddETStationParams(ByVal cmd As SqlCommand, ByRef sta As Station) As Object
         Try
             With cmd
-                ' sta.Plant must be set, since PlantID is read from it.
-                .Parameters.Add(New SqlParameter("@PlantID", sta.Plant.PlantID))
+                ' A station with no plant is stored with a null PlantID, which loads as the
+                ' default plant; its other ET parameters are still sent.
+                If sta.Plant Is Nothing Then
+                    .Parameters.Add(New SqlParameter("@PlantID", DBNull.Value))
+                Else
+                    .Parameters.Add(New SqlParameter("@PlantID", sta.Plant.PlantID))
+                End If
                 .Parameters.Add(New SqlParameter("@Maturity", sta.Maturity))
                 .Parameters.Add(New SqlParameter("@Slope", sta.Slope))
                 .Parameters.Add(New SqlParameter("@SunExposure", sta.Sun))
@@ -454,6 +459,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 .Parameters.Add(New SqlParameter("@CycleSoadMode", sta.CycleSoadMode))
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
