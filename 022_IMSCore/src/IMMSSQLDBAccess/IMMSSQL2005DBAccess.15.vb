@@ -409,15 +409,21 @@ Partial Public Class IMMSSQL2005DBAccess
     End Function
     ''' <summary>
     ''' This adds the ET and planting parameters of a station group to a command that someone else
-    ''' builds and runs. It does not execute anything or touch the connection. sg.Plant must be set,
-    ''' because PlantID is read from it.
+    ''' builds and runs. It does not execute anything or touch the connection. An error is passed on
+    ''' to the caller, which then does not run the command.
     ''' </summary>
     Public Shared Function AddSSGETParams(ByVal cmd As SqlClient.SqlCommand, ByRef sg As SSG)
         Try
 
             'Add all parameters required to insert a ET data into the database
             With cmd
-                .Parameters.Add(New SqlClient.SqlParameter("@PlantID", sg.Plant.PlantID))
+                ' A group with no plant is stored with a null PlantID, which loads as the
+                ' default plant; its other ET parameters are still sent.
+                If sg.Plant Is Nothing Then
+                    .Parameters.Add(New SqlClient.SqlParameter("@PlantID", DBNull.Value))
+                Else
+                    .Parameters.Add(New SqlClient.SqlParameter("@PlantID", sg.Plant.PlantID))
+                End If
                 .Parameters.Add(New SqlClient.SqlParameter("@Maturity", sg.Maturity))
                 .Parameters.Add(New SqlClient.SqlParameter("@Slope", sg.Slope))
                 .Parameters.Add(New SqlClient.SqlParameter("@SunExposure", sg.Sun))
@@ -432,7 +438,7 @@ Partial Public Class IMMSSQL2005DBAccess
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -480,7 +486,7 @@ Partial Public Class IMMSSQL2005DBAccess
             End If
 
             'Set the status to be in sync
-            ssg.DataStatus = DataStatus_e.InSync
+            sta.DataStatus = DataStatus_e.InSync
 
             sqlCmd.Dispose()
             AddSSGMember = True 'Return indicator of success
