@@ -70,6 +70,7 @@ Namespace IMMSSQLDBAccess
                         cmd.CommandType = CommandType.StoredProcedure
                         cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
                         cmd.ExecuteNonQuery()
+                        Return True
                     Finally
                         If cmd IsNot Nothing Then
                             cmd.Dispose()
@@ -180,6 +181,7 @@ Namespace IMMSSQLDBAccess
 
                                 Next
                             End If
+                            Return True
                         End Using
                     Catch ex As Exception
                         ueh.HandleException(ex, True)
@@ -367,6 +369,7 @@ Namespace IMMSSQLDBAccess
                         Next
                     End Using
                 End Using
+                Return True
             Catch ex As Exception
                 ueh.HandleException(ex, True)
             End Try
@@ -452,6 +455,7 @@ Namespace IMMSSQLDBAccess
                 SqlCmd.CommandType = CommandType.StoredProcedure
                 SqlCmd.ExecuteNonQuery()
                 SqlCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -485,6 +489,7 @@ Namespace IMMSSQLDBAccess
                 SqlCmd.CommandType = CommandType.StoredProcedure
                 SqlCmd.ExecuteNonQuery()
                 SqlCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -524,6 +529,7 @@ Namespace IMMSSQLDBAccess
                 If TypeOf ctl Is ACCController Then
                     DeleteETManualIrrRule(idb, ctl)
                 End If
+                Return True
 
 
             Catch ex As Exception
@@ -555,6 +561,7 @@ Namespace IMMSSQLDBAccess
                 SqlCmd.CommandType = CommandType.StoredProcedure
                 SqlCmd.ExecuteNonQuery()
                 SqlCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -588,6 +595,7 @@ Namespace IMMSSQLDBAccess
                 SqlCmd.CommandType = CommandType.StoredProcedure
                 SqlCmd.ExecuteNonQuery()
                 SqlCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
