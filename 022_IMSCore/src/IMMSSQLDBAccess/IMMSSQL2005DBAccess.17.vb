@@ -55,6 +55,7 @@ Namespace IMMSSQLDBAccess
                 ' the caller cannot tell it apart from a real delete.
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ' Every failure lands here, whether it comes from opening the connection, binding
@@ -86,6 +87,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -114,6 +116,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -145,6 +148,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -172,6 +176,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -204,6 +209,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -231,6 +237,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -263,6 +270,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -297,6 +305,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -323,6 +332,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -353,6 +363,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -380,6 +391,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -411,6 +423,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -442,6 +455,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 UEH.HandleException(ex, True)
@@ -470,6 +484,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 UEH.HandleException(ex, True)
@@ -502,6 +517,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 UEH.HandleException(ex, True)
@@ -533,6 +549,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -559,6 +576,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -586,6 +604,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -613,6 +632,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -644,6 +664,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -670,6 +691,7 @@ Namespace IMMSSQLDBAccess
                 dbCmd.CommandType = CommandType.StoredProcedure
                 dbCmd.ExecuteNonQuery()
                 dbCmd.Dispose()
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
