@@ -36,6 +36,7 @@ Namespace IMMSSQLDBAccess
         ' The command is disposed only on the success path, and the connection stays open for the
         ' caller's next call.
         cmd.Dispose()
+        Return True
       Catch ex As Exception
         ue.HandleException(ex, True)
       End Try
@@ -63,6 +64,7 @@ Namespace IMMSSQLDBAccess
         cmd.ExecuteNonQuery()
 
         cmd.Dispose()
+        Return True
       Catch ex As Exception
         ue.HandleException(ex, True)
       End Try
@@ -90,6 +92,7 @@ Namespace IMMSSQLDBAccess
               cmd.ExecuteNonQuery()
 
               cmd.Dispose()
+              Return True
           Catch ex As Exception
               ue.HandleException(ex, True)
           End Try
@@ -115,6 +118,7 @@ Namespace IMMSSQLDBAccess
               cmd.ExecuteNonQuery()
 
               cmd.Dispose()
+              Return True
           Catch ex As Exception
               ue.HandleException(ex, True)
           End Try
@@ -140,6 +144,7 @@ Namespace IMMSSQLDBAccess
         cmd.ExecuteNonQuery()
 
         cmd.Dispose()
+        Return True
       Catch ex As Exception
         ue.HandleException(ex, True)
       End Try
@@ -167,6 +172,7 @@ Namespace IMMSSQLDBAccess
         cmd.ExecuteNonQuery()
 
         cmd.Dispose()
+        Return True
       Catch ex As Exception
         ue.HandleException(ex, True)
       End Try
@@ -208,6 +214,8 @@ Namespace IMMSSQLDBAccess
           sqlConn.Close()
 
         End Using
+
+        Return True
       Catch ex As Exception
         ue.HandleException(ex, True)
       End Try
@@ -321,6 +329,8 @@ Namespace IMMSSQLDBAccess
           sqlConn.Close()
 
         End Using
+
+        Return True
       Catch ex As Exception
         ue.HandleException(ex, True)
       End Try
@@ -353,6 +363,7 @@ Namespace IMMSSQLDBAccess
         ' The map is marked stored only after the update has run without an exception.
         mapRef.DataStatus = DataStatus_e.DataStored
         cmd.Dispose()
+        Return True
 
       Catch ex As Exception
         ue.HandleException(ex, True)
@@ -382,6 +393,7 @@ Namespace IMMSSQLDBAccess
         cmd.ExecuteNonQuery()
 
         cmd.Dispose()
+        Return True
       Catch ex As Exception
         ue.HandleException(ex, True)
       End Try
@@ -420,6 +432,7 @@ Namespace IMMSSQLDBAccess
         mapRef.MapID = CInt(auto.Value)
         mapRef.DataStatus = DataStatus_e.DataStored
         cmd.Dispose()
+        Return True
 
       Catch ex As Exception
         ue.HandleException(ex, True)
