@@ -241,6 +241,7 @@ Namespace IMMSSQLDBAccess
                     Next
 
                 End If
+                Return True
             Catch ex As Exception
                 oUEH.HandleException(ex, True)
             End Try
@@ -309,9 +310,12 @@ Namespace IMMSSQLDBAccess
                 icmd.CommandType = CommandType.Text
                 If TypeOf (idb) Is SqlConnection Then
                     icmd.ExecuteNonQuery()
+                    Return True
                 End If
 
             Catch ex As Exception
+                Dim oUEH As New L337Toolkit.UnexpectedExceptionHandler("ExecuteSQL")
+                oUEH.HandleException(ex, True)
             End Try
 
         End Function
@@ -380,11 +384,11 @@ Namespace IMMSSQLDBAccess
                                 SqlConnection.ClearAllPools()
                                 nErrRetry += 1
                                 ' After the third transport error, and on any other Fill error,
-                                ' the inner Catch falls through to Return dt. The caller then gets
-                                ' the table with whatever rows it holds, often none, rather than
-                                ' Nothing.
+                                ' the inner Catch passes the error on to the outer Catch, which
+                                ' reports it and returns Nothing.
                                 If nErrRetry < 3 Then Continue Do
                             End If
+                            Throw
                         End Try
                     End Using
 
@@ -392,7 +396,7 @@ Namespace IMMSSQLDBAccess
 
 
                 Catch ex As Exception
-                    ' This Catch is reached only for errors outside Fill, and in that case the
+                    ' This Catch reports the error, whether from Fill or outside it, and the
                     ' function returns Nothing.
                     oUEH.HandleException(ex, True)
                     Exit Do
@@ -472,14 +476,16 @@ Namespace IMMSSQLDBAccess
             Dim regValue As Object
 
             Try
-                regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\GarviNia\IMMS", True)
+                regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\GarviNia\IMMS", False)
                 ' The result defaults to 0 when the IMMS key, the Settings subkey or the value is
                 ' missing. If the Settings subkey is missing, GetRegisKeyValue receives Nothing
                 ' and returns Nothing.
                 GetWaterFlowSettingsReadonly = 0
                 If regkey IsNot Nothing Then
 
+                    Dim parentKey As Microsoft.Win32.RegistryKey = regkey
                     regkey = regkey.OpenSubKey("Settings")
+                    parentKey.Close()
 
                     curWaterFlowSetting = 0
                     regValue = GetRegisKeyValue(regkey, "WaterFlowSetting")
@@ -495,6 +501,7 @@ Namespace IMMSSQLDBAccess
                             GetWaterFlowSettingsReadonly = curWaterFlowSetting
                         End Try
                     End If
+                    If regkey IsNot Nothing Then regkey.Close()
 
                 End If
 
@@ -511,10 +518,12 @@ Namespace IMMSSQLDBAccess
             Dim regValue As Object
 
             Try
-                regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\GarviNia\IMMS", True)
+                regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\GarviNia\IMMS", False)
                 If regkey IsNot Nothing Then
 
+                    Dim parentKey As Microsoft.Win32.RegistryKey = regkey
                     regkey = regkey.OpenSubKey("Settings")
+                    parentKey.Close()
 
                     curWaterFlowSetting = 0
                     ' The value is read and converted the same way as in
