@@ -46,14 +46,14 @@ Namespace IMMSSQLDBAccess
                         .Add(New SqlClient.SqlParameter("@CustomManualProgramMode", ctl.ETManualIrrigationDeficitRules.CustomManualProgramMode))
                     End With
 
-                    ctl.ETManualIrrigationDeficitRules.DataStatus = DataStatus_e.OK
-
                     'set up SQL command to execute stored procedure
                     cmd.CommandType = CommandType.StoredProcedure
                     cmd.CommandText = "spUpdate_ETManualIrrigationDeficitRules"
 
                     'execute the stored procedure
                     cmd.ExecuteNonQuery()
+
+                    ctl.ETManualIrrigationDeficitRules.DataStatus = DataStatus_e.OK
                 End Using
             Catch ex As Exception
                 Dim ueh As New UnexpectedExceptionHandler("IMMSSQLDBAccess")
@@ -70,7 +70,7 @@ Namespace IMMSSQLDBAccess
 
             Try
                 'This function will delete an existing ET Manual Irrigation Deficit Rules based on the primary key
-                Dim comm As New SqlClient.SqlCommand
+                Using comm As New SqlClient.SqlCommand
 
                 ' Only a Closed connection is opened here. The connection is left open for the
                 ' caller afterwards.
@@ -90,6 +90,7 @@ Namespace IMMSSQLDBAccess
                 comm.CommandType = CommandType.StoredProcedure
                 comm.ExecuteNonQuery()
                 comm.Dispose()
+                End Using
 
             Catch ex As Exception
                 Dim ueh As New UnexpectedExceptionHandler("IMMSSQLDBAccess")
@@ -171,6 +172,8 @@ Namespace IMMSSQLDBAccess
                 ' Any failure, including opening the connection, is reported only as False, and
                 ' etre.DataStatus keeps its previous value.
                 Return False
+            Finally
+                cmd.Dispose()
             End Try
         End Function
 
@@ -218,6 +221,8 @@ Namespace IMMSSQLDBAccess
                 ' Any failure, including opening the connection, is reported only as False, and
                 ' etpt.DataStatus keeps its previous value.
                 Return False
+            Finally
+                cmd.Dispose()
             End Try
         End Function
 
@@ -261,13 +266,15 @@ Namespace IMMSSQLDBAccess
                 ' Any failure, including opening the connection, is reported only as False, and
                 ' plt.DataStatus keeps its previous value.
                 Return False
+            Finally
+                cmd.Dispose()
             End Try
 
         End Function
 
         ''' <summary>
-        ''' Declared without a return type, so it returns Object: Nothing after a successful update
-        ''' and 0 after a handled exception. Both convert to False in a Boolean test.
+        ''' Declared without a return type, so it returns Object: True after a successful update
+        ''' and 0 after a handled exception, which converts to False in a Boolean test.
         ''' </summary>
         Public Shared Function ModifyStation(ByVal idb As System.Data.IDbConnection, ByRef sta As Station)
             'this function will modify a existing station
@@ -332,6 +339,7 @@ Namespace IMMSSQLDBAccess
 
                     'update datastatus
                     sta.DataStatus = DataStatus_e.OK
+                    Return True
 
                 End Using
 
@@ -344,7 +352,7 @@ Namespace IMMSSQLDBAccess
 
 
         ''' <summary>
-        ''' Declared without a return type, so it returns Object: Nothing after a successful update
+        ''' Declared without a return type, so it returns Object: True after a successful update
         ''' and False after a handled exception.
         ''' </summary>
         Public Shared Function ModifyProgram(ByVal idb As System.Data.IDbConnection, ByRef prog As CoreFramework.ProgramBase)
@@ -462,7 +470,7 @@ Namespace IMMSSQLDBAccess
 
                     'update datastatus
                     prog.DataStatus = DataStatus_e.OK
-
+                    Return True
 
                 End Using
 
@@ -474,8 +482,8 @@ Namespace IMMSSQLDBAccess
         End Function
 
         ''' <summary>
-        ''' Declared without a return type, so it returns Object: Nothing after a successful update
-        ''' and 0 after a handled exception.
+        ''' Declared without a return type, so it returns Object: True after a successful update
+        ''' and 0 after a handled exception, which converts to False in a Boolean test.
         ''' </summary>
         Public Shared Function ModifyRunTime(ByVal idb As System.Data.IDbConnection, ByRef rt As RuntimeBase)
             'this function will modify a existing program runtime
@@ -519,6 +527,7 @@ Namespace IMMSSQLDBAccess
 
                     'update datastatus
                     rt.DataStatus = DataStatus_e.OK
+                    Return True
 
                 End Using
 
@@ -530,7 +539,7 @@ Namespace IMMSSQLDBAccess
         End Function
 
         ''' <summary>
-        ''' Declared without a return type, so it returns Object: Nothing after a successful update
+        ''' Declared without a return type, so it returns Object: True after a successful update
         ''' and False after a handled exception.
         ''' </summary>
         Public Shared Function ModifyRunTimeSSG(ByVal idb As System.Data.IDbConnection, ByRef rt As RuntimeBase)
@@ -568,6 +577,7 @@ Namespace IMMSSQLDBAccess
 
                     'update datastatus
                     rt.DataStatus = DataStatus_e.OK
+                    Return True
 
                 End Using
 
