@@ -47,6 +47,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 ' record stays modified.
                 st.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             ' Errors are passed to the shared handler and are not rethrown, so the caller sees
             ' only the False result.
@@ -81,6 +82,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 cmd.ExecuteNonQuery()
                 alm.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
             Return False
@@ -130,6 +132,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 cmd.ExecuteNonQuery()
                 ssg.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
             Return False
@@ -184,6 +187,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 ' DataStatus.
                 sg.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
             Return False
@@ -231,6 +235,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 cmd.ExecuteNonQuery()
                 accsen.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
             Return False
@@ -259,6 +264,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 cmd.ExecuteNonQuery()
                 senresp.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
             Return False
@@ -285,6 +291,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 cmd.ExecuteNonQuery()
                 cm.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             ' Failures are reported and not rethrown. The record keeps its modified status.
             expUEH.HandleException(exp, True)
@@ -317,6 +324,7 @@ Partial Public Class IMMSSQL2005DBAccess
                 cmd.ExecuteNonQuery()
                 cme.DataStatus = DataStatus_e.Unmodified
             End Using
+            Return True
         Catch exp As Exception
             ' Failures are reported and not rethrown. The record keeps its modified status.
             expUEH.HandleException(exp, True)
@@ -324,7 +332,7 @@ Partial Public Class IMMSSQL2005DBAccess
     End Function
 
     Public Shared Function ModifyNote(ByVal idb As IDbConnection, ByRef nt As Note)
-        ' The command is created outside the Try and disposed only after a successful update.
+        ' The command is created outside the Try and disposed in the Finally block.
         Dim cmd As New SqlClient.SqlCommand
         Dim expUEH As New UnexpectedExceptionHandler("ModifyNote")
         Try
@@ -343,9 +351,11 @@ Partial Public Class IMMSSQL2005DBAccess
             ' Status is reset only after the update succeeds. A failed save leaves the note marked
             ' modified.
             nt.DataStatus = DataStatus_e.Unmodified
-            cmd.Dispose()
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
+        Finally
+            cmd.Dispose()
         End Try
     End Function
 
@@ -370,9 +380,11 @@ Partial Public Class IMMSSQL2005DBAccess
             ' Status is reset only after the update succeeds. A failed save leaves the off date
             ' marked modified.
             offdat.DataStatus = DataStatus_e.Unmodified
-            cmd.Dispose()
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
+        Finally
+            cmd.Dispose()
         End Try
     End Function
 
@@ -417,9 +429,11 @@ Partial Public Class IMMSSQL2005DBAccess
             ' Status is reset only after the update succeeds. A failed save leaves the flow meter
             ' marked modified.
             fm.DataStatus = DataStatus_e.Unmodified
-            cmd.Dispose()
+            Return True
         Catch exp As Exception
             expUEH.HandleException(exp, True)
+        Finally
+            cmd.Dispose()
         End Try
     End Function
 
