@@ -256,8 +256,9 @@ Public Class SystemSaverSQL
             Using cnInsert As New Data.SqlClient.SqlConnection(strConnString)
                 Dim dtNow As Date = Now.Date.AddDays(-31) 'remember, they always want it one day off!
                 ' The cutoff is midnight 31 days ago in the sortable pattern, so SQL Server reads
-                ' the date the same way whatever its language setting. Station-level rows only.
-                strSQL = "Select * from HistoricalEvents where eventdate > '" & Format(dtNow, Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.SortableDateTimePattern) & "' and stationID <> 0"
+                ' the date the same way whatever its language setting. Station-level rows older
+                ' than the cutoff only; the last month's events stay as they are.
+                strSQL = "Select * from HistoricalEvents where eventdate < '" & Format(dtNow, Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.SortableDateTimePattern) & "' and stationID <> 0"
                 cmSelect = New SqlClient.SqlCommand(strSQL, cnInsert)
                 cmSelect.CommandTimeout = GlobalUtility.IMMSCommandTimeout
                 _da.SelectCommand = cmSelect
@@ -332,8 +333,9 @@ Public Class SystemSaverSQL
 
                 _da.InsertCommand = cmSummaryInsert
 
-                cmDelete = New SqlClient.SqlCommand("DELETE * FROM HistoricalEvents WHERE HistID = ?", cnInsert)
+                cmDelete = New SqlClient.SqlCommand("DELETE FROM HistoricalEvents WHERE HistID = @HistID", cnInsert)
                 param = New SqlParameter
+                param.ParameterName = "@HistID"
                 ' A deleted DataRow keeps only its Original version, so HistID has to be read from
                 ' that version for the delete to find the row.
                 param.SourceVersion = DataRowVersion.Original
@@ -358,8 +360,7 @@ Public Class SystemSaverSQL
                                     dtEarliestStartTime = CDate("11:59 PM")
                                     For Each dr As DataRow In dv
                                         ' Only rows dated exactly 32 days back are added into the
-                                        ' totals, but every row selected for this controller is
-                                        ' still flagged for deletion below, whatever its date.
+                                        ' totals and flagged for deletion below.
                                         If dr.Item("EventDate") = DateAdd("d", -32, DateValue(Now)) Then
                                             bSaveData = True
                                             intControllerID = ctlr.ControllerID
@@ -367,13 +368,13 @@ Public Class SystemSaverSQL
                                             dblTotalFlow = dblTotalFlow + dr("WaterFlow") * (dr("Duration") / 60)
                                             dblTotalDuration = dblTotalDuration + dr("Duration")
                                             If TimeValue(dr("starttime")) < TimeValue(dtEarliestStartTime) Then dtEarliestStartTime = dr("StartTime")
+                                            bFirstPass = True
+                                            Try
+                                                dr.Delete() 'Flag the record as deleted
+                                            Catch exc As Exception
+                                                mExceptionHandler.HandleException(exc, True)
+                                            End Try
                                         End If
-                                        bFirstPass = True
-                                        Try
-                                            dr.Delete() 'Flag the record as deleted
-                                        Catch exc As Exception
-                                            mExceptionHandler.HandleException(exc, True)
-                                        End Try
                                     Next
                                     If bSaveData Then
 
@@ -395,9 +396,10 @@ Public Class SystemSaverSQL
                                         dr.Item("ProgramName") = ""
                                         dt.Rows.Add(dr)
                                     End If
-                                    '*Very important to reset these two!
+                                    '*Very important to reset these!
                                     dblTotalDuration = Nothing
                                     dblTotalFlow = Nothing
+                                    bSaveData = False
                                 End If
                             Next
                         End If
@@ -414,7 +416,7 @@ Public Class SystemSaverSQL
                             End If
                         End If
 
-                        If bSaveData Then
+                        If bFirstPass = True Then
                             Dim dtadd As Data.DataTable = dt.GetChanges(Data.DataRowState.Added)
                             _da.Update(dtadd)
                             dtadd.AcceptChanges()
