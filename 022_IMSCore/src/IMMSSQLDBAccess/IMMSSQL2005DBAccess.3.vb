@@ -118,6 +118,9 @@ Partial Public Class IMMSSQL2005DBAccess
             For i As Integer = 1 To Now.Day
 
                 dRetrievalDate = New Date(Now.Year, Now.Month, i)
+                accFlowDataPoints = New ControllerEmulation.SharedLib.ACCFlowDataPoints
+                accFlowDataPoints.RetrievalDate = dRetrievalDate
+                iRowLimit = 0
 
                 Dim dr() As DataRow
                 dr = dt.Select("(ControllerID = " & ctrl.ControllerID & ") AND " &
@@ -125,7 +128,7 @@ Partial Public Class IMMSSQL2005DBAccess
                                         Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.
                                         SortableDateTimePattern) & "'", sSort)
 
-                For Each row As DataRow In dt.Rows
+                For Each row As DataRow In dr
                     Dim flow As New ControllerEmulation.SharedLib.FlowPoint
                     Dim istation As Integer
                     accFlowDataPoints.RetrievalDate = dRetrievalDate
@@ -150,9 +153,8 @@ Partial Public Class IMMSSQL2005DBAccess
                     flow.MinuteVal = iMinute
 
                     accFlowDataPoints.Add(flow)
-                    ' iRowLimit is declared outside the day loop, so the count carries across
-                    ' days. Once it passes MAX_POINTS_PER_DAY, each later pass stops after adding
-                    ' one point.
+                    ' iRowLimit is reset at the start of each day, so the limit applies to each
+                    ' day separately.
                     iRowLimit += 1
                     If (iRowLimit > MAX_POINTS_PER_DAY) Then
                         Exit For
@@ -416,6 +418,7 @@ Partial Public Class IMMSSQL2005DBAccess
     ''' </summary>
     Public Shared Function GetACCSensors(ByVal idb As IDbConnection, ByRef ctlr As CoreFramework.ACCController)
         Dim uhThisMethod As New L337Toolkit.UnexpectedExceptionHandler("GetACCSensors")
+        Dim dr As SqlClient.SqlDataReader = Nothing
         Try
 
             Dim iid As Integer
@@ -460,7 +463,7 @@ Partial Public Class IMMSSQL2005DBAccess
             '
             Dim sSql As String = "SELECT * FROM ACCSensors WHERE ControllerID = " & ctlr.ControllerID() & " order by localid asc"
 
-            Dim dr As SqlClient.SqlDataReader = GetDataReader(idb, sSql)
+            dr = GetDataReader(idb, sSql)
             '
             While dr.Read()
 
@@ -564,7 +567,9 @@ Partial Public Class IMMSSQL2005DBAccess
             uhThisMethod.HandleException(ex, True)
         Finally
             Try
-
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then
+                    dr.Close()
+                End If
             Catch ex As Exception
                 uhThisMethod.HandleException(ex, True)
             End Try
@@ -578,6 +583,7 @@ Partial Public Class IMMSSQL2005DBAccess
     ''' </summary>
     Public Shared Function GetACCSensorResponses(ByVal idb As IDbConnection, ByVal sen As CoreFramework.SensorACC, ByVal Prog As CoreFramework.ACCProgram, ByVal ctlr As CoreFramework.ACCController) As Boolean
         Dim uhThisMethod As New L337Toolkit.UnexpectedExceptionHandler("GetACCSensorResponses")
+        Dim dr As SqlClient.SqlDataReader = Nothing
         Try
 
             Dim iid As Integer
@@ -585,7 +591,7 @@ Partial Public Class IMMSSQL2005DBAccess
 
             Dim sSql As String = "SELECT * FROM ACCSensorResponses WHERE ControllerID=" & ctlr.ControllerID & " AND SensorInput=" & sen.SensorNumber & "ORDER BY LocalID ASC"
             '
-            Dim dr As SqlClient.SqlDataReader = GetDataReader(idb, sSql)
+            dr = GetDataReader(idb, sSql)
 
             While dr.Read()
                 sensorResponse = Nothing
@@ -636,7 +642,9 @@ Partial Public Class IMMSSQL2005DBAccess
             Return False
         Finally
             Try
-
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then
+                    dr.Close()
+                End If
             Catch ex As Exception
                 uhThisMethod.HandleException(ex, True)
             End Try
