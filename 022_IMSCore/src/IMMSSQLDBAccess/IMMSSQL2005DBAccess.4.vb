@@ -86,6 +86,7 @@ Namespace IMMSSQLDBAccess
                         End If
                     Next
                 Next
+                Return True
             Catch ex As Exception
                 uhe.HandleException(ex, True)
             Finally
@@ -132,6 +133,7 @@ Namespace IMMSSQLDBAccess
 
                         End With
                         sCmd.ExecuteNonQuery()
+                        Return True
                     End Using
                 End Using
             Catch ex As Exception
@@ -166,7 +168,8 @@ Namespace IMMSSQLDBAccess
 
                 End Using
             Catch ex As Exception
-
+                Dim uhe As New UnexpectedExceptionHandler("GetAlarms")
+                uhe.HandleException(ex, True)
             End Try
         End Function
         ''' <summary>
@@ -326,12 +329,13 @@ Namespace IMMSSQLDBAccess
 
                     End If
                 End While
-                ' The reader is closed only after the loop ends. An exception in the loop leaves
-                ' it open for the caller.
+                ' The reader is closed after the loop ends, and again in Finally on every path.
                 dr.Close()
                 Return lstAlarms
             Catch ex As Exception
                 uhe.HandleException(ex, True)
+            Finally
+                If dr IsNot Nothing Then dr.Close()
             End Try
         End Function
         Public Shared Function GetAlarmsByControllerAndDate(ByVal cn As IDbConnection, ByVal ctl As IMSCore.CoreFramework.ControllerBase, ByVal dtStart As Date, ByVal dtEnd As Date) As List(Of CoreFramework.Alarm)
