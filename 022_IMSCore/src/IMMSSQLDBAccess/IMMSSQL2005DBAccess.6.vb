@@ -654,9 +654,9 @@ Partial Public Class IMMSSQL2005DBAccess
                 ssg.Controller = ctrl
 
                 i = i + 1
-                ' LocalID is set from the running row counter, not from the stored localid used
-                ' for the lookup. For stored ids 1, 2, 5 the groups get 1, 2, 3.
-                ssg.LocalID = i
+                ' LocalID is set from the stored localid used for the lookup, so gaps such as
+                ' stored ids 1, 2, 5 are kept as 1, 2, 5.
+                ssg.LocalID = lid
                 ssg.WaterFlowUnit = flowUnit
                 ssg.CycleTime = cycleTime
                 ssg.SoakTime = soakTime
