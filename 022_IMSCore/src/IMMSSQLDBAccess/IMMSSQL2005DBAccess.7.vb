@@ -148,11 +148,12 @@ Namespace IMMSSQLDBAccess
                 Else
                     ssg.CycleSoadMode = 0
                 End If
-
+                Return True
             Catch ex As Exception
                 ' An error part way through leaves the fields already read in place and the rest
                 ' unchanged.
                 ueh.HandleException(ex, True)
+                Return False
             End Try
         End Function
         ''' <summary>
@@ -340,12 +341,13 @@ Namespace IMMSSQLDBAccess
                                             ByVal ctrl As CoreFramework.ControllerBase, _
                                             ByVal numberStarts As Integer) As Boolean
             Dim Ds As DataTable = Nothing
+            Dim rdr As SqlDataReader = Nothing
             Dim ueh As New UnexpectedExceptionHandler("GetPrograms")
             Try
                 Dim LocalId As Integer
                 Dim qry As String = "SELECT * FROM Programs WHERE ControllerID=" & ctrl.ControllerID
 
-                Dim rdr As SqlDataReader = GetDataReader(idb, qry)
+                rdr = GetDataReader(idb, qry)
                 While rdr.Read
                     Dim convertedACCProgtoB As Boolean = False
                     LocalId = GetReaderItem(rdr, "LocalID", True, 0)
@@ -472,6 +474,10 @@ Namespace IMMSSQLDBAccess
                 Return False
             Finally
                 Try
+                    If rdr IsNot Nothing Then
+                        rdr.Close()
+                        rdr.Dispose()
+                    End If
                     If Ds IsNot Nothing Then
                         Ds.Dispose()
                     End If
@@ -578,10 +584,9 @@ Namespace IMMSSQLDBAccess
                     ' nothing to the totals.
                     Dim foundRows As DataRow() = Ds.Select("TodayFlow > 0 OR YesterdayFlow > 0 OR ThisWeekFlow > 0 OR LastWeekFlow > 0 OR ThisMonthFlow > 0 OR LastMonthFlow > 0 OR ThisYearFlow > 0 OR LastYearFlow > 0")
                     If foundRows.Length > 0 Then
-                        ' The array is sized to the number of non-zero rows, not to the highest
-                        ' SSGNumber. With non-zero rows for SSG 1 and SSG 4 the length is 2, and
-                        ' SSG 4 (index 3) fails the index check and is skipped.
-                        ReDim sFT.Flow(foundRows.Length - 1)
+                        ' The array is sized to the highest SSGNumber among the non-zero rows,
+                        ' which is the last row since they are ordered by SSGNumber.
+                        ReDim sFT.Flow(CInt(foundRows(foundRows.Length - 1)("SSGNumber")) - 1)
                         Dim gotCommTime As Boolean = False
                         For Each aDR As DataRow In foundRows
                             If gotCommTime = False Then
