@@ -289,7 +289,7 @@ Namespace IMMSSQLDBAccess
                 Return False
             Finally
                 Try
-
+                    If Not dta Is Nothing Then dta.Close()
                 Catch ex As Exception
                     _exHandler.HandleException(ex, True)
                 End Try
@@ -307,7 +307,7 @@ Namespace IMMSSQLDBAccess
                 If version Is Nothing Then version = "0"
                 ' Records the version found before the upgrade runs, not the version after it.
                 _currentDBVersion = version
-                ' Returns True only when UpdateLoop succeeds. Otherwise, including on a swallowed
+                ' Returns True only when UpdateLoop succeeds. Otherwise, including after a logged
                 ' exception, the Boolean result defaults to False.
                 If [AutoVerUpdate].UpdateLoop(version, sqlConn) Then
                     Return True
@@ -317,6 +317,8 @@ Namespace IMMSSQLDBAccess
 
 
             Catch ex As Exception
+                Dim h As New UnexpectedExceptionHandler("UpdateDBVersion")
+                h.HandleException(ex, True)
             End Try
 
 
@@ -337,6 +339,7 @@ Namespace IMMSSQLDBAccess
                 End Using
             Catch ex As Exception
                 Dim h = New UnexpectedExceptionHandler("IMMSSQLDBAccess", True)
+                h.HandleException(ex, True)
             End Try
         End Function
         Public Shared Sub HandleFlowTotals()
