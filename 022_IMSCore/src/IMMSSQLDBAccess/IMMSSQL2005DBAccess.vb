@@ -72,9 +72,16 @@ Namespace IMMSSQLDBAccess
                     cmdInsert.ExecuteNonQuery()
                 End If
 
-                stSt = "INSERT into [SystemValues] (ItemKey,ItemValue)  VALUES ('ACCRuntimeResolution'," & CStr(1) & ")"
-                cmdInsert.CommandText = stSt
-                cmdInsert.ExecuteNonQuery()
+                dt = New DataTable
+                stSt = "Select * from systemvalues where [ItemKey] = 'ACCRuntimeResolution'"
+                cmd.CommandText = stSt
+                dr = New SqlDataAdapter(cmd)
+                dr.Fill(dt)
+                If dt.Rows.Count = 0 Then
+                    stSt = "INSERT into [SystemValues] (ItemKey,ItemValue)  VALUES ('ACCRuntimeResolution'," & CStr(1) & ")"
+                    cmdInsert.CommandText = stSt
+                    cmdInsert.ExecuteNonQuery()
+                End If
 
                 ' A failure while disposing is swallowed so it can't reach the outer handler.
                 Try
