@@ -65,6 +65,7 @@ Public Class ZombieIslandSQL
         Dim ds As DataSet
         Dim Handler As New UnexpectedExceptionHandler("DoomIsland_db.DBGetDataTable")
         Try
+            Me.LastError = Nothing 'resetting the property
             If conn.State = ConnectionState.Closed Then
                 conn.Open()
             End If
@@ -86,8 +87,8 @@ Public Class ZombieIslandSQL
             End If
 
         Catch ex As Exception
-            ' On failure the function falls through and returns Nothing. This overload never
-            ' clears LastError on success, so an earlier error can remain.
+            ' On failure the function falls through and returns Nothing. LastError is cleared
+            ' at the start of each call.
             Me.LastError = ex
             Handler.HandleException(ex, True)
         End Try
