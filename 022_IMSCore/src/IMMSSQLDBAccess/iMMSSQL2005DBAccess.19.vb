@@ -69,6 +69,7 @@ Namespace IMMSSQLDBAccess
                 ' DataStatus is reset only after the update succeeds. If the update fails, the
                 ' object stays marked as changed so a later save can try again.
                 nww.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Unchanged
+                Return True
 
             Catch ex As Exception
                 ueh.HandleException(ex, True)
@@ -171,7 +172,8 @@ Namespace IMMSSQLDBAccess
         ''' <summary>
         ''' Writes all controller settings through spUpdate_Controller, then saves the controller's
         ''' manual irrigation deficit rules if they have changed. Site, Sensors and
-        ''' ETandRainRetrievalPoint must be set. Returns False when an exception reaches the Catch.
+        ''' ETandRainRetrievalPoint must be set. Returns False when an exception reaches the Catch
+        ''' or the rules could not be saved.
         ''' </summary>
         Public Shared Function ModifyController(ByVal idb As IDbConnection, ByRef ctl As IMSCore.CoreFramework.ControllerBase) As Boolean
 
@@ -341,11 +343,17 @@ Namespace IMMSSQLDBAccess
                     If (ctl.ETManualIrrigationDeficitRules.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Modified) Then
                         If TypeOf ctl Is IMSCore.CoreFramework.ACCController Then
                             ModifyETManualIrrRules(idb, ctl)
+                            If ctl.ETManualIrrigationDeficitRules.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Modified Then
+                                Return False
+                            End If
                         End If
 
                     ElseIf (ctl.ETManualIrrigationDeficitRules.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Added) Then
                         If TypeOf ctl Is IMSCore.CoreFramework.ACCController Then
                             AddETManualIrrRule(idb, ctl)
+                            If ctl.ETManualIrrigationDeficitRules.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Added Then
+                                Return False
+                            End If
                         End If
 
                     End If
