@@ -36,6 +36,10 @@ Public Module IMMSTools
 
     Public Declare Function GetLocaleInfo Lib "kernel32" Alias "GetLocaleInfoA" (ByVal Locale As Long, ByVal LCType As Long, ByVal lpLCData As String, ByVal cchData As Long) As Long
 
+    Private Declare Function GetSystemDefaultLCID32 Lib "kernel32" Alias "GetSystemDefaultLCID" () As Integer
+
+    Private Declare Function GetLocaleInfo32 Lib "kernel32" Alias "GetLocaleInfoA" (ByVal Locale As Integer, ByVal LCType As Integer, ByVal lpLCData As String, ByVal cchData As Integer) As Integer
+
     Function SensorTypeString(ByVal eValue As IMMSEnums.SensorTypes_e) As String
 
         ' Choose is 1-based, so enum value 0 maps to "None" and 1 to 5 map to the localized
@@ -79,7 +83,7 @@ Public Module IMMSTools
     Public Function ValidateTimeInt(ByVal ctlr As ControllerBase, ByVal progIndex As Integer, ByVal iTimeSec As Integer) As Integer
         Dim Sec As Integer
         ' Integer division truncates, so with MaxRuntime 99 an input of 5999 s counts as 99
-        ' minutes and is returned unchanged, although the cap is 5940 s.
+        ' minutes; the caps below therefore compare whole seconds against MaxRuntime * 60.
         Dim SecInMin As Integer = iTimeSec \ 60
         Dim SF As Double = 1
         Dim ival As Integer
@@ -92,7 +96,7 @@ Public Module IMMSTools
             Try
                 Select Case ctlr.ControllerType
                     Case IMMSEnums.ControllerType_e.SRC_Controller
-                        If SecInMin > ctlr.Rules.MaxRuntime Then
+                        If iTimeSec > ctlr.Rules.MaxRuntime * 60 Then
                             Sec = ctlr.Rules.MaxRuntime * 60
                         Else
                             Sec = iTimeSec
@@ -104,26 +108,26 @@ Public Module IMMSTools
                         ' 360 seconds equals MaxRuntime * 6 minutes, so MaxRuntime 20 gives
                         ' 7200 s.
                         If progIndex = 3 Then
-                            If SecInMin > (ctlr.Rules.MaxRuntime * 6) Then
+                            If iTimeSec > (ctlr.Rules.MaxRuntime * 360) Then
                                 Sec = ctlr.Rules.MaxRuntime * 36 * 10
                             Else
                                 Sec = iTimeSec
                             End If
                         Else
-                            If SecInMin > ctlr.Rules.MaxRuntime Then
+                            If iTimeSec > ctlr.Rules.MaxRuntime * 60 Then
                                 Sec = ctlr.Rules.MaxRuntime * 60
                             Else
                                 Sec = iTimeSec
                             End If
                         End If
                     Case IMMSEnums.ControllerType_e.ACC_Controller, IMMSEnums.ControllerType_e.ACCDecoder_Controller
-                        If SecInMin > ctlr.Rules.MaxRuntime Then
+                        If iTimeSec > ctlr.Rules.MaxRuntime * 60 Then
                             Sec = ctlr.Rules.MaxRuntime * 60
                         Else
                             Sec = iTimeSec ' does not need to be on 30 sec multiple now - handled by enum
                         End If
                     Case IMMSEnums.ControllerType_e.ProC_Controller
-                        If SecInMin > ctlr.Rules.MaxRuntime Then
+                        If iTimeSec > ctlr.Rules.MaxRuntime * 60 Then
                             Sec = ctlr.Rules.MaxRuntime * 60
                         ElseIf SecInMin < 120 Then
                             Sec = iTimeSec ' time less than 120 minutes is not truncated for Pro-C
@@ -363,7 +367,7 @@ Public Module IMMSTools
         Dim LCID As Long
         Dim s As String
 
-        LCID = GetSystemDefaultLCID()
+        LCID = GetSystemDefaultLCID32()
         ' A zero LCID skips the lookup, and Nothing is returned.
         If LCID Then
             s = GetData(LCID, LOCALE_SSHORTDATE)
@@ -380,10 +384,10 @@ Public Module IMMSTools
         ' The first call has a zero-length buffer and returns the required size including the
         ' terminating null. The second call fills a buffer of that size, and the trailing null
         ' is cut off.
-        cchData = GetLocaleInfo(Locale, LCType, lpLCData, Len(lpLCData))
+        cchData = GetLocaleInfo32(CInt(Locale), CInt(LCType), lpLCData, Len(lpLCData))
         If cchData Then
             lpLCData = Space(cchData)
-            cchData = GetLocaleInfo(Locale, LCType, lpLCData, Len(lpLCData))
+            cchData = GetLocaleInfo32(CInt(Locale), CInt(LCType), lpLCData, Len(lpLCData))
             If cchData Then
                 GetData = Left(lpLCData, cchData - 1)
             End If
