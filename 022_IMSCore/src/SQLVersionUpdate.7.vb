@@ -73,6 +73,7 @@ Partial Public Module SQLVersionUpdate
                             Try
                                 sqcCommand.ExecuteNonQuery()
                             Catch ex As Exception
+                                ehl.HandleException(ex, True)
                             End Try
                         Next
                     End If
