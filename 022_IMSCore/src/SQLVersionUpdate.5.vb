@@ -204,8 +204,8 @@ Partial Public Module SQLVersionUpdate
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
                     isColumnExist("FlowMeters", "Offset", "decimal(8,2)")
-                    ' Each isColumnExist call is separate, so KFactor is still attempted
-                    ' whatever happened with Offset.
+                    ' A failure adding Offset ends the step before KFactor, and the version is
+                    ' not recorded.
                     isColumnExist("FlowMeters", "KFactor", "decimal(8,2)")
                     If sqlComm.Connection.State = ConnectionState.Closed Then
                         sqlComm.Connection.Open()

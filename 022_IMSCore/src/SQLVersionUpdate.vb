@@ -47,7 +47,7 @@ Partial Public Module SQLVersionUpdate
                 Case "1.1", "1.2"
                     ' Both steps run in one call, so 1.1 and 1.2 finish at 1.3.
                     ptrVer = Update1_1_1_2()
-                    ptrVer = Update1_3()
+                    If ptrVer IsNot Nothing Then ptrVer = Update1_3()
                     Return True
                 Case "1.3"
                     ptrVer = Update1_4()
@@ -492,6 +492,7 @@ Partial Public Module SQLVersionUpdate
                 Me.bac.Close()
             Catch ex As Exception
                 ehl.HandleException(ex, True)
+                Throw
             End Try
         End Function
         ''' <summary>
