@@ -125,9 +125,10 @@ Public Class frmDBMoreOptions
                 Next
             End If
 
-            tvwDBList.EndUpdate()
         Catch ex As Exception
             _ExceptionHandler.HandleException(ex, True)
+        Finally
+            tvwDBList.EndUpdate()
         End Try
     End Sub
     ''' <summary>
