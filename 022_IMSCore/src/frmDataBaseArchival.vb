@@ -240,9 +240,9 @@ Public Class frmDataBaseArchival
                 nDays = -1
                 If nAge > 24 Then nAge = 24
                 ' Ages below one month cannot go through AddMonths, which takes a whole number of
-                ' months and would turn 0.5 into 0. For 0.5 the code instead subtracts the days of
-                ' the current month, e.g. 31 days back from today's midnight in a 31-day month.
-                If nAge < 1 Then nDays = Date.DaysInMonth(Now.Year, Now.Month)
+                ' months and would turn 0.5 into 0. For 0.5 the code instead subtracts that share of
+                ' the current month's days, e.g. 16 days back from today's midnight in a 31-day month.
+                If nAge < 1 Then nDays = CInt(Date.DaysInMonth(Now.Year, Now.Month) * nAge)
                 If nDays <> -1 Then
                     Return (Format(Now.Date.AddDays(-nDays), "yyyy-MM-dd HH:mm:ss"))
                 End If
@@ -406,8 +406,8 @@ Public Class frmDataBaseArchival
                 If radAge.Checked Then
                     If Len(strDateTime) = 0 Then Exit Sub
                     strHistoricalEvents = "delete from historicalevents where starttime <= '" & strDateTime & "'"
-                    ' Errors from this delete are discarded with no report. The flow detail and
-                    ' flow history purges report theirs through fw instead.
+                    ' Errors from this delete are reported through fw, as in the flow detail and
+                    ' flow history purges.
                     Try
                         ' Reload is set before the statement runs, so it is True even when the
                         ' statement fails.
@@ -419,7 +419,7 @@ Public Class frmDataBaseArchival
                         End Using
 
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 Else
                     strHistoricalEvents = "TRUNCATE TABLE historicalevents"
@@ -431,7 +431,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 End If
 
@@ -470,7 +470,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 Else
                     strAlarms = "TRUNCATE TABLE alarms"
@@ -482,7 +482,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 End If
 
@@ -651,7 +651,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 Else
                     strETData = "TRUNCATE TABLE ETRetrievalEvent"
@@ -662,7 +662,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 End If
 
@@ -700,7 +700,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 Else
                     'ELM 1021 or all
@@ -712,7 +712,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 End If
 
@@ -750,7 +750,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-
+                        fw.HandleException(ex, True)
                     End Try
                 Else
                     'ELM 1021 or all
@@ -1329,11 +1329,12 @@ Public Class frmDataBaseArchival
                             nRetryCount += 1
                             ' Three attempts in all: counts 1 and 2 retry, and the third failure
                             ' falls through to return the table as filled so far. Any other fill
-                            ' error is also swallowed, and the table is returned as it stands.
+                            ' error is reported, and the table is returned as it stands.
                             If nRetryCount < cintRetryMax Then
                                 Continue Do
                             End If
-
+                        Else
+                            fw.HandleException(ex, True)
                         End If
 
                     End Try
@@ -1452,6 +1453,9 @@ Public Class frmDataBaseArchival
                 'it worked
                 CommunicationManager.KillForm(_frmBackup)
                 _worker.RunWorkerAsync()
+            Else
+                _tmr.Stop()
+                SetDefaultCursor(Cursors.Default)
             End If
         Catch ex As Exception
             fw.HandleException(ex, True)
