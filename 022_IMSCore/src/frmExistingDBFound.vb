@@ -34,6 +34,14 @@ Public Class frmExistingDBFound
     End Property
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+        If optSaveWithNewName.Checked Then
+            Dim args As New System.ComponentModel.CancelEventArgs
+            txtNewDatabase_Validating(txtNewDatabase, args)
+            If args.Cancel Then
+                txtNewDatabase.Focus()
+                Exit Sub
+            End If
+        End If
         Try
             ' OK is set even if no option is checked. OptionChosen then keeps its Cancel default,
             ' so callers should read both values.
