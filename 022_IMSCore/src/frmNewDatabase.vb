@@ -274,7 +274,8 @@ Public Class frmNewDatabase
             Exit Sub
         Catch ex As Exception
             ' Because the exception is handled here, the completion handler sees no Error on its
-            ' event args.
+            ' event args, so the result is marked as a failure instead.
+            e.Result = False
             unexpectedExcept.HandleException(ex, True)
             Exit Sub
         Finally
@@ -290,12 +291,17 @@ Public Class frmNewDatabase
             ' our response to see if an error occurred, a cancel was
             ' requested or if we completed successfully.  
             Me.Timer1.Stop()
+            btnOK.Enabled = True
 
 
             ' CancellationPending is set when the form is closed mid-run (see OnClosing). In that
             ' case the host is not told about a new database.
             If _worker.CancellationPending Then
                 'Explicitly State a exit occured here.
+                Exit Sub
+            End If
+
+            If e.Cancelled OrElse e.Error IsNot Nothing OrElse Not CBool(e.Result) Then
                 Exit Sub
             End If
 
