@@ -59,9 +59,6 @@ Public Class frmOpenDatabase
             _dbDelegate.Invoke(_backupFileName)
         Catch ex As Exception
             _excp.HandleException(ex, True)
-        Finally
-            _tmr.Stop()
-            Me.CtlProgressBar1.Percentage = 0
         End Try
     End Sub
 
