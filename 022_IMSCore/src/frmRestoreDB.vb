@@ -130,9 +130,10 @@ Public Class frmRestoreDB
                 Try
                     conn.Open()
                 Catch
+                    Throw
                 Finally
                 End Try
-                ' If Open failed, ChangeDatabase throws and the outer Catch reports it, and the
+                ' If Open fails, the outer Catch reports it, and the
                 ' Finally block then falls back to the previous database.
                 conn.ChangeDatabase("master")
                 Try
