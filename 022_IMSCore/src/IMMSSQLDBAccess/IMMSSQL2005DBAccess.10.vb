@@ -246,6 +246,7 @@ Namespace IMMSSQLDBAccess
                     If newGPMUnits <> frmFlowUnits.FlowUnit Then
                         unitsSelectionChanged = True
                     End If
+                    frmFlowUnits.Dispose()
                 End If ' units changed = True
 
                 ' Get Sites rows, readable program names
@@ -255,7 +256,11 @@ Namespace IMMSSQLDBAccess
 
                 ReadRegisValuesReadonly(priam)
 
+                ' While a conversion is pending, sites load against the registry unit so that the
+                ' conversion below still sees each controller's and station's source unit.
+                If unitsSelectionChanged Then priam.WaterFlowUnit = newGPMUnits
                 GetSites(idb, priam, False)
+                If unitsSelectionChanged Then priam.WaterFlowUnit = oldFlowUnits
                 priam.NonWaterWindows = GetNonWaterWindows(idb, priam, DeviceType_e.None)
                 ' Updates to the nonwater windows should occur in the windows overview screen.
                 ' It is really a flaw in the structure of the applcation to allow it.
