@@ -588,8 +588,8 @@ Namespace IMMSSQLDBAccess
         End Function
 
         Public Shared Function GetETManIrrRules(ByVal idb As IDbConnection, ByVal ctlr As CoreFramework.ControllerBase)
+            Dim rdr As SqlDataReader = Nothing
             Try
-                Dim rdr As SqlDataReader
                 With ctlr
                     Dim strSQL As String = _
                            "SELECT * FROM ETManualIrrigationDeficitRules "
@@ -605,17 +605,18 @@ Namespace IMMSSQLDBAccess
 
                     Loop
 
-                    ' The reader is closed only on the normal path. An exception before this point
-                    ' skips the close.
-                    Try
-                        rdr.Close()
-                        rdr.Dispose()
-                    Catch ex As Exception
-                    End Try
-
                 End With
             Catch ex As Exception
 
+            Finally
+                ' The reader is closed on every path, also after an exception.
+                Try
+                    If rdr IsNot Nothing Then
+                        rdr.Close()
+                        rdr.Dispose()
+                    End If
+                Catch ex As Exception
+                End Try
             End Try
         End Function
 
