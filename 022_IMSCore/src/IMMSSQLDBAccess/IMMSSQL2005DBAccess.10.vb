@@ -333,6 +333,12 @@ Namespace IMMSSQLDBAccess
                 ' reported. The function then returns False, the Boolean default.
                 Call unexpectedErrorHandler.HandleException(ex, True)
                 Return False
+            Finally
+                ' An error while the systems row is read skips the close above.
+                Try
+                    If dr IsNot Nothing Then dr.Close()
+                Catch ex As Exception
+                End Try
             End Try
 
         End Function
