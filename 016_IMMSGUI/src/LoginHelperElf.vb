@@ -203,7 +203,7 @@ Public Class LoginHelperElf
         Try
             Dim str As String
             ' Get value for key.
-            Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey(frmssubkey, True)
+            Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey(frmssubkey, False)
             ' Set value to login store.
             str = CType(regKey?.GetValue(rKey), String)
             Return str
