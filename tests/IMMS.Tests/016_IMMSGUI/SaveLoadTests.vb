@@ -123,4 +123,29 @@ Public Class SaveLoadTests
         Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
     End Sub
 
+    <Fact>
+    Public Sub StoredGroupsKeepTheirLocalIDsWhenOneIsMissing()
+        ' a database of its own, so the other tests' sites stay first in theirs
+        Dim db As String = "Ssg" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        _j.Use("master").Dispose()
+        Assert.True(New DBCreation(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CurrentConnectionString).CreateDB(_j.DataDir, db))
+        Try
+            _j.WriteNewSystem(db)
+            _j.Scalar(db, "EXEC spInsert_Site @LocalID = 1, @SystemID = 1, @LocationName = 'North', @SiteType = 1" & vbCrLf &
+                "EXEC spInsert_Controller @LocalID = 1, @LocationID = 1, @ControllerName = 'Pump House', @Type = 4, @NumberOfStations = 2" & vbCrLf &
+                "INSERT INTO SSGs (LocalID, ControllerID, SSGName) VALUES (1, 1, 'Lawn')" & vbCrLf &
+                "INSERT INTO SSGs (LocalID, ControllerID, SSGName) VALUES (2, 1, 'Beds')" & vbCrLf &
+                "INSERT INTO SSGs (LocalID, ControllerID, SSGName) VALUES (5, 1, 'Trees')")
+
+            Dim c As ACCController = CType(_j.Load(db).SystemSites(0).SiteControllers(0), ACCController)
+            Dim groups = c.SSGList.Cast(Of SSG)()
+            Assert.Equal(5, groups.Single(Function(g) g.Name = "Trees").LocalID)
+            ' the default group 3 stays the only one numbered 3
+            Assert.Equal(1, groups.Count(Function(g) g.LocalID = 3))
+        Finally
+            Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
+            Dim maps As String = GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\Maps\" & db
+            If IO.Directory.Exists(maps) Then IO.Directory.Delete(maps, True)
+        End Try
+    End Sub
 End Class

@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports DraraRen.GlobalUtility
+Imports GenericCommManager.mdlApplicationFeatures
 Imports IMSCore
 Imports IMSCore.CoreFramework
 Imports Xunit
@@ -76,6 +77,37 @@ Public Class DbFormJobsTests
         End Try
     End Sub
 
+    ' A data file left in the Data folder without its log file: the server refuses to create a
+    ' database over it, so the new database is not made and the open one stays open.
+    <Fact>
+    Public Sub NewDatabaseThatIsNotCreatedIsNotOpenedAndOkCanBePressedAgain()
+        Dim name As String = "New" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim mdf As String = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Data\" & name & ".mdf"
+        Directory.CreateDirectory(Path.GetDirectoryName(mdf))
+        File.WriteAllText(mdf, "")
+        Dim f As New frmNewDatabase
+        Try
+            Dim reloaded As Boolean
+            AddHandler f.ReloadFromNewDB, Sub() reloaded = True
+            f.Init(New IMMSSystem, New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabaseName = _j.DbName})
+            f.Show()
+            Dim open As String = ApplicationFeaturesManager.ActiveDatabase
+            CType(Ctl(f, "txtNewDatabase"), TextBox).Text = name
+            Dim ok As Button = CType(Ctl(f, "btnOK"), Button)
+            ok.PerformClick()
+            Dim worker As System.ComponentModel.BackgroundWorker = CType(Ctl(f, "_worker"), System.ComponentModel.BackgroundWorker)
+            Pump(Function() Not worker.IsBusy)
+
+            Assert.False(New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DatabaseExists(name))
+            Assert.False(reloaded)
+            Assert.True(ok.Enabled)
+            Assert.Equal(open, ApplicationFeaturesManager.ActiveDatabase)
+        Finally
+            f.Close()
+            File.Delete(mdf)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MoreOptionsDropsOneDatabaseAndDetachesAnotherButNotTheActiveOne()
         Dim f As New frmDBMoreOptions
@@ -108,13 +140,16 @@ Public Class DbFormJobsTests
         File.Delete(Path.Combine(_j.DataDir, detach & ".ldf"))
     End Sub
 
-    <Fact>
-    Public Sub ArchivePurgesAlarmsOlderThanTheChosenAge()
-        _j.Scalar(_j.DbName, "DELETE FROM Alarms; INSERT INTO Alarms (LocalID, StartTime) VALUES (1, '" & Format(Now.AddYears(-2), "yyyy-MM-dd HH:mm:ss") & "'); INSERT INTO Alarms (LocalID, StartTime) VALUES (2, '" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "')")
+    ' Half a month reaches back about 15 days, so an alarm three weeks old is purged too.
+    <Theory>
+    <InlineData("12", 730)>
+    <InlineData("0.5", 21)>
+    Public Sub ArchivePurgesAlarmsOlderThanTheChosenAge(ByVal age As String, ByVal daysOld As Integer)
+        _j.Scalar(_j.DbName, "DELETE FROM Alarms; INSERT INTO Alarms (LocalID, StartTime) VALUES (1, '" & Format(Now.AddDays(-daysOld), "yyyy-MM-dd HH:mm:ss") & "'); INSERT INTO Alarms (LocalID, StartTime) VALUES (2, '" & Format(Now, "yyyy-MM-dd HH:mm:ss") & "')")
         Dim f As New frmDataBaseArchival(New IMMSSystem)
         f.Show()
         CType(Ctl(f, "radAge"), RadioButton).Checked = True
-        CType(Ctl(f, "cboAge"), ComboBox).Text = "12"
+        CType(Ctl(f, "cboAge"), ComboBox).Text = age
         CType(Ctl(f, "chkAlarms"), CheckBox).Checked = True
         Dim t As Timer = Answering(DialogResult.OK)
         CType(Ctl(f, "chkBackupFirst"), CheckBox).Checked = False

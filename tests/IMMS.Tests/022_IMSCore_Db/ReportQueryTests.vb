@@ -3,7 +3,7 @@ Imports IMSCore.CoreFramework
 Imports IMSCore.IMMSSQLDBAccess
 Imports Xunit
 
-' The report screens' queries (alarms of a day, ET report data), against the SQL Server stand-in.
+' The report screens' queries (alarms of a day, ET report data, station-group flow totals), against the SQL Server stand-in.
 <Collection("IMSCore database")>
 Public Class ReportQueryTests
 
@@ -45,5 +45,19 @@ Public Class ReportQueryTests
         _j.Use(_j.DbName).Dispose()
         Dim dt As DataTable = ACCController.GetETRetrievalEvents(Controller(73), New Date(2026, 3, 9), New Date(2026, 3, 11), "(ETAccumulation * 1.000) as [ET]")
         Assert.Equal(0.15, CDbl(dt.Rows(0)("ET")), 3)
+    End Sub
+
+    <Fact>
+    Public Sub FlowSummaryOfADayKeepsTheTotalsOfAGroupAboveTheNumberOfGroupsWithFlow()
+        ' groups 1 and 4 ran that day, as the flow summary report reads them
+        _j.Scalar(_j.DbName, "INSERT INTO ACCSSGLevelFlowHistories (CommDate, CommTime, ControllerID, SSGNumber, TodayFlow, YesterdayFlow, ThisWeekFlow, LastWeekFlow, ThisMonthFlow, LastMonthFlow, ThisYearFlow, LastYearFlow) VALUES " &
+            "('2026-03-10 00:00:00.000', '2026-03-10 06:00:00.000', 81, 1, 5, 0, 0, 0, 0, 0, 0, 0), " &
+            "('2026-03-10 00:00:00.000', '2026-03-10 06:00:00.000', 81, 4, 7, 0, 0, 0, 0, 0, 0, 0)")
+        Dim ctl As ACCController = Controller(81)
+        Using cn = _j.Use(_j.DbName)
+            Assert.True(CBool(IMMSSQL2005DBAccess.GetACCSSGLevelFlowHistories(cn, ctl, New Date(2026, 3, 10))))
+        End Using
+        Assert.Equal(5.0F, ctl.SSGLevelFlowTotals.Flow(0).Today)
+        Assert.Equal(7.0F, ctl.SSGLevelFlowTotals.Flow(3).Today)
     End Sub
 End Class
