@@ -89,7 +89,6 @@ Namespace IMMSSQLDBAccess
 
                 comm.CommandType = CommandType.StoredProcedure
                 comm.ExecuteNonQuery()
-                comm.Dispose()
                 End Using
 
             Catch ex As Exception
@@ -164,7 +163,6 @@ Namespace IMMSSQLDBAccess
                 cmd.ExecuteNonQuery()
                 'update datastatus
                 etre.DataStatus = DataStatus_e.OK
-                cmd.Dispose()
                 'return a status
                 Return True
             Catch ex As Exception
@@ -213,7 +211,6 @@ Namespace IMMSSQLDBAccess
 
                 'update datastatus
                 etpt.DataStatus = DataStatus_e.OK
-                cmd.Dispose()
                 'return a status
                 Return True
             Catch ex As Exception
@@ -258,7 +255,6 @@ Namespace IMMSSQLDBAccess
                 cmd.ExecuteNonQuery()
                 'update datastatus
                 plt.DataStatus = DataStatus_e.OK
-                cmd.Dispose()
                 'return a status
                 Return True
             Catch ex As Exception
