@@ -49,7 +49,7 @@ Partial Public Class ACCComManager
             Case CommActionType_e.ControllerRunStation : result = ExecuteManualStationStart(cmd)
             Case CommActionType_e.ControllerStartCustomManual : result = ExecuteETCommander(cmd, True)
             Case CommActionType_e.ControllerRunCustomManual : result = If(m_dlUploadComplete(cmd) = CommActionResult_e.Success, ExecuteETCommander(cmd, True), CommActionResult_e.Failed)
-            Case CommActionType_e.ControllerRetrieveCustomManual : result = ds(cmd, CType(CType(cmd.DevRef, CustomManual).Controller, ACCController), True)
+            Case CommActionType_e.ControllerRetrieveCustomManual : result = RetrieveCustomManual(cmd, CType(CType(cmd.DevRef, CustomManual).Controller, ACCController), True)
             Case CommActionType_e.ControllerProgrammableOff : result = ACC_enableProgrammableOffDaysCommListener(cmd)
             Case CommActionType_e.ControllerOnOff : result = ControllerOffDays(cmd, If(CType(cmd.CmdData, OnOffCommandData).IsOffCommand, CType(cmd.CmdData, OnOffCommandData).ACCProgOffDays, 0))
             Case CommActionType_e.ControllerRainOff : result = ControllerOffDays(cmd, CType(cmd.CmdData, RainOffDays).ACCProgrammableOffDays)
@@ -242,7 +242,7 @@ Partial Public Class ACCComManager
     ''' <summary>Sends the controller's settings, as a single-controller synchronisation does.</summary>
     Private Function UpdateController(ByVal cmd As CommAction, ByVal acc As ACCController) As Boolean
         ActiveController = acc
-        Return ds(cmd, False)
+        Return ConnectAndSynchronize(cmd, False)
     End Function
 
     ''' <summary>
@@ -252,7 +252,7 @@ Partial Public Class ACCComManager
     Private Function ResetSyncFlags(ByVal cmd As CommAction) As CommActionResult_e
         ActiveController = CType(cmd.DevRef, ACCController)
         ACCController.ResetSyncFlags(ActiveController)
-        Return If(ds(cmd, True, True), CommActionResult_e.Success, CommActionResult_e.Failed)
+        Return If(ConnectAndSynchronize(cmd, True, True), CommActionResult_e.Success, CommActionResult_e.Failed)
     End Function
 
     ''' <summary>Sends the controller's flow sensor and its sensors' configuration over the site's port.</summary>
@@ -380,7 +380,7 @@ Partial Public Class ACCComManager
         Dim isSaved As Boolean = True
         For dayIndex As Integer = 0 To CInt((Today - firstDay).TotalDays)
             If ComCancelled Then Return False
-            If ds(ActiveCommand, acc, firstDay.AddDays(dayIndex)) Is Nothing AndAlso CommErrorOccurred() Then isSaved = False
+            If RetrieveFlowDetailForDay(ActiveCommand, acc, firstDay.AddDays(dayIndex)) Is Nothing AndAlso CommErrorOccurred() Then isSaved = False
         Next
         Return isSaved
     End Function

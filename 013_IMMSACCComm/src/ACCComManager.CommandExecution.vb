@@ -280,10 +280,10 @@ Partial Public Class ACCComManager
                         ' takes the command itself rather than port settings.
                         ActiveController = CType(tmpCommand.DevRef, ACCController)
 
-                        isConnected = ds(tmpCommand, True, True)
+                        isConnected = ConnectAndSynchronize(tmpCommand, True, True)
 
                         If isConnected Then
-                            If ds(tmpCommand, ActiveController) Then
+                            If RetrieveFlowDetail(tmpCommand, ActiveController) Then
                                 currentResult = CommActionResult_e.Success
                             Else
                                 currentResult = CommActionResult_e.Failed
@@ -365,7 +365,7 @@ Partial Public Class ACCComManager
 
                     Case CommActionType_e.ControllerSynch
                         ActiveController = CType(tmpCommand.DevRef, ACCController)
-                        If ds(tmpCommand, True, True) Then
+                        If ConnectAndSynchronize(tmpCommand, True, True) Then
                             currentResult = CommActionResult_e.Success
                         Else
                             currentResult = CommActionResult_e.Failed

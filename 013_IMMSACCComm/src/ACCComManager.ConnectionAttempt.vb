@@ -11,17 +11,17 @@ Partial Public Class ACCComManager
 
 #Region " Private Members "
 
-    Private cr As structVersion
-    Private cs As Boolean
+    Private _connectedVersion As structVersion
+    Private _controllerAvailable As Boolean
 
 #End Region
 
     ''' <summary>
     ''' Runs one connection attempt. It opens the port unless openPort is False, connects, reads and
-    ''' reports the firmware version, sets cs, and then synchronizes. It returns True only when
+    ''' reports the firmware version, sets _controllerAvailable, and then synchronizes. It returns True only when
     ''' m_dlInitACCCommServer succeeds. Any exception goes to mUnknownExceptionHandler and the function returns False.
     ''' </summary>
-    Private Function ds(ByVal action As CommAction, Optional ByVal openPort As Boolean = True, Optional ByVal synchronize As Boolean = True) As Boolean
+    Private Function ConnectAndSynchronize(ByVal action As CommAction, Optional ByVal openPort As Boolean = True, Optional ByVal synchronize As Boolean = True) As Boolean
         Try
             Dim settings As GenericCommManager.mdlDeclarations.PortSettings = action.PortSettings
             Dim controller As ACCController = Me.ActiveController
@@ -41,15 +41,15 @@ Partial Public Class ACCComManager
             ' Comms can be disabled for this controller even after connecting. Retrieved is
             ' cleared so the globals held from an earlier read are not taken as current.
             If Not controller.CommEnabled Then
-                Me.cs = False
+                Me._controllerAvailable = False
                 controller.LastRetrievedGlobals.Retrieved = False
                 UpdateGUI(String.Format(I18n.GetString("CTLC_COMMDIS_1280"), controller.ControllerAddress), mdlDeclarations.CommMSGType_e.ErrorMessage, Nothing, Nothing, False)
                 Return False
             End If
-            ' The version is read into cp. On failure the troubleshooting messages are sent only
+            ' The version is read into _controllerVersion. On failure the troubleshooting messages are sent only
             ' while comms are still enabled; the attempt ends either way.
-            If Not GetControllerVersion(controller, cp, True, False) Then
-                Me.cs = False
+            If Not GetControllerVersion(controller, _controllerVersion, True, False) Then
+                Me._controllerAvailable = False
                 controller.LastRetrievedGlobals.Retrieved = False
                 If controller.CommEnabled Then
                     UpdateGUI(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_COMMMOD_690"))
@@ -61,18 +61,18 @@ Partial Public Class ACCComManager
                 End If
                 Return False
             End If
-            Me.cr = Me.cp
-            Dim versionText As String = CStr(Me.cr.FirmwareVersion / 100)
+            Me._connectedVersion = Me._controllerVersion
+            Dim versionText As String = CStr(Me._connectedVersion.FirmwareVersion / 100)
             ' The first value is replaced here. FirmwareVersion 301 with EngineeringRevision 45
             ' gives "3.01" & "." & Right("0.045", 3), which is "3.01.045". Only the last three
             ' digits of the revision appear, so 1234 shows as "234". The N formats follow the
             ' current culture's separators.
-            versionText = Format(Val(Me.cr.FirmwareVersion) / 100, "N2") & "." & Right(Format(Me.cr.EngineeringRevision / 1000, "N3"), 3)
+            versionText = Format(Val(Me._connectedVersion.FirmwareVersion) / 100, "N2") & "." & Right(Format(Me._connectedVersion.EngineeringRevision / 1000, "N3"), 3)
             UpdateGUI(String.Format(I18n.GetString("SYNC_FACEPAC_633"), versionText), mdlDeclarations.CommMSGType_e.WarningMessage, controller.Site, controller, False)
-            ' For firmware 301 and below, cs is False inside two local-time windows and True
-            ' outside them. Later firmware always sets cs True. This block does not return, so the
-            ' steps below still run and cs carries the result.
-            If Me.cr.FirmwareVersion <= 301 Then
+            ' For firmware 301 and below, _controllerAvailable is False inside two local-time windows and True
+            ' outside them. Later firmware always sets _controllerAvailable True. This block does not return, so the
+            ' steps below still run and _controllerAvailable carries the result.
+            If Me._connectedVersion.FirmwareVersion <= 301 Then
                 Dim currentTime As DateTime = Now
                 Dim timeOfDay As TimeSpan = currentTime.TimeOfDay
                 ' Both windows include their end points: 09:58:59 to 10:59:59 and 19:58:59 to
@@ -86,14 +86,14 @@ Partial Public Class ACCComManager
                 ' And binds tighter than Or in VB, so this reads as (inside first window) Or
                 ' (inside second window).
                 If timeOfDay.TotalSeconds >= firstWindowStart.TotalSeconds And timeOfDay.TotalSeconds <= firstWindowEnd.TotalSeconds Or timeOfDay.TotalSeconds >= secondWindowStart.TotalSeconds And timeOfDay.TotalSeconds <= secondWindowEnd.TotalSeconds Then
-                    Me.cs = False
+                    Me._controllerAvailable = False
                     UpdateGUI(I18n.GetString("SYNC_CONTROL_696"), mdlDeclarations.CommMSGType_e.InformationMessage, controller.Site, controller, True)
                     UpdateGUI(ActiveCommand.Action, action.DevRef, controller.Site, controller, Nothing, I18n.GetString("SYNC_CONTROL_696"))
                 Else
-                    Me.cs = True
+                    Me._controllerAvailable = True
                 End If
             Else
-                Me.cs = True
+                Me._controllerAvailable = True
             End If
             ' _commNumber is raised by 2 only while LoadControllerGlobals runs and is lowered again after it. Its result
             ' does not change the flow. The globals are kept as the last retrieved and the controller is
@@ -115,7 +115,7 @@ Partial Public Class ACCComManager
             ' Failed commands are retried only for LinkCritical actions. For other levels a failed
             ' sync simply returns False.
             If action.CommandLevel = mdlDeclarations.CommandLevel_e.LinkCritical Then
-                Me.ez(controller)
+                Me.RetryFailedCommands(controller)
             End If
             Return False
         Catch ex As Exception
@@ -128,7 +128,7 @@ Partial Public Class ACCComManager
     ''' failure list is empty. It then reports each command that still fails. It does nothing when
     ''' communication has been cancelled.
     ''' </summary>
-    Private Sub ez(ByVal controller As ACCController)
+    Private Sub RetryFailedCommands(ByVal controller As ACCController)
         Try
             If Me.ComCancelled Then Exit Sub
             If controller.CommandFailures.Count > 0 Then

@@ -84,7 +84,7 @@ Partial Public Class ACCComManager
             'send the stations
             Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_660"), IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
             Me.ProcessWindowsEvents()
-            If Not Me.GSTI(controller, True) Then
+            If Not Me.SetStationParametersCommand(controller, True) Then
               firstConnect = False
               Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0STATIO_661") _
                , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
@@ -101,7 +101,7 @@ Partial Public Class ACCComManager
           Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_660") _
            , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
           Me.ProcessWindowsEvents()
-          If Not Me.GSTI(controller, True) Then
+          If Not Me.SetStationParametersCommand(controller, True) Then
             firstConnect = False
             Me.UpdateGUI(String.Format(I18n.GetString("SYNC_0STATIO_661"), IMMSTools.GetFormattedControllerName(controller, False)) _
              , CommMSGType_e.ErrorMsg, Nothing, Nothing, False)
@@ -178,7 +178,7 @@ Partial Public Class ACCComManager
         Me.UpdateGUI(String.Format(I18n.GetString("SYNC_SENDING_666") _
          , IMMSTools.GetFormattedControllerName(controller, False)), CommMSGType_e.Normal, controller.Site, controller, False)
 
-        If Not GPNM(controller) Then
+        If Not SetProgramNamesCommand(controller) Then
           firstConnect = False
           ' A cancellation during the program send ends the whole download at once; the Finally
           ' block still resets the counter.
@@ -515,7 +515,7 @@ NoWay:
                   controller.DownloadSucceeded = False
                   Me.ActiveController = controller
                   'this will invoke the framework to send things down one by one until done
-                  If Not Me.ds(act, False, False) Then
+                  If Not Me.ConnectAndSynchronize(act, False, False) Then
                     generalSuccess = False
                   Else
                     'retrieve the pressure data

@@ -43,7 +43,7 @@ Partial Public Class ACCComManager
             End If
             ' AccessComStat runs on both the failed and the passing address path.
             ProcessWindowsEvents()
-            If Not GetControllerVersion(t, Me.cp, g, True) Then
+            If Not GetControllerVersion(t, Me._controllerVersion, g, True) Then
                 WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": Com module check failed", False, t.HasSeparateDebugFile)
                 Return False
             End If
@@ -154,7 +154,7 @@ Partial Public Class ACCComManager
                     UpdateGUI(I18n.GetString("SYNC_ETMODE_593"), GenericCommManager.mdlDeclarations.CommMSGType_e.MsgActivity, t.Site, t, False)
                     WriteToCommLog(t.Site.FullName & ", " & t.FullName & ": ET Mode = <Auto>", False, t.HasSeparateDebugFile)
                     'Run auto retrieval properly here for 20
-                    Dim tmpRetVal As ETRetrievalResult = Me.READACCETVERSION(o, t, retCheck, Me.cp)
+                    Dim tmpRetVal As ETRetrievalResult = Me.READACCETVERSION(o, t, retCheck, Me._controllerVersion)
                     Dim mOverride As SharedLib.ETMode = SharedLib.ETMode.Manual
                     ' Cancellation is checked before the capability results are read, so a
                     ' cancelled check is never treated as a failed FP or master module.

@@ -364,12 +364,12 @@ Partial Public Class ACCComManager
                                             uController.DownloadSucceeded = False
                                             If IsValidSiteForUpload(uController) = True Then
 
-                                                ' ActiveController is set before ds,
+                                                ' ActiveController is set before ConnectAndSynchronize,
                                                 ' which is given only the action and not the
                                                 ' controller.
                                                 ActiveController = uController
 
-                                                If ds(o, False, False) = False Then
+                                                If ConnectAndSynchronize(o, False, False) = False Then
                                                     bAllOK = False
                                                 Else
 

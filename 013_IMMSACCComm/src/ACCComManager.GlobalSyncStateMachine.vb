@@ -299,7 +299,7 @@ Partial Public Class ACCComManager
         End Try
     End Function
 
-    Private Function GSTI(ByVal o As ACCController, Optional ByVal immediateSend As Boolean = False) As Boolean
+    Private Function SetStationParametersCommand(ByVal o As ACCController, Optional ByVal immediateSend As Boolean = False) As Boolean
 
         'Create a station parameters record for the entire controller in one hit and send
         Try
@@ -472,7 +472,7 @@ Partial Public Class ACCComManager
         End Try
     End Function
 
-    Private Function GPNM(ByVal o As ACCController) As Boolean
+    Private Function SetProgramNamesCommand(ByVal o As ACCController) As Boolean
         Try
             Dim progNames As AccServerCore.AccCoreFramework.structProgramNames
             progNames = New AccServerCore.AccCoreFramework.structProgramNames

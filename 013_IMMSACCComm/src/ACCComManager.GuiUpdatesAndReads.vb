@@ -11,17 +11,17 @@ Partial Public Class ACCComManager
     Implements GenericCommManager.mdlDeclarations.IACCComServer
 
 
-    Private cf As AccServerCore.AccCoreFramework.structModeAlarms
-    Private cg() As AccServerCore.AccCoreFramework.structAlarmEventLog
-    Private ch() As AccServerCore.AccCoreFramework.structStationEventLog
-    Private ci() As AccServerCore.AccCoreFramework.structSystemEventLog
+    Private _flowDetailModeAlarms As AccServerCore.AccCoreFramework.structModeAlarms
+    Private _flowDetailAlarmLogs() As AccServerCore.AccCoreFramework.structAlarmEventLog
+    Private _flowDetailStationLogs() As AccServerCore.AccCoreFramework.structStationEventLog
+    Private _flowDetailSystemLogs() As AccServerCore.AccCoreFramework.structSystemEventLog
 
-    Private cp As AccServerCore.AccCoreFramework.structVersion
-
-
+    Private _controllerVersion As AccServerCore.AccCoreFramework.structVersion
 
 
-    Private Function ds(ByVal command As GenericCommManager.mdlDeclarations.CommAction) As GenericCommManager.mdlDeclarations.CommActionResult_e
+
+
+    Private Function ConnectAndLoadGlobals(ByVal command As GenericCommManager.mdlDeclarations.CommAction) As GenericCommManager.mdlDeclarations.CommActionResult_e
         Dim version As AccServerCore.AccCoreFramework.structVersion
         version = Nothing
 
@@ -342,7 +342,7 @@ Partial Public Class ACCComManager
         End Try
     End Sub
 
-    Private Function ds(ByVal controller As IMSCore.CoreFramework.ACCController, ByRef stationParams As AccServerCore.AccCoreFramework.structStationParameters, ByVal count As Integer) As Boolean
+    Private Function ReadStationParameters(ByVal controller As IMSCore.CoreFramework.ACCController, ByRef stationParams As AccServerCore.AccCoreFramework.structStationParameters, ByVal count As Integer) As Boolean
         Dim ok As Boolean
         Try
             ok = True
@@ -370,7 +370,7 @@ Partial Public Class ACCComManager
     ''' <param name="notify"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function ds(ByVal command As CommAction, ByVal controller As IMSCore.CoreFramework.ACCController, Optional ByVal notify As Boolean = True) As CommActionResult_e
+    Private Function RetrieveCustomManual(ByVal command As CommAction, ByVal controller As IMSCore.CoreFramework.ACCController, Optional ByVal notify As Boolean = True) As CommActionResult_e
         ' Settings are read before the Try so the Finally block can always disconnect them.
         Dim settings As PortSettings
         settings = IMSCore.IMMSTools.GetACCSitePortSettings(controller)
@@ -408,7 +408,7 @@ Partial Public Class ACCComManager
                 ' to be reset for every communication while the 
                 ' custom manual is received
                 '
-                If Not GetControllerVersion(controller, cp, True, True) Then
+                If Not GetControllerVersion(controller, _controllerVersion, True, True) Then
                     Return CommActionResult_e.Failure
                 End If
 
@@ -463,7 +463,7 @@ Partial Public Class ACCComManager
     ''' <param name="flowDay"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function ds(ByVal command As CommAction, ByVal controller As IMSCore.CoreFramework.ACCController, ByVal flowDay As Date) As ControllerEmulation.SharedLib.ACCFlowDataPoints
+    Private Function RetrieveFlowDetailForDay(ByVal command As CommAction, ByVal controller As IMSCore.CoreFramework.ACCController, ByVal flowDay As Date) As ControllerEmulation.SharedLib.ACCFlowDataPoints
         Dim errCode As AccServerCore.AccCoreFramework.AccCore.CommErrors
         Dim dayOnly As Date
         Dim request As AccServerCore.AccCoreFramework.structFlowDataPoints
@@ -525,7 +525,7 @@ Partial Public Class ACCComManager
     End Function
 
 
-    Private Function ds(ByVal command As CommAction, ByVal controller As IMSCore.CoreFramework.ACCController) As Boolean
+    Private Function RetrieveFlowDetail(ByVal command As CommAction, ByVal controller As IMSCore.CoreFramework.ACCController) As Boolean
 
         Dim flowArgs As ControllerEmulation.SharedLib.ACCDetailFlowArguments
 
@@ -594,7 +594,7 @@ Partial Public Class ACCComManager
 
                     ' this only works if we are connected to a latest Acc firmware 
                     '
-                    If Not GetControllerVersion(controller, cp, True, True) Then
+                    If Not GetControllerVersion(controller, _controllerVersion, True, True) Then
                         Return False
                     End If
 
@@ -713,7 +713,7 @@ Partial Public Class ACCComManager
                         ' The final step must succeed too; True is returned only when it does and
                         ' no day failed unexpectedly. Flow points already stored stay stored when
                         ' False is returned.
-                        If ReadModeAlarmsViaSerialOrTCP(controller, cf, cg, ch, ci, False, True, Nothing, False) Then
+                        If ReadModeAlarmsViaSerialOrTCP(controller, _flowDetailModeAlarms, _flowDetailAlarmLogs, _flowDetailStationLogs, _flowDetailSystemLogs, False, True, Nothing, False) Then
                             If allOk Then
                                 Return True
                             Else

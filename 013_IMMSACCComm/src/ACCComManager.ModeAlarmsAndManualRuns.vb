@@ -195,7 +195,7 @@ Partial Public Class ACCComManager
                                     For i As Integer = ApplicationFeaturesManager.ACCFlowDetailDays To 1 Step -1
                                         Dim missingReadDt As Date = Now.Date.AddDays(-i)
                                         If RecordExists(controller, missingReadDt) Then
-                                            Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = ds(oCommAction, controller, missingReadDt)
+                                            Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = RetrieveFlowDetailForDay(oCommAction, controller, missingReadDt)
                                         End If
                                     Next i
                                 End If
@@ -205,7 +205,7 @@ Partial Public Class ACCComManager
                                 For i As Integer = ApplicationFeaturesManager.ACCFlowDetailDays To 1 Step -1
                                     Dim missingReadDt As Date = Now.Date.AddDays(-i)
                                     If RecordExists(controller, missingReadDt) Then
-                                        Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = ds(oCommAction, controller, missingReadDt)
+                                        Dim flow4850 As ControllerEmulation.SharedLib.ACCFlowDataPoints = RetrieveFlowDetailForDay(oCommAction, controller, missingReadDt)
                                     End If
                                 Next i
                             End If
