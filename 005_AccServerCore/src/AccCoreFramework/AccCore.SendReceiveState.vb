@@ -64,19 +64,19 @@ Partial Public Class AccCore
     Private ReadOnly Property CommCfg() As ConnectData
         Get
             If mconnData IsNot Nothing Then Return mconnData
-            If hn IsNot Nothing Then Return hn
+            If _serialConnectData IsNot Nothing Then Return _serialConnectData
             If _connectData Is Nothing Then _connectData = New ConnectData
             Return _connectData
         End Get
     End Property
 
     Private Sub InitFields()
-        logger = _exHandler : errLogger = _exHandler : fl = _exHandler : ej = _exHandler
+        logger = _exHandler : errLogger = _exHandler : exHandler = _exHandler : eh = _exHandler
         UnhandledException = _exHandler : CoreExceptionHandler = _exHandler : SerialExceptionHandler = _exHandler
         HandleExHandler = _exHandler : TestExHandler = _exHandler
         mExceptionHandler = _exHandler : mCommExceptionHandler = _exHandler
         InitCRCTable()
-        ChecksumTable = fv
+        ChecksumTable = _crcTable
         SYNC_BYTE = ENQ_VSX
         HEADER1 = &H3C : HEADER2 = &HC3
         HEADER_BYTE_START = HEADER1 : HEADER_BYTE_LEADER = HEADER2

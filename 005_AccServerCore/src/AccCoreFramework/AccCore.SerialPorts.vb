@@ -16,18 +16,18 @@ Partial Public Class AccCore
 #Region "Declarations"
 
     ' Exception Handler
-    Private ej As L337Toolkit.UnexpectedExceptionHandler
+    Private eh As L337Toolkit.UnexpectedExceptionHandler
 
     ' Varible used to determine if modem lock timer is enabled
-    Private eq As Boolean
+    Private _modemLockEnabled As Boolean
 
     ' Modem lock timer tick count
-    Private es As Integer
+    Private _modemLockTicks As Integer
     Private b As Integer
     Private c As Integer
 
     ' Exception Handler
-    Private fl As L337Toolkit.UnexpectedExceptionHandler
+    Private exHandler As L337Toolkit.UnexpectedExceptionHandler
 
     ' Constant values
     Private Const J As Integer = 114
@@ -41,9 +41,9 @@ Partial Public Class AccCore
     Private Const r As Integer = 4000
     Private Const t As Integer = 14
 
-    Private fv() As Integer ' CRC array
+    Private _crcTable() As Integer ' CRC array
 
-    Private hn As ConnectData
+    Private _serialConnectData As ConnectData
 
 #End Region
 
@@ -51,9 +51,9 @@ Partial Public Class AccCore
 #Region "CRC"
     Private Sub InitCRCTable()
         Try
-            ' 256 entries, one per byte value, each below 65536. fv is only filled here, so this
+            ' 256 entries, one per byte value, each below 65536. _crcTable is only filled here, so this
             ' must run before any lookup into it.
-            fv = New Integer() {0, 4129, 8258, 12387, 16516, 20645, 24774, 28903, 33032, 37161, 41290, 45419, 49548,
+            _crcTable = New Integer() {0, 4129, 8258, 12387, 16516, 20645, 24774, 28903, 33032, 37161, 41290, 45419, 49548,
             53677, 57806, 61935, 4657, 528, 12915, 8786, 21173, 17044, 29431, 25302, 37689, 33560, 45947, 41818, 54205,
             50076, 62463, 58334, 9314, 13379, 1056, 5121, 25830, 29895, 17572, 21637, 42346, 46411, 34088, 38153, 58862,
             62927, 50604, 54669, 13907, 9842, 5649, 1584, 30423, 26358, 22165, 18100, 46939, 42874, 38681, 34616, 63455,
@@ -71,7 +71,7 @@ Partial Public Class AccCore
             11395, 7392, 3265, 61215, 65342, 53085, 57212, 44955, 49082, 36825, 40952, 28183, 32310, 20053, 24180, 11923,
             16050, 3793, 7920}
         Catch exc As Exception
-            fl.HandleException(exc, True)
+            exHandler.HandleException(exc, True)
         End Try
     End Sub
 
@@ -96,7 +96,7 @@ Partial Public Class AccCore
             'Trim last zero byte from ByteArray array
             ReDim Preserve ByteArray(ByteArray.Length - 1 - StartPt)
         Catch exc As Exception
-            fl.HandleException(exc, True)
+            exHandler.HandleException(exc, True)
         End Try
     End Sub
 
@@ -106,7 +106,7 @@ Partial Public Class AccCore
             'Trim last zero byte from ByteArray array
             ReDim Preserve ByteArray(ByteArray.Length - NumBytesToStrip - 1)
         Catch exc As Exception
-            fl.HandleException(exc, True)
+            exHandler.HandleException(exc, True)
         End Try
     End Sub
 #End Region
@@ -141,7 +141,7 @@ Partial Public Class AccCore
 
             Return AsciiString.Trim(New Char() {Microsoft.VisualBasic.ChrW(0), "?"c})
         Catch exc As Exception
-            ej.HandleException(exc, True)
+            eh.HandleException(exc, True)
         End Try
     End Function
 
@@ -181,7 +181,7 @@ Partial Public Class AccCore
                 Return SortedPortSList.Values()
             End If
         Catch exc As Exception
-            fl.HandleException(exc, True)
+            exHandler.HandleException(exc, True)
         End Try
     End Function
 
@@ -193,11 +193,11 @@ Partial Public Class AccCore
     ''' <returns>Boolean</returns>
     Public Function OpenPort(ByVal Baudrate As Integer, ByVal CommPort As Integer, Optional ByVal useWriteDelay As Boolean = False, Optional ByVal Use1stopBit As Boolean = False)
         Try
-            hn = New ConnectData
-            hn.BaudeRate = Baudrate
-            hn.ComPort = CommPort
+            _serialConnectData = New ConnectData
+            _serialConnectData.BaudeRate = Baudrate
+            _serialConnectData.ComPort = CommPort
 
-            hn.ConnectType = DraraRen.GlobalUtility.CommConnectionType.Hardwire
+            _serialConnectData.ConnectType = DraraRen.GlobalUtility.CommConnectionType.Hardwire
 
 
             ' Reset the modem lock varibles
@@ -428,7 +428,7 @@ Partial Public Class AccCore
             Return True
 
         Catch exc As Exception
-            fl.HandleException(exc, True)
+            exHandler.HandleException(exc, True)
             RaiseEvent Message("Close COM Port " & oCommport.PortName & " failed.")
 
         End Try
@@ -454,7 +454,7 @@ Partial Public Class AccCore
             End If
 
         Catch exc As Exception
-            fl.HandleException(exc, True)
+            exHandler.HandleException(exc, True)
         End Try
     End Sub
 
@@ -466,13 +466,13 @@ Partial Public Class AccCore
     Public Function IsModemConnected(ByVal strModem As String) As Boolean
         ' True only when connect data exists, marks a modem, names the same modem
         ' (case-insensitive), the port is open and carrier detect is held.
-        If hn Is Nothing Then
+        If _serialConnectData Is Nothing Then
             Return False
         End If
 
-        If hn.IsModem Then
+        If _serialConnectData.IsModem Then
             ' Make certain string tested is the same as the current modem
-            If String.Compare(strModem, hn.ModemString, True) = 0 Then
+            If String.Compare(strModem, _serialConnectData.ModemString, True) = 0 Then
                 ' Ensure the communication port exists
                 If oCommport Is Nothing Then
                     Return False
@@ -583,7 +583,7 @@ Partial Public Class AccCore
 
         Catch ex As Exception
 
-            fl.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
 
         Finally
 
@@ -637,7 +637,7 @@ Partial Public Class AccCore
 
         Catch ex As Exception
 
-            fl.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
             Return
         Finally
             'nothing to do right now
@@ -649,33 +649,33 @@ Partial Public Class AccCore
 #Region "Blazer Mode Test On"
     Private Sub ResetModemLock()
         Try
-            eq = False                  ' Set modem lock to false
+            _modemLockEnabled = False                  ' Set modem lock to false
             ' Stops the timer as well as clearing the flag and count, so no tick runs against the
             ' cleared state.
             _modemLockTmr.Enabled = False ' Stop timer
-            es = 0                      ' Reset tmr tick count
+            _modemLockTicks = 0                      ' Reset tmr tick count
         Catch exc As Exception
-            fl.HandleException(exc, True)
+            exHandler.HandleException(exc, True)
         End Try
     End Sub
 
     ''' <summary>
     ''' The flag and tick count are cleared before the timer starts, so a call while the timer is
-    ''' running starts the count over. eq is set True only after the timer is started. Any exception
+    ''' running starts the count over. _modemLockEnabled is set True only after the timer is started. Any exception
     ''' is swallowed without notice.
     ''' </summary>
     Private Sub SetModemLockTimeDelay()
         Try
-            eq = False
+            _modemLockEnabled = False
 
-            es = 0
+            _modemLockTicks = 0
 
             If Not _modemLockTmr.Enabled = True Then
                 _modemLockTmr.Start()
             End If
 
             ' Set the global flag to reflect that the modem may be active online
-            eq = True
+            _modemLockEnabled = True
 
         Catch exc As Exception
         End Try
