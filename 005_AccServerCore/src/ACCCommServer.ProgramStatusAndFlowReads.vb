@@ -59,7 +59,7 @@ Partial Public Class ACCCommServer
                 Return False
             End If
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -120,7 +120,7 @@ Partial Public Class ACCCommServer
 
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -173,7 +173,7 @@ Partial Public Class ACCCommServer
 
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -202,7 +202,7 @@ Partial Public Class ACCCommServer
             End If
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
 
@@ -227,7 +227,7 @@ Partial Public Class ACCCommServer
             End If
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
 
@@ -297,7 +297,7 @@ Partial Public Class ACCCommServer
 
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -332,7 +332,7 @@ Partial Public Class ACCCommServer
             End If
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -353,7 +353,7 @@ Partial Public Class ACCCommServer
             End If
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -378,7 +378,7 @@ Partial Public Class ACCCommServer
             End If
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
 
@@ -401,7 +401,7 @@ Partial Public Class ACCCommServer
             End If
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -470,7 +470,7 @@ Partial Public Class ACCCommServer
             Loop
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -550,7 +550,7 @@ Partial Public Class ACCCommServer
             Loop
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function
@@ -658,7 +658,7 @@ Partial Public Class ACCCommServer
 
 
         Catch e As Exception
-            bw.HandleException(e)
+            eh.HandleException(e)
             Return False
         End Try
     End Function

@@ -7,7 +7,7 @@ Partial Public Class ACCCommServer
 
     ' Various Constants
 
-    Friend bw As L337Toolkit.UnexpectedExceptionHandler
+    Friend eh As L337Toolkit.UnexpectedExceptionHandler
 
 #End Region
 
@@ -91,7 +91,7 @@ Partial Public Class ACCCommServer
             End If
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
 
         End Try
 
@@ -277,7 +277,7 @@ Partial Public Class ACCCommServer
 
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
 
         End Try
@@ -328,7 +328,7 @@ Partial Public Class ACCCommServer
             Return True
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
 
         End Try
@@ -371,7 +371,7 @@ Partial Public Class ACCCommServer
 
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
 
         End Try
 
@@ -440,7 +440,7 @@ Partial Public Class ACCCommServer
             ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_HDR_1EH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
 
         End Try
 
@@ -507,7 +507,7 @@ Partial Public Class ACCCommServer
             Next
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
 
         End Try
 
@@ -531,7 +531,7 @@ Partial Public Class ACCCommServer
             Return ACore.SendMessage(ACCCommServer.eACCcommands.DEL_DAY_EVENTS_25H, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
 
         End Try
 
@@ -605,7 +605,7 @@ Partial Public Class ACCCommServer
             Return True
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
 
         End Try
@@ -657,7 +657,7 @@ Partial Public Class ACCCommServer
             Return ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_NAMES_12H, CAddress, RequestAck, SendBuf.Length + 1, SendBuf, Nothing, AccStatus)
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
 
         End Try

@@ -323,7 +323,7 @@ Partial Public Class ACCCommServer
             ' AccStatus, so a failed globals read leaves it at the caller's value.
             Return False
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -364,7 +364,7 @@ Partial Public Class ACCCommServer
 
             Return False
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -399,7 +399,7 @@ Partial Public Class ACCCommServer
             If ACore.SendMessage(eACCcommands.START_CUST_MAN_PRG_5DH, CAddress, blnIsSpecificStation(CAddress), bytMSTInfo.Length + 1, bytMSTInfo, , AccStatus) Then Return True
             Return False
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -552,7 +552,7 @@ Partial Public Class ACCCommServer
                 Return False
             End If
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -622,7 +622,7 @@ Partial Public Class ACCCommServer
             Loop
         Catch ex As Exception
             ' There is no Return here, so the function yields the default value False.
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
         End Try
     End Function
 #End Region

@@ -68,9 +68,9 @@ Partial Public Class ACCCommServer
             Return True
 
         Catch ex As Exception
-            ' Any exception is handed to bw and reported as False. AccStatus is not changed
+            ' Any exception is handed to eh and reported as False. AccStatus is not changed
             ' here.
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
 
@@ -124,7 +124,7 @@ Partial Public Class ACCCommServer
 
             Return True
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -161,7 +161,7 @@ Partial Public Class ACCCommServer
             Return MessageSent
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
     End Function
@@ -270,7 +270,7 @@ Partial Public Class ACCCommServer
             Return False
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
 
@@ -408,7 +408,7 @@ Partial Public Class ACCCommServer
             Return False
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
 
@@ -445,7 +445,7 @@ Partial Public Class ACCCommServer
             Return False
 
         Catch ex As Exception
-            bw.HandleException(ex, True)
+            eh.HandleException(ex, True)
             Return False
         End Try
     End Function

@@ -322,7 +322,7 @@ Partial Public Class ACCCommServer
             End If
 
             ' The pieces' own handler fields all report through exHandler
-            MyExceptionHandler = exHandler : UnexpectedExceptionHandler = exHandler : bw = exHandler
+            MyExceptionHandler = exHandler : UnexpectedExceptionHandler = exHandler : eh = exHandler
             UnexpectedException = exHandler : oExceptionHandler = exHandler : ExceptionHandler = exHandler
 
             ' sets the path of the messages sent between the Acc and the cc
