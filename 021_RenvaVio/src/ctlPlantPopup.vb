@@ -63,8 +63,8 @@ Public Class ctlPlantPopup
 
             _varietyType.Items.Clear()
 
-            Dim eBananas() As eVariety = System.Enum.GetValues(GetType(eVariety))
-            For Each oVar As eVariety In eBananas
+            Dim oVarieties() As eVariety = System.Enum.GetValues(GetType(eVariety))
+            For Each oVar As eVariety In oVarieties
                 ' Values below 100 go to WntChoices and the rest to ColChoices. Both positions
                 ' advance on every value, so each array grows to the index of its last entry. For
                 ' example, values 1, 2 and 100 give WntChoices length 2 and ColChoices length 3,
@@ -82,7 +82,7 @@ Public Class ctlPlantPopup
 
             Dim Colville As String
             Dim Wanatchee As String
-            For Each oVar As eVariety In eBananas
+            For Each oVar As eVariety In oVarieties
                 ' Only varieties below 100 enter _varietyType. Values of 100 and above are
                 ' converted to text but not added.
                 If oVar < 100 Then
@@ -127,10 +127,10 @@ Public Class ctlPlantPopup
             End If
             '**************************************************************************************************
             cboVariety.Items.Clear()
-            Dim eBananas() As eVariety = System.Enum.GetValues(GetType(eVariety))
+            Dim oVarieties() As eVariety = System.Enum.GetValues(GetType(eVariety))
 
             Dim Colville As String
-            For Each oVar As eVariety In eBananas
+            For Each oVar As eVariety In oVarieties
                 ' Load lists only varieties below 100, the same range used for _varietyType.
                 If oVar < 100 Then
                     Colville = _ETEnumStringConversion.GetVarietyTypeString(oVar)
