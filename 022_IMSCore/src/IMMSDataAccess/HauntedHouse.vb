@@ -2450,7 +2450,7 @@ Public Class HauntedHouse
             ' before this call.
             Try
 
-                Dim coolDuDude As Integer
+                Dim programNumber As Integer
                 Dim sr As IMSCore.CoreFramework.ACCSensorResponse
                 Dim responses As IMSCore.CoreFramework.ACCSensorResponses
                 sens.Sensors = New IMSCore.CoreFramework.Sensors
@@ -2467,12 +2467,12 @@ Public Class HauntedHouse
                     sensor.SensorType = SensorTypes_e.None
                     responses = New IMSCore.CoreFramework.ACCSensorResponses
 
-                    For coolDuDude = 1 To sens.ProgramsList.Count
+                    For programNumber = 1 To sens.ProgramsList.Count
                         sr = New IMSCore.CoreFramework.ACCSensorResponse()
                         sr.ID = -1
                         sr.SensorInput = CShort(ge)
-                        sr.LocalID = CShort(coolDuDude)
-                        sr.Program = CType(sens.ProgramsList.Item(coolDuDude - 1), IMSCore.CoreFramework.ACCProgram)
+                        sr.LocalID = CShort(programNumber)
+                        sr.Program = CType(sens.ProgramsList.Item(programNumber - 1), IMSCore.CoreFramework.ACCProgram)
                         sr.DataStatus = DataStatus_e.Unmodified
                         sensor.SensorResponses.add(sr)
                     Next
