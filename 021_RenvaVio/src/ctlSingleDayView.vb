@@ -7,7 +7,7 @@ Public Class ctlSingleDayView
     ''' This is a shared event. Each cell subscribes its SetDisplayDate in AdjustToolTips, so one
     ''' raise recomputes the date text, shading and selection frame on every cell at once.
     ''' </summary>
-    Public Shared Event MonkeyFly()
+    Public Shared Event RefreshDisplayDates()
     Public Event NoteDeleted(ByVal sender As Object, ByVal ntObj As IMSCore.CoreFramework.Note)
     Public Event NoteAdded(ByVal sender As Object, ByVal ntObj As IMSCore.CoreFramework.Note)
     Public Event NoteEdited(ByVal sender As Object, ByVal ntObj As IMSCore.CoreFramework.Note)
@@ -424,8 +424,8 @@ Public Class ctlSingleDayView
     ''' exactly once.
     ''' </summary>
     Private Sub AdjustToolTips()
-        'initialize monkeyfly
-        AddHandler MonkeyFly, AddressOf SetDisplayDate
+        'initialize RefreshDisplayDates
+        AddHandler RefreshDisplayDates, AddressOf SetDisplayDate
 
         Dim intTopHz As Integer
         Dim intBottomVt As Integer
@@ -472,7 +472,7 @@ Public Class ctlSingleDayView
 
     End Sub
     Public Sub UpdateForMonth()
-        RaiseEvent MonkeyFly()
+        RaiseEvent RefreshDisplayDates()
     End Sub
     ''' <summary>
     ''' Any click on the cell stores its index as the shared selection, then raises the shared
@@ -480,7 +480,7 @@ Public Class ctlSingleDayView
     ''' </summary>
     Private Sub pnlOutterPanel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblWeekdayName.Click, pnlOutterPanel.Click, pnlDarkColor.Click, lblDay.Click, pnlDisplay.Click
         m_intControlDate = m_intIndexNumber
-        RaiseEvent MonkeyFly()
+        RaiseEvent RefreshDisplayDates()
     End Sub
 
     Public Sub New()
