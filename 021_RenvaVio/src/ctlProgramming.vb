@@ -27,7 +27,7 @@ Public Class ctlProgramming
     ''' Default matches the designer slot width of 91.
     ''' </summary>
     Private objSlotWidth As Short = 91
-    Private mobjSuperThing As New SuperThing
+    Private mobjStartTimeIndexNotifier As New SuperThing
     ''' <summary>
     ''' Upper bound 5 gives six slots, matching the six designer columns and the maximum program
     ''' count this control can lay out.
@@ -464,7 +464,7 @@ Public Class ctlProgramming
 
     Private Sub HandleStartTimeChange(ByVal index As Integer)
         ' Handle when the user wants to see multiple start times.
-        mobjSuperThing.DoIndexChange(index)
+        mobjStartTimeIndexNotifier.DoIndexChange(index)
         ' The scroller value is zero based, so value 0 is shown as start time 1.
         Me.lblStartTime.Text = (String.Format(GenericCommManager.I18n.GetString("CTLP_STARTTI_1589"), index + 1))
     End Sub
