@@ -8,7 +8,7 @@ Public Class ctlStartTimesList
 #Region "Variables"
     Private exceptionHandler As New UnexpectedExceptionHandler("ctlStartTimesList")
 
-    Private WithEvents SThing As New SuperThing
+    Private WithEvents StartTimeIndexNotifier As New SuperThing
     ''' <summary>
     ''' Shared, so every instance of this control shows the same start time position and any index
     ''' change moves all of them.
@@ -76,7 +76,7 @@ Public Class ctlStartTimesList
 
 #Region "Methods"
     'When the index changes, update the display
-    Private Sub SThing_ChangeIndex(ByVal newIndex As Integer) Handles SThing.ChangeIndex
+    Private Sub StartTimeIndexNotifier_ChangeIndex(ByVal newIndex As Integer) Handles StartTimeIndexNotifier.ChangeIndex
         Try
             ' Negative indexes are clamped to 0; there is no upper clamp here.
             If newIndex < 0 Then newIndex = 0 'Index less than zero...
