@@ -845,7 +845,7 @@ Public Class CommunicationManager
             _ex.HandleException(ex, True)
         End Try
     End Sub
-    Private Sub DoTaskThing(ByVal tsk As BasicTask)
+    Private Sub DoSystemTask(ByVal tsk As BasicTask)
         ' do the command passed by the task
         Try
             If TypeOf tsk Is SystemTask Then
@@ -883,7 +883,7 @@ Public Class CommunicationManager
 
     Private Sub _TaskMGR_PerformTask(ByVal sender As Object, ByVal tsk As BasicTask) Handles _TaskMGR.PerformTask
         Try
-            DoTaskThing(tsk)
+            DoSystemTask(tsk)
         Catch ex As Exception
             _ex.HandleException(ex, True)
         End Try
