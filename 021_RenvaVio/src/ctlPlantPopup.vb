@@ -56,28 +56,28 @@ Public Class ctlPlantPopup
             _plantType.SelectedIndex = 0
 
             'split the varieties at enum value 100 into two lists
-            Dim ColPos As Integer = 0
-            Dim WntPos As Integer = 0
-            Dim ColChoices() As eVariety
-            Dim WntChoices() As eVariety
+            Dim PlantPos As Integer = 0
+            Dim GrassPos As Integer = 0
+            Dim PlantChoices() As eVariety
+            Dim GrassChoices() As eVariety
 
             _varietyType.Items.Clear()
 
             Dim oVarieties() As eVariety = System.Enum.GetValues(GetType(eVariety))
             For Each oVar As eVariety In oVarieties
-                ' Values below 100 go to WntChoices and the rest to ColChoices. Both positions
+                ' Values below 100 go to GrassChoices and the rest to PlantChoices. Both positions
                 ' advance on every value, so each array grows to the index of its last entry. For
-                ' example, values 1, 2 and 100 give WntChoices length 2 and ColChoices length 3,
-                ' with slots 0 and 1 of ColChoices at the default value.
+                ' example, values 1, 2 and 100 give GrassChoices length 2 and PlantChoices length 3,
+                ' with slots 0 and 1 of PlantChoices at the default value.
                 If oVar < 100 Then
-                    ReDim Preserve WntChoices(WntPos)
-                    WntChoices(WntPos) = oVar
+                    ReDim Preserve GrassChoices(GrassPos)
+                    GrassChoices(GrassPos) = oVar
                 Else
-                    ReDim Preserve ColChoices(ColPos)
-                    ColChoices(ColPos) = oVar
+                    ReDim Preserve PlantChoices(PlantPos)
+                    PlantChoices(PlantPos) = oVar
                 End If
-                ColPos = ColPos + 1
-                WntPos = WntPos + 1
+                PlantPos = PlantPos + 1
+                GrassPos = GrassPos + 1
             Next
 
             Dim Colville As String
