@@ -80,16 +80,16 @@ Public Class ctlPlantPopup
                 GrassPos = GrassPos + 1
             Next
 
-            Dim Colville As String
-            Dim Wanatchee As String
+            Dim PlantVarietyText As String
+            Dim GrassVarietyText As String
             For Each oVar As eVariety In oVarieties
                 ' Only varieties below 100 enter _varietyType. Values of 100 and above are
                 ' converted to text but not added.
                 If oVar < 100 Then
-                    Wanatchee = _ETEnumStringConversion.GetVarietyTypeString(oVar)
-                    _varietyType.Items.Add(Wanatchee)
+                    GrassVarietyText = _ETEnumStringConversion.GetVarietyTypeString(oVar)
+                    _varietyType.Items.Add(GrassVarietyText)
                 Else
-                    Colville = _ETEnumStringConversion.GetVarietyTypeString(oVar)
+                    PlantVarietyText = _ETEnumStringConversion.GetVarietyTypeString(oVar)
                 End If
             Next
             _varietyType.SelectedIndex = 0
@@ -129,12 +129,12 @@ Public Class ctlPlantPopup
             cboVariety.Items.Clear()
             Dim oVarieties() As eVariety = System.Enum.GetValues(GetType(eVariety))
 
-            Dim Colville As String
+            Dim GrassVarietyText As String
             For Each oVar As eVariety In oVarieties
                 ' Load lists only varieties below 100, the same range used for _varietyType.
                 If oVar < 100 Then
-                    Colville = _ETEnumStringConversion.GetVarietyTypeString(oVar)
-                    cboVariety.Items.Add(Colville)
+                    GrassVarietyText = _ETEnumStringConversion.GetVarietyTypeString(oVar)
+                    cboVariety.Items.Add(GrassVarietyText)
                 End If
             Next
             If cboVariety.Items.Count > 0 Then
