@@ -46,10 +46,10 @@ Public Class ctlPlantPopup
             ' Enum.GetValues returns values sorted by their underlying number, so list order
             ' follows that and not declaration order.
             Dim oPlntTypes() As ePlantType = System.Enum.GetValues(GetType(ePlantType))
-            Dim Fruit As String
+            Dim PlantTypeText As String
             For Each oPlnt As ePlantType In oPlntTypes
-                Fruit = _ETEnumStringConversion.GetPlantTypeString(oPlnt)
-                _plantType.Items.Add(Fruit)
+                PlantTypeText = _ETEnumStringConversion.GetPlantTypeString(oPlnt)
+                _plantType.Items.Add(PlantTypeText)
             Next
             ' If ePlantType has no values this throws, the handler runs, and the variety list is
             ' not filled.
@@ -116,10 +116,10 @@ Public Class ctlPlantPopup
         Try
             cboType.Items.Clear()
             Dim oPlntTypes() As ePlantType = System.Enum.GetValues(GetType(ePlantType))
-            Dim Fruit As String
+            Dim PlantTypeText As String
             For Each oPlnt As ePlantType In oPlntTypes
-                Fruit = _ETEnumStringConversion.GetPlantTypeString(oPlnt)
-                cboType.Items.Add(Fruit)
+                PlantTypeText = _ETEnumStringConversion.GetPlantTypeString(oPlnt)
+                cboType.Items.Add(PlantTypeText)
             Next
             ' The count check keeps SelectedIndex from being set on an empty list.
             If cboType.Items.Count > 0 Then
