@@ -175,7 +175,7 @@ Public Class HauntedHouse
     Public Shared Function CheckForLegacyFlowUnits(ByRef priam As IMSCore.CoreFramework.IMMSSystem, _
                                                    ByRef idb As IDbConnection) As Boolean
 
-        Dim OOPSUH As New UnexpectedExceptionHandler("IMMSSQLDBAccess")
+        Dim ueh As New UnexpectedExceptionHandler("IMMSSQLDBAccess")
         Dim UpdateTime As Date = Now
         Dim retv As Boolean
 
@@ -216,7 +216,7 @@ Public Class HauntedHouse
                         comm.Connection = CType(idb, OleDbConnection)
                         comm.ExecuteNonQuery()
                     Catch ee As Exception
-                        OOPSUH.HandleException(ee, True)
+                        ueh.HandleException(ee, True)
                     End Try
                     Try
                         ' This 2-to-1 update must stay after the 1-to-0 update above it. If it ran
@@ -238,7 +238,7 @@ Public Class HauntedHouse
                         comm.ExecuteNonQuery()
 
                     Catch ee As Exception
-                        OOPSUH.HandleException(ee, True)
+                        ueh.HandleException(ee, True)
                     End Try
 
                     Try
@@ -255,7 +255,7 @@ Public Class HauntedHouse
                         comm.Connection = CType(idb, OleDbConnection)
                         comm.ExecuteNonQuery()
                     Catch ee As Exception
-                        OOPSUH.HandleException(ee, True)
+                        ueh.HandleException(ee, True)
                     End Try
                     Try
                         comm.CommandText = "Update Controllers Set WaterFlowUnits = 1 where WaterFlowUnits = 2 "
@@ -271,7 +271,7 @@ Public Class HauntedHouse
                         comm.Connection = CType(idb, OleDbConnection)
                         comm.ExecuteNonQuery()
                     Catch ee As Exception
-                        OOPSUH.HandleException(ee, True)
+                        ueh.HandleException(ee, True)
                     End Try
                     Try
                         comm.CommandText = "Update Stations Set WaterFlowUnits = 0 where WaterFlowUnits = 1 "
@@ -287,7 +287,7 @@ Public Class HauntedHouse
                         comm.Connection = CType(idb, OleDbConnection)
                         comm.ExecuteNonQuery()
                     Catch ee As Exception
-                        OOPSUH.HandleException(ee, True)
+                        ueh.HandleException(ee, True)
                     End Try
                     Try
                         comm.CommandText = "Update Stations Set WaterFlowUnits = 1 where WaterFlowUnits = 2 "
@@ -303,7 +303,7 @@ Public Class HauntedHouse
                         comm.Connection = CType(idb, OleDbConnection)
                         comm.ExecuteNonQuery()
                     Catch ee As Exception
-                        OOPSUH.HandleException(ee, True)
+                        ueh.HandleException(ee, True)
                     End Try
                     ' True only means the conversion block was entered, not that every statement
                     ' worked. Step failures go to the handler and nothing more. ExploreSystemTable
@@ -313,7 +313,7 @@ Public Class HauntedHouse
                 End If
             End If
         Catch e As Exception
-            OOPSUH.HandleException(e, True)
+            ueh.HandleException(e, True)
         End Try
         Return retv
     End Function
@@ -324,7 +324,7 @@ Public Class HauntedHouse
     ''' a partly loaded system. Only the first Systems row is read.
     ''' </summary>
     Public Function ExploreSystemTable(ByRef idb As System.Data.IDbConnection, ByRef priam As IMSCore.CoreFramework.IMMSSystem, ByVal dbm As DBMagic) As Boolean
-        Dim OOPSUH As New UnexpectedExceptionHandler("OpenTables.OpenSystemTable")
+        Dim ueh As New UnexpectedExceptionHandler("OpenTables.OpenSystemTable")
         Dim retV As Boolean = True
         Dim flowunitexception As Boolean = False
         Dim retrieveConversion As Boolean = False
@@ -608,7 +608,7 @@ Public Class HauntedHouse
             End If
 
         Catch e As Exception
-            OOPSUH.HandleException(e, True)
+            ueh.HandleException(e, True)
 
         End Try
         Return retV
@@ -959,7 +959,7 @@ Public Class HauntedHouse
     End Sub
 
     Public Sub LoadSites(ByRef idb As System.Data.IDbConnection, ByVal priam As IMSCore.CoreFramework.IMMSSystem, Optional ByVal withHammer As Boolean = False)
-        Dim OOPSUH As New UnexpectedExceptionHandler("HauntedHouse.LoadSites")
+        Dim ueh As New UnexpectedExceptionHandler("HauntedHouse.LoadSites")
 
         Try
 
@@ -1102,7 +1102,7 @@ Public Class HauntedHouse
         Catch ee As NullReferenceException
             Throw ee
         Catch e As Exception
-            OOPSUH.HandleException(e, True)
+            ueh.HandleException(e, True)
         End Try
     End Sub
 
@@ -1114,7 +1114,7 @@ Public Class HauntedHouse
     ''' rescaling.
     ''' </summary>
     Public Sub LoadControllers(ByRef idb As IDbConnection, ByRef immsSite As IMSCore.CoreFramework.SiteBase, Optional ByVal withHammer As Boolean = False)
-        Dim OOPSUH As New UnexpectedExceptionHandler("_ZI.LoadControllers")
+        Dim ueh As New UnexpectedExceptionHandler("_ZI.LoadControllers")
         Dim converted As Boolean
         Try
             Dim ctrldevice As IMSCore.CoreFramework.ControllerBase
@@ -1391,7 +1391,7 @@ Public Class HauntedHouse
 
             Next ' Row
         Catch e As Exception
-            OOPSUH.HandleException(e, True)
+            ueh.HandleException(e, True)
         End Try
 
     End Sub
@@ -1405,7 +1405,7 @@ Public Class HauntedHouse
                                         ByVal iSysDev As GenericCommManager.ISystemDevice, _
                                         ByVal deviceType As DeviceType_e) As IMSCore.CoreFramework.NonWaterWindows
 
-        Dim OOPSUH As New UnexpectedExceptionHandler("HH.LoadNonWaterWindows")
+        Dim ueh As New UnexpectedExceptionHandler("HH.LoadNonWaterWindows")
         Dim nonwws As New IMSCore.CoreFramework.NonWaterWindows
 
         Try
@@ -1449,7 +1449,7 @@ Public Class HauntedHouse
             Return nonwws
 
         Catch e As Exception
-            OOPSUH.HandleException(e, True)
+            ueh.HandleException(e, True)
             Return (New IMSCore.CoreFramework.NonWaterWindows)
         End Try
 
@@ -1457,7 +1457,7 @@ Public Class HauntedHouse
     Public Sub LoadACCNonWaterWindows(ByRef idb As System.Data.IDbConnection, _
                                         ByVal ctrl As IMSCore.CoreFramework.ACCController)
 
-        Dim OOPSUH As New UnexpectedExceptionHandler("HH.LoadACCNonWaterWindows")
+        Dim ueh As New UnexpectedExceptionHandler("HH.LoadACCNonWaterWindows")
         ' for the controller level units all of the nonwws are loaded with the controller and are 
         ' put into the correct locations, but we still need a join query to reach the program
         ' each window belongs to.
@@ -1529,18 +1529,18 @@ Public Class HauntedHouse
             Next
 
         Catch e As Exception
-            OOPSUH.HandleException(e, True)
+            ueh.HandleException(e, True)
         End Try
 
     End Sub
 
     Public Sub EnterTheScreamingHouse(ByRef idb As System.Data.IDbConnection, ByRef immssys As IMSCore.CoreFramework.IMMSSystem)
-        Dim OOPSUH As New UnexpectedExceptionHandler("HauntedHouse.EnterTheScreamingHouse")
+        Dim ueh As New UnexpectedExceptionHandler("HauntedHouse.EnterTheScreamingHouse")
 
         Try
 
         Catch e As Exception
-            OOPSUH.HandleException(e, True)
+            ueh.HandleException(e, True)
         End Try
 
     End Sub
@@ -1551,7 +1551,7 @@ Public Class HauntedHouse
     ''' seen by this instance.
     ''' </summary>
     Friend Class BumpInTheNight
-        Dim OOPSUH As New UnexpectedExceptionHandler("BumpInTheNight")
+        Dim ueh As New UnexpectedExceptionHandler("BumpInTheNight")
         Private dtStations As DataTable
         Private dtPrograms As DataTable
         Private dtEvents As DataTable
@@ -1640,7 +1640,7 @@ Public Class HauntedHouse
                 EnterTheLivingQuarters(idb, ctrldevice, needsToConvert)
 
             Catch e As System.Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
         End Sub
 
@@ -1747,7 +1747,7 @@ Public Class HauntedHouse
                 End If
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -1798,7 +1798,7 @@ Public Class HauntedHouse
                 Next itemrow
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
                 Exit Sub
             End Try
 
@@ -1822,7 +1822,7 @@ Public Class HauntedHouse
                 Return runt
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Function
@@ -1860,7 +1860,7 @@ Public Class HauntedHouse
                     End If
                 Next
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -1889,7 +1889,7 @@ Public Class HauntedHouse
                 Next
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -1916,7 +1916,7 @@ Public Class HauntedHouse
                 Next
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -1958,7 +1958,7 @@ Public Class HauntedHouse
                 Next
                 ctler.ArchivedFlowDetails.Add(FDP)
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
         End Sub
         Private Sub SyncSsgWDB(ByVal itemrow() As DataRow, ByVal ctrl As IMSCore.CoreFramework.ACCController)
@@ -2052,7 +2052,7 @@ Public Class HauntedHouse
                 Next
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -2192,7 +2192,7 @@ Public Class HauntedHouse
 
                 Next
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
 
@@ -2322,7 +2322,7 @@ Public Class HauntedHouse
                 Next
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
 
@@ -2410,7 +2410,7 @@ Public Class HauntedHouse
                 Next
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -2431,7 +2431,7 @@ Public Class HauntedHouse
                     End If
                 Next
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
         End Function
         ''' <summary>
@@ -2605,7 +2605,7 @@ Public Class HauntedHouse
 
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
         End Sub
 
@@ -2688,7 +2688,7 @@ Public Class HauntedHouse
             Catch ie As IndexOutOfRangeException
                 MessageBox.Show(I18n.GetString("IMMS_ARUNTIM_1959"))
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -2721,7 +2721,7 @@ Public Class HauntedHouse
                     End If
                 Next
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -2753,7 +2753,7 @@ Public Class HauntedHouse
                 Next
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -2815,7 +2815,7 @@ Public Class HauntedHouse
                 Conf.ProgramSchedule.Program = Conf
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Sub
@@ -2840,7 +2840,7 @@ Public Class HauntedHouse
                 Loop
 
             Catch e As Exception
-                OOPSUH.HandleException(e, True)
+                ueh.HandleException(e, True)
             End Try
 
         End Function
