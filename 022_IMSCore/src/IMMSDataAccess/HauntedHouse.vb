@@ -1574,7 +1574,7 @@ Public Class HauntedHouse
         ''' <summary>
         ''' Used only to reach the window loaders of HauntedHouse.
         ''' </summary>
-        Dim DoctorDeath As New HauntedHouse
+        Dim nonWaterWindowLoader As New HauntedHouse
         Private firstpass As Boolean = False
 
         Public Sub EnterTheGraveyard(ByRef idb As System.Data.IDbConnection, _
@@ -1724,12 +1724,12 @@ Public Class HauntedHouse
                 LoadCtrlrAlarms(itemrow, Ctrlr)
 
                 ' LOAD NON STATION DEVICE NON WATER WINDOWS
-                Ctrlr.ControllerNonWaterWindows = DoctorDeath.LoadNonWaterWindows(Conn, Ctrlr, GenericCommManager.DeviceType_e.cONTROLLER)
+                Ctrlr.ControllerNonWaterWindows = nonWaterWindowLoader.LoadNonWaterWindows(Conn, Ctrlr, GenericCommManager.DeviceType_e.cONTROLLER)
                 Ctrlr.ControllerNonWaterWindows.Parent = Ctrlr
 
                 ' LOAD STATION DEVICE SPECIFIC NONWATERWINDOWS
                 If TypeOf Ctrlr Is IMSCore.CoreFramework.ACCController Then
-                    DoctorDeath.LoadACCNonWaterWindows(Conn, CType(Ctrlr, IMSCore.CoreFramework.ACCController))
+                    nonWaterWindowLoader.LoadACCNonWaterWindows(Conn, CType(Ctrlr, IMSCore.CoreFramework.ACCController))
 
                     itemrow = dtSensors.Select("ControllerID=" & CStr(Ctrlr.ControllerID))
                     LoadSensorFunctions(itemrow, dtSResponses, Ctrlr)
