@@ -2132,8 +2132,8 @@ Public Class HauntedHouse
                             ' stations adds none.
                             r = conf.Runtimes.Count
 
-                            For indy As Integer = r To ctl.StationList.Count - 1
-                                Dim dev As ControllerEmulation.IStationDevice = ctl.StationList(indy)
+                            For stationIndex As Integer = r To ctl.StationList.Count - 1
+                                Dim dev As ControllerEmulation.IStationDevice = ctl.StationList(stationIndex)
                                 ' STATIONS IN THE STATIONLIST THAT ARE NOT CLAIMED BY RUNTIMES GET NEW RUNTIMES WITH NEW ID'S.
                                 nextID = ctl.Site.System(TableType.RunTimes_tt_e)
                                 runt = Nothing
