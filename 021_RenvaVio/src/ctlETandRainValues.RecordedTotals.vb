@@ -106,11 +106,11 @@ Partial Public Class ctlETandRainValues
 
                     ' The mode of the controller whose data is read picks the table: manual mode
                     ' reads ETDetailDataPoints, and any other mode reads ETRetrievalEvent.
-                    Dim isLikeMike As Boolean = False
+                    Dim isManualMode As Boolean = False
                     If (stationController.ETMode = ETMode.ManualMode) Then
-                        isLikeMike = True
+                        isManualMode = True
                     Else
-                        isLikeMike = False
+                        isManualMode = False
                     End If
 
                     ' Stored amounts are treated as inches. mUnit stays 1 for inches, or becomes
@@ -132,7 +132,7 @@ Partial Public Class ctlETandRainValues
                         Dim Query As String
                         ' Today's window has only a lower bound of midnight, so every row stamped
                         ' from midnight on is counted.
-                        If (islikeMike) Then
+                        If (isManualMode) Then
                             Query = "select sum(ET) as TotalET from ETDetailDataPoints where controllerid = @controllerId" &
                                     " and datemarker >= @today" &
                                     " and (ET <> 2.55)"
@@ -156,7 +156,7 @@ Partial Public Class ctlETandRainValues
 
                         ' Only the manual-mode rain queries filter on ET and rain values. Today's
                         ' ET query filters on ET values only.
-                        If (isLikeMike) Then
+                        If (isManualMode) Then
                             Query = "select sum(rain) as TotalRain from ETDetailDataPoints where controllerid = @controllerId" &
                                                " and datemarker >= @today" &
                                                " and (ET <> 2.55) and (rain < 20)"
@@ -187,7 +187,7 @@ Partial Public Class ctlETandRainValues
                         ' it is the 9th at 23:59:59 and today is the 10th at 00:00.
                         yesterday = System.DateTime.Now.Date.AddSeconds(-1)
                         Dim today As Date = Now.Date()
-                        If (isLikeMike) Then
+                        If (isManualMode) Then
                             ' DATEADD moves @yesterday back one day, so with the dates above the
                             ' window runs from the 8th at 23:59:59 up to, but not including, the
                             ' 10th at 00:00.
@@ -215,7 +215,7 @@ Partial Public Class ctlETandRainValues
                             End Try
                         End Using
 
-                        If (isLikeMike) Then
+                        If (isManualMode) Then
                             Query = "select sum(rain) as TotalRain from ETDetailDataPoints where controllerid = @controllerId" &
                                                 " and datemarker >= DATEADD (day , -1, @yesterday)" &
                                                 " and datemarker < @today" &
@@ -247,7 +247,7 @@ Partial Public Class ctlETandRainValues
                         If (objConn.State = ConnectionState.Closed) Then objConn.Open()
                         yesterday = System.DateTime.Now.Date.AddSeconds(-1)
                         today = Now.Date()
-                        If (isLikeMike) Then
+                        If (isManualMode) Then
                             ' Going back two days from @yesterday starts the window at the 7th at
                             ' 23:59:59 and ends it before today's midnight.
                             Query = "select sum(ET) as TotalET from ETDetailDataPoints where controllerid = @controllerId" &
@@ -281,7 +281,7 @@ Partial Public Class ctlETandRainValues
                         If (objConn.State = ConnectionState.Closed) Then objConn.Open()
                         yesterday = System.DateTime.Now.Date.AddSeconds(-1)
                         today = Now.Date()
-                        If (isLikeMike) Then
+                        If (isManualMode) Then
                             ' Going back seven days from @yesterday starts the window at the 2nd
                             ' at 23:59:59 when today is the 10th.
                             Query = "select sum(ET) as TotalET from ETDetailDataPoints where controllerid = @controllerId" &
@@ -310,7 +310,7 @@ Partial Public Class ctlETandRainValues
                             End Try
                         End Using
 
-                        If (isLikeMike) Then
+                        If (isManualMode) Then
                             Query = "select sum(rain) as TotalRain from ETDetailDataPoints where controllerid = @controllerId" &
                                                 " and datemarker >= DATEADD (day , -7, @yesterday)" &
                                                 " and datemarker < @today" &
