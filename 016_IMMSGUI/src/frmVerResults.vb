@@ -681,14 +681,14 @@ Public Class frmVerResults
                             ' per-program entries below are therefore built once per run, not once
                             ' per minute.
                             If _isACCTestMode Then
-                                Dim isVerifiableGlobalator As Boolean = False
+                                Dim isVerifiableController As Boolean = False
                                 For Each obj As ControllerBase In _VerifiableControllers
                                     If TypeOf obj Is ACCController AndAlso CType(obj, ACCController).ControllerID = rtu.ControllerID Then
-                                        isVerifiableGlobalator = True
+                                        isVerifiableController = True
                                         Exit For
                                     End If
                                 Next
-                                If isVerifiableGlobalator Then
+                                If isVerifiableController Then
                                     For Each prg As ProgramBase In rtu.ProgramsList
                                         ' Every program of these controllers must be an
                                         ' ACCProgram. Otherwise the cast throws, and the outer
@@ -736,7 +736,7 @@ Public Class frmVerResults
                                             End If
                                         End If
                                     Next
-                                    isVerifiableGlobalator = False
+                                    isVerifiableController = False
                                 End If
                             End If
                         End If
