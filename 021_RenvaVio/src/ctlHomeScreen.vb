@@ -516,7 +516,7 @@ Public Class ctlHomeScreen
 
 
     Public Sub ListGeneric(ByVal obj As CoreFramework.CommanderTreenode)
-        Dim tumbleweed As ISystemDevice
+        Dim previousSelection As ISystemDevice
         Dim bIC As ControllerEmulation.SharedLib.IIMMSCommander
 
         Try
@@ -529,7 +529,7 @@ Public Class ctlHomeScreen
                 ' su is saved before relisting because rebuilding the rows drops the ListView
                 ' selection. The saved object is reselected afterwards if it is among the new
                 ' rows.
-                tumbleweed = su
+                previousSelection = su
                 If Not obj.IMMSItem Is Nothing Then
                     bIC = obj.IMMSItem
                     If Not bIC Is Nothing Then
@@ -545,8 +545,8 @@ Public Class ctlHomeScreen
                     End If
                 End If
 
-                If Not tumbleweed Is Nothing Then
-                    setSelectedObject(tumbleweed)
+                If Not previousSelection Is Nothing Then
+                    setSelectedObject(previousSelection)
                 End If
             End If
         Catch ex As Exception
