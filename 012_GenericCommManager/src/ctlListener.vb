@@ -997,7 +997,7 @@ Public Class ctlListener
             If Not File.Exists(strFile) Then Exit Sub
 
 
-            Dim vulnPage As System.Diagnostics.Process = _
+            Dim logViewerProcess As System.Diagnostics.Process = _
             System.Diagnostics.Process.Start(strFile)
         Catch ex As Exception
             _ex.HandleException(ex, True)
@@ -1011,7 +1011,7 @@ Public Class ctlListener
             If Not File.Exists(strFile) Then Exit Sub
 
 
-            Dim vulnPage As System.Diagnostics.Process = _
+            Dim logViewerProcess As System.Diagnostics.Process = _
             System.Diagnostics.Process.Start(strFile)
         Catch ex As Exception
             _ex.HandleException(ex, True)
