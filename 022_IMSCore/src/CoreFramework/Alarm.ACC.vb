@@ -112,9 +112,9 @@ Public Class AlarmACC
         Get
             Dim retVal As String
             Dim snBufferA As String
-            Dim mysis As Integer
-            Dim mypeg As AccServerCore.AccCoreFramework.enumSensorTypes
-            Dim myloop As String
+            Dim capitalCount As Integer
+            Dim sensorType As AccServerCore.AccCoreFramework.enumSensorTypes
+            Dim sensorTypeName As String
             Dim test As Char
             Try
 
@@ -144,16 +144,16 @@ Public Class AlarmACC
                                     ' For description 0, index 0 to 5 is read as an
                                     ' enumSensorTypes value and its member name is shown instead
                                     ' of a program name.
-                                    mypeg = Me.pUserPrgIndex
-                                    myloop = mypeg.ToString()
-                                    mysis = 0
+                                    sensorType = Me.pUserPrgIndex
+                                    sensorTypeName = sensorType.ToString()
+                                    capitalCount = 0
                                     ' Inserts a space before each capital after the first. A name
                                     ' "ETAbc" becomes "E T Abc", which the Replace below joins
                                     ' back to "ET Abc".
-                                    For Each test In myloop
+                                    For Each test In sensorTypeName
                                         If [Char].IsUpper(test) Then
-                                            mysis = mysis + 1
-                                            If mysis > 1 Then snBufferA &= " "
+                                            capitalCount = capitalCount + 1
+                                            If capitalCount > 1 Then snBufferA &= " "
                                             snBufferA &= test
                                         Else
                                             snBufferA &= test
