@@ -246,11 +246,11 @@ Public Class ctlBasicSlider
 
             Dim range As Single = Maximum - Minimum
             Dim ppux As Single = SliderPosition
-            Dim roy As Single = Me.Width
+            Dim sliderWidth As Single = Me.Width
 
             Dim minn As Single = CSng(Minimum)
             Dim maxx As Single = CSng(Maximum)
-            ppux = CSng(value * roy / range - minn * roy / range)
+            ppux = CSng(value * sliderWidth / range - minn * sliderWidth / range)
 
             Return ppux
         Catch exp As Exception
