@@ -18,10 +18,10 @@ Public Class MapSharedTranslator
                 myInstance = New MapSharedTranslator()
                 Dim sPath As String = My.Application.Info.DirectoryPath & MAPLANGUAGES_BIN_PATH
                 If (File.Exists(sPath)) Then
-                    Dim bob As New BinaryFormatter
+                    Dim formatter As New BinaryFormatter
                     Using fs As New FileStream(sPath, FileMode.Open, FileAccess.Read)
                         Try
-                            Dim aHash As TranslationMan = DirectCast(bob.Deserialize(fs), TranslationMan)
+                            Dim aHash As TranslationMan = DirectCast(formatter.Deserialize(fs), TranslationMan)
 
                             If aHash IsNot Nothing Then
                                 myHash = aHash
