@@ -7,7 +7,7 @@ Imports DraraRen
 
 Public Class ctlProgramming
     ' This is the container for the Runtimes grid and the Program summary.
-    Dim loogger As New L337Toolkit.UnexpectedExceptionHandler("ctlProgramming")
+    Dim exHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlProgramming")
 
     Private Delegate Sub RefreshProgramSlotDelegate()
     Private Delegate Sub RefreshProgramSlotStatesDelegate()
@@ -68,7 +68,7 @@ Public Class ctlProgramming
             ' Overrides the designer value, which is False.
             CtlRuntimes1.ShowCycleAndSoak = True
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -84,7 +84,7 @@ Public Class ctlProgramming
             Try
                 SetControllerSlot(value)
             Catch ex As Exception
-                loogger.HandleException(ex, True)
+                exHandler.HandleException(ex, True)
             End Try
         End Set
     End Property
@@ -150,7 +150,7 @@ Public Class ctlProgramming
                 Next
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -167,7 +167,7 @@ Public Class ctlProgramming
                 RefreshGui()
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -175,7 +175,7 @@ Public Class ctlProgramming
         Try
             Me.CtlProgramSummary1.Refresh()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -214,7 +214,7 @@ Public Class ctlProgramming
                 Next
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -300,12 +300,12 @@ Public Class ctlProgramming
                     ' repopulate.
                     Me.scrStartTimeScroll.Left = Me.marrProgSlots(_ctrl.ProgramsList.Count - 1).Left + Me.marrProgSlots(_ctrl.ProgramsList.Count - 1).Width
                 Catch ex As Exception
-                    loogger.HandleException(ex, True)
+                    exHandler.HandleException(ex, True)
                 End Try
                 CtlRuntimes1.Populate()
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         Finally
             Me.ResumeLayout()
         End Try
@@ -338,7 +338,7 @@ Public Class ctlProgramming
                 End If
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -375,7 +375,7 @@ Public Class ctlProgramming
                 End If
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -385,7 +385,7 @@ Public Class ctlProgramming
             Me.CtlRuntimes1.UpdateRuntimeGridAppearance()
 
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -422,7 +422,7 @@ Public Class ctlProgramming
                 Me.CtlProgramSummary1.GeneralColumnWidth = Me.objSlotWidth
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -458,7 +458,7 @@ Public Class ctlProgramming
                 End Select
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -484,7 +484,7 @@ Public Class ctlProgramming
             ' ctlGroupBox, so the loop touches that one child directly.
             SetDoubleBuffering()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -501,7 +501,7 @@ Public Class ctlProgramming
             Next
 
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -521,7 +521,7 @@ Public Class ctlProgramming
                 End If
             End If
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -532,7 +532,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -546,7 +546,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -561,7 +561,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -572,7 +572,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -588,7 +588,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -603,7 +603,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -613,7 +613,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -629,7 +629,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -643,7 +643,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -653,7 +653,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -668,7 +668,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -682,7 +682,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -692,7 +692,7 @@ Public Class ctlProgramming
             CtlRuntimes1.Populate()
 
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -707,7 +707,7 @@ Public Class ctlProgramming
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -719,7 +719,7 @@ Public Class ctlProgramming
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -728,7 +728,7 @@ Public Class ctlProgramming
             RaiseEvent ETModeChanged(sender)
             CtlRuntimes1.Populate()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -741,7 +741,7 @@ Public Class ctlProgramming
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -754,7 +754,7 @@ Public Class ctlProgramming
             RefreshRuntimesGrid()
             UpdateRuntimeGridAppearance()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -766,7 +766,7 @@ Public Class ctlProgramming
         Try
             RaiseEvent RunProgram(prog, pt)
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -778,7 +778,7 @@ Public Class ctlProgramming
         Try
             RefreshRuntimesGrid()
         Catch ex As Exception
-            loogger.HandleException(ex, True)
+            exHandler.HandleException(ex, True)
         End Try
     End Sub
 
