@@ -5,8 +5,8 @@
 Public Class BrivanixSelection
     Inherits System.Collections.CollectionBase
 
-    Private nh As Drawing.PointF
-    Private ni As Boolean
+    Private _rotationPoint As Drawing.PointF
+    Private _rotationPointOverride As Boolean
     'use Item: indexed get (default) to get element
 
     Public Function Contains(ByVal oent As BrivanixGraphicObject) As Boolean
@@ -133,15 +133,15 @@ Public Class BrivanixSelection
 
     Public Property RotationPointOverride() As Boolean
         Get
-            Return ni
+            Return _rotationPointOverride
         End Get
         Set(ByVal bool As Boolean)
-            ni = bool
+            _rotationPointOverride = bool
         End Set
     End Property
     Public WriteOnly Property RotationPoint() As PointF
         Set(ByVal Value As PointF)
-            Me.nh = Value
+            Me._rotationPoint = Value
         End Set
     End Property
     ''' <summary>
