@@ -8,7 +8,7 @@ Imports L337Toolkit
 Public Class EmuRectangleGraphic
     Inherits BrivanixShapeGraphicObject
 
-    Private ng As Double
+    Private _area As Double
     Public Sub New(ByVal position As PointF, ByVal grProps As EmuGraphicStyle, ByVal size As SizeF)
         Me.SetPosition(position)
         Me.Rotation = 0.0
@@ -39,7 +39,7 @@ Public Class EmuRectangleGraphic
             Return Me.Width * Height
         End Get
         Set(ByVal Value As Double)
-            ng = Value
+            _area = Value
         End Set
     End Property
     Public Overrides Function ToString() As String
