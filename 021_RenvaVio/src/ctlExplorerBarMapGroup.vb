@@ -521,15 +521,15 @@ Public Class ctlExplorerBarMapGroup
 
                         End If
                     Else
-                        Dim gdegroup As Infragistics.Win.UIElement = item.UIElement.GetDescendant(GetType(Infragistics.Win.UltraWinExplorerBar.ItemAreaInnerUIElement))
-                        Dim gdoubtergroup As Infragistics.Win.UIElement = item.UIElement.GetDescendant(GetType(Infragistics.Win.UltraWinExplorerBar.ItemAreaOuterUIElement))
-                        If (gdegroup IsNot Nothing) AndAlso (gdoubtergroup IsNot Nothing) Then
-                            Dim goh As Infragistics.Win.UltraWinExplorerBar.ItemAreaOuterUIElement = CType(gdoubtergroup, Infragistics.Win.UltraWinExplorerBar.ItemAreaOuterUIElement)
-                            Dim gdhg As Infragistics.Win.UltraWinExplorerBar.ItemAreaInnerUIElement = CType(gdegroup, Infragistics.Win.UltraWinExplorerBar.ItemAreaInnerUIElement)
+                        Dim innerElement As Infragistics.Win.UIElement = item.UIElement.GetDescendant(GetType(Infragistics.Win.UltraWinExplorerBar.ItemAreaInnerUIElement))
+                        Dim outerElement As Infragistics.Win.UIElement = item.UIElement.GetDescendant(GetType(Infragistics.Win.UltraWinExplorerBar.ItemAreaOuterUIElement))
+                        If (innerElement IsNot Nothing) AndAlso (outerElement IsNot Nothing) Then
+                            Dim outerArea As Infragistics.Win.UltraWinExplorerBar.ItemAreaOuterUIElement = CType(outerElement, Infragistics.Win.UltraWinExplorerBar.ItemAreaOuterUIElement)
+                            Dim innerArea As Infragistics.Win.UltraWinExplorerBar.ItemAreaInnerUIElement = CType(innerElement, Infragistics.Win.UltraWinExplorerBar.ItemAreaInnerUIElement)
                             ' The header-image difference is measured until it first comes out
                             ' positive, and then kept for later calls.
                             If m_bIsMapsRestored = False Then
-                                m_iDiffBetweenHeaderImageHgt = goh.Rect.Height - gdhg.Rect.Height
+                                m_iDiffBetweenHeaderImageHgt = outerArea.Rect.Height - innerArea.Rect.Height
                                 If m_iDiffBetweenHeaderImageHgt > 0 Then
                                     m_bIsMapsRestored = True
                                 End If
