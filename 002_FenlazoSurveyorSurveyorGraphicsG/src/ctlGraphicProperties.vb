@@ -65,7 +65,7 @@ Public Class ctlGraphicProperties
     ''' Every handler passes its exceptions here with True, except the selection and vertex mode
     ''' handlers, which ignore them.
     ''' </summary>
-    Private br As New L337Toolkit.UnexpectedExceptionHandler("ctlGraphicProperties")
+    Private m_ExHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlGraphicProperties")
 
 #Region " constructors "
     ''' <summary>
@@ -102,7 +102,7 @@ Public Class ctlGraphicProperties
             AddHandler Me.btnAddPoint.Click, AddressOf Me.HandleAddVertexModeButtonClick
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -129,7 +129,7 @@ Public Class ctlGraphicProperties
                 Me.m_MapEditModeMGR.PublishGlobalVertexModeChange(Me, m_MapEditModeMGR.CurrentVertexMode)
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -145,7 +145,7 @@ Public Class ctlGraphicProperties
             End If
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -159,7 +159,7 @@ Public Class ctlGraphicProperties
             Me.cboLayers = smgc.cboLayers
             Me.CurrentSMapSurface = smgc.CurrentSMapSurface
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -214,7 +214,7 @@ Public Class ctlGraphicProperties
                 End If
             Next
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -284,7 +284,7 @@ Public Class ctlGraphicProperties
             tmpGOS.DashStyle = dsDS
             Return tmpGOS
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
             Return New GraphicObjects.SMGraphicStyle(Tools.SMDeclarations.SYSTEM_STYLENAME_DEFAULTSTYLE)
         End Try
     End Function
@@ -316,7 +316,7 @@ Public Class ctlGraphicProperties
                 Return DashStyle.Solid
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
             Return DashStyle.Solid
         End Try
     End Function
@@ -336,7 +336,7 @@ Public Class ctlGraphicProperties
                 End If
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -353,7 +353,7 @@ Public Class ctlGraphicProperties
                 Return
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Sub numUDTextHeight_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numUDTextHeight.ValueChanged
@@ -375,7 +375,7 @@ Public Class ctlGraphicProperties
                 Me.CurrentSMapSurface.Invalidate()
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -440,7 +440,7 @@ Public Class ctlGraphicProperties
             End If
             Me.btnTextColor.Focus()
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Sub btnTextColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTextColor.Click
@@ -462,7 +462,7 @@ Public Class ctlGraphicProperties
                 Me.CurrentSMapSurface.Invalidate()
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Sub btnLineColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLineColor.Click
@@ -491,7 +491,7 @@ Public Class ctlGraphicProperties
             End If
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -521,7 +521,7 @@ Public Class ctlGraphicProperties
             End If
             ToolTip1.SetToolTip(Me.btnFillColor, CtlTransparencyFillColor.Value.ToString)
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -549,7 +549,7 @@ Public Class ctlGraphicProperties
 
             Me.ToolTip1.SetToolTip(Me.btnLineColor, Me.CtlTransparencyLineColor.Value.ToString)
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -598,7 +598,7 @@ Public Class ctlGraphicProperties
                 CurrentSMapSurface.Invalidate()
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -626,7 +626,7 @@ Public Class ctlGraphicProperties
                 CurrentSMapSurface.Invalidate()
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -654,7 +654,7 @@ Public Class ctlGraphicProperties
             End If
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -718,7 +718,7 @@ Public Class ctlGraphicProperties
                     MsgBox("Names must be at least one character in length.", MsgBoxStyle.Information)
             End Select
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -735,7 +735,7 @@ Public Class ctlGraphicProperties
                 Me.m_frmNamedStyles.ShowDialog(Me.ParentForm)
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -767,7 +767,7 @@ Public Class ctlGraphicProperties
             Me.lblGraphicObject.Text = Me.TranslateMapItem("SMAP_ENTITY_170")
             Me.chkBoxFill.Text = Me.TranslateMapItem("GRPR_FILL_93")
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -782,7 +782,7 @@ Public Class ctlGraphicProperties
                 Me.Enabled = True
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -811,7 +811,7 @@ Public Class ctlGraphicProperties
             End If
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -888,7 +888,7 @@ Public Class ctlGraphicProperties
             End If
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Sub btnFillColor_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFillColor.Click
@@ -915,7 +915,7 @@ Public Class ctlGraphicProperties
             End If
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -960,7 +960,7 @@ Public Class ctlGraphicProperties
                 Me.bPropertyComboLayer = True
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1105,7 +1105,7 @@ Public Class ctlGraphicProperties
             Me.AddNamedStylesMenuItems()
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1119,7 +1119,7 @@ Public Class ctlGraphicProperties
         Try
             Me.AddNamedStylesMenuItems()
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1133,7 +1133,7 @@ Public Class ctlGraphicProperties
             Me.AddNamedStylesMenuItems()
             RaiseEvent ModifiedNamedStyles()
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1144,7 +1144,7 @@ Public Class ctlGraphicProperties
             Me.CurrentSMapSurface.Invalidate()
 
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1223,7 +1223,7 @@ Public Class ctlGraphicProperties
                     Me.btnSegment.IsPressed = False
             End Select
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -1233,7 +1233,7 @@ Public Class ctlGraphicProperties
 
             Me.ToolTip1.SetToolTip(Me.lblGraphicObject, Me.TranslateMapItem("SMAP_ENTITY_170"))
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1296,7 +1296,7 @@ Public Class ctlGraphicProperties
                 End If
             End If
         Catch ex As Exception
-            Me.br.HandleException(ex, True)
+            Me.m_ExHandler.HandleException(ex, True)
         End Try
     End Sub
 
