@@ -397,12 +397,12 @@ Partial Public Class ctlVerticalTabbedStrip
             m_UnexpectedExHandler.HandleException(ex, True)
         End Try
     End Sub
-    Public Sub Init(ByVal db As SMDB, ByVal aa As Object, ByVal mapSurf As Object)
+    Public Sub Init(ByVal db As SMDB, ByVal clientDatabase As Object, ByVal mapSurf As Object)
         Try
             Database = db
             ' ClientDB's setter converts the Object to IFenlazoCentralDatabase. A value that does
             ' not implement it throws here, before the surface is stored or LoadAll runs.
-            ClientDB = aa
+            ClientDB = clientDatabase
             CurrentSMapSurface = mapSurf
 
             LoadAll()

@@ -8,11 +8,11 @@ Partial Public Class ctlVerticalTabbedStrip
 
 #Region "Property Page Display Fields Declarations"
 
-    Private cr As eUnlinkedViewOptions
+    Private m_LoadAllViewOption As eUnlinkedViewOptions
     ''' <summary>
     ''' LoadSurveyorTree reads these as station objects and removes entries as it places them.
     ''' </summary>
-    Private ct As ArrayList
+    Private m_UnplacedStations As ArrayList
 
 #End Region
 
@@ -55,7 +55,7 @@ Partial Public Class ctlVerticalTabbedStrip
                 End If
             Next
         Catch ex As Exception
-            ep.HandleException(ex, True)
+            m_ExHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -64,7 +64,7 @@ Partial Public Class ctlVerticalTabbedStrip
         Try
 
         Catch ex As Exception
-            ep.HandleException(ex, True)
+            m_ExHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -105,7 +105,7 @@ Partial Public Class ctlVerticalTabbedStrip
             RefreshSurveyorNodes(survObjs)
 
         Catch ex As Exception
-            ep.HandleException(ex, True)
+            m_ExHandler.HandleException(ex, True)
 
         End Try
 
@@ -217,7 +217,7 @@ Partial Public Class ctlVerticalTabbedStrip
             ' Both databases are needed, otherwise the panel is disabled. The step after this
             ' If still runs either way.
             If Not Me.ClientDB Is Nothing AndAlso Not Me.Database Is Nothing Then
-                mwtvwSetActiveViewRefreshOnly(cr)
+                mwtvwSetActiveViewRefreshOnly(m_LoadAllViewOption)
 
                 panelLayerEdit.Enabled = True
             Else
@@ -227,7 +227,7 @@ Partial Public Class ctlVerticalTabbedStrip
             LoadLayersList()
 
         Catch ex As Exception
-            ep.HandleException(ex, True)
+            m_ExHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -256,7 +256,7 @@ Partial Public Class ctlVerticalTabbedStrip
             Return n
 
         Catch ex As Exception
-            ep.HandleException(ex, True)
+            m_ExHandler.HandleException(ex, True)
             ' The node is returned even after a failure, so callers never get Nothing.
             Return n
         End Try
@@ -283,7 +283,7 @@ Partial Public Class ctlVerticalTabbedStrip
             Return n
 
         Catch ex As Exception
-            ep.HandleException(ex, True)
+            m_ExHandler.HandleException(ex, True)
             Return n
         End Try
     End Function
@@ -295,7 +295,7 @@ Partial Public Class ctlVerticalTabbedStrip
     Private Sub LoadSurveyorTree(ByRef sdbLocal As IFenlazoCentralDatabase)
         Try
             Me.SuspendLayout()
-            LoadStationsFromDatabase(sdbLocal) : ct = zstationSortedList
+            LoadStationsFromDatabase(sdbLocal) : m_UnplacedStations = zstationSortedList
             mwtvwSurveyorObjects.Nodes.Clear()
 
 
@@ -320,7 +320,7 @@ Partial Public Class ctlVerticalTabbedStrip
                         End If
                     Next
                     Dim AllStationsDone As Boolean = False
-                    For Each sObj As ILinkableStationObject In ct
+                    For Each sObj As ILinkableStationObject In m_UnplacedStations
                         If sObj.ManagementGroupID_Readonly = mg.ManagementGroupId AndAlso sObj.LocationGroupID_Readonly = lg.LocationGroupID_Readonly Then
                             Dim cNode As SMExtendedTreeViewNode = CreateStationNode(sObj)
 
@@ -357,7 +357,7 @@ Partial Public Class ctlVerticalTabbedStrip
 
                         Else
                             ' Same rule as the removal loop below: a pair's stations must be
-                            ' next to each other in ct. AllStationsDone is only set once a
+                            ' next to each other in m_UnplacedStations. AllStationsDone is only set once a
                             ' station with a controller has been added, so a run of stations
                             ' without controllers never ends the scan early.
                             If AllStationsDone Then
@@ -370,20 +370,20 @@ Partial Public Class ctlVerticalTabbedStrip
                     AllStationsDone = False
 
                     ' Walks backwards so that removing an entry does not shift the indexes
-                    ' still to be visited. Matching entries are dropped from ct, so later
+                    ' still to be visited. Matching entries are dropped from m_UnplacedStations, so later
                     ' pairs scan a shorter list and each station is placed under one pair at
                     ' most. Stations skipped above for lacking a controller are dropped here
                     ' too.
-                    For I As Int32 = ct.Count - 1 To 0 Step -1 ' built into class must be directional not from 1 to many
-                        Dim sObj As ILinkableStationObject = ct.Item(I)
+                    For I As Int32 = m_UnplacedStations.Count - 1 To 0 Step -1 ' built into class must be directional not from 1 to many
+                        Dim sObj As ILinkableStationObject = m_UnplacedStations.Item(I)
 
 
                         If sObj.ManagementGroupID_Readonly = mg.ManagementGroupId AndAlso sObj.LocationGroupID_Readonly = lg.LocationGroupID_Readonly Then
-                            ct.Remove(ct.Item(I))
+                            m_UnplacedStations.Remove(m_UnplacedStations.Item(I))
 
                             AllStationsDone = True
                         Else
-                            ' Stops at the first miss after a run of matches, so ct must hold
+                            ' Stops at the first miss after a run of matches, so m_UnplacedStations must hold
                             ' each group/location pair's stations next to each other. A match
                             ' after the gap stays in the list.
                             If AllStationsDone Then
@@ -406,7 +406,7 @@ Partial Public Class ctlVerticalTabbedStrip
             Me.ResumeLayout()
             mwtvwSurveyorObjects.Refresh()
         Catch ex As Exception
-            ep.HandleException(ex, True)
+            m_ExHandler.HandleException(ex, True)
 
         End Try
     End Sub

@@ -88,7 +88,7 @@ Partial Public Class ctlVerticalTabbedStrip
 
   Private WithEvents m_frmAddNewLayer As frmAddNewLayer
 
-  Private ep As New UnexpectedExceptionHandler("ctlVerticalTabbedStrip")
+  Private m_ExHandler As New UnexpectedExceptionHandler("ctlVerticalTabbedStrip")
 
 #End Region
 
@@ -144,7 +144,7 @@ Partial Public Class ctlVerticalTabbedStrip
       LoadControlLayerData()
 
     Catch exc As Exception
-      ep.HandleException(exc, True)
+      m_ExHandler.HandleException(exc, True)
     End Try
   End Sub
 
@@ -185,7 +185,7 @@ Partial Public Class ctlVerticalTabbedStrip
         Case eUnlinkedViewOptions.None
       End Select
     Catch exc As Exception
-      ep.HandleException(exc, True)
+      m_ExHandler.HandleException(exc, True)
     End Try
   End Sub
 
@@ -229,7 +229,7 @@ Partial Public Class ctlVerticalTabbedStrip
         Case eUnlinkedViewOptions.None
       End Select
     Catch exc As Exception
-      ep.HandleException(exc, True)
+      m_ExHandler.HandleException(exc, True)
     End Try
   End Sub
 
@@ -271,7 +271,7 @@ Partial Public Class ctlVerticalTabbedStrip
         End If
       End If
     Catch exc As Exception
-      ep.HandleException(exc, True)
+      m_ExHandler.HandleException(exc, True)
     End Try
   End Sub
 
@@ -324,7 +324,7 @@ Partial Public Class ctlVerticalTabbedStrip
         End Try
       End If
     Catch exc As Exception
-      ep.HandleException(exc, True)
+      m_ExHandler.HandleException(exc, True)
     End Try
   End Sub
 
@@ -361,7 +361,7 @@ Partial Public Class ctlVerticalTabbedStrip
       Next
       mwtvwSurveyorObjects.ImageList = m_imgListLayerAnalyser
     Catch exc As Exception
-      ep.HandleException(exc, True)
+      m_ExHandler.HandleException(exc, True)
     End Try
   End Sub
 
@@ -434,7 +434,7 @@ Partial Public Class ctlVerticalTabbedStrip
       Next
       mwTVGraphicObjects.ImageList = mimgListLayerExplorer
     Catch exc As Exception
-      ep.HandleException(exc, True)
+      m_ExHandler.HandleException(exc, True)
     End Try
   End Sub
 
