@@ -193,7 +193,7 @@ Public Class smgopcontrol
             AddHandler Me.btnToggleLGs.Click, AddressOf Me.btnToggleLGs_Click
             AddHandler Me.btnToggleCTLRs.Click, AddressOf Me.btnToggleCTLRs_Click
             AddHandler Me.btnLoad.Click, AddressOf Me.btnLoad_Click
-            AddHandler Me.btnSaveAs.Click, AddressOf Me.smp
+            AddHandler Me.btnSaveAs.Click, AddressOf Me.btnSaveAs_Click
             AddHandler Me.btnNewMap.Click, AddressOf Me.btnNewMap_Click
             AddHandler Me.btnPan.Click, AddressOf Me.btnPan_Click
             AddHandler Me.btnNamedViews.Click, AddressOf Me.btnNamedViews_Click
@@ -1222,7 +1222,7 @@ Public Class smgopcontrol
     ''' <summary>
     ''' Handler for the save-as button, wired in HookControlEvents.
     ''' </summary>
-    Private Sub smp(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSaveAs_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             Me.SaveSMP()
         Catch ex As Exception
