@@ -7,10 +7,10 @@ Public Class MapComponentInitializer
 
     Private _exhandler As New UnexpectedExceptionHandler("MapComponentInitializer")
     ''' <summary>
-    ''' Gives each recognised control the client database aa and then links them to each other.
+    ''' Gives each recognised control the client database clientDatabase and then links them to each other.
     ''' Controls of other types are ignored.
     ''' </summary>
-    Public Sub InitMapComponents(ByRef aa As Object, ByRef mapControls As System.Collections.ICollection)
+    Public Sub InitMapComponents(ByRef clientDatabase As Object, ByRef mapControls As System.Collections.ICollection)
 
         ' An exception stops the wiring part way through. Controls handled before it keep their
         ' assignments.
@@ -30,24 +30,24 @@ Public Class MapComponentInitializer
                 ' type, the last one found is the one linked below.
                 If TypeOf ctl Is Fenlazo.Surveyor.SurveyorGraphics.GraphicObjectProperties.smgopcontrol Then
                     gopc = CType(ctl, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjectProperties.smgopcontrol)
-                    gopc.ClientDB = aa
+                    gopc.ClientDB = clientDatabase
                 ElseIf TypeOf ctl Is Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.ctlDrawingToolbar Then
                     ctldrt = CType(ctl, Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.ctlDrawingToolbar)
-                    ctldrt.ClientDB = aa
+                    ctldrt.ClientDB = clientDatabase
                 ElseIf TypeOf ctl Is Fenlazo.Surveyor.SurveyorGraphics.SMapControls.MapSurface Then
                     msp = CType(ctl, Fenlazo.Surveyor.SurveyorGraphics.SMapControls.MapSurface)
-                    msp.ClientDB = aa
+                    msp.ClientDB = clientDatabase
                     msp.InitMapSettings(Fenlazo.Surveyor.SurveyorGraphics.Tools.eMapProductType.Surveyor)
                     Dim site = msp.ActiveSite
                     msp.Visible = True
                 ElseIf TypeOf ctl Is Fenlazo.Surveyor.SurveyorGraphics.GraphicObjectProperties.ctlVerticalTabbedStrip Then
                     vts = CType(ctl, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjectProperties.ctlVerticalTabbedStrip)
-                    vts.ClientDB = aa
+                    vts.ClientDB = clientDatabase
                 ElseIf TypeOf ctl Is Fenlazo.Surveyor.SurveyorGraphics.GraphicObjectProperties.ctlGraphicProperties Then
                     gprp = CType(ctl, Fenlazo.Surveyor.SurveyorGraphics.GraphicObjectProperties.ctlGraphicProperties)
                 ElseIf TypeOf ctl Is Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.ctlMapStatusPanel Then
                     mapstatpanel = CType(ctl, Fenlazo.Surveyor.SurveyorGraphics.MapToolbars.ctlMapStatusPanel)
-                    mapstatpanel.ClientDB = aa
+                    mapstatpanel.ClientDB = clientDatabase
                 End If
             Next
 
@@ -81,7 +81,7 @@ Public Class MapComponentInitializer
             ' Without a map surface and an active site, the tabbed strip and status panel get only
             ' ClientDB and no site database.
             If Not vts Is Nothing AndAlso Not msp Is Nothing AndAlso Not msp.ActiveSite Is Nothing Then
-                vts.Init(msp.ActiveSite.Database, aa, msp)
+                vts.Init(msp.ActiveSite.Database, clientDatabase, msp)
             End If
             If Not mapstatpanel Is Nothing AndAlso Not msp Is Nothing AndAlso Not msp.ActiveSite Is Nothing Then
                 mapstatpanel.GraphicsDB = msp.ActiveSite.Database
