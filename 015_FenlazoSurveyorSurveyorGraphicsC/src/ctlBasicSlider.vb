@@ -67,7 +67,7 @@ Public Class ctlBasicSlider
     ''' One tooltip per slider. Its text is replaced on every mouse enter, hover, move and
     ''' press.
     ''' </summary>
-    Private WithEvents tt As New ToolTip
+    Private WithEvents _toolTip As New ToolTip
     Private _ueh As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("ctlSlider")
 
 
@@ -421,7 +421,7 @@ Public Class ctlBasicSlider
 
                 ' CInt already rounds to a whole number, with halves going to even, so the
                 ' tooltip shows 2 for 2.5 whatever Precision is.
-                tt.SetToolTip(Me, Decimal.Round(CInt(val), 0).ToString())
+                _toolTip.SetToolTip(Me, Decimal.Round(CInt(val), 0).ToString())
                 Invalidate()
             Else
 
@@ -433,7 +433,7 @@ Public Class ctlBasicSlider
                 '  a picturebox or such that is drawn with the new scale with wihch to view the slider values and then
                 '  this is done and the slider tooltip is 'erased'.. but if it stays on the screen, erase it right away
                 '
-                tt.SetToolTip(Me, "")
+                _toolTip.SetToolTip(Me, "")
             End If
         Catch exp As Exception
             _ueh.HandleException(exp, False)
@@ -507,7 +507,7 @@ Public Class ctlBasicSlider
             Value = val
             RaiseEvent ValueChanged(val)
 
-            tt.SetToolTip(Me, Decimal.Round(CInt(val), 0).ToString())
+            _toolTip.SetToolTip(Me, Decimal.Round(CInt(val), 0).ToString())
             Invalidate()
         Catch exp As Exception
             _ueh.HandleException(exp, False)
@@ -548,7 +548,7 @@ Public Class ctlBasicSlider
     Protected Overrides Sub OnMouseHover(ByVal e As System.EventArgs)
         'Show the value with which the slider is associated.
         Try
-            tt.SetToolTip(Me, CInt(Value).ToString())
+            _toolTip.SetToolTip(Me, CInt(Value).ToString())
         Catch
         End Try
     End Sub
@@ -619,7 +619,7 @@ Public Class ctlBasicSlider
     Protected Overrides Sub OnMouseEnter(ByVal e As System.EventArgs)
         MyBase.OnMouseEnter(e)
         Try
-            tt.SetToolTip(Me, CInt(Value).ToString)
+            _toolTip.SetToolTip(Me, CInt(Value).ToString)
         Catch
         End Try
     End Sub
