@@ -4,7 +4,7 @@ Option Explicit On
 Public Class frmInputSetting
 
 
-    Private ito As New L337Toolkit.UnexpectedExceptionHandler("frmInputSetting")
+    Private ueh As New L337Toolkit.UnexpectedExceptionHandler("frmInputSetting")
     Private _Runtime As Long
     Private _Min As Long
     Private _Max As Long
@@ -61,7 +61,7 @@ Public Class frmInputSetting
                 End If
             End If
         Catch ex As Exception
-            ito.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Function
 
