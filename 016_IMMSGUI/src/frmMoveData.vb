@@ -3,7 +3,7 @@ Imports DraraRen.GlobalUtility
 
 Public Class frmMoveData
 
-    Private efh As New L337Toolkit.UnexpectedExceptionHandler("frmMoveData")
+    Private ueh As New L337Toolkit.UnexpectedExceptionHandler("frmMoveData")
     Private WithEvents _tmr As System.Windows.Forms.Timer
     Private _imms As IMMSSystem
     Private _DBUpdated As Boolean
@@ -15,7 +15,7 @@ Public Class frmMoveData
             _tmr.Interval = 60
             Me.lblMessage.Text = "Moving IMMS data files, please wait ... "
         Catch ex As Exception
-            efh.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -39,7 +39,7 @@ Public Class frmMoveData
                 Me.Refresh()
             End If
         Catch ex As Exception
-            efh.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -137,7 +137,7 @@ Public Class frmMoveData
             ' Hide it instead.  Nice trick.
             Me.Hide()
         Catch ex As Exception
-            Me.efh.HandleException(ex, True)
+            Me.ueh.HandleException(ex, True)
         End Try
     End Sub
 
