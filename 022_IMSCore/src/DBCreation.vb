@@ -5,7 +5,7 @@ Imports System.Data.SqlClient
 ''' default system values and applies version updates.
 ''' </summary>
 Public Class DBCreation
-    Private mw As New L337Toolkit.UnexpectedExceptionHandler("DBCreation")
+    Private ueh As New L337Toolkit.UnexpectedExceptionHandler("DBCreation")
     Public FileName As String
     Private _command As SqlCommand = Nothing
     Private _NewMDFPath As String
@@ -120,7 +120,7 @@ Public Class DBCreation
                 Try
                     _command.ExecuteNonQuery()
                 Catch ex As Exception
-                    mw.HandleException(ex, True)
+                    ueh.HandleException(ex, True)
                 End Try
             End Using
 
@@ -134,7 +134,7 @@ Public Class DBCreation
                 If smoconn.DatabaseExists(dbName) = True Then
                 End If
             Catch ex As Exception
-                mw.HandleException(ex, True)
+                ueh.HandleException(ex, True)
             End Try
             DraraRen.GlobalUtility.delay_ms(3000)
             Windows.Forms.Application.DoEvents()
@@ -150,7 +150,7 @@ Public Class DBCreation
             Try
             Catch ex2 As Exception
             End Try
-            mw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
             NewMDFPath = ""
             Return False
 
@@ -176,7 +176,7 @@ Public Class DBCreation
                     Try
                         scripts.Add(s)
                     Catch ex As Exception
-                        mw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                     counter += 1
                 Next
@@ -190,7 +190,7 @@ Public Class DBCreation
             End If
 
         Catch ex As Exception
-            mw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
             Return False
         End Try
 
