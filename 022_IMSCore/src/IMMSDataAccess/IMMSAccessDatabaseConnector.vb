@@ -10,7 +10,7 @@ Namespace IMMSDataAccess
     ''' </summary>
     Public Class IMMSAccessDatabaseConnector
         Implements IIMMSDataAccess
-        Private mw As New L337Toolkit.UnexpectedExceptionHandler("IMMSAccessDatabaseConnector")
+        Private ueh As New L337Toolkit.UnexpectedExceptionHandler("IMMSAccessDatabaseConnector")
 
         Private _sys As IMSCore.CoreFramework.IMMSSystem
         Private WithEvents _da As OleDb.OleDbDataAdapter
@@ -70,7 +70,7 @@ Namespace IMMSDataAccess
                 If _conn.State = ConnectionState.Open Then
                     _conn.Close()
                 End If
-                mw.HandleException(ex, True)
+                ueh.HandleException(ex, True)
                 Return False
             End Try
         End Function
@@ -112,7 +112,7 @@ Namespace IMMSDataAccess
                 If _conn.State = ConnectionState.Open Then
                     _conn.Close()
                 End If
-                mw.HandleException(ex, True)
+                ueh.HandleException(ex, True)
             End Try
 
             Return False
