@@ -47,7 +47,7 @@ Public Class frmDataBaseArchival
 #End Region
 
 #Region "Declarations"
-    Private fw As New L337Toolkit.UnexpectedExceptionHandler("frmDatabaseArchival")
+    Private ueh As New L337Toolkit.UnexpectedExceptionHandler("frmDatabaseArchival")
     Private WithEvents _worker As New System.ComponentModel.BackgroundWorker
     ''' <summary>
     ''' Set True by any purge that reaches its statement, and reset to False when the form loads.
@@ -119,7 +119,7 @@ Public Class frmDataBaseArchival
             resetLabels()
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -129,7 +129,7 @@ Public Class frmDataBaseArchival
         Try
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -153,7 +153,7 @@ Public Class frmDataBaseArchival
             lblElapsedTime.Text = I18n.GetString("FRMD_DATA_2333")
             chkBackupFirst.Text = I18n.GetString("FRMG_CREATEB_910")
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -185,7 +185,7 @@ Public Class frmDataBaseArchival
             End If
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -217,7 +217,7 @@ Public Class frmDataBaseArchival
             _frmBackup.Show()
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -255,7 +255,7 @@ Public Class frmDataBaseArchival
                 Return ("")
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Function
 
@@ -330,7 +330,7 @@ Public Class frmDataBaseArchival
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -384,7 +384,7 @@ Public Class frmDataBaseArchival
                 Next
             End Using
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -406,7 +406,7 @@ Public Class frmDataBaseArchival
                 If radAge.Checked Then
                     If Len(strDateTime) = 0 Then Exit Sub
                     strHistoricalEvents = "delete from historicalevents where starttime <= '" & strDateTime & "'"
-                    ' Errors from this delete are reported through fw, as in the flow detail and
+                    ' Errors from this delete are reported through ueh, as in the flow detail and
                     ' flow history purges.
                     Try
                         ' Reload is set before the statement runs, so it is True even when the
@@ -419,7 +419,7 @@ Public Class frmDataBaseArchival
                         End Using
 
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 Else
                     strHistoricalEvents = "TRUNCATE TABLE historicalevents"
@@ -431,7 +431,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 End If
 
@@ -439,7 +439,7 @@ Public Class frmDataBaseArchival
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -470,7 +470,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 Else
                     strAlarms = "TRUNCATE TABLE alarms"
@@ -482,14 +482,14 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 End If
 
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -497,7 +497,7 @@ Public Class frmDataBaseArchival
         Try
             Return (ApplicationFeaturesManager.ActiveDatabase)
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Function
 
@@ -526,7 +526,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 Else
                     sql = "TRUNCATE TABLE ACCFlowDetailPoints"
@@ -539,7 +539,7 @@ Public Class frmDataBaseArchival
                         End Using
 
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 End If
 
@@ -547,7 +547,7 @@ Public Class frmDataBaseArchival
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -580,7 +580,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 Else
                     sql = "TRUNCATE TABLE " & strTable
@@ -591,14 +591,14 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 End If
 
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -611,7 +611,7 @@ Public Class frmDataBaseArchival
             PurgeFlowHistories("ACCStationLevelFlowHistories")
             PurgeFlowHistories("ACCSSGLevelFlowHistories")
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -621,7 +621,7 @@ Public Class frmDataBaseArchival
             PurgeEtLogs()
             PurgeETRetrievalEvents()
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -651,7 +651,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 Else
                     strETData = "TRUNCATE TABLE ETRetrievalEvent"
@@ -662,7 +662,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 End If
 
@@ -670,7 +670,7 @@ Public Class frmDataBaseArchival
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -700,7 +700,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 Else
                     'ELM 1021 or all
@@ -712,7 +712,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 End If
 
@@ -721,7 +721,7 @@ Public Class frmDataBaseArchival
 
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -750,7 +750,7 @@ Public Class frmDataBaseArchival
                             cmd.ExecuteNonQuery()
                         End Using
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 Else
                     'ELM 1021 or all
@@ -764,7 +764,7 @@ Public Class frmDataBaseArchival
                         End Using
 
                     Catch ex As Exception
-                        fw.HandleException(ex, True)
+                        ueh.HandleException(ex, True)
                     End Try
                 End If
 
@@ -772,7 +772,7 @@ Public Class frmDataBaseArchival
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -791,7 +791,7 @@ Public Class frmDataBaseArchival
                 Return True
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Function
 
@@ -812,7 +812,7 @@ Public Class frmDataBaseArchival
             pbxSL.Hide()
             pbxSL.Image = My.Resources.Checked_InProgress
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -892,7 +892,7 @@ Public Class frmDataBaseArchival
                     lblBackup.Visible = False
             End Select
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -906,7 +906,7 @@ Public Class frmDataBaseArchival
                 Format(Now, strDateFormat) & ".bak"
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -932,12 +932,12 @@ Public Class frmDataBaseArchival
                 Try
                     System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(ApplicationFeaturesManager.Culture, False)
                 Catch ex As Exception
-                    fw.HandleException(ex, True)
+                    ueh.HandleException(ex, True)
                 End Try
                 Try
                     System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo(ApplicationFeaturesManager.Culture, False)
                 Catch ex As Exception
-                    fw.HandleException(ex, True)
+                    ueh.HandleException(ex, True)
                 End Try
             End If
 
@@ -1022,7 +1022,7 @@ Public Class frmDataBaseArchival
             _worker.ReportProgress(100)
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1030,7 +1030,7 @@ Public Class frmDataBaseArchival
         Try
             ResetReOptimizeDatabase()
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1046,7 +1046,7 @@ Public Class frmDataBaseArchival
                 ProgressBar1.Value = CInt(dblPerc)
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1057,7 +1057,7 @@ Public Class frmDataBaseArchival
         Try
             HandleProgress(e.ProgressPercentage)
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1069,7 +1069,7 @@ Public Class frmDataBaseArchival
                 Me.Cursor = Cursors.Default
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1085,7 +1085,7 @@ Public Class frmDataBaseArchival
             RefreshLabels()
             _tmr.Stop()
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1300,16 +1300,16 @@ Public Class frmDataBaseArchival
             End Using
 
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
     ''' <summary>
     ''' Fills a table from strSQL and retries transport-level failures. Errors are reported under
-    ''' its own handler name, which shadows the form's fw.
+    ''' its own handler name, which shadows the form's ueh.
     ''' </summary>
     Private Function GetDataTable(ByVal ConnName As String, ByVal strSQL As String) As DataTable
-        Dim fw As New L337Toolkit.UnexpectedExceptionHandler("GetDataTable")
+        Dim ueh As New L337Toolkit.UnexpectedExceptionHandler("GetDataTable")
         Dim DT As New DataTable
         Const cintRetryMax As Integer = 3
         Dim nRetryCount As Integer
@@ -1334,7 +1334,7 @@ Public Class frmDataBaseArchival
                                 Continue Do
                             End If
                         Else
-                            fw.HandleException(ex, True)
+                            ueh.HandleException(ex, True)
                         End If
 
                     End Try
@@ -1344,7 +1344,7 @@ Public Class frmDataBaseArchival
                 Return (DT)
 
             Catch ex As Exception
-                fw.HandleException(ex, True)
+                ueh.HandleException(ex, True)
                 ' After an error outside the fill the loop exits and the function returns Nothing.
                 Exit Do
 
@@ -1361,7 +1361,7 @@ Public Class frmDataBaseArchival
         Try
             ApplicationFeaturesManager.ArchivingDB = False
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1378,7 +1378,7 @@ Public Class frmDataBaseArchival
             ' months selected. CheckedChanged enables cboAge.
             radAge.Checked = True
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1386,7 +1386,7 @@ Public Class frmDataBaseArchival
         Try
             Me.Close()
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1401,7 +1401,7 @@ Public Class frmDataBaseArchival
                 cboAge.Enabled = False
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1413,7 +1413,7 @@ Public Class frmDataBaseArchival
                 cboAge.Enabled = True
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1431,7 +1431,7 @@ Public Class frmDataBaseArchival
             ' Days are not included, so a run of 25 hours reads 01:00:00.
             lblTime.Text = Format(tsElapsed.Hours, "00") & ":" & Format(tsElapsed.Minutes, "00") & ":" & Format(tsElapsed.Seconds, "00")
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1440,7 +1440,7 @@ Public Class frmDataBaseArchival
         Try
             SetElapsedTime()
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1458,7 +1458,7 @@ Public Class frmDataBaseArchival
                 SetDefaultCursor(Cursors.Default)
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1474,7 +1474,7 @@ Public Class frmDataBaseArchival
                 End If
             End If
         Catch ex As Exception
-            fw.HandleException(ex, True)
+            ueh.HandleException(ex, True)
         End Try
     End Sub
 
