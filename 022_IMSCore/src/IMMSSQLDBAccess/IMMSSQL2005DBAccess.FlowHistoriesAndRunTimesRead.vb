@@ -5,7 +5,7 @@ Imports DraraRen
 Namespace IMMSSQLDBAccess
 Partial Public Class IMMSSQL2005DBAccess
 
-    Private Shared py As L337Toolkit.UnexpectedExceptionHandler
+    Private Shared _flowHistoriesUeh As L337Toolkit.UnexpectedExceptionHandler
 
     ''' <summary>
     ''' Returns True only when a row matched. With no row, the controller's totals are left
@@ -221,7 +221,7 @@ Partial Public Class IMMSSQL2005DBAccess
 
 
         Catch ex As Exception
-            py.HandleException(ex, True)
+            _flowHistoriesUeh.HandleException(ex, True)
         End Try
 
     End Function

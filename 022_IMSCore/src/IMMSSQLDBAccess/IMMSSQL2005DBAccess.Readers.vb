@@ -36,7 +36,7 @@ Namespace IMMSSQLDBAccess
         ''' Writes the rows of a HistoricalEvents table, one INSERT a row with the columns the row
         ''' fills (the identity column stays to the server).
         ''' </summary>
-        Private Shared Sub pz(ByVal dt As DataTable, ByVal conn As SqlConnection)
+        Private Shared Sub InsertHistoricalEvents(ByVal dt As DataTable, ByVal conn As SqlConnection)
             If conn.State = ConnectionState.Closed Then conn.Open()
             For Each row As DataRow In dt.Rows
                 Dim cols As New List(Of String)

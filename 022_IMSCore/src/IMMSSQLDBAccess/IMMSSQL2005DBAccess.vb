@@ -420,7 +420,7 @@ Namespace IMMSSQLDBAccess
                             Dim db As DataTable = da.GetChanges(DataRowState.Added)
                             If Not db Is Nothing AndAlso db.Rows.Count > 0 Then
                                 Using dc As New SqlClient.SqlConnection(ApplicationFeaturesManager.CurrentConnectionString)
-                                    pz(db, dc)
+                                    InsertHistoricalEvents(db, dc)
                                     Try
                                         da.Dispose()
                                         If db IsNot Nothing Then db.Dispose()
