@@ -69,13 +69,13 @@ Public Class NonWaterWindows
 
     Public Property Parent() As GenericCommManager.mdlDeclarations.ISystemDevice
         Get
-            Return avs
+            Return m_Parent
         End Get
         Set(ByVal value As GenericCommManager.mdlDeclarations.ISystemDevice)
-            avs = value
+            m_Parent = value
         End Set
     End Property
-    Private avs As GenericCommManager.mdlDeclarations.ISystemDevice
+    Private m_Parent As GenericCommManager.mdlDeclarations.ISystemDevice
 #End Region
 
 #Region "IDataObject - casting as public"
