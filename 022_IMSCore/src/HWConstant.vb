@@ -19,14 +19,14 @@ Partial Public Module SQLVersionUpdate
         Function Update179() As String
             Try
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     ' The timeout comes from GlobalUtility, so long script batches are not held to
                     ' SqlCommand's default of 30 seconds.
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    cmd.Connection = m_DBConn
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim cmdText As String = ""
 
                     ' CREATE PROCEDURE fails when the procedure already exists, so it is dropped
@@ -77,12 +77,12 @@ Partial Public Module SQLVersionUpdate
         Function Update180() As String
             Try
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    cmd.Connection = m_DBConn
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spInsert_ETDataPoint]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spInsert_ETDataPoint]"
@@ -119,12 +119,12 @@ Partial Public Module SQLVersionUpdate
         Function Update181() As String
             Try
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    cmd.Connection = m_DBConn
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spGet_AlarmCounts]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spGet_AlarmCounts]"
@@ -160,12 +160,12 @@ Partial Public Module SQLVersionUpdate
         Function Update182() As String
             Try
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    cmd.Connection = m_DBConn
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spGet_AlarmCounts]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spGet_AlarmCounts]"
@@ -202,12 +202,12 @@ Partial Public Module SQLVersionUpdate
         Function Update183() As String
             Try
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    cmd.Connection = m_DBConn
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim cmdText As String = ""
 
 
@@ -246,12 +246,12 @@ Partial Public Module SQLVersionUpdate
         Function Update184() As String
             Try
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    cmd.Connection = m_DBConn
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim cmdText As String = ""
 
 
@@ -288,12 +288,12 @@ Partial Public Module SQLVersionUpdate
         Function Update185() As String
             Try
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    cmd.Connection = m_DBConn
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim cmdText As String = ""
 
                     cmdText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[spGet_AlarmCountsForRange]') AND type in (N'P', N'PC')) DROP PROCEDURE [dbo].[spGet_AlarmCountsForRange]"
@@ -332,14 +332,14 @@ Partial Public Module SQLVersionUpdate
             Try
 
                 Dim cmdText As String = ""
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using cmd As New SqlClient.SqlCommand
                     cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                    cmd.Connection = bac
+                    cmd.Connection = m_DBConn
                     ' Each column is added only when the table lacks it. IPAddress is CHAR(45), which
                     ' is long enough for the longest IPv6 text form with an embedded IPv4 address.
                     ' CHAR pads shorter values with trailing spaces.
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
 
                     '
                     'Locations
@@ -347,10 +347,10 @@ Partial Public Module SQLVersionUpdate
                     isColumnExist("Locations", "IPAddress", "CHAR(45)")
                     ' The connection is reopened between column calls, so the next call finds it
                     ' open whatever the previous isColumnExist left.
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     ' An INTEGER holds any TCP or UDP port from 0 to 65535.
                     isColumnExist("Locations", "IPPort", "INTEGER")
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     isColumnExist("Locations", "ComPort", "INTEGER")
 
                 End Using
@@ -364,8 +364,8 @@ Partial Public Module SQLVersionUpdate
                 ' default applies to these batches.
                 If Len(cmdText) > 0 Then
                     Using cmd As New SqlClient.SqlCommand
-                        cmd.Connection = bac
-                        If bac.State = ConnectionState.Closed Then bac.Open()
+                        cmd.Connection = m_DBConn
+                        If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                         Dim SQL As String() = cmdText.Split(New String() {"GO"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim sqlLine As String
                         For Each sqlLine In SQL
@@ -388,8 +388,8 @@ Partial Public Module SQLVersionUpdate
                     ' command as a Using block would.
                     Dim cmd As New SqlClient.SqlCommand
                     Try
-                        cmd.Connection = bac
-                        If bac.State = ConnectionState.Closed Then bac.Open()
+                        cmd.Connection = m_DBConn
+                        If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                         Dim SQL As String() = cmdText.Split(New String() {"GO"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim sqlLine As String
                         For Each sqlLine In SQL

@@ -27,7 +27,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "CREATE VIEW dbo.vw_SRCStations AS SELECT     StationName, WaterFlow AS Flow, WaterFlowUnits AS [Flow Units], ControllerID FROM         dbo.Stations"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -60,7 +60,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "CREATE VIEW dbo.vw_Overview AS SELECT     EventType, SiteName, ControllerName, StationName, StartDate, StartTime, EndTime, RunTime, Description, Mode, EstimatedFlow FROM         dbo.OverviewReport"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -100,9 +100,9 @@ Partial Public Module SQLVersionUpdate
                         vbTab & "[ThisMonthFlow] [float] NULL," & vbTab & "[LastMonthFlow] [float] NULL," &
                         vbTab & "[ThisYearFlow] [float] NULL," & vbTab & "[LastYearFlow] [float] NULL," &
                         "CONSTRAINT [PK_ACCStationLevelFlowHistories] PRIMARY KEY CLUSTERED ([ID] ASC)) "
-                    cmd = New SqlCommand(strSql, bac)
+                    cmd = New SqlCommand(strSql, m_DBConn)
                     sqlCmd = cmd
-                    dbAccess.DBExecuteSQL(bac, sqlCmd, False)
+                    dbAccess.DBExecuteSQL(m_DBConn, sqlCmd, False)
                     cmd = sqlCmd
                 End If
 
@@ -115,9 +115,9 @@ Partial Public Module SQLVersionUpdate
                         vbTab & "[ThisMonthFlow] [float] NULL," & vbTab & "[LastMonthFlow] [float] NULL," &
                         vbTab & "[ThisYearFlow] [float] NULL," & vbTab & "[LastYearFlow] [float] NULL," &
                         "CONSTRAINT [PK_ACCSSGLevelFlowHistories] PRIMARY KEY CLUSTERED ([ID] ASC)) "
-                    cmd = New SqlCommand(strSql, bac)
+                    cmd = New SqlCommand(strSql, m_DBConn)
                     sqlCmd = cmd
-                    dbAccess.DBExecuteSQL(bac, sqlCmd, False)
+                    dbAccess.DBExecuteSQL(m_DBConn, sqlCmd, False)
                     cmd = sqlCmd
                 End If
 
@@ -161,10 +161,10 @@ Partial Public Module SQLVersionUpdate
         Private Function UpdateAlarmsLogAndStoredProcs() As String
             Dim strNewDBVersion As String
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Dim cmd As New SqlCommand
                 cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                cmd.Connection = bac
+                cmd.Connection = m_DBConn
 
                 Dim strQueries As String = My.Resources.UpdateAlarmsTableAndSprocs
 
@@ -203,10 +203,10 @@ Partial Public Module SQLVersionUpdate
         Private Function UpdateAlarmModifySproc() As String
             Dim strNewDBVersion As String
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Dim cmd As New SqlCommand
                 cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
-                cmd.Connection = bac
+                cmd.Connection = m_DBConn
 
                 Dim strQueries As String = My.Resources.UpdateAlarmModifySproc
 
@@ -264,7 +264,7 @@ Partial Public Module SQLVersionUpdate
 
                     objCmd.CommandText = strSQL
                     objCmd.CommandType = CommandType.Text
-                    objCmd.Connection = bac
+                    objCmd.Connection = m_DBConn
                     Try
                         objCmd.ExecuteNonQuery()
                     Catch ex As Exception
@@ -289,13 +289,13 @@ Partial Public Module SQLVersionUpdate
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
                 OpenSQLConnection()
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 'Stored procedure for updating plant data in the Plants table.
                 strSQL = "DROP PROCEDURE [dbo].[spUpdate_Plant]"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -346,7 +346,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = strSQL & " SET" & vbTab & "@NewID = SCOPE_IDENTITY() "
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -388,7 +388,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = strSQL & "end"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -425,7 +425,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "Alter Table Stations ADD [PlantID] [int] NULL, [Maturity] [int] NULL, [Slope] [int] NULL, [SunExposure] [int] NULL, [SoilType] [int] NULL, [SprinklerType] [int] NULL, [PrecipRate] [decimal](18, 2) NULL, [Deficit] [decimal](18, 2) NULL, [program] [int] NULL, [ETAdjustPct] [int] NULL, [ETAmount] [decimal](18, 2) NULL"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -458,7 +458,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "DROP PROCEDURE [dbo].[spUpdate_Station]"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
                 Try
                     theCmd.ExecuteNonQuery()
                 Catch ex As Exception
@@ -491,7 +491,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = strSQL & "WHERE  StationID =@StationID"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -525,7 +525,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "DROP PROCEDURE [dbo].[spInsert_Station]"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -587,7 +587,7 @@ Partial Public Module SQLVersionUpdate
 
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -620,7 +620,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "Alter Table Programs ADD [IsETProgram] [bit] NULL"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()
@@ -648,7 +648,7 @@ Partial Public Module SQLVersionUpdate
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
                 OpenSQLConnection()
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 strSQL = My.Resources.ModifyUpdateProgramProcedure
 
@@ -685,7 +685,7 @@ Partial Public Module SQLVersionUpdate
                 theCmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
 
                 OpenSQLConnection()
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 strSQL = My.Resources.ModifyInsertProgramProcedure
 
@@ -725,7 +725,7 @@ Partial Public Module SQLVersionUpdate
                 strSQL = "Alter Table Stations ADD [Efficiency] [decimal](18, 2) NULL"
                 theCmd.CommandText = strSQL
                 theCmd.CommandType = CommandType.Text
-                theCmd.Connection = bac
+                theCmd.Connection = m_DBConn
 
                 Try
                     theCmd.ExecuteNonQuery()

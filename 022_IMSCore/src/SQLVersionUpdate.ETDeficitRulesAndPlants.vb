@@ -18,10 +18,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
 
@@ -98,10 +98,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     ' Repeated before each step so that no step runs on a closed shared
                     ' connection.
@@ -151,10 +151,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     strSql = My.Resources.AlterETColumns_4DecimalPlaces
@@ -186,10 +186,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     strSql = My.Resources.Alter_spInsert_ETRetrievalEvent
@@ -238,10 +238,10 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
 
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     isColumnExist("Controllers", "ETRateMinMaxEnforced", "BIT")
@@ -298,9 +298,9 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
                     ' Drops the old point procedure only if present. Type P is a T-SQL procedure
@@ -343,9 +343,9 @@ Partial Public Module SQLVersionUpdate
                 Dim strSql As String
                 Dim SQLCmdString() As String
 
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     If Cmd.Connection.State = ConnectionState.Closed Then Cmd.Connection.Open()
 
@@ -412,9 +412,9 @@ Partial Public Module SQLVersionUpdate
                     Dim sr As New StreamReader(My.Application.Info.DirectoryPath & strSqlStatements(i))
                     Dim strSql As String = sr.ReadToEnd()
                     sr.Close()
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Using Cmd As New SqlClient.SqlCommand
-                        Cmd.Connection = bac
+                        Cmd.Connection = m_DBConn
                         Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                         ' String.Compare here is case-sensitive, so the skip only matches this
                         ' exact spelling of the path.
@@ -449,7 +449,7 @@ Partial Public Module SQLVersionUpdate
         ''' </summary>
         Public Function Update172() As String
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using Cmd As New SqlClient.SqlCommand
                     'update null values with 1900-01-01 00:00:00.000
                     Cmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
@@ -458,7 +458,7 @@ Partial Public Module SQLVersionUpdate
                     ' are replaced as well. 1900-01-01 00:00:00.000 is the datetime value for
                     ' zero.
                     Dim strSql1 As String = "update controllers set lastetretrievetime = '1900-01-01 00:00:00.000' where isdate(lastetretrievetime) <> 1"
-                    Cmd.Connection = bac
+                    Cmd.Connection = m_DBConn
                     Cmd.CommandText = strSql1
                     Try
                         Cmd.ExecuteNonQuery()

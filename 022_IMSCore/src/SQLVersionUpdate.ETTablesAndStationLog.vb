@@ -36,7 +36,7 @@ Partial Public Module SQLVersionUpdate
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
                 ' Working with stored procedures
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 'New Stored Procedure spInsert_ETDataPoint  
                 spString = My.Resources.spInsert_ETDataPoint
@@ -98,7 +98,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 OpenSQLConnection()
                 ' Working with stored procedures
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
                 ' Must set the timeout
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
@@ -151,7 +151,7 @@ Partial Public Module SQLVersionUpdate
                 ' Must set the timeout
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
 
                 'New Stored Procedure spDelete_ETDataPoint  
@@ -203,7 +203,7 @@ Partial Public Module SQLVersionUpdate
                 ' Must set the timeout
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 ' The columns are added before either procedure script runs, and the version is
                 ' written only after both scripts.
@@ -281,7 +281,7 @@ Partial Public Module SQLVersionUpdate
                 Try
                     ' The connection is closed only after the version is recorded. A close failure
                     ' is reported but does not change the returned version.
-                    bac.Close()
+                    m_DBConn.Close()
                 Catch ex As Exception
                     ehl.HandleException(ex, True)
                 End Try
@@ -313,7 +313,7 @@ Partial Public Module SQLVersionUpdate
                 OpenSQLConnection()
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 If Not TableExists("ETRetrievalEvent") Then
 
@@ -351,7 +351,7 @@ Partial Public Module SQLVersionUpdate
         End Function
 
         ''' <summary>
-        ''' This installs spDelete_ETRetrievalEvent and records 1.44. It opens bac directly
+        ''' This installs spDelete_ETRetrievalEvent and records 1.44. It opens m_DBConn directly
         ''' instead of calling OpenSQLConnection.
         ''' </summary>
         Private Function UpdateTo44() As String
@@ -364,16 +364,16 @@ Partial Public Module SQLVersionUpdate
 
                 ' Open errors are ignored here. Every command below then fails inside its own Try,
                 ' and the version write is still reached.
-                If bac.State <> ConnectionState.Open Then
+                If m_DBConn.State <> ConnectionState.Open Then
                     Try
-                        bac.Open()
+                        m_DBConn.Open()
                     Catch ex As Exception
 
                     End Try
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 spString = My.Resources.spDelete_ETRetrievalEvent
 
@@ -423,15 +423,15 @@ Partial Public Module SQLVersionUpdate
                 ' The timeout can be set before the connection opens because it applies only when
                 ' the command executes.
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                If bac.State <> ConnectionState.Open Then
+                If m_DBConn.State <> ConnectionState.Open Then
                     Try
-                        bac.Open()
+                        m_DBConn.Open()
                     Catch ex As Exception
 
                     End Try
                 End If
                 ' Working with stored procedures
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 ' The columns are added before the procedure scripts run, matching the order used
                 ' in UpdateTo42.
@@ -527,12 +527,12 @@ Partial Public Module SQLVersionUpdate
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Only a Closed connection is opened. If Open throws, the outer handler runs and
                 ' no version is recorded.
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
                 ' Working with stored procedures
 
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 ' Only SlopePct is checked, and both columns go in one ALTER, so they are added
                 ' together or not at all. If SlopePct already exists, CycleSoadMode is not added
@@ -581,12 +581,12 @@ Partial Public Module SQLVersionUpdate
 
             Try
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
                 ' Working with stored procedures
 
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 'New Stored Procedure ModifyInsertStationProc2
                 spString = My.Resources.ModifyInsertStationProc2
@@ -652,13 +652,13 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
 
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
 
                 ' The column is added before the procedure scripts run, and the version is written
@@ -740,13 +740,13 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
 
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
 
                 ' Unlike UpdateTo43, no TableExists check guards this script, so it runs every
@@ -819,13 +819,13 @@ Partial Public Module SQLVersionUpdate
             Dim spString, sNewDBVersion, sSP As String
 
             Try
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
                 sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                 ' Working with stored procedures
 
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
 
                 isColumnExist("Alarms", "FacepackFirmwareVersion", "INT")
@@ -839,10 +839,10 @@ Partial Public Module SQLVersionUpdate
                 'New Stored Procedure ModifyInsertAlarm
                 spString = My.Resources.ModifyInsertAlarm
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
-                sqlCmd.Connection = bac
+                sqlCmd.Connection = m_DBConn
 
                 If Len(spString) > 0 Then
                     ' GO is an MS SQL Server Keyword, not a regular SQL thing.
@@ -913,12 +913,12 @@ Partial Public Module SQLVersionUpdate
             Try
 
                 ' The Using block disposes the command on every exit, including an exception.
-                ' Disposing the command does not close bac.
+                ' Disposing the command does not close m_DBConn.
                 Using sqlCmd As New SqlCommand
                     sqlCmd.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
                     sqlCmd.CommandType = CommandType.Text
                     ' Working with stored procedures
-                    sqlCmd.Connection = bac
+                    sqlCmd.Connection = m_DBConn
                     ' An Open failure here is not caught inside the block. It leaves the Using
                     ' block, disposes the command and reaches the outer handler, so no version is
                     ' recorded.
@@ -981,8 +981,8 @@ Partial Public Module SQLVersionUpdate
                 ' The close runs only after the Using block, so the connection stays open across
                 ' both scripts and the version write. If an exception is thrown, this close is
                 ' skipped and the connection keeps whatever state it had.
-                If bac.State = ConnectionState.Open Then
-                    bac.Close()
+                If m_DBConn.State = ConnectionState.Open Then
+                    m_DBConn.Close()
                 End If
 
             Catch ex As Exception

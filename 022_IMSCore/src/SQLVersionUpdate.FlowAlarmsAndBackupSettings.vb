@@ -33,7 +33,7 @@ Partial Public Module SQLVersionUpdate
 
                 OpenSQLConnection()
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyUpdateStationProcedure
 
@@ -89,7 +89,7 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertStationProcedure
 
@@ -132,7 +132,7 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandText = sql
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -168,7 +168,7 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyUpdateControllerProc
 
@@ -211,7 +211,7 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertControllerProc
 
@@ -297,7 +297,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 ' CREATE fails when the procedure already exists. That error is swallowed, so an
                 ' existing procedure keeps its old body and is not replaced.
@@ -324,7 +324,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -349,7 +349,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -373,7 +373,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 spcmd.CommandText = spstring
                 spcmd.CommandType = CommandType.Text
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 Try
                     spcmd.ExecuteNonQuery()
@@ -412,8 +412,8 @@ Partial Public Module SQLVersionUpdate
                 Try
                     ' This step opens the connection itself instead of calling OpenSQLConnection, and
                     ' it ignores any error from Open.
-                    If bac.State <> ConnectionState.Open Then
-                        bac.Open()
+                    If m_DBConn.State <> ConnectionState.Open Then
+                        m_DBConn.Open()
                     End If
                 Catch ex As Exception
                 End Try
@@ -461,7 +461,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd = New SqlCommand
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
                 spcmd.CommandType = CommandType.Text
                 spcmd.CommandText = stcmd
 
@@ -472,8 +472,8 @@ Partial Public Module SQLVersionUpdate
 
 
                 Try
-                    If bac.State <> ConnectionState.Open Then
-                        bac.Open()
+                    If m_DBConn.State <> ConnectionState.Open Then
+                        m_DBConn.Open()
                     End If
                 Catch ex As Exception
                 End Try
@@ -532,7 +532,7 @@ Partial Public Module SQLVersionUpdate
                 spcmd = New SqlCommand
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
                 spcmd.CommandType = CommandType.Text
                 spcmd.CommandText = stcmd
 
@@ -566,7 +566,7 @@ Partial Public Module SQLVersionUpdate
                 ' TableName is placed into the SQL text as is, so it must be a plain table name.
                 ' Every row of the table is read only to learn its columns.
                 Dim sql As String = "select * from " & TableName
-                spcmd = New SqlCommand(sql, bac)
+                spcmd = New SqlCommand(sql, m_DBConn)
                 spcmd.CommandTimeout = IMMSCommandTimeout
                 da = New SqlDataAdapter(spcmd)
                 da.Fill(dt)
@@ -615,7 +615,7 @@ Partial Public Module SQLVersionUpdate
 
                     spcmd.CommandText = UpdateSystemSQL
                     spcmd.CommandType = CommandType.Text
-                    spcmd.Connection = bac
+                    spcmd.Connection = m_DBConn
 
 
                     Try
@@ -651,7 +651,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 OpenSQLConnection()
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
@@ -691,7 +691,7 @@ Partial Public Module SQLVersionUpdate
             Try
                 OpenSQLConnection()
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertSSGProcedure
@@ -742,7 +742,7 @@ Partial Public Module SQLVersionUpdate
 
                     spcmd.CommandText = UpdateSystemSQL
                     spcmd.CommandType = CommandType.Text
-                    spcmd.Connection = bac
+                    spcmd.Connection = m_DBConn
 
 
                     Try
@@ -778,7 +778,7 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyUpdateControllerProc2
 
@@ -818,7 +818,7 @@ Partial Public Module SQLVersionUpdate
 
                 spcmd.CommandTimeout = IMMSCommandTimeout
 
-                spcmd.Connection = bac
+                spcmd.Connection = m_DBConn
 
                 UpdateSystemSQL = My.Resources.Resources.ModifyInsertControllerProc2
 
@@ -883,7 +883,7 @@ Partial Public Module SQLVersionUpdate
 
                     spcmd.CommandText = UpdateSystemSQL
                     spcmd.CommandType = CommandType.Text
-                    spcmd.Connection = bac
+                    spcmd.Connection = m_DBConn
 
 
                     Try

@@ -23,16 +23,16 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                ' A Nothing bac throws here inside the Try, so the step ends in the
+                ' A Nothing m_DBConn throws here inside the Try, so the step ends in the
                 ' handler with an empty result.
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
-                ' Disposing the command at End Using leaves bac open for the next step.
+                ' Disposing the command at End Using leaves m_DBConn open for the next step.
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     ' The timeout applies to each batch separately, not to the whole script.
                     sqlComm.CommandTimeout = IMMSCommandTimeout
@@ -122,13 +122,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -193,13 +193,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -267,13 +267,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -337,13 +337,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -407,13 +407,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -480,13 +480,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -533,13 +533,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -586,13 +586,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -640,13 +640,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -693,13 +693,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 
@@ -764,13 +764,13 @@ Partial Public Module SQLVersionUpdate
 
             Try
 
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
 
                 Using sqlComm As New SqlClient.SqlCommand
 
-                    sqlComm.Connection = bac
+                    sqlComm.Connection = m_DBConn
 
                     sqlComm.CommandTimeout = IMMSCommandTimeout
 

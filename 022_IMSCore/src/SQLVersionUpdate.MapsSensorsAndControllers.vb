@@ -11,19 +11,19 @@ Partial Public Module SQLVersionUpdate
         ''' <summary>
         ''' Brings the schema to 1.73. It makes the isColumnExist calls first, then runs eight procedure
         ''' scripts batch by batch in a fixed order, then records the version. The Using block
-        ''' disposes only the command, and bac is left open when the method returns.
+        ''' disposes only the command, and m_DBConn is left open when the method returns.
         ''' </summary>
         Public Function Update173() As String
             Dim stSucceeded As String
             Try
                 ' Only the Closed state triggers Open. A connection in any other state is used as
                 ' it is.
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using sqcCommand As New SqlCommand
                     ' The timeout applies to each ExecuteNonQuery call, so it limits one batch,
                     ' not a whole script or the whole method.
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                    sqcCommand.Connection = bac
+                    sqcCommand.Connection = m_DBConn
 
                     'Modify Table fields
                     isColumnExist("Controllers", "SendContactInfo", "BIT")
@@ -35,7 +35,7 @@ Partial Public Module SQLVersionUpdate
                     isColumnExist("Programs", "SendProgramName", "BIT")
 
                     'Update spInsert_Controller stored procedure
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim stCommand As String = My.Resources.ModifyInsertControllerProc8
                     ' Len returns 0 for both an empty string and Nothing, so a missing or empty
                     ' resource skips this step without any report.
@@ -183,9 +183,9 @@ Partial Public Module SQLVersionUpdate
         Public Function Update174() As String
             Dim stSucceeded As String
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using sqcCommand As New SqlCommand
-                    sqcCommand.Connection = bac
+                    sqcCommand.Connection = m_DBConn
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
                     'Modify Table fields
@@ -194,7 +194,7 @@ Partial Public Module SQLVersionUpdate
                     isColumnExist("ACCSensorResponses", "SendSensorOperation", "BIT")
 
                     'Update spInsert_FlowMeter stored procedure
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     ' The state check just above covers this first script only. Later scripts in
                     ' this method rely on the connection staying open.
                     Dim stCommand As String = My.Resources.Alter_spInsert_FlowMeter3
@@ -297,16 +297,16 @@ Partial Public Module SQLVersionUpdate
         Public Function Update175() As String
             Dim stSucceeded As String
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using sqcCommand As New SqlCommand
-                    sqcCommand.Connection = bac
+                    sqcCommand.Connection = m_DBConn
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
                     'Modify Table fields
                     isColumnExist("Systems", "RootMapURI", "nvarchar(500)")
 
                     'Update spInsert_System stored procedure
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim stCommand As String = My.Resources.Alter_spInsert_Systems
                     If Len(stCommand) > 0 Then
                         Dim rt() As String = stCommand.Split(New String() {"GO"}, StringSplitOptions.RemoveEmptyEntries)
@@ -353,17 +353,17 @@ Partial Public Module SQLVersionUpdate
         Public Function Update176() As String
             Dim stSucceeded As String
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using sqcCommand As New SqlCommand
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                    sqcCommand.Connection = bac
+                    sqcCommand.Connection = m_DBConn
 
                     'Modify Table fields
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     isColumnExist("Locations", "MapID", "INT")
 
                     'Create Maps table
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     ' Whether running this on a database that already holds the table gives an
                     ' error depends on the script's own checks. Any such error is reported and the
                     ' method goes on.
@@ -470,19 +470,19 @@ Partial Public Module SQLVersionUpdate
         Public Function Update177() As String
             Dim stSucceeded As String
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using sqcCommand As New SqlCommand
-                    sqcCommand.Connection = bac
+                    sqcCommand.Connection = m_DBConn
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
 
                     ' This check and the one before the scripts duplicate the check above. Only
                     ' the check before the first ExecuteNonQuery matters to the scripts.
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     ' Modify Table fields
                     isColumnExist("Maps", "IsRootMap", "BIT")
 
                     ' Update spInsert_Map stored procedure
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     Dim stCommand As String = My.Resources.Alter_spInsert_Map
                     If Len(stCommand) > 0 Then
                         Dim rt() As String = stCommand.Split(New String() {"GO"}, StringSplitOptions.RemoveEmptyEntries)
@@ -531,17 +531,17 @@ Partial Public Module SQLVersionUpdate
             Dim stSucceeded As String
 
             Try
-                If bac.State = ConnectionState.Closed Then bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                 Using sqcCommand As New SqlCommand
                     sqcCommand.CommandTimeout = DraraRen.GlobalUtility.IMMSCommandTimeout
-                    sqcCommand.Connection = bac
+                    sqcCommand.Connection = m_DBConn
 
                     ' Modify Table fields
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     isColumnExist("Controllers", "MapID", "INT")
 
                     'Update spInsert_Controller stored procedure
-                    If bac.State = ConnectionState.Closed Then bac.Open()
+                    If m_DBConn.State = ConnectionState.Closed Then m_DBConn.Open()
                     ' Like the other steps, an error here is reported and the update script below
                     ' still runs.
                     Dim stCommand As String = My.Resources.ModifyInsertControllerProc9

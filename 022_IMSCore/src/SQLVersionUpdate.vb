@@ -6,7 +6,7 @@ Imports DraraRen
 Partial Public Module SQLVersionUpdate
     Partial Public Class DBVersionUpdate
         Public FileName As String
-        Private bac As SqlConnection
+        Private m_DBConn As SqlConnection
         Dim ehl As New L337Toolkit.UnexpectedExceptionHandler("DBVersionUpdate")
         Public Sub New(ByVal fileName As String)
             Me.FileName = fileName
@@ -21,10 +21,10 @@ Partial Public Module SQLVersionUpdate
         ''' </summary>
         Public Property DBConn() As SqlConnection
             Get
-                Return bac
+                Return m_DBConn
             End Get
             Set(ByVal value As SqlConnection)
-                bac = value
+                m_DBConn = value
             End Set
         End Property
         ''' <summary>
@@ -311,11 +311,11 @@ Partial Public Module SQLVersionUpdate
         ''' </summary>
         Public Function UpdatingDBVersion(ByVal strver As String) As String
             Try
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
                 Dim sqlstring As String = "Update SystemValues set ItemValue = @ItemValue where ItemKey = 'DBVERSION'"
-                Dim cmd As New SqlCommand(sqlstring, bac)
+                Dim cmd As New SqlCommand(sqlstring, m_DBConn)
                 ' A Nothing version is sent as empty text, so the parameter always has a value.
                 cmd.Parameters.AddWithValue("@ItemValue", If(strver, String.Empty))
                 cmd.CommandTimeout = GlobalUtility.IMMSCommandTimeout
@@ -383,7 +383,7 @@ Partial Public Module SQLVersionUpdate
         Public Function UpdateLoop(ByVal strVer As String, ByVal conn As SqlConnection) As Boolean
             Try
                 UpdateLoop = True
-                bac = conn
+                m_DBConn = conn
                 'updating the table and stored procedures
                 Try
                     ' The creation script runs before the version steps, so steps can rely on its
@@ -438,9 +438,9 @@ Partial Public Module SQLVersionUpdate
         ''' </summary>
         Private Function TableExists(ByVal strTableName As String) As Boolean
             Try
-                Dim serverName As String = Me.bac.DataSource
+                Dim serverName As String = Me.m_DBConn.DataSource
                 Dim objSMO As New SQLMOTools.SQLSMOFramework(serverName)
-                If objSMO.TableExists(bac.Database, strTableName) Then
+                If objSMO.TableExists(m_DBConn.Database, strTableName) Then
                     Return True
                 Else
                     Return False
@@ -455,8 +455,8 @@ Partial Public Module SQLVersionUpdate
 #Region "DataAccess Methods"
         Private Function OpenSQLConnection() As Boolean
             Try
-                If bac.State = ConnectionState.Closed Then
-                    bac.Open()
+                If m_DBConn.State = ConnectionState.Closed Then
+                    m_DBConn.Open()
                 End If
             Catch ex As Exception
                 ehl.HandleException(ex, True)
@@ -489,7 +489,7 @@ Partial Public Module SQLVersionUpdate
                 DisposeCommandAdapter(cmd, da)
                 ' Leaves the shared connection closed. Later steps reopen it through
                 ' OpenSQLConnection or UpdatingDBVersion.
-                Me.bac.Close()
+                Me.m_DBConn.Close()
             Catch ex As Exception
                 ehl.HandleException(ex, True)
                 Throw
@@ -535,7 +535,7 @@ Partial Public Module SQLVersionUpdate
         ''' </summary>
         Private Function CreateCommand(ByRef cmd As SqlClient.SqlCommand, ByVal sCmd As String, ByVal cmdType As CommandType) As Object
             Try
-                cmd = New SqlClient.SqlCommand(sCmd, Me.bac)
+                cmd = New SqlClient.SqlCommand(sCmd, Me.m_DBConn)
             Catch ex As Exception
                 ehl.HandleException(ex, True)
             End Try
@@ -600,7 +600,7 @@ Partial Public Module SQLVersionUpdate
 
                 cmd.CommandText = sCmd
                 cmd.CommandType = CommandType.Text
-                cmd.Connection = Me.bac
+                cmd.Connection = Me.m_DBConn
 
                 ' A failure here, for example because the view already exists, is ignored, so the
                 ' version is still recorded.
@@ -632,7 +632,7 @@ Partial Public Module SQLVersionUpdate
 
                 cmd.CommandText = sCmd
                 cmd.CommandType = CommandType.Text
-                cmd.Connection = Me.bac
+                cmd.Connection = Me.m_DBConn
 
                 Try
                     cmd.ExecuteNonQuery()
@@ -663,7 +663,7 @@ Partial Public Module SQLVersionUpdate
                     "FROM         dbo.Stations"
                 cmd.CommandText = sCmd
                 cmd.CommandType = CommandType.Text
-                cmd.Connection = Me.bac
+                cmd.Connection = Me.m_DBConn
 
                 Try
                     cmd.ExecuteNonQuery()
