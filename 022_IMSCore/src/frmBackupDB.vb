@@ -116,7 +116,7 @@ Public Class frmBackupDB
         End Try
     End Sub
 
-    Private Sub cnt(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmBackupDB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' The timer starts on Load, before Shown starts the worker, so the bar is already
             ' moving.
