@@ -27,11 +27,11 @@ Public Class HauntedHouse
     Const REGSUBKEY_SETTINGSSUB As String = "Software\GarviNia\IMMS\Settings"
     Const REGSUBKEY_SECURITY As String = "Software\GarviNia\IMMS\Security"
 
-    Dim op As UnexpectedExceptionHandler
+    Dim ueh As UnexpectedExceptionHandler
 
     Sub New()
         sqlZomby = New ZombieIsland()
-        op = New UnexpectedExceptionHandler("IMMSDataAccess")
+        ueh = New UnexpectedExceptionHandler("IMMSDataAccess")
     End Sub
 
     ''' <summary>
@@ -48,7 +48,7 @@ Public Class HauntedHouse
             retv = rkey.GetValue(keyvalue)
             Return retv
         Catch e As Exception
-            Me.op.HandleException(e, True)
+            Me.ueh.HandleException(e, True)
         End Try
     End Function
 
@@ -158,7 +158,7 @@ Public Class HauntedHouse
                 rKey.Close()
             End If
         Catch e As Exception
-            Me.op.HandleException(e, True)
+            Me.ueh.HandleException(e, True)
         End Try
     End Sub
     ''' <summary>
@@ -786,7 +786,7 @@ Public Class HauntedHouse
                 Next 'site
             End If
         Catch ex As Exception
-            Me.op.HandleException(ex, True)
+            Me.ueh.HandleException(ex, True)
         End Try
     End Sub
 
@@ -906,7 +906,7 @@ Public Class HauntedHouse
             Next
 
         Catch e As Exception
-            Me.op.HandleException(e, True)
+            Me.ueh.HandleException(e, True)
         End Try
     End Sub
     ''' <summary>
@@ -916,7 +916,7 @@ Public Class HauntedHouse
     ''' <param name="priam">The system that will have all the notes added to its note list</param>
     ''' <remarks></remarks>
     Public Sub LoadNotes(ByRef idb As IDbConnection, ByVal priam As IMSCore.CoreFramework.IMMSSystem)
-        Dim op As New UnexpectedExceptionHandler("HauntedHouse.LoadNotes")
+        Dim ueh As New UnexpectedExceptionHandler("HauntedHouse.LoadNotes")
         Dim nl As New IMSCore.CoreFramework.Notes
         Try
             Dim dt As DataTable
@@ -953,7 +953,7 @@ Public Class HauntedHouse
 
 
         Catch e As Exception
-            op.HandleException(e, True)
+            ueh.HandleException(e, True)
         End Try
 
     End Sub
