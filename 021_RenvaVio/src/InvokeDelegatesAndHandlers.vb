@@ -2,8 +2,8 @@
 ' UI thread with (Invoke), constants, trace output.
 
 Partial Class ctlACCFlowSummaryReport
-    Private Delegate Sub ae()
-    Private Delegate Sub af()
+    Private Delegate Sub UpdateFlowUnitLabelCallback()
+    Private Delegate Sub ChangeSystemCallback()
     Private Delegate Sub UpdateUICtl()
 End Class
 

@@ -3,15 +3,15 @@ Imports IMSCore.IMMSSQLDBAccess
 Partial Public Class ctlACCFlowSummaryReport
     Inherits UserControl
 
-    Private fr As Boolean
-    Private gq As DataTable
-    Private gr As DataTable
-    Private gu As Date
-    Private hd As GenericCommManager.mdlDeclarations.ACCReportSourceType
-    Private hj As Boolean
-    Private ib As String
-    Private ic As New List(Of IMSCore.CoreFramework.ControllerBase)
-    Private ii As IMSCore.CoreFramework.ControllerBase
+    Private _flowDataFound As Boolean
+    Private _rangeChartTable As DataTable
+    Private _rangeGridTable As DataTable
+    Private _reportDate As Date
+    Private _openedFromSourceType As GenericCommManager.mdlDeclarations.ACCReportSourceType
+    Private _systemInitialized As Boolean
+    Private _controllerNames As String
+    Private _markedControllers As New List(Of IMSCore.CoreFramework.ControllerBase)
+    Private _firstMarkedController As IMSCore.CoreFramework.ControllerBase
 
     Private Sub CtlCommReportMonthView1_PostActiveDay(ByVal sender As Object, ByVal xDa As Date) Handles CtlCommReportMonthView1.PostActiveDay
         Try
@@ -37,21 +37,21 @@ Partial Public Class ctlACCFlowSummaryReport
                 Next
 
                 If accControllers.Count > 0 Then
-                    ' The first marked controller is kept in ii. Its system supplies the flow unit
+                    ' The first marked controller is kept in _firstMarkedController. Its system supplies the flow unit
                     ' for range reports, and ChangeSystem reselects it.
-                    ii = accControllers.Item(0)
-                    m_ReportCurrentController = ii
+                    _firstMarkedController = accControllers.Item(0)
+                    m_ReportCurrentController = _firstMarkedController
                     m_ReportSingleController = accControllers
 
                     Try
-                        ib = ""
+                        _controllerNames = ""
                         ' Names are joined with ", " and no trailing separator. An exception part
-                        ' way through leaves ib with the names joined so far.
+                        ' way through leaves _controllerNames with the names joined so far.
                         For i As Integer = 0 To accControllers.Count - 1
                             If i < accControllers.Count - 1 Then
-                                ib &= accControllers.Item(i).FullName & ", "
+                                _controllerNames &= accControllers.Item(i).FullName & ", "
                             Else
-                                ib &= accControllers.Item(i).FullName
+                                _controllerNames &= accControllers.Item(i).FullName
 
                             End If
                         Next
@@ -59,21 +59,21 @@ Partial Public Class ctlACCFlowSummaryReport
 
                     End Try
                 Else
-                    ib = ""
+                    _controllerNames = ""
                 End If
 
 
                 If Me.optReportSingleDay.Checked Then
                     If ctlrIDList.Count = 0 Then
-                        Me.CtlCommReportMonthView1.Initialize(gu, "ACCControllerLevelFlowHistories", "CommDate", -1)
+                        Me.CtlCommReportMonthView1.Initialize(_reportDate, "ACCControllerLevelFlowHistories", "CommDate", -1)
                     Else
-                        Me.CtlCommReportMonthView1.Initialize(gu, "ACCControllerLevelFlowHistories", "CommDate", ctlrIDList.ToArray)
+                        Me.CtlCommReportMonthView1.Initialize(_reportDate, "ACCControllerLevelFlowHistories", "CommDate", ctlrIDList.ToArray)
                     End If
                     For Each currentController In accControllers
                         ' On success the program, station and group histories load on the same
-                        ' open connection, and fr records that data exists.
+                        ' open connection, and _flowDataFound records that data exists.
                         If IMMSSQL2005DBAccess.GetACCControllerLevelFlowHistories(conn, currentController, xDa) Then
-                            fr = True
+                            _flowDataFound = True
 
                             For Each currentProgram In currentController.ProgramsList
 
@@ -104,9 +104,9 @@ Partial Public Class ctlACCFlowSummaryReport
                 Else
 
                     If ctlrIDList.Count = 0 Then
-                        Me.CtlCommReportMonthView1.Initialize(gu, "ACCFlowTotals", "CommDate", -1)
+                        Me.CtlCommReportMonthView1.Initialize(_reportDate, "ACCFlowTotals", "CommDate", -1)
                     Else
-                        Me.CtlCommReportMonthView1.Initialize(gu, "ACCFlowTotals", "CommDate", ctlrIDList.ToArray)
+                        Me.CtlCommReportMonthView1.Initialize(_reportDate, "ACCFlowTotals", "CommDate", ctlrIDList.ToArray)
                     End If
 
 
@@ -114,7 +114,7 @@ Partial Public Class ctlACCFlowSummaryReport
                     ctlrIDStringList = New List(Of String)
 
                     ' With no controller marked the sub leaves here. The Using blocks still close
-                    ' the connection, and the chart and fr keep their previous state.
+                    ' the connection, and the chart and _flowDataFound keep their previous state.
                     If ctlrIDList.Count = 0 Then
                         Exit Sub
                     Else
@@ -141,9 +141,9 @@ Partial Public Class ctlACCFlowSummaryReport
                     Dim flowUnitType As ControllerEmulation.FlowUnit_e
                     Dim flowUnit As String
 
-                    ' ii is always set at this point, because an empty controller list has already
+                    ' _firstMarkedController is always set at this point, because an empty controller list has already
                     ' left above. Its system's unit chooses both the factor and the unit name.
-                    flowUnitType = ii.Site.System.WaterFlowUnit
+                    flowUnitType = _firstMarkedController.Site.System.WaterFlowUnit
                     Select Case flowUnitType
                         Case ControllerEmulation.FlowUnit_e.GPM
                             flowRate = 1.0
@@ -184,27 +184,27 @@ Partial Public Class ctlACCFlowSummaryReport
                             cmd.Parameters.AddWithValue("@ctlr" & count.ToString(), ctlrIDList(count))
                         Next
                         Using Da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(cmd)
-                            Me.gq = New DataTable("ACCFlowTotals")
-                            Me.gr = New DataTable("ACCFlowTotals")
+                            Me._rangeChartTable = New DataTable("ACCFlowTotals")
+                            Me._rangeGridTable = New DataTable("ACCFlowTotals")
 
                             ' Each Fill runs the command again, so the same query reaches the
                             ' database twice.
-                            Da.Fill(gq)
-                            Da.Fill(gr)
+                            Da.Fill(_rangeChartTable)
+                            Da.Fill(_rangeGridTable)
                             ' The range's rows are what the export renders and writes, and what its
                             ' PDF lists.
-                            m_FlowTotalTable = gr
-                            ACCFlowDetailReportDataSource = gr
+                            m_FlowTotalTable = _rangeGridTable
+                            ACCFlowDetailReportDataSource = _rangeGridTable
 
-                            If gq.Rows.Count > 0 Then
-                                fr = True
+                            If _rangeChartTable.Rows.Count > 0 Then
+                                _flowDataFound = True
 
-                                SetupFlowTotalsChart(ultraChartFlowTotals, gq, dtpStart.Value.Date, dtpEnd.Value.Date)
+                                SetupFlowTotalsChart(ultraChartFlowTotals, _rangeChartTable, dtpStart.Value.Date, dtpEnd.Value.Date)
 
                                 SetupForACCFlowSummary(flowRate, dtpStart.Value.Date, dtpEnd.Value.Date, False)
 
                             Else
-                                fr = False
+                                _flowDataFound = False
 
                                 Me.ultraChartFlowTotals.DataSource = Nothing
                             End If
@@ -216,7 +216,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
             End Using
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -225,7 +225,7 @@ Partial Public Class ctlACCFlowSummaryReport
     ''' </summary>
     Private Sub SetupFlowTotalsChart(ByVal chart As Infragistics.Win.UltraWinChart.UltraChart, ByVal table As DataTable, ByVal startDate As Date, ByVal endDate As Date)
         Try
-            Dim xj As Integer
+            Dim rowIndex As Integer
             Dim dr As DataRow
             chart.Data.SwapRowsAndColumns = True
 
@@ -292,20 +292,20 @@ Partial Public Class ctlACCFlowSummaryReport
             ReDim rl(table.Rows.Count - 1)
             If table.Rows.Count > 30 Then
                 For Each dr In table.Rows
-                    If (xj Mod ratio) = 0 Then
-                        rl(xj) = Format(dr.Item(0), dateFormat)
+                    If (rowIndex Mod ratio) = 0 Then
+                        rl(rowIndex) = Format(dr.Item(0), dateFormat)
                     Else
-                        rl(xj) = " "
+                        rl(rowIndex) = " "
                     End If
-                    xj += 1
+                    rowIndex += 1
                 Next
 
                 chart.DataSource = table
                 chart.Data.SetRowLabels(rl)
             Else
                 For Each dr In table.Rows
-                    rl(xj) = Format(dr.Item(0), dateFormat)
-                    xj += 1
+                    rl(rowIndex) = Format(dr.Item(0), dateFormat)
+                    rowIndex += 1
                 Next
 
                 chart.DataSource = table
@@ -315,7 +315,7 @@ Partial Public Class ctlACCFlowSummaryReport
             chart.DataBind()
 
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Function GetChartRangeMax(ByVal value As Double) As Integer
@@ -338,22 +338,22 @@ Partial Public Class ctlACCFlowSummaryReport
         Catch ex As Exception
             ' A maximum beyond the Integer range throws on return; after the handler runs the
             ' function returns 0.
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
     Private Sub btnUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdate.Click
         Try
-            ir()
+            RefreshReport()
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Function GetMarkedController() As List(Of IMSCore.CoreFramework.ControllerBase)
         Try
-            ' The previous list is emptied in place before Me.ic is replaced, so anything still
+            ' The previous list is emptied in place before Me._markedControllers is replaced, so anything still
             ' holding it sees no controllers.
-            Me.ic.Clear()
+            Me._markedControllers.Clear()
 
             ' An empty tree returns Nothing rather than an empty list, as does any caught
             ' exception, so callers must allow for Nothing.
@@ -409,11 +409,11 @@ Partial Public Class ctlACCFlowSummaryReport
 
             End If
 
-            Me.ic = controllers
+            Me._markedControllers = controllers
 
             Return controllers
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -466,7 +466,7 @@ Partial Public Class ctlACCFlowSummaryReport
             End With
 
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -484,7 +484,7 @@ Partial Public Class ctlACCFlowSummaryReport
             End If
 
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -494,7 +494,7 @@ Partial Public Class ctlACCFlowSummaryReport
             ' The tree takes the controller view's mode, as choosing the type does, so selecting the
             ' node below makes ctlr the current controller.
             SetTreeSelectionMode()
-            ' The tree is rebuilt first so the node for ctlr exists when it is selected. ir() runs
+            ' The tree is rebuilt first so the node for ctlr exists when it is selected. RefreshReport() runs
             ' last, so it reports yesterday as a single day.
             RefreshControllerTreeview()
 
@@ -502,9 +502,9 @@ Partial Public Class ctlACCFlowSummaryReport
 
             Me.dtpSingleDay.Value = Now.Date.AddDays(-1)
             Me.optReportSingleDay.Checked = True
-            ir()
+            RefreshReport()
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -546,14 +546,14 @@ Partial Public Class ctlACCFlowSummaryReport
 
 
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         Finally
             Try
                 If Not Me.tvwSystem.SelectedNode Is Nothing Then
                     Me.tvwSystem.SelectedNode.EnsureVisible()
                 End If
             Catch ex As Exception
-                fq.HandleException(ex, True)
+                _exceptionHandler.HandleException(ex, True)
             End Try
         End Try
     End Sub
@@ -562,7 +562,7 @@ Partial Public Class ctlACCFlowSummaryReport
             ' Tree and label changes must run on the UI thread; Invoke blocks until the call there
             ' finishes.
             If Me.InvokeRequired Then
-                Me.Invoke(New ae(AddressOf UpdateFlowUnitLabel))
+                Me.Invoke(New UpdateFlowUnitLabelCallback(AddressOf UpdateFlowUnitLabel))
                 Return
             Else
                 Dim flowUnitText As String
@@ -579,16 +579,16 @@ Partial Public Class ctlACCFlowSummaryReport
                 lblFlowUnitsValue.Text = flowUnitText
 
                 ' The report is redrawn so its values follow the new unit.
-                ir()
+                RefreshReport()
             End If
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Sub ChangeSystem()
         Try
             If Me.InvokeRequired Then
-                Me.Invoke(New af(AddressOf ChangeSystem))
+                Me.Invoke(New ChangeSystemCallback(AddressOf ChangeSystem))
             Else
                 ' The tree is cleared before the Nothing check, so setting no system leaves an
                 ' empty tree.
@@ -615,24 +615,24 @@ Partial Public Class ctlACCFlowSummaryReport
 
                 UpdateFlowUnitLabel()
 
-                ' When hj is False, the root is ticked, the month view scrolls to a week back and
-                ' yesterday is selected. Otherwise ir() runs, in addition to the call already made
+                ' When _systemInitialized is False, the root is ticked, the month view scrolls to a week back and
+                ' yesterday is selected. Otherwise RefreshReport() runs, in addition to the call already made
                 ' inside UpdateFlowUnitLabel.
-                If Me.hj = False Then
+                If Me._systemInitialized = False Then
                     If Me.tvwSystem.Nodes.Count > 0 Then
                         Me.tvwSystem.Nodes(0).Checked = True
                     End If
                     Me.CtlCommReportMonthView1.ScrollDayIntoView(Now.Date.AddDays(-7))
                     Me.CtlCommReportMonthView1.SelectDay(Now.Date.AddDays(-1), True)
                 Else
-                    ir()
+                    RefreshReport()
                 End If
 
                 ' Reselects the first controller of the last report; when the screen was opened
                 ' from the controllers view, that node is also ticked.
-                If Not Me.ii Is Nothing Then
-                    SelectNodeBasedOnObject(Me.ii)
-                    If Me.hd = GenericCommManager.mdlDeclarations.ACCReportSourceType.ACCReportSourceType_AtControllersView Then
+                If Not Me._firstMarkedController Is Nothing Then
+                    SelectNodeBasedOnObject(Me._firstMarkedController)
+                    If Me._openedFromSourceType = GenericCommManager.mdlDeclarations.ACCReportSourceType.ACCReportSourceType_AtControllersView Then
 
                         If Not Me.tvwSystem.SelectedNode Is Nothing Then
                             Me.tvwSystem.SelectedNode.Checked = True
@@ -643,7 +643,7 @@ Partial Public Class ctlACCFlowSummaryReport
                 End If
             End If
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 

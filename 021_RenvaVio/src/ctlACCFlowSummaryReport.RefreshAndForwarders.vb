@@ -30,15 +30,15 @@ Partial Class ctlACCFlowSummaryReport
         If SystemObject Is Nothing Then Return
         HideNoDataToDisplay()
         GetMarkedController()
-        gu = If(optReportSingleDay.Checked, dtpSingleDay.Value.Date, dtpStart.Value.Date)
+        _reportDate = If(optReportSingleDay.Checked, dtpSingleDay.Value.Date, dtpStart.Value.Date)
         If _reportSourceType = GenericCommManager.mdlDeclarations.ACCReportSourceType.ControllerView AndAlso optReportSingleDay.Checked Then
             _reportSource = _reportSourceType
             _daCtrl = _currentSelectedController
-            _dtmReportDate = gu
+            _dtmReportDate = _reportDate
             GenerateDataSources()
             Return
         End If
-        CtlCommReportMonthView1_PostActiveDay(Me, gu)
+        CtlCommReportMonthView1_PostActiveDay(Me, _reportDate)
         If optReportSingleDay.Checked Then
             PopulateFlowTotalDataGridNoThreadSafe()
         End If
@@ -50,7 +50,7 @@ Partial Class ctlACCFlowSummaryReport
         UpdatePrintButtonStatus()
     End Sub
 
-    Private Sub ir()
+    Private Sub RefreshReport()
         RefreshSummaryGrid()
     End Sub
 
@@ -68,7 +68,7 @@ Partial Class ctlACCFlowSummaryReport
 
     ''' <summary>Fills the grid for one day and notes whether there was data.</summary>
     Private Sub GenerateGridDataSource(ByVal reportDate As Date)
-        gu = reportDate
+        _reportDate = reportDate
         CtlCommReportMonthView1_PostActiveDay(Me, reportDate)
         PopulateFlowTotalDataGridNoThreadSafe()
         _matchingDataExists = gridACCFlowTotals.DataSource IsNot Nothing
@@ -80,10 +80,10 @@ Partial Class ctlACCFlowSummaryReport
         DownloadComplete()
     End Sub
 
-    ''' <summary>Shows the flow of the date range (read into gr) in the grid.</summary>
+    ''' <summary>Shows the flow of the date range (read into _rangeGridTable) in the grid.</summary>
     Private Sub SetupForACCFlowSummary(ByVal flowFactor As Double, ByVal startDate As Date, ByVal endDate As Date, ByVal singleDay As Boolean)
-        gridACCFlowTotals.DataSource = gr
-        _matchingDataExists = gr IsNot Nothing AndAlso gr.Rows.Count > 0
+        gridACCFlowTotals.DataSource = _rangeGridTable
+        _matchingDataExists = _rangeGridTable IsNot Nothing AndAlso _rangeGridTable.Rows.Count > 0
         If _matchingDataExists Then HideNoDataToDisplay() Else ShowNoDataToDisplay()
         UpdatePrintButtonStatus()
     End Sub
@@ -105,9 +105,9 @@ Partial Class ctlACCFlowSummaryReport
             Next
         End If
         If optReportSingleDay.Checked Then
-            CtlCommReportMonthView1.Initialize(gu, "ACCFlowDetailPoints", "ReportDate", ids.ToArray())
+            CtlCommReportMonthView1.Initialize(_reportDate, "ACCFlowDetailPoints", "ReportDate", ids.ToArray())
         Else
-            CtlCommReportMonthView1.Initialize(gu, "ACCFlowTotals", "CommDate", ids.ToArray())
+            CtlCommReportMonthView1.Initialize(_reportDate, "ACCFlowTotals", "CommDate", ids.ToArray())
         End If
         CtlCommReportMonthView1.Refresh()
     End Sub

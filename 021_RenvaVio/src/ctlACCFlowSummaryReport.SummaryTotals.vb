@@ -9,8 +9,8 @@ Partial Public Class ctlACCFlowSummaryReport
     Inherits System.Windows.Forms.UserControl
 
     'Is a flow report being print?
-    Dim fm As Boolean
-    Dim fq As New UnexpectedExceptionHandler("ctlACCFlowSummaryReport")
+    Dim _printFlowReport As Boolean
+    Dim _exceptionHandler As New UnexpectedExceptionHandler("ctlACCFlowSummaryReport")
 
     ''' <summary>
     ''' Must be set to True before GetACCFlowSummaryReportDataSource is called, or that method
@@ -18,10 +18,10 @@ Partial Public Class ctlACCFlowSummaryReport
     ''' </summary>
     Public Property PrintFlowReport() As Boolean
         Get
-            Return fm
+            Return _printFlowReport
         End Get
         Set(ByVal value As Boolean)
-            fm = value
+            _printFlowReport = value
         End Set
     End Property
 
@@ -66,7 +66,7 @@ Partial Public Class ctlACCFlowSummaryReport
                 End If
             Next
         Catch ex As Exception
-            fq.HandleException(ex, False)
+            _exceptionHandler.HandleException(ex, False)
         End Try
     End Sub
 
@@ -89,7 +89,7 @@ Partial Public Class ctlACCFlowSummaryReport
             item.LastYear = sys.FlowTotalsOtherDay(7) * factor
             Return item
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
 
@@ -116,7 +116,7 @@ Partial Public Class ctlACCFlowSummaryReport
             item.LastYear = site.FlowTotalsOtherDay(7) * factor
             Return item
         Catch ex As Exception
-            fq.HandleException(ex, False)
+            _exceptionHandler.HandleException(ex, False)
 
         End Try
     End Function
@@ -142,7 +142,7 @@ Partial Public Class ctlACCFlowSummaryReport
             ' stations and SSGs as well.
             If item.HasFlow Then Return item Else Return Nothing
         Catch ex As Exception
-            fq.HandleException(ex, False)
+            _exceptionHandler.HandleException(ex, False)
 
         End Try
     End Function
@@ -187,7 +187,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
 
         Catch ex As Exception
-            fq.HandleException(ex, False)
+            _exceptionHandler.HandleException(ex, False)
 
         End Try
 
@@ -228,7 +228,7 @@ Partial Public Class ctlACCFlowSummaryReport
                 End Try
             End If
         Catch ex As Exception
-            fq.HandleException(ex, False)
+            _exceptionHandler.HandleException(ex, False)
 
         End Try
 
@@ -272,7 +272,7 @@ Partial Public Class ctlACCFlowSummaryReport
                 End Try
             End If
         Catch ex As Exception
-            fq.HandleException(ex, False)
+            _exceptionHandler.HandleException(ex, False)
 
         End Try
     End Function
@@ -410,7 +410,7 @@ Partial Public Class ctlACCFlowSummaryReport
             End If
 
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -418,7 +418,7 @@ Partial Public Class ctlACCFlowSummaryReport
         Try
             Me.CtlNoDataToDisplay1.Visible = False
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -427,7 +427,7 @@ Partial Public Class ctlACCFlowSummaryReport
             Me.CtlNoDataToDisplay1.Visible = True
             Me.CtlNoDataToDisplay1.BringToFront()
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
     End Sub
@@ -456,7 +456,7 @@ Partial Public Class ctlACCFlowSummaryReport
             End If
 
         Catch ex As Exception
-            fq.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
     End Function
