@@ -13,7 +13,7 @@ Partial Class ctlControllerSettings
 End Class
 
 Partial Class ctlETSettings
-    Private Delegate Sub at()
+    Private Delegate Sub PopulateDelegate()
     Private Delegate Sub WorkingOnItDelegate()
 End Class
 

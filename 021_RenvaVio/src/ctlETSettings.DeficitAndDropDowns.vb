@@ -14,7 +14,7 @@ Partial Public Class ctlETSettings
     Private Delegate Sub LoadingOff()
     Private Delegate Sub LoadingOn()
     Public Delegate Sub SavePlantsEventHandler(ByVal obj As Object)
-    Private anp As Integer
+    Private _editRowIndex As Integer
 
     ''' <summary>
     ''' Handles formatting the values based on the column
@@ -104,9 +104,9 @@ Partial Public Class ctlETSettings
 
                 Catch ex As Exception
 
-                    amt.HandleException(ex, True)
+                    _errorHandler.HandleException(ex, True)
                 Finally
-                    ' Disposal runs even when drawing fails, and errors from it go to amt instead
+                    ' Disposal runs even when drawing fails, and errors from it go to _errorHandler instead
                     ' of leaving the method.
                     Try
                         If Not dcStartLinGrad Is Nothing Then dcStartLinGrad.Dispose()
@@ -116,7 +116,7 @@ Partial Public Class ctlETSettings
                         bmDeficitAsPercentOfTawImage.Dispose()
                     Catch ex As Exception
 
-                        amt.HandleException(ex, True)
+                        _errorHandler.HandleException(ex, True)
                     End Try
 
 
@@ -127,7 +127,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -215,9 +215,9 @@ Partial Public Class ctlETSettings
 
                 Catch ex As Exception
 
-                    amt.HandleException(ex, True)
+                    _errorHandler.HandleException(ex, True)
                 Finally
-                    ' Errors while disposing are ignored here rather than passed to amt.
+                    ' Errors while disposing are ignored here rather than passed to _errorHandler.
                     Try
                         If Not dcStartLinGrad Is Nothing Then dcStartLinGrad.Dispose()
                         If Not grGraph Is Nothing Then grGraph.Dispose()
@@ -233,7 +233,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -242,14 +242,14 @@ Partial Public Class ctlETSettings
     ''' Handles formatting the values based on the column
     ''' </summary>
     Private Sub grdETSettings_InitializeRow(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeRowEventArgs) Handles grdETSettings.InitializeRow
-        ' Sets each row's color, deficit bar and visibility from the matching amv item whenever
+        ' Sets each row's color, deficit bar and visibility from the matching _gridItems item whenever
         ' the grid initializes the row.
         Try
 
             If Not Me.Controller Is Nothing Then
-                ' The grid row index is used directly as an index into amv, so the grid rows must
-                ' stay in the same order and count as amv.
-                Dim ETSetting As ETSettingsItem = CType(Me.amv(e.Row.Index), ETSettingsItem)
+                ' The grid row index is used directly as an index into _gridItems, so the grid rows must
+                ' stay in the same order and count as _gridItems.
+                Dim ETSetting As ETSettingsItem = CType(Me._gridItems(e.Row.Index), ETSettingsItem)
                 Dim stationDevice As IStationDevice = ETSetting.StationDevice
 
                 If Not ETSetting Is Nothing Then
@@ -331,7 +331,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
     Private Sub _ETProg_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs) Handles _ETProg.SelectionChangeCommitted
@@ -342,34 +342,34 @@ Partial Public Class ctlETSettings
                 Return
             End If
 
-            ' When anm is True the selection is not written to the model at all, but the combo is
+            ' When _editorsJustAdded is True the selection is not written to the model at all, but the combo is
             ' still hidden further down.
-            If Not Me.anm Then
-                ' Row positions cover stations first and then groups. When anp is aob or more, the
-                ' row is the group at SSGList index anp - aob. Otherwise anp is a StationList
-                ' index. With aob = 12 and anp = 14, the group at SSGList index 2 is edited.
-                If anp > (aob - 1) Then
+            If Not Me._editorsJustAdded Then
+                ' Row positions cover stations first and then groups. When _editRowIndex is _stationCount or more, the
+                ' row is the group at SSGList index _editRowIndex - _stationCount. Otherwise _editRowIndex is a StationList
+                ' index. With _stationCount = 12 and _editRowIndex = 14, the group at SSGList index 2 is edited.
+                If _editRowIndex > (_stationCount - 1) Then
                     ' Group rows are only edited for ACC and ACCDecoder controllers, and only when the
                     ' group has at least one member. Any other case drops the choice without a
                     ' message.
                     If ((_controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC) OrElse (_controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder)) Then
-                        If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
-                            ' anr decides the action. Left commits the choice to the model. Right
+                        If CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Count > 0 Then
+                            ' _editMouseButton decides the action. Left commits the choice to the model. Right
                             ' passes the selected text to RightClickOnControl and changes no
                             ' setting. Any other button changes nothing.
-                            If Me.anr = MouseButtons.Left Then
-                                If Not CType(_controller, ACCController).SSGList.Item(anp - aob).ProgramIndex = 0 Then
+                            If Me._editMouseButton = MouseButtons.Left Then
+                                If Not CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).ProgramIndex = 0 Then
                                     ' ssgprog must be read before ProgramIndex is overwritten
                                     ' below, because the runtime being cleared belongs to the old
                                     ' program.
-                                    Dim ssgprog As Integer = CType(_controller, ACCController).SSGList.Item(anp - aob).ProgramIndex
+                                    Dim ssgprog As Integer = CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).ProgramIndex
 
                                     Dim chosenprog As Integer = Me.FromETProgString(Me._ETProg.SelectedItem.ToString)
                                     'delete the flow if the ETProg has been reset
                                     If Not ssgprog = chosenprog Then
                                         'clear the flows
                                         Dim Program As IMSCore.CoreFramework.ProgramBase = Me.GetProgramByIndex(ssgprog)
-                                        Dim iSSGList As SSG = CType(_controller, ACCController).SSGList.Item(anp - aob)
+                                        Dim iSSGList As SSG = CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount)
                                         Dim Runtime As RuntimeBase = ControllerBase.GetRuntime(Program, iSSGList)
                                         ' When the program changes to a different one, the runtime
                                         ' duration under the old program is zeroed. Nothing is
@@ -382,26 +382,26 @@ Partial Public Class ctlETSettings
                                     End If
                                 End If
 
-                                CType(_controller, ACCController).SSGList.Item(anp - aob).ProgramIndex = Me.FromETProgString(Me._ETProg.SelectedItem.ToString)
-                            ElseIf Me.anr = MouseButtons.Right Then
+                                CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).ProgramIndex = Me.FromETProgString(Me._ETProg.SelectedItem.ToString)
+                            ElseIf Me._editMouseButton = MouseButtons.Right Then
                                 RightClickOnControl(Me._ETProg.SelectedItem.ToString)
                                 Me._ETProg.Visible = False
                             End If
                         End If
                     End If
                 Else
-                    If Me.anr = MouseButtons.Left Then
-                        If Not Me.Controller.StationList.Item(anp).ProgramIndex = 0 Then
+                    If Me._editMouseButton = MouseButtons.Left Then
+                        If Not Me.Controller.StationList.Item(_editRowIndex).ProgramIndex = 0 Then
                             ' prog is read before ProgramIndex is reassigned below, so the runtime
                             ' cleared is the one under the old program.
-                            Dim prog As Integer = Me.Controller.StationList.Item(anp).ProgramIndex
+                            Dim prog As Integer = Me.Controller.StationList.Item(_editRowIndex).ProgramIndex
 
                             Dim chosenprog As Integer = Me.FromETProgString(Me._ETProg.SelectedItem.ToString)
                             'delete the flow if the ETProg has been reset
                             If Not prog = chosenprog Then
                                 'clear the flows
                                 Dim Program As IMSCore.CoreFramework.ProgramBase = Me.GetProgramByIndex(prog)
-                                Dim listStation As Station = Me.Controller.StationList.Item(anp)
+                                Dim listStation As Station = Me.Controller.StationList.Item(_editRowIndex)
                                 Dim Runtime As RuntimeBase = ControllerBase.GetRuntime(Program, listStation)
                                 ' Only a station moving from one non-zero program to another has
                                 ' its old runtime zeroed.
@@ -412,8 +412,8 @@ Partial Public Class ctlETSettings
                             End If
                         End If
 
-                        _controller.StationList.Item(anp).ProgramIndex = Me.FromETProgString(Me._ETProg.SelectedItem.ToString)
-                    ElseIf Me.anr = MouseButtons.Right Then
+                        _controller.StationList.Item(_editRowIndex).ProgramIndex = Me.FromETProgString(Me._ETProg.SelectedItem.ToString)
+                    ElseIf Me._editMouseButton = MouseButtons.Right Then
                         RightClickOnControl(Me._ETProg.SelectedItem.ToString)
                         Me._ETProg.Visible = False
                     End If
@@ -426,7 +426,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -438,20 +438,20 @@ Partial Public Class ctlETSettings
             If _controller Is Nothing Then
                 Return
             End If
-            If anp > (aob - 1) Then
-                If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
-                    If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
-                        If Me.anr = MouseButtons.Left Then
-                            CType(_controller, ACCController).SSGList.Item(anp - aob).CycleSoadMode = Me.amw.GetSelectedCycleSoakMode(Me._cboCSMode.SelectedItem.ToString)
-                        ElseIf Me.anr = MouseButtons.Right Then
+            If _editRowIndex > (_stationCount - 1) Then
+                If CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Count > 0 Then
+                    If CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Count > 0 Then
+                        If Me._editMouseButton = MouseButtons.Left Then
+                            CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).CycleSoadMode = Me._enumStrings.GetSelectedCycleSoakMode(Me._cboCSMode.SelectedItem.ToString)
+                        ElseIf Me._editMouseButton = MouseButtons.Right Then
                             RightClickOnControl(Me._cboCSMode.SelectedItem.ToString)
                         End If
                     End If
                 End If
             Else
-                If Me.anr = MouseButtons.Left Then
-                    _controller.StationList.Item(anp).CycleSoadMode = Me.amw.GetSelectedCycleSoakMode(Me._cboCSMode.SelectedItem.ToString)
-                ElseIf Me.anr = MouseButtons.Right Then
+                If Me._editMouseButton = MouseButtons.Left Then
+                    _controller.StationList.Item(_editRowIndex).CycleSoadMode = Me._enumStrings.GetSelectedCycleSoakMode(Me._cboCSMode.SelectedItem.ToString)
+                ElseIf Me._editMouseButton = MouseButtons.Right Then
                     RightClickOnControl(Me._cboCSMode.SelectedItem.ToString)
                 End If
             End If
@@ -463,7 +463,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -477,21 +477,21 @@ Partial Public Class ctlETSettings
             If _controller Is Nothing Then
                 Return
             End If
-            If anp > (aob - 1) Then
+            If _editRowIndex > (_stationCount - 1) Then
                 If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
-                    If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
-                        If Me.anr = MouseButtons.Left Then
-                            CType(_controller, ACCController).SSGList.Item(anp - aob).Soil = Me.amw.GetSelectedSoilType(Me._soilType.SelectedItem.ToString)
-                        ElseIf Me.anr = MouseButtons.Right Then
+                    If CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Count > 0 Then
+                        If Me._editMouseButton = MouseButtons.Left Then
+                            CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Soil = Me._enumStrings.GetSelectedSoilType(Me._soilType.SelectedItem.ToString)
+                        ElseIf Me._editMouseButton = MouseButtons.Right Then
                             RightClickOnControl(Me._soilType.SelectedItem.ToString)
                             Me._soilType.Visible = False
                         End If
                     End If
                 End If
             Else
-                If Me.anr = MouseButtons.Left Then
-                    _controller.StationList.Item(anp).Soil = Me.amw.GetSelectedSoilType(Me._soilType.SelectedItem.ToString)
-                ElseIf Me.anr = MouseButtons.Right Then
+                If Me._editMouseButton = MouseButtons.Left Then
+                    _controller.StationList.Item(_editRowIndex).Soil = Me._enumStrings.GetSelectedSoilType(Me._soilType.SelectedItem.ToString)
+                ElseIf Me._editMouseButton = MouseButtons.Right Then
                     RightClickOnControl(Me._soilType.SelectedItem.ToString)
                     Me._soilType.Visible = False
                 End If
@@ -500,7 +500,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -514,40 +514,40 @@ Partial Public Class ctlETSettings
             If _controller Is Nothing Then
                 Return
             End If
-            If anp > (aob - 1) Then
+            If _editRowIndex > (_stationCount - 1) Then
                 If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
-                    If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
-                        If Me.anr = MouseButtons.Left Then
+                    If CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Count > 0 Then
+                        If Me._editMouseButton = MouseButtons.Left Then
 
                             Dim selectedPlant As IMSCore.CoreFramework.Plant = Me.GetPlantByUserString(Me._plantType.SelectedItem.ToString)
                             ' If no plant matches the selected text, the row keeps its current
                             ' plant and the user is shown a message instead.
                             If Not selectedPlant Is Nothing Then
-                                CType(_controller, ACCController).SSGList.Item(anp - aob).Plant = selectedPlant
+                                CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Plant = selectedPlant
                                 ' IsInUse is set on the plant after it is assigned, so the chosen
                                 ' plant is marked as used.
-                                CType(_controller, ACCController).SSGList.Item(anp - aob).Plant.IsInUse = True
+                                CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Plant.IsInUse = True
                             Else
                                 MessageBox.Show(I18n.GetString("CTLE_NOPLANT_1469"), I18n.GetString("CTLE_NOPLANT_1470"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                             End If
-                        ElseIf Me.anr = MouseButtons.Right Then
+                        ElseIf Me._editMouseButton = MouseButtons.Right Then
                             RightClickOnControl(Me._plantType.SelectedItem.ToString)
                             Me._plantType.Visible = False
                         End If
                     End If
                 End If
             Else
-                If Me.anr = MouseButtons.Left Then
+                If Me._editMouseButton = MouseButtons.Left Then
                     Dim selectedPlant As IMSCore.CoreFramework.Plant = Me.GetPlantByUserString(Me._plantType.SelectedItem.ToString)
                     If Not selectedPlant Is Nothing Then
-                        _controller.StationList.Item(anp).Plant = selectedPlant
-                        _controller.StationList.Item(anp).Plant.IsInUse = True
+                        _controller.StationList.Item(_editRowIndex).Plant = selectedPlant
+                        _controller.StationList.Item(_editRowIndex).Plant.IsInUse = True
 
                     Else
                         MessageBox.Show(I18n.GetString("CTLE_NOPLANT_1469"), I18n.GetString("CTLE_NOPLANT_1470"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
 
-                ElseIf Me.anr = MouseButtons.Right Then
+                ElseIf Me._editMouseButton = MouseButtons.Right Then
                     RightClickOnControl(Me._plantType.SelectedItem.ToString)
                     Me._plantType.Visible = False
 
@@ -557,7 +557,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -571,21 +571,21 @@ Partial Public Class ctlETSettings
             If _controller Is Nothing Then
                 Return
             End If
-            If anp > (aob - 1) Then
+            If _editRowIndex > (_stationCount - 1) Then
                 If _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACC OrElse _controller.ControllerType = IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
-                    If CType(_controller, ACCController).SSGList.Item(anp - aob).Count > 0 Then
-                        If Me.anr = MouseButtons.Left Then
-                            CType(_controller, ACCController).SSGList.Item(anp - aob).Maturity = Me.amw.GetSelectedMaturityType(Me._maturityType.SelectedItem.ToString)
-                        ElseIf Me.anr = MouseButtons.Right Then
+                    If CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Count > 0 Then
+                        If Me._editMouseButton = MouseButtons.Left Then
+                            CType(_controller, ACCController).SSGList.Item(_editRowIndex - _stationCount).Maturity = Me._enumStrings.GetSelectedMaturityType(Me._maturityType.SelectedItem.ToString)
+                        ElseIf Me._editMouseButton = MouseButtons.Right Then
                             RightClickOnControl(_maturityType.SelectedItem.ToString)
                             Me._maturityType.Visible = False
                         End If
                     End If
                 End If
             Else
-                If Me.anr = MouseButtons.Left Then
-                    _controller.StationList.Item(anp).Maturity = Me.amw.GetSelectedMaturityType(Me._maturityType.SelectedItem.ToString)
-                ElseIf Me.anr = MouseButtons.Right Then
+                If Me._editMouseButton = MouseButtons.Left Then
+                    _controller.StationList.Item(_editRowIndex).Maturity = Me._enumStrings.GetSelectedMaturityType(Me._maturityType.SelectedItem.ToString)
+                ElseIf Me._editMouseButton = MouseButtons.Right Then
                     RightClickOnControl(_maturityType.SelectedItem.ToString)
                     Me._maturityType.Visible = False
                 End If
@@ -595,7 +595,7 @@ Partial Public Class ctlETSettings
 
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -608,7 +608,7 @@ Partial Public Class ctlETSettings
             e.RaiseErrorEvent = False
         Catch ex As Exception
 
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 

@@ -10,8 +10,8 @@ Partial Public Class ctlETSettings
 
     'Private Items
 #Region "PRIVATE OBJECTS FOR GRIDS"
-    Private anr As MouseButtons
-    Private ans As Control
+    Private _editMouseButton As MouseButtons
+    Private _pickList As Control
 #End Region
 
     ''' <summary>
@@ -25,7 +25,7 @@ Partial Public Class ctlETSettings
             'Record the scroll position in the current controller
             _controller.ColRegionScrollPos = e.ColScrollRegion.Position
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -35,15 +35,15 @@ Partial Public Class ctlETSettings
     ''' </summary>
     Private Sub grdETSettings_AfterRowUpdate(ByVal d As Object, ByVal e As Infragistics.Win.UltraWinGrid.RowEventArgs) Handles grdETSettings.AfterRowUpdate
         Try
-            aon()
+            UpdateControllerForET()
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
     Private Sub grdETSettings_DoubleClick(ByVal d As Object, ByVal e As System.EventArgs) Handles grdETSettings.DoubleClick
         Try
-            anr = MouseButtons.Left
+            _editMouseButton = MouseButtons.Left
             'Catch cases of invalid selection
             If _controller Is Nothing Then Return
             ' Edit mode is entered only when exactly one cell is selected, which avoids guessing
@@ -55,14 +55,14 @@ Partial Public Class ctlETSettings
             gr.PerformAction(UltraGridAction.EnterEditMode)
 
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
     Private Sub grdETSettings_InitializeLayout(ByVal d As Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles grdETSettings.InitializeLayout
         Try
             'hide picklist on layout load
-            If ans IsNot Nothing Then ans.Hide()
+            If _pickList IsNot Nothing Then _pickList.Hide()
             ' With CellSelect a single click only selects a cell, so editing starts from the
             ' double-click handler.
             e.Layout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.CellSelect
@@ -117,7 +117,7 @@ Partial Public Class ctlETSettings
                 ' following the current culture.
                 grdETSettings.DisplayLayout.Bands(0).Columns("DeficitPercentage").Format = "N1"
             Catch ex As Exception
-                amt.HandleException(ex, True)
+                _errorHandler.HandleException(ex, True)
             End Try
             'Max Deficit
             grdETSettings.DisplayLayout.Bands(0).Columns("Deficit").Header.VisiblePosition = 4
@@ -207,11 +207,11 @@ Partial Public Class ctlETSettings
                 ' bad position is reported without losing the layout work above.
                 grdETSettings.ActiveColScrollRegion.Position = _controller.ColRegionScrollPos
             Catch ex As Exception
-                amt.HandleException(ex, True)
+                _errorHandler.HandleException(ex, True)
             End Try
 
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
         'End Set grid appearance
 
@@ -237,7 +237,7 @@ Partial Public Class ctlETSettings
             _nudEfficy.Visible = False
             _cboCSMode.Visible = False
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 End Class

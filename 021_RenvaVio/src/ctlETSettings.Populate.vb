@@ -11,20 +11,20 @@ Partial Public Class ctlETSettings
     Inherits System.Windows.Forms.UserControl
 
 #Region "Member Variables"
-    Private amt As New L337Toolkit.UnexpectedExceptionHandler("ctlETSettings")
+    Private _errorHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlETSettings")
 
-    Private amv As New CoreFramework.ETSettingsItems
-    Private amw As New CoreFramework.ETEnumStringConversion
-    Private anm As Boolean
-    Private ann As Boolean
+    Private _gridItems As New CoreFramework.ETSettingsItems
+    Private _enumStrings As New CoreFramework.ETEnumStringConversion
+    Private _editorsJustAdded As Boolean
+    Private _populating As Boolean
 
-    Private anq As CoreFramework.Plants
+    Private _sitePlants As CoreFramework.Plants
 
-    Private aoa As Integer
-    Private aob As Integer
-    Private aod As Boolean
+    Private _gridRowCount As Integer
+    Private _stationCount As Integer
+    Private _populatedBefore As Boolean
 
-    Private aoi As New Hashtable
+    Private _columnWidths As New Hashtable
 
 #End Region
 
@@ -39,10 +39,10 @@ Partial Public Class ctlETSettings
 
             Try
                 If Not value Is Nothing Then
-                    ' The site's plant list is cached in anq for filling the plant combo in
+                    ' The site's plant list is cached in _sitePlants for filling the plant combo in
                     ' Populate.
-                    anq = _controller.Site.System.PlantsObj
-                    _plants = anq
+                    _sitePlants = _controller.Site.System.PlantsObj
+                    _plants = _sitePlants
 
                     If value.Site.System.WaterFlowUnit = ControllerEmulation.FlowUnit_e.Gallons Then
                         _nudDeficit.Maximum = 5
@@ -59,7 +59,7 @@ Partial Public Class ctlETSettings
                 ' controller, including Nothing.
                 _cycleSoakEditor.Controller = value
 
-                aod = False
+                _populatedBefore = False
 
                 ' The grid is rebuilt only while the ET settings sub-screen of irrigation programs
                 ' is showing.
@@ -70,7 +70,7 @@ Partial Public Class ctlETSettings
                 CtlETandRainValues1.Controller = value
 
             Catch ex As Exception
-                amt.HandleException(ex, True)
+                _errorHandler.HandleException(ex, True)
             End Try
         End Set
     End Property
@@ -89,7 +89,7 @@ Partial Public Class ctlETSettings
     ''' 	1/16/2006	Created  - SWMD-1652
     ''' </history>
     ''' --------------------------------------------------------------------------------
-    Private Sub h()
+    Private Sub AddEditorsToGrid()
         Try
             With Me.grdETSettings
                 .Controls.Add(_soilType) 'SWMD-1651
@@ -146,7 +146,7 @@ Partial Public Class ctlETSettings
 
                 ' The lists are filled only after the editors are hidden and added to the grid, so
                 ' the selections set there apply to the hosted controls.
-                aol() 'SWMD-1651
+                FillDropDownLists() 'SWMD-1651
 
                 ' DropDownList stops free text, so each combo value is always one of the listed
                 ' strings.
@@ -157,9 +157,9 @@ Partial Public Class ctlETSettings
                 Next
 
             End With
-            anm = True
+            _editorsJustAdded = True
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -175,7 +175,7 @@ Partial Public Class ctlETSettings
     '''     06-Feb-2006 Modified to remove the use of year comparision methods
     ''' </history>
     ''' --------------------------------------------------------------------------------
-    Private Sub aol()
+    Private Sub FillDropDownLists()
         Try
 
             Dim CycleSoakdrpDwnVal As String
@@ -189,35 +189,35 @@ Partial Public Class ctlETSettings
             ' Items are added in Enum.GetValues order, so a list index is the enum's position in
             ' that order.
             For Each so As ETCalc.ETCalc.eSoilType In [Enum].GetValues(GetType(ETCalc.ETCalc.eSoilType))
-                soil = amw.GetSoilTypeString(so)
+                soil = _enumStrings.GetSoilTypeString(so)
                 _soilType.Items.Add(soil)
             Next
             _soilType.SelectedIndex = 0 'SWMD-1651
 
             _sunType.Items.Clear()
             For Each su As ETCalc.ETCalc.eSunExposure In [Enum].GetValues(GetType(ETCalc.ETCalc.eSunExposure))
-                sun = amw.GetSunTypeString(su)
+                sun = _enumStrings.GetSunTypeString(su)
                 _sunType.Items.Add(sun)
             Next
             _sunType.SelectedIndex = 0 'SWMD-1651
 
             _maturityType.Items.Clear()
             For Each ma As ETCalc.ETCalc.eMaturity In [Enum].GetValues(GetType(ETCalc.ETCalc.eMaturity))
-                maturity = amw.GetMaturiyTypeString(ma)
+                maturity = _enumStrings.GetMaturiyTypeString(ma)
                 _maturityType.Items.Add(maturity)
             Next
             _maturityType.SelectedIndex = 0 'SWMD-1651
 
             _sprinklerType.Items.Clear()
             For Each sp As ETCalc.ETCalc.eSprinklerType In [Enum].GetValues(GetType(ETCalc.ETCalc.eSprinklerType))
-                sprinkler = amw.GetSprinklerString(sp)
+                sprinkler = _enumStrings.GetSprinklerString(sp)
                 _sprinklerType.Items.Add(sprinkler)
             Next
             _sprinklerType.SelectedIndex = 0 'SWMD -1658
 
             _cboCSMode.Items.Clear()
             For Each cs As ControllerEmulation.SharedLib.CycleSoakMode In [Enum].GetValues(GetType(ControllerEmulation.SharedLib.CycleSoakMode))
-                CycleSoakdrpDwnVal = amw.GetCycleSoakString(cs)
+                CycleSoakdrpDwnVal = _enumStrings.GetCycleSoakString(cs)
                 _cboCSMode.Items.Add(CycleSoakdrpDwnVal)
             Next
 
@@ -226,11 +226,11 @@ Partial Public Class ctlETSettings
 
 
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
-    Private Sub aom(ByVal plants As CoreFramework.Plants)
+    Private Sub FillPlantList(ByVal plants As CoreFramework.Plants)
         Try
             _plantType.Items.Clear()
 
@@ -244,7 +244,7 @@ Partial Public Class ctlETSettings
                 End If
             Next
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -258,11 +258,11 @@ Partial Public Class ctlETSettings
 
             For Each progbase As CoreFramework.ProgramBase In _controller.ProgramsList
                 If progbase.IsETProgram Then
-                    _ETProg.Items.Add(aok(progbase))
+                    _ETProg.Items.Add(GetProgramName(progbase))
                 End If
             Next
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -276,12 +276,12 @@ Partial Public Class ctlETSettings
             ' Grid and combo updates must run on the UI thread, so calls from other threads are
             ' marshalled through Invoke.
             If Me.InvokeRequired Then
-                Me.Invoke(New at(AddressOf Populate))
+                Me.Invoke(New PopulateDelegate(AddressOf Populate))
             Else
                 If _controller Is Nothing Then Exit Sub
 
-                apo()
-                ann = True
+                HostEditors()
+                _populating = True
 
                 _ETProg.Items.Clear()
                 _ETProg.Items.Add(I18n.GetString("CTLC_NOTASSI_1297"))
@@ -294,9 +294,9 @@ Partial Public Class ctlETSettings
                     End If
                 Next
 
-                aom(anq)
+                FillPlantList(_sitePlants)
 
-                If anm = True Then
+                If _editorsJustAdded = True Then
                     If _ETProg.Items.Count > 0 Then
                         _ETProg.SelectedIndex = 0
                     End If
@@ -309,7 +309,7 @@ Partial Public Class ctlETSettings
                 Dim firstRowIndex As Integer
                 Dim activeRowIndex As Integer
 
-                If aod = True Then
+                If _populatedBefore = True Then
                     If grdETSettings.ActiveRowScrollRegion.FirstRow IsNot Nothing Then
                         firstRowIndex = grdETSettings.ActiveRowScrollRegion.FirstRow.Index
                     End If
@@ -319,52 +319,52 @@ Partial Public Class ctlETSettings
                     End If
                 End If
 
-                ' The grid is detached while amv is cleared and refilled, and rebound only after
+                ' The grid is detached while _gridItems is cleared and refilled, and rebound only after
                 ' every row has been added.
                 grdETSettings.DataSource = Nothing 'clear datasource
-                amv.Clear()
+                _gridItems.Clear()
 
                 If _controller.ControllerMode = ControllerEmulation.ControllerMode_e.Virtual Then
                     ' Virtual controllers count station devices, which can include SSGs. Others
                     ' count stations only.
-                    aoa = _controller.StationDevices.Count
+                    _gridRowCount = _controller.StationDevices.Count
                 Else
-                    aoa = _controller.StationList.Count
+                    _gridRowCount = _controller.StationList.Count
                 End If
 
-                ' aob is the station count, the offset at which SSG indices begin.
-                aob = _controller.StationList.Count
+                ' _stationCount is the station count, the offset at which SSG indices begin.
+                _stationCount = _controller.StationList.Count
 
                 ' When StationDevices outnumbers StationList (virtual mode), indices past the last
-                ' station map to SSGList(ind - aob). Example: 10 stations and 14 devices gives ind
+                ' station map to SSGList(ind - _stationCount). Example: 10 stations and 14 devices gives ind
                 ' 10..13, which reads SSGs 0..3. Only ACC and ACCDecoder controllers add rows
                 ' for those indices.
-                For ind As Integer = 0 To aoa - 1
+                For ind As Integer = 0 To _gridRowCount - 1
 
                     If ind > _controller.StationList.Count - 1 Then
                         'get ssg object from its link list
                         Select Case _controller.ControllerType 'PAO.0
                             Case IMSCore.IMMSEnums.ControllerType_e.ACC, IMSCore.IMMSEnums.ControllerType_e.ACCDecoder
-                                Dim ssg As IMSCore.CoreFramework.SSG = CType(_controller, CoreFramework.ACCController).SSGList(ind - aob)
-                                aok(ssg, amv)
+                                Dim ssg As IMSCore.CoreFramework.SSG = CType(_controller, CoreFramework.ACCController).SSGList(ind - _stationCount)
+                                AddETSettingsItem(ssg, _gridItems)
                         End Select
                     Else
                         'stationmodule or station if its single stationmodule controller
                         Dim station As CoreFramework.Station = _controller.StationList.Item(ind)
-                        aok(station, amv)
+                        AddETSettingsItem(station, _gridItems)
                     End If
                 Next
 
-                grdETSettings.DataSource = amv
+                grdETSettings.DataSource = _gridItems
 
                 'SWMD-4480
                 For i As Integer = 0 To Me.grdETSettings.DisplayLayout.Bands(0).Columns.Count - 1 'SWMD-42139, SWMD-42153
-                    If aoi.Count > 0 AndAlso aoi.ContainsKey(Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Key) Then
-                        Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Width = CInt(aoi.Item(Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Key))
+                    If _columnWidths.Count > 0 AndAlso _columnWidths.ContainsKey(Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Key) Then
+                        Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Width = CInt(_columnWidths.Item(Me.grdETSettings.DisplayLayout.Bands(0).Columns(i).Key))
                     End If
                 Next
 
-                If aod = True Then
+                If _populatedBefore = True Then
                     ' Rows are restored only when the first visible row is not below the active
                     ' row.
                     If firstRowIndex > activeRowIndex Then Exit Sub
@@ -388,16 +388,16 @@ Partial Public Class ctlETSettings
                 End If
             End If
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         Finally
-            ' anm is set by h(), so only the first Populate after building the editors resets the
+            ' _editorsJustAdded is set by AddEditorsToGrid(), so only the first Populate after building the editors resets the
             ' program and plant lists to their first entry.
-            anm = False
-            ann = False
-            ' aod becomes True after the first pass, so later calls keep the user's scroll
+            _editorsJustAdded = False
+            _populating = False
+            ' _populatedBefore becomes True after the first pass, so later calls keep the user's scroll
             ' position and active row. The Controller setter clears it so a new controller starts
             ' at the top.
-            aod = True
+            _populatedBefore = True
         End Try
     End Sub
 
@@ -406,14 +406,14 @@ Partial Public Class ctlETSettings
 #Region "ETSetting code"
 
     'PAO.0a
-    Private Sub aok(ByVal ssg As CoreFramework.SSG, ByRef etlist As CoreFramework.ETSettingsItems)
+    Private Sub AddETSettingsItem(ByVal ssg As CoreFramework.SSG, ByRef etlist As CoreFramework.ETSettingsItems)
         Try
 
             Dim item As New CoreFramework.ETSettingsItem
             item.StationDevice = ssg
             item.Name = ssg.NumberAndName
 
-            item.CycleSoakMode = amw.GetCycleSoakString(ssg.CycleSoadMode)
+            item.CycleSoakMode = _enumStrings.GetCycleSoakString(ssg.CycleSoadMode)
 
             ' Minutes are shown as H:MM, so 90 becomes "1:30". TimeSpan.Hours excludes whole days,
             ' so 1500 minutes shows as "1:00".
@@ -432,11 +432,11 @@ Partial Public Class ctlETSettings
             End If
 
             item.PlantType = ssg.Plant.Name
-            item.Maturity = amw.GetMaturiyTypeString(ssg.Maturity)
+            item.Maturity = _enumStrings.GetMaturiyTypeString(ssg.Maturity)
             item.SlopePct = CStr(ssg.SlopePct)
-            item.Soil = amw.GetSoilTypeString(ssg.Soil)
-            item.Sun = amw.GetSunTypeString(ssg.Sun)
-            item.SprinklerType = amw.GetSprinklerString(ssg.SprinklerType)
+            item.Soil = _enumStrings.GetSoilTypeString(ssg.Soil)
+            item.Sun = _enumStrings.GetSunTypeString(ssg.Sun)
+            item.SprinklerType = _enumStrings.GetSprinklerString(ssg.SprinklerType)
 
             Dim mm As Double = 1
             If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
@@ -449,21 +449,21 @@ Partial Public Class ctlETSettings
             item.Deficit = CStr(Math.Round(ssg.Deficit * mm, 3))
 
             ''overall mad improvement display
-            aok(ssg, item)
+            SetDeficitPercentage(ssg, item)
 
-            item.Program = aom(ssg.ProgramIndex)
+            item.Program = GetProgramText(ssg.ProgramIndex)
             item.Pct = String.Format(ssg.PctETAdjustment, " ##%")
 
             item.Efficiency = CType(ssg.Efficiency, String)
 
             etlist.Add(item)
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
 
-    Private Sub aok(ByVal station As CoreFramework.Station, ByRef etlist As CoreFramework.ETSettingsItems)
+    Private Sub AddETSettingsItem(ByVal station As CoreFramework.Station, ByRef etlist As CoreFramework.ETSettingsItems)
         Try
 
             Dim item As New CoreFramework.ETSettingsItem
@@ -471,7 +471,7 @@ Partial Public Class ctlETSettings
             item.StationDevice = station
             item.Name = station.NumberAndName
 
-            item.CycleSoakMode = amw.GetCycleSoakString(station.CycleSoadMode)
+            item.CycleSoakMode = _enumStrings.GetCycleSoakString(station.CycleSoadMode)
 
             Dim time As TimeSpan = TimeSpan.FromMinutes(CType(station.CycleTime, Double))
             item.Cycle = String.Format("{0:0}:{1:0#}", time.Hours, time.Minutes)
@@ -481,7 +481,7 @@ Partial Public Class ctlETSettings
 
             ' Stations without a plant, or with PlantID 0, get the full-ET plant. If the site has
             ' none, the first site plant is used. station.Plant is therefore non-null before
-            ' aok(station, item) reads it.
+            ' SetDeficitPercentage(station, item) reads it.
             If station.Plant IsNot Nothing Then
                 If station.Plant.PlantID = 0 Then
                     station.Plant = _controller.Site.System.GetFULLETPlant 'SWMD-1900
@@ -493,11 +493,11 @@ Partial Public Class ctlETSettings
                 station.Plant = _controller.Site.System.PlantsObj(0)
             End If
             item.PlantType = station.Plant.Name
-            item.Maturity = amw.GetMaturiyTypeString(station.Maturity)
+            item.Maturity = _enumStrings.GetMaturiyTypeString(station.Maturity)
             item.SlopePct = CStr(station.SlopePct)
-            item.Soil = amw.GetSoilTypeString(station.Soil)
-            item.Sun = amw.GetSunTypeString(station.Sun)
-            item.SprinklerType = amw.GetSprinklerString(station.SprinklerType)
+            item.Soil = _enumStrings.GetSoilTypeString(station.Soil)
+            item.Sun = _enumStrings.GetSunTypeString(station.Sun)
+            item.SprinklerType = _enumStrings.GetSprinklerString(station.SprinklerType)
             Dim mm As Double = 1
             If Not Controller Is Nothing AndAlso Controller.Site.System.WaterFlowUnit <> ControllerEmulation.FlowUnit_e.Gallons Then
                 mm = CoreFramework.ControllerBase.InchesToMillimeters(1)
@@ -506,20 +506,20 @@ Partial Public Class ctlETSettings
             item.Deficit = CStr(Math.Round(station.Deficit * mm, 3))
 
             ''overall mad improvement display
-            aok(station, item)
+            SetDeficitPercentage(station, item)
 
-            item.Program = aom(station.ProgramIndex)
+            item.Program = GetProgramText(station.ProgramIndex)
             item.Pct = String.Format(station.PctETAdjustment, " ##%")
 
             item.Efficiency = CType(station.Efficiency, String)
 
             etlist.Add(item)
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
-    Private Sub aok(ByVal station As CoreFramework.Station, ByVal item As CoreFramework.ETSettingsItem)
+    Private Sub SetDeficitPercentage(ByVal station As CoreFramework.Station, ByVal item As CoreFramework.ETSettingsItem)
         Try
 
             Dim curEtCalc As New ETCalc.ETCalc
@@ -554,10 +554,10 @@ Partial Public Class ctlETSettings
             item.DeficitPercentage = CStr(Math.Round(deficitDisplay, 1))
 
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
-    Private Sub aok(ByVal ssg As CoreFramework.SSG, ByVal item As CoreFramework.ETSettingsItem)
+    Private Sub SetDeficitPercentage(ByVal ssg As CoreFramework.SSG, ByVal item As CoreFramework.ETSettingsItem)
         Try
             'Validation for overall mad/deficit
             'variables regarding overall mad water deficit display.
@@ -588,12 +588,12 @@ Partial Public Class ctlETSettings
             item.DeficitPercentage = CStr(Math.Round(deficitDisplay, 1))
 
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
 
     'set controller ET master programs
-    Private Sub aon() Handles _soilType.SelectionChangeCommitted
+    Private Sub UpdateControllerForET() Handles _soilType.SelectionChangeCommitted
         Try
             If _controller Is Nothing Then Exit Sub
             CoreFramework.ControllerBase.UpdateControllerCycleAndSoakForET(Controller)
@@ -601,13 +601,13 @@ Partial Public Class ctlETSettings
             Populate()
             _controller.RunEmulator(True)
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
     ''' Returns Nothing for program index 0 or a Nothing program.
     ''' </summary>
-    Private Function aok(ByVal program As CoreFramework.ProgramBase) As String
+    Private Function GetProgramName(ByVal program As CoreFramework.ProgramBase) As String
         Try
             If Not program Is Nothing Then
                 Dim index As Integer = program.ProgramIndex
@@ -617,10 +617,10 @@ Partial Public Class ctlETSettings
             End If
             Return Nothing
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Function
-    Private Function aom(ByVal programNumber As Integer) As String
+    Private Function GetProgramText(ByVal programNumber As Integer) As String
         Try
             ' Program number 0 means not assigned and is shown with the localized text, not a
             ' program name.
@@ -628,15 +628,15 @@ Partial Public Class ctlETSettings
                 Return I18n.GetString("CTLC_NOTASSI_1297")
             Else
                 Dim program As CoreFramework.ProgramBase
-                program = aok(programNumber)
+                program = FindProgramByIndex(programNumber)
                 Return program.LetterandName
             End If
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
     End Function
 
-    Private Function aok(ByVal id As Integer) As CoreFramework.ProgramBase
+    Private Function FindProgramByIndex(ByVal id As Integer) As CoreFramework.ProgramBase
         Try
             ' A linear search of ProgramsList on ProgramIndex returns the first match.
             For Each program As CoreFramework.ProgramBase In _controller.ProgramsList
@@ -645,12 +645,12 @@ Partial Public Class ctlETSettings
                 End If
             Next
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
             Return Nothing
         End Try
     End Function
 
-    Private Function aok(ByVal programname As Object) As CoreFramework.ProgramBase
+    Private Function FindProgramByName(ByVal programname As Object) As CoreFramework.ProgramBase
         Try
             For Each program As CoreFramework.ProgramBase In _controller.ProgramsList
                 If program.LetterandName = programname Then
@@ -658,23 +658,23 @@ Partial Public Class ctlETSettings
                 End If
             Next
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
             Return Nothing
         End Try
     End Function
 
-    Private Function aok(ByVal name As String) As Integer
+    Private Function ProgramIndexFromName(ByVal name As String) As Integer
         Try
             ' The not-assigned text is compared ignoring case and maps to program index 0. Any
             ' other name is looked up by LetterandName.
             If String.Compare(name, I18n.GetString("CTLC_NOTASSI_1297"), True) = 0 Then
                 Return 0
             Else
-                Dim program As CoreFramework.ProgramBase = aok(CObj(name))
+                Dim program As CoreFramework.ProgramBase = FindProgramByName(CObj(name))
                 Return program.ProgramIndex
             End If
         Catch ex As Exception
-            amt.HandleException(ex, True)
+            _errorHandler.HandleException(ex, True)
         End Try
 
     End Function

@@ -5,8 +5,8 @@ Imports IMSCore.CoreFramework
 Partial Public Class ctlETSettings
 
     ''' <summary>Hosts the in-cell editors on the grid (once the grid exists) before each fill.</summary>
-    Private Sub apo()
-        h()
+    Private Sub HostEditors()
+        AddEditorsToGrid()
     End Sub
 
     ''' <summary>
@@ -96,20 +96,20 @@ Partial Public Class ctlETSettings
 
     ''' <summary>The index of the program a combo text names (0 for "not assigned").</summary>
     Private Function GetProgramIndex(ByVal name As String) As Integer
-        Return aok(name)
+        Return ProgramIndexFromName(name)
     End Function
 
     ''' <summary>The program with the given index.</summary>
     Private Function GetProgramIndex(ByVal index As Integer) As ProgramBase
-        Return aok(index)
+        Return FindProgramByIndex(index)
     End Function
 
     Private Function FromETProgString(ByVal name As String) As Integer
-        Return aok(name)
+        Return ProgramIndexFromName(name)
     End Function
 
     Private Function GetProgramByIndex(ByVal index As Integer) As ProgramBase
-        Return aok(index)
+        Return FindProgramByIndex(index)
     End Function
 
     ''' <summary>The plant of the controller's system that the plant combo's text names.</summary>
