@@ -29,8 +29,8 @@ Partial Class ctlOverviewCalendar
 End Class
 
 Partial Class ctlStationSettings
-    Private Delegate Sub ct(ByVal Value As IMSCore.CoreFramework.ControllerBase)
-    Private Delegate Sub cu()
+    Private Delegate Sub OnControllerChangedDelegate(ByVal Value As IMSCore.CoreFramework.ControllerBase)
+    Private Delegate Sub PopulateDelegate()
 End Class
 
 Partial Class ctlStationDelayInput

@@ -15,12 +15,12 @@ Partial Class ctlStationSettings
 
     ''' <summary>Hosts the overlay editors on the grids.</summary>
     Private Sub InitializeEditors()
-        h()
+        AddEditorsToGrids()
     End Sub
 
     ''' <summary>Asks the ACC controller for its station groups.</summary>
     Private Sub DoWork()
-        dks()
+        RequestLoadSSG()
     End Sub
 
     Private Function GetSSG() As SSG
@@ -114,7 +114,7 @@ Partial Class ctlStationSettings
     End Sub
 
     Private Sub UpdateSSGCycleSoak()
-        dkv()
+        BindSSGGrid()
     End Sub
 
     ''' <summary>Shows the controller's flow unit in the flow column's header.</summary>

@@ -25,18 +25,18 @@ Partial Public Class ctlStationSettings
     Inherits UserControl
 
 #Region "private variable"
-    Private dib(2) As NumericUpDown
-    Private dig As Boolean
-    Private dii As Boolean ' =True use for retrieve only form
-    Private dij As IMMSEnums.RetrieveStationSSGDisplayType_e
-    Private dil As Boolean
-    Private [dim] As SSG
+    Private _numericEditors(2) As NumericUpDown
+    Private _editorsJustAdded As Boolean
+    Private _retrieveMode As Boolean ' =True use for retrieve only form
+    Private _retrieveDisplayType As IMMSEnums.RetrieveStationSSGDisplayType_e
+    Private _flowColumnLocked As Boolean
+    Private _firstSSG As SSG
 
-    Private din As ControllerEmulation.FlowUnit_e
-    Private dip As Boolean
+    Private _lastFlowUnit As ControllerEmulation.FlowUnit_e
+    Private _stationGridBuilt As Boolean
     Private dix As Integer
-    Private diy As New UnexpectedExceptionHandler("ctlStationSettings")
-    Private djg As SSGViewMode
+    Private mExceptionHandler As New UnexpectedExceptionHandler("ctlStationSettings")
+    Private _ssgViewModeOnLoad As SSGViewMode
 
 #End Region
 
@@ -49,36 +49,36 @@ Partial Public Class ctlStationSettings
     ''' <remarks></remarks>
     Public Property RetrieveMode() As Boolean
         Get
-            RetrieveMode = dii
+            RetrieveMode = _retrieveMode
         End Get
         Set(ByVal value As Boolean)
-            dii = value
+            _retrieveMode = value
 
         End Set
     End Property
-#Region "Private Sub dks"
+#Region "Private Sub RequestLoadSSG"
     ''' <summary>
     ''' Initiates A StoreEngineering 
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub dks()
+    Private Sub RequestLoadSSG()
         Try
             ' Only accessory controllers load group settings. For any other controller type this
             ' does nothing.
             If TypeOf Controller Is CoreFramework.ACCController Then
-                Dim dll As New mdlDeclarations.CommAction
-                dll.DevRef = Controller
-                dll.DevType = mdlDeclarations.DeviceType_e.Accessory
-                dll.Action = mdlDeclarations.CommActionType_e.LoadSSG
-                dll.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Controller)
+                Dim cmd As New mdlDeclarations.CommAction
+                cmd.DevRef = Controller
+                cmd.DevType = mdlDeclarations.DeviceType_e.Accessory
+                cmd.Action = mdlDeclarations.CommActionType_e.LoadSSG
+                cmd.PortSettings = IMSCore.IMMSTools.GetACCSitePortSettings(Controller)
                 ' The command must be placed on the shared manager before ExecuteCommCommand runs
                 ' it.
-                Controller.Site.System.ComMGR.ActiveCommand = dll
+                Controller.Site.System.ComMGR.ActiveCommand = cmd
                 Controller.Site.System.ComMGR.ExecuteCommCommand()
             End If
 
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -91,23 +91,23 @@ Partial Public Class ctlStationSettings
     ''' <remarks></remarks>
     Public Property RetrieveDisplayType() As IMMSEnums.RetrieveStationSSGDisplayType_e
         Get
-            RetrieveDisplayType = dij
+            RetrieveDisplayType = _retrieveDisplayType
         End Get
         Set(ByVal Value As IMMSEnums.RetrieveStationSSGDisplayType_e)
-            dij = Value
+            _retrieveDisplayType = Value
             ' The label updates only in retrieve mode, so RetrieveMode must be set before
             ' RetrieveDisplayType.
             If RetrieveMode = True Then
-                dkt()
+                UpdateRetrieveLabel()
             End If
         End Set
     End Property
-#Region "Private Sub dkt"
+#Region "Private Sub UpdateRetrieveLabel"
     ''' <summary>
     ''' Update what will be opened to show the _
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub dkt()
+    Private Sub UpdateRetrieveLabel()
         Try
             Select Case RetrieveDisplayType
                 Case IMMSEnums.RetrieveStationSSGDisplayType_e.RetrieveStations
@@ -124,19 +124,19 @@ Partial Public Class ctlStationSettings
                     Exit Sub
             End Select
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
 #End Region
 
-#Region "Private Sub __nd4735e3a265e16eee03f5971(ByVal Value As IMSCore.CoreFramework.ControllerBase)"
-    Private Sub __nd4735e3a265e16eee03f5971(ByVal Value As IMSCore.CoreFramework.ControllerBase)
+#Region "Private Sub OnControllerChanged(ByVal Value As IMSCore.CoreFramework.ControllerBase)"
+    Private Sub OnControllerChanged(ByVal Value As IMSCore.CoreFramework.ControllerBase)
         Try
             ' Reruns on the UI thread with the same argument, then stops so the body runs only
             ' once.
             If InvokeRequired Then
-                Invoke(New ct(AddressOf __nd4735e3a265e16eee03f5971), New Object() {Value})
+                Invoke(New OnControllerChangedDelegate(AddressOf OnControllerChanged), New Object() {Value})
                 Exit Sub
 
             End If
@@ -146,7 +146,7 @@ Partial Public Class ctlStationSettings
             _cycleSoakEditorSSG.Controller = Value
             ' Cleared so the first station grid build for this controller does not reuse the
             ' previous controller's scroll position and active row.
-            dip = False
+            _stationGridBuilt = False
 
             ' Repopulates only while the ACC settings screen is showing.
             If ApplicationFeaturesManager.ApplicationScreen = ApplicationScreen_e.ACC Then
@@ -156,7 +156,7 @@ Partial Public Class ctlStationSettings
             End If
             If Not (Value Is Nothing) Then
                 If TypeOf Value Is CoreFramework.ACCController Then
-                    If djg = SSGViewMode.HideSSGs Then
+                    If _ssgViewModeOnLoad = SSGViewMode.HideSSGs Then
                         'Controller setting all SSGs are hidden on screen
                         HideSSGs_Local()
 
@@ -176,7 +176,7 @@ Partial Public Class ctlStationSettings
                 pnlStationDevices.Height = Me.Height
             End If
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -189,7 +189,7 @@ Partial Public Class ctlStationSettings
 
 
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -208,14 +208,14 @@ Partial Public Class ctlStationSettings
             ' The field is stored before the refresh below, which reads Controller and may call
             ' Populate.
             _Controller = Value
-            __nd4735e3a265e16eee03f5971(Value)
+            OnControllerChanged(Value)
         End Set
     End Property
 
 #End Region
 
-#Region "Private Sub h()"
-    Private Sub h()
+#Region "Private Sub AddEditorsToGrids()"
+    Private Sub AddEditorsToGrids()
         Try
 
             Dim enms() As IMMSEnums.ACCFlowDesignation_e
@@ -259,10 +259,10 @@ Partial Public Class ctlStationSettings
                 _mv.Visible = False
                 _cycleSoakEditor.Visible = False
                 _cycleSoakEditorSSG.Visible = False
-                ' dib must already have at least three slots when h runs.
-                dib(0) = _decPF
-                dib(1) = _flowEditor
-                dib(2) = _limit
+                ' _numericEditors must already have at least three slots when AddEditorsToGrids runs.
+                _numericEditors(0) = _decPF
+                _numericEditors(1) = _flowEditor
+                _numericEditors(2) = _limit
 
 
                 _flowDesignation.Items.Clear()
@@ -289,11 +289,11 @@ Partial Public Class ctlStationSettings
 
 
             Catch ex As System.Exception
-                diy.HandleException(ex, True)
+                mExceptionHandler.HandleException(ex, True)
             End Try
         Finally
-            ' dig is True after h whether or not setup succeeded.
-            dig = True
+            ' _editorsJustAdded is True after AddEditorsToGrids whether or not setup succeeded.
+            _editorsJustAdded = True
         End Try
     End Sub
 #End Region
@@ -301,7 +301,7 @@ Partial Public Class ctlStationSettings
     ''' <summary>
     ''' Hides only the station grid editors. The two group grid editors keep their visibility.
     ''' </summary>
-    Private Sub dku()
+    Private Sub HideStationEditors()
         Try
             'SSG cycle soak setting, flow editor, limit editor and flow unit dropdown.
             _cycleSoakEditor.Visible = False
@@ -318,7 +318,7 @@ Partial Public Class ctlStationSettings
             _cboUnitMulticellEdit.Visible = False
             _ctlMultipleCellsEdit.Visible = False
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -330,10 +330,10 @@ Partial Public Class ctlStationSettings
     Public Sub Populate()
         Try
             If Me.InvokeRequired Then
-                Me.Invoke(New cu(AddressOf Populate))
+                Me.Invoke(New PopulateDelegate(AddressOf Populate))
                 Exit Sub
             End If
-            dig = False
+            _editorsJustAdded = False
             ' With no controller, both grids are emptied and their unbound columns dropped, and
             ' nothing else is loaded.
             If Controller Is Nothing Then
@@ -344,7 +344,7 @@ Partial Public Class ctlStationSettings
                 Exit Sub
             End If
             'SSG cycle soak setting, flow editor, limit editor and flow unit dropdown.
-            dku()
+            HideStationEditors()
             _delay.Controller = _Controller
             _delay.AlarmDelay = True
             _ctlMultipleCellsEdit.Controller = _Controller
@@ -424,7 +424,7 @@ Partial Public Class ctlStationSettings
                     lblTrueCountValue.Text = CType(Controller, CoreFramework.ACCController).TrueStationSize 'i.e., 4096
                 End If
             End If
-            If dig Then
+            If _editorsJustAdded Then
                 _flowUnit.SelectedIndex = 0
                 _cboUnitMulticellEdit.SelectedIndex = 0
             End If
@@ -437,28 +437,28 @@ Partial Public Class ctlStationSettings
 
             dix = 0
             If TypeOf _Controller Is CoreFramework.ACCController Then
-                dil = CType(_Controller, CoreFramework.ACCController).FlowColumnLocked
-                dkx()
+                _flowColumnLocked = CType(_Controller, CoreFramework.ACCController).FlowColumnLocked
+                PopulateStationGrid()
                 pnlSSGGroup.Visible = True
 
                 ' Fills the group grid before its first row is read below.
-                dkw()
+                PopulateSSGPanel()
 
                 ' The first group row is read only when the grid has at least one row.
                 If grdSSGs.Rows.Count > 0 Then
-                    [dim] = CType(grdSSGs.Rows(0).Tag, CoreFramework.SSG)
+                    _firstSSG = CType(grdSSGs.Rows(0).Tag, CoreFramework.SSG)
                 Else
-                    [dim] = Nothing
+                    _firstSSG = Nothing
                 End If
-                If [dim] IsNot Nothing Then
-                    grdSSGs_AfterSelectChange([dim])
+                If _firstSSG IsNot Nothing Then
+                    grdSSGs_AfterSelectChange(_firstSSG)
                 Else
                     lvwSSGMembers.Items.Clear()
                 End If
                 pnlFlow.Visible = True
 
                 ' ResetFlowColumnViews receives 1 when the flow column is locked, otherwise 0.
-                If dil Then
+                If _flowColumnLocked Then
                     ResetFlowColumnViews(1)
                 Else
                     ResetFlowColumnViews(0)
@@ -466,7 +466,7 @@ Partial Public Class ctlStationSettings
 
 
             Else
-                dkx()
+                PopulateStationGrid()
                 pnlSSGGroup.Visible = False
                 pnlFlow.Visible = False
 
@@ -475,18 +475,18 @@ Partial Public Class ctlStationSettings
             End If
             txtStationCount.Text = CStr(_Controller.StationList.Count)
 
-            ' Cached last, so a failure earlier in Populate leaves the previous unit in din.
-            din = Controller.Site.System.WaterFlowUnit
+            ' Cached last, so a failure earlier in Populate leaves the previous unit in _lastFlowUnit.
+            _lastFlowUnit = Controller.Site.System.WaterFlowUnit
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         Finally
-            dig = False
+            _editorsJustAdded = False
         End Try
     End Sub
 #End Region
 
-#Region "Private Sub dkv()"
-    Private Sub dkv()
+#Region "Private Sub BindSSGGrid()"
+    Private Sub BindSSGGrid()
         Try
             If TypeOf _Controller Is CoreFramework.ACCController Then
                 ' One record is added per group, in SSGList order.
@@ -502,21 +502,21 @@ Partial Public Class ctlStationSettings
                 grdSSGs.DataBind()
             End If
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
 #End Region
 
-#Region "Private Sub dkw()"
-    Private Sub dkw()
+#Region "Private Sub PopulateSSGPanel()"
+    Private Sub PopulateSSGPanel()
         Try
             ' The member list is cleared for every controller type; the station list is cleared
             ' only for accessory controllers.
             lvwSSGMembers.Items.Clear()
 
             If TypeOf _Controller Is CoreFramework.ACCController Then
-                dkv()
+                BindSSGGrid()
                 Dim Sta As Station
                 Dim lvwi As ListViewItem
                 Dim str As String
@@ -547,7 +547,7 @@ Partial Public Class ctlStationSettings
                 End If
             End If
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -611,14 +611,14 @@ Partial Public Class ctlStationSettings
             UpdateUnitChangeFlowValue = result
 
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
 #End Region
 
-#Region "Private Sub __n5feceb66ffc86f38d952786c(ByRef Sta As CoreFramework.Station)"
-    Private Sub __n5feceb66ffc86f38d952786c(ByRef Sta As CoreFramework.Station)
+#Region "Private Sub SyncStationFlowUnit(ByRef Sta As CoreFramework.Station)"
+    Private Sub SyncStationFlowUnit(ByRef Sta As CoreFramework.Station)
         Try
 
 
@@ -686,20 +686,20 @@ Partial Public Class ctlStationSettings
             End If
 
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
 
 #End Region
-#Region "Private Sub dkx()"
-    Private Sub dkx()
+#Region "Private Sub PopulateStationGrid()"
+    Private Sub PopulateStationGrid()
         Try
             Dim i As Integer
             Dim firstRowIndex As Integer
             ' Scroll position and active row are kept only on rebuilds after the first one for the
-            ' current controller. The Controller setter clears dip.
-            If dip = True Then
+            ' current controller. The Controller setter clears _stationGridBuilt.
+            If _stationGridBuilt = True Then
                 If Not gridStations.ActiveRowScrollRegion.FirstRow Is Nothing Then firstRowIndex = gridStations.ActiveRowScrollRegion.FirstRow.Index
                 If Not gridStations.ActiveRow Is Nothing Then i = gridStations.ActiveRow.Index
             End If
@@ -720,7 +720,7 @@ Partial Public Class ctlStationSettings
                 ' Must run before the two lines below. It rewrites the station's unit and setting
                 ' to match the controller, and the unit label and converted flow are read from the
                 ' result.
-                __n5feceb66ffc86f38d952786c(Sta)
+                SyncStationFlowUnit(Sta)
                 rec.FlowUnits = CvtFlowUnitEnumToName(Sta.WaterFlowSetting)
 
 
@@ -772,20 +772,20 @@ Partial Public Class ctlStationSettings
             gridStations.DataSource = col
 
             Dim StationListGridRow As UltraGridRow
-            Dim ssv As Int32
+            Dim rowIndex As Int32
             ' Tags are matched to stations by position, so grid rows must stay in StationList
             ' order. Rows beyond the station count get no tag.
             For Each StationListGridRow In gridStations.Rows
-                If ssv <= _Controller.StationList.Count - 1 Then
-                    StationListGridRow.Tag = Controller.StationList.Item(ssv)
+                If rowIndex <= _Controller.StationList.Count - 1 Then
+                    StationListGridRow.Tag = Controller.StationList.Item(rowIndex)
                     StationListGridRow.Hidden = False
                 End If
-                ssv += 1
+                rowIndex += 1
             Next StationListGridRow
             UpdateFlowRelatedColumns()
-            If dip = True Then
+            If _stationGridBuilt = True Then
                 ' Position is restored only when the first visible row is not below the active
-                ' row. Exit Sub still runs the Finally, so dip is set either way.
+                ' row. Exit Sub still runs the Finally, so _stationGridBuilt is set either way.
                 If firstRowIndex > i Then Exit Sub
                 gridStations.DisplayLayout.RowScrollRegions(0).FirstRow = gridStations.Rows(firstRowIndex)
                 If Not gridStations.ActiveRow Is Nothing Then
@@ -794,10 +794,10 @@ Partial Public Class ctlStationSettings
                 End If
             End If
         Catch ex As System.Exception
-            diy.HandleException(ex, True)
+            mExceptionHandler.HandleException(ex, True)
         Finally
             ' Set even when the rebuild fails, so the next rebuild tries to restore position.
-            dip = True
+            _stationGridBuilt = True
         End Try
     End Sub
 
