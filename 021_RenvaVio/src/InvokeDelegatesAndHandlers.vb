@@ -23,8 +23,8 @@ End Class
 
 Partial Class ctlOverviewCalendar
     Private Delegate Sub ShowProgDelegate()
-    Private Delegate Sub bq()
-    Private Delegate Sub br(ByVal selNode As IMSCore.CoreFramework.CommanderTreenode)
+    Private Delegate Sub SelectTopNodeDelegate()
+    Private Delegate Sub SelectAndCheckRelatedNodeDelegate(ByVal selNode As IMSCore.CoreFramework.CommanderTreenode)
     Private Delegate Sub UpdateInvokeDelegate()
 End Class
 

@@ -20,14 +20,14 @@ Partial Public Class ctlOverviewCalendar
 #Region " Class Variables "
 
     'Overview screen Calendar Control 
-    Private bps As Boolean = True
+    Private m_bHandleAfterCheck As Boolean = True
 
 
 #End Region
 
 #Region " Event Handlers "
 
-    Private Sub bts _
+    Private Sub AddAlarmRows _
       (ByVal connection As Data.SqlClient.SqlConnection, ByVal controller As ACCController, Optional ByVal startDate As Date = Nothing, Optional ByVal endDate As Date = Nothing)
 
 
@@ -57,13 +57,13 @@ Partial Public Class ctlOverviewCalendar
                 End If '  alarms.Count
             End If ' alarms
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
 
     End Sub
 
-    Private Sub bts(ByVal controller As BController)
+    Private Sub AddNonWaterWindowRows(ByVal controller As BController)
 
         Try
             Dim window As NonWaterWindow
@@ -118,12 +118,12 @@ Partial Public Class ctlOverviewCalendar
 
             Next
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
 
-    Private Sub __nd4735e3a265e16eee03f5971(ByVal controller As ACCController)
+    Private Sub AddNonWaterWindowRows(ByVal controller As ACCController)
 
 
         Try
@@ -177,12 +177,12 @@ Partial Public Class ctlOverviewCalendar
 
             Next
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
 
-    Private Sub bts(ByVal controller As BController, ByVal alarm As Alarm)
+    Private Sub AddAlarmRow(ByVal controller As BController, ByVal alarm As Alarm)
 
 
         Try
@@ -236,12 +236,12 @@ Partial Public Class ctlOverviewCalendar
             item.ImageIndex = 1
 
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
 
-    Private Sub bts _
+    Private Sub AddAlarmRows _
       (ByVal connection As Data.SqlClient.SqlConnection, ByVal controller As BController, ByVal startDate As Date, ByVal endDate As Date)
 
 
@@ -257,7 +257,7 @@ Partial Public Class ctlOverviewCalendar
                         ' endDate is kept whatever its hour.
                         If DateValue(alarm.AlarmDate) >= startDate AndAlso DateValue(alarm.AlarmDate) <= endDate Then
 
-                            bts(controller, alarm)
+                            AddAlarmRow(controller, alarm)
 
                         End If
 
@@ -265,7 +265,7 @@ Partial Public Class ctlOverviewCalendar
                 End If '  alarms.Count
             End If ' alarms
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
 
@@ -275,7 +275,7 @@ Partial Public Class ctlOverviewCalendar
     ''' Maps an EnumTimeDown value to localized text. An unmatched value, or an exception, returns
     ''' Nothing.
     ''' </summary>
-    Private Function bts(ByVal timeDown As Integer) As String
+    Private Function GetTimeDownText(ByVal timeDown As Integer) As String
         Try
             Select Case timeDown
                 Case EnumTimeDown.DAY
@@ -367,7 +367,7 @@ Partial Public Class ctlOverviewCalendar
             UpdateDate(m_dtSelectedDate, True, False)
             GenerateAndDisplay()
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -382,7 +382,7 @@ Partial Public Class ctlOverviewCalendar
             GenerateAndDisplay()
 
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
 
@@ -409,14 +409,14 @@ Partial Public Class ctlOverviewCalendar
             day1.UpdateForMonth()
 
             'OK WE NEED TO ASSIGN A DATE TO EACH IND
-            bpq.Clear()
+            m_htDayViewsByDate.Clear()
             Dim key As String
             For Each dayView As ctlSingleDayView In m_DayViews
                 key = CStr(DateValue(dayView.DisplayDate.Date))
-                If Not bpq.ContainsKey(key) Then bpq.Add(DateValue(dayView.DisplayDate.Date), dayView)
+                If Not m_htDayViewsByDate.ContainsKey(key) Then m_htDayViewsByDate.Add(DateValue(dayView.DisplayDate.Date), dayView)
             Next
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -424,7 +424,7 @@ Partial Public Class ctlOverviewCalendar
     ''' Returns True if any descendant at any depth is checked. The node's own check is not
     ''' considered, and a node with no children returns False.
     ''' </summary>
-    Private Function bts(ByVal node As TreeNode) As Boolean
+    Private Function HasCheckedDescendant(ByVal node As TreeNode) As Boolean
 
 
         If node.Nodes.Count = 0 Then Return False
@@ -433,7 +433,7 @@ Partial Public Class ctlOverviewCalendar
             If child.Checked = True Then
                 Return True
             End If
-            If bts(child) = True Then
+            If HasCheckedDescendant(child) = True Then
                 Return True
             End If
         Next
@@ -444,14 +444,14 @@ Partial Public Class ctlOverviewCalendar
         Try
             'is this an expensive call?
             If Me.InvokeRequired Then
-                Dim invoker As New bq(AddressOf SelectTopNode)
+                Dim invoker As New SelectTopNodeDelegate(AddressOf SelectTopNode)
                 Me.Invoke(invoker)
             Else
                 ' This assumes the tree has at least one root node.
                 tvwOverview.SelectedNode = tvwOverview.Nodes(0)
             End If
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -460,7 +460,7 @@ Partial Public Class ctlOverviewCalendar
 
         Try
             If Me.InvokeRequired Then
-                Dim invoker As New br(AddressOf SelectAndCheckRelatedNode)
+                Dim invoker As New SelectAndCheckRelatedNodeDelegate(AddressOf SelectAndCheckRelatedNode)
                 Me.Invoke(invoker, New Object() {selNode})
             Else
                 ' Nodes are matched by SiteID or ControllerID, not by node, so the node passed in
@@ -502,32 +502,32 @@ Partial Public Class ctlOverviewCalendar
                 End Select
             End If
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
 
     ''' <summary>
-    ''' Setting Checked on any node raises this event again. bps gates the handler: it is cleared
+    ''' Setting Checked on any node raises this event again. m_bHandleAfterCheck gates the handler: it is cleared
     ''' before parents are updated so those changes do not cascade back down, and it is set True
     ''' again at the end.
     ''' </summary>
     Private Sub tvwOverview_AfterCheck(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles tvwOverview.AfterCheck
 
         Try
-            ' While bps is False, this event came from a Checked change made below, so it only
+            ' While m_bHandleAfterCheck is False, this event came from a Checked change made below, so it only
             ' updates the check box.
-            If bps = False Then Exit Sub
+            If m_bHandleAfterCheck = False Then Exit Sub
 
             Dim child As TreeNode
             Dim isChecked As Boolean
             Dim node As TreeNode = e.Node
             isChecked = node.Checked
 
-            ' Each child Checked change raises this event again while bps is still True, so every
+            ' Each child Checked change raises this event again while m_bHandleAfterCheck is still True, so every
             ' level below cascades its own subtree and parents.
             For Each child In e.Node.Nodes
-                bts(child, isChecked)
+                SetCheckedWithDescendants(child, isChecked)
             Next
 
             'Deal With The Parent, Call a "Do I have any children checked"
@@ -536,8 +536,8 @@ Partial Public Class ctlOverviewCalendar
                 ' The parent is the top node. A parent ends up checked only if some node beneath
                 ' it is checked, so clearing the last checked controller also clears its site.
                 If node.Parent.Parent Is Nothing Then
-                    bps = False
-                    If bts(node.Parent) Then
+                    m_bHandleAfterCheck = False
+                    If HasCheckedDescendant(node.Parent) Then
                         node.Parent.Checked = True
                     Else
                         node.Parent.Checked = False
@@ -545,17 +545,17 @@ Partial Public Class ctlOverviewCalendar
                 Else
                     ' The tree is handled at most two levels up from the changed node (controller
                     ' to site to top node). Deeper trees would leave higher ancestors stale.
-                    bps = False
-                    If bts(node.Parent) Then
+                    m_bHandleAfterCheck = False
+                    If HasCheckedDescendant(node.Parent) Then
                         node.Parent.Checked = True
-                        If bts(node.Parent.Parent) Then
+                        If HasCheckedDescendant(node.Parent.Parent) Then
                             node.Parent.Parent.Checked = True
                         Else
                             node.Parent.Parent.Checked = False
                         End If
                     Else
                         node.Parent.Checked = False
-                        If bts(node.Parent.Parent) Then
+                        If HasCheckedDescendant(node.Parent.Parent) Then
                             node.Parent.Parent.Checked = True
                         Else
                             node.Parent.Parent.Checked = False
@@ -565,9 +565,9 @@ Partial Public Class ctlOverviewCalendar
             End If
 
 
-            bps = True
+            m_bHandleAfterCheck = True
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -581,7 +581,7 @@ Partial Public Class ctlOverviewCalendar
     ''' Sets the node first and then every descendant, depth first. Each assignment raises
     ''' AfterCheck.
     ''' </summary>
-    Private Sub bts _
+    Private Sub SetCheckedWithDescendants _
       (ByVal node As TreeNode, _
        ByVal isChecked As Boolean)
 
@@ -589,10 +589,10 @@ Partial Public Class ctlOverviewCalendar
             node.Checked = isChecked
             Dim child As TreeNode
             For Each child In node.Nodes
-                bts(child, isChecked)
+                SetCheckedWithDescendants(child, isChecked)
             Next
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub

@@ -51,7 +51,7 @@ Partial Public Class ctlOverviewCalendar
             Dim ctlIthSdv As ctlSingleDayView
 
             'First clear everything...
-            For Each entry In Me.bpq
+            For Each entry In Me.m_htDayViewsByDate
                 ' Records are appended with AddRecord, so every day view has to be cleared first.
                 ' Otherwise a second update would show each window and note twice.
                 ctlIthSdv = CType(entry.Value, ctlSingleDayView)
@@ -76,8 +76,8 @@ Partial Public Class ctlOverviewCalendar
 
                         ' Keys are date-only values. Days in the range without a day view are
                         ' skipped.
-                        If Me.bpq.ContainsKey(currentDate.Date) Then
-                            ctlIthSdv = CType(Me.bpq.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
+                        If Me.m_htDayViewsByDate.ContainsKey(currentDate.Date) Then
+                            ctlIthSdv = CType(Me.m_htDayViewsByDate.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
 
                             'Parametres for SP
                             Dim start_date As DateTime = currentDate
@@ -215,8 +215,8 @@ Partial Public Class ctlOverviewCalendar
             'tree once more (none before a system is loaded: the designer sets System_IMMS to Nothing)
             For i As Integer = 1 To maxNumberOfDaysDisplayd
                 currentDate = Me.calendarStartDate.AddDays(i - 1)
-                If Me.bpq.ContainsKey(currentDate.Date) AndAlso Me.AnalysisMGR.SystemObject IsNot Nothing Then
-                    ctlIthSdv = CType(Me.bpq.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
+                If Me.m_htDayViewsByDate.ContainsKey(currentDate.Date) AndAlso Me.AnalysisMGR.SystemObject IsNot Nothing Then
+                    ctlIthSdv = CType(Me.m_htDayViewsByDate.Item(DateValue(CStr(currentDate))), ctlSingleDayView)
                     PassThroughSystem(Me.AnalysisMGR.SystemObject, CDate(currentDate), ctlIthSdv)
                 End If
             Next

@@ -8,12 +8,12 @@ Imports DraraRen
 Partial Public Class ctlOverviewCalendar
     Inherits UserControl
 
-    Private bpg As New L337Toolkit.UnexpectedExceptionHandler("ctlOverviewCalendar")
-    Private bpj As ListViewItemComparer
-    Private bpk As Short
-    Private bpl As SortOrder
-    Private bpm As Boolean
-    Private bpq As New Hashtable
+    Private _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlOverviewCalendar")
+    Private m_ReportSorter As ListViewItemComparer
+    Private m_ReportSortColumn As Short
+    Private m_ReportSortOrder As SortOrder
+    Private m_bReportSortOnDate As Boolean
+    Private m_htDayViewsByDate As New Hashtable
     Private bpu As CommanderTreenode
     Private bqd As frmOverviewReport
 
@@ -42,7 +42,7 @@ Partial Public Class ctlOverviewCalendar
             Next
             tvwOverview.EndUpdate()
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -63,7 +63,7 @@ NextSCNode:
             Next
 
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -76,7 +76,7 @@ NextSCNode:
             'no station nodes
             controllerNode.Text = cont.FullName
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -223,7 +223,7 @@ NextSCNode:
                 m_frmReport.ShowDialog()
             End If
         Catch Exc As Exception
-            bpg.HandleException(Exc, True)
+            _exceptionHandler.HandleException(Exc, True)
 
         End Try
     End Function
@@ -268,9 +268,9 @@ NextSCNode:
                     If Filters.WaterFilter Then
                         For idx = 1 To iDay
                             cd = calendarStartDate.AddDays(idx - 1)
-                            ' bpq is keyed by date without time. Days with no entry are skipped.
-                            If bpq.ContainsKey(cd.Date) Then
-                                SingledayView = CType(bpq.Item(DateValue(cd)), ctlSingleDayView)
+                            ' m_htDayViewsByDate is keyed by date without time. Days with no entry are skipped.
+                            If m_htDayViewsByDate.ContainsKey(cd.Date) Then
+                                SingledayView = CType(m_htDayViewsByDate.Item(DateValue(cd)), ctlSingleDayView)
                                 ' With no irrigation for the day, the day view is marked as having
                                 ' none and each controller's history for that day is checked.
                                 If SingledayView.IrrigationForDay Is Nothing OrElse SingledayView.IrrigationForDay.Count = 0 Then
@@ -456,9 +456,9 @@ NextSCNode:
                             If TypeOf obj Is ControllerBase Then
                                 cont = CType(obj, ControllerBase)
                                 If TypeOf cont Is BController Then
-                                    bts(sqlCon, CType(cont, BController), calendarStartDate, calendarEndDate)
+                                    AddAlarmRows(sqlCon, CType(cont, BController), calendarStartDate, calendarEndDate)
                                 Else
-                                    bts(sqlCon, CType(cont, ACCController), calendarStartDate, calendarEndDate)
+                                    AddAlarmRows(sqlCon, CType(cont, ACCController), calendarStartDate, calendarEndDate)
                                 End If
                             End If
                         Next
@@ -469,9 +469,9 @@ NextSCNode:
                             If TypeOf obj Is ControllerBase Then
                                 cont = CType(obj, ControllerBase)
                                 If TypeOf cont Is BController Then
-                                    bts(CType(cont, BController))
+                                    AddNonWaterWindowRows(CType(cont, BController))
                                 Else
-                                    __nd4735e3a265e16eee03f5971(CType(cont, ACCController))
+                                    AddNonWaterWindowRows(CType(cont, ACCController))
                                 End If
                             End If
                         Next
@@ -519,53 +519,53 @@ NextSCNode:
             ' EndUpdate pairs with the BeginUpdate above and runs whether or not IsReport is set.
             lvwReport.EndUpdate()
 
-            ' The sorter is created on first use. It takes its settings from bpk, bpl and bpm only
+            ' The sorter is created on first use. It takes its settings from m_ReportSortColumn, m_ReportSortOrder and m_bReportSortOnDate only
             ' when there are rows, and is then reattached and applied.
-            If bpj Is Nothing Then bpj = New ListViewItemComparer
+            If m_ReportSorter Is Nothing Then m_ReportSorter = New ListViewItemComparer
             If lvwReport.Items.Count > 0 Then
-                If Not bpj Is Nothing Then
-                    bpj.ColumnNumber = bpk
-                    bpj.SortOrder = bpl
-                    bpj.ObjectIsDate = bpm
+                If Not m_ReportSorter Is Nothing Then
+                    m_ReportSorter.ColumnNumber = m_ReportSortColumn
+                    m_ReportSorter.SortOrder = m_ReportSortOrder
+                    m_ReportSorter.ObjectIsDate = m_bReportSortOnDate
                 End If
             End If
-            lvwReport.ListViewItemSorter = bpj
+            lvwReport.ListViewItemSorter = m_ReportSorter
             lvwReport.Sort()
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
     ''' <summary>
     ''' Builds one alarm row for an ACC controller and gives it ImageIndex 1.
     ''' </summary>
-    Private Sub LoadAlarms(ByVal q As ACCController, ByVal radio As AlarmACC)
+    Private Sub LoadAlarms(ByVal controller As ACCController, ByVal alarm As AlarmACC)
         Dim strDesc As String
         Dim strMode As String
         Try
-            Dim eventdate As DateTime = radio.EventDate_ACC
+            Dim eventdate As DateTime = alarm.EventDate_ACC
             Dim i As Int32
             Dim newrunitem As New ListViewItem
-            i = q.Site.System.SystemSites.IndexOf(q.Site)
+            i = controller.Site.System.SystemSites.IndexOf(controller.Site)
             If i >= 0 Then
                 i = i + 1
                 ' The site's 1-based position prefixes its name, padded to two digits. The third
                 ' site "North" becomes "(03) North", and the twelfth becomes "(12) North".
                 If i < 10 Then
-                    newrunitem.Text = String.Concat("(", Format(i, "00"), ") ", q.Site.SiteName) 'SiteName
+                    newrunitem.Text = String.Concat("(", Format(i, "00"), ") ", controller.Site.SiteName) 'SiteName
                 Else
-                    newrunitem.Text = String.Concat("(", CStr(i), ") ", q.Site.SiteName) 'SiteName
+                    newrunitem.Text = String.Concat("(", CStr(i), ") ", controller.Site.SiteName) 'SiteName
                 End If
-                i = q.Site.SiteControllers.IndexOf(q)
-                newrunitem.SubItems.Add(q.FullName) 'Controllername
+                i = controller.Site.SiteControllers.IndexOf(controller)
+                newrunitem.SubItems.Add(controller.FullName) 'Controllername
                 newrunitem.SubItems.Add("----") 'n/a
-                eventdate = radio.EventDate_ACC
+                eventdate = alarm.EventDate_ACC
                 newrunitem.SubItems.Add(eventdate.ToShortDateString) 'date
                 newrunitem.SubItems.Add(eventdate.ToLongTimeString) 'time
                 newrunitem.SubItems.Add("----") 'n/a
                 newrunitem.SubItems.Add("----") 'n/a
-                strDesc = radio.DescriptionText
-                strMode = radio.ModeText
+                strDesc = alarm.DescriptionText
+                strMode = alarm.ModeText
                 newrunitem.SubItems.Add(strDesc) 'Description 
                 newrunitem.SubItems.Add(strMode) 'Mode 
                 newrunitem.SubItems.Add("----") 'Estimated Flow
@@ -573,7 +573,7 @@ NextSCNode:
             lvwReport.Items.Add(newrunitem)
             newrunitem.ImageIndex = 1
         Catch ex As Exception
-            bpg.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 End Class
