@@ -200,16 +200,16 @@ Public Class ctlHomeScreen
     Public Property SelectedObject() As ISystemDevice
 
         Get
-            Return su
+            Return _selectedObject
         End Get
         Set(ByVal Value As ISystemDevice)
-            ' su changes for any value. s1 and _lastController change only for a site or a
+            ' _selectedObject changes for any value. _lastSite and _lastController change only for a site or a
             ' controller and otherwise keep the last one seen.
-            su = Value
+            _selectedObject = Value
             Try
                 If Not Value Is Nothing Then
                     If TypeOf Value Is IMSCore.CoreFramework.SiteBase Then
-                        s1 = CType(Value, IMSCore.CoreFramework.SiteBase)
+                        _lastSite = CType(Value, IMSCore.CoreFramework.SiteBase)
                     ElseIf TypeOf Value Is IMSCore.CoreFramework.ControllerBase Then
                         _lastController = CType(Value, IMSCore.CoreFramework.ControllerBase)
                     End If
@@ -226,8 +226,8 @@ Public Class ctlHomeScreen
 
     Private WithEvents _lastController As IMSCore.CoreFramework.ControllerBase
 
-    Private s1 As IMSCore.CoreFramework.SiteBase
-    Private su As ISystemDevice
+    Private _lastSite As IMSCore.CoreFramework.SiteBase
+    Private _selectedObject As ISystemDevice
     Private lastList As LastList_e = LastList_e.SystemList_e
 
     Public Delegate Sub SelectLVDelegate()
@@ -253,10 +253,10 @@ Public Class ctlHomeScreen
                     Dim newObj As ISystemDevice = CType(ole.Tag, ISystemDevice)
 
                     If Not newObj Is Nothing Then
-                        ' The event is raised before su is updated, so a handler reading
+                        ' The event is raised before _selectedObject is updated, so a handler reading
                         ' SelectedObject still sees the previous selection.
                         RaiseEvent SelectionChanged(Me, newObj)
-                        su = newObj
+                        _selectedObject = newObj
                         ' Pushes the choice back to the system object so that a later relist can
                         ' reselect it.
                         SystemObject.SelectedObject = newObj
@@ -526,10 +526,10 @@ Public Class ctlHomeScreen
             Else
                 If obj Is Nothing Then Exit Sub
 
-                ' su is saved before relisting because rebuilding the rows drops the ListView
+                ' _selectedObject is saved before relisting because rebuilding the rows drops the ListView
                 ' selection. The saved object is reselected afterwards if it is among the new
                 ' rows.
-                previousSelection = su
+                previousSelection = _selectedObject
                 If Not obj.IMMSItem Is Nothing Then
                     bIC = obj.IMMSItem
                     If Not bIC Is Nothing Then
@@ -759,7 +759,7 @@ Public Class ctlHomeScreen
 
 #Region "List both system and site"
 
-    Private Sub ListBoth(ByRef a As CoreFramework.CommanderTreenode, ByRef b As CoreFramework.IMMSSystem, ByVal blnSelectNode As Boolean)
+    Private Sub ListBoth(ByRef cmder As CoreFramework.CommanderTreenode, ByRef immsSys As CoreFramework.IMMSSystem, ByVal blnSelectNode As Boolean)
         Dim bAC As Boolean
 
         Try
@@ -768,7 +768,7 @@ Public Class ctlHomeScreen
                 ' bUpdating on this thread, the UI-thread pass has already finished.
                 If InvokeRequired Then
                     Dim d As New DLBstatic(AddressOf ListBoth)
-                    Invoke(d, New Object() {a, b, blnSelectNode})
+                    Invoke(d, New Object() {cmder, immsSys, blnSelectNode})
                     Exit Sub
                 End If
 
@@ -778,16 +778,16 @@ Public Class ctlHomeScreen
                 If bUpdating Then Exit Sub
                 bUpdating = True
 
-                ' su is assigned before the Nothing check, so passing no system clears the current
+                ' _selectedObject is assigned before the Nothing check, so passing no system clears the current
                 ' selection without touching the list.
-                su = b
-                If b Is Nothing Then Exit Sub
+                _selectedObject = immsSys
+                If immsSys Is Nothing Then Exit Sub
 
-                mCommandSelected = a
+                mCommandSelected = cmder
                 lastList = LastList_e.SystemList_e
-                If a Is Nothing Then Exit Sub
+                If cmder Is Nothing Then Exit Sub
 
-                ' setupColumns reads su, which now holds b, so the column count follows this
+                ' setupColumns reads _selectedObject, which now holds immsSys, so the column count follows this
                 ' system.
                 setupColumns()
 
@@ -810,10 +810,10 @@ Public Class ctlHomeScreen
                 Dim r As CoreFramework.SiteBase
                 Dim lvw As ListViewItem
                 Dim cti As Integer
-                For Each r In b.SystemSites
+                For Each r In immsSys.SystemSites
                     Dim newButton As ControllerEmulation.SharedLib.IIMMSCommander = r 'Cast to interface
                     ' Each pass replaces mCommandSelected. Once the loop ends, CommandSelected
-                    ' wraps the last site listed rather than a. SelectListView and
+                    ' wraps the last site listed rather than cmder. SelectListView and
                     ' RefreshAfterClearAlarms read that node.
                     mCommandSelected = New CoreFramework.CommanderTreenode(newButton)
                     r = CType(newButton, CoreFramework.SiteBase)
@@ -965,7 +965,7 @@ Public Class ctlHomeScreen
 
                 Next
 
-                UltraGroupBox1.Text = b.SystemName
+                UltraGroupBox1.Text = immsSys.SystemName
                 ' With blnSelectNode False the rebuilt list has no row selected.
                 If blnSelectNode AndAlso Not SystemObject Is Nothing AndAlso Not SystemObject.SelectedObject Is Nothing Then
                     setSelectedObject(SystemObject.SelectedObject)
@@ -1221,9 +1221,9 @@ Public Class ctlHomeScreen
                 Invoke(d, New Object() {cmder, immssite})
 
             Else
-                ' su and lastList are set before listing so setupColumns sizes the columns for
+                ' _selectedObject and lastList are set before listing so setupColumns sizes the columns for
                 ' this site.
-                su = immssite
+                _selectedObject = immssite
 
                 mCommandSelected = cmder
                 lastList = LastList_e.SiteList_e
@@ -1355,8 +1355,8 @@ Public Class ctlHomeScreen
     Private Sub RefreshSelectedGannt()
         Try
             ' Only a selected controller has a chart; other selections leave it unchanged.
-            If Not su Is Nothing AndAlso TypeOf su Is CoreFramework.ControllerBase Then
-                Dim ctlr As CoreFramework.ControllerBase = CType(su, CoreFramework.ControllerBase)
+            If Not _selectedObject Is Nothing AndAlso TypeOf _selectedObject Is CoreFramework.ControllerBase Then
+                Dim ctlr As CoreFramework.ControllerBase = CType(_selectedObject, CoreFramework.ControllerBase)
                 Me.EmuDisplayItemsColumn1.Controller = ctlr
                 Me.EmuDisplay1.PopulateDatabase(ctlr.Emulator, 1)
             End If
@@ -1411,10 +1411,10 @@ Public Class ctlHomeScreen
                 ' it, also on the calling thread after Invoke has returned.
                 If bRunning Then Exit Sub
                 bRunning = True
-                If Not su Is Nothing Then
+                If Not _selectedObject Is Nothing Then
                     ' The chart panel is shown only while a controller is selected; sites, systems
                     ' and no selection hide it.
-                    If TypeOf su Is CoreFramework.ControllerBase Then
+                    If TypeOf _selectedObject Is CoreFramework.ControllerBase Then
                         Me.pnlBrivanixDisplay.Visible = True
                         RefreshSelectedGannt()
 
