@@ -11,7 +11,7 @@ Public Class ctlHomeScreenGrid
     ''' <summary>
     ''' Errors in the setter and column building are passed here rather than rethrown.
     ''' </summary>
-    Dim auz As New L337Toolkit.UnexpectedExceptionHandler("ctlHomeScreen")
+    Dim _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlHomeScreen")
 
     Public Sub New()
         MyBase.New()
@@ -94,7 +94,7 @@ Public Class ctlHomeScreenGrid
                 End If
 
             Catch ex As Exception
-                auz.HandleException(ex, True)
+                _exceptionHandler.HandleException(ex, True)
             End Try
 
         End Set
@@ -135,7 +135,7 @@ Public Class ctlHomeScreenGrid
             End If
 
         Catch ex As Exception
-            auz.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
