@@ -12,9 +12,9 @@ Imports L337Toolkit
 Partial Public Class ctlACCSensorSiteResponse
 
     ''' <summary>
-    ''' Every handler passes its exceptions to nm with True instead of letting them reach WinForms.
+    ''' Every handler passes its exceptions to _exceptionHandler with True instead of letting them reach WinForms.
     ''' </summary>
-    Private nm As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("ctlACCSensorSiteResponse")
+    Private _exceptionHandler As UnexpectedExceptionHandler = New UnexpectedExceptionHandler("ctlACCSensorSiteResponse")
 
     Public Sub New()
         MyBase.New()
@@ -94,7 +94,7 @@ Partial Public Class ctlACCSensorSiteResponse
             Next
 
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -297,7 +297,7 @@ Partial Public Class ctlACCSensorSiteResponse
 
             cboSensorType.SelectedIndex = cboSensorType.FindString(sensorTypeInfo)
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -309,7 +309,7 @@ Partial Public Class ctlACCSensorSiteResponse
             m_sensor.SensorName = txtName.Text
 
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -354,7 +354,7 @@ Partial Public Class ctlACCSensorSiteResponse
 
             End If
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -470,7 +470,7 @@ Partial Public Class ctlACCSensorSiteResponse
             End If
 
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -488,7 +488,7 @@ Partial Public Class ctlACCSensorSiteResponse
 
 
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -595,7 +595,7 @@ Partial Public Class ctlACCSensorSiteResponse
             e.DrawFocusRectangle()
 
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -611,7 +611,7 @@ Partial Public Class ctlACCSensorSiteResponse
                 Try
 
                     ' Exceptions from here on are absorbed by the inner Catch, so a drawing
-                    ' failure leaves the item blank without reaching nm.
+                    ' failure leaves the item blank without reaching _exceptionHandler.
                     Dim cb As ComboBox = CType(sender, ComboBox)
                     Dim ComboType As String = CType(sender.tag, String)
                     ' Draw the text and graphics for the item depending on its type and the DisplayMode 
@@ -773,7 +773,7 @@ Partial Public Class ctlACCSensorSiteResponse
             End If
 
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -813,7 +813,7 @@ Partial Public Class ctlACCSensorSiteResponse
 
             End If
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -850,7 +850,7 @@ Partial Public Class ctlACCSensorSiteResponse
             MapObjectToControl()
 
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -873,7 +873,7 @@ Partial Public Class ctlACCSensorSiteResponse
                 RaiseEvent AddressChanged(Me, Sensor.Address)
             End If
         Catch ex As Exception
-            nm.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
