@@ -9,7 +9,7 @@ Public Class ctlBTypeStations
 
 #Region " GLOBALS "
     'Create an instance of the Global Exception Handler
-    Private sw As New L337Toolkit.UnexpectedExceptionHandler("ctlBTypeStations")
+    Private _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlBTypeStations")
 #End Region
 
 #Region " BASE CLASS COMPONENTS "
@@ -18,7 +18,7 @@ Public Class ctlBTypeStations
         Try
             'Initialize components if there are any
         Catch ex As Exception
-            sw.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -47,7 +47,7 @@ Public Class ctlBTypeStations
             End If
             grdStations.DataSource = mBController.StationList
         Catch ex As Exception
-            sw.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
