@@ -16,7 +16,7 @@ Public Class ctlCommEnabled
     'Make sure to send it the exact name of the form
     'Sub Substitute the blank space with the actual class name
     'call it
-    Private sw As New L337Toolkit.UnexpectedExceptionHandler("ctlCommEnabled")
+    Private _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("ctlCommEnabled")
 
 #End Region
 
@@ -44,7 +44,7 @@ Public Class ctlCommEnabled
                 RefreshView()
                 mbSelectedIsSet = False
             Catch ex As Exception
-                sw.HandleException(ex, True)
+                _exceptionHandler.HandleException(ex, True)
             End Try
         End Set
     End Property
@@ -111,7 +111,7 @@ Public Class ctlCommEnabled
 
             End If
         Catch ex As Exception
-            sw.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -168,7 +168,7 @@ Public Class ctlCommEnabled
                 chkCommEnabled.Checked = False
             End If
         Catch ex As Exception
-            sw.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -190,7 +190,7 @@ Public Class ctlCommEnabled
             ' stays until an object is set.
             lblCommEnablement.Text = I18n.GetString("CTLC_COMMENA_1279")
         Catch ex As Exception
-            sw.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
