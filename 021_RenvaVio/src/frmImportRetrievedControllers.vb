@@ -27,7 +27,7 @@ Imports System.Collections.Generic
 ''' to Init.
 ''' </summary>
 Public Class frmImportRetrievedControllers
-    Private ex As New L337Toolkit.UnexpectedExceptionHandler("frmImportRetrievedControllers")
+    Private _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("frmImportRetrievedControllers")
     ''' <summary>
     ''' Init appends every controller it lists here and does not clear the list first.
     ''' </summary>
@@ -116,7 +116,7 @@ Public Class frmImportRetrievedControllers
                 lblMessage.Text = I18n.GetString("FRMI_AREYOUS_1865")
             End If
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -176,7 +176,7 @@ Public Class frmImportRetrievedControllers
                 newCtrlSSG.SetDataStatus(DataStatus_e.Loaded)
             Next i
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -338,7 +338,7 @@ Public Class frmImportRetrievedControllers
 
             End If
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -499,7 +499,7 @@ Public Class frmImportRetrievedControllers
                 cusCtrlCM.SetDataStatus(DataStatus_e.Loaded)
             Next
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -520,7 +520,7 @@ Public Class frmImportRetrievedControllers
                 ControllerBase.UpdateControllerProgramsForET(controller)
             End If
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -569,7 +569,7 @@ Public Class frmImportRetrievedControllers
                 newSensorData.SetDataStatus(DataStatus_e.Loaded)
             Next
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -604,7 +604,7 @@ Public Class frmImportRetrievedControllers
             controller.ControllerMode = controllerData.ControllerMode
             controller.RetrievalTime = controllerData.RetrievalTime
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -623,7 +623,7 @@ Public Class frmImportRetrievedControllers
             controller.FlowMeter.SetDataStatus(DataStatus_e.Loaded)
 
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -677,7 +677,7 @@ Public Class frmImportRetrievedControllers
                     newNWW.Program = newCtrlProgram
                     newNWW.SetDataStatus(DataStatus_e.Loaded)
                 Catch ex As Exception
-                    Me.ex.HandleException(ex, True)
+                    Me._exceptionHandler.HandleException(ex, True)
                 End Try
 
                 ' Depends on mUpdateRuntimesType and the stored station list, which are both set
@@ -688,7 +688,7 @@ Public Class frmImportRetrievedControllers
                 newCtrlProgram.SetDS(DataStatus_e.Loaded)
             Next
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -714,7 +714,7 @@ Public Class frmImportRetrievedControllers
                 ReadETSourceForCtrl(controller)
             End If
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         Finally
             ' Keeps an exception here from escaping Finally.
             Try
@@ -724,7 +724,7 @@ Public Class frmImportRetrievedControllers
                 LoadStatusManager.IsLoading = False
 
             Catch ex As Exception
-                Me.ex.HandleException(ex, True)
+                Me._exceptionHandler.HandleException(ex, True)
             End Try
         End Try
     End Sub
@@ -772,7 +772,7 @@ Public Class frmImportRetrievedControllers
             btnCancel.Enabled = True
         Catch ex As Exception
             btnCancel.Enabled = True
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -817,7 +817,7 @@ Public Class frmImportRetrievedControllers
             btnCancel.Enabled = True
         Catch ex As Exception
             btnCancel.Enabled = True
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -834,7 +834,7 @@ Public Class frmImportRetrievedControllers
                 i.Checked = True
             Next
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -845,7 +845,7 @@ Public Class frmImportRetrievedControllers
                 i.Checked = False
             Next
         Catch ex As Exception
-            Me.ex.HandleException(ex, True)
+            Me._exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
