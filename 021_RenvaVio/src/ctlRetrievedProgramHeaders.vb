@@ -18,7 +18,7 @@ Public Class ctlRetrievedProgramHeaders
 
     Private m_Program As ACCProgram
     Private m_Controller As ACCController
-    Private eoh As New UnexpectedExceptionHandler("ctlRetrievedProgramHeaders")
+    Private _exceptionHandler As New UnexpectedExceptionHandler("ctlRetrievedProgramHeaders")
     ''' <summary>
     ''' Starts True so the time and in-use handlers ignore events raised while designer values and
     ''' the first program are loaded. Populate clears it only after every field is filled. A
@@ -65,7 +65,7 @@ Public Class ctlRetrievedProgramHeaders
             Next
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -84,7 +84,7 @@ Public Class ctlRetrievedProgramHeaders
                 End If
             Next
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -139,7 +139,7 @@ Public Class ctlRetrievedProgramHeaders
 
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -175,7 +175,7 @@ Public Class ctlRetrievedProgramHeaders
 
             End Select
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -219,7 +219,7 @@ Public Class ctlRetrievedProgramHeaders
                 i += 1
             Next
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -239,7 +239,7 @@ Public Class ctlRetrievedProgramHeaders
             End If
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -363,7 +363,7 @@ Public Class ctlRetrievedProgramHeaders
             m_IsPopulating = False
         Catch ex As Exception
             m_IsPopulating = False
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -397,7 +397,7 @@ Public Class ctlRetrievedProgramHeaders
             CtlNoWaterWindowIndicator1.Refresh()
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -411,7 +411,7 @@ Public Class ctlRetrievedProgramHeaders
             End If
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -422,7 +422,7 @@ Public Class ctlRetrievedProgramHeaders
                 CtlACCStackOverlapMode1.Program = m_Program
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -438,7 +438,7 @@ Public Class ctlRetrievedProgramHeaders
                 End If
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -452,7 +452,7 @@ Public Class ctlRetrievedProgramHeaders
                 End If
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -474,7 +474,7 @@ Public Class ctlRetrievedProgramHeaders
             End If
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -489,7 +489,7 @@ Public Class ctlRetrievedProgramHeaders
                 e.Handled = True
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -502,7 +502,7 @@ Public Class ctlRetrievedProgramHeaders
                 Exit Function
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -515,7 +515,7 @@ Public Class ctlRetrievedProgramHeaders
             Next
             Return True
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Function
 
@@ -527,7 +527,7 @@ Public Class ctlRetrievedProgramHeaders
             End If
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -550,7 +550,7 @@ Public Class ctlRetrievedProgramHeaders
             If m_IsPopulating = False Then ShowScheduleModePanels()
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -574,7 +574,7 @@ Public Class ctlRetrievedProgramHeaders
             If m_IsPopulating = False Then ShowScheduleModePanels()
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -587,7 +587,7 @@ Public Class ctlRetrievedProgramHeaders
             If m_IsPopulating = False Then ShowScheduleModePanels()
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -598,7 +598,7 @@ Public Class ctlRetrievedProgramHeaders
             Ctl7DayOnOffSingleRow1.Program = m_Program
             If m_IsPopulating = False Then ShowScheduleModePanels()
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -609,7 +609,7 @@ Public Class ctlRetrievedProgramHeaders
             ActiveProgram.ProgramSchedule.IntervalOddEvenExclusion = OddEvenDayExclusion.EvenDays
             Ctl7DayOnOffSingleRow1.Program = m_Program
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -619,7 +619,7 @@ Public Class ctlRetrievedProgramHeaders
             ActiveProgram.ProgramSchedule.IntervalOddEvenExclusion = OddEvenDayExclusion.OddDays
             Ctl7DayOnOffSingleRow1.Program = m_Program
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -629,7 +629,7 @@ Public Class ctlRetrievedProgramHeaders
             ActiveProgram.ProgramSchedule.IntervalOddEvenExclusion = OddEvenDayExclusion.NoExclusion
             Ctl7DayOnOffSingleRow1.Program = m_Program
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -672,7 +672,7 @@ Public Class ctlRetrievedProgramHeaders
                 If Not newProg Is Nothing Then LastProgramIndex = newProg.ProgramIndex
                 Populate()
             Catch ex As Exception
-                eoh.HandleException(ex, True)
+                _exceptionHandler.HandleException(ex, True)
             End Try
         End Set
     End Property
@@ -681,7 +681,7 @@ Public Class ctlRetrievedProgramHeaders
         Try
             BackButtonClicked()
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -697,7 +697,7 @@ Public Class ctlRetrievedProgramHeaders
             End If
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -712,7 +712,7 @@ Public Class ctlRetrievedProgramHeaders
                 Me.ActiveProgram = CType(SelectedController.ProgramsList(oneNextIndex - 1), IMSCore.CoreFramework.ACCProgram)
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -723,7 +723,7 @@ Public Class ctlRetrievedProgramHeaders
                 Me.ActiveProgram = CType(SelectedController.ProgramsList(0), IMSCore.CoreFramework.ACCProgram)
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -733,7 +733,7 @@ Public Class ctlRetrievedProgramHeaders
                 Me.ActiveProgram = CType(SelectedController.ProgramsList(SelectedController.ProgramsList.Count - 1), IMSCore.CoreFramework.ACCProgram)
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -742,7 +742,7 @@ Public Class ctlRetrievedProgramHeaders
         Try
             FirstButtonClicked()
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -750,7 +750,7 @@ Public Class ctlRetrievedProgramHeaders
         Try
             LastButtonClicked()
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -758,7 +758,7 @@ Public Class ctlRetrievedProgramHeaders
         Try
             NextButtonClicked()
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -779,7 +779,7 @@ Public Class ctlRetrievedProgramHeaders
             m_Program.ProgramSchedule.RemainingDay = RemainingDays
 
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -819,7 +819,7 @@ Public Class ctlRetrievedProgramHeaders
 
         Catch ex As Exception
 
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
 
@@ -847,7 +847,7 @@ Public Class ctlRetrievedProgramHeaders
 
             ValidateNonWaterWindow()
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -875,7 +875,7 @@ Public Class ctlRetrievedProgramHeaders
                 End If
             End If
         Catch ex As Exception
-            eoh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
