@@ -17,7 +17,7 @@ Imports System.Reflection
 Public Class frmModeAlarms
 
 #Region "AUTOMATIC INITIALIZERS"
-    Private enh As New L337Toolkit.UnexpectedExceptionHandler("frmModeAlarms")
+    Private _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("frmModeAlarms")
     Private WithEvents _sys As IMMSSystem
 #End Region
 
@@ -159,7 +159,7 @@ Public Class frmModeAlarms
                 End If
             End If
         Catch ex As Exception
-            enh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -179,7 +179,7 @@ Public Class frmModeAlarms
         Try
             btnCancel.Focus()
         Catch ex As Exception
-            enh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -190,7 +190,7 @@ Public Class frmModeAlarms
                 btnCancel.PerformClick()
             End If
         Catch ex As Exception
-            enh.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
