@@ -4,7 +4,7 @@ Imports L337Toolkit
 Public Class frmConfigureMaps
 
     Private _SystemRef As IMMSSystem
-    Private ehs As New UnexpectedExceptionHandler("frmConfigureMaps")
+    Private _exceptionHandler As New UnexpectedExceptionHandler("frmConfigureMaps")
 
     Public Sub New()
         ' This call is required by the Windows Form Designer.
@@ -16,7 +16,7 @@ Public Class frmConfigureMaps
             ' The form is drawn 70 percent opaque.
             Me.Opacity = 0.7
         Catch ex As Exception
-            ehs.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -38,7 +38,7 @@ Public Class frmConfigureMaps
             ' Replaces the designer's fixed Exit text.
             btnExit.Text = GenericCommManager.I18n.GetString("FRMD_EXIT_160")
         Catch ex As Exception
-            ehs.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -46,7 +46,7 @@ Public Class frmConfigureMaps
         Try
             Me.Close()
         Catch ex As Exception
-            ehs.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 End Class
