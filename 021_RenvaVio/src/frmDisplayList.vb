@@ -32,7 +32,7 @@ Public Class frmDisplayList
 
             Me.lblReportDateValue.Text = cellDT.ToShortDateString
         Catch ex As Exception
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -50,7 +50,7 @@ Public Class frmDisplayList
     End Enum
 
 #Region " Handles "
-    Dim ect As New L337Toolkit.UnexpectedExceptionHandler("frmDisplayList")
+    Dim _exceptionHandler As New L337Toolkit.UnexpectedExceptionHandler("frmDisplayList")
     Private mcol_SiteInfoColsForPrinting As ControllerEmulation.ColInfoCollection
 #End Region
 
@@ -281,7 +281,7 @@ Public Class frmDisplayList
 
             End If
         Catch ex As Exception
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -342,7 +342,7 @@ Public Class frmDisplayList
             End Select
 
         Catch ex As Exception
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
 
@@ -445,7 +445,7 @@ Public Class frmDisplayList
             End If
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -499,7 +499,7 @@ Public Class frmDisplayList
             Return printItems
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -527,7 +527,7 @@ Public Class frmDisplayList
 
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -662,7 +662,7 @@ Public Class frmDisplayList
             Return m_AlarmPrintReportItem
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -803,7 +803,7 @@ Public Class frmDisplayList
 
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
     End Function
@@ -1035,7 +1035,7 @@ Public Class frmDisplayList
 
             Return itemList
         Catch ex As Exception
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -1332,7 +1332,7 @@ Public Class frmDisplayList
             Me.lblFlowUnits.Text = defaultGUnit
             Return itemList
         Catch ex As Exception
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Function
@@ -1376,7 +1376,7 @@ Public Class frmDisplayList
             End If
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -1453,7 +1453,7 @@ Public Class frmDisplayList
 
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -1469,7 +1469,7 @@ Public Class frmDisplayList
             Me.Close()
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -1486,7 +1486,7 @@ Public Class frmDisplayList
             Me.Close()
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
 
     End Sub
@@ -1519,7 +1519,7 @@ Public Class frmDisplayList
             End If
 
         Catch ex As Exception
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 
@@ -1533,7 +1533,7 @@ Public Class frmDisplayList
 
         Catch ex As Exception
 
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
         End Try
     End Sub
 #End Region
@@ -1564,7 +1564,7 @@ Public Class frmDisplayList
             End If
 
         Catch ex As Exception
-            ect.HandleException(ex, True)
+            _exceptionHandler.HandleException(ex, True)
 
         End Try
     End Sub
