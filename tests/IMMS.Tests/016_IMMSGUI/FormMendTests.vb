@@ -6,7 +6,7 @@ Imports B = App.Irrigation.SiteControllerBuilder
 
 ' The tree's Add and Delete Stations dialogs and the verification screen, on a system built in
 ' memory.
-Public Class FormMendTests
+Public Class ControllerFormTests
 
     Private Shared Function NewSystem() As IMMSSystem
         Return New IMMSSystem With {.SystemName = "Sys", .SystemSites = New Sites, .WaterFlowUnit = FlowUnit_e.Gallons}

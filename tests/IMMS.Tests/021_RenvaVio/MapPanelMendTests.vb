@@ -7,7 +7,7 @@ Imports Fenlazo.Surveyor.SurveyorGraphics.Tools
 Imports Xunit
 
 ' The map's style panels: what they show of the picked object or style, and what they store.
-Public Class MapPanelMendTests
+Public Class MapStylePanelTests
 
     Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
         Return CType(parent.Controls.Find(name, True)(0), T)
