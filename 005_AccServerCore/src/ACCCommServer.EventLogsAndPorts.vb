@@ -156,7 +156,7 @@ GetMoreData:
                 End Try
 
                 Try
-                    StationEL(intRecordIndex).ModeID = CType(CInt((EventID And &H3F0) \ 32), enumModeID)
+                    StationEL(intRecordIndex).ModeID = CType((EventID And &H3F0) \ 32, enumModeID)
                 Catch ex As Exception
                     StationEL(intRecordIndex).IsValid = False
                     InvalidLogFields = InvalidLogFields Or InvalidStationLogFields.InvalidModeID

@@ -49,7 +49,7 @@ Partial Public Class ACCComManager
             Case CommActionType_e.ControllerRunStation : result = ExecuteManualStationStart(cmd)
             Case CommActionType_e.ControllerStartCustomManual : result = ExecuteETCommander(cmd, True)
             Case CommActionType_e.ControllerRunCustomManual : result = If(m_dlUploadComplete(cmd) = CommActionResult_e.Success, ExecuteETCommander(cmd, True), CommActionResult_e.Failed)
-            Case CommActionType_e.ControllerRetrieveCustomManual : result = RetrieveCustomManual(cmd, CType(CType(cmd.DevRef, CustomManual).Controller, ACCController), True)
+            Case CommActionType_e.ControllerRetrieveCustomManual : result = RetrieveCustomManual(cmd, CType(cmd.DevRef, CustomManual).Controller, True)
             Case CommActionType_e.ControllerProgrammableOff : result = ACC_enableProgrammableOffDaysCommListener(cmd)
             Case CommActionType_e.ControllerOnOff : result = ControllerOffDays(cmd, If(CType(cmd.CmdData, OnOffCommandData).IsOffCommand, CType(cmd.CmdData, OnOffCommandData).ACCProgOffDays, 0))
             Case CommActionType_e.ControllerRainOff : result = ControllerOffDays(cmd, CType(cmd.CmdData, RainOffDays).ACCProgrammableOffDays)

@@ -261,7 +261,7 @@ Public Class IMMSTabNavmaster
                     Case ControllerEmulation.FlowUnit_e.GPM
                         Select Case site.WaterFlowUnits
                             Case ControllerEmulation.WaterFlowSetting_e.GPH
-                                site.MaxWaterFlow = CSng(site.MaxWaterFlow / 60)
+                                site.MaxWaterFlow = site.MaxWaterFlow / 60
                             Case ControllerEmulation.WaterFlowSetting_e.GPM
                             Case ControllerEmulation.WaterFlowSetting_e.LPM
                                 ' 0.2642007926 is 1/3.785, the inverse of the LPM factor.
@@ -275,7 +275,7 @@ Public Class IMMSTabNavmaster
                         For Each ctrl As IMSCore.CoreFramework.ControllerBase In site.SiteControllers
                             Select Case ctrl.WaterFlowUnits
                                 Case ControllerEmulation.WaterFlowSetting_e.GPH
-                                    ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow / 60)
+                                    ctrl.MaxWaterFlow = ctrl.MaxWaterFlow / 60
                                 Case ControllerEmulation.WaterFlowSetting_e.GPM
                                 Case ControllerEmulation.WaterFlowSetting_e.LPM
                                     ctrl.MaxWaterFlow = CSng(ctrl.MaxWaterFlow * 0.2642007926023778)

@@ -366,9 +366,9 @@ Namespace CoreFramework
                     Dim intIndex As Int16
                     ' Walks backwards so RemoveAt does not skip the entry after a removed one. The
                     ' Int16 index limits this to 32767 entries.
-                    For intIndex = CType(ctlr.StationList, Stations).Count To 1 Step -1
-                        If CType(ctlr.StationList, Stations)(intIndex - 1) Is sta Then
-                            CType(ctlr.StationList, Stations).RemoveAt(intIndex - 1)
+                    For intIndex = ctlr.StationList.Count To 1 Step -1
+                        If ctlr.StationList(intIndex - 1) Is sta Then
+                            ctlr.StationList.RemoveAt(intIndex - 1)
                         End If
                     Next
                     'remove station from program runtimes
@@ -561,7 +561,7 @@ Namespace CoreFramework
                         For Each ssgItem As SSG In SSGList
                             ' Membership is matched by StationID, so the station leaves every
                             ' group it belongs to.
-                            Dim staBase1 As Station = CType(ssgItem.GetStationMemberByStaID(DirectCast(sta, StationACC).StationID), Station)
+                            Dim staBase1 As Station = ssgItem.GetStationMemberByStaID(DirectCast(sta, StationACC).StationID)
                             If staBase1 Is Nothing = False Then
                                 ssgItem.Remove(staBase1)
                             End If

@@ -296,7 +296,7 @@ Partial Public Class IMMSSQL2005DBAccess
 
             Call GetAlarms(idb, ctrl, True)
 
-            ctrl.ControllerNonWaterWindows = GetNonWaterWindows(idb, ctrl, CType(GenericCommManager.DeviceType_e.NonWaterWindows, GenericCommManager.mdlDeclarations.DeviceType_e))
+            ctrl.ControllerNonWaterWindows = GetNonWaterWindows(idb, ctrl, GenericCommManager.DeviceType_e.NonWaterWindows)
             ctrl.ControllerNonWaterWindows.Parent = ctrl
 
             If TypeOf ctrl Is CoreFramework.ACCController Then

@@ -77,7 +77,7 @@ Namespace Database
         Public Shared Function FromXml(ByVal doc As XDocument) As SMDB
             Dim root As XElement = doc.Root
             Dim db As New SMDB
-            db.m_units = CType([Enum].Parse(GetType(eMapDrawingUnits), CStr(root.@units)), eMapDrawingUnits)
+            db.m_units = CType([Enum].Parse(GetType(eMapDrawingUnits), root.@units), eMapDrawingUnits)
             Dim sz() As Single = Pair(root.@size)
             db.m_size = New SizeF(sz(0), sz(1))
             Dim tr() As Single = Pair(root.@transform)
@@ -93,8 +93,8 @@ Namespace Database
                 If SystemLayers.Contains(name) Then
                     l = SystemLayers(name)
                 Else
-                    Dim lt As eLayerType = CType([Enum].Parse(GetType(eLayerType), CStr(le.@type)), eLayerType)
-                    Select Case CStr(le.@kind)
+                    Dim lt As eLayerType = CType([Enum].Parse(GetType(eLayerType), le.@type), eLayerType)
+                    Select Case le.@kind
                         Case GetType(SMPipeLayer).Name : l = New SMPipeLayer(name, lt)
                         Case GetType(SMMGRPLayer).Name : l = New SMMGRPLayer(name, lt)
                         Case GetType(SMControlZoneLayer).Name : l = New SMControlZoneLayer(name, lt)
@@ -151,7 +151,7 @@ Namespace Database
             st.Fill = CBool(se.@fill)
             st.LineWidth = S(se.@lineWidth)
             st.TextHeight = S(se.@textHeight)
-            st.DashStyle = CType([Enum].Parse(GetType(DashStyle), CStr(se.@dash)), DashStyle)
+            st.DashStyle = CType([Enum].Parse(GetType(DashStyle), se.@dash), DashStyle)
             Return st
         End Function
 
@@ -197,12 +197,12 @@ Namespace Database
                 Dim p As SMPathGraphic = CType(o, SMPathGraphic)
                 p.IsClosed = CBool(e.@closed)
                 Dim pts As New List(Of PointF)
-                For Each pt As String In CStr(e.@points).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                For Each pt As String In e.@points.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                     Dim xy() As Single = Pair(pt)
                     pts.Add(New PointF(xy(0), xy(1)))
                 Next
                 If pts.Count > 0 Then
-                    p.UpdateGPath(pts.ToArray, CStr(e.@types).Split(" "c).Select(Function(ty) Byte.Parse(ty)).ToArray)
+                    p.UpdateGPath(pts.ToArray, e.@types.Split(" "c).Select(Function(ty) Byte.Parse(ty)).ToArray)
                 End If
                 If TypeOf o Is SMPipeGraphic Then CType(o, SMPipeGraphic).Diameter = Double.Parse(e.@diameter, Inv)
             ElseIf TypeOf o Is SMTextGraphic Then
@@ -210,7 +210,7 @@ Namespace Database
                 tg.Text = e.@text
                 tg.X = S(e.@x)
                 tg.Y = S(e.@y)
-                tg.Font = New Font(CStr(e.@font), S(e.@fontSize))
+                tg.Font = New Font(e.@font, S(e.@fontSize))
                 tg.ShowFrame = CBool(e.@showFrame)
                 tg.FillFrame = CBool(e.@fillFrame)
             End If
