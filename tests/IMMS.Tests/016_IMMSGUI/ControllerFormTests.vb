@@ -63,11 +63,11 @@ Public Class ControllerFormTests
         Dim ctlr As ControllerBase = GuiTests.NewAccController(sys)
         ctlr.MaxWaterFlow = 10
         ctlr.Site.MaxWaterFlow = 100
-        Dim prog As ProgramBase = CType(ctlr.ProgramsList(0), ProgramBase)
+        Dim prog As ProgramBase = ctlr.ProgramsList(0)
         prog.ProgramStartTimes(0).StartTime = "6:00 AM"
         prog.ProgramStartTimes(1).StartTime = "11:50 PM"
-        CType(prog.Runtimes(0), RuntimeBase).Duration = 1200
-        CType(ctlr.StationList(0), Station).WaterFlow = 20
+        prog.Runtimes(0).Duration = 1200
+        ctlr.StationList(0).WaterFlow = 20
         Using f As New IMMSGUI.frmVerResults
             f.Init(sys)
             f.Show()

@@ -167,10 +167,10 @@ Public Class GuiTests
         Dim sys As IMMSSystem = NewSystem()
         Dim ctlr As ControllerBase = NewAccController(sys)
         ' program A waters station 1 for ten minutes at 10 gpm from 6 AM
-        Dim prog As ProgramBase = CType(ctlr.ProgramsList(0), ProgramBase)
+        Dim prog As ProgramBase = ctlr.ProgramsList(0)
         prog.ProgramStartTimes(0).StartTime = "6:00 AM"
-        CType(prog.Runtimes(0), RuntimeBase).Duration = 600
-        CType(ctlr.StationList(0), Station).WaterFlow = 10
+        prog.Runtimes(0).Duration = 600
+        ctlr.StationList(0).WaterFlow = 10
 
         Using host As New Form, screen As New RenvaVio.ctlAnalysis
             host.Controls.Add(screen)
@@ -270,7 +270,7 @@ Public Class GuiTests
         Dim sys As IMMSSystem = NewSystem()
         Dim ctlr As ControllerBase = NewAccController(sys)
         ' program A: its first start left OFF, its second at 6 AM
-        Dim prog As ProgramBase = CType(ctlr.ProgramsList(0), ProgramBase)
+        Dim prog As ProgramBase = ctlr.ProgramsList(0)
         prog.ProgramStartTimes(1).StartTime = "6:00 AM"
         Dim report As New Infragistics.Documents.Report.Report()
         Dim file As String = IO.Path.GetTempFileName()
@@ -280,7 +280,7 @@ Public Class GuiTests
         report.Publish(file, Infragistics.Documents.Report.FileFormat.Text)
         Dim starts As String() = IO.File.ReadAllLines(file).Single(Function(l) l.StartsWith(GenericCommManager.I18n.GetString("FRMG_STARTS_959") & vbTab)).Split(ControlChars.Tab)
         IO.File.Delete(file)
-        Assert.Equal(CStr(prog.ProgramStartTimes(1).StartTime), starts(1))
+        Assert.Equal(prog.ProgramStartTimes(1).StartTime, starts(1))
     End Sub
 
 End Class

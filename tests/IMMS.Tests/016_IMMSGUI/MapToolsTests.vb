@@ -32,7 +32,7 @@ Public Class MapToolsTests
         Dim sys As New IMMSSystem With {.SystemSites = New Sites, .Maps = New SMMapReferences}
         B.AddSite(sys, SiteType_e.AccSite_e)
         site = CType(B.NewItem, SiteBase)
-        Dim item As ControllerEmulation.SharedLib.IIMMSCommander = CType(site, ControllerEmulation.SharedLib.IIMMSCommander)
+        Dim item As ControllerEmulation.SharedLib.IIMMSCommander = site
         sys.TreeviewSelection = New CommanderTreenode(item) With {.IMMSItem = item}
         Dim map As New RenvaVio.ctlMapContainer With {.Size = New Size(600, 400)}
         map.SystemReference = sys
@@ -51,7 +51,7 @@ Public Class MapToolsTests
         Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
         Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
             Raise(surf, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 10, 50, 0))
-            Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
+            Assert.Same(site, surf.GetAllDrawingEntities()(0).ClientObjectRef)
         End Using
     End Sub
 
@@ -60,7 +60,7 @@ Public Class MapToolsTests
     Public Sub ASiteZoneMenuHoldsTheSiteCommands()
         Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
         Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
-            Dim zone As SMGraphicObject = CType(surf.GetAllDrawingEntities()(0), SMGraphicObject)
+            Dim zone As SMGraphicObject = surf.GetAllDrawingEntities()(0)
             SMDeclarations.LinkGraphicObjectsToDB(site, {zone})
             Dim linker As New SMControlZoneAccess(zone, eGraphicsLinkObjectType.LinkableLocations) With {.ClientDB = map.SystemReference}
             map.SystemReference.GenerateMapMenu(linker)
@@ -75,7 +75,7 @@ Public Class MapToolsTests
             Dim node As New Infragistics.Win.UltraWinTree.UltraTreeNode(site.Key, site.FullName) With {.Tag = site}
             Dim at As Point = surf.PointToScreen(New Point(10, 50))
             Raise(surf, "OnDragDrop", New DragEventArgs(New DataObject(node), 0, at.X, at.Y, DragDropEffects.Link, DragDropEffects.Link))
-            Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
+            Assert.Same(site, surf.GetAllDrawingEntities()(0).ClientObjectRef)
         End Using
     End Sub
     ' A site dragged from the left tree (its tree node, as the tree builds it) and dropped on a zone links it.
@@ -85,7 +85,7 @@ Public Class MapToolsTests
         Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
             Dim at As Point = surf.PointToScreen(New Point(10, 50))
             Raise(surf, "OnDragDrop", New DragEventArgs(New DataObject(map.SystemReference.TreeviewSelection), 0, at.X, at.Y, DragDropEffects.Link, DragDropEffects.Link))
-            Assert.Same(site, CType(surf.GetAllDrawingEntities()(0), SMGraphicObject).ClientObjectRef)
+            Assert.Same(site, surf.GetAllDrawingEntities()(0).ClientObjectRef)
         End Using
     End Sub
     ' Saving the link form's choice of a controller for a controller zone registers the zone with the controller.

@@ -67,7 +67,7 @@ Public Class NavigationTests
             Dim site As SiteBase = Nothing
             Dim tree As RenvaVio.ctlLeftTreeview = Build(main, True, site)
             ' the home list's row menu hands its own node, which is in no tree, as the selection
-            Dim ctlr As ControllerEmulation.SharedLib.IIMMSCommander = CType(site.SiteControllers(1), ControllerEmulation.SharedLib.IIMMSCommander)
+            Dim ctlr As ControllerEmulation.SharedLib.IIMMSCommander = site.SiteControllers(1)
             tree.IMMSSelected = New CommanderTreenode(ctlr) With {.IMMSItem = ctlr}
             [Call](main, "DoSelectMenuCommand", IMMSGUI.IMMSGUIEnumerations.GUIMainToolBar_gui.homebutton)
             Assert.NotNull(tree.IMMSSelected)

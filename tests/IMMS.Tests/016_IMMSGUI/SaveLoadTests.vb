@@ -50,11 +50,11 @@ Public Class SaveLoadTests
         B.AddSite(sys, SiteType_e.ConventionalSite_e)
         Dim conv As SiteBase = CType(B.NewItem, SiteBase)
         Dim master As ControllerBase = B.CreateController(sys, acc, ControllerType_e.ACC, B.ControllerDesignation_e.ACCMaster, Data(ControllerType_e.ACC, 4), 5)
-        Dim icc As ControllerBase = B.AddController(sys, conv, CType(conv.SiteControllers(0), ControllerBase), B.ControllerDesignation_e.SiteInterface, Data(ControllerType_e.ICC, 3), 1, ControllerType_e.ICC)
+        Dim icc As ControllerBase = B.AddController(sys, conv, conv.SiteControllers(0), B.ControllerDesignation_e.SiteInterface, Data(ControllerType_e.ICC, 3), 1, ControllerType_e.ICC)
         B.CreateController(sys, conv, ControllerType_e.SRC, B.ControllerDesignation_e.Standard, Data(ControllerType_e.SRC, 2), 2)
-        CType(master.ProgramsList(0), ProgramBase).Runtimes(0).Duration = 600
-        CType(icc.ProgramsList(0), ProgramBase).Runtimes(1).Duration = 300
-        CType(icc.ProgramsList(0), ProgramBase).ProgramStartTimes(0).StartTime = "06:30"
+        master.ProgramsList(0).Runtimes(0).Duration = 600
+        icc.ProgramsList(0).Runtimes(1).Duration = 300
+        icc.ProgramsList(0).ProgramStartTimes(0).StartTime = "06:30"
         Dim nww As New NonWaterWindow With {.InUse = True, .DeviceRef = conv, .StartTime = Today.AddHours(8), .EndTime = Today.AddHours(9), .Note = "mowing"}
         nww.NonWaterWindowID = sys.NextId(TableType.NonWaterWindow)
         conv.SiteNonWaterWindows.Add(nww)
@@ -66,28 +66,28 @@ Public Class SaveLoadTests
         Dim master2 As ControllerBase = acc2.SiteControllers(0)
         Assert.Equal(master.ControllerName, master2.ControllerName)
         Assert.Equal(4, master2.StationList.Count)
-        Assert.Equal(600, CType(master2.ProgramsList(0), ProgramBase).Runtimes(0).Duration)
+        Assert.Equal(600, master2.ProgramsList(0).Runtimes(0).Duration)
         Assert.Equal(2, conv2.SiteControllers.Count)
         Dim icc2 As ControllerBase = conv2.SiteControllers.Cast(Of ControllerBase).Single(Function(c) c.ControllerType = ControllerType_e.ICC)
         Assert.Equal(3, icc2.StationList.Count)
-        Assert.Equal(300, CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration)
-        Assert.Equal(CDate("06:30"), CDate(CType(icc2.ProgramsList(0), ProgramBase).ProgramStartTimes(0).StartTime))
+        Assert.Equal(300, icc2.ProgramsList(0).Runtimes(1).Duration)
+        Assert.Equal(CDate("06:30"), CDate(icc2.ProgramsList(0).ProgramStartTimes(0).StartTime))
         Assert.Equal(2, conv2.SiteControllers.Cast(Of ControllerBase).Single(Function(c) c.ControllerType = ControllerType_e.SRC).StationList.Count)
         Assert.Equal("mowing", conv2.SiteNonWaterWindows.Cast(Of NonWaterWindow).Single().Note)
 
         ' an edit of each, saved again
         acc2.SiteName = "North"
         master2.ControllerName = "Pump House"
-        CType(icc2.StationList(0), Station).Name = "Roses"
-        CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration = 420
+        icc2.StationList(0).Name = "Roses"
+        icc2.ProgramsList(0).Runtimes(1).Duration = 420
         icc2.ValveDelay = 15
         sys = Save(db, sys)
         acc2 = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteACC)
         Assert.Equal("North", acc2.SiteName)
         Assert.Equal("Pump House", acc2.SiteControllers(0).ControllerName)
         icc2 = sys.SystemSites.Cast(Of SiteBase).Single(Function(s) TypeOf s Is SiteConventional).SiteControllers.Cast(Of ControllerBase).Single(Function(c) c.ControllerType = ControllerType_e.ICC)
-        Assert.Equal("Roses", CType(icc2.StationList(0), Station).Name)
-        Assert.Equal(420, CType(icc2.ProgramsList(0), ProgramBase).Runtimes(1).Duration)
+        Assert.Equal("Roses", icc2.StationList(0).Name)
+        Assert.Equal(420, icc2.ProgramsList(0).Runtimes(1).Duration)
         Assert.Equal(15, icc2.ValveDelay)
         Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
     End Sub

@@ -45,10 +45,10 @@ Public Class DbJobsTests
         Assert.Equal({"Bed 1", "Bed 2"}, c.StationList.Cast(Of Station).Select(Function(s) s.Name).ToArray())
         Assert.Equal(1, c.ProgramsList.Count)
 
-        CType(c.StationList(1), Station).Name = "Roses"
+        c.StationList(1).Name = "Roses"
         Dim settings As New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabasePath = _j.DataDir & "\" & _j.DbName & ".mdf"}
         Assert.True(DatabaseFunctions.SaveSQLDB(settings, sys))
-        Assert.Equal("Roses", CType(Load().SystemSites(0).SiteControllers(0).StationList(1), Station).Name)
+        Assert.Equal("Roses", Load().SystemSites(0).SiteControllers(0).StationList(1).Name)
     End Sub
 
     <Fact>
