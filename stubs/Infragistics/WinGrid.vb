@@ -722,8 +722,7 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim g As UltraGrid = Row.Grid
             Dim dc As DataGridViewCell = g?.ViewCell(Me)
             If dc Is Nothing Then Return Nothing
-            Dim r As Rectangle = g.View.GetCellDisplayRectangle(dc.ColumnIndex, dc.RowIndex, False)
-            Return New UIElement(Nothing, r, Me)
+            Return New UIElement(Nothing, g.View.GetCellDisplayRectangle(dc.ColumnIndex, dc.RowIndex, False), Me)
         End Function
         Friend Shared Function FormatValue(v As Object, col As UltraGridColumn) As String
             If v Is Nothing OrElse TypeOf v Is DBNull Then Return ""

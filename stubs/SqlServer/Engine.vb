@@ -341,13 +341,11 @@ Public Class Engine
 
     Private Function Eval(ByVal cond As List(Of Tok), ByVal vars As Dictionary(Of String, Object)) As Boolean
         Dim sql As String = "SELECT CASE WHEN " & Translate(cond) & " THEN 1 ELSE 0 END"
-        Dim rs As ResultSet = Query(sql, vars, cond)
-        Return Convert.ToInt64(rs.Rows(0)(0)) = 1
+        Return Convert.ToInt64(Query(sql, vars, cond).Rows(0)(0)) = 1
     End Function
 
     Private Function ScalarOf(ByVal expr As List(Of Tok), ByVal vars As Dictionary(Of String, Object)) As Object
-        Dim rs As ResultSet = Query("SELECT " & Translate(expr), vars, expr)
-        Return rs.Rows(0)(0)
+        Return Query("SELECT " & Translate(expr), vars, expr).Rows(0)(0)
     End Function
 
     ' Splits tokens at top-level commas.
@@ -489,8 +487,7 @@ Public Class Engine
         If u = "DELETE" AndAlso st.Count > 1 AndAlso Not st(1).Is_("FROM") Then st.Insert(1, New Tok(TT.W, "FROM"))
         Dim sql As String = Translate(st)
         If u = "SELECT" OrElse u = "WITH" Then
-            Dim rs As ResultSet = Query(sql, vars, st)
-            items.Add(rs)
+            items.Add(Query(sql, vars, st))
         Else
             Dim n As Integer = RunSqlite(sql, vars)
             Dim cmd As Integer = If(u = "INSERT", &HC3, If(u = "UPDATE", &HC5, If(u = "DELETE", &HC4, 0)))

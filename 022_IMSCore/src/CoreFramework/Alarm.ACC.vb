@@ -191,8 +191,7 @@ Public Class AlarmACC
                             Case 4
                                 ' The custom manual index is zero-based and shown one-based, as
                                 ' for description 32 below: index 0 gives "Cust. Man. #1".
-                                Dim SnName As String = "Cust. Man. #" & (pUserPrgIndex + 1)
-                                retVal = SnName
+                                retVal = "Cust. Man. #" & (pUserPrgIndex + 1)
                             Case Else
                                 Dim text As String = GenericCommManager.I18n.GetString("CTLA_PROGRAM_1213")
 
