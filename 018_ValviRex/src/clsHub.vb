@@ -2938,11 +2938,11 @@ Partial Public Class clsHub
             Loop
             ModemQueryResponse = strResponse
         Catch ex As UnauthorizedAccessException
-            ePortState = 4
+            ePortState = ComPortResponse.CommInUse
         Catch ex As IO.IOException
-            ePortState = 5
+            ePortState = ComPortResponse.CommPortInvalid
         Catch ex As ArgumentException
-            ePortState = 5
+            ePortState = ComPortResponse.CommPortInvalid
         Catch ex As Exception
             Select Case Err.Number
                 Case 8005
