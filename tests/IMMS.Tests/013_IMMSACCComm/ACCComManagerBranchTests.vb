@@ -6,7 +6,7 @@ Imports IMSCore
 Imports IMSCore.CoreFramework
 Imports Xunit
 
-' The comm jobs ACCComManager had no branch for, sent as the GUI builds them (the system's
+' Comm jobs ACCComManager runs for the system, a site or a controller, sent as the GUI builds them (the system's
 ' commands carry no port, the others their site's) to the ACC controller stand-in.
 Public Class ACCComManagerBranchTests
 
