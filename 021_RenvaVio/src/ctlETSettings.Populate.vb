@@ -89,7 +89,7 @@ Partial Public Class ctlETSettings
     ''' 	1/16/2006	Created  - SWMD-1652
     ''' </history>
     ''' --------------------------------------------------------------------------------
-    Private Sub AddEditorsToGrid()
+    Private Sub HostEditors()
         Try
             With Me.grdETSettings
                 .Controls.Add(_soilType) 'SWMD-1651
@@ -390,7 +390,7 @@ Partial Public Class ctlETSettings
         Catch ex As Exception
             _errorHandler.HandleException(ex, True)
         Finally
-            ' _editorsJustAdded is set by AddEditorsToGrid(), so only the first Populate after building the editors resets the
+            ' _editorsJustAdded is set by HostEditors(), so only the first Populate after building the editors resets the
             ' program and plant lists to their first entry.
             _editorsJustAdded = False
             _populating = False
@@ -628,7 +628,7 @@ Partial Public Class ctlETSettings
                 Return I18n.GetString("CTLC_NOTASSI_1297")
             Else
                 Dim program As CoreFramework.ProgramBase
-                program = FindProgramByIndex(programNumber)
+                program = GetProgramByIndex(programNumber)
                 Return program.LetterandName
             End If
         Catch ex As Exception
@@ -636,7 +636,7 @@ Partial Public Class ctlETSettings
         End Try
     End Function
 
-    Private Function FindProgramByIndex(ByVal id As Integer) As CoreFramework.ProgramBase
+    Private Function GetProgramByIndex(ByVal id As Integer) As CoreFramework.ProgramBase
         Try
             ' A linear search of ProgramsList on ProgramIndex returns the first match.
             For Each program As CoreFramework.ProgramBase In _controller.ProgramsList
@@ -663,7 +663,7 @@ Partial Public Class ctlETSettings
         End Try
     End Function
 
-    Private Function ProgramIndexFromName(ByVal name As String) As Integer
+    Private Function FromETProgString(ByVal name As String) As Integer
         Try
             ' The not-assigned text is compared ignoring case and maps to program index 0. Any
             ' other name is looked up by LetterandName.

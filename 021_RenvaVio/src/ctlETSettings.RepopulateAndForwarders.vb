@@ -4,11 +4,6 @@ Imports IMSCore.CoreFramework
 ' piece that does the work under another name.
 Partial Public Class ctlETSettings
 
-    ''' <summary>Hosts the in-cell editors on the grid (once the grid exists) before each fill.</summary>
-    Private Sub HostEditors()
-        AddEditorsToGrid()
-    End Sub
-
     ''' <summary>
     ''' Starts the in-cell editors hidden (the grid takes them in Populate) and reads which columns
     ''' the settings show.
@@ -96,20 +91,12 @@ Partial Public Class ctlETSettings
 
     ''' <summary>The index of the program a combo text names (0 for "not assigned").</summary>
     Private Function GetProgramIndex(ByVal name As String) As Integer
-        Return ProgramIndexFromName(name)
+        Return FromETProgString(name)
     End Function
 
     ''' <summary>The program with the given index.</summary>
     Private Function GetProgramIndex(ByVal index As Integer) As ProgramBase
-        Return FindProgramByIndex(index)
-    End Function
-
-    Private Function FromETProgString(ByVal name As String) As Integer
-        Return ProgramIndexFromName(name)
-    End Function
-
-    Private Function GetProgramByIndex(ByVal index As Integer) As ProgramBase
-        Return FindProgramByIndex(index)
+        Return GetProgramByIndex(index)
     End Function
 
     ''' <summary>The plant of the controller's system that the plant combo's text names.</summary>

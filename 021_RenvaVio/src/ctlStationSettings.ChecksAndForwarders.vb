@@ -13,11 +13,6 @@ Partial Class ctlStationSettings
     ''' <summary>Whether a value may be applied to several selected cells at once.</summary>
     Private AllowMultiCellOperations As Boolean
 
-    ''' <summary>Hosts the overlay editors on the grids.</summary>
-    Private Sub InitializeEditors()
-        AddEditorsToGrids()
-    End Sub
-
     ''' <summary>Asks the ACC controller for its station groups.</summary>
     Private Sub DoWork()
         RequestLoadSSG()

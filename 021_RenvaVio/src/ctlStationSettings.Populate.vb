@@ -214,8 +214,8 @@ Partial Public Class ctlStationSettings
 
 #End Region
 
-#Region "Private Sub AddEditorsToGrids()"
-    Private Sub AddEditorsToGrids()
+#Region "Private Sub InitializeEditors()"
+    Private Sub InitializeEditors()
         Try
 
             Dim enms() As IMMSEnums.ACCFlowDesignation_e
@@ -259,7 +259,7 @@ Partial Public Class ctlStationSettings
                 _mv.Visible = False
                 _cycleSoakEditor.Visible = False
                 _cycleSoakEditorSSG.Visible = False
-                ' _numericEditors must already have at least three slots when AddEditorsToGrids runs.
+                ' _numericEditors must already have at least three slots when InitializeEditors runs.
                 _numericEditors(0) = _decPF
                 _numericEditors(1) = _flowEditor
                 _numericEditors(2) = _limit
@@ -292,7 +292,7 @@ Partial Public Class ctlStationSettings
                 mExceptionHandler.HandleException(ex, True)
             End Try
         Finally
-            ' _editorsJustAdded is True after AddEditorsToGrids whether or not setup succeeded.
+            ' _editorsJustAdded is True after InitializeEditors whether or not setup succeeded.
             _editorsJustAdded = True
         End Try
     End Sub
