@@ -299,7 +299,7 @@ Partial Public Class ACCCommServer
     Public Function CommGetGlobals(ByVal cAddress As Integer) As Boolean
         Dim blnTwiceTry As Boolean
         blnTwiceTry = blnIsSpecificStation(cAddress)
-        ACore.SendMessage(eACCcommands.COMMODULE_GET_GLOBALS_92H, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
+        Return ACore.SendMessage(eACCcommands.COMMODULE_GET_GLOBALS_92H, cAddress, blnTwiceTry, 1, Nothing, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
     End Function
 
     'Gets AMS type of Controller and Software Version Number
@@ -337,10 +337,10 @@ Partial Public Class ACCCommServer
             ' Only these two test kinds send anything, and any other eTest value sends no
             ' message.
             If eTest = eCommModuleCommands.COMMODULE_TEST_9FH Then
-                ACore.SendMessage(eACCcommands.COMMODULE_TEST_9FH, cAddress, blnTwiceTry, iMessageLength, cTest, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
+                Return ACore.SendMessage(eACCcommands.COMMODULE_TEST_9FH, cAddress, blnTwiceTry, iMessageLength, cTest, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
 
             ElseIf eTest = eCommModuleCommands.FACEPACK_TEST_0FH Then
-                ACore.SendMessage(eACCcommands.FACEPACK_TEST_0FH, cAddress, blnTwiceTry, iMessageLength, cTest, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
+                Return ACore.SendMessage(eACCcommands.FACEPACK_TEST_0FH, cAddress, blnTwiceTry, iMessageLength, cTest, Nothing, AccCore.CommErrors.NoError, False, Nothing, False)
 
 
             End If
