@@ -437,7 +437,7 @@ Partial Public Class ACCCommServer
             ' Send all above data using this call
             Dim RequestAck As Boolean
             RequestAck = blnIsSpecificStation(CAddress)
-            ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_HDR_1EH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
+            Return ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_HDR_1EH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
 
         Catch ex As Exception
             eh.HandleException(ex, True)
@@ -502,9 +502,10 @@ Partial Public Class ACCCommServer
                 ' Send run times
                 Dim RequestAck As Boolean
                 RequestAck = blnIsSpecificStation(CAddress)
-                ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_STA_RT_1FH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus)
+                If Not ACore.SendMessage(ACCCommServer.eACCcommands.SET_PROG_STA_RT_1FH, CAddress, RequestAck, buf.Length + 1, buf, Nothing, AccStatus) Then Return False
 
             Next
+            Return True
 
         Catch ex As Exception
             eh.HandleException(ex, True)
