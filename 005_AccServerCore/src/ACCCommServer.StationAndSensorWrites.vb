@@ -401,6 +401,8 @@ Partial Public Class ACCCommServer
 
                 End If
 
+            Else
+                Return False
             End If
 
             MessageSent = ACore.SendMessage(eACCcommands.SET_SENSOR_CONFIG_1CH, CAddress, blnIsSpecificStation(CAddress), Message.Length + 1, Message, Nothing, AccStatus, False, ePHXcommands.None, False)
