@@ -590,8 +590,8 @@ Partial Public Class ACCCommServer
                             ReDim Preserve runtimes((Links - 1))
                             firStart = False 'don't do this again
                         Else
-                            ReDim Preserve runtimes(runtimes.Length + Links)
-                            base += Links
+                            ReDim Preserve runtimes(runtimes.Length + Links - 1)
+                            base = runtimes.Length - Links
                         End If
                         'save the number of links to base
                         For i = 0 To Links - 1
