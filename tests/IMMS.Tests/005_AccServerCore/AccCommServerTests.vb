@@ -217,4 +217,83 @@ Public Class AccCommServerTests
         Assert.False(server.GetSystemGlobals(300, sg))
         server.Disconnect(True)
     End Sub
+
+    <Fact>
+    Public Sub CommModuleGlobalsAndTestReportAnAnsweredSend()
+        Dim controller As NetworkStream = Nothing
+        Dim server As ACCCommServer = Connect(controller)
+        Dim fake = Play(controller, Function(cmd, data) New Byte() {cmd}.Concat(data).ToArray())
+
+        Assert.True(server.CommGetGlobals(300))
+        Assert.True(server.CommTest(3, 300, ACCCommServer.eCommModuleCommands.COMMODULE_TEST_9FH))
+        server.Disconnect(True)
+    End Sub
+
+    <Fact>
+    Public Sub ProgramRuntimesAreSentInBlocksAndAFailedBlockStopsTheSend()
+        Dim controller As NetworkStream = Nothing
+        Dim server As ACCCommServer = Connect(controller)
+        Dim blocks As Integer = 0
+        Dim refuse As Boolean = False
+        ' Answers each block with its data, or, once refuse is set, with error 6.
+        Dim fake = Play(controller, Function(cmd, data)
+                                        blocks += 1
+                                        If refuse Then Return New Byte() {&HFF, cmd, 6}
+                                        Return New Byte() {cmd}.Concat(data).ToArray()
+                                    End Function)
+        ' 50 runtimes of program 1: a block of 40, then one of 10.
+        Dim prt As structProgramRuntime() = Enumerable.Range(1, 50).Select(Function(n) New structProgramRuntime With {.ProgramNo = 1, .StationOrSSGNumber = n, .StationRuntime = 60}).ToArray()
+
+        Assert.True(server.SetProgramRuntimes(300, prt))
+        Assert.Equal(2, blocks)
+        ' An error reply is no reply: the block fails when its single try times out.
+        refuse = True
+        blocks = 0
+        server.tcpAttempts = 1
+        Assert.False(server.SetProgramRuntimes(300, prt))
+        Assert.Equal(1, blocks)
+        server.Disconnect(True)
+    End Sub
+
+    <Fact>
+    Public Sub SensorConfigurationIsNotSentWhenTheGlobalsCannotBeRead()
+        Dim controller As NetworkStream = Nothing
+        Dim server As ACCCommServer = Connect(controller)
+        Dim commands As New List(Of Byte)
+        ' The globals request (02) is answered cut off after the station count, anything else
+        ' with its data.
+        Dim fake = Play(controller, Function(cmd, data)
+                                        commands.Add(cmd)
+                                        If cmd = 2 Then Return New Byte() {2, &H90, 1, 0, 24, 0}
+                                        Return New Byte() {cmd}.Concat(data).ToArray()
+                                    End Function)
+
+        Assert.False(server.SetControllerSensorConfiguration(300, New structControllerSensorConfiguration))
+        Assert.DoesNotContain(CByte(&H1C), commands)
+        server.Disconnect(True)
+    End Sub
+
+    <Fact>
+    Public Sub ProgramRuntimesReadOverPagesOfDifferentSizesHoldEachStationOnce()
+        Dim controller As NetworkStream = Nothing
+        Dim server As ACCCommServer = Connect(controller)
+        ' Program 1 runs station n for 10n seconds, stations 1 to 5: three on the first page, two on the
+        ' next, then none; no station groups. The header (3E) comes back zeroed.
+        Dim fake = Play(controller, Function(cmd, data)
+                                        If cmd <> &H3F Then Return New Byte() {cmd}.Concat(New Byte(39) {}).ToArray()
+                                        Dim first As Integer = data(1) + 256 * data(2)
+                                        Dim n As Integer = If(first = 0, 3, If(first = 3, 2, 0))
+                                        Dim a As New List(Of Byte) From {cmd, CByte(n), 0}
+                                        For st As Integer = first To first + n - 1
+                                            a.AddRange(New Byte() {CByte(st), 0, CByte(10 * (st + 1)), 0})
+                                        Next
+                                        Return a.ToArray()
+                                    End Function)
+        Dim fcp As New structFCPProgram(0) With {.ProgramNo = 1}
+
+        Assert.True(server.GetFCPProgram(300, fcp))
+        Assert.Equal(New Integer() {1, 2, 3, 4, 5}, fcp.ProgramRuntimes.Select(Function(r) r.Number).ToArray())
+        Assert.Equal(New Integer() {10, 20, 30, 40, 50}, fcp.ProgramRuntimes.Select(Function(r) r.Runtime).ToArray())
+        server.Disconnect(True)
+    End Sub
 End Class
