@@ -1031,24 +1031,24 @@ Public Class IMMSSmartMenu
         If ApplicationFeaturesManager.UserType = EnumUserType.ReadOnlyUser Then
             Select Case CommanderNode.IMMSItem.IMMSType
                 Case IMMSCommandType_e.System
-                    Select Case mi.Text
-                        Case "Set System Date/Time", "Set System Season Adjust", "Set System Rain Off", "Set System On/Off", "Stop Stations", "Synchronize System", "Add Site"
+                    Select Case mi.Command.Command
+                        Case IMMSMenuCommand_e.SystemSetDateTime, IMMSMenuCommand_e.SystemSeasonAdjust, IMMSMenuCommand_e.RainOff, IMMSMenuCommand_e.SystemOnOff, IMMSMenuCommand_e.SystemStopStations, IMMSMenuCommand_e.SystemSynchronize, IMMSMenuCommand_e.AddSite
                             'we can't be too careful
                             MessageBox.Show(I18n.GetString("GUIS_USERDOE_1111"), I18n.GetString("GUIS_USERPER_1112"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Exit Sub
                         Case Else
                     End Select
                 Case IMMSCommandType_e.Site
-                    Select Case mi.Text
-                        Case "Set Site Date/Time", "Set Site Season Adjust", "Set Site Rain Off", "Set Site On/Off", "Stop Stations", "Synchronize Site", "Add Site", "Add Controller", "Delete Site"
+                    Select Case mi.Command.Command
+                        Case IMMSMenuCommand_e.SiteSetDateTime, IMMSMenuCommand_e.SiteSeasonAdjust, IMMSMenuCommand_e.Pump, IMMSMenuCommand_e.SiteOnOff, IMMSMenuCommand_e.SiteStopStations, IMMSMenuCommand_e.SiteSynchronize, IMMSMenuCommand_e.AddSite, IMMSMenuCommand_e.AddController, IMMSMenuCommand_e.DeleteSite, IMMSMenuCommand_e.Breikeeper, IMMSMenuCommand_e.Cancels
                             'we can't be too careful
                             MessageBox.Show(I18n.GetString("GUIS_USERDOE_1111"), I18n.GetString("GUIS_USERPER_1112"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Exit Sub
                         Case Else
                     End Select
                 Case IMMSCommandType_e.Controller
-                    Select Case mi.Text
-                        Case "Program", "Set Controller Date/Time", "Set Controller Season Adjust", "Set Controller Rain Off", "Set Controller On/Off", "Synchronize Controller", "Run Program", "Run Station", "Stop Stations", "Controller", "Stations", "Repair", "Reset Sensors", "Set Globals", "Comm Check", "Set Programmable Days Off (1-31)", "Cancel Programmable Days Off", "Report Current Flow", "Report Flow Detail Data", "Clear Display Messages", "Pause Irrigation", "Cancel Pause Irrigation", "Stop Irrigation"
+                    Select Case mi.Command.Command
+                        Case IMMSMenuCommand_e.Programming, IMMSMenuCommand_e.ControllerSetDateTime, IMMSMenuCommand_e.NOTMaster, IMMSMenuCommand_e.ControllerRainOff, IMMSMenuCommand_e.ControllerOnOff, IMMSMenuCommand_e.ControllerSynchronize, IMMSMenuCommand_e.ProgramRun, IMMSMenuCommand_e.StationRun, IMMSMenuCommand_e.Stop, IMMSMenuCommand_e.AddController, IMMSMenuCommand_e.CManage, IMMSMenuCommand_e.AddStation, IMMSMenuCommand_e.DeleteController, IMMSMenuCommand_e.CRepair, IMMSMenuCommand_e.ResetSensors, IMMSMenuCommand_e.CommCheck, IMMSMenuCommand_e.ProgramDayOff, IMMSMenuCommand_e.WeatherSenDayOff, IMMSMenuCommand_e.WeatherSenDayOn, IMMSMenuCommand_e.CurrentFLowDetailData, IMMSMenuCommand_e.FLowDetailData, IMMSMenuCommand_e.ClearMessages, IMMSMenuCommand_e.Pause, IMMSMenuCommand_e.CancelPause
                             'we can't be too careful
                             MessageBox.Show(I18n.GetString("GUIS_USERDOE_1111"), I18n.GetString("GUIS_USERPER_1112"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Exit Sub
