@@ -131,6 +131,36 @@ Public Class GuiTests
     End Sub
 
     <Fact>
+    Public Sub SmartMenuRefusesAReadOnlyUserTheCommandsThatChangeTheSystemWhateverTheirLabelsRead()
+        Dim sys As IMMSSystem = NewSystem()
+        Dim menu As New IMMSGUI.IMMSSmartMenu(SystemFonts.DefaultFont)
+        menu.CommanderNode = New CommanderTreenode(sys) With {.IMMSItem = sys}
+        Dim published As IMMSCommand = Nothing
+        AddHandler menu.PublishMenuCommand, Sub(c) published = c
+        Dim item = Function(cmd As IMMSMenuCommand_e) menu.Menu.MenuItems.OfType(Of ExtendedMenuItem)().Single(Function(m) m.Command IsNot Nothing AndAlso m.Command.Command = cmd)
+        ' answers the refusal
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
+                                   f.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        Try
+            ApplicationFeaturesManager.UserType = EnumUserType.ReadOnlyUser
+            t.Start()
+            item(IMMSMenuCommand_e.SystemSetDateTime).PerformClick()
+            item(IMMSMenuCommand_e.SystemSynchronize).PerformClick()
+            t.Stop()
+            Assert.Null(published)
+            item(IMMSMenuCommand_e.Overview).PerformClick()
+            Assert.Equal(IMMSMenuCommand_e.Overview, published.Command)
+        Finally
+            t.Stop()
+            ApplicationFeaturesManager.UserType = EnumUserType.eNormalUser
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BuilderAddsASiteAControllerAndItsStationsAsTheAddDialogAsks()
         Dim sys As IMMSSystem = NewSystem()
         App.Irrigation.SiteControllerBuilder.AddSite(sys, SiteType_e.ConventionalSite_e)
