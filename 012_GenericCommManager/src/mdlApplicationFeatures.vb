@@ -301,12 +301,12 @@ Public Module mdlApplicationFeatures
                 _accFlowDetailDays = value
             End Set
         End Property
-        Public Shared ReadOnly CONNSTRING_DEFAULT As String = "Data Source=(local)\IMMS;Initial Catalog=master;User Id=sa;Password=YOUR_SA_PASSWORD;"
+        Public Shared ReadOnly CONNSTRING_DEFAULT As String = "Data Source=(local)\IMMS;Initial Catalog=master;"
 
         ''' <summary>
-        ''' Keeps the server and catalog from connStr but always replaces the login, switches to SQL
-        ''' authentication and turns on MARS and async processing. If connStr fails to parse, the
-        ''' handler runs and the function returns Nothing.
+        ''' Keeps the server and catalog from connStr but always replaces the login with SALOGIN and
+        ''' SAPASS, switches to SQL authentication and turns on MARS and async processing. If connStr
+        ''' fails to parse, the handler runs and the function returns Nothing.
         ''' </summary>
         Public Shared Function ConvertConnString(ByVal connStr As String) As String
             Try
@@ -316,8 +316,8 @@ Public Module mdlApplicationFeatures
 
                 builder.IntegratedSecurity = False
                 builder.MultipleActiveResultSets = True
-                builder.UserID = "sa"
-                builder.Password = "YOUR_SA_PASSWORD"
+                builder.UserID = SALOGIN
+                builder.Password = SAPASS
                 builder.AsynchronousProcessing = True
                 Return builder.ConnectionString
 
@@ -337,8 +337,8 @@ Public Module mdlApplicationFeatures
                 builder.IntegratedSecurity = False
                 builder.MultipleActiveResultSets = True
                 builder.Pooling = True
-                builder.UserID = "sa"
-                builder.Password = "YOUR_SA_PASSWORD"
+                builder.UserID = SALOGIN
+                builder.Password = SAPASS
                 builder.AsynchronousProcessing = True
                 Return builder.ConnectionString
             Catch ex As Exception
@@ -361,8 +361,8 @@ Public Module mdlApplicationFeatures
                 builder.AsynchronousProcessing = True
 
                 If Not blnSSPI Then
-                    builder.UserID = "sa"
-                    builder.Password = "YOUR_SA_PASSWORD"
+                    builder.UserID = SALOGIN
+                    builder.Password = SAPASS
                 End If
                 Return builder
             Catch ex As Exception
