@@ -100,7 +100,7 @@ Public Module Singleton
                         _ex.HandleException(ex, True)
                     End Try
                     Try
-                        Select Case 0
+                        Select Case Me.ActiveLanguage
                             Case translationLanguage.spanish
                                 ti.spanish = CType(dr("StringValue"), String)
                             Case translationLanguage.french
