@@ -1215,9 +1215,9 @@ Public Class frmComHistory
 #Region " DateTimePicker1 "
 
     ''' <summary>
-    ''' Only a change of day counts; a time-of-day change in the picker is ignored. Setting
-    ''' _currentDate before SelectDay means a PostActiveDay for this same day finds no change
-    ''' and starts no second load.
+    ''' Only a change of day counts; a time-of-day change in the picker is ignored. _currentDate
+    ''' is left to the month view's PostActiveDay, which SelectDay raises for the new day, so that
+    ''' handler finds the change and loads the day.
     ''' </summary>
     Private Sub DateTimePicker1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged
 
@@ -1226,13 +1226,11 @@ Public Class frmComHistory
             If DateTimePicker1.Value.Date <> Me._currentDate.Date Then
 
 
-                _currentDate = DateTimePicker1.Value.Date
-
-                Dim lastDayOfPrevMonth As Date = _currentDate
-                ' Scrolls to the day seven days before the chosen one; for example, the 10th
-                ' scrolls to the 3rd.
-                Me.CtlCommReportMonthView1.ScrollDayIntoView(lastDayOfPrevMonth.AddDays(-7))
-                Me.CtlCommReportMonthView1.SelectDay(Me._currentDate, False)
+                Dim lastDayOfPrevMonth As Date = DateTimePicker1.Value.Date
+                ' Scrolls to the day seven days before the chosen one, without making it the
+                ' active day; for example, the 10th scrolls to the 3rd.
+                Me.CtlCommReportMonthView1.UltraMonthViewSingle1.ScrollDayIntoView(lastDayOfPrevMonth.AddDays(-7), False)
+                Me.CtlCommReportMonthView1.SelectDay(DateTimePicker1.Value.Date, False)
 
 
             End If
@@ -1586,7 +1584,7 @@ Public Class frmComHistory
 
             If dtVal <> _currentDate Then
                 Me._currentDate = dtVal
-                DateTimePicker1.Text = CStr(dtVal.Date)
+                DateTimePicker1.Value = dtVal.Date
                 Me._loadWorker.RunWorkerAsync()
 
             End If
