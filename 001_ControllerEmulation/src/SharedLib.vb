@@ -559,6 +559,8 @@ Public Module SharedLib
         ' type, so its field and property arrays line up with this object's; pairing them through
         ' iIdx depends on that.
         oNewContainerObject = Activator.CreateInstance(Me.GetType)
+        ' The points sit in the inner list, which neither loop below reaches.
+        CType(oNewContainerObject, ACCFlowDataPoints).AddRange(Me.InnerList)
 
         Dim oCurFldInfo As FieldInfo
         Dim iIdx As Integer = 0
