@@ -112,6 +112,42 @@ Public Class GenericCommManagerTests
     End Sub
 
     <Fact>
+    Public Sub TranslatedTextFromTheDatabaseIsShownInTheActiveLanguage()
+        Dim hash = Singleton.SharedStringHash.Instance
+        Dim dt As New DataTable
+        dt.Columns.Add("ResourceName") : dt.Columns.Add("ResourceID", GetType(Integer))
+        dt.Columns.Add("OriginalString") : dt.Columns.Add("StringValue")
+        dt.Rows.Add("TEST_TRANSLATED_3", 3, "Day", "Día")
+        Dim oldLang = hash.ActiveLanguage
+        Try
+            hash.ActiveLanguage = ITranslation.translationLanguage.spanish
+            hash.PopulateStringHash(dt)
+            IO.File.Delete(IO.Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location) & "\Languages.bin")
+            Assert.Equal("Día", hash.GetValueFromHash("TEST_TRANSLATED_3"))
+        Finally
+            hash.ActiveLanguage = oldLang
+        End Try
+        Assert.Equal("Day", hash.GetValueFromHash("TEST_TRANSLATED_3"))
+    End Sub
+
+    <Fact>
+    Public Sub PickingADayInTheCommHistoryPickerLoadsThatDay()
+        Using f As New frmComHistory
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim worker = CType(GetType(frmComHistory).GetProperty("_loadWorker", flags).GetValue(f), ComponentModel.BackgroundWorker)
+            Dim picker = CType(GetType(frmComHistory).GetProperty("DateTimePicker1", flags).GetValue(f), DateTimePicker)
+            picker.Value = Today.AddDays(-3)
+            Assert.True(worker.IsBusy)
+            Assert.Equal(Today.AddDays(-3), CDate(GetType(frmComHistory).GetField("_currentDate", flags).GetValue(f)))
+            Assert.Equal(Today.AddDays(-3), picker.Value.Date)
+            Dim until As Date = Now.AddSeconds(20)
+            While worker.IsBusy AndAlso Now < until
+                Application.DoEvents()
+            End While
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CommFailureNamesItsCommandInTheListAndInThePrintedReport()
         ' A failure posted with no message of its own names the command it was part of.
         Dim root As New CommAction With {.Action = CommActionType_e.ControllerRetrieveAll}
@@ -148,6 +184,20 @@ Public Class GenericCommManagerTests
         Assert.Equal("IMSData", b.InitialCatalog)
         Assert.True(b.MultipleActiveResultSets)
         Assert.False(b.IntegratedSecurity)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionStringsTakeTheLoginFromItsSettingAndSSPIOnesCarryNone()
+        Assert.Equal("sa", New SqlConnectionStringBuilder(ApplicationFeaturesManager.GetConnString("127.0.0.1,14330", "IMSData")).UserID)
+        Dim oldPass As String = ApplicationFeaturesManager.SAPASS
+        Try
+            ApplicationFeaturesManager.SAPASS = "Other1"
+            Assert.Equal("Other1", New SqlConnectionStringBuilder(ApplicationFeaturesManager.GetConnString("127.0.0.1,14330", "IMSData")).Password)
+            Assert.Equal("Other1", New SqlConnectionStringBuilder(ApplicationFeaturesManager.ConvertConnString("Data Source=127.0.0.1,14330;Integrated Security=SSPI")).Password)
+        Finally
+            ApplicationFeaturesManager.SAPASS = oldPass
+        End Try
+        Assert.Equal("", ApplicationFeaturesManager.GetSQLConnStringBuilder("127.0.0.1,14330", "IMSData", True).Password)
     End Sub
 
 End Class
