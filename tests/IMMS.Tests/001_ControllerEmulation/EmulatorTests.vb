@@ -122,4 +122,16 @@ Public Class EmulatorTests
         Assert.Equal(15 * 0.25, bar.Height, 2)       ' a quarter of the 15 px row
         Assert.Equal(15 + 15 * 0.35, bar.Y, 2)       ' about mid-height in program 2's row
     End Sub
+
+    <Fact>
+    Public Sub FlowPointsCloneHoldsTheReadingsOfItsDay()
+        Dim pts As New SharedLib.ACCFlowDataPoints With {.RetrievalDate = Day, .ID = 7}
+        pts.Add(New SharedLib.FlowPoint With {.MinuteVal = 0, .Flow = 5})
+        pts.Add(New SharedLib.FlowPoint With {.MinuteVal = 1, .Flow = 6.5F})
+        Dim copy = CType(pts.Clone(), SharedLib.ACCFlowDataPoints)
+        Assert.Equal(Day, copy.RetrievalDate)
+        Assert.Equal(2, copy.Count)
+        Assert.Equal(6.5F, copy(1).Flow)
+        Assert.Equal(1, copy(1).MinuteVal)
+    End Sub
 End Class
