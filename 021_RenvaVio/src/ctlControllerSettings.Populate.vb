@@ -628,30 +628,30 @@ Partial Public Class ctlControllerSettings
                 Dim dblRain As Double = ControllerBase.InchesToMillimeters(_controller.Rainthreshold)
                 If dblRain > Convert.ToDouble(udMaxRainMetric.Maximum) Then
                     dblRain = Convert.ToDouble(udMaxRainMetric.Maximum)
-                    _controller.Rainthreshold = dblRain
+                    _controller.Rainthreshold = ControllerBase.MillimetersToInches(dblRain)
                 ElseIf dblRain < Convert.ToDouble(udMaxRainMetric.Minimum) Then
                     dblRain = Convert.ToDouble(udMaxRainMetric.Minimum)
-                    _controller.Rainthreshold = dblRain
+                    _controller.Rainthreshold = ControllerBase.MillimetersToInches(dblRain)
                 End If
                 udMaxRainMetric.Value = CDec(dblRain)
 
                 Dim dblWind As Double = ControllerBase.MphToKph(_controller.Windthreshold)
                 If dblWind > Convert.ToDouble(udMaxWindMetric.Maximum) Then
                     dblWind = Convert.ToDouble(udMaxWindMetric.Maximum)
-                    _controller.Windthreshold = dblWind
+                    _controller.Windthreshold = ControllerBase.KphToMph(dblWind)
                 ElseIf dblWind < Convert.ToDouble(udMaxWindMetric.Minimum) Then
                     dblWind = Convert.ToDouble(udMaxWindMetric.Minimum)
-                    _controller.Windthreshold = dblWind
+                    _controller.Windthreshold = ControllerBase.KphToMph(dblWind)
                 End If
                 udMaxWindMetric.Value = CDec(dblWind)
 
                 Dim dblTemp As Double = ControllerBase.FahrenheitToCelsium(_controller.Tempthreshold)
                 If dblTemp > Convert.ToDouble(udMaxTempMetric.Maximum) Then
                     dblTemp = Convert.ToDouble(udMaxTempMetric.Maximum)
-                    _controller.Tempthreshold = dblTemp
+                    _controller.Tempthreshold = ControllerBase.CelsiumToFahrenheit(dblTemp)
                 ElseIf dblTemp < Convert.ToDouble(udMaxTempMetric.Minimum) Then
                     dblTemp = Convert.ToDouble(udMaxTempMetric.Minimum)
-                    _controller.Tempthreshold = dblTemp
+                    _controller.Tempthreshold = ControllerBase.CelsiumToFahrenheit(dblTemp)
                 End If
                 udMaxTempMetric.Value = CDec(dblTemp)
 
