@@ -145,11 +145,13 @@ Partial Public Class ctlControllerSettings
                 Next
             Next
 
-            ' Sensor locations return to Default on every toggle, whether the box was checked or
-            ' unchecked.
-            For Each Sensor As SensorACC In DirectCast(_controller, ACCController).Sensors
-                Sensor.SensorLocation = SensorLocationType.Controller
-            Next
+            ' An ACC controller's sensor locations return to Default on every toggle, whether the
+            ' box was checked or unchecked.
+            If TypeOf _controller Is ACCController Then
+                For Each Sensor As SensorACC In DirectCast(_controller, ACCController).Sensors
+                    Sensor.SensorLocation = SensorLocationType.Controller
+                Next
+            End If
             PopulateACCETSensor()
             _controller.CallForRefreshGUI()
         Catch ex As Exception
