@@ -145,8 +145,10 @@ Partial Public Class ctlETSettings
                 _cycleSoakEditor.Visible = False
 
                 ' The lists are filled only after the editors are hidden and added to the grid, so
-                ' the selections set there apply to the hosted controls.
-                FillDropDownLists() 'SWMD-1651
+                ' the selections set there apply to the hosted controls. They are filled on the
+                ' first Populate for a controller only: a later one runs while a choice is committed
+                ' and must leave that choice in its list.
+                If Not _populatedBefore Then FillDropDownLists() 'SWMD-1651
 
                 ' DropDownList stops free text, so each combo value is always one of the listed
                 ' strings.
