@@ -231,6 +231,85 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub ControllerSettingsOnAMetricSiteKeepsThresholdsRaisedToTheBoxesLeastInImperialUnits()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Liters, 1)
+        sys.ComMGR = New GenericCommManager.CommunicationManager(Nothing, New IMMSACCComm.ACCComManager, Nothing)
+        ' a new controller: no rain, wind or temperature threshold, each below its metric box's least
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        Using host As New Form, screen As New RenvaVio.ctlControllerSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            ' 0.25 mm, 1.609 km/h and -3.9 °C, kept in inches, mph and °F
+            Assert.Equal(ControllerBase.MillimetersToInches(0.25), ctlr.Rainthreshold, 6)
+            Assert.Equal(ControllerBase.KphToMph(1.609), ctlr.Windthreshold, 6)
+            Assert.Equal(25.0, ctlr.Tempthreshold, 3)
+            ' shown again, the rain box still shows 0.25 mm
+            screen.Populate()
+            Assert.Equal(0.25D, Find(Of NumericUpDown)(screen, "udMaxRainMetric").Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ControllerSettingsETSensorTickedOnAConventionalControllerMakesItASourceAndRefreshes()
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Gallons, .SystemName = "Sys", .SystemSites = New Sites}
+        Dim site As New SiteConventional With {.System = sys, .SiteControllers = New Controllers, .SiteName = "South"}
+        sys.SystemSites.Add(site)
+        Dim ctlr As New BController(ControllerType_e.ICC) With {.Site = site, .StationList = New Stations, .ProgramsList = New Programs, _
+            .ControllerID = 1, .ControllerName = "C1"}
+        ctlr.CreateEmptySensors()
+        site.SiteControllers.Add(ctlr)
+        Dim refreshed As Integer
+        AddHandler ctlr.RefreshGui, Sub() refreshed += 1
+        Using host As New Form, screen As New RenvaVio.ctlControllerSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            Find(Of CheckBox)(screen, "chkETInstalled").Checked = True
+            Assert.Same(ctlr, ctlr.ETSource)
+            ' the source list is filled again, with this controller, and the screens are refreshed
+            Assert.Equal(2, Find(Of ComboBox)(screen, "cboETSource").Items.Count)
+            Assert.Equal(1, refreshed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ETSettingsSoilAndCycleSoakModePickedInACellAreTheOnesKept()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
+        sys.PlantsObj = New Plants
+        sys.PlantsObj.Add(plant)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, _
+            .PctETAdjustment = 100, .Soil = ETCalc.ETCalc.eSoilType.SOIL_LOAM, .CycleSoadMode = SharedLib.CycleSoakMode.Manual}
+        ctlr.StationList.Add(sta)
+        Dim names As New ETEnumStringConversion
+        Dim commit As Reflection.MethodInfo = GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Using host As New Form With {.Width = 1200}, screen As New RenvaVio.ctlETSettings With {.Dock = DockStyle.Fill}
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = screen.grdETSettings
+            ' the grid's editor lists, found by what they list
+            Dim lists As ComboBox() = grid.Controls.OfType(Of ComboBox).ToArray()
+            Dim soil As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetSoilTypeString(ETCalc.ETCalc.eSoilType.SOIL_CLAY)))
+            Dim mode As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto)))
+            ' the soil cell double-clicked, Clay picked; then Auto picked as the cycle/soak mode
+            grid.ActiveCell = grid.Rows(0).Cells("Soil")
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
+            soil.SelectedItem = names.GetSoilTypeString(ETCalc.ETCalc.eSoilType.SOIL_CLAY)
+            commit.Invoke(soil, {EventArgs.Empty})
+            Assert.Equal(ETCalc.ETCalc.eSoilType.SOIL_CLAY, sta.Soil)
+            mode.SelectedItem = names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto)
+            commit.Invoke(mode, {EventArgs.Empty})
+            Assert.Equal(SharedLib.CycleSoakMode.Auto, sta.CycleSoadMode)
+            Assert.Equal(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto), mode.SelectedItem)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OverviewReportListsNonWaterWindowsOnlyWhenTheirFilterIsOn()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
