@@ -273,8 +273,7 @@ Partial Public Class ACCComManager
                     m_HasNoErrors = False
                   Else
                     ' Retrieve the mode alarms and logs
-                    m_HasNoErrors = ReadModeAlarmsViaSerialOrTCP(mctrl, currModeAlarmsLogs, cStationsActivatedLogs, cStationEventLogs, cSystemEventLogs, False, False, Nothing, False)
-                    If m_HasNoErrors Then
+                    If ReadModeAlarmsViaSerialOrTCP(mctrl, currModeAlarmsLogs, cStationsActivatedLogs, cStationEventLogs, cSystemEventLogs, False, False, Nothing, False) Then
                       retrievedModeAlarms = New ACCModeAlarms
                       retrievedModeAlarms = ConvertModeAlarms(currModeAlarmsLogs)
                       retrievedModeAlarms.Controller = mctrl
