@@ -284,7 +284,7 @@ Partial Public Class ACCComManager
 
                 '   Retrieve information regardless of
                 '   retrieval status of all other controllers
-                Result = PerformModeAlarmCom(cont, CType(Nothing, FlowTotalsParameters))
+                Result = PerformModeAlarmCom(cont, CType(Nothing, FlowTotalsParameters)) AndAlso Result
 
                 If Result Then
                     Return CommActionResult_e.OK
