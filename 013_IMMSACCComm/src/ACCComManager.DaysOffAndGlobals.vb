@@ -479,7 +479,6 @@ Partial Public Class ACCComManager
                                         ' download here counts as failure.
                                         If ReadModeAlarmsViaSerialOrTCP(uAccDev, tModeAlarms, tControllerAlarms, tStationAlarms, tEvents, False, False, Nothing, False) = True Then
                                             UpdateLastCommTimeDB(uAccDev, True)
-                                            bAllOK = True
                                         Else
                                             bAllOK = False
                                         End If
