@@ -516,10 +516,10 @@ Partial Public Class ACCComManager
                 ' shifts into the removed slot.
                 For i As Integer = acc_objRet.RAW_FCPPrograms.Count - 1 To 0 Step -1
                     Dim templist As AccServerCore.AccCoreFramework.structFCPProgram = acc_objRet.RAW_FCPPrograms(i)
-                    ' Stored entries are matched on ProgramIndex - 1, while the request below
-                    ' carries ProgramIndex itself. Keep both sides consistent when changing
+                    ' Stored entries carry the ProgramIndex the request below sends, as
+                    ' GetFCPProgram gives it back. Keep both sides consistent when changing
                     ' either.
-                    If templist.ProgramNo = acc_prog.ProgramIndex - 1 Then
+                    If templist.ProgramNo = acc_prog.ProgramIndex Then
                         acc_objRet.RAW_FCPPrograms.Remove(templist)
                     End If
                 Next
