@@ -80,6 +80,66 @@ Public Class ACCComManagerBranchTests
         Assert.Contains(CByte(command), sent)
     End Sub
 
+    ''' <summary>
+    ''' Puts a controller with no address (0) ahead of controller 1 on its site: it fails, controller 1 does not.
+    ''' </summary>
+    Private Shared Function UnaddressedFirst(ByVal c As ACCController) As ACCController
+        c.Site.SiteControllers.Insert(0, New ACCController With {.Site = c.Site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .CommEnabled = True,
+            .StationList = New Stations, .ProgramsList = New Programs})
+        Return c
+    End Function
+
+    ''' <summary>
+    ''' Jobs with a step that fails before a later one succeeds, and the command the later step sends: the
+    ''' alarm sync and the site's on (globals) where the first controller has no address; the controller's
+    ''' new clock, whose name read and write fail before the flow read.
+    ''' </summary>
+    Public Shared Function FailedSteps() As IEnumerable(Of Object())
+        Return New List(Of Object()) From {
+            New Object() {CommActionType_e.AlarmSyncCheck, Nothing, New Func(Of ACCController, Object)(Function(c) UnaddressedFirst(c).Site.System), &H72},
+            New Object() {CommActionType_e.SiteOnOff, New OnOffCommandData(False, 0), New Func(Of ACCController, Object)(Function(c) UnaddressedFirst(c).Site), &H72},
+            New Object() {CommActionType_e.GetNewClock, Nothing, OnController, &H72}}
+    End Function
+
+    <Theory>
+    <MemberData(NameOf(FailedSteps))>
+    Public Sub JobFailsWhenAnEarlierStepFailedThoughALaterOneSucceeds(ByVal action As CommActionType_e, ByVal data As Object, ByVal pick As Func(Of ACCController, Object), ByVal command As Integer)
+        Dim result As CommActionResult_e
+        Dim sent As Byte() = Send(action, data, pick, result)
+        Assert.Contains(CByte(command), sent)
+        Assert.Equal(CommActionResult_e.Failed, result)
+    End Sub
+
+    ''' <summary>
+    ''' Program A's fixed cycle read twice where an earlier retrieval left B's: the retrieved copy keeps one
+    ''' entry of each.
+    ''' </summary>
+    <Fact>
+    Public Sub FixedCycleProgramReadAgainReplacesOnlyItsOwnEntry()
+        Using standIn As New AccControllerStandIn()
+            Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+            Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
+                .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = standIn.Port}
+            sys.SystemSites.Add(site)
+            Dim ctlr As New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
+                .ProgramsList = New Programs}
+            site.SiteControllers.Add(ctlr)
+            ctlr.CreateEmptyPrograms(sys)
+            ctlr.RetrievedController = New ACCControllerRetrieved With {.ProgramsList = ctlr.ProgramsList}
+            ctlr.RetrievedController.RAW_FCPPrograms.Add(New AccServerCore.AccCoreFramework.structFCPProgram(0) With {.ProgramNo = 2})
+            Dim mgr As New ACCComManager()
+            Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
+            mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.RetrieveWholeSite, .DevRef = site, .PortSettings = IMMSTools.GetACCSitePortSettings(ctlr)}
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Assert.True(CBool(GetType(ACCComManager).GetMethod("_connect", flags).Invoke(mgr, New Object() {mgr.ActiveCommand.PortSettings, False})))
+            For Each p As Integer In {0, 0}
+                Assert.True(CBool(GetType(ACCComManager).GetMethod("SetupACCProgramFixedCycle", flags).Invoke(mgr, New Object() {ctlr, ctlr.ProgramsList(p)})))
+            Next
+            mgr.Disconnect(mgr.ActiveCommand.PortSettings)
+            Assert.Equal(New Short() {2, 1}, ctlr.RetrievedController.RAW_FCPPrograms.Select(Function(f) f.ProgramNo).ToArray())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FlowTotalsAreReadForTheListedControllers()
         Dim result As CommActionResult_e
