@@ -336,6 +336,10 @@ Partial Public Class ctlETSettings
 
                 ' _stationCount is the station count, the offset at which SSG indices begin.
                 _stationCount = _controller.StationList.Count
+                mNumStations = _stationCount
+                _devicelistRowOffset = _stationCount
+                _numStations = _stationCount
+                _stationRowCount = _stationCount
 
                 ' When StationDevices outnumbers StationList (virtual mode), indices past the last
                 ' station map to SSGList(ind - _stationCount). Example: 10 stations and 14 devices gives ind
