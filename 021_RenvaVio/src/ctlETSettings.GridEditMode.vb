@@ -54,6 +54,8 @@ Partial Public Class ctlETSettings
             oCellInfo = grdETSettings.ActiveCell.GetUIElement
             sColumnKey = grdETSettings.ActiveCell.Column.Key
             mActiveCellRow = grdETSettings.ActiveCell.Row.Index
+            _editRowIndex = mActiveCellRow
+            mSelectedCellRow = mActiveCellRow
 
             ' DeficitPercentage is never edited here, unlike Deficit, which has its own editor.
             If sColumnKey = "DeficitPercentage" Then
