@@ -44,6 +44,7 @@ Partial Public Class ctlETSettings
     Private Sub grdETSettings_DoubleClick(ByVal d As Object, ByVal e As System.EventArgs) Handles grdETSettings.DoubleClick
         Try
             _editMouseButton = MouseButtons.Left
+            mMouseButton = _editMouseButton
             'Catch cases of invalid selection
             If _controller Is Nothing Then Return
             ' Edit mode is entered only when exactly one cell is selected, which avoids guessing
