@@ -89,6 +89,8 @@ Partial Public Class ctlETSettings
                             ' This is recorded only for right clicks, so it keeps the last right
                             ' click, not the last click.
                             _lastMouseButton = e.Button
+                            _editMouseButton = e.Button
+                            mMouseButton = e.Button
                             Dim iLastSelected As Integer = grdETSettings.Selected.Cells.Count - 1
                             ' The last selected cell becomes active so the editor is placed over
                             ' it and seeded from its value.
