@@ -310,6 +310,52 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub ETSettingsPickInTheCellOfALaterStationChangesThatStation()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
+        sys.PlantsObj = New Plants
+        sys.PlantsObj.Add(plant)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        For i As Integer = 1 To 2
+            ctlr.StationList.Add(New Station With {.Controller = ctlr, .LocalID = i, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, _
+                .PctETAdjustment = 100, .Maturity = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT, .SprinklerType = ETCalc.ETCalc.eSprinklerType.ROTOR, _
+                .CycleSoadMode = SharedLib.CycleSoakMode.Manual})
+        Next
+        Dim first As Station = ctlr.StationList(0), second As Station = ctlr.StationList(1)
+        Dim names As New ETEnumStringConversion
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim commit As Reflection.MethodInfo = GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", flags)
+        Using host As New Form With {.Width = 1200}, screen As New RenvaVio.ctlETSettings With {.Dock = DockStyle.Fill}
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = screen.grdETSettings
+            Dim lists As ComboBox() = grid.Controls.OfType(Of ComboBox).ToArray()
+            Dim sprinkler As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetSprinklerString(ETCalc.ETCalc.eSprinklerType.DRIP)))
+            Dim maturity As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetMaturiyTypeString(ETCalc.ETCalc.eMaturity.NEW_PLANT)))
+            Dim mode As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto)))
+            ' a cell double-clicked (left) or right-clicked, and a value picked in its list
+            Dim pickIn = Sub(row As Integer, key As String, list As ComboBox, item As String, button As MouseButtons)
+                             grid.ActiveCell = grid.Rows(row).Cells(key)
+                             If button = MouseButtons.Left Then
+                                 GetType(Control).GetMethod("OnDoubleClick", flags).Invoke(grid, {EventArgs.Empty})
+                             Else
+                                 GetType(Control).GetMethod("OnMouseUp", flags).Invoke(grid, {New MouseEventArgs(button, 1, 0, 0, 0)})
+                             End If
+                             list.SelectedItem = item
+                             commit.Invoke(list, {EventArgs.Empty})
+                         End Sub
+            pickIn(1, "SprinklerType", sprinkler, names.GetSprinklerString(ETCalc.ETCalc.eSprinklerType.DRIP), MouseButtons.Left)
+            Assert.Equal({ETCalc.ETCalc.eSprinklerType.ROTOR, ETCalc.ETCalc.eSprinklerType.DRIP}, {first.SprinklerType, second.SprinklerType})
+            pickIn(1, "CycleSoakMode", mode, names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto), MouseButtons.Left)
+            Assert.Equal({SharedLib.CycleSoakMode.Manual, SharedLib.CycleSoakMode.Auto}, {first.CycleSoadMode, second.CycleSoadMode})
+            pickIn(0, "Maturity", maturity, names.GetMaturiyTypeString(ETCalc.ETCalc.eMaturity.NEW_PLANT), MouseButtons.Right)
+            Assert.Equal({ETCalc.ETCalc.eMaturity.NEW_PLANT, ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT}, {first.Maturity, second.Maturity})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OverviewReportListsNonWaterWindowsOnlyWhenTheirFilterIsOn()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
