@@ -826,7 +826,7 @@ Public Class ctlControllerGlobals
 
     Private Sub btnGetStatus_Click(ByVal a As Object, ByVal b As EventArgs) Handles btnGetStatus.Click
         Try
-            ResetSyncFlags()
+            GetControllerStatus()
         Catch ex As Exception
             eh.HandleException(ex, True)
         End Try
