@@ -82,11 +82,10 @@ Class ListViewItemComparer
 			' ranks equal.
 			If _SortOrder = System.Windows.Forms.SortOrder.Ascending Then
 				If ObjectIsDate Then
-					' In date mode a first value that is not a date returns 0. The string
-					' comparison is used only when the first value is a date and the second is
-					' not.
+					' In date mode two dates compare as dates. When either value is not a date
+					' the two compare as strings, whichever of them comes first.
 					If Not IsDate(sTemp1) Then
-						Exit Function
+						Return String.Compare(sTemp1, sTemp2)
 					End If
 
 					Dim dtimeValue1 As Date = CDate(sTemp1)
@@ -105,7 +104,7 @@ Class ListViewItemComparer
 			ElseIf _SortOrder = System.Windows.Forms.SortOrder.Descending Then
 				If ObjectIsDate Then
 					If Not IsDate(sTemp1) Then
-						Exit Function
+						Return String.Compare(sTemp2, sTemp1)
 					End If
 					Dim dtimeValue1 As Date = CDate(sTemp1)
 					If IsDate(sTemp2) Then
