@@ -177,9 +177,9 @@ Public Class ctlBasicHMS
                     sTime(1) = 0
                 End If
 
-                ' Non-ACC types read h:mm, so "1:30" gives 5400. Parts past the second are
-                ' ignored.
-                If mControllerType <> IMSCore.IMMSEnums.ControllerType_e.ACC Then
+                ' Types other than ACC and ACCDecoder read h:mm, so "1:30" gives 5400. Parts
+                ' past the second are ignored.
+                If mControllerType <> IMSCore.IMMSEnums.ControllerType_e.ACC AndAlso mControllerType <> IMSCore.IMMSEnums.ControllerType_e.ACCDecoder Then
                     If sTime(0).Length > 0 Then
                         ' hh:mm
                         If (Val(Trim(sTime(0))) * 3600) + (Val(Trim(sTime(1))) * 60) > Int32.MaxValue Then
