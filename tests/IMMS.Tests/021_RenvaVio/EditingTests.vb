@@ -59,6 +59,29 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub DecoderTimeBoxReadsTheTextInTheFormItShows()
+        Dim site As New SiteACC With {.System = New IMMSSystem With {.SystemSites = New Sites}, .SiteControllers = New Controllers}
+        Dim decoder As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACCDecoder, .StationList = New Stations, .ProgramsList = New Programs}
+        Using box As New RenvaVio.ctlBasicHMS
+            box.Controller = decoder
+            Dim enter As Reflection.MethodInfo = box.GetType().GetMethod("txtTime_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            ' a run time typed as h:mm:ss, then Enter
+            box.Time = TimeSpan.FromMinutes(1)
+            Assert.Equal("0:01:00", box.Text)
+            box.Text = "0:01:30"
+            enter.Invoke(box, New Object() {box, New KeyEventArgs(Keys.Enter)})
+            Assert.Equal(90.0, box.Time.TotalSeconds)
+            Assert.Equal("0:01:30", box.Text)
+            ' an alarm delay typed as mm:ss
+            box.AlarmDelay = True
+            box.Text = "01:30"
+            enter.Invoke(box, New Object() {box, New KeyEventArgs(Keys.Enter)})
+            Assert.Equal(90.0, box.Time.TotalSeconds)
+            Assert.Equal("01:30", box.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HeaderMovedFromAnACCToAnICCKeepsTheICCsSeasonAdjust()
         Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
         Dim acc As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations, .ProgramsList = New Programs}

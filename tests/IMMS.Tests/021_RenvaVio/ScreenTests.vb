@@ -61,6 +61,23 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub GetStatusOfAControllerAsksItsStatus()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        sys.ComMGR = New GenericCommManager.CommunicationManager(Nothing, New IMMSACCComm.ACCComManager, Nothing)
+        ' A manager that is busy takes the command as its active one and starts no worker.
+        sys.ComMGR.IsCommunicating = True
+        Using f As New Form, globals As New RenvaVio.ctlControllerGlobals
+            f.Controls.Add(globals)
+            f.Show()
+            globals.Controller = ctlr
+            Find(Of Button)(globals, "btnGetStatus").PerformClick()
+        End Using
+        Assert.Equal(GenericCommManager.mdlDeclarations.CommActionType_e.ControllerGetAlarmsAndStatus, sys.ComMGR.ActiveCommand.Action)
+        Assert.Same(ctlr, sys.ComMGR.ActiveCommand.DevRef)
+    End Sub
+
+    <Fact>
     Public Sub FlowSummaryTotalsAreTheMarkedControllersInTheSystemUnit()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Liters, 2)
         Dim c1 As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
@@ -386,6 +403,18 @@ Public Class ScreenTests
             overview.DisplayReport()
             Assert.Equal(0, report.Items.Count)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListSortedOnADateColumnRanksABlankCellTheSameWayRoundEitherWay()
+        Dim sorter As IComparer = CType(Activator.CreateInstance(GetType(RenvaVio.ctlOverviewCalendar).Assembly.GetType("RenvaVio.ListViewItemComparer")), IComparer)
+        CallByName(sorter, "ObjectIsDate", CallType.Let, True)
+        Dim blank As New ListViewItem(""), dated As New ListViewItem("2024-01-05")
+        For Each order As SortOrder In New SortOrder() {SortOrder.Ascending, SortOrder.Descending}
+            CallByName(sorter, "SortOrder", CallType.Let, order)
+            Assert.NotEqual(0, sorter.Compare(blank, dated))
+            Assert.Equal(-Math.Sign(sorter.Compare(dated, blank)), Math.Sign(sorter.Compare(blank, dated)))
+        Next
     End Sub
 
     <Fact>
