@@ -292,42 +292,7 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub ETSettingsSoilAndCycleSoakModePickedInACellAreTheOnesKept()
-        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
-        sys.PlantsObj = New Plants
-        sys.PlantsObj.Add(plant)
-        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
-        Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, _
-            .PctETAdjustment = 100, .Soil = ETCalc.ETCalc.eSoilType.SOIL_LOAM, .CycleSoadMode = SharedLib.CycleSoakMode.Manual}
-        ctlr.StationList.Add(sta)
-        Dim names As New ETEnumStringConversion
-        Dim commit As Reflection.MethodInfo = GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Using host As New Form With {.Width = 1200}, screen As New RenvaVio.ctlETSettings With {.Dock = DockStyle.Fill}
-            host.Controls.Add(screen)
-            host.Show()
-            screen.Controller = ctlr
-            screen.Populate()
-            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = screen.grdETSettings
-            ' the grid's editor lists, found by what they list
-            Dim lists As ComboBox() = grid.Controls.OfType(Of ComboBox).ToArray()
-            Dim soil As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetSoilTypeString(ETCalc.ETCalc.eSoilType.SOIL_CLAY)))
-            Dim mode As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto)))
-            ' the soil cell double-clicked, Clay picked; then Auto picked as the cycle/soak mode
-            grid.ActiveCell = grid.Rows(0).Cells("Soil")
-            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
-            soil.SelectedItem = names.GetSoilTypeString(ETCalc.ETCalc.eSoilType.SOIL_CLAY)
-            commit.Invoke(soil, {EventArgs.Empty})
-            Assert.Equal(ETCalc.ETCalc.eSoilType.SOIL_CLAY, sta.Soil)
-            mode.SelectedItem = names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto)
-            commit.Invoke(mode, {EventArgs.Empty})
-            Assert.Equal(SharedLib.CycleSoakMode.Auto, sta.CycleSoadMode)
-            Assert.Equal(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto), mode.SelectedItem)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ETSettingsPickInTheCellOfALaterStationChangesThatStation()
+    Public Sub ETSettingsPickInACellChangesThatCellsStationAndStaysPicked()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
         sys.PlantsObj = New Plants
@@ -336,7 +301,7 @@ Public Class ScreenTests
         For i As Integer = 1 To 2
             ctlr.StationList.Add(New Station With {.Controller = ctlr, .LocalID = i, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, _
                 .PctETAdjustment = 100, .Maturity = ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT, .SprinklerType = ETCalc.ETCalc.eSprinklerType.ROTOR, _
-                .CycleSoadMode = SharedLib.CycleSoakMode.Manual})
+                .Soil = ETCalc.ETCalc.eSoilType.SOIL_LOAM, .CycleSoadMode = SharedLib.CycleSoakMode.Manual})
         Next
         Dim first As Station = ctlr.StationList(0), second As Station = ctlr.StationList(1)
         Dim names As New ETEnumStringConversion
@@ -349,6 +314,7 @@ Public Class ScreenTests
             screen.Populate()
             Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = screen.grdETSettings
             Dim lists As ComboBox() = grid.Controls.OfType(Of ComboBox).ToArray()
+            Dim soil As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetSoilTypeString(ETCalc.ETCalc.eSoilType.SOIL_CLAY)))
             Dim sprinkler As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetSprinklerString(ETCalc.ETCalc.eSprinklerType.DRIP)))
             Dim maturity As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetMaturiyTypeString(ETCalc.ETCalc.eMaturity.NEW_PLANT)))
             Dim mode As ComboBox = lists.Single(Function(c) c.Items.Contains(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto)))
@@ -363,10 +329,13 @@ Public Class ScreenTests
                              list.SelectedItem = item
                              commit.Invoke(list, {EventArgs.Empty})
                          End Sub
+            pickIn(1, "Soil", soil, names.GetSoilTypeString(ETCalc.ETCalc.eSoilType.SOIL_CLAY), MouseButtons.Left)
+            Assert.Equal({ETCalc.ETCalc.eSoilType.SOIL_LOAM, ETCalc.ETCalc.eSoilType.SOIL_CLAY}, {first.Soil, second.Soil})
             pickIn(1, "SprinklerType", sprinkler, names.GetSprinklerString(ETCalc.ETCalc.eSprinklerType.DRIP), MouseButtons.Left)
             Assert.Equal({ETCalc.ETCalc.eSprinklerType.ROTOR, ETCalc.ETCalc.eSprinklerType.DRIP}, {first.SprinklerType, second.SprinklerType})
             pickIn(1, "CycleSoakMode", mode, names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto), MouseButtons.Left)
             Assert.Equal({SharedLib.CycleSoakMode.Manual, SharedLib.CycleSoakMode.Auto}, {first.CycleSoadMode, second.CycleSoadMode})
+            Assert.Equal(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto), mode.SelectedItem)
             pickIn(0, "Maturity", maturity, names.GetMaturiyTypeString(ETCalc.ETCalc.eMaturity.NEW_PLANT), MouseButtons.Right)
             Assert.Equal({ETCalc.ETCalc.eMaturity.NEW_PLANT, ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT}, {first.Maturity, second.Maturity})
         End Using
