@@ -29,8 +29,8 @@ Partial Public Class ctlETSettings
     ''' </summary>
     Private _mouseButton As MouseButtons
     ''' <summary>
-    ''' Indexed by the integer value of eSprinklerType. It needs an entry for every sprinkler
-    ''' type that can be picked, or the lookup in the SprinklerType case throws.
+    ''' Indexed by the integer value of eSprinklerType. The SprinklerType case reads the same
+    ''' table under its other name, dblCoverageRatio, and dblEfficiency for _etEfficiency.
     ''' </summary>
     Private _etRate As Double()
 
@@ -278,9 +278,9 @@ Partial Public Class ctlETSettings
                                             ' Changing sprinkler type resets precipitation and
                                             ' efficiency from the tables. Any value typed in by
                                             ' hand is overwritten. A type whose integer value is
-                                            ' 3 takes _etRate(3) and _etEfficiency(3).
-                                            CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).PrecipRate = _etRate(CInt(selectedSprinkType))
-                                            CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).Efficiency = _etEfficiency(CInt(selectedSprinkType))
+                                            ' 3 takes dblCoverageRatio(3) and dblEfficiency(3), as a one-cell pick does.
+                                            CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).PrecipRate = dblCoverageRatio(CInt(selectedSprinkType))
+                                            CType(_controller, ACCController).SSGList(rowIndex - _devicelistRowOffset).Efficiency = dblEfficiency(CInt(selectedSprinkType))
 
                                         End If
 
@@ -289,8 +289,8 @@ Partial Public Class ctlETSettings
 
                                 Else
                                     Controller.StationList(rowIndex).SprinklerType = selectedSprinkType
-                                    Controller.StationList(rowIndex).PrecipRate = _etRate(CInt(selectedSprinkType))
-                                    Controller.StationList(rowIndex).Efficiency = _etEfficiency(CInt(selectedSprinkType))
+                                    Controller.StationList(rowIndex).PrecipRate = dblCoverageRatio(CInt(selectedSprinkType))
+                                    Controller.StationList(rowIndex).Efficiency = dblEfficiency(CInt(selectedSprinkType))
 
                                 End If
 
