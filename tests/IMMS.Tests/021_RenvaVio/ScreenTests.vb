@@ -338,6 +338,10 @@ Public Class ScreenTests
             Assert.Equal(names.GetCycleSoakString(SharedLib.CycleSoakMode.Auto), mode.SelectedItem)
             pickIn(0, "Maturity", maturity, names.GetMaturiyTypeString(ETCalc.ETCalc.eMaturity.NEW_PLANT), MouseButtons.Right)
             Assert.Equal({ETCalc.ETCalc.eMaturity.NEW_PLANT, ETCalc.ETCalc.eMaturity.ESTABLISHED_PLANT}, {first.Maturity, second.Maturity})
+            ' a right-click sprinkler pick takes the type's precipitation and efficiency, as a double-click one does
+            pickIn(0, "SprinklerType", sprinkler, names.GetSprinklerString(ETCalc.ETCalc.eSprinklerType.DRIP), MouseButtons.Right)
+            Assert.Equal({second.PrecipRate, second.Efficiency}, {first.PrecipRate, first.Efficiency})
+            Assert.Equal(ETCalc.ETCalc.eSprinklerType.DRIP, first.SprinklerType)
         End Using
     End Sub
 
