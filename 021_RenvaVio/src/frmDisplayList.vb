@@ -1434,9 +1434,9 @@ Public Class frmDisplayList
             Dim blnIsDate As Boolean
 
             ' Date-aware sorting is chosen by comparing the caption, minus its two-character
-            ' arrow, to the literal texts "Start Time" and "Date". Option Compare Text makes the
-            ' match ignore case. A localized caption with other wording is sorted as plain text.
-            If Me.m_columnHeaderSortedBy.Text.Substring(2) = "Start Time" OrElse Me.m_columnHeaderSortedBy.Text.Substring(2) = "Date" Then
+            ' arrow, to the Start Time and Date captions in the active language. Option Compare
+            ' Text makes the match ignore case.
+            If Me.m_columnHeaderSortedBy.Text.Substring(2) = I18n.GetString("FORM_STARTTI_62") OrElse Me.m_columnHeaderSortedBy.Text.Substring(2) = I18n.GetString("CTLA_DATE_1266") Then
                 blnIsDate = True
             Else
                 blnIsDate = False
