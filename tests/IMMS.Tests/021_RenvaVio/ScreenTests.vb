@@ -379,7 +379,7 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub ListSortedOnADateColumnRanksABlankCellTheSameWayRoundEitherWay()
+    Public Sub ListSortedOnADateColumnSortsAsDatesAndRanksABlankCellTheSameWayRoundEitherWay()
         Dim sorter As IComparer = CType(Activator.CreateInstance(GetType(RenvaVio.ctlOverviewCalendar).Assembly.GetType("RenvaVio.ListViewItemComparer")), IComparer)
         CallByName(sorter, "ObjectIsDate", CallType.Let, True)
         Dim blank As New ListViewItem(""), dated As New ListViewItem("2024-01-05")
@@ -388,6 +388,20 @@ Public Class ScreenTests
             Assert.NotEqual(0, sorter.Compare(blank, dated))
             Assert.Equal(-Math.Sign(sorter.Compare(dated, blank)), Math.Sign(sorter.Compare(blank, dated)))
         Next
+        ' the overview report's Start Time column, whatever its caption reads, sorts as times: clicked twice, ascending
+        Using host As New Form, overview As New RenvaVio.ctlOverviewCalendar
+            overview.IsReport = True
+            host.Controls.Add(overview)
+            host.Show()
+            Dim report As ListView = Find(Of ListView)(overview, "lvwReport")
+            For Each time As String In {"10:20 AM", "9:00 AM"}
+                report.Items.Add(New ListViewItem({"Site", "C1", "1", "1/5/2024", time, "", "", "", "", ""}))
+            Next
+            Dim click As Reflection.MethodInfo = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            click.Invoke(report, {New ColumnClickEventArgs(4)})
+            click.Invoke(report, {New ColumnClickEventArgs(4)})
+            Assert.Equal("9:00 AM", report.Items(0).SubItems(4).Text)
+        End Using
     End Sub
 
     <Fact>
