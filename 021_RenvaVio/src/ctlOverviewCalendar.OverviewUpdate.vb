@@ -642,9 +642,7 @@ Partial Public Class ctlOverviewCalendar
             'Some fields (text, numerics) are fine and can be handled just using text.  but if we are ordering by dates (mm/dd/yyyy), then we 
             'should use a SPECIALIZED COMPARER which can narrow down each sub-segment of the text (month, day, year) and compare them piece by piece 
             'numerically.
-            If lvwrptColumnHeader_Sorting.Text.Substring(2) = GenericCommManager.I18n.GetString("FORM_STARTTI_62") OrElse _
-                                lvwrptColumnHeader_Sorting.Text.Substring(2) = GenericCommManager.I18n.GetString("CTLO_ENDTIME_1559") OrElse _
-                                 lvwrptColumnHeader_Sorting.Text.Substring(2) = GenericCommManager.I18n.GetString("CTLA_STARTDA_1246") Then
+            If ch Is chStarttime OrElse ch Is chEndtime OrElse ch Is chStartdate Then
 
                 lvwrptSortingOnDate = True
             Else
