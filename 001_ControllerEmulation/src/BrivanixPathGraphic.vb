@@ -669,7 +669,6 @@ Public MustInherit Class BrivanixPathGraphic
         Dim newPtArrayList As PointF()
         Dim pt0, px As PointF
         Dim xseg, yseg As Single
-        Dim dist As Double
         Dim insertedType As Byte
 
         Dim segpts As PointList
@@ -703,19 +702,15 @@ Public MustInherit Class BrivanixPathGraphic
                 'do the actual testing
                 xseg = px.X - pt0.X 'x dist between two consecutive points
                 yseg = px.Y - pt0.Y 'y dist between two consecutive points
-                dist = SMVector.ReturnDistance(pt0, px)
-
-                ' The tolerance is the segment's own length, with a minimum of 3 units, so a pick
-                ' counts when it is closer to the line than the segment is long. Example: a 2-unit
-                ' segment accepts picks within 3 units.
-                If dist < 3 Then dist = 3
+                ' A pick counts when it is closer to the line than distTolerance, whatever the
+                ' segment's length.
 
                 distToLine = SMVector.DistPointToLine(tempPt.X, tempPt.Y, 0, _
                                             pt0.X, pt0.Y, 0, _
                                             xseg, yseg, 0, newline)
 
                 ' Only hits for which DistPointToLine leaves newline False are counted.
-                If distToLine < dist AndAlso newline = False Then
+                If distToLine < distTolerance AndAlso newline = False Then
                     'its on the line, add the points to our entity and return the proper index
                     Dim pauses() As PointF = New PointF() {pt0, tempPt, px}
                     validsegpts = pauses
