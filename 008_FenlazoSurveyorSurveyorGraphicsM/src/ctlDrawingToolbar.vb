@@ -606,7 +606,7 @@ ContinueForEachLoop:
                 objToolBarButton.Style = ToolBarButtonStyle.DropDownButton
                 Select Case strItemName
                     Case "Pipes"
-                        imageIcon = CType(DefaultToolbarButtonImage("Pipes", eResourceType.rtIcon), Icon)
+                        imageIcon = TryCast(DefaultToolbarButtonImage("Pipes", eResourceType.rtIcon), Icon)
 
                         If Not imageIcon Is Nothing Then
                             m_ImageList.Images.Add(imageIcon)
@@ -630,7 +630,7 @@ ContinueForEachLoop:
                         objToolBarButton.ToolTipText = ""
                         Buttons.Add(objToolBarButton)
                     Case "Control Zones"
-                        imageIcon = CType(DefaultToolbarButtonImage("Control Zones", eResourceType.rtIcon), Icon)
+                        imageIcon = TryCast(DefaultToolbarButtonImage("Control Zones", eResourceType.rtIcon), Icon)
 
                         If Not imageIcon Is Nothing Then
                             m_ImageList.Images.Add(imageIcon)
@@ -658,7 +658,7 @@ ContinueForEachLoop:
                         objToolBarButton.ToolTipText = ""
                         Buttons.Add(objToolBarButton)
                     Case "Primitives"
-                        imageIcon = CType(DefaultToolbarButtonImage("Primitives", eResourceType.rtIcon), Icon)
+                        imageIcon = TryCast(DefaultToolbarButtonImage("Primitives", eResourceType.rtIcon), Icon)
 
                         If Not imageIcon Is Nothing Then
                             m_ImageList.Images.Add(imageIcon)
