@@ -124,6 +124,21 @@ Public Class EmulatorTests
     End Sub
 
     <Fact>
+    Public Sub PathPointInsertKeepsToTheGivenPickTolerance()
+        Dim line As BrivanixPathGraphic = New BrivanixPolylineGraphic
+        line.GPath = New Drawing2D.GraphicsPath(New PointF() {New PointF(0, 0), New PointF(100, 0)}, New Byte() {0, 1})
+        Dim found() As PointF = Nothing
+        Dim newType As Byte
+
+        ' A pick 20 units off a 100-unit segment, with a 3-unit tolerance, adds no point.
+        Assert.Equal(New Integer() {-1, -1}, line.RefineSegmentInPointArray(New PointF(50, 20), 3, line, found, newType))
+        Assert.Equal(2, line.GPath.PointCount)
+        ' A pick within the tolerance goes in between the segment's points.
+        Assert.Equal(New Integer() {0, 1}, line.RefineSegmentInPointArray(New PointF(50, 2), 3, line, found, newType))
+        Assert.Equal(New PointF(50, 2), line.GPath.PathPoints(1))
+    End Sub
+
+    <Fact>
     Public Sub FlowPointsCloneHoldsTheReadingsOfItsDay()
         Dim pts As New SharedLib.ACCFlowDataPoints With {.RetrievalDate = Day, .ID = 7}
         pts.Add(New SharedLib.FlowPoint With {.MinuteVal = 0, .Flow = 5})
