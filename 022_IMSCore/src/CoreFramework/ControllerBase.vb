@@ -2788,8 +2788,11 @@ Namespace CoreFramework
                                 'Delete contact
                                 IMMSSQLDBAccess.IMMSSQL2005DBAccess.DeleteACCSensor(Conn, contact)
 
-                                'delete sensors and responses
-                                IMMSSQLDBAccess.IMMSSQL2005DBAccess.DeleteACCSensorResponses(Conn, contact.Controller.ControllerID)
+                                'delete this sensor's responses
+                                Dim cr As ACCSensorResponse
+                                For Each cr In contact.SensorResponses
+                                    IMMSSQLDBAccess.IMMSSQL2005DBAccess.DeleteACCSensorResponse(Conn, cr)
+                                Next
                         End Select 'Select Case contact.DataStatus
                     Next 'For Each contact In Me.Sensors
 
