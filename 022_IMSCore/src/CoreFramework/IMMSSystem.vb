@@ -785,12 +785,13 @@ Public Class IMMSSystem
         End Set
     End Property
 
+    Dim m_datLastAlarmSyncTime As Date
     Public Property LastAlarmSyncTime() As Date
         Get
-            Return m_datLastSyncTime
+            Return m_datLastAlarmSyncTime
         End Get
         Set(ByVal value As Date)
-            m_datLastSyncTime = value
+            m_datLastAlarmSyncTime = value
         End Set
     End Property
 
