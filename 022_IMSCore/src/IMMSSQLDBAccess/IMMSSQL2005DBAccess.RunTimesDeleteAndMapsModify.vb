@@ -468,8 +468,8 @@ Namespace IMMSSQLDBAccess
               ' Date and time values go through SQLDateTimeValue before binding, while the other
               ' fields are bound as they stand.
               .Parameters.Add(New SqlParameter("@SyncStartTime", SQLDateTimeValue(priam.SyncStartTime)))
-              .Parameters.Add(New SqlParameter("@LastSyncDate", SQLDateTimeValue(priam.LastAlarmSyncDate)))
-              .Parameters.Add(New SqlParameter("@LastSyncTime", SQLDateTimeValue(priam.LastAlarmSyncTime)))
+              .Parameters.Add(New SqlParameter("@LastSyncDate", SQLDateTimeValue(priam.LastSyncDate)))
+              .Parameters.Add(New SqlParameter("@LastSyncTime", SQLDateTimeValue(priam.LastSyncTime)))
               .Parameters.Add(New SqlParameter("@SpecialistName", priam.SpecialistName))
               .Parameters.Add(New SqlParameter("@SpecialistAccount", priam.SpecialistAccount))
               .Parameters.Add(New SqlParameter("@SpecialistAddress", priam.SpecialistAddress))
