@@ -37,10 +37,10 @@ Public Class NonWaterWindowsACC
     ''' Remove a specific non water window item from the list
     ''' </summary>
     ''' <param name="obj">object to remove</param>
-    ''' <remarks>This method is implemented by calling the underlying object list.remove method.</remarks>
+    ''' <remarks>This method is implemented by calling the base collection's remove method.</remarks>
     Public Overloads Sub remove(ByRef obj As NonWaterWindowACC)
-        ' Takes out the first matching entry only.
-        MyBase.InnerList.Remove(obj)
+        ' A saved window is marked and passed to its deleted list, as the base collection does.
+        MyBase.remove(obj)
     End Sub
 End Class
 End Namespace
