@@ -21,7 +21,7 @@ Namespace CoreFramework
         Implements SharedLib.IDataObject '6/17/2012 Case 794
 
         <NonSerialized()> _
-        Private myUnexpectedExceptionHandler As UnexpectedExceptionHandler
+        Private myUnexpectedExceptionHandler As New UnexpectedExceptionHandler("IMMSSystem")
 #Region " - - - PRIVATE DECLARATIONS - - - "
         Private myProgramID As Integer
         Private myProgramIndex As Integer
