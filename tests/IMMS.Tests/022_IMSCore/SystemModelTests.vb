@@ -63,6 +63,25 @@ Public Class SystemModelTests
         Assert.Equal(2 * 480, prog.TotalProgramRunTimePerProgram)
     End Sub
 
+    ' A day given as blank text: the program's own handler logs the error and the day counts no runtime.
+    <Fact>
+    Public Sub ProgramBandRuntimeForABlankDayIsLoggedAndZero()
+        Dim sys As New IMMSSystem
+        Dim ctlr As BController = BuildController(sys, ControllerType_e.ICC_Controller, 1)
+
+        Assert.Equal(0, ctlr.ProgramsList(0).GetStartTimeProgramBandRuntime(EmulationOptions_e.EMU_Simple_e, "", 1))
+    End Sub
+
+    ' An alarm check's time is kept apart from the last full sync's.
+    <Fact>
+    Public Sub LastAlarmSyncTimeIsKeptApartFromTheLastSyncTime()
+        Dim sys As New IMMSSystem With {.LastSyncTime = #6:00:00 AM#}
+        sys.LastAlarmSyncTime = #7:00:00 PM#
+
+        Assert.Equal(#6:00:00 AM#, sys.LastSyncTime)
+        Assert.Equal(#7:00:00 PM#, sys.LastAlarmSyncTime)
+    End Sub
+
     <Fact>
     Public Sub FlowUnitsChangeConvertsSiteControllerAndStationFlows()
         Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.GPM}
@@ -113,6 +132,22 @@ Public Class SystemModelTests
         ctlr.AddMissingCustomManuals()
 
         Assert.Equal({1, 2, 3, 4}, ctlr.CustomManualList.Cast(Of CustomManual).Select(Function(cm) cm.LocalID).ToArray())
+    End Sub
+
+    ' A saved ACC non-water window removed from an ACC window list is marked for deletion, so the
+    ' list's save deletes its row.
+    <Fact>
+    Public Sub SavedAccWindowRemovedFromItsListIsMarkedForDeletion()
+        Dim site As New SiteACC With {.System = New IMMSSystem, .SiteControllers = New Controllers}
+        Dim ctlr As New ACCController With {.Site = site}
+        Dim w As NonWaterWindowACC = New CoreFramework.ACCProgram(ctlr, 1).NonWaterWindowACC
+        w.SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.Loaded)
+        Dim list As New NonWaterWindowsACC
+        list.Add(w)
+
+        list.remove(w)
+
+        Assert.Equal(ControllerEmulation.SharedLib.DataStatus_e.Deleted, w.DataStatus)
     End Sub
 
     ' A repeating non-water window is active on a later day at a time inside its hours, and not
