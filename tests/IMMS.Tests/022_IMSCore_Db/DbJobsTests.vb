@@ -51,6 +51,66 @@ Public Class DbJobsTests
         Assert.Equal("Roses", Load().SystemSites(0).SiteControllers(0).StationList(1).Name)
     End Sub
 
+    ' The system row keeps the last full sync's date and time apart from the last alarm check's.
+    <Fact>
+    Public Sub SavedSystemKeepsItsLastSyncApartFromItsLastAlarmSync()
+        _j.WriteNewSystem(_j.DbName)
+        Dim sys As IMMSSystem = Load()
+        sys.LastSyncDate = #1/2/2024#
+        sys.LastSyncTime = #1/2/2024 6:00:00 AM#
+        sys.LastAlarmSyncDate = #3/4/2024#
+        sys.LastAlarmSyncTime = #3/4/2024 7:00:00 PM#
+
+        Dim settings As New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabasePath = _j.DataDir & "\" & _j.DbName & ".mdf"}
+        Assert.True(DatabaseFunctions.SaveSQLDB(settings, sys))
+        Assert.Equal(#1/2/2024#, Load().LastSyncDate)
+        Assert.Equal(#1/2/2024 6:00:00 AM#, CDate(_j.Scalar(_j.DbName, "select LastSyncTime from Systems")))
+    End Sub
+
+    ' The same for the system row written into an empty database.
+    <Fact>
+    Public Sub SystemWrittenToAnEmptyDatabaseKeepsItsLastSyncApartFromItsLastAlarmSync()
+        _j.WriteNewSystem(_j.DbName)
+        Dim sys As IMMSSystem = Load()
+        sys.LastSyncDate = #1/2/2024#
+        sys.LastSyncTime = #1/2/2024 6:00:00 AM#
+        sys.LastAlarmSyncDate = #3/4/2024#
+        sys.LastAlarmSyncTime = #3/4/2024 7:00:00 PM#
+
+        Using cn = _j.Use(_j.DbName)
+            Assert.True(IMMSSQL2005DBAccess.SaveIMMSObj(cn, sys))
+        End Using
+        Assert.Equal(#1/2/2024#, Load().LastSyncDate)
+        Assert.Equal(#1/2/2024 6:00:00 AM#, CDate(_j.Scalar(_j.DbName, "select LastSyncTime from Systems")))
+    End Sub
+
+    ' A saved ACC controller (ID 90, no other rows of it) with a stored response on sensors 1 and 2;
+    ' sensor 1 is deleted and the controller saved.
+    <Fact>
+    Public Sub DeletingOneAccSensorKeepsTheOtherSensorsResponses()
+        _j.Scalar(_j.DbName, "INSERT INTO ACCSensorResponses (LocalID, ControllerID, SensorInput) VALUES (1, 90, 1)" & vbCrLf &
+            "INSERT INTO ACCSensorResponses (LocalID, ControllerID, SensorInput) VALUES (1, 90, 2)")
+        Dim site As New SiteACC With {.System = New IMMSSystem, .SiteControllers = New Controllers}
+        Dim ctlr As New ACCController With {.Site = site, .ControllerID = 90, .FlowMeter = New FlowMeter}
+        ctlr.SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.Modified)
+        For i As Integer = 1 To 2
+            Dim sen As New SensorACC With {.Controller = ctlr, .SensorNumber = i, .SensorResponses = New ACCSensorResponses}
+            sen.SensorResponses.add(New ACCSensorResponse With {.SensorInput = i,
+                .ID = CInt(_j.Scalar(_j.DbName, "select ACCSensorResponseID from ACCSensorResponses where ControllerID = 90 and SensorInput = " & i))})
+            sen.SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.Clean)
+            ctlr.Sensors.add(sen)
+        Next
+        ctlr.Sensors(0).SetDataStatus(ControllerEmulation.SharedLib.DataStatus_e.ReadyToDelete)
+
+        Using cn = _j.Use(_j.DbName)
+            Assert.True(ctlr.WriteToDB(cn))
+        End Using
+
+        Assert.Equal(0, CInt(_j.Scalar(_j.DbName, "select count(*) from ACCSensorResponses where ControllerID = 90 and SensorInput = 1")))
+        Assert.Equal(1, CInt(_j.Scalar(_j.DbName, "select count(*) from ACCSensorResponses where ControllerID = 90 and SensorInput = 2")))
+        _j.Scalar(_j.DbName, "DELETE FROM ACCSensorResponses WHERE ControllerID = 90")
+    End Sub
+
     <Fact>
     Public Sub SaveAsCopiesTheOpenDatabaseUnderTheNewName()
         Dim copy As String = "Copy" & Guid.NewGuid().ToString("N").Substring(0, 6)
