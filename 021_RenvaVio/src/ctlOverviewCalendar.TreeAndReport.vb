@@ -367,11 +367,12 @@ NextSCNode:
                                                                 unitScalar = 0.22712470704
                                                                 strFlowUnit = I18n.GetString("CTLA_CUBICME_1214")
                                                                 ' Duration is in seconds (see FromSeconds above), so
-                                                                ' Duration / 60 is minutes times the station flow.
-                                                                ' 600 seconds at a flow of 5 gives 10 * 5 = 50
+                                                                ' Duration / 3600 is hours times the station flow,
+                                                                ' which the scalar turns from gpm into m3/h.
+                                                                ' 1800 seconds at a flow of 10 gives 0.5 * 10 = 5
                                                                 ' before the scalar. For ACC controllers the flow is
                                                                 ' scaled by a factor that depends on the unit.
-                                                                dblStationEMUWaterVolume = (rt.Duration / 60.0) * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar
+                                                                dblStationEMUWaterVolume = (rt.Duration / 3600.0) * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar
                                                                 strUnit = I18n.GetString("CTLA_MHR_1270")
                                                             Case ControllerEmulation.FlowUnit_e.GALLONS
                                                                 strFlowUnit = I18n.GetString("EMUD_GALLONS_140")
@@ -400,7 +401,7 @@ NextSCNode:
                                                             Case ControllerEmulation.FlowUnit_e.CubicMeters
                                                                 unitScalar = 1.0
                                                                 strFlowUnit = I18n.GetString("CTLA_CUBICME_1214")
-                                                                dblStationEMUWaterVolume = (rt.Duration / 60.0) * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar
+                                                                dblStationEMUWaterVolume = (rt.Duration / 3600.0) * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar
                                                                 strUnit = I18n.GetString("CTLA_MHR_1270")
                                                             Case ControllerEmulation.FlowUnit_e.GALLONS
                                                                 strFlowUnit = I18n.GetString("EMUD_GALLONS_140")
@@ -408,7 +409,7 @@ NextSCNode:
                                                                 If dev.WaterFlowSetting = ControllerEmulation.WaterFlowSetting_e.GPH Then
                                                                     unitScalar = 1.0
                                                                     strUnit = "gpm"
-                                                                    dblStationEMUWaterVolume = rt.Duration * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar
+                                                                    dblStationEMUWaterVolume = (rt.Duration / 3600.0) * rt.ParentRuntTime.StationDevice.WaterFlow * unitScalar
                                                                 Else
                                                                     unitScalar = 1.0
                                                                     strUnit = "gpm"
