@@ -958,7 +958,7 @@ Public Class frmDisplayList
                                         ConvFactor = 1
                                         FlowString = "gpm"
 
-                                        Flow = singlestationevent.Duration * singlestationevent.ParentRuntTime.StationDevice.WaterFlow * ConvFactor
+                                        Flow = singlestationevent.Duration / 3600 * singlestationevent.ParentRuntTime.StationDevice.WaterFlow * ConvFactor
 
                                     Else
                                         ConvFactor = 1
