@@ -86,8 +86,9 @@ Public Class AnalysisChartDataSource
 
     ''' <summary>
     ''' Volume of one simulated sub-event in the system flow unit. Duration is divided by 3600 for m
-    ''' and by 60 otherwise. Example, non-ACC m: 5400 s at 2 gives 5400 / 3600 * 2 = 3. ACC programs
-    ''' apply a fixed factor for m and litres; other controllers use the stored rate unchanged.
+    ''' and for a non-ACC station's gallons per hour, and by 60 otherwise. Example, non-ACC m: 5400 s
+    ''' at 2 gives 5400 / 3600 * 2 = 3. ACC programs apply a fixed factor for m and litres; other
+    ''' controllers use the stored rate unchanged.
     ''' </summary>
     Private Function CalculateWaterFlow(ByVal subEvent As EMUSubEvent, ByVal flowUnit As FlowUnit_e) As Single
         Try
@@ -138,7 +139,7 @@ Public Class AnalysisChartDataSource
                         If stm.WaterFlowSetting = WaterFlowSetting_e.GPH Then
                             fltConversionFactor = 1.0F
                             strFlowText = "gpm"
-                            fltValue = subEvent.Duration * subEvent.ParentRuntTime.StationDevice.WaterFlow * fltConversionFactor
+                            fltValue = subEvent.Duration / 3600.0 * subEvent.ParentRuntTime.StationDevice.WaterFlow * fltConversionFactor
                         Else
                             fltConversionFactor = 1.0F
                             strFlowText = "gpm"
