@@ -378,6 +378,87 @@ Public Class ScreenTests
         End Using
     End Sub
 
+    ' A conventional controller on its own site in a system of the unit, with one station of the
+    ' flow setting and flow, which program A waters for an hour each day from 6:00.
+    Private Shared Function BuildConventionalSystemWateringAnHour(ByVal unit As FlowUnit_e, ByVal setting As WaterFlowSetting_e, ByVal flow As Single) As IMMSSystem
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = unit, .SystemName = "Sys", .SystemSites = New Sites}
+        Dim site As New SiteConventional With {.System = sys, .SiteControllers = New Controllers, .SiteName = "South"}
+        sys.SystemSites.Add(site)
+        Dim ctlr As New BController(ControllerType_e.ICC_Controller) With {.Site = site, .StationList = New Stations, .ProgramsList = New Programs, .ControllerName = "C1"}
+        site.SiteControllers.Add(ctlr)
+        ctlr.CreateEmptyPrograms(sys)
+        ctlr.ControllerMode = ControllerMode_e.ES_SCHEDULES_MODE
+        ctlr.SeasonAdjust = 100
+        Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Name = "S1", .WaterFlowSetting = setting, .WaterFlow = flow}
+        ctlr.StationList.Add(sta)
+        Dim prog As ProgramBase = ctlr.ProgramsList(0)
+        prog.AddRuntime(New RuntimeBase(1, 60, prog, sta))
+        prog.ProgramStartTimes(0).StartTime = "6:00 AM"
+        prog.ProgramSchedule.SchedMode = ScheduleMode.weekday_sm
+        prog.ProgramSchedule.dayOfWeek = {True, True, True, True, True, True, True}
+        Return sys
+    End Function
+
+    ' The estimated flow the overview report shows for the first run from tomorrow on, the system's
+    ' first controller ticked.
+    Private Shared Function OverviewReportsEstimatedFlow(ByVal sys As IMMSSystem) As String
+        Using overview As New RenvaVio.ctlOverviewCalendar
+            overview.IsReport = True
+            overview.System_IMMS = sys
+            Find(Of TreeView)(overview, "tvwOverview").Nodes(0).Nodes(0).Nodes(0).Checked = True
+            Find(Of DateTimePicker)(overview, "dtpEnddate").Value = Today.AddDays(3)
+            Find(Of DateTimePicker)(overview, "dtpStartDate").Value = Today.AddDays(1)
+            overview.Filters = New IMSCore.OverviewFilters With {.WaterFilter = True, .AlarmFilter = False, .NotesFilter = False, .NonWaterWindowFilter = False}
+            overview.GenerateAndDisplay()
+            Return Find(Of ListView)(overview, "lvwReport").Items(0).SubItems(9).Text
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub OverviewReportEstimatesAConventionalStationsHourAtItsGallonsPerHour()
+        ' a conventional station keeps its flow in the unit it is set to: 120 gallons an hour
+        Dim sys As IMMSSystem = BuildConventionalSystemWateringAnHour(FlowUnit_e.Gallons, WaterFlowSetting_e.GPH, 120)
+        Assert.Equal("120 " & GenericCommManager.I18n.GetString("EMUD_GALLONS_140"), OverviewReportsEstimatedFlow(sys))
+    End Sub
+
+    <Fact>
+    Public Sub OverviewReportEstimatesAConventionalStationsHourAtItsCubicMetresPerHour()
+        ' 2 m3 an hour for an hour
+        Dim sys As IMMSSystem = BuildConventionalSystemWateringAnHour(FlowUnit_e.CubicMeters, WaterFlowSetting_e.M3PH, 2)
+        Assert.Equal("2 " & GenericCommManager.I18n.GetString("CTLA_CUBICME_1214"), OverviewReportsEstimatedFlow(sys))
+    End Sub
+
+    <Fact>
+    Public Sub OverviewReportEstimatesAnACCStationsHourInCubicMetres()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.CubicMeters, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ' an ACC station keeps its flow in gpm: 10 gpm is 2.27 m3 an hour
+        Dim sta As New StationACC With {.Controller = ctlr, .LocalID = 1, .StationID = 7, .Name = "S1", .WaterFlowSetting = WaterFlowSetting_e.M3PH, .WaterFlow = 10}
+        ctlr.StationList.Add(sta)
+        Dim prog As New IMSCore.CoreFramework.ACCProgram(ctlr, 1)
+        ctlr.ProgramsList.Add(prog)
+        prog.AddRuntime(New RuntimeBase(1, 3600, prog, sta))
+        prog.ProgramStartTimes.Add(New StartTimeIMMS With {.ParentProgram = prog, .LocalID = 1, .ID = 1, .StartTime = "6:00 AM"})
+        prog.ProgramSchedule.SchedMode = ScheduleMode.weekday_sm
+        prog.ProgramSchedule.dayOfWeek = {True, True, True, True, True, True, True}
+        Assert.Equal("2.3 " & GenericCommManager.I18n.GetString("CTLA_CUBICME_1214"), OverviewReportsEstimatedFlow(sys))
+    End Sub
+
+    <Fact>
+    Public Sub DayListEstimatesAConventionalStationsHourAtItsGallonsPerHour()
+        Dim sys As IMMSSystem = BuildConventionalSystemWateringAnHour(FlowUnit_e.Gallons, WaterFlowSetting_e.GPH, 120)
+        Dim ctlr As ControllerBase = sys.SystemSites(0).SiteControllers(0)
+        Dim day As Date = Today.AddDays(1)
+        ' the list a click on the day's irrigation opens, after the day's analysis
+        Dim mgr As New IMSCore.AnalysisManager(sys, Nothing)
+        mgr.RunAnalysisForSelectedControllers(day, day, EmulationOptions_e.WateringWindow, New ArrayList From {ctlr})
+        Using list As New RenvaVio.frmDisplayList(mgr, day)
+            list.DataSource = ctlr.Emulator.BandCollectionsByDay(0)
+            list.Show()
+            Assert.Equal("120", Find(Of ListView)(list, "lvwInformation").Items(0).SubItems(7).Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ListSortedOnADateColumnSortsAsDatesAndRanksABlankCellTheSameWayRoundEitherWay()
         Dim sorter As IComparer = CType(Activator.CreateInstance(GetType(RenvaVio.ctlOverviewCalendar).Assembly.GetType("RenvaVio.ListViewItemComparer")), IComparer)
@@ -448,6 +529,19 @@ Public Class ScreenTests
             accumulate.Invoke(New RenvaVio.AnalysisChartDataSource, args)
             Assert.Equal(CSng(run(3)), CSng(args(2)))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub AnalysisOfAConventionalStationsHourAtItsGallonsPerHourIsItsVolume()
+        Dim sys As IMMSSystem = BuildConventionalSystemWateringAnHour(FlowUnit_e.Gallons, WaterFlowSetting_e.GPH, 120)
+        Dim ctlr As ControllerBase = sys.SystemSites(0).SiteControllers(0)
+        Dim day As Date = Today.AddDays(1)
+        Dim mgr As New IMSCore.AnalysisManager(sys, Nothing)
+        mgr.RunAnalysisForSelectedControllers(day, day, EmulationOptions_e.WateringWindow, New ArrayList From {ctlr})
+        Dim run As ControllerEmulation.EMUSubEvent = CType(ctlr.Emulator.BandCollectionsByDay(0)(0), StartTimeProgramBand).SubEvents(0)
+        Dim calculate As Reflection.MethodInfo = GetType(RenvaVio.AnalysisChartDataSource).GetMethod("CalculateWaterFlow", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        ' an hour at 120 gallons an hour: 120 gallons
+        Assert.Equal(120.0F, CSng(calculate.Invoke(New RenvaVio.AnalysisChartDataSource, {run, FlowUnit_e.Gallons})))
     End Sub
 
     ' The tool bars the toolbar stand-in draws inside a control.
