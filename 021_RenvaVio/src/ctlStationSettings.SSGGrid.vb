@@ -75,8 +75,8 @@ Partial Public Class ctlStationSettings
 
             'Get the column Header and save the row Index
             u_iElement = Me.grdSSGs.ActiveCell.GetUIElement()
-            ' This index is reused later by the flow unit, delay and limit handlers to pick the
-            ' station to change.
+            ' The flow unit, delay and limit handlers pick their station by the station grid's
+            ' row (_activeRowIdx), not by this SSG row.
             _rowIndex = Me.grdSSGs.ActiveCell.Row.Index
 
             col = grdSSGs.ActiveCell.Column.Key
@@ -261,10 +261,9 @@ Partial Public Class ctlStationSettings
         Try
             If (Me._Controller IsNot Nothing) Then
 
-                ' _rowIndex indexes StationList directly. It is the last stored row index, and
-                ' BeforeEnterEditMode sets it from the SSG grid, so the row order must match the
-                ' station list.
-                Me._Controller.StationList(_rowIndex).WaterFlowSetting = Me.getIntFlowUnits(Me._flowUnit.SelectedItem.ToString)
+                ' _activeRowIdx indexes StationList directly. It is the station grid row that last
+                ' entered edit mode, and the grid's rows are in station list order.
+                Me._Controller.StationList(_activeRowIdx).WaterFlowSetting = Me.getIntFlowUnits(Me._flowUnit.SelectedItem.ToString)
                 UpdateUnitInColumnHeader()
                 ' Or evaluates both comparisons. Only these two controller types get their flow
                 ' values rechecked after a unit change.
@@ -733,9 +732,9 @@ Partial Public Class ctlStationSettings
             ' Sanity Check
             If (Me._generalValue < 15) Then Me._generalValue = 15
             If (Me._generalValue > 5999) Then Me._generalValue = 5999
-            ' The station at _rowIndex must be a StationACC. Any other type makes the cast throw,
+            ' The station at _activeRowIdx must be a StationACC. Any other type makes the cast throw,
             ' which goes to the error handler.
-            CType(Me._Controller.StationList.Item(Me._rowIndex), IMSCore.CoreFramework.StationACC).FlowAlarmDelay = Me._generalValue
+            CType(Me._Controller.StationList.Item(Me._activeRowIdx), IMSCore.CoreFramework.StationACC).FlowAlarmDelay = Me._generalValue
 
             result = TimeSpan.FromSeconds(CDbl(Me._generalValue))
             ' Hours are folded into minutes so the cell always reads m:ss. For example, 3725
@@ -801,7 +800,7 @@ Partial Public Class ctlStationSettings
             Me._generalValue = Convert.ToInt32(Me._limit.Value)
             ' The control's Decimal value is rounded half to even before it is stored as the
             ' percentage.
-            CType(Me._Controller.StationList.Item(Me._rowIndex), IMSCore.CoreFramework.StationACC).FlowLimitPercentage = Convert.ToInt32(Me._limit.Value)
+            CType(Me._Controller.StationList.Item(Me._activeRowIdx), IMSCore.CoreFramework.StationACC).FlowLimitPercentage = Convert.ToInt32(Me._limit.Value)
         Catch ex As Exception
             ' Handle the exception
             _errorHandler.HandleException(ex, True)
