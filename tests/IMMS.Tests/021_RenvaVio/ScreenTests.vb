@@ -605,6 +605,39 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub StationSettingsFlowLimitEditedAfterAGroupCellChangesTheEditedRowsStation()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        For i As Integer = 1 To 3
+            ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .LocalID = i, .SSGID = i, .Name = "G" & i})
+            ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i, .FlowLimitPercentage = 120})
+        Next
+        ' flow columns are edited by an administrator
+        Dim userType As GenericCommManager.EnumUserType = GenericCommManager.ApplicationFeaturesManager.UserType
+        GenericCommManager.ApplicationFeaturesManager.UserType = GenericCommManager.EnumUserType.eAdminUser
+        Try
+            Using host As New Form, screen As New RenvaVio.ctlStationSettings
+                host.Controls.Add(screen)
+                host.Show()
+                screen.Controller = ctlr
+                screen.Populate()
+                ' the user edits the second group's name, then the third station's flow limit
+                screen.grdSSGs.Rows(1).Cells("Name").Activate()
+                screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+                screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode)
+                screen.gridStations.Rows(2).Cells("FlowLimit").Activate()
+                screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+                Dim limit As NumericUpDown = screen.gridStations.Controls.OfType(Of NumericUpDown).Single(Function(c) c.Visible)
+                limit.Value = 150
+                Assert.Equal(150, CType(ctlr.StationList(2), StationACC).FlowLimitPercentage)
+                Assert.Equal(120, CType(ctlr.StationList(1), StationACC).FlowLimitPercentage)
+            End Using
+        Finally
+            GenericCommManager.ApplicationFeaturesManager.UserType = userType
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub StationSettingsOfAControllerWithNoGroupsShowsItsStations()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
