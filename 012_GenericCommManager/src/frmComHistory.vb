@@ -519,9 +519,9 @@ Public Class frmComHistory
     ''' export and delete. For each report it adds the ID, a BEGIN COMMAND marker timed at the
     ''' report time, the report's listener items and failures, and a blank row timed at its last
     ''' listener item. When there are no items, index -1 throws, the empty Catch keeps the
-    ''' earlier time, and the blank row gets the report time. Only reports that have been
-    ''' through PopulateRPT carry loaded listener items and failures, because
-    ''' GetCommReportsForDate does not fill them.
+    ''' earlier time, and the blank row gets the report time. Each report is loaded through
+    ''' PopulateRPT first, as a clicked one is, because GetCommReportsForDate does not fill
+    ''' its listener items, failures and summary.
     ''' </summary>
     Private Function GetSelectedReports() As CommTransmissionReport
         Try
@@ -542,6 +542,7 @@ Public Class frmComHistory
                 If selectedlistviewitem.Tag IsNot Nothing AndAlso TypeOf (selectedlistviewitem.Tag) Is CommTransmissionReport Then
 
                     Dim rpt As CommTransmissionReport = CType(selectedlistviewitem.Tag, CommTransmissionReport)
+                    PopulateRPT(rpt)
                     comRPTSpanning.ReportIDs.Add(rpt.ID)
                     pTime = rpt.ReportTime
                     Dim strRES As String = "<<< BEGIN COMMAND : (" & Trim(rpt.SimpleSummary.MainCommand) & ") >>>"
