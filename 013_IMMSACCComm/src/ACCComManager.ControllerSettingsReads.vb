@@ -215,7 +215,7 @@ Partial Public Class ACCComManager
                         ' One failed program does not stop the loop. The remaining programs are
                         ' still requested, and the function returns False at the end.
                         allRetrieved = False
-                        UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_502"), [templist].ProgramLetter, IMSCore.IMMSTools.GetFormattedControllerName(acc_contr, False)), CommMSGType_e.Information, acc_contr.Site, acc_contr, False)
+                        UpdateGUI(String.Format(I18n.GetString("SYNC_RETRIEV_502"), [templist].ProgramLetter, IMSCore.IMMSTools.GetFormattedControllerName(acc_contr, False)), CommMSGType_e.Err, acc_contr.Site, acc_contr, False)
                         SetTimeoutToFailure(acc_contr)
                     End If
                 Next
