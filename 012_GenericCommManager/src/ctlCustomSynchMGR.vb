@@ -95,19 +95,19 @@ Public Class ctlCustomSynchMGR
             e.Layout.Override.CellClickAction = Infragistics.Win.UltraWinGrid.CellClickAction.RowSelect
 
             With UltraGrid1.DisplayLayout.Bands(0)
-                ' These localized keys must match the bound item's property names or the lookup
-                ' throws.
-                .Columns(I18n.GetString("CTLC_DBNAME_255")).Header.VisiblePosition = 1
-                .Columns(I18n.GetString("CTLC_FILEPAT_256")).Header.VisiblePosition = 2
+                ' The columns are looked up by the bound item's property names, which no
+                ' language changes.
+                .Columns("DBName").Header.VisiblePosition = 1
+                .Columns("FilePath").Header.VisiblePosition = 2
                 .Columns("StartTime").Header.VisiblePosition = 3
-                .Columns(I18n.GetString("CTLC_STATUS_257")).Header.VisiblePosition = 4
+                .Columns("Status").Header.VisiblePosition = 4
                 .Columns("TimeOverride").Header.VisiblePosition = 5
 
                 ' Widths are fractions of the grid width. At 677 pixels that is 135, 102, 237 and
                 ' 102. The 15% left over goes to the last column through ExtendLastColumn.
-                .Columns(I18n.GetString("CTLC_DBNAME_255")).Width = CInt(UltraGrid1.Width * 0.2)
-                .Columns(I18n.GetString("CTLC_STATUS_257")).Width = CInt(UltraGrid1.Width * 0.15)
-                .Columns(I18n.GetString("CTLC_FILEPAT_256")).Width = CInt(UltraGrid1.Width * 0.35)
+                .Columns("DBName").Width = CInt(UltraGrid1.Width * 0.2)
+                .Columns("Status").Width = CInt(UltraGrid1.Width * 0.15)
+                .Columns("FilePath").Width = CInt(UltraGrid1.Width * 0.35)
                 .Columns("StartTime").Width = CInt(UltraGrid1.Width * 0.15)
             End With
         Catch ex As Exception
