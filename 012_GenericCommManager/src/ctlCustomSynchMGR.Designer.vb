@@ -127,7 +127,7 @@ Partial Class ctlCustomSynchMGR
         Appearance9.BackGradientStyle = Infragistics.Win.GradientStyle.Horizontal
         Appearance9.BorderColor = System.Drawing.SystemColors.Window
         Me.UltraGrid1.DisplayLayout.Override.GroupByRowAppearance = Appearance9
-        Appearance10.TextHAlignAsString = I18n.GetString("CTLC_LEFT_253")
+        Appearance10.TextHAlignAsString = "Left"
         Me.UltraGrid1.DisplayLayout.Override.HeaderAppearance = Appearance10
         Me.UltraGrid1.DisplayLayout.Override.HeaderClickAction = Infragistics.Win.UltraWinGrid.HeaderClickAction.SortMulti
         Me.UltraGrid1.DisplayLayout.Override.HeaderStyle = Infragistics.Win.HeaderStyle.WindowsXPCommand
