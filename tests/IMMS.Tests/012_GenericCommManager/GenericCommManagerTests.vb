@@ -98,6 +98,29 @@ Public Class GenericCommManagerTests
     End Sub
 
     <Fact>
+    Public Sub CustomSyncGridIsMadeWithItsHeadersLeftAligned()
+        Using c As New ctlCustomSynchMGR
+            Dim grid = CType(c.GridObject, Infragistics.Win.UltraWinGrid.UltraGrid)
+            Assert.Equal(Infragistics.Win.HAlign.Left, grid.DisplayLayout.Override.HeaderAppearance.TextHAlign)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomSyncGridLaysOutItsColumnsByTheItemsPropertyNames()
+        Using c As New ctlCustomSynchMGR With {.Width = 677}
+            Dim mgr As New CustomSynchMGR
+            mgr.Add(New CustomSynchMGRItem With {.DBName = "IMSData", .FilePath = "IMSData.mdf"})
+            c.SyncMGR = mgr
+            Dim grid = CType(c.GridObject, Infragistics.Win.UltraWinGrid.UltraGrid)
+            With grid.DisplayLayout.Bands(0)
+                Assert.Equal(1, .Columns("DBName").Header.VisiblePosition)
+                Assert.Equal(4, .Columns("Status").Header.VisiblePosition)
+                Assert.Equal(CInt(grid.Width * 0.35), .Columns("FilePath").Width)
+            End With
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GetStringGivesTheTextOfAKnownKeyAndAnUnknownKeyBack()
         Dim dt As New DataTable
         dt.Columns.Add("ResourceName") : dt.Columns.Add("ResourceID", GetType(Integer))
@@ -144,6 +167,60 @@ Public Class GenericCommManagerTests
             While worker.IsBusy AndAlso Now < until
                 Application.DoEvents()
             End While
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectedCommReportsAreAllPrintedWithTheirItemsThoughOnlyOneWasClicked()
+        Dim oldConn As String = ApplicationFeaturesManager.CurrentConnectionString
+        Using srv As New SqlServerStandIn
+            Try
+                ApplicationFeaturesManager.InitSQLConnectionString(ApplicationFeaturesManager.GetConnString(srv.ServerName, "master"))
+                Using cn As New SqlConnection(ApplicationFeaturesManager.CurrentConnectionString)
+                    cn.Open()
+                    Call New SqlCommand("CREATE DATABASE [CommHistory]", cn).ExecuteNonQuery()
+                End Using
+                ApplicationFeaturesManager.InitSQLConnectionString(ApplicationFeaturesManager.GetConnString(srv.ServerName, "CommHistory"))
+                ' two reports of today, each with one listener item and its summary
+                Using cn As New SqlConnection(ApplicationFeaturesManager.CurrentConnectionString)
+                    cn.Open()
+                    For Each sql As String In {
+                        "CREATE TABLE [dbo].[CommReports] ([ID] int IDENTITY(1,1) NOT NULL, [ReportDate] datetime NULL, [ReportTime] datetime NULL, [Description] nvarchar(255) NULL, [TransmissionType] int NULL, CONSTRAINT [PK_CommReports] PRIMARY KEY ([ID]))",
+                        "CREATE TABLE [dbo].[CommListenerItems] ([ID] int IDENTITY(1,1) NOT NULL, [LocalID] int NULL, [CommReportID] int NULL, [CommMSGType] int NULL, [ItemTime] datetime NULL, [SiteID] int NULL, [ControllerID] int NULL, [SiteName] nvarchar(150) NULL, [ControllerName] nvarchar(150) NULL, [ItemText] nvarchar(1000) NULL, [Indentation] int NULL, CONSTRAINT [PK_CommListenerItems] PRIMARY KEY ([ID]))",
+                        "CREATE TABLE [dbo].[CommFailureItems] ([ID] int IDENTITY(1,1) NOT NULL, [LocalID] int NULL, [CommReportID] int NULL, [ItemTime] datetime NULL, [Command] nvarchar(255) NULL, [RootCommand] nvarchar(255) NULL, [SiteID] int NULL, [ControllerID] int NULL, [SiteName] nvarchar(150) NULL, [ControllerName] nvarchar(150) NULL, CONSTRAINT [PK_CommFailureItems] PRIMARY KEY ([ID]))",
+                        "CREATE TABLE [dbo].[CommSimpleSummaries] ([ID] int IDENTITY(1,1) NOT NULL, [CommReportID] int NULL, [IsAutoSync] bit NULL, [MainCommand] nvarchar(255) NULL, [TotalFailures] int NULL, CONSTRAINT [PK_CommSimpleSummaries] PRIMARY KEY ([ID]))"}
+                        Call New SqlCommand(sql, cn).ExecuteNonQuery()
+                    Next
+                    For r As Integer = 1 To 2
+                        Dim cmd As New SqlCommand("INSERT INTO CommReports (ReportDate, ReportTime, Description, TransmissionType) VALUES (@d, @t, @c, 0);" &
+                            "INSERT INTO CommListenerItems (LocalID, CommReportID, CommMSGType, ItemTime, SiteID, ControllerID, SiteName, ControllerName, ItemText, Indentation) VALUES (1, " & r & ", 0, @t, 1, 1, 'Site', 'Controller', @i, 0);" &
+                            "INSERT INTO CommSimpleSummaries (CommReportID, IsAutoSync, MainCommand, TotalFailures) VALUES (" & r & ", 0, @c, 0)", cn)
+                        cmd.Parameters.AddWithValue("@d", Today)
+                        cmd.Parameters.AddWithValue("@t", Today.AddHours(8 + r))
+                        cmd.Parameters.AddWithValue("@c", "Command " & r)
+                        cmd.Parameters.AddWithValue("@i", "Item of report " & r)
+                        cmd.ExecuteNonQuery()
+                    Next
+                End Using
+
+                Using f As New frmComHistory
+                    Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    Dim rpts As Object = GetType(frmComHistory).GetMethod("GetCommReportsForDate", flags).Invoke(f, New Object() {Today})
+                    GetType(frmComHistory).GetMethod("InitializeFromDB", flags).Invoke(f, New Object() {rpts})
+                    Dim history = CType(GetType(frmComHistory).GetProperty("lvwHistory", flags).GetValue(f), ListView)
+                    Dim handle As IntPtr = history.Handle
+                    ' the first is clicked (and shown), the second only added to the selection
+                    history.Items(0).Selected = True
+                    history.Items(1).Selected = True
+                    Dim spanning = CType(GetType(frmComHistory).GetMethod("GetSelectedReports", flags).Invoke(f, Nothing), CommTransmissionReport)
+                    Dim messages As List(Of String) = spanning.ListenerItems.Cast(Of CommListenerItem).Select(Function(li) li.Message).ToList()
+                    Assert.Contains("Item of report 1", messages)
+                    Assert.Contains("Item of report 2", messages)
+                    Assert.Contains("<<< BEGIN COMMAND : (Command 2) >>>", messages)
+                End Using
+            Finally
+                ApplicationFeaturesManager.InitSQLConnectionString(oldConn)
+            End Try
         End Using
     End Sub
 
