@@ -140,6 +140,39 @@ Public Class ACCComManagerBranchTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The program names read from a controller that stopped answering after the connection: each failed read
+    ''' is posted as an error.
+    ''' </summary>
+    <Fact>
+    Public Sub ProgramNameThatCannotBeReadIsPostedAsAnError()
+        Dim posted As New List(Of CommListenerItem)
+        Dim nameOfA As String = Nothing
+        Dim standIn As New AccControllerStandIn()
+        Using standIn
+            Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+            Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
+                .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = standIn.Port}
+            sys.SystemSites.Add(site)
+            Dim ctlr As New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
+                .ProgramsList = New Programs}
+            site.SiteControllers.Add(ctlr)
+            ctlr.CreateEmptyPrograms(sys)
+            ctlr.RetrievedController = New ACCControllerRetrieved With {.ProgramsList = ctlr.ProgramsList}
+            Dim mgr As New ACCComManager()
+            Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
+            mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.RetrieveWholeSite, .DevRef = site, .PortSettings = IMMSTools.GetACCSitePortSettings(ctlr)}
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Assert.True(CBool(GetType(ACCComManager).GetMethod("_connect", flags).Invoke(mgr, New Object() {mgr.ActiveCommand.PortSettings, False})))
+            standIn.Dispose()
+            nameOfA = String.Format(I18n.GetString("SYNC_RETRIEV_502"), ctlr.ProgramsList(0).ProgramLetter, IMMSTools.GetFormattedControllerName(ctlr, False))
+            AddHandler mgr.PostCommListenerItem, Sub(s, cli, csa) posted.Add(cli)
+            Assert.False(CBool(GetType(ACCComManager).GetMethod("SetupACCProgramNames", flags).Invoke(mgr, New Object() {ctlr})))
+            mgr.Disconnect(mgr.ActiveCommand.PortSettings)
+        End Using
+        Assert.Equal(CommMSGType_e.Err, posted.First(Function(li) li.Message = nameOfA).CommMSGType)
+    End Sub
+
     <Fact>
     Public Sub FlowTotalsAreReadForTheListedControllers()
         Dim result As CommActionResult_e
