@@ -158,6 +158,10 @@ Public Class frmSaveAs
             End If
             _tmr.Start()
             Me.Cursor = Cursors.WaitCursor
+            ' The copy runs on the worker while the form stays live, so neither button can start
+            ' a second copy or close the form under it; the worker closes the form when done.
+            btnOK.Enabled = False
+            btnCancel.Enabled = False
             _worker.RunWorkerAsync()
         Catch ex As Exception
             mErrorNotifier.HandleException(ex, True)
@@ -185,59 +189,57 @@ Public Class frmSaveAs
     End Sub
     Private Sub RunBackgroundWork()
         Try
-            ' DoWork calls this on the worker thread, so the whole copy is marshalled back onto
-            ' the form's thread and DoWork waits until it finishes.
-            If Me.InvokeRequired = True Then
-                Dim d As New ProcessWorks(AddressOf RunBackgroundWork)
-                Me.Invoke(d)
-            Else
-                ' "usewindows" is compared case-insensitively and keeps the thread's current
-                ' culture. Each setter has its own Try, so a rejected UI culture still lets the
-                ' formatting culture be set.
-                If Not String.Compare(ApplicationFeaturesManager.Culture, "usewindows", True) = 0 Then
-                    Try
-                        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo(ApplicationFeaturesManager.Culture, False)
-                    Catch eX As Exception
-                        mErrorNotifier.HandleException(eX, True)
-                    End Try
-                    Try
-                        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(ApplicationFeaturesManager.Culture, False)
-                    Catch x As Exception
-                        mErrorNotifier.HandleException(x, True)
-                    End Try
-                End If
-                Dim strOldDBName As String
+            ' DoWork calls this on the worker thread, so the copy runs there and the form's thread
+            ' stays free for the timer and the bar. The message, cursor and close are marshalled
+            ' back onto the form's thread.
+            ' "usewindows" is compared case-insensitively and keeps the thread's current
+            ' culture. Each setter has its own Try, so a rejected UI culture still lets the
+            ' formatting culture be set.
+            If Not String.Compare(ApplicationFeaturesManager.Culture, "usewindows", True) = 0 Then
                 Try
-                    ' Read before the connection string is switched so that SignalSavedAs receives
-                    ' the name of the database that was open.
-                    strOldDBName = ApplicationFeaturesManager.ActiveDatabase
-                    If DatabaseName.Length > 0 Then
-                        CtlProgressBar1.Message = String.Format(I18n.GetString("FRMS_SAVINGD_1954"), DatabaseName)
-                        ' On a failed copy the connection, settings and event are left untouched,
-                        ' but the form is still closed below.
-                        If DatabaseFunctions.CopySQLDB(DatabaseName, strOldDBName, mSettings, _priam, True) Then
-                            ' Order matters: the connection is moved to the copy first, then the
-                            ' settings are saved, and only then are listeners told.
-                            ApplicationFeaturesManager.InitSQLConnectionString(ApplicationFeaturesManager.GetConnString(mSettings.SQLServerName, DatabaseName))
-                            DatabaseFunctions.SaveSettingsXML(mSettings, _priam)
-                            'Raise an event that the currently opened database has been saved 
-                            'to a new database
-                            _priam.SignalSavedAs(strOldDBName, DatabaseName)
-                        End If
-
-                    End If
-
-                    ' Reached even when the name is empty or the copy returns False. Only an
-                    ' exception skips closing the form.
-                    Me.Cursor = Cursors.Default
-                    Me.Close()
+                    Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo(ApplicationFeaturesManager.Culture, False)
                 Catch eX As Exception
                     mErrorNotifier.HandleException(eX, True)
-                Finally
-
                 End Try
-
+                Try
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(ApplicationFeaturesManager.Culture, False)
+                Catch x As Exception
+                    mErrorNotifier.HandleException(x, True)
+                End Try
             End If
+            Dim strOldDBName As String
+            Try
+                ' Read before the connection string is switched so that SignalSavedAs receives
+                ' the name of the database that was open.
+                strOldDBName = ApplicationFeaturesManager.ActiveDatabase
+                If DatabaseName.Length > 0 Then
+                    Me.Invoke(New ProcessWorks(Sub() CtlProgressBar1.Message = String.Format(I18n.GetString("FRMS_SAVINGD_1954"), DatabaseName)))
+                    ' On a failed copy the connection, settings and event are left untouched,
+                    ' but the form is still closed below.
+                    If DatabaseFunctions.CopySQLDB(DatabaseName, strOldDBName, mSettings, _priam, True) Then
+                        ' Order matters: the connection is moved to the copy first, then the
+                        ' settings are saved, and only then are listeners told.
+                        ApplicationFeaturesManager.InitSQLConnectionString(ApplicationFeaturesManager.GetConnString(mSettings.SQLServerName, DatabaseName))
+                        DatabaseFunctions.SaveSettingsXML(mSettings, _priam)
+                        'Raise an event that the currently opened database has been saved 
+                        'to a new database
+                        _priam.SignalSavedAs(strOldDBName, DatabaseName)
+                    End If
+
+                End If
+
+                ' Reached even when the name is empty or the copy returns False. Only an
+                ' exception skips closing the form.
+                Me.Invoke(New ProcessWorks(Sub()
+                                               Me.Cursor = Cursors.Default
+                                               Me.Close()
+                                           End Sub))
+            Catch eX As Exception
+                mErrorNotifier.HandleException(eX, True)
+            Finally
+
+            End Try
+
         Catch ex As Exception
             mErrorNotifier.HandleException(ex, True)
         End Try
@@ -256,8 +258,10 @@ Public Class frmSaveAs
 
         Try
             ' Runs once DoWork has returned, which is after the copy and the form close have been
-            ' attempted.
+            ' attempted. The buttons come back for a form that an exception left open.
             _tmr.Stop()
+            btnOK.Enabled = True
+            btnCancel.Enabled = True
         Catch ex As Exception
             mErrorNotifier.HandleException(ex, True)
         End Try
