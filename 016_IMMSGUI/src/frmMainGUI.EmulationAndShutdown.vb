@@ -502,8 +502,8 @@ Partial Public Class frmMainGUI
         If _Priam.IsLoaded Then
           Select Case MessageBox.Show(I18n.GetString("FRMG_DOYOUWA_964"), I18n.GetString("FRMG_SAVEDAT_965"), _
         MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
-            ' OK is treated like Yes. SelectAccessDatabase runs whether the save succeeds, returns
-            ' False or throws.
+            ' OK is treated like Yes. A save that returns False or throws skips SelectAccessDatabase,
+            ' as Cancel does, so the unsaved data stays open.
             Case Windows.Forms.DialogResult.OK, Windows.Forms.DialogResult.Yes
               Me.Cursor = Cursors.WaitCursor
               Try
@@ -513,6 +513,7 @@ Partial Public Class frmMainGUI
               Catch ex As Exception
                 ' Could not Save
               End Try
+              GoTo Cancel
 Exit_:
               SelectAccessDatabase()
               Me.Cursor = Cursors.Default
@@ -584,9 +585,10 @@ Cancel:
                         MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly) = Windows.Forms.DialogResult.Yes Then
 
               ' The extension check ignores case. SQL databases are saved first, and the settings
-              ' XML is saved for every database type.
+              ' XML is saved for every database type. A failed SQL save keeps the program open,
+              ' so its unsaved data is not lost.
               If String.Compare(Path.GetExtension(_settings.ActiveDatabasePath), ".mdf", True) = 0 Then
-                SaveSQLDB(_settings, _Priam)
+                If Not SaveSQLDB(_settings, _Priam) Then e.Cancel = True : Return
               End If
 
               SaveSettingsXML(_settings, _Priam)
