@@ -72,8 +72,9 @@ Public Module DatabaseFunctions
             Dim dbName As String = System.IO.Path.GetFileNameWithoutExtension(settingsObj.ActiveDatabasePath)
             Using dbConnection As New SqlConnection(ApplicationFeaturesManager.ConvertConnString("Data Source =" & settingsObj.SQLServerName & "; Integrated Security=true; Pooling='true'; Initial Catalog=" & dbName))
                 ' The connection is handed over as created here, and this method never opens it.
-                priam.WriteToDB(dbConnection)
-                ' Settings are written only after WriteToDB returns without throwing, so a failed
+                ' WriteToDB catches its own errors and reports a failed write as False.
+                If Not priam.WriteToDB(dbConnection) Then Return False
+                ' Settings are written only after WriteToDB reports success, so a failed
                 ' database write leaves Settings.xml as it was.
                 SaveSettingsXML(settingsObj, priam)
 
