@@ -1456,8 +1456,9 @@ Public Class IMMSSystem
             ' The write order is system row, plants, maps, non-water windows, deleted non-water
             ' windows, notes, sites, deleted sites. The status returns to ReadFromDB only when
             ' every step completes; any exception leaves the status unchanged and the method
-            ' returns False.
-            IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifySystem(Me)
+            ' returns False. ModifySystem catches its own errors, so its False (the system row
+            ' not written, e.g. the server not reached) returns False here too.
+            If Not IMMSSQLDBAccess.IMMSSQL2005DBAccess.ModifySystem(Me) Then Return False
             If PlantsObj IsNot Nothing Then
                 If m_objPlants.Count > 0 Then
                     m_objPlants.WriteToDB(sqlConn)
