@@ -73,7 +73,7 @@ Partial Public Class frmMainGUI
                 If _Priam.DataStatus = DataStatus_e.FileSaveNeeded Then
                     If MessageBox.Show(I18n.GetString("FRMG_DOYOUWA_915"), I18n.GetString("FRMG_OPENDAT_916"), MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
 
-                        SaveSQLDB(_settings, _Priam)
+                        If Not SaveSQLDB(_settings, _Priam) Then Exit Sub
 
                     End If
 
@@ -83,7 +83,7 @@ Partial Public Class frmMainGUI
                 SaveAsAccessDatabase()
             End If
 
-            ' Runs whether the user answered Yes or No; an exception from the save skips it.
+            ' Runs whether the user answered Yes or No; a failed save or an exception skips it.
             SelectDatabaseFile()
 
         Catch ex As Exception
