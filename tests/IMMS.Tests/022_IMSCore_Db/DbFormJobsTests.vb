@@ -108,6 +108,39 @@ Public Class DbFormJobsTests
         End Try
     End Sub
 
+    ' The copy runs on the screen's worker, so the progress bar keeps moving while it runs (here
+    ' a copy that takes a while, as a large database's does), and the screen closes on the copy.
+    <Fact>
+    Public Sub SaveAsCopiesWhileItsProgressBarMovesAndClosesOnTheCopy()
+        Dim copy As String = "SaveAs" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        _j.Use(_j.DbName).Dispose()
+        Dim sys As New IMMSSystem
+        Dim f As New frmSaveAs
+        Dim bar As BellaNia.ctlProgressBar = CType(Ctl(f, "CtlProgressBar1"), BellaNia.ctlProgressBar)
+        Dim moved As Double
+        AddHandler sys.SavedAs, Sub(s, o, n)
+                                    Threading.Thread.Sleep(800)
+                                    moved = bar.Percentage
+                                End Sub
+        Try
+            f.Init(sys, False, New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabaseName = _j.DbName})
+            f.Show()
+            CType(Ctl(f, "txtNewDatabase"), TextBox).Text = copy
+            CType(Ctl(f, "btnOK"), Button).PerformClick()
+            Dim worker As System.ComponentModel.BackgroundWorker = CType(Ctl(f, "_worker"), System.ComponentModel.BackgroundWorker)
+            Pump(Function() Not worker.IsBusy)
+
+            Assert.True(moved > 0)
+            Assert.False(f.Visible)
+            Assert.Equal(copy, f.DatabaseName)
+            Assert.True(New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DatabaseExists(copy))
+        Finally
+            f.Dispose()
+            _j.Use(_j.DbName).Dispose()
+            Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(copy)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MoreOptionsDropsOneDatabaseAndDetachesAnotherButNotTheActiveOne()
         Dim f As New frmDBMoreOptions

@@ -111,6 +111,19 @@ Public Class DbJobsTests
         _j.Scalar(_j.DbName, "DELETE FROM ACCSensorResponses WHERE ControllerID = 90")
     End Sub
 
+    ' A save whose server cannot be reached reports its failure, so the jobs that save first stop.
+    <Fact>
+    Public Sub SaveThatCannotReachTheServerReportsFailure()
+        Dim sys As New IMMSSystem With {.SystemID = 1, .SystemName = "Park", .PlantsObj = New Plants, .SystemSites = New Sites, .NonWaterWindows = New NonWaterWindows, .NotesList = New Notes, .Maps = New SMMapReferences}
+        Dim settings As New ImmsSettings With {.SQLServerName = "127.0.0.1,1", .ActiveDatabasePath = _j.DataDir & "\" & _j.DbName & ".mdf"}
+        Try
+            GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.InitSQLConnectionString(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString("127.0.0.1,1", _j.DbName))
+            Assert.False(DatabaseFunctions.SaveSQLDB(settings, sys))
+        Finally
+            _j.Use(_j.DbName).Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SaveAsCopiesTheOpenDatabaseUnderTheNewName()
         Dim copy As String = "Copy" & Guid.NewGuid().ToString("N").Substring(0, 6)
