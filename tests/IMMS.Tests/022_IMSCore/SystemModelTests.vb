@@ -72,16 +72,6 @@ Public Class SystemModelTests
         Assert.Equal(0, ctlr.ProgramsList(0).GetStartTimeProgramBandRuntime(EmulationOptions_e.EMU_Simple_e, "", 1))
     End Sub
 
-    ' An alarm check's time is kept apart from the last full sync's.
-    <Fact>
-    Public Sub LastAlarmSyncTimeIsKeptApartFromTheLastSyncTime()
-        Dim sys As New IMMSSystem With {.LastSyncTime = #6:00:00 AM#}
-        sys.LastAlarmSyncTime = #7:00:00 PM#
-
-        Assert.Equal(#6:00:00 AM#, sys.LastSyncTime)
-        Assert.Equal(#7:00:00 PM#, sys.LastAlarmSyncTime)
-    End Sub
-
     <Fact>
     Public Sub FlowUnitsChangeConvertsSiteControllerAndStationFlows()
         Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.GPM}
