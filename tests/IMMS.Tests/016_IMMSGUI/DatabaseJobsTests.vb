@@ -10,17 +10,27 @@ Public Class DatabaseJobsTests
         GetType(IMMSGUI.frmMainGUI).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, If(args.Length = 0, {Nothing}, args))
     End Sub
 
-    ' A main form holding unsaved changes of a SQL database whose server can no longer be reached.
-    Private Shared Function UnsavedOnALostServer() As IMMSGUI.frmMainGUI
-        Dim main As New IMMSGUI.frmMainGUI
-        Dim sys As IMSCore.CoreFramework.IMMSSystem = CType(MapToolsTests.Member(main, "_Priam"), IMSCore.CoreFramework.IMMSSystem)
-        sys.IsLoaded = True
-        sys.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Modified
-        Dim settings As DraraRen.GlobalUtility.ImmsSettings = CType(MapToolsTests.Member(main, "_settings"), DraraRen.GlobalUtility.ImmsSettings)
-        settings.SQLServerName = "127.0.0.1,1"
-        settings.ActiveDatabasePath = "C:\Data\Park.mdf"
-        ApplicationFeaturesManager.InitSQLConnectionString(ApplicationFeaturesManager.GetConnString("127.0.0.1,1", "Park"))
-        Return main
+    ' Runs act on a main form holding unsaved changes of a SQL database whose server can no longer
+    ' be reached, answering Yes to each question it asks; returns the other dialogs it opened.
+    Private Shared Function OnALostServerAnsweringYes(ByVal act As Action(Of IMMSGUI.frmMainGUI)) As List(Of String)
+        Dim others As New List(Of String)
+        Using main As New IMMSGUI.frmMainGUI
+            Dim sys As IMSCore.CoreFramework.IMMSSystem = CType(MapToolsTests.Member(main, "_Priam"), IMSCore.CoreFramework.IMMSSystem)
+            sys.IsLoaded = True
+            sys.DataStatus = ControllerEmulation.SharedLib.DataStatus_e.Modified
+            Dim settings As DraraRen.GlobalUtility.ImmsSettings = CType(MapToolsTests.Member(main, "_settings"), DraraRen.GlobalUtility.ImmsSettings)
+            settings.SQLServerName = "127.0.0.1,1"
+            settings.ActiveDatabasePath = "C:\Data\Park.mdf"
+            ApplicationFeaturesManager.InitSQLConnectionString(ApplicationFeaturesManager.GetConnString("127.0.0.1,1", "Park"))
+            Dim t As Timer = AnsweringYes(others)
+            Try
+                act(main)
+            Finally
+                t.Stop()
+                ApplicationFeaturesManager.InitSQLConnectionString("")
+            End Try
+        End Using
+        Return others
     End Function
 
     ' Answers Yes to each question the main form asks, and cancels any other dialog, naming it.
@@ -44,55 +54,29 @@ Public Class DatabaseJobsTests
     ' database is offered, so the changes stay open instead of being dropped.
     <Fact>
     Public Sub OpenFromFileStopsWhenTheSaveBeforeItFails()
-        Dim others As New List(Of String)
-        Using main As IMMSGUI.frmMainGUI = UnsavedOnALostServer()
-            Dim t As Timer = AnsweringYes(others)
-            Try
-                Raise(main, "ConfirmAndSaveDatabase", main, EventArgs.Empty)
-            Finally
-                t.Stop()
-                ApplicationFeaturesManager.InitSQLConnectionString("")
-            End Try
-        End Using
-        Assert.Empty(others)
+        Assert.Empty(OnALostServerAnsweringYes(Sub(main) Raise(main, "ConfirmAndSaveDatabase", main, EventArgs.Empty)))
     End Sub
 
     ' The same in the Access switch: Yes to saving, the save fails, no Access file is asked for.
     <Fact>
     Public Sub AccessSwitchStopsWhenTheSaveBeforeItFails()
-        Dim others As New List(Of String)
-        Using main As IMMSGUI.frmMainGUI = UnsavedOnALostServer()
-            Dim t As Timer = AnsweringYes(others)
-            Try
-                GetType(IMMSGUI.frmMainGUI).GetMethod("IMMSExit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
-            Finally
-                t.Stop()
-                ApplicationFeaturesManager.InitSQLConnectionString("")
-            End Try
-        End Using
-        Assert.Empty(others)
+        Assert.Empty(OnALostServerAnsweringYes(Sub(main) GetType(IMMSGUI.frmMainGUI).GetMethod("IMMSExit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)))
     End Sub
 
     ' Yes to leaving, Yes to saving, and the save fails: the program stays open with the changes.
     ' Leaving stores the window's settings for the user; the test keeps them from being stored.
     <Fact>
     Public Sub ExitStaysOpenWhenTheSaveBeforeItFails()
-        Dim others As New List(Of String)
         Dim e As New System.ComponentModel.CancelEventArgs
         Dim settings As Configuration.ApplicationSettingsBase = CType(GetType(IMMSGUI.frmMainGUI).Assembly.GetType("IMMSGUI.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
         Dim keep As Configuration.SettingsSavingEventHandler = Sub(s, a) a.Cancel = True
         AddHandler settings.SettingsSaving, keep
-        Using main As IMMSGUI.frmMainGUI = UnsavedOnALostServer()
-            Dim t As Timer = AnsweringYes(others)
-            Try
-                Raise(main, "IMMSShutDown", main, e)
-            Finally
-                t.Stop()
-                ApplicationFeaturesManager.InitSQLConnectionString("")
-                RemoveHandler settings.SettingsSaving, keep
-                settings.Reload()
-            End Try
-        End Using
+        Try
+            OnALostServerAnsweringYes(Sub(main) Raise(main, "IMMSShutDown", main, e))
+        Finally
+            RemoveHandler settings.SettingsSaving, keep
+            settings.Reload()
+        End Try
         Assert.True(e.Cancel)
     End Sub
 

@@ -51,37 +51,28 @@ Public Class DbJobsTests
         Assert.Equal("Roses", Load().SystemSites(0).SiteControllers(0).StationList(1).Name)
     End Sub
 
-    ' The system row keeps the last full sync's date and time apart from the last alarm check's.
+    ' The system row, saved or written into an empty database, keeps the last full sync's date and
+    ' time apart from the last alarm check's.
     <Fact>
-    Public Sub SavedSystemKeepsItsLastSyncApartFromItsLastAlarmSync()
+    Public Sub SystemRowKeepsItsLastSyncApartFromItsLastAlarmSync()
         _j.WriteNewSystem(_j.DbName)
-        Dim sys As IMMSSystem = Load()
-        sys.LastSyncDate = #1/2/2024#
-        sys.LastSyncTime = #1/2/2024 6:00:00 AM#
-        sys.LastAlarmSyncDate = #3/4/2024#
-        sys.LastAlarmSyncTime = #3/4/2024 7:00:00 PM#
-
         Dim settings As New ImmsSettings With {.SQLServerName = _j.Srv.ServerName, .ActiveDatabasePath = _j.DataDir & "\" & _j.DbName & ".mdf"}
-        Assert.True(DatabaseFunctions.SaveSQLDB(settings, sys))
-        Assert.Equal(#1/2/2024#, Load().LastSyncDate)
-        Assert.Equal(#1/2/2024 6:00:00 AM#, CDate(_j.Scalar(_j.DbName, "select LastSyncTime from Systems")))
-    End Sub
-
-    ' The same for the system row written into an empty database.
-    <Fact>
-    Public Sub SystemWrittenToAnEmptyDatabaseKeepsItsLastSyncApartFromItsLastAlarmSync()
-        _j.WriteNewSystem(_j.DbName)
-        Dim sys As IMMSSystem = Load()
-        sys.LastSyncDate = #1/2/2024#
-        sys.LastSyncTime = #1/2/2024 6:00:00 AM#
-        sys.LastAlarmSyncDate = #3/4/2024#
-        sys.LastAlarmSyncTime = #3/4/2024 7:00:00 PM#
-
-        Using cn = _j.Use(_j.DbName)
-            Assert.True(IMMSSQL2005DBAccess.SaveIMMSObj(cn, sys))
-        End Using
-        Assert.Equal(#1/2/2024#, Load().LastSyncDate)
-        Assert.Equal(#1/2/2024 6:00:00 AM#, CDate(_j.Scalar(_j.DbName, "select LastSyncTime from Systems")))
+        Dim writeIntoEmpty As Func(Of IMMSSystem, Boolean) = Function(sys)
+                                                                 Using cn = _j.Use(_j.DbName)
+                                                                     Return IMMSSQL2005DBAccess.SaveIMMSObj(cn, sys)
+                                                                 End Using
+                                                             End Function
+        For Each write As Func(Of IMMSSystem, Boolean) In {Function(sys) DatabaseFunctions.SaveSQLDB(settings, sys), writeIntoEmpty}
+            Dim sys As IMMSSystem = Load()
+            sys.LastSyncDate = #1/2/2024#
+            sys.LastSyncTime = #1/2/2024 6:00:00 AM#
+            sys.LastAlarmSyncDate = #3/4/2024#
+            sys.LastAlarmSyncTime = #3/4/2024 7:00:00 PM#
+            Assert.True(write(sys))
+            Assert.Equal(#1/2/2024#, Load().LastSyncDate)
+            Assert.Equal(#1/2/2024 6:00:00 AM#, CDate(_j.Scalar(_j.DbName, "select LastSyncTime from Systems")))
+            _j.Scalar(_j.DbName, "update Systems set LastSyncDate = null, LastSyncTime = null")
+        Next
     End Sub
 
     ' A saved ACC controller (ID 90, no other rows of it) with a stored response on sensors 1 and 2;
