@@ -10,6 +10,34 @@ Imports Xunit
 ' commands carry no port, the others their site's) to the ACC controller stand-in.
 Public Class ACCComManagerBranchTests
 
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>Controller 1 (comm ticked) on a TCP site of its own system, pointing at the stand-in.</summary>
+    Private Shared Function TcpController(ByVal standIn As AccControllerStandIn) As ACCController
+        Dim sys As New IMMSSystem With {.SystemSites = New Sites}
+        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
+            .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = standIn.Port}
+        sys.SystemSites.Add(site)
+        Dim ctlr As New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
+            .ProgramsList = New Programs}
+        site.SiteControllers.Add(ctlr)
+        Return ctlr
+    End Function
+
+    ''' <summary>
+    ''' A manager retrieving the controller's site, connected to it; the controller has empty programs that its
+    ''' retrieved copy shares.
+    ''' </summary>
+    Private Shared Function RetrievingConnected(ByVal ctlr As ACCController) As ACCComManager
+        ctlr.CreateEmptyPrograms(ctlr.Site.System)
+        ctlr.RetrievedController = New ACCControllerRetrieved With {.ProgramsList = ctlr.ProgramsList}
+        Dim mgr As New ACCComManager()
+        Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
+        mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.RetrieveWholeSite, .DevRef = ctlr.Site, .PortSettings = IMMSTools.GetACCSitePortSettings(ctlr)}
+        Assert.True(CBool(GetType(ACCComManager).GetMethod("_connect", Flags).Invoke(mgr, New Object() {mgr.ActiveCommand.PortSettings, False})))
+        Return mgr
+    End Function
+
     ''' <summary>
     ''' A system with one TCP site holding controller 1 (with its custom manuals and flow sensor); the command goes
     ''' to the object pick chooses, through a manager whose parent is the program's
@@ -18,13 +46,7 @@ Public Class ACCComManagerBranchTests
     Private Shared Function Send(ByVal action As CommActionType_e, ByVal data As Object, ByVal pick As Func(Of ACCController, Object), ByRef result As CommActionResult_e) As Byte()
         Dim standIn As New AccControllerStandIn()
         Using standIn
-            Dim sys As New IMMSSystem With {.SystemSites = New Sites}
-            Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
-                .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = standIn.Port}
-            sys.SystemSites.Add(site)
-            Dim ctlr As New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
-                .ProgramsList = New Programs}
-            site.SiteControllers.Add(ctlr)
+            Dim ctlr As ACCController = TcpController(standIn)
             ctlr.CreateDefaultCustomManuals()
             ctlr.CreateDefaultFlowSensor()
             Dim mgr As New ACCComManager()
@@ -117,23 +139,11 @@ Public Class ACCComManagerBranchTests
     <Fact>
     Public Sub FixedCycleProgramReadAgainReplacesOnlyItsOwnEntry()
         Using standIn As New AccControllerStandIn()
-            Dim sys As New IMMSSystem With {.SystemSites = New Sites}
-            Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
-                .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = standIn.Port}
-            sys.SystemSites.Add(site)
-            Dim ctlr As New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
-                .ProgramsList = New Programs}
-            site.SiteControllers.Add(ctlr)
-            ctlr.CreateEmptyPrograms(sys)
-            ctlr.RetrievedController = New ACCControllerRetrieved With {.ProgramsList = ctlr.ProgramsList}
+            Dim ctlr As ACCController = TcpController(standIn)
+            Dim mgr As ACCComManager = RetrievingConnected(ctlr)
             ctlr.RetrievedController.RAW_FCPPrograms.Add(New AccServerCore.AccCoreFramework.structFCPProgram(0) With {.ProgramNo = 2})
-            Dim mgr As New ACCComManager()
-            Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
-            mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.RetrieveWholeSite, .DevRef = site, .PortSettings = IMMSTools.GetACCSitePortSettings(ctlr)}
-            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-            Assert.True(CBool(GetType(ACCComManager).GetMethod("_connect", flags).Invoke(mgr, New Object() {mgr.ActiveCommand.PortSettings, False})))
             For Each p As Integer In {0, 0}
-                Assert.True(CBool(GetType(ACCComManager).GetMethod("SetupACCProgramFixedCycle", flags).Invoke(mgr, New Object() {ctlr, ctlr.ProgramsList(p)})))
+                Assert.True(CBool(GetType(ACCComManager).GetMethod("SetupACCProgramFixedCycle", Flags).Invoke(mgr, New Object() {ctlr, ctlr.ProgramsList(p)})))
             Next
             mgr.Disconnect(mgr.ActiveCommand.PortSettings)
             Assert.Equal(New Short() {2, 1}, ctlr.RetrievedController.RAW_FCPPrograms.Select(Function(f) f.ProgramNo).ToArray())
@@ -150,24 +160,12 @@ Public Class ACCComManagerBranchTests
         Dim nameOfA As String = Nothing
         Dim standIn As New AccControllerStandIn()
         Using standIn
-            Dim sys As New IMMSSystem With {.SystemSites = New Sites}
-            Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .CommEnabled = True,
-                .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = standIn.Port}
-            sys.SystemSites.Add(site)
-            Dim ctlr As New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True, .StationList = New Stations,
-                .ProgramsList = New Programs}
-            site.SiteControllers.Add(ctlr)
-            ctlr.CreateEmptyPrograms(sys)
-            ctlr.RetrievedController = New ACCControllerRetrieved With {.ProgramsList = ctlr.ProgramsList}
-            Dim mgr As New ACCComManager()
-            Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
-            mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.RetrieveWholeSite, .DevRef = site, .PortSettings = IMMSTools.GetACCSitePortSettings(ctlr)}
-            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-            Assert.True(CBool(GetType(ACCComManager).GetMethod("_connect", flags).Invoke(mgr, New Object() {mgr.ActiveCommand.PortSettings, False})))
+            Dim ctlr As ACCController = TcpController(standIn)
+            Dim mgr As ACCComManager = RetrievingConnected(ctlr)
             standIn.Dispose()
             nameOfA = String.Format(I18n.GetString("SYNC_RETRIEV_502"), ctlr.ProgramsList(0).ProgramLetter, IMMSTools.GetFormattedControllerName(ctlr, False))
             AddHandler mgr.PostCommListenerItem, Sub(s, cli, csa) posted.Add(cli)
-            Assert.False(CBool(GetType(ACCComManager).GetMethod("SetupACCProgramNames", flags).Invoke(mgr, New Object() {ctlr})))
+            Assert.False(CBool(GetType(ACCComManager).GetMethod("SetupACCProgramNames", Flags).Invoke(mgr, New Object() {ctlr})))
             mgr.Disconnect(mgr.ActiveCommand.PortSettings)
         End Using
         Assert.Equal(CommMSGType_e.Err, posted.First(Function(li) li.Message = nameOfA).CommMSGType)
