@@ -20,6 +20,13 @@ Public Class ScreenTests
         Return sys
     End Function
 
+    ' Gives the system one plant, Turf (grass), and returns it.
+    Private Shared Function AddTurf(ByVal sys As IMMSSystem) As Plant
+        sys.PlantsObj = New Plants
+        sys.PlantsObj.Add(New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6})
+        Return CType(sys.PlantsObj(0), Plant)
+    End Function
+
     Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
         Return CType(parent.Controls.Find(name, True)(0), T)
     End Function
@@ -160,9 +167,7 @@ Public Class ScreenTests
     Public Sub ETSettingsShowEachStationsPrecipAndDeficitInTheSystemUnit()
         For Each unit As FlowUnit_e In New FlowUnit_e() {FlowUnit_e.Gallons, FlowUnit_e.Liters}
             Dim sys As IMMSSystem = BuildAccSystem(unit, 1)
-            Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
-            sys.PlantsObj = New Plants
-            sys.PlantsObj.Add(plant)
+            Dim plant As Plant = AddTurf(sys)
             Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
             Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.25, .Efficiency = 0.7, .PctETAdjustment = 100}
             ctlr.StationList.Add(sta)
@@ -187,9 +192,7 @@ Public Class ScreenTests
     <Fact>
     Public Sub ETSettingsRainfallAdjustMovesEachStationFromItsOwnDeficitAndCancelKeepsIt()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
-        sys.PlantsObj = New Plants
-        sys.PlantsObj.Add(plant)
+        Dim plant As Plant = AddTurf(sys)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
         Dim sta As New Station With {.Controller = ctlr, .LocalID = 1, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, .PctETAdjustment = 100}
         ctlr.StationList.Add(sta)
@@ -294,9 +297,7 @@ Public Class ScreenTests
     <Fact>
     Public Sub ETSettingsPickInACellChangesThatCellsStationAndStaysPicked()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim plant As New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6}
-        sys.PlantsObj = New Plants
-        sys.PlantsObj.Add(plant)
+        Dim plant As Plant = AddTurf(sys)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
         For i As Integer = 1 To 2
             ctlr.StationList.Add(New Station With {.Controller = ctlr, .LocalID = i, .Plant = plant, .PrecipRate = 1.5, .Deficit = 0.1, .Efficiency = 0.7, _
@@ -552,8 +553,7 @@ Public Class ScreenTests
     <Fact>
     Public Sub PlantsToolOfTheETTabEditsTheSystemsPlants()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        sys.PlantsObj = New Plants
-        sys.PlantsObj.Add(New Plant With {.SystemObj = sys, .PlantID = 1, .Name = "Turf", .Type = ETCalc.ETCalc.ePlantType.GRASS, .CustomKc = 0.8, .RootDepth = 6})
+        AddTurf(sys)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
         Dim rows As Integer = -1
         ' reads the plant editor's grid as it opens, then closes it as the user would
