@@ -548,7 +548,7 @@ Public Class BasicStationSettingsItem
                             Flow = Math.Round(Value, 1)
                             sflowdisplayed = Math.Round(Value, 1)
                         Case WaterFlowSetting_e.M3PH
-                            Flow = Math.Round(Value, 1)
+                            Flow = Math.Round(Value, 2)
                             sflowdisplayed = Math.Round(Value, 2)
                     End Select
 

@@ -95,6 +95,20 @@ Public Class SystemModelTests
         Assert.Equal(2.271, sta.WaterFlow, 3)
     End Sub
 
+    ' A B controller station holds its flow in the unit shown, two places for cubic metres.
+    <Fact>
+    Public Sub DisplayedFlowInCubicMetresKeepsTwoPlacesOnABControllerStation()
+        Dim sys As New IMMSSystem
+        Dim ctlr As BController = BuildController(sys, ControllerType_e.ICC_Controller, 1)
+        Dim sta As Station = ctlr.StationList(0)
+        sta.WaterFlowSetting = WaterFlowSetting_e.M3PH
+        Dim item As New BasicStationSettingsItem(sta)
+
+        item.DisplayedFlow = 2.27
+
+        Assert.Equal(2.27, sta.WaterFlow, 2)
+    End Sub
+
     <Fact>
     Public Sub AStationAddedLaterHasItsRuntimeEditsSentInEveryProgram()
         Dim sys As New IMMSSystem
