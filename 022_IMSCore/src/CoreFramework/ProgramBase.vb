@@ -90,7 +90,7 @@ Namespace CoreFramework
                 If (SharedLib.LoadStatusManager.IsLoading = False) Then
                     ' Changes made while loading are not marked Modified, so loading data does not
                     ' flag the program. Outside loading this goes through the DataStatus setter,
-                    ' which needs Controller, Site and System set.
+                    ' which marks the system too once there is one.
                     Me.DataStatus = SharedLib.DataStatus_e.Modified
                 End If
 
@@ -1078,11 +1078,11 @@ Namespace CoreFramework
             Set(ByVal Value As SharedLib.DataStatus_e)
 
                 ' Only transitions that IsNewstatusValid allows are applied. Moving to Modified
-                ' also marks the whole system, so Controller, Site and System must be set.
+                ' also marks the whole system, once the program has a controller on a site.
                 If IMMSTools.IsNewstatusValid(_DataStatus, Value) Then
                     _DataStatus = Value
 
-                    If _DataStatus = SharedLib.DataStatus_e.Modified Then
+                    If _DataStatus = SharedLib.DataStatus_e.Modified AndAlso Me.Controller IsNot Nothing AndAlso Me.Controller.Site IsNot Nothing Then
                         Me.Controller.Site.System.DataStatus = SharedLib.DataStatus_e.Modified
                     End If
                 End If

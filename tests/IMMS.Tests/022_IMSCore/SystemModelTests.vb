@@ -109,6 +109,19 @@ Public Class SystemModelTests
         Assert.Equal(2.27, sta.WaterFlow, 2)
     End Sub
 
+    ' A program not yet given a controller takes a name, a first date and an overlap setting.
+    <Fact>
+    Public Sub AProgramWithoutAControllerTakesItsSettings()
+        Dim p As New CoreFramework.ACCProgram
+
+        p.ProgramName = "Front"
+        p.FirstDate = Today
+        p.ProgramStackOverlapSetting = ProgramStackOverlapSetting.Overlap
+
+        Assert.Equal("Front", p.ProgramName)
+        Assert.Equal(ControllerEmulation.SharedLib.DataStatus_e.Modified, p.DataStatus)
+    End Sub
+
     <Fact>
     Public Sub AStationAddedLaterHasItsRuntimeEditsSentInEveryProgram()
         Dim sys As New IMMSSystem
