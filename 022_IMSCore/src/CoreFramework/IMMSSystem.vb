@@ -2568,7 +2568,7 @@ Public Class IMMSSystem
                             Dim lstnObjito As ILinkableStationObject = CType(clientToGraphicObject, ILinkableHeadObject).StationRef
                             If lstnObjito IsNot Nothing Then
                                 Call v01ctlr.Menu.MenuItems.Clear()
-                                smsm = New SMExtendedMenuItem(I18n.GetString("MDLD_STOPIRR_401") & " " & CType(lstnObjito, ILinkableClientObject).GetName, AddressOf v01ctlr.StartSelectedStations_Click) 'no localization req.
+                                smsm = New SMExtendedMenuItem(I18n.GetString("MDLD_RUNSTAT_399") & " " & CType(lstnObjito, ILinkableClientObject).GetName, AddressOf v01ctlr.StartSelectedStations_Click) 'no localization req.
                                 CType(smsm, SMExtendedMenuItem).Tag = lstnObjito
                                 v01ctlr.Menu.MenuItems.Add(smsm)
                             End If

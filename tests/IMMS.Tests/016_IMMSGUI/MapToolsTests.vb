@@ -68,6 +68,54 @@ Public Class MapToolsTests
         End Using
     End Sub
 
+    ' A sprinkler head on the map, of the station it waters.
+    Private Class Head
+        Implements ILinkableHeadObject
+        Public Station As ILinkableStationObject
+        Public ReadOnly Property StationRef As ILinkableStationObject Implements ILinkableHeadObject.StationRef
+            Get
+                Return Station
+            End Get
+        End Property
+        Public ReadOnly Property Key As String = "H1" Implements ILinkableClientObject.Key
+        Public ReadOnly Property GraphicObjectRef As Object Implements ILinkableClientObject.GraphicObjectRef
+        Public Property GraphicObjectRefs As SMKeyedGraphicItemsCollection Implements ILinkableClientObject.GraphicObjectRefs
+        Public Function GetFlow() As Double Implements ILinkableHeadObject.GetFlow
+            Return 0
+        End Function
+        Public Function GetHeadTypeModel() As String Implements ILinkableHeadObject.GetHeadTypeModel
+            Return ""
+        End Function
+        Public Function GetRadius() As Double Implements ILinkableHeadObject.GetRadius
+            Return 0
+        End Function
+        Public Function GetName() As String Implements ILinkableClientObject.GetName
+            Return "Head 1"
+        End Function
+        Public Function GetMapText() As String Implements ILinkableClientObject.GetMapText
+            Return ""
+        End Function
+    End Class
+
+    ' Right click on a head offers to run its station, as right click on the station itself does;
+    ' the item starts the station.
+    <Fact>
+    Public Sub AHeadMenuRunsItsStationAndSaysSo()
+        Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
+        Using map As RenvaVio.ctlMapContainer = Setup(site, surf)
+            Dim sta As New Station With {.Name = "Lawn"}
+            Dim zone As SMGraphicObject = surf.GetAllDrawingEntities()(0)
+            Dim texts As New List(Of String)
+            For Each linkable As Object In {sta, New Head With {.Station = sta}}
+                SMDeclarations.LinkGraphicObjectsToDB(linkable, {zone})
+                Dim linker As New SMControlZoneAccess(zone, SMDeclarations.GetLinkableObjectType(zone)) With {.ClientDB = map.SystemReference}
+                map.SystemReference.GenerateMapMenu(linker)
+                texts.Add(linker.Menu.MenuItems.Cast(Of MenuItem).Single().Text)
+            Next
+            Assert.Equal(texts(0), texts(1))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ATreeNodeDroppedOnAZoneLinksItsSite()
         Dim site As SiteBase = Nothing, surf As MapSurface = Nothing
