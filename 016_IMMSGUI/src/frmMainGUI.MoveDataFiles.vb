@@ -14,8 +14,8 @@ Partial Public Class frmMainGUI
 
     ''' <summary>
     ''' Moves per-install data into the shared application data folder. It also detaches the
-    ''' user databases, moves their files and reattaches the active database. Progress steps run
-    ''' from 10 to 100.
+    ''' user databases whose files lie in the install's Data folder, moves their files and
+    ''' reattaches the active database. Progress steps run from 10 to 100.
     ''' </summary>
     Public Sub MoveDataFiles()
         Try
@@ -313,12 +313,15 @@ Partial Public Class frmMainGUI
                         Dim allDbs As Collections.Generic.List(Of String) = smoFramework.GetDatabaseNames
                         If allDbs.Count > 0 Then
                             For Each thisDb As String In allDbs
-                                ' System databases stay attached. The names are compared
-                                ' without regard to case.
+                                ' System databases stay attached, and so does any database
+                                ' whose .mdf is not in the install's Data folder, such as
+                                ' another application's: only files from there are moved
+                                ' below. The names are compared without regard to case.
                                 If String.Compare(thisDb, "master", True) <> 0 And _
                                     String.Compare(thisDb, "model", True) <> 0 And _
                                     String.Compare(thisDb, "msdb", True) <> 0 And _
-                                    String.Compare(thisDb, "tempdb", True) <> 0 Then
+                                    String.Compare(thisDb, "tempdb", True) <> 0 And _
+                                    File.Exists(appDirectory & "\Data\" & thisDb & ".mdf") Then
                                     Try
                                         WriteLogLine(Format(Now, "yyyy-M-dd H:mm:ss tt") & " - Detaching database '" & thisDb & "'", writer)
                                     Catch ex As Exception
@@ -434,7 +437,8 @@ Partial Public Class frmMainGUI
                             ueh.HandleException(ex, True)
                         End Try
                         ' Only the active database is attached again. The other databases
-                        ' detached above stay detached.
+                        ' detached above, whose files were moved into the shared Data folder,
+                        ' stay detached until File>Open attaches them from there.
                         IMMSSQL2005DBAccess.AttachDB(currentDB, currentServer)
                     End If
                 End Using

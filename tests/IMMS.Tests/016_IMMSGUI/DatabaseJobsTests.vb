@@ -2,8 +2,9 @@ Imports System.Reflection
 Imports GenericCommManager.mdlApplicationFeatures
 Imports Xunit
 
-' The main form's database jobs that need no server: the archival alert in its status bar and
-' the ET columns that the settings screen lists on a first start.
+' The main form's database jobs: the archival alert in its status bar, the ET columns that the
+' settings screen lists on a first start, and that start's move of the data files (against the
+' SQL Server stand-in).
 Public Class DatabaseJobsTests
 
     Private Shared Sub Raise(ByVal main As IMMSGUI.frmMainGUI, ByVal handler As String, ByVal ParamArray args() As Object)
@@ -78,6 +79,30 @@ Public Class DatabaseJobsTests
             settings.Reload()
         End Try
         Assert.True(e.Cancel)
+    End Sub
+
+    ' The first start with no shared Settings.xml moves the install's data files; another
+    ' application's database on the same server, whose files are not among them, stays attached.
+    <Fact>
+    Public Sub MovingTheDataFilesLeavesAnotherApplicationsDatabaseAttached()
+        Dim settingsXml As String = ApplicationFeaturesManager.CommonApplicationDataFolderPath & "\Settings.xml"
+        Dim kept As String = If(IO.File.Exists(settingsXml), IO.File.ReadAllText(settingsXml), Nothing)
+        Dim config As String = IO.Path.Combine(IO.Path.GetDirectoryName(Assembly.GetEntryAssembly().Location), "SQLServer.config")
+        Using srv As New SqlServerStandIn, main As New IMMSGUI.frmMainGUI
+            IO.File.WriteAllText(config, "SQLServer=" & srv.ServerName)
+            IO.File.Delete(settingsXml)
+            Try
+                Using cn As New SqlClient.SqlConnection(ApplicationFeaturesManager.GetConnString(srv.ServerName, "master"))
+                    cn.Open()
+                    Call New SqlClient.SqlCommand("CREATE DATABASE OtherApp", cn).ExecuteNonQuery()
+                End Using
+                main.MoveDataFiles()
+                Assert.True(New SQLMOTools.SQLSMOFramework(srv.ServerName).DatabaseExists("OtherApp"))
+            Finally
+                IO.File.Delete(config)
+                If kept IsNot Nothing Then IO.File.WriteAllText(settingsXml, kept)
+            End Try
+        End Using
     End Sub
 
     <Fact>
