@@ -546,10 +546,11 @@ Partial Public Module SQLVersionUpdate
                     sqlCmd.CommandType = CommandType.Text
                     ' Run it
                     Try
-                        ' An ALTER failure is swallowed, and 1.46 is still recorded.
+                        ' An ALTER failure ends the step in the handler below before 1.46 is
+                        ' recorded, so the step runs again at the next load.
                         sqlCmd.ExecuteNonQuery()
                     Catch ex As Exception
-
+                        Throw
                     End Try
                 End If
 

@@ -23,6 +23,26 @@ Public Class DbJobsTests
         Assert.Equal("1.00", CStr(_j.Scalar(_j.DbName, "select ItemValue from SystemValues where ItemKey = 'WaterCost'")))
     End Sub
 
+    ' An older database upgraded from 1.45 whose Stations columns fail to be added (here the ALTER
+    ' meets a CycleSoadMode already there) stays at 1.45, so the step runs again at the next load.
+    <Fact>
+    Public Sub StationsColumnsThatFailToBeAddedLeaveTheDatabaseAt145()
+        Dim db As String = "Old" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        _j.Scalar("master", "CREATE DATABASE " & db)
+        Try
+            _j.Scalar(db, "CREATE TABLE Stations (StationID int, CycleSoadMode int NULL)" & vbCrLf &
+                "CREATE TABLE SystemValues (ItemKey nvarchar(50), ItemValue nvarchar(50))" & vbCrLf &
+                "INSERT INTO SystemValues VALUES ('DBVERSION', '1.45')")
+            Dim ver As String = "1.45"
+            Using cn = _j.Use(db)
+                Call New SQLVersionUpdate.DBVersionUpdate With {.DBConn = cn}.DoUpdate(ver)
+            End Using
+            Assert.Equal("1.45", CStr(_j.Scalar(db, "select ItemValue from SystemValues where ItemKey = 'DBVERSION'")))
+        Finally
+            Call New SQLMOTools.SQLSMOFramework(_j.Srv.ServerName).DropDB(db)
+        End Try
+    End Sub
+
     Private Function Load() As IMMSSystem
         Return _j.Load(_j.DbName)
     End Function
