@@ -621,7 +621,9 @@ Partial Public Module SQLVersionUpdate
                     Try
                         spcmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        'Probably existed already, set the version number
+                        ' The columns were checked missing above: a failed ALTER ends the step
+                        ' in the handler below before the version is recorded.
+                        Throw
                     End Try
 
                 End If
@@ -748,7 +750,9 @@ Partial Public Module SQLVersionUpdate
                     Try
                         spcmd.ExecuteNonQuery()
                     Catch ex As Exception
-                        'Probably existed already, set the version number
+                        ' The columns were checked missing above: a failed ALTER ends the step
+                        ' in the handler below before the version is recorded.
+                        Throw
                     End Try
 
                 End If
