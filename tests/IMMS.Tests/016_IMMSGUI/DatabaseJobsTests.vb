@@ -100,7 +100,7 @@ Public Class DatabaseJobsTests
                 Assert.True(New SQLMOTools.SQLSMOFramework(srv.ServerName).DatabaseExists("OtherApp"))
             Finally
                 IO.File.Delete(config)
-                If kept IsNot Nothing Then IO.File.WriteAllText(settingsXml, kept)
+                If kept IsNot Nothing Then IO.File.WriteAllText(settingsXml, kept) Else IO.File.Delete(settingsXml)
             End Try
         End Using
     End Sub
