@@ -402,7 +402,7 @@ Partial Public Class ctlACCFlowSummaryReport
 
     ''' <summary>
     ''' Produces "C.ControllerID = 3 or C.ControllerID = 8" for two controllers, with no trailing
-    ''' "or". An empty list gives an empty string.
+    ''' "or". An empty list gives "1 = 0", which matches no controller.
     ''' </summary>
     Private Function ConstructControllerstring() As String
         Dim newStr As String = ""
@@ -417,6 +417,7 @@ Partial Public Class ctlACCFlowSummaryReport
                 End If
 
             Next
+            If newStr = "" Then newStr = "1 = 0"
             Return newStr
 
 

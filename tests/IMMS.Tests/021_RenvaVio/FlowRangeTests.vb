@@ -68,4 +68,16 @@ Public Class FlowRangeTests
             Assert.Equal(3.785, CDbl(rows.Rows(0)("Flow")), 3)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RangeTotalsWithNoControllerListedGiveAnEmptyTable()
+        _j.Use(_j.DbName).Dispose()
+        Using report As New RenvaVio.ctlACCFlowSummaryReport
+            ' the range export's totals query, while no controller is listed
+            GetType(RenvaVio.ctlACCFlowSummaryReport).GetMethod("RenderWaterFlowSummaryPDFbtnGetFlowTotals_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(report, New Object() {1.0, Today.AddDays(-3), Today.AddDays(-1), False})
+            Dim rows As DataTable = Assert.IsType(Of DataTable)(report.gridACCFlowTotals.DataSource)
+            Assert.Equal(0, rows.Rows.Count)
+        End Using
+    End Sub
 End Class
