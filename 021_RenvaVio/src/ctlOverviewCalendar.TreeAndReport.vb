@@ -30,7 +30,10 @@ Partial Public Class ctlOverviewCalendar
             'Add root (system) node
             tvwOverview.Nodes.Clear()
             ' With no system loaded, the tree stays cleared and empty.
-            If m_IMMSSystem Is Nothing Then Exit Sub
+            If m_IMMSSystem Is Nothing Then
+                tvwOverview.EndUpdate()
+                Exit Sub
+            End If
             rootNode = New CommanderTreenode(m_IMMSSystem)
             tvwOverview.Nodes.Add(rootNode)
             rootNode.IMMSItem = m_IMMSSystem
@@ -272,7 +275,7 @@ NextSCNode:
                             If m_htDayViewsByDate.ContainsKey(cd.Date) Then
                                 SingledayView = CType(m_htDayViewsByDate.Item(DateValue(cd)), ctlSingleDayView)
                                 ' With no irrigation for the day, the day view is marked as having
-                                ' none and each controller's history for that day is checked.
+                                ' none and the controllers' history for that day is checked until one has some.
                                 If SingledayView.IrrigationForDay Is Nothing OrElse SingledayView.IrrigationForDay.Count = 0 Then
                                     'Do historical data check here
                                     SingledayView.HasIrrigationEvents = False
@@ -288,6 +291,7 @@ NextSCNode:
                                             If historydt.Rows.Count > 0 Then
                                                 'this controller has historical data. Don't need to set HasHistoricalEvents to false
                                                 SingledayView.HasHistoricalEvents = True
+                                                Exit For
                                             Else
                                                 SingledayView.HasHistoricalEvents = False
                                             End If

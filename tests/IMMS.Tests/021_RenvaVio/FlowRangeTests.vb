@@ -3,7 +3,7 @@ Imports IMSCore.CoreFramework
 Imports IMSCore.IMMSEnums
 Imports Xunit
 
-' The flow report over a range of days, read from the database on the SQL Server stand-in.
+' The flow report and the overview report over a range of days, read from the database on the SQL Server stand-in.
 <Collection("IMSCore database")>
 Public Class FlowRangeTests
 
@@ -78,6 +78,36 @@ Public Class FlowRangeTests
                 .Invoke(report, New Object() {1.0, Today.AddDays(-3), Today.AddDays(-1), False})
             Dim rows As DataTable = Assert.IsType(Of DataTable)(report.gridACCFlowTotals.DataSource)
             Assert.Equal(0, rows.Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OverviewReportMarksADayOnlyAnEarlierControllerWateredAsHavingHistory()
+        ' the 2nd of last month: controller 95 watered, controller 96 did not
+        Dim day As Date = Today.AddDays(1 - Today.Day).AddMonths(-1).AddDays(1)
+        _j.Scalar(_j.DbName, "INSERT INTO HistoricalEvents (LocalID, StationID, ProgramLocalID, StartTime, Duration, EventDate) VALUES (95, 1, 1, '" &
+            day.ToString("yyyy-MM-dd 06:00:00.000", Globalization.CultureInfo.InvariantCulture) & "', 600, '" & day.ToString("yyyy-MM-dd 00:00:00.000", Globalization.CultureInfo.InvariantCulture) & "')")
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Gallons, .SystemName = "Sys", .SystemSites = New Sites}
+        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .SiteName = "North"}
+        sys.SystemSites.Add(site)
+        For Each id As Integer In {95, 96}
+            site.SiteControllers.Add(New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations,
+                .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = id, .ControllerName = "C" & id})
+        Next
+
+        Using overview As New RenvaVio.ctlOverviewCalendar
+            overview.IsReport = True
+            overview.System_IMMS = sys
+            overview.DateChange(-1)
+            Dim tree As TreeView = CType(overview.Controls.Find("tvwOverview", True)(0), TreeView)
+            tree.Nodes(0).Nodes(0).Nodes(0).Checked = True
+            tree.Nodes(0).Nodes(0).Nodes(1).Checked = True
+            CType(overview.Controls.Find("dtpEnddate", True)(0), DateTimePicker).Value = day.AddDays(2)
+            CType(overview.Controls.Find("dtpStartDate", True)(0), DateTimePicker).Value = day.AddDays(-1)
+            overview.Filters = New IMSCore.OverviewFilters With {.WaterFilter = True, .AlarmFilter = False, .NotesFilter = False, .NonWaterWindowFilter = False}
+            overview.GenerateAndDisplay()
+            Dim days As Hashtable = CType(GetType(RenvaVio.ctlOverviewCalendar).GetField("m_htDayViewsByDate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(overview), Hashtable)
+            Assert.True(CType(days(day), RenvaVio.ctlSingleDayView).HasHistoricalEvents)
         End Using
     End Sub
 End Class

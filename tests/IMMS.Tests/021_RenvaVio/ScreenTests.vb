@@ -499,6 +499,18 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub OverviewTreeOfASystemLoadedAfterNoneIsDrawn()
+        Using host As New Form, overview As New RenvaVio.ctlOverviewCalendar
+            ' no system yet, as the main form's designer sets it
+            overview.System_IMMS = Nothing
+            host.Controls.Add(overview)
+            host.Show()
+            overview.System_IMMS = BuildAccSystem(FlowUnit_e.Gallons, 1)
+            Assert.True(Find(Of TreeView)(overview, "tvwOverview").Nodes(0).IsVisible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FlowAnalysisChartTableHoldsTotalFlow()
         ' the type the analysis screen's Flow choice sets (ctlAnalysis.optEvalType)
         Dim dt As DataTable = New RenvaVio.AnalysisChartDataSource().CreateDataTable(AnalysisType_e.FLOW_TOTALS)
