@@ -480,7 +480,7 @@ Partial Public Class ctlACCFlowSummaryReport
                                 Dim intTotalFlow As Double = Convert.ToDouble(objResult)
 
 
-                                chartObj.TitleBottom.Text = "Controller: " & _daCtrl.Site.FullName & "\" & _daCtrl.FullName & "     Total Flow: " & Format(intTotalFlow, "N0") & " " & strFlowUnit & "     Report Date: " & Format(_dtmReportDate.Date, System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.ShortDatePattern)
+                                chartObj.TitleBottom.Text = "Controller: " & _daCtrl.Site.FullName & "\" & _daCtrl.FullName & "     Total Flow: " & Format(intTotalFlow, "N0") & " " & strFlowUnit & "     Report Date: " & Format(dtmQueryStart, System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.ShortDatePattern)
 
 
                                 chartObj.TitleBottom.HorizontalAlign = StringAlignment.Near

@@ -50,4 +50,34 @@ Public Class FlowDetailTests
             Assert.Equal(1440, CType(chart.DataSource, DataTable).Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RangeOfOneDayTitlesItsChartWithThatDay()
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Gallons, .SystemName = "Sys", .SystemSites = New Sites}
+        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .SiteName = "North"}
+        sys.SystemSites.Add(site)
+        Dim ctlr As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations,
+            .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = 94, .ControllerName = "C94"}
+        site.SiteControllers.Add(ctlr)
+        Dim day As Date = Today.AddDays(-3)
+        Dim pts As New ACCFlowDataPoints With {.RetrievalDate = day}
+        pts.Add(New FlowPoint With {.MinuteVal = 0, .Flow = 5})
+        _j.Use(_j.DbName).Dispose()
+        ACCController.AddDetailFlowDataPoints(ctlr, pts, GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.CurrentConnectionString)
+
+        ' Flow Detail opened on yesterday, then a range from and to that day
+        Using f As New Form, report As New RenvaVio.ctlACCFlowSummaryReport
+            f.Controls.Add(report)
+            report.SystemObject = sys
+            f.Show()
+            report.InitializeForFlowDetail(ctlr)
+            CType(report.Controls.Find("optReportRange", True)(0), RadioButton).PerformClick()
+            CType(report.Controls.Find("dtpStart", True)(0), DateTimePicker).Value = day
+            CType(report.Controls.Find("dtpEnd", True)(0), DateTimePicker).Value = day
+            Dim chart As Infragistics.Win.UltraWinChart.UltraChart = CType(report.Controls.Find("ultraChartDetailFlow", True)(0), Infragistics.Win.UltraWinChart.UltraChart)
+            Dim singleDay As Boolean
+            report.GenerateChartDataSource(chart, singleDay)
+            Assert.EndsWith("Report Date: " & Format(day, Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.ShortDatePattern), chart.TitleBottom.Text)
+        End Using
+    End Sub
 End Class
