@@ -124,7 +124,7 @@ Namespace IMMSSQLDBAccess
                     End If
                     ' as this data is time, we only want the time part of the date check
                     priam.SyncStartTime = CStr(GetReaderItem(dr, "SyncStartTime", True, "12:00 AM"))
-                    priam.LastSyncTime = TimeValue(CStr(GetReaderItem(dr, "SyncStartTime", True, "12:00 AM")))
+                    priam.LastSyncTime = TimeValue(CStr(GetReaderItem(dr, "LastSyncTime", True, "12:00 AM")))
                     priam.LastSyncDate = DateValue(CStr(GetReaderItem(dr, "LastSyncDate", True, "12:00 AM")))
 
                     priam.ACCHardwirePort = CType(GetReaderItem(dr, "AccHardwirePort", True, 0), CommPort_e)
@@ -328,9 +328,9 @@ Namespace IMMSSQLDBAccess
                 Return True
 
             Catch ex As NullReferenceException
+                ' Reported like any other error; the function then returns False, the Boolean default.
+                Call unexpectedErrorHandler.HandleException(ex, True)
             Catch ex As Exception
-                ' A NullReferenceException is caught by the empty handler above and is not
-                ' reported. The function then returns False, the Boolean default.
                 Call unexpectedErrorHandler.HandleException(ex, True)
                 Return False
             Finally

@@ -95,6 +95,14 @@ Public Class DbJobsTests
         Next
     End Sub
 
+    ' The last full sync's time loads from its own column, not from the sync start time.
+    <Fact>
+    Public Sub SystemLoadsItsLastSyncTime()
+        _j.WriteNewSystem(_j.DbName)
+        _j.Scalar(_j.DbName, "update Systems set SyncStartTime = '2024-01-01 01:00', LastSyncTime = '2024-01-02 06:00'")
+        Assert.Equal(New TimeSpan(6, 0, 0), Load().LastSyncTime.TimeOfDay)
+    End Sub
+
     ' A saved ACC controller (ID 90, no other rows of it) with a stored response on sensors 1 and 2;
     ' sensor 1 is deleted and the controller saved.
     <Fact>
@@ -133,6 +141,22 @@ Public Class DbJobsTests
         Finally
             _j.Use(_j.DbName).Dispose()
         End Try
+    End Sub
+
+    ' Opening a database whose server cannot be reached fails, and the failure is logged under the load.
+    <Fact>
+    Public Sub LoadThatCannotReachTheServerIsLogged()
+        Dim log As String = IO.Path.Combine(Windows.Forms.Application.StartupPath, "UnexpectedException.log")
+        Dim before As Long = If(IO.File.Exists(log), New IO.FileInfo(log).Length, 0)
+        Using cn As New SqlClient.SqlConnection(GenericCommManager.mdlApplicationFeatures.ApplicationFeaturesManager.GetConnString("127.0.0.1,1", _j.DbName))
+            Assert.False(IMMSSQL2005DBAccess.GetSystem(cn, New IMMSSystem))
+        End Using
+        Dim logged As String
+        Using r As New IO.StreamReader(log)
+            r.BaseStream.Seek(before, IO.SeekOrigin.Begin)
+            logged = r.ReadToEnd()
+        End Using
+        Assert.Contains("Module: GetSystem", logged)
     End Sub
 
     <Fact>
