@@ -95,6 +95,7 @@ Namespace IMMSSQLDBAccess
             Try
 
                 rdr.GetSchemaTable.DefaultView.RowFilter = "ColumnName='" & strField & "' "
+                Return rdr.GetSchemaTable.DefaultView.Count > 0
 
             Catch ex As Exception
 

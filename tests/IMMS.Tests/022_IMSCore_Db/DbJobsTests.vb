@@ -174,6 +174,16 @@ Public Class DbJobsTests
     End Sub
 
     <Fact>
+    Public Sub ReaderReportsWhetherItHoldsAColumn()
+        Using cn = _j.Use(_j.DbName)
+            Using rdr = IMMSSQL2005DBAccess.GetDataReader(cn, "select * from Systems")
+                Assert.True(IMMSSQL2005DBAccess.DoesReaderHaveColumn(rdr, "SystemName"))
+                Assert.False(IMMSSQL2005DBAccess.DoesReaderHaveColumn(rdr, "NoSuchColumn"))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub QueryOnAMissingTableEndsInTheReadersErrorPath()
         Using cn = _j.Use(_j.DbName)
             Assert.Null(IMMSSQL2005DBAccess.GetDataReader(cn, "select * from NoSuchTable"))
