@@ -17,13 +17,12 @@ Namespace AccCoreFramework
                 ' throws and the function returns False.
                 j = ByteArr(0)
                 ByteLen = ByteArr.Length
-                ' The packet width depends on Me.IsMixedVSX, not on the False passed here.
-                SendMessage(CType(j, ACCCommServer.eACCcommands), cAddress, True, ByteLen, ByteArr, Nothing, CommErrors.NoError, False, ACCCommServer.ePHXcommands.None, False)
+                ' The packet width depends on Me.IsMixedVSX, not on the False passed here. A send
+                ' that fails or gets no reply returns False before a reply buffer is shown.
+                If Not SendMessage(CType(j, ACCCommServer.eACCcommands), cAddress, True, ByteLen, ByteArr, Nothing, CommErrors.NoError, False, ACCCommServer.ePHXcommands.None, False) Then Return False
                 If ReceiveRAWmsgOutput IsNot Nothing Then
                     RaiseEvent Message(ArrayToString(ReceiveRAWmsgOutput, 0))
                 End If
-                ' True means only that no exception was raised. The result of SendMessage is not
-                ' checked.
                 Return True
             Catch ex As Exception
                 logger.HandleException(ex, True)

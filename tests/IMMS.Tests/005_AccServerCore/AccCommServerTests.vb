@@ -230,6 +230,17 @@ Public Class AccCommServerTests
     End Sub
 
     <Fact>
+    Public Sub PhoneInfoReportsWhetherItWasAnswered()
+        Dim controller As NetworkStream = Nothing
+        Dim server As ACCCommServer = Connect(controller)
+        Dim fake = Play(controller, Function(cmd, data) New Byte() {cmd}.Concat(data).ToArray())
+
+        Assert.True(server.ACoreRef.SetPhoneInfo(300, New Byte() {&HF9, 1, 2}))
+        server.Disconnect(True)
+        Assert.False(server.ACoreRef.SetPhoneInfo(300, New Byte() {&HF9, 1, 2}))
+    End Sub
+
+    <Fact>
     Public Sub ProgramRuntimesAreSentInBlocksAndAFailedBlockStopsTheSend()
         Dim controller As NetworkStream = Nothing
         Dim server As ACCCommServer = Connect(controller)
