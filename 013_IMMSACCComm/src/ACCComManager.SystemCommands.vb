@@ -42,8 +42,7 @@ Partial Public Class ACCComManager
                     If TypeOf imsSite Is SiteACC Then
                         Dim siteComSettings As PortSettings = IMMSTools.GetACCSitePortSettings(imsSite)
 
-                        ' A site that cannot be connected is skipped without changing
-                        ' comSuccessful.
+                        ' A site that cannot be connected is skipped and marks the action failed.
                         If _connect(siteComSettings, False) Then
                             'if success, disable it
                             For y As Integer = 0 To imsSite.SiteControllers.Count - 1
@@ -58,6 +57,8 @@ Partial Public Class ACCComManager
                                 delay_ms(3000)
                             Next
                             Me.Disconnect(siteComSettings)
+                        Else
+                            comSuccessful = False
                         End If
                     End If
                 Next
@@ -83,10 +84,10 @@ Partial Public Class ACCComManager
                     'send the rain off days to each ACC site
                     Dim imsSite As SiteBase = imsSystem.SystemSites(i)
                     If TypeOf imsSite Is SiteACC Then
-                        ' Only the ACC part of the off days is sent. Each ACC site's result
-                        ' replaces the previous one; with no ACC site the initial ActionSuccess is
-                        ' returned.
-                        result = CancelProgrammableDaysOff(acomAction, CType(imsSite, SiteACC), myRainOffDays.ACCProgrammableOffDays)
+                        ' Only the ACC part of the off days is sent. A failed ACC site fails the
+                        ' action whatever the later sites give; with no ACC site the initial
+                        ' ActionSuccess is returned.
+                        If CancelProgrammableDaysOff(acomAction, CType(imsSite, SiteACC), myRainOffDays.ACCProgrammableOffDays) <> CommActionResult_e.ActionSuccess Then result = CommActionResult_e.ActionFailed
                     End If
                 Next
             End If

@@ -112,15 +112,36 @@ Public Class ACCComManagerBranchTests
     End Function
 
     ''' <summary>
+    ''' Puts an ACC site with controller 1 on a port nobody listens on any more ahead of the controller's site;
+    ''' returns the system.
+    ''' </summary>
+    Private Shared Function UnreachableSiteFirst(ByVal c As ACCController) As IMMSSystem
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+        Dim site As New SiteACC With {.System = c.Site.System, .SiteControllers = New Controllers, .CommEnabled = True,
+            .CommType = IMMSEnums.CommType_e.TCPIP, .IPAddress = "127.0.0.1", .IPPort = port}
+        site.SiteControllers.Add(New ACCController With {.Site = site, .ControllerType = IMMSEnums.ControllerType_e.ACC, .ControllerAddress = 1, .CommEnabled = True,
+            .StationList = New Stations, .ProgramsList = New Programs})
+        c.Site.System.SystemSites.Clear()
+        c.Site.System.SystemSites.Add(site)
+        c.Site.System.SystemSites.Add(c.Site)
+        Return c.Site.System
+    End Function
+
+    ''' <summary>
     ''' Jobs with a step that fails before a later one succeeds, and the command the later step sends: the
     ''' alarm sync and the site's on (globals) where the first controller has no address; the controller's
-    ''' new clock, whose name read and write fail before the flow read.
+    ''' new clock, whose name read and write fail before the flow read; the system's rain off where the first
+    ''' site cannot be reached.
     ''' </summary>
     Public Shared Function FailedSteps() As IEnumerable(Of Object())
         Return New List(Of Object()) From {
             New Object() {CommActionType_e.AlarmSyncCheck, Nothing, New Func(Of ACCController, Object)(Function(c) UnaddressedFirst(c).Site.System), &H72},
             New Object() {CommActionType_e.SiteOnOff, New OnOffCommandData(False, 0), New Func(Of ACCController, Object)(Function(c) UnaddressedFirst(c).Site), &H72},
-            New Object() {CommActionType_e.GetNewClock, Nothing, OnController, &H72}}
+            New Object() {CommActionType_e.GetNewClock, Nothing, OnController, &H72},
+            New Object() {CommActionType_e.SystemRainOffDays, New RainOffDays(3, 3), New Func(Of ACCController, Object)(AddressOf UnreachableSiteFirst), &H52}}
     End Function
 
     <Theory>
@@ -129,6 +150,24 @@ Public Class ACCComManagerBranchTests
         Dim result As CommActionResult_e
         Dim sent As Byte() = Send(action, data, pick, result)
         Assert.Contains(CByte(command), sent)
+        Assert.Equal(CommActionResult_e.Failed, result)
+    End Sub
+
+    ''' <summary>
+    ''' Muting the system's controllers where the first site cannot be reached: the second site's controller is
+    ''' muted, and the action fails.
+    ''' </summary>
+    <Fact>
+    Public Sub SystemMuteFailsWhenASiteCannotBeReached()
+        Dim result As CommActionResult_e
+        Using standIn As New AccControllerStandIn()
+            Dim sys As IMMSSystem = UnreachableSiteFirst(TcpController(standIn))
+            Dim mgr As New ACCComManager()
+            Dim parent As New CommunicationManager(Nothing, mgr, Nothing)
+            mgr.ActiveCommand = New CommAction With {.Action = CommActionType_e.SystemSynch, .DevRef = sys}
+            result = CType(GetType(ACCComManager).GetMethod("DisableComToSystem", Flags).Invoke(mgr, New Object() {mgr.ActiveCommand}), CommActionResult_e)
+            Assert.NotEmpty(standIn.Requests)
+        End Using
         Assert.Equal(CommActionResult_e.Failed, result)
     End Sub
 
