@@ -347,9 +347,11 @@ Partial Public Class ctlControllerSettings
                 Dim iControllerAddress As Integer = 1
                 ' Candidates run from 1 while the counter is at most 999. The body always runs at
                 ' least once. Each pass over the site's other controllers moves the candidate past
-                ' any address it matches. The current controller is skipped by ID, so its own
-                ' address remains in the list.
+                ' any address it matches, and a moved candidate is checked again from the first
+                ' controller. The current controller is skipped by ID, so its own address remains
+                ' in the list.
                 Do
+                    Dim iCheckedAddress As Integer = iControllerAddress
                     'CHECK IF THE ADDRESS IS NOT ALREADY TAKEN AT THAT SITE
                     For Each myController As ControllerBase In Controller.Site.SiteControllers
                         If myController.ControllerID <> _controller.ControllerID Then
@@ -358,6 +360,7 @@ Partial Public Class ctlControllerSettings
                             End If
                         End If
                     Next  'DO THE ABOVE LOGIC FOR EACH SITE BECAUSE THE ADDRESS FIELD REQUIRES GLOBAL ADDRESSING
+                    If iControllerAddress <> iCheckedAddress Then Continue Do
 
                     'ADD THE NEXT AVAILABLE ADDRESS NODE TO THE COMBOBOX
                     cboAddresses.Items.Add(iControllerAddress)

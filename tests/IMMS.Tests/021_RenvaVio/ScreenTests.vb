@@ -272,6 +272,23 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub ControllerSettingsOffersNoAddressAnotherControllerOfTheSiteHolds()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 3)
+        sys.ComMGR = New GenericCommManager.CommunicationManager(Nothing, New IMMSACCComm.ACCComManager, Nothing)
+        Dim site As SiteBase = sys.SystemSites(0)
+        ' the site's other controllers listed with the higher address first
+        site.SiteControllers(1).ControllerAddress = 3
+        site.SiteControllers(2).ControllerAddress = 2
+        Using host As New Form, screen As New RenvaVio.ctlControllerSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = site.SiteControllers(0)
+            screen.Populate()
+            Assert.Equal({1, 4, 5}, Find(Of ComboBox)(screen, "cboAddresses").Items.Cast(Of Integer)().Take(3))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ControllerSettingsETSensorTickedOnAConventionalControllerMakesItASourceAndRefreshes()
         Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Gallons, .SystemName = "Sys", .SystemSites = New Sites}
         Dim site As New SiteConventional With {.System = sys, .SiteControllers = New Controllers, .SiteName = "South"}
