@@ -383,7 +383,7 @@ Public Class ctlStationDelayInput
                                 iSeconds = CInt(Val(saArray(2)))
 
                                 Return (iHours * SECONDS_IN_HOUR) + (iMinutes * SECONDS_IN_MINUTE) + iSeconds
-                            Case iUpperBound > 2
+                            Case Is > 2
                                 iHours = CInt(Val(saArray(0)))
                                 iMinutes = CInt(Val(saArray(1)))
                                 iSeconds = CInt(Val(saArray(2)))
@@ -404,7 +404,7 @@ Public Class ctlStationDelayInput
                                 ' As under HHMMSS_e, two parts are read here as minutes and
                                 ' seconds.
                                 Return (iHours * SECONDS_IN_MINUTE) + iSeconds
-                            Case iUpperBound > 1
+                            Case Is > 1
                                 iHours = CInt(Val(saArray(0)))
                                 iMinutes = CInt(Val(saArray(1)))
                                 iSeconds = CInt(Val(saArray(2)))
@@ -429,7 +429,7 @@ Public Class ctlStationDelayInput
                                 iMinutes = CInt(Val(saArray(UBound(saArray) - 1)))
                                 iSeconds = CInt(Val(saArray(UBound(saArray))))
                                 Return (iMinutes * SECONDS_IN_MINUTE) + iSeconds
-                            Case iUpperBound > 2
+                            Case Is > 2
                                 iMinutes = CInt(Val(saArray(UBound(saArray) - 1)))
                                 iSeconds = CInt(Val(saArray(UBound(saArray))))
                                 Return (iMinutes * SECONDS_IN_MINUTE) + iSeconds
@@ -495,7 +495,7 @@ Public Class ctlStationDelayInput
                                 iSeconds = CInt(Val(saArray(2)))
 
                                 Return (iHours * SECONDS_IN_HOUR) + (iMinutes * SECONDS_IN_MINUTE) + iSeconds
-                            Case iUpperBound > 2
+                            Case Is > 2
                                 iHours = CInt(Val(saArray(0)))
                                 iMinutes = CInt(Val(saArray(1)))
                                 iSeconds = CInt(Val(saArray(2)))
@@ -517,7 +517,7 @@ Public Class ctlStationDelayInput
                                 ' and minutes, so "12:30" is 12 * SECONDS_IN_HOUR + 30 *
                                 ' SECONDS_IN_MINUTE.
                                 Return (iHours * SECONDS_IN_HOUR) + (iMinutes * SECONDS_IN_MINUTE)
-                            Case iUpperBound > 1
+                            Case Is > 1
                                 iHours = CInt(Val(saArray(0)))
                                 iMinutes = CInt(Val(saArray(1)))
                                 iSeconds = CInt(Val(saArray(2)))
@@ -536,7 +536,7 @@ Public Class ctlStationDelayInput
                                 iSeconds = CInt(Val(saArray(1)))
 
                                 Return (iMinutes * SECONDS_IN_MINUTE) + iSeconds
-                            Case iUpperBound > 1
+                            Case Is > 1
                                 ' Unlike the text box overload, three or more parts are read here
                                 ' as hours, minutes and seconds.
                                 iHours = CInt(Val(saArray(0)))

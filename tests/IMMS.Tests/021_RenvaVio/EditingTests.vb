@@ -47,6 +47,28 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub StationDelayTypedWithHoursMinutesAndSecondsIsReadInEachFormat()
+        Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
+        Using input As New RenvaVio.ctlStationDelayInput With {.RoundToIncrement = True}
+            Dim box As TextBox = CType(input.Controls.Find("txtBoxDelay", True)(0), TextBox)
+            Dim enter As Reflection.MethodInfo = input.GetType().GetMethod("txtBoxDelay_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            ' PROC shows hours:minutes; the delay typed as h:mm:ss, then entered
+            input.Controller = Conventional(site, ControllerType_e.PROC, 3)
+            input.Value = New TimeSpan(0, 0, 437)
+            input.Text = "1:30:00"
+            Assert.Equal(5400.0, input.Value.TotalSeconds)
+            box.Text = "0:45:00"
+            enter.Invoke(input, New Object() {box, New KeyEventArgs(Keys.Enter)})
+            Assert.Equal(2700.0, input.Value.TotalSeconds)
+            ' ICC shows minutes:seconds below 600 seconds
+            input.Controller = Conventional(site, ControllerType_e.ICC, 2)
+            input.Value = New TimeSpan(0, 0, 60)
+            input.Text = "0:05:30"
+            Assert.Equal(330.0, input.Value.TotalSeconds)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ConventionalCycleTimeIsShownAndKeptWithinAnHour()
         Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
         Using editor As New RenvaVio.ctlCycleSoakEditor
