@@ -273,6 +273,7 @@ Partial Public Class ctlStationSettings
                     _cycleSoakEditor.ControlType = ctlCycleSoakEditor.EditorType.Soak
                     _cycleSoakEditor.Text = gridStations.ActiveCell.Value
                     _cycleSoakEditor.Visible = True
+                    _cycleSoakEditor.StationDevice = _activeDevice
                     _activeEditorControl = _cycleSoakEditor
 
                     Exit Sub

@@ -667,6 +667,32 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub StationSettingsSoakEditedAfterACycleOnAnotherRowChangesTheEditedRowsStation()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ctlr.ControllerType = ControllerType_e.ACCDecoder
+        For i As Integer = 1 To 2
+            ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i, _
+                .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10, .SoakTime = 10})
+        Next
+        Using host As New Form, screen As New RenvaVio.ctlStationSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            ' the user opens the first station's cycle, then the second station's soak, and steps it up
+            For Each cell As String() In {({"0", "Cycle"}), ({"1", "Soak"})}
+                screen.gridStations.Rows(CInt(cell(0))).Cells(cell(1)).Activate()
+                screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+            Next
+            Dim editor As RenvaVio.ctlCycleSoakEditor = screen.gridStations.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
+            editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                .Invoke(editor, New Object() {editor, New KeyEventArgs(Keys.Up)})
+            Assert.Equal({10, 11}, ctlr.StationList.Cast(Of Station).Select(Function(s) CInt(s.SoakTime)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StationSettingsOfAControllerWithNoGroupsShowsItsStations()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
