@@ -328,7 +328,8 @@ Partial Public Class ctlETSettings
 
             If grdETSettings.Selected.Columns.Count > 0 Then
 
-                For iIndex = 0 To grdETSettings.Selected.Columns.Count - 1
+                ' From the last column down, as each one unselected leaves the collection.
+                For iIndex = grdETSettings.Selected.Columns.Count - 1 To 0 Step -1
                     If grdETSettings.Selected.Columns(iIndex).Selected Then
                         ' Clearing whole-column selection on leave keeps a selected column from
                         ' carrying over when focus returns.
