@@ -65,10 +65,14 @@ Partial Public Class ctlStationSettings
         Try
             ' First get the active SSG object from the grid
             _activeSSG = getSSGFromGrid()
+            ' The mode cell (grdSSGs_CellChange) and the cycle/soak editor
+            ' (_cycleSoakEditorSSG_Change) write the group through these names.
+            Spot = _activeSSG
 
             ' Show the members of the active SSG, if there is one
             If _activeSSG IsNot Nothing Then
                 populateSSGMembersFromDeviceId(_activeSSG)
+                SSGNumber = _activeSSG.LocalID - 1
             Else
                 lvwSSGMembers.Items.Clear()
             End If

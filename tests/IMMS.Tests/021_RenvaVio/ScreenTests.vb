@@ -693,6 +693,49 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub StationSettingsGroupCycleEditedOnTheSecondRowChangesTheSecondGroup()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        For i As Integer = 1 To 2
+            ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .SSGID = i, .Name = "G" & i, .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10})
+        Next
+        Using host As New Form, screen As New RenvaVio.ctlStationSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            ' the user opens the second group's cycle and steps it up
+            screen.grdSSGs.Rows(1).Cells("Cycle").Activate()
+            screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+            Dim editor As RenvaVio.ctlCycleSoakEditor = screen.grdSSGs.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
+            editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                .Invoke(editor, New Object() {editor, New KeyEventArgs(Keys.Up)})
+            Assert.Equal({10, 11}, ctlr.SSGList.Cast(Of SSG).Select(Function(g) CInt(g.CycleTime)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StationSettingsGroupModeChosenInTheGridChangesThatGroup()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        For i As Integer = 1 To 2
+            ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .SSGID = i, .Name = "G" & i, .CycleSoadMode = SharedLib.CycleSoakMode.Auto})
+        Next
+        Using host As New Form, screen As New RenvaVio.ctlStationSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            ' the user picks Manual in the second group's mode cell
+            screen.grdSSGs.Rows(1).Cells("CycleSoakMode").Activate()
+            screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+            screen.grdSSGs.Controls.OfType(Of DataGridView).Single().EditingControl.Text = GenericCommManager.I18n.GetString("CTLS_MANUAL_1661")
+            screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode)
+            Assert.Equal({SharedLib.CycleSoakMode.Auto, SharedLib.CycleSoakMode.Manual}, ctlr.SSGList.Cast(Of SSG).Select(Function(g) g.CycleSoadMode).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StationSettingsOfAControllerWithNoGroupsShowsItsStations()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
