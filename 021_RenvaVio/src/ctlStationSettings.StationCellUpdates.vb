@@ -327,6 +327,7 @@ Partial Public Class ctlStationSettings
                 ' or a call made from the active cell. Otherwise the click does nothing here.
                 If bResult AndAlso (e = Windows.Forms.MouseButtons.Right Or fromActiveCell) Then
                     MouseButton = e
+                    _buttonDown = e
                     iindex = gridStations.Selected.Cells.Count - 1
                     ' The last selected cell becomes the active cell, so the editor is drawn over
                     ' it.
@@ -373,6 +374,7 @@ Partial Public Class ctlStationSettings
                                 _cycleSoakEditor.ControlType = ctlCycleSoakEditor.EditorType.Cycle
                                 _cycleSoakEditor.Text = CStr(gridStations.ActiveCell.Value)
                                 _cycleSoakEditor.Visible = True
+                                _cycleSoakEditor.StationDevice = sTag
                                 aCell = _cycleSoakEditor
 
                             Case "Soak"
@@ -395,6 +397,7 @@ Partial Public Class ctlStationSettings
                                 _cycleSoakEditor.ControlType = ctlCycleSoakEditor.EditorType.Soak
                                 _cycleSoakEditor.Text = CStr(gridStations.ActiveCell.Value)
                                 _cycleSoakEditor.Visible = True
+                                _cycleSoakEditor.StationDevice = sTag
                                 aCell = _cycleSoakEditor
 
                             Case "Flow"
