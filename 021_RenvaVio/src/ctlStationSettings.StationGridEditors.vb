@@ -246,6 +246,7 @@ Partial Public Class ctlStationSettings
                     _cycleSoakEditor.Text = gridStations.ActiveCell.Value
                     _cycleSoakEditor.Visible = True
                     _cycleSoakEditor.StationDevice = _activeDevice
+                    _stationDevice = _activeDevice
                     _activeEditorControl = _cycleSoakEditor
                     Exit Sub
 
@@ -274,6 +275,7 @@ Partial Public Class ctlStationSettings
                     _cycleSoakEditor.Text = gridStations.ActiveCell.Value
                     _cycleSoakEditor.Visible = True
                     _cycleSoakEditor.StationDevice = _activeDevice
+                    _stationDevice = _activeDevice
                     _activeEditorControl = _cycleSoakEditor
 
                     Exit Sub
