@@ -154,6 +154,7 @@ Partial Public Class ctlStationSettings
                 ' We just act as if the left mouse button had been clicked.
                 '
                 mMouseButtonUsed = Windows.Forms.MouseButtons.Left
+                _buttonDown = Windows.Forms.MouseButtons.Left
 
                 ' The edit only opens when exactly one cell is selected.
                 If Me.gridStations.Selected.Cells.Count = 1 Then

@@ -766,6 +766,35 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub StationSettingsCycleTypedAfterADoubleClickChangesThatRowsStation()
+        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
+        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+        ctlr.ControllerType = ControllerType_e.ACCDecoder
+        For i As Integer = 1 To 2
+            ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i, _
+                .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10, .SoakTime = 10})
+        Next
+        Using host As New Form, screen As New RenvaVio.ctlStationSettings
+            host.Controls.Add(screen)
+            host.Show()
+            screen.Controller = ctlr
+            screen.Populate()
+            ' the user double-clicks the second station's cycle, types 0:20 and presses Enter
+            screen.gridStations.Rows(1).Cells("Cycle").Activate()
+            screen.gridStations.Rows(1).Cells("Cycle").Selected = True
+            screen.GetType().GetMethod("gridStations_DoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                .Invoke(screen, New Object() {screen.gridStations, EventArgs.Empty})
+            Dim editor As RenvaVio.ctlCycleSoakEditor = screen.gridStations.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
+            editor.Text = "0:20"
+            editor.GetType().GetMethod("txtTime_KeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                .Invoke(editor, New Object() {editor, New KeyPressEventArgs("0"c)})
+            editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+                .Invoke(editor, New Object() {editor, New KeyEventArgs(Keys.Enter)})
+            Assert.Equal({10, 20}, ctlr.StationList.Cast(Of Station).Select(Function(s) CInt(s.CycleTime)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StationSettingsOfAControllerWithNoGroupsShowsItsStations()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
