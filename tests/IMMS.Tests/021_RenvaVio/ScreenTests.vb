@@ -666,28 +666,44 @@ Public Class ScreenTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub StationSettingsSoakEditedAfterACycleOnAnotherRowChangesTheEditedRowsStation()
-        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
+    ' An ACC decoder controller with two stations on manual cycle and soak, 10 minutes each.
+    Private Shared Function DecoderWithTwoManualStations() As ACCController
+        Dim ctlr As ACCController = CType(BuildAccSystem(FlowUnit_e.Gallons, 1).SystemSites(0).SiteControllers(0), ACCController)
         ctlr.ControllerType = ControllerType_e.ACCDecoder
         For i As Integer = 1 To 2
             ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i, _
                 .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10, .SoakTime = 10})
         Next
-        Using host As New Form, screen As New RenvaVio.ctlStationSettings
-            host.Controls.Add(screen)
-            host.Show()
-            screen.Controller = ctlr
-            screen.Populate()
+        Return ctlr
+    End Function
+
+    ' The station settings screen of the controller, shown on the host form.
+    Private Shared Function ShownStationSettings(ByVal host As Form, ByVal ctlr As ControllerBase) As RenvaVio.ctlStationSettings
+        Dim screen As New RenvaVio.ctlStationSettings
+        host.Controls.Add(screen)
+        host.Show()
+        screen.Controller = ctlr
+        screen.Populate()
+        Return screen
+    End Function
+
+    ' A key released in the cycle/soak editor's time box.
+    Private Shared Sub KeyUp(ByVal editor As RenvaVio.ctlCycleSoakEditor, ByVal key As Keys)
+        editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+            .Invoke(editor, New Object() {editor, New KeyEventArgs(key)})
+    End Sub
+
+    <Fact>
+    Public Sub StationSettingsSoakEditedAfterACycleOnAnotherRowChangesTheEditedRowsStation()
+        Dim ctlr As ACCController = DecoderWithTwoManualStations()
+        Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user opens the first station's cycle, then the second station's soak, and steps it up
             For Each cell As String() In {({"0", "Cycle"}), ({"1", "Soak"})}
                 screen.gridStations.Rows(CInt(cell(0))).Cells(cell(1)).Activate()
                 screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
             Next
             Dim editor As RenvaVio.ctlCycleSoakEditor = screen.gridStations.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
-            editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-                .Invoke(editor, New Object() {editor, New KeyEventArgs(Keys.Up)})
+            KeyUp(editor, Keys.Up)
             Assert.Equal({10, 11}, ctlr.StationList.Cast(Of Station).Select(Function(s) CInt(s.SoakTime)))
         End Using
     End Sub
@@ -699,17 +715,12 @@ Public Class ScreenTests
         For i As Integer = 1 To 2
             ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .SSGID = i, .Name = "G" & i, .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10})
         Next
-        Using host As New Form, screen As New RenvaVio.ctlStationSettings
-            host.Controls.Add(screen)
-            host.Show()
-            screen.Controller = ctlr
-            screen.Populate()
+        Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user opens the second group's cycle and steps it up
             screen.grdSSGs.Rows(1).Cells("Cycle").Activate()
             screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
             Dim editor As RenvaVio.ctlCycleSoakEditor = screen.grdSSGs.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
-            editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-                .Invoke(editor, New Object() {editor, New KeyEventArgs(Keys.Up)})
+            KeyUp(editor, Keys.Up)
             Assert.Equal({10, 11}, ctlr.SSGList.Cast(Of SSG).Select(Function(g) CInt(g.CycleTime)))
         End Using
     End Sub
@@ -721,11 +732,7 @@ Public Class ScreenTests
         For i As Integer = 1 To 2
             ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .SSGID = i, .Name = "G" & i, .CycleSoadMode = SharedLib.CycleSoakMode.Auto})
         Next
-        Using host As New Form, screen As New RenvaVio.ctlStationSettings
-            host.Controls.Add(screen)
-            host.Show()
-            screen.Controller = ctlr
-            screen.Populate()
+        Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user picks Manual in the second group's mode cell
             screen.grdSSGs.Rows(1).Cells("CycleSoakMode").Activate()
             screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
@@ -737,18 +744,8 @@ Public Class ScreenTests
 
     <Fact>
     Public Sub StationSettingsCycleOpenedByARightClickChangesTheClickedRowsStation()
-        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
-        ctlr.ControllerType = ControllerType_e.ACCDecoder
-        For i As Integer = 1 To 2
-            ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i, _
-                .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10, .SoakTime = 10})
-        Next
-        Using host As New Form, screen As New RenvaVio.ctlStationSettings
-            host.Controls.Add(screen)
-            host.Show()
-            screen.Controller = ctlr
-            screen.Populate()
+        Dim ctlr As ACCController = DecoderWithTwoManualStations()
+        Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user opens the first station's cycle, then right-clicks the second station's cycle and steps it up
             screen.gridStations.Rows(0).Cells("Cycle").Activate()
             screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
@@ -759,26 +756,15 @@ Public Class ScreenTests
                 .Invoke(screen, New Object() {screen.gridStations, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
             Dim editor As RenvaVio.ctlCycleSoakEditor = screen.gridStations.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
             Assert.True(editor.Visible)
-            editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-                .Invoke(editor, New Object() {editor, New KeyEventArgs(Keys.Up)})
+            KeyUp(editor, Keys.Up)
             Assert.Equal({10, 11}, ctlr.StationList.Cast(Of Station).Select(Function(s) CInt(s.CycleTime)))
         End Using
     End Sub
 
     <Fact>
     Public Sub StationSettingsCycleTypedAfterADoubleClickChangesThatRowsStation()
-        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
-        ctlr.ControllerType = ControllerType_e.ACCDecoder
-        For i As Integer = 1 To 2
-            ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i, _
-                .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10, .SoakTime = 10})
-        Next
-        Using host As New Form, screen As New RenvaVio.ctlStationSettings
-            host.Controls.Add(screen)
-            host.Show()
-            screen.Controller = ctlr
-            screen.Populate()
+        Dim ctlr As ACCController = DecoderWithTwoManualStations()
+        Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user double-clicks the second station's cycle, types 0:20 and presses Enter
             screen.gridStations.Rows(1).Cells("Cycle").Activate()
             screen.gridStations.Rows(1).Cells("Cycle").Selected = True
@@ -788,8 +774,7 @@ Public Class ScreenTests
             editor.Text = "0:20"
             editor.GetType().GetMethod("txtTime_KeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
                 .Invoke(editor, New Object() {editor, New KeyPressEventArgs("0"c)})
-            editor.GetType().GetMethod("txtTime_Keyup", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-                .Invoke(editor, New Object() {editor, New KeyEventArgs(Keys.Enter)})
+            KeyUp(editor, Keys.Enter)
             Assert.Equal({10, 20}, ctlr.StationList.Cast(Of Station).Select(Function(s) CInt(s.CycleTime)))
         End Using
     End Sub
