@@ -14,14 +14,20 @@ Public Class FlowDetailTests
         _j = j
     End Sub
 
-    <Fact>
-    Public Sub FlowDetailOfADayShowsThatDaysPointsInTheDetailChart()
+    ' An ACC controller of the given ID, alone on site North of a new system in gallons.
+    Private Shared Function AccControllerOfNewSystem(ByVal id As Integer) As ACCController
         Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Gallons, .SystemName = "Sys", .SystemSites = New Sites}
         Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .SiteName = "North"}
         sys.SystemSites.Add(site)
         Dim ctlr As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations,
-            .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = 93, .ControllerName = "C93"}
+            .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = id, .ControllerName = "C" & id}
         site.SiteControllers.Add(ctlr)
+        Return ctlr
+    End Function
+
+    <Fact>
+    Public Sub FlowDetailOfADayShowsThatDaysPointsInTheDetailChart()
+        Dim ctlr As ACCController = AccControllerOfNewSystem(93)
         ' yesterday's first hour, a point a minute, stored as a retrieve stores them
         Dim pts As New ACCFlowDataPoints With {.RetrievalDate = Today.AddDays(-1)}
         For m As Integer = 0 To 59
@@ -33,7 +39,7 @@ Public Class FlowDetailTests
         ' as the controller's Flow Detail opens the report on yesterday
         Using f As New Form, report As New RenvaVio.ctlACCFlowSummaryReport
             f.Controls.Add(report)
-            report.SystemObject = sys
+            report.SystemObject = ctlr.Site.System
             f.Show()
             report.InitializeForFlowDetail(ctlr)
             Dim chart As Infragistics.Win.UltraWinChart.UltraChart = CType(report.Controls.Find("ultraChartDetailFlow", True)(0), Infragistics.Win.UltraWinChart.UltraChart)
@@ -53,12 +59,7 @@ Public Class FlowDetailTests
 
     <Fact>
     Public Sub RangeOfOneDayTitlesItsChartWithThatDay()
-        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Gallons, .SystemName = "Sys", .SystemSites = New Sites}
-        Dim site As New SiteACC With {.System = sys, .SiteControllers = New Controllers, .SiteName = "North"}
-        sys.SystemSites.Add(site)
-        Dim ctlr As New ACCController With {.Site = site, .ControllerType = ControllerType_e.ACC, .StationList = New Stations,
-            .ProgramsList = New Programs, .SSGList = New SSGs, .ControllerID = 94, .ControllerName = "C94"}
-        site.SiteControllers.Add(ctlr)
+        Dim ctlr As ACCController = AccControllerOfNewSystem(94)
         Dim day As Date = Today.AddDays(-3)
         Dim pts As New ACCFlowDataPoints With {.RetrievalDate = day}
         pts.Add(New FlowPoint With {.MinuteVal = 0, .Flow = 5})
@@ -68,7 +69,7 @@ Public Class FlowDetailTests
         ' Flow Detail opened on yesterday, then a range from and to that day
         Using f As New Form, report As New RenvaVio.ctlACCFlowSummaryReport
             f.Controls.Add(report)
-            report.SystemObject = sys
+            report.SystemObject = ctlr.Site.System
             f.Show()
             report.InitializeForFlowDetail(ctlr)
             CType(report.Controls.Find("optReportRange", True)(0), RadioButton).PerformClick()
