@@ -1191,9 +1191,7 @@ Namespace CoreFramework
                         Case ScheduleMode.even_sm
                             If CDate(NextEvenRun(dtVal)).Date = dtVal.Date Then
                                 Dim onOff As BitArray = Schedule.GetOnOffPatternAsBitArray(Me.ProgramSchedule.OddEvenOnOffPattern)
-                                ' Even days index the on/off pattern by day of month, while odd
-                                ' days below index it by DayOfWeek.
-                                Dim i As Integer = dtVal.Day
+                                Dim i As Integer = CType(dtVal.DayOfWeek, Integer)
                                 If i > onOff.Length Then
                                     If i Mod 7 = 0 Then
                                         i = 6

@@ -151,6 +151,18 @@ Public Class SystemModelTests
         Assert.Equal({1, 2, 3, 4}, ctlr.CustomManualList.Cast(Of CustomManual).Select(Function(cm) cm.LocalID).ToArray())
     End Sub
 
+    ' An even-day ACC program whose on/off pattern leaves only Sunday on (index 0, as it is sent to
+    ' the controller) runs on an even Sunday and not on an even Tuesday.
+    <Fact>
+    Public Sub EvenDayAccProgramKeepsItsWeekdayPattern()
+        Dim p As New CoreFramework.ACCProgram
+        p.ProgramSchedule.SchedMode = ScheduleMode.even_sm
+        p.ProgramSchedule.OddEvenOnOffPattern = "YNNNNNN"
+
+        Assert.True(p.RunsToday(#3/10/2024#))
+        Assert.False(p.RunsToday(#3/12/2024#))
+    End Sub
+
     ' A saved ACC non-water window removed from an ACC window list is marked for deletion, so the
     ' list's save deletes its row.
     <Fact>
