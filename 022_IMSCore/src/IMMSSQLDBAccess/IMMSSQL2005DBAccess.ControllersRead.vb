@@ -774,9 +774,10 @@ Namespace IMMSSQLDBAccess
                     sta.CycleSoadMode = CycleSoakMode.Auto
 
                 End If
+                Return True
             Catch ex As Exception
                 ' An error part way through leaves the remaining station fields at their earlier
-                ' values.
+                ' values, and False is returned.
                 sExcptTrace.HandleException(ex, True)
             End Try
 

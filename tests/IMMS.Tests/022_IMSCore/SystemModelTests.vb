@@ -95,6 +95,24 @@ Public Class SystemModelTests
         Assert.Equal(2.271, sta.WaterFlow, 3)
     End Sub
 
+    ' A station's ET settings loaded from its row report success.
+    <Fact>
+    Public Sub StationEtSettingsLoadedFromARowReportSuccess()
+        Dim sys As New IMMSSystem With {.PlantsObj = New Plants}
+        sys.PlantsObj.Add(New Plant With {.SystemObj = sys, .PlantID = 7})
+        Dim sta As Station = BuildController(sys, ControllerType_e.ICC_Controller, 1).StationList(0)
+        Dim t As New DataTable
+        For Each col As String In {"PlantID", "Maturity", "SunExposure", "SoilType", "SprinklerType", "PrecipRate", "Deficit", "Program", "ETAdjustPct", "ETAmount", "Efficiency", "SlopePct", "CycleSoadMode"}
+            t.Columns.Add(col)
+        Next
+        Dim row As DataRow = t.NewRow()
+        row("PlantID") = 7
+        row("PrecipRate") = 1.2
+
+        Assert.True(IMMSSQLDBAccess.IMMSSQL2005DBAccess.GetETStationParams(row, sta))
+        Assert.Equal(1.2, sta.PrecipRate, 3)
+    End Sub
+
     ' A B controller station holds its flow in the unit shown, two places for cubic metres.
     <Fact>
     Public Sub DisplayedFlowInCubicMetresKeepsTwoPlacesOnABControllerStation()
