@@ -556,11 +556,13 @@ Namespace IMMSSQLDBAccess
 
                             Case ControllerEmulation.FlowUnit_e.GPM
 
-                                ' l/min uses 1/3.785 and m3/hr uses 1000 / 60 / 3.785411784.
-                                ' Example: 100 l/min becomes 26.42 GPM and 10 m3/hr becomes 44.03
-                                ' GPM.
+                                ' GPH uses 1/60, l/min uses 1/3.785 and m3/hr uses 1000 / 60 /
+                                ' 3.785411784. Example: 120 GPH becomes 2 GPM, 100 l/min becomes
+                                ' 26.42 GPM and 10 m3/hr becomes 44.03 GPM.
                                 Select Case indexSite.WaterFlowUnits
                                     Case ControllerEmulation.WaterFlowSetting_e.GPH
+                                        ' GPH (current) to GPM
+                                        indexSite.MaxWaterFlow = indexSite.MaxWaterFlow / 60
 
                                     Case ControllerEmulation.WaterFlowSetting_e.GPM
                                         ' No operational change needed here
@@ -583,6 +585,7 @@ Namespace IMMSSQLDBAccess
                                     Select Case indexController.WaterFlowUnits
 
                                         Case ControllerEmulation.WaterFlowSetting_e.GPH
+                                            indexController.MaxWaterFlow = indexController.MaxWaterFlow / 60
 
                                         Case ControllerEmulation.WaterFlowSetting_e.GPM
 

@@ -95,6 +95,25 @@ Public Class SystemModelTests
         Assert.Equal(2.271, sta.WaterFlow, 3)
     End Sub
 
+    ' A site and a controller holding their flow in GPH, switched to a gallons system, hold it in GPM.
+    <Fact>
+    Public Sub FlowUnitsChangeToGallonsConvertsGphFlowsToGpm()
+        Dim sys As New IMMSSystem With {.WaterFlowUnit = FlowUnit_e.Liters}
+        Dim ctlr As BController = BuildController(sys, ControllerType_e.ICC_Controller, 1)
+        Dim site As SiteBase = ctlr.Site
+        site.WaterFlowUnits = WaterFlowSetting_e.GPH
+        site.MaxWaterFlow = 120
+        ctlr.WaterFlowUnits = WaterFlowSetting_e.GPH
+        ctlr.MaxWaterFlow = 60
+
+        IMMSSQLDBAccess.IMMSSQL2005DBAccess.HandleUnitsChange(sys, FlowUnit_e.GPM, FlowUnit_e.Liters)
+
+        Assert.Equal(WaterFlowSetting_e.GPM, site.WaterFlowUnits)
+        Assert.Equal(2.0, site.MaxWaterFlow, 3)
+        Assert.Equal(WaterFlowSetting_e.GPM, ctlr.WaterFlowUnits)
+        Assert.Equal(1.0, ctlr.MaxWaterFlow, 3)
+    End Sub
+
     ' A station's ET settings loaded from its row report success.
     <Fact>
     Public Sub StationEtSettingsLoadedFromARowReportSuccess()
