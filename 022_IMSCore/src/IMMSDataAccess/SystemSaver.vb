@@ -2489,15 +2489,15 @@ Namespace IMMSDataAccess
 
             Catch ex As Exception
                 errHandler.HandleException(ex, True)
-
+                Throw ex
             End Try
         End Sub
 
         ' Save all the programs of the controller, with their runtimes and start times
         Private Function SavePrograms(ByVal c2 As CoreFramework.ControllerBase) As Boolean
-            ' Writes each program, then its runtimes, then its start times. SaveProgram and
-            ' SaveStartTimes log their own errors and carry on, while SaveRuntimes rethrows. So
-            ' only a runtime failure makes this return False and roll back the save.
+            ' Writes each program, then its runtimes, then its start times. SaveStartTimes logs
+            ' its own errors and carries on, while SaveProgram and SaveRuntimes rethrow. So a
+            ' program or runtime failure makes this return False and roll back the save.
             Try
                 Dim myProgram As IMSCore.CoreFramework.ProgramBase
                 SavePrograms = True
