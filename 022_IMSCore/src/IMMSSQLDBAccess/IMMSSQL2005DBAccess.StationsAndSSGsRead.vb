@@ -175,6 +175,7 @@ Partial Public Class IMMSSQL2005DBAccess
             Else
                 sta.CycleSoadMode = ControllerEmulation.SharedLib.CycleSoakMode.Auto
             End If
+            Return True
         Catch ex As Exception
             h.HandleException(ex, True)
         End Try
