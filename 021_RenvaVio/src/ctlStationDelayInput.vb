@@ -714,7 +714,7 @@ Public Class ctlStationDelayInput
             szText = txtBoxDelay.Text ' get the text in the form of minutes:seconds
             iSeconds = TextToSeconds(szText)
             ' Check for min/max
-            Me.Value = New TimeSpan(0, 0, iSeconds)
+            Me.Value = New TimeSpan(0, 0, CheckMinMax(iSeconds))
 
             ' Then check to see if the value changed and if so, raise the VaueChanged Event.
             If bTextHasChanged Then
@@ -855,11 +855,11 @@ Public Class ctlStationDelayInput
             secUI = CInt(Value.TotalSeconds)
             iIncrementDirection = SmallIncrementUI(secUI, IncrementDirection_e.Updir_e)
             ' The step is Increment times the multiplier from SmallIncrementUI, such as 5 seconds
-            ' below 600 on an ICC. With Increment 0 the value stays put but ValueChanged
-            ' below is still raised.
+            ' below 600 on an ICC. The result is kept within Minimum and Maximum. With Increment 0
+            ' the range is 0 to 0, so the value becomes 0, and ValueChanged below is still raised.
             iIncrement = Increment * iIncrementDirection
 
-            Value = Value.Add(New TimeSpan(0, 0, iIncrement))
+            Value = New TimeSpan(0, 0, CheckMinMax(secUI + iIncrement))
 
             RaiseEvent ValueChanged()
             ' Down arrow
@@ -872,7 +872,7 @@ Public Class ctlStationDelayInput
             iIncrementDirection = SmallIncrementUI(secUI, IncrementDirection_e.Downdir_e)
             iIncrement = Increment * iIncrementDirection
 
-            Value = Value.Subtract(New TimeSpan(0, 0, iIncrement))
+            Value = New TimeSpan(0, 0, CheckMinMax(secUI - iIncrement))
 
             RaiseEvent ValueChanged()
 
@@ -883,7 +883,7 @@ Public Class ctlStationDelayInput
             ' minutes:seconds or just seconds
             iSeconds = TextToSeconds()
             ' Check for min/max
-            Value = New TimeSpan(0, 0, iSeconds)
+            Value = New TimeSpan(0, 0, CheckMinMax(iSeconds))
 
             ' Enter raises ValueChanged only after a digit or Delete was typed, then clears the
             ' flag so a second Enter stays silent.
@@ -977,7 +977,7 @@ Public Class ctlStationDelayInput
                 iDirection = SmallIncrementUI(iCurrentSeconds, IncrementDirection_e.Updir_e)
                 iSmallIncrementSeconds = Increment * iDirection
 
-                Value = Value.Add(New TimeSpan(0, 0, iSmallIncrementSeconds))
+                Value = New TimeSpan(0, 0, CheckMinMax(iCurrentSeconds + iSmallIncrementSeconds))
             Else
                 Dim iCurrentSeconds As Integer
                 Dim iDirection As Integer
@@ -987,7 +987,7 @@ Public Class ctlStationDelayInput
                 iDirection = SmallIncrementUI(iCurrentSeconds, IncrementDirection_e.Downdir_e)
                 iSmallIncrementSeconds = Increment * iDirection
 
-                Value = Value.Subtract(New TimeSpan(0, 0, iSmallIncrementSeconds))
+                Value = New TimeSpan(0, 0, CheckMinMax(iCurrentSeconds - iSmallIncrementSeconds))
             End If
         Catch Exc As Exception
             Me.moErrorHandler.HandleException(Exc, True)

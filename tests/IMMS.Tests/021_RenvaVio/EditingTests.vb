@@ -69,6 +69,24 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub StationDelayEnteredOrSteppedStaysWithinTheControllersRange()
+        Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
+        Using input As New RenvaVio.ctlStationDelayInput With {.RoundToIncrement = True}
+            Dim box As TextBox = CType(input.Controls.Find("txtBoxDelay", True)(0), TextBox)
+            Dim keyDown As Reflection.MethodInfo = input.GetType().GetMethod("txtBoxDelay_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            ' ICC takes 0 to 10 hours: 12 hours typed and entered, then the Down arrow at zero
+            input.Controller = Conventional(site, ControllerType_e.ICC, 2)
+            input.Value = New TimeSpan(0, 0, 3600)
+            box.Text = "12:00:00"
+            keyDown.Invoke(input, New Object() {box, New KeyEventArgs(Keys.Enter)})
+            Assert.Equal(36000.0, input.Value.TotalSeconds)
+            input.Value = New TimeSpan(0, 0, 0)
+            keyDown.Invoke(input, New Object() {box, New KeyEventArgs(Keys.Down)})
+            Assert.Equal(0.0, input.Value.TotalSeconds)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ConventionalCycleTimeIsShownAndKeptWithinAnHour()
         Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
         Using editor As New RenvaVio.ctlCycleSoakEditor
