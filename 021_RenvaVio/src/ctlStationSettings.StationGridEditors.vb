@@ -393,12 +393,6 @@ Partial Public Class ctlStationSettings
 
                     _delay.Visible = True
                     _activeEditorControl = _delay
-
-
-                    ' The grid's own edit mode is cancelled even though the delay editor has
-                    ' just been shown over the cell, so keystrokes go to the overlaid control
-                    ' and not to the cell.
-                    e.Cancel = True
                     Exit Sub
 
                 Case "FLOWUNITS"

@@ -780,6 +780,26 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub StationSettingsAlarmDelayEditorIsHiddenWhenTheUserMovesToAnotherCell()
+        Dim ctlr As ACCController = DecoderWithTwoManualStations()
+        ' flow columns are edited by an administrator
+        Dim userType As GenericCommManager.EnumUserType = GenericCommManager.ApplicationFeaturesManager.UserType
+        GenericCommManager.ApplicationFeaturesManager.UserType = GenericCommManager.EnumUserType.eAdminUser
+        Try
+            Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
+                ' the user opens the first station's alarm delay, then moves to the second station's name
+                screen.gridStations.Rows(0).Cells("AlarmDelay").Activate()
+                screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+                Dim delay As RenvaVio.ctlMMHHSS = screen.gridStations.Controls.OfType(Of RenvaVio.ctlMMHHSS).Single(Function(c) c.Visible)
+                screen.gridStations.Rows(1).Cells("Name").Activate()
+                Assert.False(delay.Visible)
+            End Using
+        Finally
+            GenericCommManager.ApplicationFeaturesManager.UserType = userType
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub StationSettingsOfAControllerWithNoGroupsShowsItsStations()
         Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
         Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
