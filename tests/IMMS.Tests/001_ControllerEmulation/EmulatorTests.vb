@@ -139,6 +139,19 @@ Public Class EmulatorTests
     End Sub
 
     <Fact>
+    Public Sub PolylineCloneCarriesTheLinePath()
+        Dim line As New BrivanixPolylineGraphic With {.GraphicProperties = New EmuGraphicStyle, .Key = "L1"}
+        line.UpdateGPath(New PointF() {New PointF(0, 0), New PointF(100, 0), New PointF(100, 50)}, New Byte() {0, 1, 1})
+
+        Dim copy = CType(line.Clone(), BrivanixPolylineGraphic)
+        Assert.Equal(line.GPath.PathPoints, copy.GPath.PathPoints)
+        Assert.Equal(New SizeF(100, 50), copy.GetSize())
+        ' Moving the copy leaves the original where it was.
+        copy.TranslatePath(10, 10)
+        Assert.Equal(New PointF(0, 0), line.GPath.PathPoints(0))
+    End Sub
+
+    <Fact>
     Public Sub FlowPointsCloneHoldsTheReadingsOfItsDay()
         Dim pts As New SharedLib.ACCFlowDataPoints With {.RetrievalDate = Day, .ID = 7}
         pts.Add(New SharedLib.FlowPoint With {.MinuteVal = 0, .Flow = 5})
