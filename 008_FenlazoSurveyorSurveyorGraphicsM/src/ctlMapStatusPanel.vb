@@ -930,11 +930,12 @@ Partial Public Class ctlMapStatusPanel
             If m_OEnt IsNot Nothing Then
                 If m_OEnt.ClientObjectRef IsNot Nothing Then
                     If TypeOf m_OEnt.ClientObjectRef Is ILinkableClientObject Then
-                        ' Clear empties the client object's whole GraphicObjectRefs list, so every
-                        ' graphic recorded there is dropped from it, not only m_OEnt.
-                        CType(m_OEnt.ClientObjectRef, ILinkableClientObject).GraphicObjectRefs.Clear()
+                        ' Only m_OEnt is dropped from the client object's GraphicObjectRefs list;
+                        ' the other graphics linked to it stay there.
+                        CType(m_OEnt.ClientObjectRef, ILinkableClientObject).GraphicObjectRefs.Remove(m_OEnt.Key)
                     End If
                     m_OEnt.ClientObjectRef = Nothing
+                    m_OEnt.ClientKey = ""
                     ClearSelectionFilterCombos()
                     MessageBox.Show("Link cleared for graphic object", "Graphics Object Link Status")
                 End If
