@@ -309,8 +309,6 @@ Public Class ctlControllerGlobals
             End If
 
             If TypeOf (Me.Controller) Is BController Then
-                ' BController types not listed here keep whatever Enabled state the previous
-                ' controller left on these two inputs.
                 Select Case Me.Controller.ControllerType
                     Case IMMSEnums.ControllerType_e.ICC
                         udSeasonAdjust.Enabled = True
@@ -321,6 +319,9 @@ Public Class ctlControllerGlobals
                     Case IMMSEnums.ControllerType_e.SRC
                         udSeasonAdjust.Enabled = False
                         CtlStationDelayInput2.Enabled = False
+                    Case Else
+                        udSeasonAdjust.Enabled = True
+                        CtlStationDelayInput2.Enabled = True
                 End Select
             Else
                 ' Non-B controllers always get season adjust but never the station delay input.

@@ -142,6 +142,19 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub MovingFromAnSRCToAnOtherControllerLetsItsSeasonAdjustAndStationDelayBeEdited()
+        Dim site As SiteConventional = ConventionalSite(New IMMSSystem With {.SystemSites = New Sites}, "North")
+        Dim src As BController = Conventional(site, ControllerType_e.SRC, 1)
+        Dim other As BController = Conventional(site, ControllerType_e.Other, 2)
+        Using globals As New RenvaVio.ctlControllerGlobals
+            globals.Controller = src
+            globals.Controller = other
+            Assert.True(globals.Controls.Find("udSeasonAdjust", True)(0).Enabled)
+            Assert.True(globals.Controls.Find("CtlStationDelayInput2", True)(0).Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MovingAControllerOntoASitesPlaceholderKeepsTheControllersAlreadyThere()
         Dim sys As New IMMSSystem With {.SystemSites = New Sites}
         Dim moving As BController = Conventional(ConventionalSite(sys, "North"), ControllerType_e.ICC, 1)
