@@ -594,8 +594,10 @@ Public Class ctlProgramHeader
                     Case ControllerType_e.SRC
                         Me.udSeasonAdjust.Enabled = False
                         Me.ctlStationDelayInput1.Enabled = False
+                    Case Else
+                        Me.udSeasonAdjust.Enabled = True
+                        Me.ctlStationDelayInput1.Enabled = True
                 End Select
-                ' Other BController types keep whatever Enabled state the controls already had.
                 Exit Sub
             End If
             ' Non-B controllers edit season adjust only. The station delay input is hidden for ACC

@@ -152,6 +152,13 @@ Public Class EditingTests
             Assert.True(globals.Controls.Find("udSeasonAdjust", True)(0).Enabled)
             Assert.True(globals.Controls.Find("CtlStationDelayInput2", True)(0).Enabled)
         End Using
+        ' The program screen's header switches the same way.
+        Using header As New RenvaVio.ctlProgramHeader
+            header.Controller = src
+            header.Controller = other
+            Assert.True(header.Controls.Find("udSeasonAdjust", True)(0).Enabled)
+            Assert.True(header.Controls.Find("ctlStationDelayInput1", True)(0).Enabled)
+        End Using
     End Sub
 
     <Fact>
