@@ -842,10 +842,6 @@ Public Class frmDisplayList
                     For Each theRunTime As EMUSubEvent In theStartTimeBand.SubEvents
 
                         stationeventsList.Add(theRunTime)
-                        ' The count covers every sub-event of every band, taken before the date
-                        ' filter below. The event count can therefore include events that are not
-                        ' listed for CellDate.
-                        Me.m_nonWWCount += 1
                     Next
                 End If
             Next
@@ -1018,6 +1014,8 @@ Public Class frmDisplayList
                         Me.m_flTotalFlow = Me.m_flTotalFlow + Flow
 
                         Me.lvwInformation.Items.Add(lvwItem)
+                        ' Only the events listed for CellDate are counted.
+                        Me.m_nonWWCount += 1
 
                     End If
 

@@ -478,6 +478,29 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub DayListCountsOnlyTheEventsItListsForItsDay()
+        Dim sys As IMMSSystem = BuildConventionalSystemWateringAnHour(FlowUnit_e.Gallons, WaterFlowSetting_e.GPH, 120)
+        Dim ctlr As ControllerBase = sys.SystemSites(0).SiteControllers(0)
+        Dim day As Date = Today.AddDays(1)
+        ' two days' runs, the list opened for the first day
+        Dim mgr As New IMSCore.AnalysisManager(sys, Nothing)
+        mgr.RunAnalysisForSelectedControllers(day, day.AddDays(1), EmulationOptions_e.WateringWindow, New ArrayList From {ctlr})
+        Dim bands As New StartTimeProgramBands
+        For Each band As StartTimeProgramBand In ctlr.Emulator.BandCollectionsByDay(0)
+            bands.Add(band)
+        Next
+        For Each band As StartTimeProgramBand In ctlr.Emulator.BandCollectionsByDay(1)
+            bands.Add(band)
+        Next
+        Using list As New RenvaVio.frmDisplayList(mgr, day)
+            list.DataSource = bands
+            list.Show()
+            Assert.Equal(1, Find(Of ListView)(list, "lvwInformation").Items.Count)
+            Assert.Equal("1", Find(Of Label)(list, "lblIrrEventCount").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ListSortedOnADateColumnSortsAsDatesAndRanksABlankCellTheSameWayRoundEitherWay()
         Dim sorter As IComparer = CType(Activator.CreateInstance(GetType(RenvaVio.ctlOverviewCalendar).Assembly.GetType("RenvaVio.ListViewItemComparer")), IComparer)
         CallByName(sorter, "ObjectIsDate", CallType.Let, True)
