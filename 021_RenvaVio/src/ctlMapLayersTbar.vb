@@ -588,11 +588,13 @@ Public Class ctlMapLayersTbar
 
             Dim newLayer As SMLayer = CType(cboLayers.SelectedItem, SMLayer)
 
-            ' System and zero layers become active here at once; a user layer is made active
-            ' further down, and only when something is selected. Or evaluates both sides.
+            ' The picked layer becomes active here at once, selection or not; system and zero
+            ' layers also become the layer of the current graphic properties. Or evaluates both sides.
             If newLayer.LayerType = eLayerType.System Or _
                 newLayer.Equals(SMDB.SystemLayers(SYSTEM_LAYERNAME_ZERO)) Then
                 CurrentSMapSurface.ActiveSite.Database.CurrentGraphicProperties.Layer = CurrentSMapSurface.ActiveSite.Database.SetActiveLayer(newLayer.Name)
+            Else
+                CurrentSMapSurface.ActiveSite.Database.SetActiveLayer(newLayer.Name)
             End If
 
             If newLayer.LayerOn Then

@@ -73,4 +73,19 @@ Public Class MapStylePanelTests
         Assert.False(db.UserLayers.Contains("Trees"))
     End Sub
 
+    ' A user layer picked in the map's layer bar with nothing selected is the one new objects go on.
+    <Fact>
+    Public Sub LayerBarPickingAUserLayerWithNothingSelectedMakesItActive()
+        Dim surf As MapSurface = NewMap()
+        Dim db As SMDB = surf.ActiveSite.Database
+        Dim fence As New SMLayer("Fence", eLayerType.User)
+        db.UserLayers.Add(fence)
+        Using bar As New RenvaVio.ctlMapLayersTbar With {.CurrentSMapSurface = surf}
+            bar.LoadComboLayers()
+            bar.cboLayers.SelectedItem = fence
+            GetType(RenvaVio.ctlMapLayersTbar).GetMethod("cboLayers_SelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(bar, {bar.cboLayers, EventArgs.Empty})
+        End Using
+        Assert.Same(fence, db.ActiveLayer)
+    End Sub
+
 End Class
