@@ -664,29 +664,18 @@ Public Class ScreenTests
             ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .LocalID = i, .SSGID = i, .Name = "G" & i})
             ctlr.StationList.Add(New StationACC With {.Controller = ctlr, .LocalID = i, .StationID = i, .Name = "S" & i, .FlowLimitPercentage = 120})
         Next
-        ' flow columns are edited by an administrator
-        Dim userType As GenericCommManager.EnumUserType = GenericCommManager.ApplicationFeaturesManager.UserType
-        GenericCommManager.ApplicationFeaturesManager.UserType = GenericCommManager.EnumUserType.eAdminUser
-        Try
-            Using host As New Form, screen As New RenvaVio.ctlStationSettings
-                host.Controls.Add(screen)
-                host.Show()
-                screen.Controller = ctlr
-                screen.Populate()
-                ' the user edits the second group's name, then the third station's flow limit
-                screen.grdSSGs.Rows(1).Cells("Name").Activate()
-                screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
-                screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode)
-                screen.gridStations.Rows(2).Cells("FlowLimit").Activate()
-                screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
-                Dim limit As NumericUpDown = screen.gridStations.Controls.OfType(Of NumericUpDown).Single(Function(c) c.Visible)
-                limit.Value = 150
-                Assert.Equal(150, CType(ctlr.StationList(2), StationACC).FlowLimitPercentage)
-                Assert.Equal(120, CType(ctlr.StationList(1), StationACC).FlowLimitPercentage)
-            End Using
-        Finally
-            GenericCommManager.ApplicationFeaturesManager.UserType = userType
-        End Try
+        AsAdministrator(Sub()
+                            Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
+                                ' the user edits the second group's name, then the third station's flow limit
+                                EditCell(screen.grdSSGs, 1, "Name")
+                                screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode)
+                                EditCell(screen.gridStations, 2, "FlowLimit")
+                                Dim limit As NumericUpDown = screen.gridStations.Controls.OfType(Of NumericUpDown).Single(Function(c) c.Visible)
+                                limit.Value = 150
+                                Assert.Equal(150, CType(ctlr.StationList(2), StationACC).FlowLimitPercentage)
+                                Assert.Equal(120, CType(ctlr.StationList(1), StationACC).FlowLimitPercentage)
+                            End Using
+                        End Sub)
     End Sub
 
     ' An ACC decoder controller with two stations on manual cycle and soak, 10 minutes each.
@@ -716,14 +705,39 @@ Public Class ScreenTests
             .Invoke(editor, New Object() {editor, New KeyEventArgs(key)})
     End Sub
 
+    ' The user opens a cell of one of the screen's grids for editing.
+    Private Shared Sub EditCell(ByVal grid As Infragistics.Win.UltraWinGrid.UltraGrid, ByVal row As Integer, ByVal column As String)
+        grid.Rows(row).Cells(column).Activate()
+        grid.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+    End Sub
+
+    ' Runs the body as an administrator, who edits the flow columns, and restores the user type.
+    Private Shared Sub AsAdministrator(ByVal body As Action)
+        Dim userType As GenericCommManager.EnumUserType = GenericCommManager.ApplicationFeaturesManager.UserType
+        GenericCommManager.ApplicationFeaturesManager.UserType = GenericCommManager.EnumUserType.eAdminUser
+        Try
+            body()
+        Finally
+            GenericCommManager.ApplicationFeaturesManager.UserType = userType
+        End Try
+    End Sub
+
+    ' An ACC controller with two groups, G1 and G2, in the given cycle/soak mode.
+    Private Shared Function AccControllerWithTwoGroups(ByVal mode As SharedLib.CycleSoakMode) As ACCController
+        Dim ctlr As ACCController = CType(BuildAccSystem(FlowUnit_e.Gallons, 1).SystemSites(0).SiteControllers(0), ACCController)
+        For i As Integer = 1 To 2
+            ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .SSGID = i, .Name = "G" & i, .CycleSoadMode = mode, .CycleTime = 10})
+        Next
+        Return ctlr
+    End Function
+
     <Fact>
     Public Sub StationSettingsSoakEditedAfterACycleOnAnotherRowChangesTheEditedRowsStation()
         Dim ctlr As ACCController = DecoderWithTwoManualStations()
         Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user opens the first station's cycle, then the second station's soak, and steps it up
             For Each cell As String() In {({"0", "Cycle"}), ({"1", "Soak"})}
-                screen.gridStations.Rows(CInt(cell(0))).Cells(cell(1)).Activate()
-                screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+                EditCell(screen.gridStations, CInt(cell(0)), cell(1))
             Next
             Dim editor As RenvaVio.ctlCycleSoakEditor = screen.gridStations.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
             KeyUp(editor, Keys.Up)
@@ -733,15 +747,10 @@ Public Class ScreenTests
 
     <Fact>
     Public Sub StationSettingsGroupCycleEditedOnTheSecondRowChangesTheSecondGroup()
-        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
-        For i As Integer = 1 To 2
-            ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .SSGID = i, .Name = "G" & i, .CycleSoadMode = SharedLib.CycleSoakMode.Manual, .CycleTime = 10})
-        Next
+        Dim ctlr As ACCController = AccControllerWithTwoGroups(SharedLib.CycleSoakMode.Manual)
         Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user opens the second group's cycle and steps it up
-            screen.grdSSGs.Rows(1).Cells("Cycle").Activate()
-            screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+            EditCell(screen.grdSSGs, 1, "Cycle")
             Dim editor As RenvaVio.ctlCycleSoakEditor = screen.grdSSGs.Controls.OfType(Of RenvaVio.ctlCycleSoakEditor).Single()
             KeyUp(editor, Keys.Up)
             Assert.Equal({10, 11}, ctlr.SSGList.Cast(Of SSG).Select(Function(g) CInt(g.CycleTime)))
@@ -750,15 +759,10 @@ Public Class ScreenTests
 
     <Fact>
     Public Sub StationSettingsGroupModeChosenInTheGridChangesThatGroup()
-        Dim sys As IMMSSystem = BuildAccSystem(FlowUnit_e.Gallons, 1)
-        Dim ctlr As ACCController = CType(sys.SystemSites(0).SiteControllers(0), ACCController)
-        For i As Integer = 1 To 2
-            ctlr.SSGList.Add(New SSG With {.Controller = ctlr, .SSGID = i, .Name = "G" & i, .CycleSoadMode = SharedLib.CycleSoakMode.Auto})
-        Next
+        Dim ctlr As ACCController = AccControllerWithTwoGroups(SharedLib.CycleSoakMode.Auto)
         Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user picks Manual in the second group's mode cell
-            screen.grdSSGs.Rows(1).Cells("CycleSoakMode").Activate()
-            screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+            EditCell(screen.grdSSGs, 1, "CycleSoakMode")
             screen.grdSSGs.Controls.OfType(Of DataGridView).Single().EditingControl.Text = GenericCommManager.I18n.GetString("CTLS_MANUAL_1661")
             screen.grdSSGs.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode)
             Assert.Equal({SharedLib.CycleSoakMode.Auto, SharedLib.CycleSoakMode.Manual}, ctlr.SSGList.Cast(Of SSG).Select(Function(g) g.CycleSoadMode).ToArray())
@@ -770,8 +774,7 @@ Public Class ScreenTests
         Dim ctlr As ACCController = DecoderWithTwoManualStations()
         Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
             ' the user opens the first station's cycle, then right-clicks the second station's cycle and steps it up
-            screen.gridStations.Rows(0).Cells("Cycle").Activate()
-            screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+            EditCell(screen.gridStations, 0, "Cycle")
             screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode)
             screen.gridStations.Rows(1).Cells("Cycle").Activate()
             screen.gridStations.Rows(1).Cells("Cycle").Selected = True
@@ -805,21 +808,15 @@ Public Class ScreenTests
     <Fact>
     Public Sub StationSettingsAlarmDelayEditorIsHiddenWhenTheUserMovesToAnotherCell()
         Dim ctlr As ACCController = DecoderWithTwoManualStations()
-        ' flow columns are edited by an administrator
-        Dim userType As GenericCommManager.EnumUserType = GenericCommManager.ApplicationFeaturesManager.UserType
-        GenericCommManager.ApplicationFeaturesManager.UserType = GenericCommManager.EnumUserType.eAdminUser
-        Try
-            Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
-                ' the user opens the first station's alarm delay, then moves to the second station's name
-                screen.gridStations.Rows(0).Cells("AlarmDelay").Activate()
-                screen.gridStations.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
-                Dim delay As RenvaVio.ctlMMHHSS = screen.gridStations.Controls.OfType(Of RenvaVio.ctlMMHHSS).Single(Function(c) c.Visible)
-                screen.gridStations.Rows(1).Cells("Name").Activate()
-                Assert.False(delay.Visible)
-            End Using
-        Finally
-            GenericCommManager.ApplicationFeaturesManager.UserType = userType
-        End Try
+        AsAdministrator(Sub()
+                            Using host As New Form, screen As RenvaVio.ctlStationSettings = ShownStationSettings(host, ctlr)
+                                ' the user opens the first station's alarm delay, then moves to the second station's name
+                                EditCell(screen.gridStations, 0, "AlarmDelay")
+                                Dim delay As RenvaVio.ctlMMHHSS = screen.gridStations.Controls.OfType(Of RenvaVio.ctlMMHHSS).Single(Function(c) c.Visible)
+                                screen.gridStations.Rows(1).Cells("Name").Activate()
+                                Assert.False(delay.Visible)
+                            End Using
+                        End Sub)
     End Sub
 
     <Fact>
